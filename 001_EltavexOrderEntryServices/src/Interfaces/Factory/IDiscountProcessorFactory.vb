@@ -1,0 +1,11 @@
+Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
+
+Namespace Interfaces.Factory
+    ''' <summary>
+    ''' Hands out the string-based consumer, not the typed processor.
+    ''' </summary>
+    Public Interface IDiscountProcessorFactory
+        Function CreateInstance() As IDiscountProcessorConsumer
+
+    End Interface
+End Namespace

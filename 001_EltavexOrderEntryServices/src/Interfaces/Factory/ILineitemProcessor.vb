@@ -1,0 +1,11 @@
+Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
+
+Namespace Interfaces.Factory
+    ''' <summary>
+    ''' PriceItem returns an attributer rather than nothing, so callers use the returned value.
+    ''' </summary>
+    Public Interface ILineitemProcessor
+        Function PriceItem(ByVal attrib As IAttributerStrategy) As IAttributerStrategy
+        Function CreateNewLineitem(ByVal input As String) As String
+    End Interface
+End Namespace

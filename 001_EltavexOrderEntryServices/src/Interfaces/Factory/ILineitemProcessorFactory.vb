@@ -1,0 +1,8 @@
+Namespace Interfaces.Factory
+    ''' <summary>
+    ''' Returns the string-based consumer.
+    ''' </summary>
+    Public Interface ILineitemProcessorFactory
+        Function CreateInstance() As ILineitemProcessorConsumer
+    End Interface
+End Namespace

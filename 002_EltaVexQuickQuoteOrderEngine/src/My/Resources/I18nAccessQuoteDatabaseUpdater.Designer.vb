@@ -1,0 +1,106 @@
+Option Strict On
+Option Explicit On
+
+Imports System
+
+Namespace My.Resources
+    
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
+    Friend Class I18nAccessQuoteDatabaseUpdater
+        
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        
+        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
+        Friend Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<summary>
+        '''  Returns the cached ResourceManager instance used by this class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("EltaVex.QuickQuote.OrderEngine.I18nAccessQuoteDatabaseUpdater", GetType(I18nAccessQuoteDatabaseUpdater).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Overrides the current thread's CurrentUICulture property for all
+        '''  resource lookups using this strongly typed resource class.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                resourceCulture = value
+            End Set
+        End Property
+        
+        Friend Shared ReadOnly Property BackingUpTheDatabase() As String
+            Get
+                Return ResourceManager.GetString("BackingUpTheDatabase", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property RemovingOrphanRecords() As String
+            Get
+                Return ResourceManager.GetString("RemovingOrphanRecords", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property TheDatabaseCouldNotBeBackedUp() As String
+            Get
+                Return ResourceManager.GetString("TheDatabaseCouldNotBeBackedUp", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property TheDatabaseUpdateCouldNotBeCompleted() As String
+            Get
+                Return ResourceManager.GetString("TheDatabaseUpdateCouldNotBeCompleted", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property TheDatabaseUpdateIsComplete() As String
+            Get
+                Return ResourceManager.GetString("TheDatabaseUpdateIsComplete", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property UpdatingTheDatabaseToVersion_0_() As String
+            Get
+                Return ResourceManager.GetString("UpdatingTheDatabaseToVersion_0_", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ValidatingForeignKeys() As String
+            Get
+                Return ResourceManager.GetString("ValidatingForeignKeys", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ValidatingIndexes() As String
+            Get
+                Return ResourceManager.GetString("ValidatingIndexes", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ValidatingPrimaryKeys() As String
+            Get
+                Return ResourceManager.GetString("ValidatingPrimaryKeys", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace

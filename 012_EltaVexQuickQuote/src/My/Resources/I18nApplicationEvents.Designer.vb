@@ -1,0 +1,57 @@
+Option Strict On
+Option Explicit On
+
+Imports System.ComponentModel
+Imports System.Globalization
+Imports System.Reflection
+Imports System.Resources
+
+Namespace My.Resources
+<Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+ Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")> _
+Friend Class I18nApplicationEvents
+    
+    Private Shared resourceMan As Global.System.Resources.ResourceManager
+    
+    Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+    
+    <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
+    Friend Sub New()
+        MyBase.New
+    End Sub
+    
+    '<summary>
+    '  Returns the cached ResourceManager instance used by this class.
+    '</summary>
+    <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+    Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Get
+            If Object.ReferenceEquals(resourceMan, Nothing) Then
+                Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("EltaVex.QuickQuote.I18nApplicationEvents", GetType(I18nApplicationEvents).Assembly)
+                resourceMan = temp
+            End If
+            Return resourceMan
+        End Get
+    End Property
+    
+    '<summary>
+    '  Overrides the current thread's CurrentUICulture property for all
+    '  resource lookups using this strongly typed resource class.
+    '</summary>
+    <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+    Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Get
+            Return resourceCulture
+        End Get
+        Set
+            resourceCulture = value
+        End Set
+    End Property
+    
+    Friend Shared ReadOnly Property AutoUpdaterIsRunning() As String
+        Get
+            Return ResourceManager.GetString("AutoUpdaterIsRunning", resourceCulture)
+        End Get
+    End Property
+End Class
+End Namespace

@@ -1,0 +1,27 @@
+Namespace Interfaces.ProductCatalogs
+    ''' <summary>
+    ''' Both members take an entity ID as a String. The parameter names differ only in case
+    ''' (entityID, entityId), which Visual Basic ignores.
+    ''' </summary>
+    Public Interface ICatalogInfo
+        ''' <summary>
+        ''' Determine if a catalog is entitled to show performance data.
+        ''' This is different from CatalogInfo.ShowPerformanceData which is
+        ''' an Attribute that is used to determine whether or not to show performance
+        ''' data by default.  This function determines if performance data
+        ''' should be shown if specifically requested by a user.
+        ''' </summary>
+        ''' <returns>
+        ''' true if performance data can be shown for the given entity.
+        ''' </returns>
+        Function ShowPerformanceData(ByVal entityID As String) As Boolean
+
+        ''' <summary>
+        ''' Get the display name for the catalog based on the entity in the customer database.
+        ''' </summary>
+        ''' <param name="entityID">the Entity ID</param>
+        ''' <returns></returns>
+        ''' <remarks></remarks>
+        Function GetCatalogDisplayName(ByVal entityId As String) As String
+    End Interface
+End Namespace

@@ -1,0 +1,14 @@
+Namespace DLO
+''' <summary>
+''' Implicit values from 0, so ArcExtended is the default of an unset field.
+''' </summary>
+Public Enum DLOTypes
+    ArcExtended
+    Ellipse
+    Oval
+    Polygon
+    Rectangle
+    Gothic
+    InvertedArc
+End Enum
+End Namespace

@@ -1,0 +1,7 @@
+Imports System
+
+Imports EltaVex.Drawing.DrawingElements
+
+Namespace Decorators
+
+End Namespace

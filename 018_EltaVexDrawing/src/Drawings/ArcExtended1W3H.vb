@@ -1,0 +1,226 @@
+Imports EltaVex.Drawing.DrawingElements
+Imports EltaVex.Drawing.DrawingElements.Messaging
+Imports EltaVex.Drawing.DrawingElements.Errors
+Imports EltaVex.Drawing.Geometry
+Imports EltaVex.Drawing.DrawingElementInfo
+Imports EltaVex.Drawing.DLO
+
+Namespace Drawings
+
+    '
+    '******************************************************************************
+    ' ArcExtended1W3H DRAWING CLASS
+    '******************************************************************************
+    '
+
+
+    '
+    ' ArcExtended1W3H DRAWING
+    '
+    <DrawingType(DrawingTypes.ArcExtended1W3H)> _
+    Friend NotInheritable Class ArcExtended1W3H
+        Inherits Component
+
+        '
+        '******************************************************************************
+        ' CONSTANTS
+        '******************************************************************************
+        '
+
+        Private Const thisDrawingType As DrawingTypes = DrawingTypes.ArcExtended1W3H
+
+        '
+        '******************************************************************************
+        ' VARIABLE DECLARATIONS
+        '******************************************************************************
+        '
+
+        Private m_dloList As List(Of Component)
+        ''' <summary>
+        ''' Closed frame outline. Element 0 must stay the top arc, because CreateOpenings casts it
+        ''' to CircleSegment.
+        ''' </summary>
+        Private m_drawingPath As List(Of Curve)
+
+        '
+        '******************************************************************************
+        ' CONSTRUCTORS
+        '******************************************************************************
+        '
+
+
+        '
+        ' DEFAULT CONSTRUCTOR
+        '
+        Public Sub New(ByVal componentInfo As ComponentInfo)
+
+            MyBase.New(componentInfo)
+
+            ' Initialize works from Bounds, so keep it after the base constructor call.
+            Initialize(componentInfo)
+
+        End Sub 'New
+
+
+        '
+        ' OVERLOAD CONSTRUCTOR FOR DRAWING USE
+        '
+        Public Sub New(ByVal x As Double, ByVal y As Double, ByVal componentInfo As ComponentInfo)
+
+            MyBase.New(x, y, componentInfo)
+
+            Initialize(componentInfo)
+
+        End Sub 'New
+
+        '
+        '******************************************************************************
+        ' INTERFACE METHODS
+        '******************************************************************************
+        '
+
+        '
+        ' DRAW
+        '
+        Public Overrides Sub Draw(ByVal Surface As IDraw)
+
+            ' Set the drawing extents
+            If Not IsMullComponent Then Surface.SetDrawingExtents(Bounds)
+
+            ' Openings are drawn first and the frame outline after them, so the outline comes last
+            ' in the drawing order.
+            For Each dlo As Component In m_dloList
+
+                dlo.Draw(Surface)
+
+            Next
+
+            For Each part As Curve In m_drawingPath
+
+                part.Draw(Surface)
+
+            Next
+
+        End Sub
+        '
+        '******************************************************************************
+        ' METHODS
+        '******************************************************************************
+        '
+
+        '
+        ' CREATE OPENINGS
+        '
+        Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions As DLOPositions())
+
+            ' Get the outside framing width and mullion width
+            Dim fw As Double = componentInfo.FramingWidth
+            Dim mw As Double = componentInfo.MullionWidth
+
+            ' Get the individual DLO infos
+            Dim topPanelInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.Top)
+            Dim centerPanelInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.Center)
+            Dim botPanelInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.Bottom)
+
+            ' CType throws if element 0 is not a CircleSegment.
+            Dim topCenterPoint As CircleSegment = CType(Me.m_drawingPath(0), CircleSegment)
+            ' The inner edge of the arched frame is concentric with the outer arc and its radius
+            ' is shorter by fw.
+            Dim clippingCircle As CircleSegment = New CircleSegment(topCenterPoint.Center, topCenterPoint.Radius - fw)
+
+            ' Vertical lines at the inner faces of the side frames, tall enough to reach the inner
+            ' arc.
+            Dim rightLine As New LineSegment(Me.Bounds.Right - fw, Me.Bounds.Bottom, Me.Bounds.Right - fw, Me.Bounds.Top)
+            Dim leftLine As New LineSegment(Me.Bounds.Left + fw, Me.Bounds.Bottom, Me.Bounds.Left + fw, Me.Bounds.Top)
+            ' The arched opening starts above both stacked openings plus half a mullion. With
+            ' Bottom 0, bottom 800, centre 700 and mw 60, perpY is 1530. Y grows from Bottom
+            ' toward Top.
+            Dim perpY As Double = Me.Bounds.Bottom + botPanelInfo.OpeningHeight + centerPanelInfo.OpeningHeight + mw / 2
+            Dim perpLine As New LineSegment(Me.Bounds.Left, perpY, Me.Bounds.Right, perpY)
+            ' Points in order: the left and right hits on the inner arc, then the right and left
+            ' hits on the split line. (0) takes the first hit returned, so the side lines must
+            ' meet the inner arc.
+            Dim extendedDimensions() As PointF = New PointF(3) {Calc.LineCircleSegmentIntersection(leftLine, clippingCircle, True)(0), Calc.LineCircleSegmentIntersection(rightLine, clippingCircle, True)(0), Calc.LineLineIntersection(rightLine, perpLine, False), Calc.LineLineIntersection(perpLine, leftLine, False)}
+            ' The rectangle spans the inner width and runs from the split line to the inner apex.
+            ' Top 2000, fw 50 and perpY 1530 give a height of 420.
+            Dim topOpeningRectangle As New RectangleF(extendedDimensions(3).X, extendedDimensions(3).Y, extendedDimensions(1).X - extendedDimensions(0).X, Me.Bounds.Top - fw - perpY)
+
+            ' Arc, right side down, split line back, left side up. Each segment starts where the
+            ' previous one ends, which closes the shape.
+            Dim extendedPathSegments As New List(Of Curve)
+            extendedPathSegments.Add(New CircleSegment(extendedDimensions(0), extendedDimensions(1), clippingCircle.Radius, True))
+            extendedPathSegments.Add(New LineSegment(extendedDimensions(1), extendedDimensions(2)))
+            extendedPathSegments.Add(New LineSegment(extendedDimensions(2), extendedDimensions(3)))
+            extendedPathSegments.Add(New LineSegment(extendedDimensions(3), extendedDimensions(0)))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.ArcExtended, topOpeningRectangle, extendedPathSegments, topPanelInfo))
+
+            ' OpeningHeight counts the frame and half-mullion shares, so the glass is shorter by
+            ' both. With fw 50, mw 60 and a height of 800, the glass is 720 high and its top is at
+            ' 770 when Bottom is 0.
+            Dim botRect As New RectangleF(Me.Bounds.Left + fw, Me.Bounds.Bottom + fw, Me.Bounds.Width - 2 * fw, botPanelInfo.OpeningHeight - mw / 2 - fw)
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, botRect, botPanelInfo))
+            ' The centre glass starts one mullion above the bottom glass and loses half a mullion
+            ' at each end. Continuing the example, it starts at 830 and is 640 high, so its top at
+            ' 1470 sits one mullion below perpY (1530).
+            Dim centerRect As New RectangleF(Me.Bounds.Left + fw, Me.Bounds.Bottom + botRect.Height + mw + fw, Me.Bounds.Width - 2 * fw, centerPanelInfo.OpeningHeight - mw)
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, centerRect, centerPanelInfo))
+        End Sub 'CreateOpenings
+
+
+        '
+        ' CREATE OUTLINE PATH
+        '
+        Private Sub CreateOutline(ByVal componentInfo As ComponentInfo)
+
+            ' Get componentInfo information 
+            Dim shoulderHeight As Double = componentInfo.ShoulderHeight
+
+            ' Left shoulder, apex at mid-width on the top edge, right shoulder, then the two
+            ' bottom corners.
+            Dim points As PointF() = New PointF(4) {}
+            Dim arcRadius As Double
+
+            points(0) = New PointF(Me.Bounds.Left, Me.Bounds.Bottom + shoulderHeight)
+            points(1) = New PointF(Me.Bounds.Left + Me.Bounds.Width / 2, Me.Bounds.Top)
+            points(2) = New PointF(Me.Bounds.Right, Me.Bounds.Bottom + shoulderHeight)
+            points(3) = New PointF(Me.Bounds.Right, Me.Bounds.Bottom)
+            points(4) = New PointF(Me.Bounds.Left, Me.Bounds.Bottom)
+
+            ' This is the radius of the circle through both shoulders and the apex. A width of
+            ' 1200 with the apex 200 above the shoulders gives (600² + 200²) / 400 = 1000.
+            ' shoulderHeight must stay below the full height, or the three points are collinear.
+            arcRadius = CircleSegment.RadiusFromPoints(points(0), points(1), points(2))
+
+            ' The loop runs along the arc, down the right side, across the bottom and up the left
+            ' side. The arc must stay first.
+            Me.m_drawingPath = New List(Of Curve)((New Curve() {New CircleSegment(points(0), points(2), arcRadius, True), _
+                        New LineSegment(points(2), points(3)), _
+                        New LineSegment(points(3), points(4)), _
+                        New LineSegment(points(4), points(0))}))
+
+        End Sub
+
+
+        '
+        ' INITIALIZE
+        '
+        Private Sub Initialize(ByVal componentInfo As ComponentInfo)
+
+            ' Create the outline of the component unit.  This is here to 
+            ' retain the state where an empty component is passed to the client.
+            CreateOutline(componentInfo)
+
+            'Initialize open/close DLO object array
+            Me.m_dloList = New List(Of Component)
+
+            ' Sanity check that we are using the correct Component class to draw this type of unit
+            Debug.Assert(componentInfo.DrawingType = DrawingTypes.ArcExtended1W3H)
+
+            ' Create the openings
+            CreateOpenings(componentInfo, New DLOPositions() {DLOPositions.Top, DLOPositions.Center, DLOPositions.Bottom})
+
+        End Sub 'Initialize
+
+    End Class 'ArcExtended1W3H
+
+End Namespace

@@ -1,0 +1,157 @@
+Imports EltaVex.Drawing.DrawingElements
+Imports EltaVex.Drawing.DrawingElementInfo
+Imports EltaVex.Drawing.Geometry
+Imports EltaVex.Drawing.DLO
+
+Namespace Drawings
+    ''' <summary>
+    ''' Component with four openings in a lower row and two in an upper row, separated by one
+    ''' horizontal transom bar and enclosed by an outer frame of FramingWidth.
+    ''' </summary>
+    <DrawingType(DrawingTypes.Rect2H2W4W)> _
+    Friend NotInheritable Class Rect2H2W4W
+        Inherits EltaVex.Drawing.DrawingElements.Component
+
+        Private Const thisDrawingType As DrawingTypes = DrawingTypes.Rect2H2W4W
+        Private m_dloList As System.Collections.Generic.List(Of EltaVex.Drawing.DrawingElements.Component)
+        Private m_framingWidth As Double
+        Private m_mullionWidth As Double
+        Private m_transomBottom() As Double
+        Private m_transomTop() As Double
+
+        Public Sub New(ByVal componentInfo As EltaVex.Drawing.DrawingElementInfo.ComponentInfo)
+            MyBase.New(componentInfo)
+            Initialize(componentInfo)
+        End Sub
+
+
+        Public Sub New(ByVal x As Double, ByVal y As Double, ByVal componentInfo As EltaVex.Drawing.DrawingElementInfo.ComponentInfo)
+            MyBase.New(x, y, componentInfo)
+            Initialize(componentInfo)
+        End Sub
+
+        ''' <summary>
+        ''' Openings are drawn first, then the outer frame, the inner frame outline and the transom
+        ''' lines over them.
+        ''' </summary>
+        Public Overrides Sub Draw(ByVal Surface As IDraw)
+            'assumption: all dlos are same height, but some have different spacing on the bottom and top
+
+            If Not Me.IsMullComponent Then
+                ' A mull component leaves the drawing extents alone; only a standalone unit sizes
+                ' the surface to its own bounds.
+                Surface.SetDrawingExtents(Me.Bounds)
+            End If
+
+            Dim dlo As EltaVex.Drawing.DrawingElements.Component
+            For Each dlo In Me.m_dloList
+                dlo.Draw(Surface)
+            Next
+
+
+            With Surface
+                .DrawRectangle(Me.Bounds)
+                ' Negative inflation shrinks every side by the framing width, so bounds 100 wide
+                ' with framing 3 give an inner outline 94 wide.
+                .DrawRectangle(RectangleF.Inflate(Me.Bounds, -m_framingWidth, -m_framingWidth))
+
+                ' The transom arrays stay Nothing until Initialize fills them. One index walks
+                ' both arrays, so they must have the same length.
+                If Me.m_transomBottom IsNot Nothing Then
+                    Dim c As Integer
+                    For c = 0 To Me.m_transomBottom.Length - 1
+                        ' Transom lines run between the inner frame edges, not across the outer
+                        ' frame.
+                        .DrawLine(Me.Bounds.Left + m_framingWidth, Me.m_transomBottom(c), Me.Bounds.Right - m_framingWidth, Me.m_transomBottom(c))
+                        .DrawLine(Me.Bounds.Left + m_framingWidth, Me.m_transomTop(c), Me.Bounds.Right - m_framingWidth, Me.m_transomTop(c))
+                    Next
+                End If
+            End With
+        End Sub
+
+
+        Private Sub Initialize(ByVal componentInfo As EltaVex.Drawing.DrawingElementInfo.ComponentInfo)
+            ' This is only checked in debug builds; release builds accept any drawing type here.
+            Debug.Assert(componentInfo.DrawingType = DrawingTypes.Rect2H2W4W)
+            Me.m_framingWidth = componentInfo.FramingWidth
+            Me.m_mullionWidth = componentInfo.MullionWidth
+
+            Dim mullWidth As Double
+            ' With DoNotDrawFirstMull set, vertical mullion gaps collapse to zero and the openings
+            ' widen into them. Height allowances still use the full mullion width.
+            If ((componentInfo.DrawingOptions And DrawingOptions.DoNotDrawFirstMull) = DrawingOptions.None) Then
+                mullWidth = Me.m_mullionWidth
+            Else
+                mullWidth = 0.0
+            End If
+            Dim LowerCenterLeftInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.LowerCenterLeft)
+            Dim LowerCenterRightInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.LowerCenterRight)
+            Dim LowerLeftInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.LowerLeft)
+            Dim LowerRightInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.LowerRight)
+            Dim UpperLeftInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.UpperLeft)
+            Dim UpperRightInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.UpperRight)
+
+            ' Outer openings lose half a mullion and one framing width. An opening 24 wide with
+            ' mullion 2 and framing 3 gives 24 - 1 - 3 = 20, and a height of 30 gives 30 - 1 - 3 =
+            ' 26.
+            Dim lowerLeftBounds As RectangleF = New RectangleF( _
+                Me.Bounds.Left + m_framingWidth, _
+                Me.Bounds.Bottom + m_framingWidth, _
+                LowerLeftInfo.OpeningWidth - 0.5 * mullWidth - m_framingWidth, _
+                LowerLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+
+            ' Inner openings have a mullion on both sides and lose half of each, so 24 becomes 22.
+            ' Each opening starts one mullion right of its neighbour, so the row must be built
+            ' left to right.
+            Dim lowerCenterLeftBounds As RectangleF = New RectangleF( _
+                lowerLeftBounds.Right + mullWidth, _
+                lowerLeftBounds.Bottom, _
+                LowerCenterLeftInfo.OpeningWidth - mullWidth, _
+                LowerCenterLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+
+            Dim lowerCenterRightBounds As RectangleF = New RectangleF( _
+                lowerCenterLeftBounds.Right + mullWidth, _
+                lowerCenterLeftBounds.Bottom, _
+                LowerCenterRightInfo.OpeningWidth - mullWidth, _
+                LowerCenterRightInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+
+            Dim lowerRightBounds As RectangleF = New RectangleF( _
+                lowerCenterRightBounds.Right + mullWidth, _
+                lowerCenterRightBounds.Bottom, _
+                LowerRightInfo.OpeningWidth - 0.5 * mullWidth - m_framingWidth, _
+                LowerRightInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+
+            ' The upper row starts one mullion above the lower row's top edge, which leaves room
+            ' for the transom bar.
+            Dim upperLeftBounds As RectangleF = New RectangleF( _
+                lowerLeftBounds.Left, _
+                lowerLeftBounds.Top + m_mullionWidth, _
+                UpperLeftInfo.OpeningWidth - 0.5 * mullWidth - m_framingWidth, _
+                UpperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+
+            Dim upperRightBounds As RectangleF = New RectangleF( _
+                upperLeftBounds.Right + mullWidth, _
+                upperLeftBounds.Bottom, _
+                UpperRightInfo.OpeningWidth - 0.5 * mullWidth - m_framingWidth, _
+                UpperRightInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+
+
+            Me.m_dloList = New System.Collections.Generic.List(Of EltaVex.Drawing.DrawingElements.Component)
+            Me.m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, lowerLeftBounds, LowerLeftInfo))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, lowerCenterLeftBounds, LowerCenterLeftInfo))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, lowerCenterRightBounds, LowerCenterRightInfo))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, lowerRightBounds, LowerRightInfo))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, upperLeftBounds, UpperLeftInfo))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, upperRightBounds, UpperRightInfo))
+
+            Me.m_transomBottom = New Double(0) {}
+            Me.m_transomTop = New Double(0) {}
+
+            ' The transom bar is centred on the lower center-left opening height. A height of 30
+            ' with mullion 2 puts the lines at 29 and 31.
+            Me.m_transomBottom(0) = LowerCenterLeftInfo.OpeningHeight - 0.5 * Me.m_mullionWidth
+            Me.m_transomTop(0) = LowerCenterLeftInfo.OpeningHeight + 0.5 * Me.m_mullionWidth
+        End Sub
+
+    End Class
+End Namespace

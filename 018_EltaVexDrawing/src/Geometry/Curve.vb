@@ -1,0 +1,14 @@
+Option Explicit On
+Option Strict On
+
+Namespace Geometry
+    ''' <summary>
+    ''' This is the base for drawable pieces. The clip helpers in Calc accept only LineSegment and
+    ''' CircleSegment.
+    ''' </summary>
+    Friend MustInherit Class Curve
+
+        Public MustOverride Sub Draw(ByVal surface As Draw.IDraw)
+
+    End Class
+End Namespace

@@ -1,0 +1,147 @@
+Imports WW.Cad.Model.Entities
+
+''' <summary>
+''' Moves the outline's reference points to width DimA, side height DimB and arc top DimC, then
+''' refits the top arc to match.
+''' </summary>
+Friend Class clsWNCsmtHalfRnd_Win
+    Inherits clsBase_Window
+
+    Private Const MOD_NAME As String = "[clsCsmtHalfRnd_Win."
+
+    Private m_vaOuterArcInfo As List(Of OuterArcInfo)
+
+
+    Public Overrides Sub Resize(llcX As Double, llcY As Double,
+                     urcX As Double, urcY As Double, DimA As Double,
+                     DimB As Double, DimC As Double, DimD As Double,
+                     DimE As Double, DimF As Double, DimV As Object)
+        With Me
+
+
+            ' With no arc height given, DimB is taken as the full height and the sides lose half
+            ' the width. DimA 36 and DimB 60 give DimC 60 and DimB 42.
+            If DimC = 0 Then
+                DimC = DimB
+                DimB = DimC - (DimA * 0.5)
+
+            End If
+
+            Dim wAnchor(2) As Anchor
+            ' Anchor indices in rising order of new height: 0 at 0, 2 at DimB, 1 at DimC.
+            Dim ArVrt() As Integer = {0, 2, 1}
+            Dim ArHrz() As Integer = {0, 1}
+
+            .DXF_Anc_Ref(llcX, llcY, urcX, urcY,
+                         DimA, DimB, DimC, DimD, wAnchor)
+
+            ResizeAll(wAnchor, ArHrz, ArVrt, m_vaOuterArcInfo, True)
+
+        End With
+    End Sub
+
+    Public Overrides Sub DrawCasement(dTrim As Double, llcX As Double, llcY As Double,
+                     urcX As Double, urcY As Double, DimA As Double,
+                     DimB As Double, DimC As Double, DimD As Double,
+                     DimE As Double, DimF As Double, DimV As Object)
+        With Me
+
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' wAnchor is ByVal, but the array itself is shared, so the anchors filled here reach Resize.
+    ''' </summary>
+    Private Sub DXF_Anc_Ref(llcX As Double, llcY As Double, urcX As Double,
+                         urcY As Double, DimA As Double, DimB As Double,
+                         DimC As Double, DimD As Double, ByVal wAnchor() As Anchor)
+        'starts at bottom left and goes clockwise
+        Dim sSource As String
+        On Error GoTo ErrHandler
+        ' Rebuilt on every call so repeated resizes do not stack arc entries.
+        m_vaOuterArcInfo = New List(Of OuterArcInfo)
+
+        With Me
+            'dimA is the offset, dimb is the SH (excluding head)
+
+            Dim wParams As OuterArcInfo
+            Dim dX1 As Double, dY1 As Double, dX2 As Double, dY2 As Double, dX3 As Double, dY3 As Double
+            Dim OuterAIndex As Integer, LeftOuterL As DxfLine, BottomOuterL As DxfLine, ArcOut As DxfArc
+            ArcOut = Nothing
+            LeftOuterL = Nothing
+            BottomOuterL = Nothing
+
+            ' Despite the names, BottomOuterL gets the vertical edge at llcX and LeftOuterL the
+            ' horizontal edge at llcY.
+            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, BottomOuterL, 0.05, True, True) 'left
+            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, LeftOuterL, 0.05, True, True) 'bottom
+
+            ' Searches the bottom edge's X span with Y bounds wide enough to take any height.
+            FindOutsideArc(LeftOuterL.Start.X, LeftOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True) 'top arc
+
+            With wAnchor(0)
+                .RefX = LeftOuterL.Start.X
+                .RefY = BottomOuterL.Start.Y
+                .NewRefX = 0
+                .NewRefY = 0
+            End With
+
+            'refx,refy start at top of arc, go cw
+            With wAnchor(1)
+                .RefX = LeftOuterL.End.X
+                .RefY = ArcHighPoint(OuterAIndex)
+                .NewRefX = DimA
+                .NewRefY = DimC
+
+            End With
+
+            With wAnchor(2)
+                .RefX = wAnchor(0).RefX
+                ' Top of the left vertical, where the arc springs.
+                .RefY = BottomOuterL.End.Y
+                .NewRefX = 0
+                .NewRefY = DimB
+            End With
+
+
+            wParams.CenterX = ArcOut.Center.X
+            wParams.CenterY = ArcOut.Center.Y
+            wParams.NewCenterX = 0
+            wParams.NewCenterY = 0
+            wParams.EntityIndex = OuterAIndex
+            wParams.NewRadius = 0
+            wParams.OldRadius = ArcOut.Radius
+
+
+            ' Arc through both spring points and the apex at mid-width. DimA 36, DimB 42 and DimC
+            ' 60 give radius 18 centered at (18, 42).
+            dX1 = 0 : dY1 = DimB
+            dX2 = DimA * 0.5 : dY2 = DimC
+            dX3 = DimA : dY3 = DimB
+            ' Radius and center are copied out before End Using disposes tArc.
+            Using tArc As DxfArc = ArcFrom3Points(dX3, dY3, dX2, dY2, dX1, dY1)
+                With wParams
+                    .NewRadius = tArc.Radius
+                    .NewCenterX = tArc.Center.X
+                    .NewCenterY = tArc.Center.Y
+                End With
+            End Using
+            Me.m_vaOuterArcInfo.Add(wParams)
+
+        End With
+
+        Exit Sub
+ErrHandler:
+        ' Errors tagged "BLDraw" are re-raised with this class and method as source. Others keep
+        ' their own source.
+        If Err.Source = "BLDraw" Then
+            sSource = "[clsCsmtHalfRnd_Win.DXF_Anc_Ref]"
+        Else
+            sSource = Err.Source
+        End If
+        Err.Raise(Err.Number, sSource, Err.Description)
+        Resume
+
+    End Sub
+
+End Class

@@ -1,0 +1,3 @@
+namespace EltaVex.QuickQuote.CustomExport.Zendevio.My
+{
+}

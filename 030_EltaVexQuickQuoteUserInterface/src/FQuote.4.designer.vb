@@ -1,0 +1,62 @@
+Partial Class FQuote
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents uxContextMenuStrip As System.Windows.Forms.ContextMenuStrip
+    Private WithEvents uxContextNewMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextOpenMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextCloneMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxContextCopyLineItemsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextPasteLineItemsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxContextDeleteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxContextMoveLineItemDownMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextMoveLineItemUpMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxContextExportDxfMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextPrintMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxContextSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxContextPropertiesMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxPanel As System.Windows.Forms.Panel
+    Private WithEvents uxMenu As System.Windows.Forms.MenuStrip
+    Private WithEvents uxPriceVersionButton As System.Windows.Forms.Button
+    Private WithEvents uxInstallationMaterialsButton As Button
+    Private WithEvents ilsInstallationMaterials As ImageList
+    Private WithEvents uxLineItemsListViewSerialNumberColumnHeader As System.Windows.Forms.ColumnHeader
+    Private WithEvents uxQuoteRetrieveCustomPricingMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxQuoteImportMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxDepositAmountTextBox As System.Windows.Forms.TextBox
+    Private WithEvents uxDepositAmountLabel As System.Windows.Forms.Label
+    Private WithEvents uxToolBar As System.Windows.Forms.ToolStrip
+    Private WithEvents uxToolBarCatalogsButton As ToolStripDropDownButtonEx
+    Private WithEvents uxToolBarSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxToolBarOpenButton As ToolStripButtonEx
+    Private WithEvents uxToolBarCloneButton As ToolStripButtonEx
+    Private WithEvents uxToolBarDeleteButton As ToolStripButtonEx
+    Private WithEvents uxToolBarSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxToolBarPrintButton As ToolStripButtonEx
+    Private WithEvents uxToolBarPreviewButton As ToolStripButtonEx
+    Private WithEvents uxToolBarSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxToolBarChangeAllButton As ToolStripButtonEx
+    Private WithEvents uxToolBarHeaderButton As ToolStripButtonEx
+    Private WithEvents uxToolBarHeaderQuoteMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxToolBarHeaderServiceOrderMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxToolBarCommentsButton As ToolStripButtonEx
+    Private WithEvents uxToolBarDiscountsButton As ToolStripButtonEx
+    Private WithEvents uxToolBarSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Private WithEvents uxToolBarImportButton As ToolStripButtonEx
+    Private WithEvents uxToolBarExportButton As ToolStripButtonEx
+    Private WithEvents uxToolBarStatusButton As ToolStripButtonEx
+    Private WithEvents uxToolBarSendButton As ToolStripDropDownButtonEx
+    Private WithEvents uxToolBarSendPdfMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxToolBarSendEtxMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxToolBarHelpButton As ToolStripButtonEx
+    Private WithEvents uxProductGroupsToolBar As System.Windows.Forms.ToolStrip
+    Private WithEvents uxToolBarAdditionalChargesButton As ToolStripButtonEx
+    Private WithEvents uxToolBarNotesButton As ToolStripButtonEx
+    Private WithEvents uxToolBarHeaderServiceOrderButton As ToolStripSplitButtonEx
+    Private WithEvents uxViewProductPicturesNoneToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Private WithEvents uxViewProductPicturesSmallToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class FQuoteHeader_NU
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents uxSoldToAddressTabPage As TabPage
+    Private WithEvents uxTabControl As TabControl
+    Private WithEvents uxDiscountsTaxesTabPage As TabPage
+    Private WithEvents uxCommentsTabPage As TabPage
+    Private WithEvents uxMiscellaneousTabPage As TabPage
+    Private WithEvents ToolTip1 As ToolTip
+    Private WithEvents uxOkButton As Button
+    Private WithEvents uxCancelButton As Button
+    Private WithEvents uxSoldToAddressGroupBox As GroupBox
+    Private WithEvents uxEndCustomerTextBox As TextBox
+    Private WithEvents uxSoldToNameComboBox As ComboBox
+    Private WithEvents uxSoldToAddressTextBox As TextBox
+    Private WithEvents uxSoldToCityTextBox As TextBox
+    Private WithEvents uxSoldToZipComboBox As ComboBox
+    Private WithEvents uxSoldToCountryComboBox As ComboBox
+    Private WithEvents uxSoldToStateComboBox As ComboBox
+    Private WithEvents uxSoldToContactTextBox As TextBox
+    Private WithEvents uxSoldToPhoneTextBox As TextBox
+    Private WithEvents uxSoldToFaxTextBox As TextBox
+    Private WithEvents uxEndCustomerLabel As Label
+    Private WithEvents uxSoldToPhoneLabel As Label
+    Private WithEvents uxSoldToNameLabel As Label
+    Private WithEvents uxSoldToAddressLabel As Label
+    Private WithEvents uxSoldToCityLabel As Label
+    Private WithEvents uxSoldToStateLabel As Label
+    Private WithEvents uxSoldToFaxLabel As Label
+    Private WithEvents uxSoldToZipLabel As Label
+    Private WithEvents uxSoldToCountryLabel As Label
+    Private WithEvents uxSoldToContactLabel As Label
+    Private WithEvents uxTaxesGroupBox As GroupBox
+    Private WithEvents uxAccrueTax2toTax1CheckBox As CheckBox
+    Private WithEvents uxTaxDescription1TextBox As TextBox
+    Private WithEvents uxTaxDescription2TextBox As TextBox
+    Private WithEvents uxTaxRate1TextBox As TextBox
+    Private WithEvents uxTaxRate2TextBox As TextBox
+    Private WithEvents uxTaxDescriptionLabel As Label
+    Private WithEvents uxTaxRateLabel As Label
+    Private WithEvents uxTax1Label As Label
+    Private WithEvents uxTax2Label As Label
+    Private WithEvents uxTaxPercentage2Label As Label
+    Private WithEvents uxTaxPercentage1Label As Label
+    Private WithEvents uxCommentTextBox As TextBox
+    Private WithEvents uxCommentLabel As Label
+    Private WithEvents uxShippingMethodGroupBox As GroupBox
+    Private WithEvents uxShippingMethodGroundRadioButton As RadioButton
+    Private WithEvents uxShippingMethodPriorityRadioButton As RadioButton
+    Private WithEvents uxShippingMethodNextDayRadioButton As RadioButton
+    Private WithEvents uxShippingMethodLabel As Label
+    Private WithEvents uxContractBillingGroupBox As GroupBox
+    Private WithEvents uxContractNoTextBox As TextBox
+    Private WithEvents uxLotNoTextBox As TextBox
+    Private WithEvents uxElevationTextBox As TextBox
+    Private WithEvents uxModelTextBox As TextBox
+End Class

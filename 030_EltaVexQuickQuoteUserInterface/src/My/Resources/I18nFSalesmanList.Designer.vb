@@ -1,0 +1,98 @@
+Namespace My.Resources
+'''<summary>
+'''  A strongly-typed resource class, for looking up localized strings, etc.
+'''</summary>
+<Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"), _
+ Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+Friend Class I18nFSalesmanList
+
+    Private Shared resourceMan As Global.System.Resources.ResourceManager
+
+    Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+
+    Friend Sub New()
+    End Sub
+
+    '''<summary>
+    '''  Returns the cached ResourceManager instance used by this class.
+    '''</summary>
+    <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+    Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Get
+            If Object.ReferenceEquals(resourceMan, Nothing) Then
+                Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("EltaVex.QuickQuote.UserInterface.I18nFSalesmanList", GetType(I18nFSalesmanList).Assembly)
+                resourceMan = temp
+            End If
+            Return resourceMan
+        End Get
+    End Property
+
+    '''<summary>
+    '''  Overrides the current thread's CurrentUICulture property for all
+    '''  resource lookups using this strongly typed resource class.
+    '''</summary>
+    <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+    Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Get
+            Return resourceCulture
+        End Get
+        Set(ByVal value As Global.System.Globalization.CultureInfo)
+            resourceCulture = value
+        End Set
+    End Property
+
+    Friend Shared ReadOnly Property Delete_0_FromTheListOfSalesReps() As String
+        Get
+            Return ResourceManager.GetString("Delete_0_FromTheListOfSalesReps", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property DeleteSalesRep() As String
+        Get
+            Return ResourceManager.GetString("DeleteSalesRep", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property InvalidSalesRepName() As String
+        Get
+            Return ResourceManager.GetString("InvalidSalesRepName", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property NewSalesRep() As String
+        Get
+            Return ResourceManager.GetString("NewSalesRep", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property PleaseEnterTheNewSalesRepNameInTheSpaceBelow() As String
+        Get
+            Return ResourceManager.GetString("PleaseEnterTheNewSalesRepNameInTheSpaceBelow", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property TheSalesRepNameMayNotContainTheDoubleQuoteCharacter() As String
+        Get
+            Return ResourceManager.GetString("TheSalesRepNameMayNotContainTheDoubleQuoteCharacter", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property TheSalesRepNameMayNotContainTheSingleQuoteCharacter() As String
+        Get
+            Return ResourceManager.GetString("TheSalesRepNameMayNotContainTheSingleQuoteCharacter", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property TheSalesRepNameMustBe20CharactersOrLess() As String
+        Get
+            Return ResourceManager.GetString("TheSalesRepNameMustBe20CharactersOrLess", resourceCulture)
+        End Get
+    End Property
+
+    Friend Shared ReadOnly Property TheSalesRepNameYouEntered_0_AlreadyExists() As String
+        Get
+            Return ResourceManager.GetString("TheSalesRepNameYouEntered_0_AlreadyExists", resourceCulture)
+        End Get
+    End Property
+End Class
+End Namespace
