@@ -10,4 +10,6 @@ Public Enum MeasurementUnits
     ''' Unit of measure is millimeters.
     ''' </summary>
     Millimeter
+    Inches = Inch
+    Millimeters = Millimeter
 End Enum

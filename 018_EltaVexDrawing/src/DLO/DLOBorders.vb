@@ -40,6 +40,8 @@ Public Enum DLOBorders
     ''' use the center divider
     ''' </summary>
     CenterHorz = 32
+    CenterHorizontally = CenterVert
+    CenterVertically = CenterHorz
 
     ''' <summary>
     ''' use all borders

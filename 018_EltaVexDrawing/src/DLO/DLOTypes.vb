@@ -10,5 +10,8 @@ Public Enum DLOTypes
     Rectangle
     Gothic
     InvertedArc
+    Circle
+    PatioDoor
+    DoubleArch
 End Enum
 End Namespace

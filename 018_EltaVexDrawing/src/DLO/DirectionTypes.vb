@@ -32,5 +32,6 @@ Public Enum DirectionTypes
     TiltLeftDownSolid
     TiltRightDownSolid
     Fixed
+    SlidingDoubleHungUp = SlidingDoubleHung
 End Enum
 End Namespace

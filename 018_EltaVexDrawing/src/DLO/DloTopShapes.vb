@@ -11,5 +11,6 @@ Public Enum DloTopShapes
     ''' Gets or sets a value indicating that the lights will have a arched top.
     ''' </summary>
     Arc
+    None = Flat
 End Enum
 End Namespace

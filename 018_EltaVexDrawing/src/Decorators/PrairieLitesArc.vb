@@ -42,7 +42,7 @@ Namespace Decorators
             Dim dloCount As Integer = curves.Count
             ' This center is the side every parallel offset moves toward. For example, bounds at
             ' 0,0 with size 40x30 give a center of 20,15.
-            Dim surroundingRectangleCenter As New Drawing.Geometry.PointF(outerBounds.X + (outerBounds.Width / 2), outerBounds.Y + (outerBounds.Height / 2))
+            Dim surroundingRectangleCenter As New Geometry.PointF(outerBounds.X + (outerBounds.Width / 2), outerBounds.Y + (outerBounds.Height / 2))
             Dim drawingPath As New List(Of Curve)
             If dloCount = 2 Then
                 'The only perfect mullion in a 2 segment mullion is the circle.  We will look for and use that
@@ -119,14 +119,14 @@ Namespace Decorators
                 End If
 
                 ' This holds the right-hand intersection whenever leftMostLine is False.
-                Dim leftMostPoint As Drawing.Geometry.PointF
+                Dim leftMostPoint As Geometry.PointF
 
                 'inner curve
                 newCircle = New CircleSegment(circleEdge.Center, circleEdge.Radius - borderWidth) 'get parallel line at mullionWidth
                 ' The arc runs from the top intersection with the side edge to the first
                 ' intersection with the horizontal edge. Each list must be non-empty.
-                Dim plt As List(Of Drawing.Geometry.PointF) = Geometry.Calc.LineCircleSegmentIntersection(sideEdge, newCircle, True) 'to split the curve
-                Dim pet As List(Of Drawing.Geometry.PointF) = Geometry.Calc.LineCircleSegmentIntersection(horizontalEdge, newCircle, True)
+                Dim plt As List(Of Geometry.PointF) = Geometry.Calc.LineCircleSegmentIntersection(sideEdge, newCircle, True) 'to split the curve
+                Dim pet As List(Of Geometry.PointF) = Geometry.Calc.LineCircleSegmentIntersection(horizontalEdge, newCircle, True)
                 drawingPath.Add(New CircleSegment(Geometry.Calc.TopPoint(plt), pet(0), newCircle.Radius, True))
 
                 newCircle = New CircleSegment(circleEdge.Center, circleEdge.Radius - borderWidth - barWidth) 'get parallel line at mullionWidth
@@ -176,9 +176,9 @@ Namespace Decorators
                 Dim leftMostLine As Boolean = True
                 Dim point1 As LineSegment = Nothing
                 Dim newLine3 As LineSegment = Nothing
-                Dim plt As List(Of Drawing.Geometry.PointF)
-                Dim hlp As List(Of Drawing.Geometry.PointF)
-                Dim v2 As Drawing.Geometry.PointF
+                Dim plt As List(Of Geometry.PointF)
+                Dim hlp As List(Of Geometry.PointF)
+                Dim v2 As Geometry.PointF
 
                 For dloIndex As Integer = 0 To dloCount - 1
                     If TypeOf curves(dloIndex) Is CircleSegment Then
@@ -240,7 +240,7 @@ Namespace Decorators
                     drawingPath.Add(New LineSegment(Geometry.Calc.TopPoint(hlp), Geometry.Calc.LineLineIntersection(newLine2, topEdge, False)))
 
                     'left side
-                    point1 = New LineSegment(New Drawing.Geometry.PointF(leftTopEdge.P0.X, leftHeight), Geometry.Calc.TopPoint(plt))
+                    point1 = New LineSegment(New Geometry.PointF(leftTopEdge.P0.X, leftHeight), Geometry.Calc.TopPoint(plt))
                     ' v2 only tells LineParallelPointDistance which side to offset toward. Its X
                     ' is half the X difference, so 12 and 10 give 1.
                     v2 = New PointF((newLine.P0.X - leftTopEdge.P0.X) / 2, newLine.Midpoint.Y)
@@ -253,7 +253,7 @@ Namespace Decorators
                     drawingPath.Add(New LineSegment(Geometry.Calc.LineLineIntersection(newLine3, leftTopEdge, False), Geometry.Calc.LineLineIntersection(newLine3, newLine, False)))
 
                     'right side
-                    point1 = New LineSegment(New Drawing.Geometry.PointF(rightTopEdge.P0.X, rightHeight), Geometry.Calc.TopPoint(hlp))
+                    point1 = New LineSegment(New Geometry.PointF(rightTopEdge.P0.X, rightHeight), Geometry.Calc.TopPoint(hlp))
                     v2 = New PointF((rightTopEdge.P0.X - newLine2.P0.X) / 2, newLine2.Midpoint.Y)
                     newLine3 = Calc.ExtendLine(Calc.LineParallelPointDistance(point1, v2, barWidth / 2), 100)
                     drawingPath.Add(New LineSegment(Geometry.Calc.LineLineIntersection(newLine3, rightTopEdge, False), Geometry.Calc.LineLineIntersection(newLine3, newLine2, False)))
@@ -330,7 +330,7 @@ Namespace Decorators
                     End If
 
                     ' The diagonal is anchored at vLine.P0.X and the reference height.
-                    point1 = New LineSegment(New Drawing.Geometry.PointF(vLine.P0.X, referenceHeight), Geometry.Calc.TopPoint(plt))
+                    point1 = New LineSegment(New Geometry.PointF(vLine.P0.X, referenceHeight), Geometry.Calc.TopPoint(plt))
 
                     If leftReference Then
                         ' The operands flip with the reference side so the difference keeps the

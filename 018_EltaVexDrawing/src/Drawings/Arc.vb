@@ -432,7 +432,7 @@ Namespace Drawings
       Next
     End Sub
 
-    Protected Sub CreateOpenings(componentInfo As ComponentInfo, dloPositions() As DLOPositions)
+    Protected Sub CreateOpenings(componentInfo As ComponentInfo, positions() As DLOPositions)
       Dim framingWidth As Double = componentInfo.FramingWidth
       Dim mullionWidth As Double = componentInfo.MullionWidth
       Dim topDLOInfo As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.Top)

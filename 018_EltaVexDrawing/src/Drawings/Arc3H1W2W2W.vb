@@ -49,7 +49,7 @@ Namespace Drawings
 #End Region
 
 #Region " Create Openings "
-        Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions() As DLOPositions)
+        Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal positions() As DLOPositions)
 
             Dim framingWidth As Double = componentInfo.FramingWidth
             Dim mullionWidth As Double = componentInfo.MullionWidth

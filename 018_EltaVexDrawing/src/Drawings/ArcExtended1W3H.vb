@@ -111,7 +111,7 @@ Namespace Drawings
         '
         ' CREATE OPENINGS
         '
-        Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions As DLOPositions())
+        Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal positions As DLOPositions())
 
             ' Get the outside framing width and mullion width
             Dim fw As Double = componentInfo.FramingWidth

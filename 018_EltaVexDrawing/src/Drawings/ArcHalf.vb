@@ -116,7 +116,7 @@ Namespace Drawings
 				New LineSegment(innerPoints(2), innerPoints(0))})
 			' Negative inflation shrinks every side: a 30 by 40 bounds with a sash of 2 gives 26
 			' by 36.
-			Return DrawingElements.DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.ArcExtended, RectangleF.Inflate(Bounds, -sashWidth, -sashWidth), dloPath, dloInfo)
+			Return DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.ArcExtended, RectangleF.Inflate(Bounds, -sashWidth, -sashWidth), dloPath, dloInfo)
 		End Function 'CreateCenterDLO
 
 		''' <summary>

@@ -125,13 +125,13 @@ Namespace Drawings
 			Dim topDLOPath As New List(Of Curve)(New Curve() {New CircleSegment(innerPoints(0), innerPoints(1), innerArc.Radius, True), _
 				New LineSegment(innerPoints(1), innerPoints(2)), _
 				New LineSegment(innerPoints(2), innerPoints(0))})
-			m_dloList.Add(DrawingElements.DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.ArcExtended, topDLOFrame, topDLOPath, topDLOInfo))
+			m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.ArcExtended, topDLOFrame, topDLOPath, topDLOInfo))
 
 			' Create the bottom DLO
 			Dim bottomDLOFrame As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, Bounds.Width - (2 * framingWidth), mullBuffer - mullWidth - framingWidth)
 			' The bottom height stops one mullion below mullBuffer: with Bottom 0, mullBuffer 21,
 			' a mullion of 2 and framing of 1 it is 18.
-			m_dloList.Add(DrawingElements.DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, bottomDLOFrame, bottomDLOInfo))
+			m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, bottomDLOFrame, bottomDLOInfo))
 
 		End Sub 'CreateOpenings
 

@@ -130,20 +130,20 @@ Namespace Drawings
 			Dim topDLOPath As New List(Of Curve)(New Curve() {New CircleSegment(innerPoints(0), innerPoints(1), innerArc.Radius, True), _
 				New LineSegment(innerPoints(1), innerPoints(2)), _
 				New LineSegment(innerPoints(2), innerPoints(0))})
-			m_dloList.Add(DrawingElements.DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.ArcExtended, topDLOFrame, topDLOPath, topDLOInfo))
+			m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.ArcExtended, topDLOFrame, topDLOPath, topDLOInfo))
 
 			' Create the bottom DLO
 			Dim bottomDLOFrame As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, Bounds.Width - (2 * framingWidth), bottomDLOInfo.OpeningHeight - (mullWidth / 2) - framingWidth)
 			' The bottom height comes from its opening height less half a mullion and the framing:
 			' 20, 2 and 1 give 18.
-			m_dloList.Add(DrawingElements.DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, bottomDLOFrame, bottomDLOInfo))
+			m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, bottomDLOFrame, bottomDLOInfo))
 
 			' Create the center DLO
 			Dim centerDLOFrame As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + bottomDLOFrame.Height + mullWidth + framingWidth, Bounds.Width - (2 * framingWidth), centerDLOInfo.OpeningHeight - mullWidth)
 			' Must follow the bottom frame, whose height it reads. Y sits one mullion past the
 			' bottom opening: Bottom 0, height 18, mullion 2, framing 1 gives 21, and the height
 			' is the center opening height less a full mullion.
-			m_dloList.Add(DrawingElements.DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, centerDLOFrame, centerDLOInfo))
+			m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, centerDLOFrame, centerDLOInfo))
 
 		End Sub 'CreateOpenings
 

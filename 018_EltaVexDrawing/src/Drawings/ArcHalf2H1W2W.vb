@@ -72,7 +72,7 @@ Friend NotInheritable Class ArcHalf2H1W2W
 	''' shoulder height.
 	''' </summary>
 	Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, _
-		ByVal dloPositions() As DLOPositions)
+		ByVal positions() As DLOPositions)
         Dim FrameWidth As Double = componentInfo.FramingWidth
         Dim MullionWidth As Double = componentInfo.MullionWidth
         Dim TopDLO As DLOInfo = componentInfo.DLOInfoCollection(DLOPositions.Top)
@@ -236,12 +236,12 @@ Friend NotInheritable Class ArcHalf2H1W2W
 		' Check drawing type.
 		Debug.Assert(componentInfo.DrawingType = DrawingTypes.ArcHalf2H1W2W)
 
-		Dim dloPositions() As DLOPositions = { _
+		Dim positions() As DLOPositions = { _
 			DLOPositions.Top, _
 			DLOPositions.Center, _
 			DLOPositions.Bottom}
 		' Set openings.
-		CreateOpenings(componentInfo, dloPositions)
+		CreateOpenings(componentInfo, positions)
 	End Sub
 #End Region
 End Class

@@ -71,7 +71,7 @@ Friend NotInheritable Class ArcHalfExtended1W2H
 	''' mullion.
 	''' </summary>
 	Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, _
-		ByVal dloPositions() As DLOPositions)
+		ByVal positions() As DLOPositions)
 		Dim FrameWidth As Double = componentInfo.FramingWidth
 
         Dim MullionWidth As Double = componentInfo.MullionWidth
@@ -189,11 +189,11 @@ Friend NotInheritable Class ArcHalfExtended1W2H
 		' Check drawing type.
 		Debug.Assert(componentInfo.DrawingType = DrawingTypes.ArcHalfExtended1W2H)
 
-		Dim dloPositions() As DLOPositions = { _
+		Dim positions() As DLOPositions = { _
 			DLOPositions.Top, _
 			DLOPositions.Bottom}
 		' Set openings.
-		CreateOpenings(componentInfo, dloPositions)
+		CreateOpenings(componentInfo, positions)
 	End Sub
 #End Region
 End Class

@@ -26,5 +26,7 @@ Public Enum DrawingOptions
     ''' Gets or sets a value indicating that horizontal lites will be drawn internally.  The default is <c>true</c>.
     ''' </summary>
     InternalHorizontalLines = 2
+    BuildUnit = 4
+    DoNotDrawFirstMull = 8
 End Enum
 End Namespace

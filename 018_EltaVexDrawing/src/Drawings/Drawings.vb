@@ -186,7 +186,7 @@ Namespace Drawings
 #End Region
 
 #Region " Private Methods "
-        Private Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions() As DLOPositions)
+        Private Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal positions() As DLOPositions)
             Dim framingWidth As Double = componentInfo.FramingWidth
             Dim mullionWidth As Double = componentInfo.MullionWidth
 
@@ -324,7 +324,7 @@ Namespace Drawings
 #End Region
 
 #Region " Private Methods "
-        Private Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions() As DLOPositions)
+        Private Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal positions() As DLOPositions)
             Dim framingWidth As Double = componentInfo.FramingWidth
             Dim mullionWidth As Double = componentInfo.MullionWidth
 
@@ -454,7 +454,7 @@ Namespace Drawings
 
 #Region " Private Methods"
 
-        Private Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions() As DLOPositions)
+        Private Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal positions() As DLOPositions)
             Dim topDLOInfo As DLOInfo
             Dim leftBottomDLOInfo As DLOInfo
             Dim rightBottomDLOInfo As DLOInfo

@@ -52,7 +52,7 @@ Public MustInherit Class InvertedHalfArc
     ''' the bottom line and the other on a vertical line radialWidth in from the peak side. An empty
     ''' dloPositions fails at the first array write.
     ''' </summary>
-    Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions As DLO.DLOPositions())
+    Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal ParamArray dloPositions As DLO.DLOPositions())
         ' The glass inset comes from FramingWidth, while CreateOutline uses RadialWidth.
         Dim radialWidth As Double = componentInfo.FramingWidth
         Dim framingSpiner As Geometry.LineSegment

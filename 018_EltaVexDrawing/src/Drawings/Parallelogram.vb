@@ -91,7 +91,7 @@ Namespace Drawings
                 Dim dloInfo As DLOInfo = componentInfo.DLOInfoCollection(DLO.DLOPositions.Center)
                 ' The rectangle is Bounds inset by FramingWidth. The polygon's shape comes from
                 ' frameCurves.
-                m_dloList.Add(Me.CreateDLO(DLO.DLOTypes.Polygon, RectangleF.Inflate(Me.Bounds, -FramingWidth, -FramingWidth), frameCurves, dloInfo))
+                m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, RectangleF.Inflate(Me.Bounds, -FramingWidth, -FramingWidth), frameCurves, dloInfo))
             End If
         End Sub
 #Region "Private Methods"

@@ -104,13 +104,13 @@ Namespace Drawings
             Dim dloBoundsTop As New RectangleF(points(0).X + FramingWidth, points(0).Y + FramingWidth, Bounds.Width - (FramingWidth * 2), Bounds.Top - FramingWidth - dloInfoBottom.OpeningHeight - (MullionWidth / 2))
             ' Height is Top - FramingWidth - bottom opening - MullionWidth/2. With Top 100 and the
             ' numbers above, that is 57.5.
-            Me.m_dloList.Add(Me.CreateDLO(DLO.DLOTypes.Polygon, dloBoundsTop, frameCurves, dloInfoTop))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, dloBoundsTop, frameCurves, dloInfoTop))
 
             ' Create Bottom DLO 
             Dim dloBounds As New RectangleF(Bounds.Left + FramingWidth, Bounds.Bottom + FramingWidth, Bounds.Width - (2 * FramingWidth), dloInfoBottom.OpeningHeight - FramingWidth - (MullionWidth / 2))
             ' A plain rectangle with no border curves. With the numbers above, it starts at Bottom
             ' + 2 and is 40 - 2 - 0.5 = 37.5 tall.
-            Me.m_dloList.Add(Me.CreateDLO(DLO.DLOTypes.Rectangle, dloBounds, dloInfoBottom))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBounds, dloInfoBottom))
         End Sub
 
         ''' <summary>
@@ -242,18 +242,18 @@ Namespace Drawings
             ' Create Top Peakhead DLO
             Dim dloBoundsTop As New RectangleF(points(0).X + FramingWidth, points(0).Y + FramingWidth, Bounds.Width - (FramingWidth * 2), Bounds.Top - FramingWidth - dloInfoBottom.OpeningHeight - dloInfoCenter.OpeningHeight - (MullionWidth / 2))
             ' With Top 100 and the numbers above, the height is 100 - 2 - 40 - 30 - 0.5 = 27.5.
-            Me.m_dloList.Add(Me.CreateDLO(DLO.DLOTypes.Polygon, dloBoundsTop, frameCurves, dloInfoTop))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, dloBoundsTop, frameCurves, dloInfoTop))
 
             ' Create Bottom DLO
             Dim dloBoundsBottom As New RectangleF(Bounds.Left + FramingWidth, Bounds.Bottom + FramingWidth, Bounds.Width - (2 * FramingWidth), dloInfoBottom.OpeningHeight - FramingWidth - (MullionWidth / 2))
             ' With the numbers above, it is 40 - 2 - 0.5 = 37.5 tall.
-            Me.m_dloList.Add(Me.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsBottom, dloInfoBottom))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsBottom, dloInfoBottom))
 
             ' Create Middle DLO
             Dim dloBoundsMiddle As New RectangleF(Bounds.Left + FramingWidth, Bounds.Bottom + dloBoundsBottom.Height + MullionWidth + FramingWidth, Bounds.Width - (2 * FramingWidth), dloInfoCenter.OpeningHeight - MullionWidth)
             ' Reads dloBoundsBottom, so it must be built after it. With the numbers above, it
             ' starts at 0 + 37.5 + 1 + 2 = 40.5 and is 30 - 1 = 29 tall.
-            Me.m_dloList.Add(Me.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsMiddle, dloInfoCenter))
+            Me.m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsMiddle, dloInfoCenter))
         End Sub
 
         ''' <summary>

@@ -37,7 +37,7 @@ Friend NotInheritable Class Rect3W2H1H1H
     ' surface keeps the extents it already has.
     If Not IsMullComponent Then Surface.SetDrawingExtents(Bounds)
 
-    For Each dlo In m_dloList
+    For Each dlo As Component In m_dloList
       dlo.Draw(Surface)
     Next
 

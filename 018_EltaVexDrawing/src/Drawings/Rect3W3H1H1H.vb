@@ -35,7 +35,7 @@ Friend NotInheritable Class Rect3W3H1H1H
     ' Extents come from Bounds unless IsMullComponent is set.
     If Not IsMullComponent Then Surface.SetDrawingExtents(Bounds)
 
-    For Each dlo In m_dloList
+    For Each dlo As Component In m_dloList
       dlo.Draw(Surface)
     Next
 

@@ -126,7 +126,7 @@ Namespace Drawings
                                                          Bounds.Width - (framingWidth * 2),
                                                          Bounds.Top - globalOpeningHeight)
 
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Polygon, triangleDLORect, frameinPolygon, topOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, triangleDLORect, frameinPolygon, topOpeningInfo))
 
 
       ' The bottom pane loses one frame width and a full mullion from the opening height. For
@@ -136,7 +136,7 @@ Namespace Drawings
                                                        Bounds.Width - (2.0 * framingWidth),
                                                        globalOpeningHeight - framingWidth - mullionWidth)
 
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Rectangle, bottomDLORect, bottomOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, bottomDLORect, bottomOpeningInfo))
 
 
     End Sub

@@ -127,7 +127,7 @@ Namespace Drawings
                                                          Bounds.Width - (framingWidth * 2),
                                                          Bounds.Top - globalOpeningHeight)
 
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Polygon, triangleDLORect, frameinPolygon, topOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, triangleDLORect, frameinPolygon, topOpeningInfo))
 
 
       ' The bottom pane's height comes from its own opening info, less the outer frame and half
@@ -136,7 +136,7 @@ Namespace Drawings
                                                        Bounds.Bottom + framingWidth,
                                                        Bounds.Width - (2.0 * framingWidth),
                                                        bottomOpeningInfo.OpeningHeight - framingWidth - (mullionWidth / 2))
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Rectangle, bottomDLORect, bottomOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, bottomDLORect, bottomOpeningInfo))
 
 
       ' The center pane starts one mullion above the bottom pane, so bottomDLORect must be built
@@ -148,7 +148,7 @@ Namespace Drawings
                                                        centerOpeningInfo.OpeningHeight - mullionWidth)
 
 
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Rectangle, centerDLORect, centerOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, centerDLORect, centerOpeningInfo))
 
 
     End Sub

@@ -126,7 +126,7 @@ Namespace Drawings
                                                          Bounds.Width - (framingWidth * 2),
                                                          Bounds.Top - globalOpeningHeight)
 
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Polygon, triangleDLORect, frameinPolygon, topOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, triangleDLORect, frameinPolygon, topOpeningInfo))
 
 
       ' Each bottom width is its opening width less the outer frame and half the shared mullion.
@@ -137,7 +137,7 @@ Namespace Drawings
                                                         bottomleftOpeningInfo.OpeningWidth - framingWidth - (mullionWidth / 2),
                                                         globalOpeningHeight - mullionWidth - framingWidth)
 
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Rectangle, bottomleftRect, bottomleftOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, bottomleftRect, bottomleftOpeningInfo))
 
       ' The right pane starts one mullion past the left pane, so bottomleftRect must be built
       ' first. For example, Left + 3 + 46 + 2 = Left + 51.
@@ -146,7 +146,7 @@ Namespace Drawings
                                                         bottomRightOpeningInfo.OpeningWidth - framingWidth - (mullionWidth / 2),
                                                         globalOpeningHeight - mullionWidth - framingWidth)
 
-      m_dloList.Add(CreateDLO(DLO.DLOTypes.Rectangle, bottomrightRect, bottomRightOpeningInfo))
+      m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, bottomrightRect, bottomRightOpeningInfo))
 
 
     End Sub

@@ -110,7 +110,7 @@ Namespace Drawings
             '  --- handle simple case where there is one full size lite that does not 
             '      touch the framing ---
             Dim dloInfo As DrawingElementInfo.DLOInfo = componentInfo.DLOInfoCollection( _
-                                                               DLOPositions.Center)
+                                                               DLO.DLOPositions.Center)
 
             ' A single opening depends on the collection having a Center entry. The bounds passed
             ' here are the drawing bounds inflated by minus the framing width on both axes. The

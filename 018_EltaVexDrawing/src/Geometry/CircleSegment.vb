@@ -278,7 +278,7 @@ Namespace Geometry
             End Set
         End Property
 
-        Public Overrides Sub Draw(ByVal surface As Draw.IDraw)
+        Public Overrides Sub Draw(ByVal surface As IDraw)
             ' The surface receives degrees, so a sweep of π/2 radians becomes 90.
             surface.DrawCircleArc(Me.m_center.X, Me.m_center.Y, Me.m_radius, Me.m_startAngle / Math.PI * 180, Me.m_sweepAngle / Math.PI * 180)
         End Sub

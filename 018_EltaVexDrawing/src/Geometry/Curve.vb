@@ -8,7 +8,7 @@ Namespace Geometry
     ''' </summary>
     Friend MustInherit Class Curve
 
-        Public MustOverride Sub Draw(ByVal surface As Draw.IDraw)
+        Public MustOverride Sub Draw(ByVal surface As IDraw)
 
     End Class
 End Namespace
