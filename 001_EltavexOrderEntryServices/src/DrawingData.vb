@@ -1,3 +1,4 @@
+Namespace Global.Eltavex.OrderEntry.Services
 ''' <summary>
 ''' Binary serialization fails unless whatever is stored in the Object-typed properties is
 ''' itself serializable.
@@ -89,3 +90,4 @@ Public Class DrawingData
 		Return Clone()
 	End Function
 End Class
+End Namespace

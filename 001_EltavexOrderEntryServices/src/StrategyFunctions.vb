@@ -1,3 +1,4 @@
+Namespace Global.Eltavex.OrderEntry.Services
 Public NotInheritable Class StrategyFunctions
     ''' <summary>
     ''' Private so the class cannot be instantiated; only its Shared helpers are used.
@@ -21,3 +22,4 @@ Public NotInheritable Class StrategyFunctions
        End Sub
 
    End Class
+End Namespace

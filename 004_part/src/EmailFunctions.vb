@@ -206,7 +206,7 @@ Public NotInheritable Class EmailFunctions
                 Public Sub New(ByVal outer As RecipientList)
                     m_count = outer.Count
 
-                    Dim ptr As Integer
+                    Dim ptr As IntPtr
                     If m_count = 0 Then
                         m_handle = IntPtr.Zero
                     Else
@@ -215,7 +215,7 @@ Public NotInheritable Class EmailFunctions
                         Dim size As Integer = Marshal.SizeOf(GetType(MapiRecipDescriptor))
                         m_handle = Marshal.AllocHGlobal(m_count * size)
 
-                        ptr = m_handle.ToInt32
+                        ptr = m_handle
                         For Each recip In outer
                             mapiDesc = recip.GetInteropRepresentation()
                             ' fDeleteOld is False because the block from AllocHGlobal holds no
@@ -250,7 +250,7 @@ Public NotInheritable Class EmailFunctions
                         If m_handle <> IntPtr.Zero Then
                             Dim t As Type = GetType(MapiRecipDescriptor)
                             Dim itemSize As Integer = Marshal.SizeOf(t)
-                            Dim pointer As Integer = m_handle.ToInt32
+                            Dim pointer As IntPtr = m_handle
                             For i As Integer = 0 To m_count - 1
                                 Marshal.DestroyStructure(CType(pointer, IntPtr), t)
                                 pointer += itemSize
@@ -296,7 +296,7 @@ Public NotInheritable Class EmailFunctions
                         ' StructureToPtr call copies the object's current values, which is why one
                         ' instance can be reused for every path.
                         mapiDesc.position = -1
-                        Dim ptr As Integer = m_handle.ToInt32
+                        Dim ptr As IntPtr = m_handle
                         For Each path As String In outer
                             ' name holds only the file name shown in the message, and path is the
                             ' full path the mail client reads from.
@@ -327,7 +327,7 @@ Public NotInheritable Class EmailFunctions
                         If m_handle <> IntPtr.Zero Then
                             Dim t As Type = GetType(MapiFileDescriptor)
                             Dim itemSize As Integer = Marshal.SizeOf(t)
-                            Dim pointer As Integer = m_handle.ToInt32
+                            Dim pointer As IntPtr = m_handle
                             For i As Integer = 0 To m_count - 1
                                 Marshal.DestroyStructure(CType(pointer, IntPtr), t)
                                 pointer += itemSize

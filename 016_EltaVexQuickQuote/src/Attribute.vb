@@ -510,12 +510,12 @@ Public Class Attribute
         ' Empty mask text skips GetMaskList and leaves the cache Nothing, so this test runs again
         ' on each call. If GetMaskList returns an empty list, that list is cached and later calls
         ' return False without rebuilding it.
-        If m_exclusionMasks Is Nothing AndAlso Not String.IsNullOrEmpty(m_exclusionMask) Then m_exclusionMasks = MaskTesting.MaskTestFunctions.GetMaskList(m_exclusionType, m_exclusionMask)
+        If m_exclusionMasks Is Nothing AndAlso Not String.IsNullOrEmpty(m_exclusionMask) Then m_exclusionMasks = MaskTestFunctions.GetMaskList(m_exclusionType, m_exclusionMask)
         ' With no masks, nothing excludes the attribute.
         If m_exclusionMasks Is Nothing OrElse m_exclusionMasks.Count = 0 Then Return False
 
         ' The ByRef values are passed on to MaskMatches unchanged.
-        Return MaskTesting.MaskTestFunctions.MaskMatches(lineitem, m_exclusionMasks, excludingType, excludingMask)
+        Return MaskTestFunctions.MaskMatches(lineitem, m_exclusionMasks, excludingType, excludingMask)
     End Function
 
 #End Region '>>ends region "Properties"
@@ -537,9 +537,9 @@ Public Class Attribute
         ' MaskMatches path.
         If lineitem Is Nothing Then Return True
 
-        If m_hiddenMasks Is Nothing AndAlso Not String.IsNullOrEmpty(m_hiddenMask) Then m_hiddenMasks = MaskTesting.MaskTestFunctions.GetMaskList(m_hiddenType, m_hiddenMask)
+        If m_hiddenMasks Is Nothing AndAlso Not String.IsNullOrEmpty(m_hiddenMask) Then m_hiddenMasks = MaskTestFunctions.GetMaskList(m_hiddenType, m_hiddenMask)
         If m_hiddenMasks Is Nothing OrElse m_hiddenMasks.Count = 0 Then Return False
-        Return MaskTesting.MaskTestFunctions.MaskMatches(lineitem, m_hiddenMasks, hidingType, hidingMask)
+        Return MaskTestFunctions.MaskMatches(lineitem, m_hiddenMasks, hidingType, hidingMask)
     End Function
 
 #End Region '>>ends region "Methods"

@@ -227,7 +227,7 @@ Public Class AttributeDescription
 
         ' If GetMaskList returns an empty list, that list is cached. If it returns Nothing, it is
         ' called again on every call.
-        If m_masks Is Nothing AndAlso Not String.IsNullOrEmpty(m_exclusionMask) Then m_masks = MaskTesting.MaskTestFunctions.GetMaskList(m_exclusionType, m_exclusionMask)
+        If m_masks Is Nothing AndAlso Not String.IsNullOrEmpty(m_exclusionMask) Then m_masks = MaskTestFunctions.GetMaskList(m_exclusionType, m_exclusionMask)
 
         ' Blank mask text means valid for every line item. Mask text that is not blank but yields
         ' no masks means valid for none. Whitespace-only text reaches GetMaskList, but if that
@@ -235,7 +235,7 @@ Public Class AttributeDescription
         If m_masks Is Nothing OrElse m_masks.Count = 0 Then Return String.IsNullOrWhiteSpace(m_exclusionMask)
 
         ' Any matching mask makes the description invalid for this line item.
-        Return Not MaskTesting.MaskTestFunctions.MaskMatches(lineitem, m_masks)
+        Return Not MaskTestFunctions.MaskMatches(lineitem, m_masks)
     End Function
 
 #End Region '>>ends region "Methods"

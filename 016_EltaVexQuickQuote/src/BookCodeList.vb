@@ -47,20 +47,20 @@ Partial Public Class BookCodeList
     ''' <summary>
     ''' The default order is by size.
     ''' </summary>
-    Public Overloads Sub Sort()
+    Public Overloads Sub Sort() Implements Interfaces.Model.IBookCodeList.Sort
         SortBySize()
     End Sub
 
     Public Overloads Sub Sort( _
     ByVal sortAttrs As IEnumerable(Of Interfaces.Model.BookcodeSortAttributes)
-    )
+    ) Implements Interfaces.Model.IBookCodeList.Sort
         ' Reset runs after sorting so iteration restarts from the first item in the new order
         ' instead of resuming at a stale position.
         MyBase.Sort(New IBookCodeComparer(sortAttrs))
         Reset()
     End Sub
 
-    Public Overloads Sub Sort(ByVal comparer As IComparer(Of Interfaces.Model.IBookCode))
+    Public Overloads Sub Sort(ByVal comparer As IComparer(Of Interfaces.Model.IBookCode)) Implements Interfaces.Model.IBookCodeList.Sort
         MyBase.Sort(comparer)
         Reset()
     End Sub
@@ -197,6 +197,57 @@ Partial Public Class BookCodeList
     checkVisibility _
         )
 
+    End Function
+
+    ''' <summary>
+    ''' Keeps the codes that pass every criterion given (Nothing skips a criterion) and every one
+    ''' of the filters. Text compares ignore case; sizes compare exactly or within Min and Max.
+    ''' </summary>
+    Public Function GetFilteredList( _
+        ByVal dataManager As Interfaces.ProductCatalogs.IDataManager, _
+        ByVal operatingMode As Attributer.OperatingModes, _
+        ByVal filters As IEnumerable(Of Predicate(Of Interfaces.Model.IBookCode)), _
+        Optional ByVal bookCodeId As String = Nothing, _
+        Optional ByVal genericName As String = Nothing, _
+        Optional ByVal entityId As String = Nothing, _
+        Optional ByVal productGroupId As String = Nothing, _
+        Optional ByVal priceVersion As String = Nothing, _
+        Optional ByVal bookCodeIdPrefix As String = Nothing, _
+        Optional ByVal genericNameList As String = Nothing, _
+    Optional sizeVal1 As System.Nullable(Of Double) = Nothing, _
+    Optional ByVal sizeVal1Min As System.Nullable(Of Double) = Nothing, _
+    Optional ByVal sizeVal1Max As System.Nullable(Of Double) = Nothing, _
+    Optional sizeVal2 As System.Nullable(Of Double) = Nothing, _
+    Optional ByVal sizeVal2Min As System.Nullable(Of Double) = Nothing, _
+    Optional ByVal sizeVal2Max As System.Nullable(Of Double) = Nothing, _
+    Optional sizeVal3 As System.Nullable(Of Double) = Nothing, _
+    Optional ByVal sizeVal3Min As System.Nullable(Of Double) = Nothing, _
+    Optional ByVal sizeVal3Max As System.Nullable(Of Double) = Nothing, _
+    Optional ByVal matchVal1 As String = Nothing, _
+    Optional ByVal matchVal2 As String = Nothing, _
+    Optional ByVal matchVal3 As String = Nothing, _
+    Optional ByVal checkVisibility As System.Nullable(Of Boolean) = Nothing _
+    ) As Interfaces.Model.IBookCodeList Implements Interfaces.Model.IBookCodeList.GetFilteredList
+
+        Dim criteria As New List(Of Predicate(Of Interfaces.Model.IBookCode))
+        Dim textIs = Function(value As String, wanted As String) String.Equals(value, wanted, StringComparison.OrdinalIgnoreCase)
+        Dim sizeIn = Function(value As Double, exact As Double?, min As Double?, max As Double?) (Not exact.HasValue OrElse value = exact.Value) AndAlso (Not min.HasValue OrElse value >= min.Value) AndAlso (Not max.HasValue OrElse value <= max.Value)
+
+        If bookCodeId IsNot Nothing Then criteria.Add(Function(bc) textIs(bc.BookCode, bookCodeId))
+        If genericName IsNot Nothing Then criteria.Add(Function(bc) textIs(bc.GenericName, genericName))
+        If entityId IsNot Nothing Then criteria.Add(AddressOf New EntityIdFilter(dataManager, entityId).IsValidBookCode)
+        If productGroupId IsNot Nothing Then criteria.Add(AddressOf New ProductGroupIdFilter(dataManager, productGroupId).IsValidBookCode)
+        If priceVersion IsNot Nothing Then criteria.Add(Function(bc) String.IsNullOrEmpty(bc.PriceVersion) OrElse textIs(bc.PriceVersion, priceVersion))
+        If bookCodeIdPrefix IsNot Nothing Then criteria.Add(Function(bc) bc.BookCode IsNot Nothing AndAlso bc.BookCode.StartsWith(bookCodeIdPrefix, StringComparison.OrdinalIgnoreCase))
+        If genericNameList IsNot Nothing Then criteria.Add(Function(bc) genericNameList.Split(","c).Any(Function(name) textIs(name.Trim(), bc.GenericName)))
+        criteria.Add(Function(bc) sizeIn(bc.SizeValue1, sizeVal1, sizeVal1Min, sizeVal1Max) AndAlso sizeIn(bc.SizeValue2, sizeVal2, sizeVal2Min, sizeVal2Max) AndAlso sizeIn(bc.SizeValue3, sizeVal3, sizeVal3Min, sizeVal3Max))
+        If matchVal1 IsNot Nothing Then criteria.Add(Function(bc) textIs(bc.MatchValue1, matchVal1))
+        If matchVal2 IsNot Nothing Then criteria.Add(Function(bc) textIs(bc.MatchValue2, matchVal2))
+        If matchVal3 IsNot Nothing Then criteria.Add(Function(bc) textIs(bc.MatchValue3, matchVal3))
+        If checkVisibility.GetValueOrDefault() Then criteria.Add(Function(bc) bc.MidevioVisible)
+        If filters IsNot Nothing Then criteria.AddRange(filters)
+
+        Return GetFilteredListByFilters(criteria)
     End Function
 
     Public Function GetFilteredListByFilters( _

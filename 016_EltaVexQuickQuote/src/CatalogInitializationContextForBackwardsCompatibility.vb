@@ -34,7 +34,7 @@ Public Class CatalogInitializationContextForBackwardsCompatibility
 
 #Region "ICatalogInitializationContext Implementation"
 
-    Public Function TryGetConnection(catalogInfo As ICatalogInfo, ByRef conn As IJwDbConnection, ByRef ex As Exception) As Boolean Implements CatalogManager.ICatalogInitializationContext.TryGetConnection
+    Public Function TryGetConnection(catalogInfo As ICatalogInfo, ByRef conn As IJwDbConnection, ByRef ex As Exception) As Boolean Implements Interfaces.CatalogManager.ICatalogInitializationContext.TryGetConnection
 
         Dim dbPath = m_databasePath
 
@@ -60,43 +60,43 @@ Public Class CatalogInitializationContextForBackwardsCompatibility
         Return False
     End Function
 
-    Public ReadOnly Property AssemblyPath As String Implements CatalogManager.ICatalogInitializationContext.AssemblyPath
+    Public ReadOnly Property AssemblyPath As String Implements Interfaces.CatalogManager.ICatalogInitializationContext.AssemblyPath
         Get
             Throw m_notImplementedException
         End Get
     End Property
 
-    Public ReadOnly Property DatabaseStatusCode As Integer Implements CatalogManager.ICatalogInitializationContext.DatabaseStatusCode
+    Public ReadOnly Property DatabaseStatusCode As Integer Implements Interfaces.CatalogManager.ICatalogInitializationContext.DatabaseStatusCode
         Get
             Return m_statusCode
         End Get
     End Property
 
-    Public ReadOnly Property DatabaseStatusDescription As String Implements CatalogManager.ICatalogInitializationContext.DatabaseStatusDescription
+    Public ReadOnly Property DatabaseStatusDescription As String Implements Interfaces.CatalogManager.ICatalogInitializationContext.DatabaseStatusDescription
         Get
             Return m_statusDescription
         End Get
     End Property
 
-    Public ReadOnly Property DataPath As String Implements CatalogManager.ICatalogInitializationContext.DataPath
+    Public ReadOnly Property DataPath As String Implements Interfaces.CatalogManager.ICatalogInitializationContext.DataPath
         Get
             Throw m_notImplementedException
         End Get
     End Property
 
-    Public ReadOnly Property DrawingsPath As String Implements CatalogManager.ICatalogInitializationContext.DrawingsPath
+    Public ReadOnly Property DrawingsPath As String Implements Interfaces.CatalogManager.ICatalogInitializationContext.DrawingsPath
         Get
             Throw m_notImplementedException
         End Get
     End Property
 
-    Public ReadOnly Property Enabled As Boolean Implements CatalogManager.ICatalogInitializationContext.Enabled
+    Public ReadOnly Property Enabled As Boolean Implements Interfaces.CatalogManager.ICatalogInitializationContext.Enabled
         Get
             Throw m_notImplementedException
         End Get
     End Property
 
-    Public ReadOnly Property Name As String Implements CatalogManager.ICatalogInitializationContext.Name
+    Public ReadOnly Property Name As String Implements Interfaces.CatalogManager.ICatalogInitializationContext.Name
         Get
             Throw m_notImplementedException
         End Get

@@ -501,7 +501,7 @@ Partial Public MustInherit Class DataManagerBase
 
                ' Generic names match ignoring case. Items with an empty Generic never match, so
                ' an empty genericName always yields no pattern code.
-               filters.Add(Function(rec As Interfaces.Model.IItem) Not String.IsNullOrEmpty(rec.Generic) AndAlso String.Equals(rec.Generic, genericName, StringComparison.OrdinalIgnoreCase))
+               filters.Add(Function(rec As Interfaces.Model.IItem) Not String.IsNullOrEmpty(rec.GenericName) AndAlso String.Equals(rec.GenericName, genericName, StringComparison.OrdinalIgnoreCase))
                filteredList = ListFunctions.FilterList(itemData, filters)
 
                If filteredList Is Nothing OrElse filteredList.Count = 0 Then

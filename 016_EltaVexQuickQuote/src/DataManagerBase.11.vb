@@ -122,7 +122,7 @@ Partial Public MustInherit Class DataManagerBase
                 Loop
             End If
         End Using
-        m_cache.Add(EltaVex.QuickQuote.DataType.PriceValues, 0, priceValues)
+        m_cache.Add(DataManagerCache.CacheType.PriceValues, 0, priceValues)
         m_logger.Debug("Loaded and cached {0} j_price_val records.", priceValues.Count)
     End Sub
 
@@ -139,17 +139,17 @@ Partial Public MustInherit Class DataManagerBase
             Dim cachedPriceValsObject As Object = Nothing
 
             SyncLock m_cache
-                If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.PriceValues, 0, cachedPriceValsObject) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.PriceValues, 0, cachedPriceValsObject) Then
                     cachedPriceVals = DirectCast(cachedPriceValsObject, List(Of IPriceValue))
                 Else
                     Call PopulatePriceValueDataInCache()
-                    If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.PriceValues, 0, cachedPriceValsObject) Then
+                    If m_cache.TryGetValue(DataManagerCache.CacheType.PriceValues, 0, cachedPriceValsObject) Then
                         cachedPriceVals = DirectCast(cachedPriceValsObject, List(Of IPriceValue))
                     End If
                 End If
             End SyncLock
 
-            Return cachedPriceVals.Where(Function(i) (i.PriceCode = valueCode AndAlso i.PriceVersion = priceVersion)).ToList()
+            Return cachedPriceVals.Where(Function(i) (i.ValCode = valueCode AndAlso i.VersionCode = priceVersion)).ToList()
 
         Catch ex As Exception
             m_logger.ErrorException("An unexpected error occurred.", ex)
@@ -315,7 +315,7 @@ Partial Public MustInherit Class DataManagerBase
                 End If
             End Using
         End Using
-        m_cache.Add(EltaVex.QuickQuote.DataType.PriceVersions, 0, priceVersions)
+        m_cache.Add(DataManagerCache.CacheType.PriceVersions, 0, priceVersions)
         m_logger.Debug("Loaded and cached {0} j_price_version records.", priceVersions.Count)
     End Sub
 
@@ -330,11 +330,11 @@ Partial Public MustInherit Class DataManagerBase
                 Dim cachedPriceVersions As List(Of Model.IPriceVersion) = Nothing
                 Dim cachedPriceVersionsObj As Object = Nothing
                 SyncLock m_cache
-                    If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.PriceVersions, 0, cachedPriceVersionsObj) Then
+                    If m_cache.TryGetValue(DataManagerCache.CacheType.PriceVersions, 0, cachedPriceVersionsObj) Then
                         cachedPriceVersions = DirectCast(cachedPriceVersionsObj, List(Of Model.IPriceVersion))
                     Else
                         PopulatePriceVersionDataInCache()
-                        If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.PriceVersions, 0, cachedPriceVersionsObj) Then
+                        If m_cache.TryGetValue(DataManagerCache.CacheType.PriceVersions, 0, cachedPriceVersionsObj) Then
                             cachedPriceVersions = DirectCast(cachedPriceVersionsObj, List(Of Model.IPriceVersion))
                         End If
                     End If
@@ -362,7 +362,7 @@ Partial Public MustInherit Class DataManagerBase
         pricingGroup = String.Empty
         Try
             SyncLock m_cache
-                If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.Skus, entityId, cachedData) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.Skus, entityId, cachedData) Then
                     cachedDataList = DirectCast(cachedData, List(Of IItem))
                 Else
                     cachedDataList = PopulateItemDataByEntityInCache(entityId)
@@ -394,7 +394,7 @@ Partial Public MustInherit Class DataManagerBase
         pricingGroup = String.Empty
         Try
             SyncLock m_cache
-                If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.Skus, entityId, cachedData) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.Skus, entityId, cachedData) Then
                     cachedDataList = DirectCast(cachedData, List(Of IItem))
                 Else
                     cachedDataList = PopulateItemDataByEntityInCache(entityId)
@@ -530,7 +530,7 @@ Partial Public MustInherit Class DataManagerBase
                 Loop
             End If
         End Using
-        m_cache.Add(EltaVex.QuickQuote.DataType.ItemCust, 0, itemCustList)
+        m_cache.Add(DataManagerCache.CacheType.ItemCust, 0, itemCustList)
         Return itemCustList
     End Function
 #Region "Get Item Cust Data"
@@ -542,7 +542,7 @@ Partial Public MustInherit Class DataManagerBase
         Try
 
             SyncLock m_cache
-                If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.ItemCust, 0, cachedData) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.ItemCust, 0, cachedData) Then
                     cachedDataList = DirectCast(cachedData, List(Of IItemCust))
                 Else
                     cachedDataList = PopulateItemCustDataInCache()
@@ -552,7 +552,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim predicates As New List(Of Predicate(Of Model.IItemCust))
             ' All three fields must match exactly. Rows whose in_entity was null were stored
             ' as "*", so they match only when entityId is "*".
-            predicates.Add(Function(itemCust) itemCust.CustNo = custNo AndAlso itemCust.InEntity = entityId AndAlso itemCust.AttrStr = attrStr)
+            predicates.Add(Function(itemCust) itemCust.CustomerNumber = custNo AndAlso itemCust.Entity = entityId AndAlso itemCust.AttributeString = attrStr)
             filteredList = ListFunctions.FilterList(cachedDataList, predicates)
             Return filteredList
 
@@ -569,7 +569,7 @@ Partial Public MustInherit Class DataManagerBase
         Try
 
             SyncLock m_cache
-                If m_cache.TryGetValue(EltaVex.QuickQuote.DataType.ItemCust, 0, cachedData) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.ItemCust, 0, cachedData) Then
                     cachedDataList = DirectCast(cachedData, List(Of IItemCust))
                 Else
                     cachedDataList = PopulateItemCustDataInCache()
@@ -578,7 +578,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim predicates As New List(Of Predicate(Of Model.IItemCust))
             ' Rows are matched only on customer number and entity; the "*" rule for a null
             ' in_entity applies here too.
-            predicates.Add(Function(itemCust) itemCust.CustNo = custNo AndAlso itemCust.InEntity = entityId)
+            predicates.Add(Function(itemCust) itemCust.CustomerNumber = custNo AndAlso itemCust.Entity = entityId)
             filteredList = ListFunctions.FilterList(cachedDataList, predicates)
             Return filteredList
 

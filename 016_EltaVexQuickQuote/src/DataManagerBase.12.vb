@@ -42,9 +42,9 @@ Partial Public MustInherit Class DataManagerBase
             ' A blank CustNo, EntityId or GenericItemId on a cached row acts as a wildcard. For
             ' example, a row with an empty CustNo and EntityId "E1" matches every customer for
             ' entity E1.
-            criteria.Add(Function(t) (String.IsNullOrWhiteSpace(t.CustNo) OrElse t.CustNo = custNo) AndAlso
-                                     (String.IsNullOrWhiteSpace(t.EntityId) OrElse t.EntityId = entityId) AndAlso
-                                     (String.IsNullOrWhiteSpace(t.GenericItemId) OrElse t.GenericItemId = genericName))
+            criteria.Add(Function(t) (String.IsNullOrWhiteSpace(t.CustomerNumber) OrElse t.CustomerNumber = custNo) AndAlso
+                                     (String.IsNullOrWhiteSpace(t.Entity) OrElse t.Entity = entityId) AndAlso
+                                     (String.IsNullOrWhiteSpace(t.GenericName) OrElse t.GenericName = genericName))
             Return ListFunctions.FilterList(Of Interfaces.Model.IItemCust)(results, criteria)
         Catch ex As Exception
             m_logger.ErrorException(String.Format("custNo={0}, entityId={1}, genericName={2}", custNo, entityId, genericName), ex)
@@ -73,9 +73,9 @@ Partial Public MustInherit Class DataManagerBase
             Dim criteria As New List(Of System.Predicate(Of Interfaces.Model.IItemCust))
             ' Same wildcard rule as the generic-item lookup: a blank EntityId, Sku or CustNo on a
             ' row matches any argument value.
-            criteria.Add(Function(t) (String.IsNullOrWhiteSpace(t.EntityId) OrElse t.EntityId = entityId) AndAlso
+            criteria.Add(Function(t) (String.IsNullOrWhiteSpace(t.Entity) OrElse t.Entity = entityId) AndAlso
                                      (String.IsNullOrWhiteSpace(t.Sku) OrElse t.Sku = sku) AndAlso
-                                     (String.IsNullOrWhiteSpace(t.CustNo) OrElse t.CustNo = custNo))
+                                     (String.IsNullOrWhiteSpace(t.CustomerNumber) OrElse t.CustomerNumber = custNo))
             Return ListFunctions.FilterList(Of Interfaces.Model.IItemCust)(results, criteria)
         Catch ex As Exception
             m_logger.ErrorException(String.Format("custNo={0}, entityId={1}, sku={2}", custNo, entityId, sku), ex)
@@ -549,7 +549,7 @@ Partial Public MustInherit Class DataManagerBase
             ' empty or was NULL, because NULL is read as String.Empty.
             Dim criteria As New List(Of System.Predicate(Of JCostCtsk))
             If maxLength.HasValue Then
-                criteria.Add(Function(t) t.MaxLen = maxLength)
+                criteria.Add(Function(t) t.MaxLength = maxLength)
             End If
             If linearLength.HasValue Then
                 criteria.Add(Function(t) t.LinearLength = linearLength)

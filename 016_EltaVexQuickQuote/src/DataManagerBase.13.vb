@@ -8,6 +8,70 @@ Imports EltaVex.QuickQuote.DataProvider
 Partial Public MustInherit Class DataManagerBase
     Implements IDataManager
 
+#Region " Connection "
+
+    ''' <summary>
+    ''' Opens the catalog database through the initialization context and notes which optional
+    ''' tables and columns this catalog's database holds.
+    ''' </summary>
+    Private Sub InitializeConnection()
+        Dim ex As Exception = Nothing
+        If Not m_initializationContext.TryGetConnection(m_catalogInfo, m_conn, ex) Then
+            Throw If(ex, New InvalidOperationException("The catalog database could not be opened."))
+        End If
+
+        m_additChargeMidevioExists = m_conn.TableExists("addit_charge_midevio")
+        m_certXrefExists = m_conn.TableExists("cert_xref")
+        m_custEntExists = m_conn.TableExists("cust_ent")
+        m_estarZonesExists = m_conn.TableExists("estar_zones")
+        m_energystar_zoneExists = m_conn.TableExists("energystar_zone")
+        m_itemCustTableExists = m_conn.TableExists("item_cust")
+        m_itemMidevioExists = m_conn.TableExists("item_midevio")
+        m_itemLeadTimeExists = m_conn.ColumnExists("item", "lead_time")
+        m_itemStatusCodeExists = m_conn.ColumnExists("item", "status_code")
+        m_jaControlExists = m_conn.TableExists("ja_control")
+        m_jAskAttrStdExists = m_conn.TableExists("j_askattr_std")
+        m_jAttrDtlExists = m_conn.TableExists("j_attr_dtl")
+        m_jBookEntityListExists = m_conn.ColumnExists("j_book", "entity_list")
+        m_jGenProdMasterGenericExists = m_conn.ColumnExists("j_genprod", "master_generic")
+        m_languageXrefTableExists = m_conn.TableExists("languagexref")
+        m_jPricePromoExists = m_conn.TableExists("j_price_promo")
+        m_jRawXrefGenericItemNoColumnExists = m_conn.ColumnExists("j_rawxref", "generic_item_no")
+        m_jRulesHdrExists = m_conn.TableExists("j_rules_hdr")
+        m_jDrwgReqRecTypeExists = m_conn.ColumnExists("j_drwgreq", "rec_type")
+        m_jSysDrvAttribListExists = m_conn.ColumnExists("j_sysdrv", "attrib_list")
+        m_jSysDrvLocSeqExists = m_conn.ColumnExists("j_sysdrv", "loc_seq")
+        m_leadTimeExists = m_conn.TableExists("lead_time")
+        m_locationTableExists = m_conn.TableExists("location")
+        m_lsqLineTableExists = m_conn.TableExists("lsq_line")
+        m_lsqLinePriceVersionColumnExists = m_lsqLineTableExists AndAlso m_conn.ColumnExists("lsq_line", "price_version")
+        m_pricDiscHasEffDates = m_conn.ColumnExists("pric_disc", "eff_start_date")
+        m_productLineSeqNoExists = m_conn.ColumnExists("productline", "seqno")
+        m_servicePartGroupExists = m_conn.TableExists("servicepartgroup")
+        m_titanVisibleExists = m_conn.ColumnExists("j_book", "titanvisible")
+        m_val_overrideExists = m_conn.TableExists("val_override")
+        m_jPriceValInEntityExists = m_conn.ColumnExists("j_price_val", "in_entity")
+    End Sub
+
+#End Region
+
+#Region " j_askattr "
+
+    ''' <summary>
+    ''' The display format and factor of one ask attribute.
+    ''' </summary>
+    Private NotInheritable Class JAskAttrRecord
+        Public ReadOnly Format As String
+        Public ReadOnly Factor As Integer
+
+        Public Sub New(format As String, factor As Integer)
+            Me.Format = format
+            Me.Factor = factor
+        End Sub
+    End Class
+
+#End Region
+
 #Region "JBOOK_ADD"
 
 #End Region
@@ -48,6 +112,23 @@ Partial Public MustInherit Class DataManagerBase
         ConfigsSearchedForByLikeConcat
         ConfigsSearchedForByConcat
         SearchedForByEntitySeriesConfig
+    End Enum
+
+    ''' <summary>
+    ''' The BomRef category holds the keys of both lookups below, so their values never meet.
+    ''' </summary>
+    Private Enum CacheDictionaryType
+        Ordinals
+        SelectByConcat
+        SelectByLikeConfig
+        SelectByEntitySeriesConfigCodeName
+    End Enum
+
+    Private Enum BomRefKeyIndexes
+        OrdinalsDictionary = 10
+        DeductionDictionaryByConcatField
+        BomRefDictionary
+        BomRefDictionaryForTryGet
     End Enum
 
 #End Region
@@ -384,6 +465,58 @@ End Class
 ''' </summary>
 Public Class DataManagerCache
     Private Shared m_logger As NLog.Logger = NLog.LogManager.GetCurrentClassLogger
+
+    ''' <summary>
+    ''' The categories of the cache, one a table or a kind of query result. The pieces of
+    ''' DataManagerBase name this enum under several names (see the project's imports).
+    ''' </summary>
+    Public Enum CacheType
+        AdditCharge_Midevio
+        AttributeGeneric
+        BomRef
+        BookCode
+        BookCodeAddCharge
+        BookCodeAttributes
+        CfgSpr
+        Codex
+        CustEnt
+        CustInfo
+        Customer
+        discount
+        EnergyStarZones
+        EntityResults
+        GenericsByGroupResults
+        GenRef
+        Item
+        ItemCust
+        ItemWhs
+        j_askattr
+        j_rawxref
+        j_rules_hdr
+        JAControl
+        JAskAttrStd
+        JAttrDtl
+        JAttrPick
+        JCostCtsk
+        JDrwgReq
+        JMullSub
+        JPricePromo
+        JShgcVlt
+        JUFactors
+        LanguageIndex
+        LanguageXref
+        LineAttributeResults
+        LsqLines
+        PricDisc
+        PriceDrivers
+        PriceValues
+        PriceVersions
+        RulesDetail
+        RulesHeader
+        RulesValue
+        Skus
+        SystemDriverResults
+    End Enum
 
 #Region " Initialize Cache "
 

@@ -14,7 +14,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' <summary>
     ''' Returns the bom_ref deduction as expected.
     ''' </summary>
-    Public Function TryGetBomRefDeduction(concatField As String, ByRef deduction As Double) As Boolean
+    Public Function TryGetBomRefDeduction(concatField As String, ByRef deduction As Double) As Boolean Implements IDataManager.TryGetBomRefDeduction
 
         ' Returns True and the deduction of the bom_ref row whose concat_field matches. Both
         ' found and not-found results are cached per concat field, so each field is queried at
@@ -97,7 +97,7 @@ Partial Public MustInherit Class DataManagerBase
 
         ' "E1", "S2" and "C3" give "E1-S2-C3". This key only records that the combination was
         ' queried, and it is compared case-insensitively.
-        Dim strEntitySeriesConfig As String = StringEx.Concat(entity, "-", seriesName, "-", config)
+        Dim strEntitySeriesConfig As String = String.Concat(entity, "-", seriesName, "-", config)
         Dim refList As List(Of IBomRef) = Nothing
         SyncLock m_cache
             Dim cacheData As Object = Nothing
@@ -200,7 +200,7 @@ Partial Public MustInherit Class DataManagerBase
         Dim bomRefListforSeriesByConfig As List(Of IBomRef) = GetBomRefListByEntitySeriesConfig(entity, seriesName, config)
         ' FirstOrDefault returns Nothing when no bom_ref meets the comparison. Otherwise it
         ' returns the first match in the order of the filtered list.
-        Return bomRefListforSeriesByConfig.FirstOrDefault(Function(p) ComparisonFunctions.MeetsCondition(p.CodeNameAsDecimal, codeNameOper, codeName))
+        Return bomRefListforSeriesByConfig.FirstOrDefault(Function(p) ComparisonFunctions.CompareItems(Val(p.CodeName), codeNameOper, codeName))
 
     End Function
 
@@ -235,11 +235,11 @@ Partial Public MustInherit Class DataManagerBase
                             Dim ordinals As Dictionary(Of String, Integer) = Nothing
                             ' Ordinals are cached once from the first j_book_add reader and
                             ' reused, so every later query must return the same column order.
-                            If m_cache.TryGetValue(CacheObjectTypes.BookCodeAddCharge, BookCodeAddChargeKeyIndexes.Ordinals, added) Then
+                            If m_cache.TryGetValue(CacheObjectTypes.BookCodeAddCharge, JBookAddKeys.Ordinals, added) Then
                                 ordinals = added
                             Else
                                 ordinals = DataReaderFunctions.GetOrdinals(reader)
-                                m_cache.Add(CacheObjectTypes.BookCodeAddCharge, BookCodeAddChargeKeyIndexes.Ordinals, ordinals)
+                                m_cache.Add(CacheObjectTypes.BookCodeAddCharge, JBookAddKeys.Ordinals, ordinals)
                             End If
                             Dim addDescOrdinal As Integer = DataReaderFunctions.GetOrdinal(ordinals, "add_desc")
                             Dim addOnOrdinal As Integer = DataReaderFunctions.GetOrdinal(ordinals, "add_on")
@@ -308,11 +308,11 @@ Partial Public MustInherit Class DataManagerBase
                         ' Ordinals are taken from the first j_book reader and reused for every
                         ' generic, which relies on SELECT * returning the same column order
                         ' each time.
-                        If m_cache.TryGetValue(CacheObjectTypes.BookCode, BookCodeKeyIndexes.Ordinals, cacheData) Then
+                        If m_cache.TryGetValue(CacheObjectTypes.BookCode, JBookKeys.Ordinals, cacheData) Then
                             dictOrdinals = cacheData
                         Else
                             dictOrdinals = DataReaderFunctions.GetOrdinals(reader)
-                            m_cache.Add(CacheObjectTypes.BookCode, BookCodeKeyIndexes.Ordinals, dictOrdinals)
+                            m_cache.Add(CacheObjectTypes.BookCode, JBookKeys.Ordinals, dictOrdinals)
                         End If
 
                         Dim bookcodeNameOrdinal As Integer = DataReaderFunctions.GetOrdinal(dictOrdinals, "bookcode")
@@ -423,7 +423,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' Never returns Nothing. The result is an empty BookCodeList when genericName is empty or
     ''' has no rows.
     ''' </summary>
-    Public Function GetBookCodesByGeneric(genericName As String) As IBookCodeList
+    Public Function GetBookCodesByGeneric(genericName As String) As IBookCodeList Implements IDataManager.GetBookCodesByGeneric
 
         Try
             Dim genericBookCodeList As New BookCodeList
@@ -446,7 +446,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' dictionary enumerates them. Returns an empty list when GetGenericsByProductGroup gives
     ''' Nothing.
     ''' </summary>
-    Public Function GetBookCodesByProductGroup(productGroupId As String) As IBookCodeList
+    Public Function GetBookCodesByProductGroup(productGroupId As String) As IBookCodeList Implements IDataManager.GetBookCodesByProductGroup
 
         Try
             Dim bookCodeListByProductGroup As New BookCodeList

@@ -190,7 +190,7 @@ Partial Public MustInherit Class DataManagerBase
         cfgSprList = New List(Of Predicate(Of ICfgSpr))
         ' Both tests are exact equality. decSize must equal the stored double exactly, so 0.5
         ' matches 0.5 but 0.5000001 does not.
-        cfgSprList.Add(Function(x) entityId = x.EntityType)
+        cfgSprList.Add(Function(x) entityId = x.EntityId)
         cfgSprList.Add(Function(y) decSize = y.DecSize)
 
         Return ListFunctions.FilterList(fullList, cfgSprList)
@@ -272,7 +272,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' <param name="entityId">The entity id.</param>
     ''' <returns>Returns the charge_cust.</returns>
     ''' <remarks>Implements the IDataManager Interface.</remarks>
-    Public Function GetChargeCustForCustNo(ByVal customerNumber As String, ByVal entityId As String) As String Implements IDataManager.GetChargeCustForCustNo
+    Public Function GetChargeCustForCustNo(ByVal customerNumber As String, ByVal entityId As String) As String
 
         Try
             Dim retVal As String = String.Empty
@@ -525,7 +525,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks>This method uses the m_custInfo variable because it is a memory copy of the db.</remarks>
-    Public Function GetDiscountDate(customerNumber As String) As Date Implements ProductCatalogs.IDataManager.GetDiscountDate
+    Public Function GetDiscountDate(customerNumber As String) As Date Implements Interfaces.ProductCatalogs.IDataManager.GetDiscountDate
 
         ' The incoming number is decrypted before the in-memory lookup, so callers pass the stored
         ' (encrypted) form of the customer ID.
@@ -542,7 +542,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' <param name="discountCode">The disc_code.</param>
     ''' <returns>Returns the Discount info.</returns>
     ''' <remarks>Implements the IDataManager Interface.</remarks>
-    Public Function GetDiscountData(ByVal discountCode As String) As IDiscount Implements IDataManager.GetDiscountData
+    Public Function GetDiscountData(ByVal discountCode As String) As Interfaces.Model.IDiscount Implements IDataManager.GetDiscountData
 
         Dim model As Discount = Nothing
         SyncLock m_cache
@@ -574,7 +574,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' <param name="pricingGroup">The pricing group (or "*")</param>
     ''' <param name="customerNumber">The customer number</param>
     ''' <returns></returns>
-    Public Function GetDiscountList(pricingGroup As String, customerNumber As String) As List(Of IPricDisc) Implements ProductCatalogs.IDataManager.GetDiscountList
+    Public Function GetDiscountList(pricingGroup As String, customerNumber As String) As List(Of IPricDisc) Implements Interfaces.ProductCatalogs.IDataManager.GetDiscountList
         'Returning the date range as today is a way to get all records that aren't expired
         Return GetDiscountList(pricingGroup, customerNumber, Now(), Now())
     End Function
@@ -624,7 +624,7 @@ Partial Public MustInherit Class DataManagerBase
     ''' <param name="pricingGroup">The pricing group (or "*").</param>
     ''' <param name="customerNumber">The customer number.</param>
     ''' <returns>Returns the Discount info.</returns>
-    Public Function GetDiscountList(pricingGroup As String, customerNumber As String, startDateToCheck? As Date, endDateToCheck? As Date) As List(Of IPricDisc) Implements ProductCatalogs.IDataManager.GetDiscountList
+    Public Function GetDiscountList(pricingGroup As String, customerNumber As String, startDateToCheck? As Date, endDateToCheck? As Date) As List(Of IPricDisc) Implements Interfaces.ProductCatalogs.IDataManager.GetDiscountList
 
         ' Customers held in memory are answered from there. That path skips this cache and the
         ' date filter below.

@@ -107,7 +107,7 @@ Partial Public MustInherit Class DataManagerBase
                 ' The cached path filters the whole master list, including entries added by
                 ' exact-match calls and other prefixes. The one-argument StartsWith compares
                 ' with the current culture, case-sensitively.
-                filters.Add(Function (itemIn As IGenRef) (itemIn.LookupValue.StartsWith(lookupBegins)))
+                filters.Add(Function (itemIn As IGenRef) (itemIn.LookUp.StartsWith(lookupBegins)))
                 rtnValues = ListFunctions.FilterDictionaryToList(Of String, IGenRef)(masterList, filters)
             Else
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.GenRef, CachePerformanceCounterManager.CacheActionType.Miss)
@@ -173,7 +173,7 @@ Partial Public MustInherit Class DataManagerBase
                 ' Ordinal comparison keeps entries at or above lookupGE. With prefix "SZ" and
                 ' lookupGE "SZ05", "SZ05" and "SZ10" remain and "SZ01" is dropped. Ordinally
                 ' "SZ10" sorts before "SZ2".
-                filters.Add(Function (itemIn As IGenRef) StringComparer.Ordinal.Compare(itemIn.LookupValue, lookupGE) >= 0)
+                filters.Add(Function (itemIn As IGenRef) StringComparer.Ordinal.Compare(itemIn.LookUp, lookupGE) >= 0)
 
                 genRefList = ListFunctions.FilterList(Of IGenRef)(genRefList, filters)
             End If
@@ -476,7 +476,7 @@ Partial Public MustInherit Class DataManagerBase
 
             'Apply date filter 
             Dim filters As New List(Of Predicate(Of IPromoCode))
-            filters.Add(Function(itemIn As IPromoCode) (itemIn.DateRangeContains(activeDate)))
+            filters.Add(Function(itemIn As IPromoCode) (itemIn.StartDate <= activeDate AndAlso itemIn.EndDate >= activeDate))
             Dim filteredPromoCodes As IPromoCodeList = allPromoCodes.GetFilteredListByFilters(filters)
 
             Dim rtnValue As IPromoCode = Nothing

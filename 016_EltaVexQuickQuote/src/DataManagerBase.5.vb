@@ -326,7 +326,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim filters As New List(Of Predicate(Of IItemWhs))
             ' Both item number and warehouse must match. If several rows match, the first one in
             ' the filtered list sets the price.
-            filters.Add(Function(item) item.ItemNo = itemId AndAlso item.WhsCode = whsCode)
+            filters.Add(Function(item) item.ItemNumber = itemId AndAlso item.WhsCode = whsCode)
             Dim filtered As List(Of IItemWhs) = ListFunctions.FilterList(Of IItemWhs)(itemWhsList, filters)
             If filtered IsNot Nothing AndAlso filtered.Count > 0 Then
                 ' Only Price01 is used as the item price.
@@ -451,7 +451,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim filters As New List(Of Predicate(Of IPromoCode))
             ' Both ends are inclusive and use local time, and DateTime.Now is read again for each
             ' item.
-            filters.Add(Function(item) item.EffectiveDate <= System.DateTime.Now AndAlso item.ExpirationDate >= System.DateTime.Now)
+            filters.Add(Function(item) item.StartDate <= System.DateTime.Now AndAlso item.EndDate >= System.DateTime.Now)
 
             Dim filteredListFromFilters As IPromoCodeList = allPromoCodes.GetFilteredListByFilters(filters)
 
@@ -506,7 +506,7 @@ Partial Public MustInherit Class DataManagerBase
                 ' promoCodes must not be Nothing, because ToLower would throw, and the error would
                 ' be logged and rethrown. Both sides are lowercased, so codes match regardless of
                 ' case. Drivers whose promo code is empty or "*" always pass.
-                Dim chargePromoCodes() As String = StringFunctions.Split(promoCodes.ToLower, ",")
+                Dim chargePromoCodes() As String = StringFunctions.Split(promoCodes.ToLower, ",").ToArray()
                 filters.Add(Function(item) chargePromoCodes.Contains(item.PromoCode.ToLower) OrElse item.PromoCode = "*" OrElse String.IsNullOrEmpty(item.PromoCode))
                 If useGenericPattern Then
                     ' For price code "F" three spaces are appended to the ValEntity pattern, so
@@ -516,10 +516,10 @@ Partial Public MustInherit Class DataManagerBase
                     genericName = genericName.ToUpper
                     ' genericName was upper-cased above, and that upper-cased value is what the
                     ' catch block logs.
-                    filters.Add(Function(item) (item.PriceCode = "F" AndAlso genericName Like item.ValEntity & "   ") OrElse (item.PriceCode <> "F" AndAlso genericName Like item.ValEntity))
+                    filters.Add(Function(item) (item.PriceCode = "F" AndAlso genericName Like item.ValidEntities & "   ") OrElse (item.PriceCode <> "F" AndAlso genericName Like item.ValidEntities))
                 Else
                     ' Without pattern matching, ValEntity must equal the generic name as passed.
-                    filters.Add(Function(item) item.ValEntity = genericName)
+                    filters.Add(Function(item) item.ValidEntities = genericName)
                 End If
                 ' Drivers with price code "H" are always left out of this list.
                 filters.Add(Function(item) item.PriceCode <> "H")

@@ -387,13 +387,13 @@ Partial Public MustInherit Class DataManagerBase
         If Not (type Is Nothing) Then
             ' type is parsed again for every item that is tested. A non-numeric type throws
             ' FormatException, but only when the cached list has at least one item.
-            predicates.Add(Function(item) CInt(item.ItemType) = Integer.Parse(type))
+            predicates.Add(Function(item) CInt(item.Type) = Integer.Parse(type))
         End If
 
         If Not (itemNumber Is Nothing) Then
             ' Ordinal, case-sensitive substring match, so "12" also matches "A123". An empty
             ' itemNumber matches every item.
-            predicates.Add(Function(item) item.ItemNo.Contains(itemNumber))
+            predicates.Add(Function(item) item.ItemNumber.Contains(itemNumber))
         End If
 
         If predicates.Count = 0 Then
@@ -412,7 +412,7 @@ Partial Public MustInherit Class DataManagerBase
 
         ' itemNumber must not be Nothing, because String.Contains throws ArgumentNullException
         ' on Nothing. The matching is the same substring match that GetItemList uses.
-        predicates.Add(Function(itmWhs) itmWhs.ItemNo.Contains(itemNumber))
+        predicates.Add(Function(itmWhs) itmWhs.ItemNumber.Contains(itemNumber))
 
         Return ListFunctions.FilterList(result, predicates)
     End Function
@@ -514,12 +514,12 @@ Partial Public MustInherit Class DataManagerBase
         End Try
     End Function
 
-    Public Function RuleHeaderExists(ruleCategory As String, ruleCode As String) As Boolean
+    Public Function RuleHeaderExists(ruleCategory As String, ruleCode As String) As Boolean Implements Interfaces.ProductCatalogs.IDataManager.RuleHeaderExists
         Dim ruleRecord = GetRuleHeader(ruleCategory, ruleCode)
         Return Not (ruleRecord Is Nothing)
     End Function
 
-    Public Function GetRuleHeader(ruleCategory As String, ruleCode As String) As Model.IRuleHeader
+    Public Function GetRuleHeader(ruleCategory As String, ruleCode As String) As Model.IRuleHeader Implements Interfaces.ProductCatalogs.IDataManager.GetRuleHeader
         'ruleCategory:   the rule category to use as the parent, or 0.0 to return a list of parent rule
         'ruleCode:   the rule code (within the provided category) to find
         Try
@@ -622,7 +622,7 @@ Partial Public MustInherit Class DataManagerBase
                 Else
                     Dim predicates As New List(Of Predicate(Of Model.IRuleHeader))
 
-                    predicates.Add(Function(rh) rh.RuleCategory = ruleCategory)
+                    predicates.Add(Function(rh) rh.Category = ruleCategory)
 
                     If String.IsNullOrEmpty(key1) Then
                         predicates.Add(AddressOf ListFunctions.NoMatchRequired)

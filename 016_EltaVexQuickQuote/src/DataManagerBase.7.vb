@@ -13,23 +13,12 @@ Partial Public MustInherit Class DataManagerBase
 	Implements IDataManager
 
 	''' <summary>
-	''' Doubles single quotes so a value can sit inside a quoted SQL literal, for example O'Neil
-	''' becomes O''Neil. Null and empty are returned unchanged.
-	''' </summary>
-	Private Shared Function EscapeSqlLiteral(value As String) As String
-		If (String.IsNullOrEmpty(value)) Then
-			Return value
-		End If
-		Return value.Replace("'", "''")
-	End Function
-
-	''' <summary>
 	''' Gets the rule details of a particular rule
 	''' </summary>
 	''' <param name="headerId">Rule Id</param>
 	''' <param name="parentId">Parent Rule Id</param>
 	''' <returns> The rule details </returns>
-	Public Function GetRuleDetails(headerId As String, parentId As Integer) As List(Of IRuleDetail)
+	Public Function GetRuleDetails(headerId As String, parentId As Integer) As List(Of IRuleDetail) Implements IDataManager.GetRuleDetails
 		Try
 			Dim ruleDetails As New List(Of IRuleDetail)
 			' parentId is an Integer, so it is formatted without quotes. ORDER BY node_seq
@@ -75,7 +64,7 @@ Partial Public MustInherit Class DataManagerBase
 	''' <param name="headerId">Rule Id</param>
 	''' <param name="valueId">Value Id</param>
 	''' <returns> The rule value </returns>
-	Public Function GetRuleValues(headerId As String, valueId As String) As List(Of IRuleValue)
+	Public Function GetRuleValues(headerId As String, valueId As String) As List(Of IRuleValue) Implements IDataManager.GetRuleValues
 		Try
 			Dim ruleValues As New List(Of IRuleValue)
 			Dim strCriteria As String = String.Format("SELECT * FROM j_rules_val WHERE hdr_id = '{0}' AND val_id = '{1}'", _
@@ -118,7 +107,7 @@ Partial Public MustInherit Class DataManagerBase
 
 	Private Sub ClearCustomerInfoFromCache()
 		SyncLock m_cache
-			m_cache.Clear(DataManagerCache.ObjectType.CustInfo)
+			m_cache.Clear(DataManagerCache.CacheType.CustInfo)
 		End SyncLock
 	End Sub
 
@@ -240,7 +229,7 @@ Partial Public MustInherit Class DataManagerBase
 	End Function
 
 	Private Function GetAttributeValue(lineItem As ILineItem, attributeName As String) As String
-		Dim attr As IAttribute = Nothing
+		Dim attr As Interfaces.Attributer.IAttribute = Nothing
 		Dim value As String = String.Empty
 		If (lineItem.MIDEVIOAttributes.TryGetValue(attributeName, attr)) Then
 			' Ask attributes take their value from Value, and all other types from
@@ -341,7 +330,7 @@ Partial Public MustInherit Class DataManagerBase
 
 			'Clear cached Price Adjustment Records.
 			If (category = DataCategoryTypes.JAControl) Then
-				m_cache.Clear(DataManagerCache.ObjectType.JAControl)
+				m_cache.Clear(DataManagerCache.CacheType.JAControl)
 			End If
 
 			'Clear cached rules
@@ -352,9 +341,9 @@ Partial Public MustInherit Class DataManagerBase
 				' of the three rule tables changed. The Exit Sub below keeps these three
 				' categories away from the numeric cast at the end.
 				SyncLock m_cache
-					m_cache.Clear(DataManagerCache.ObjectType.RulesHeader)
-					m_cache.Clear(DataManagerCache.ObjectType.RulesDetail)
-					m_cache.Clear(DataManagerCache.ObjectType.RulesValue)
+					m_cache.Clear(DataManagerCache.CacheType.RulesHeader)
+					m_cache.Clear(DataManagerCache.CacheType.RulesDetail)
+					m_cache.Clear(DataManagerCache.CacheType.RulesValue)
 				End SyncLock
 
 				Exit Sub
@@ -364,10 +353,10 @@ Partial Public MustInherit Class DataManagerBase
 
 			SyncLock m_cache
 				' This cast assumes each remaining DataCategoryTypes value has the same
-				' numeric value as the matching DataManagerCache.ObjectType member. Adding a
+				' numeric value as the matching DataManagerCache.CacheType member. Adding a
 				' category without a matching ObjectType value would clear the wrong cache or
 				' none.
-				m_cache.Clear(CType(category, DataManagerCache.ObjectType))
+				m_cache.Clear(CType(category, DataManagerCache.CacheType))
 			End SyncLock
 		Catch ex As Exception
 			m_logger.ErrorException("category=" & CStr(category), ex)
@@ -396,13 +385,13 @@ Partial Public MustInherit Class DataManagerBase
 		SyncLock m_cache
 			' As with the other cached lookups, the query runs while m_cache is locked, so all
 			' m_cache users wait on it.
-			If (Not m_cache.TryGetValue(DataManagerCache.ObjectType.JMullSub, key, value)) Then
+			If (Not m_cache.TryGetValue(DataManagerCache.CacheType.JMullSub, key, value)) Then
 				CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_mullsub, CachePerformanceCounterManager.CacheActionType.Miss)
 				Using cmd As New GetJMullSub(Me.Connection, genericName, matchVal1, matchVal2, matchVal3)
 					table = cmd.GetTable()
 				End Using
 
-				m_cache.Add(DataManagerCache.ObjectType.JMullSub, key, table)
+				m_cache.Add(DataManagerCache.CacheType.JMullSub, key, table)
 				CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_mullsub, CachePerformanceCounterManager.CacheActionType.Add)
 			Else
 				CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_mullsub, CachePerformanceCounterManager.CacheActionType.Hit)
@@ -412,7 +401,7 @@ Partial Public MustInherit Class DataManagerBase
 		Return table
 	End Function
 
-	Private Function IDataManager_GetValidMullSublineGenerics(genericName As String, matchVal1 As String, matchVal2 As String, matchVal3 As String) As String Implements IDataManager.GetValidMullSublineGenerics
+	Private Function GetValidMullSublineGenerics(genericName As String, matchVal1 As String, matchVal2 As String, matchVal3 As String) As String Implements IDataManager.GetValidMullSublineGenerics
 		Try
 			Dim table As DataTable = GetJMullSubData(genericName, matchVal1, matchVal2, matchVal3)
 			If (table IsNot Nothing AndAlso table.Rows.Count > 0) Then
@@ -445,7 +434,7 @@ Partial Public MustInherit Class DataManagerBase
 		Dim cache As Object = Nothing
 		Dim codes As Dictionary(Of String, Codex) = Nothing
 		SyncLock m_cache
-			If (Not m_cache.TryGetValue(DataManagerCache.ObjectType.Codex, codeId, cache)) Then
+			If (Not m_cache.TryGetValue(DataManagerCache.CacheType.Codex, codeId, cache)) Then
 				codes = New Dictionary(Of String, Codex)(StringComparer.OrdinalIgnoreCase)
 
 				Dim criteria As String = String.Format(CODEX_SELECT_BY_IDENTIFIER, EscapeSqlLiteral(codeId))
@@ -469,7 +458,7 @@ Partial Public MustInherit Class DataManagerBase
 
 				' An identifier with no rows still caches an empty dictionary, so later
 				' lookups for it skip the database.
-				m_cache.Add(DataManagerCache.ObjectType.Codex, codeId, codes)
+				m_cache.Add(DataManagerCache.CacheType.Codex, codeId, codes)
 			Else
 				codes = CType(cache, Dictionary(Of String, Codex))
 			End If
@@ -500,13 +489,13 @@ Partial Public MustInherit Class DataManagerBase
 		Dim table As DataTable = Nothing
 
 		SyncLock m_cache
-			If (Not m_cache.TryGetValue(DataManagerCache.ObjectType.JDrwgReq, key, value)) Then
+			If (Not m_cache.TryGetValue(DataManagerCache.CacheType.JDrwgReq, key, value)) Then
 				CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_drwg_req, CachePerformanceCounterManager.CacheActionType.Miss)
 				Using cmd As New GetJDrwgReq(Me.Connection, entityId, genericName)
 					table = cmd.GetTable()
 				End Using
 				CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_drwg_req, CachePerformanceCounterManager.CacheActionType.Add)
-				m_cache.Add(DataManagerCache.ObjectType.JDrwgReq, key, table)
+				m_cache.Add(DataManagerCache.CacheType.JDrwgReq, key, table)
 			Else
 				CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_drwg_req, CachePerformanceCounterManager.CacheActionType.Hit)
 				table = CType(value, DataTable)

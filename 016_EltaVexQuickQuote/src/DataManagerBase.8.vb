@@ -20,21 +20,21 @@ Partial Public MustInherit Class DataManagerBase
 
 #Region " Public Methods"
 
-    Private Function GetAttributeListByGeneric(ByVal genericName As String) As List(Of IAttribute)
+    Private Function GetAttributeListByGeneric(ByVal genericName As String) As List(Of Interfaces.Model.IAttribute)
         ' An empty or null name returns Nothing without touching the cache.
         If String.IsNullOrEmpty(genericName) Then Return Nothing
 
         Dim cacheValue As Object = Nothing
-        Dim resultList As List(Of IAttribute)
+        Dim resultList As List(Of Interfaces.Model.IAttribute)
         ' The lock is held across the database query, so a cache miss for one generic blocks
         ' lookups for all other generics until the read finishes. The check, the load and the add
         ' stay together so two threads cannot load the same generic twice.
         SyncLock m_cache
-            If m_cache.TryGetValue(DataManagerCache.eCacheTables.AttributeGeneric, genericName, cacheValue) Then
-                resultList = DirectCast(cacheValue, List(Of IAttribute))
+            If m_cache.TryGetValue(DataManagerCache.CacheType.AttributeGeneric, genericName, cacheValue) Then
+                resultList = DirectCast(cacheValue, List(Of Interfaces.Model.IAttribute))
                 m_logger.Debug("Retrieved {0} cached attribute records for generic '{1}'.", resultList.Count, genericName)
             Else
-                resultList = New List(Of IAttribute)
+                resultList = New List(Of Interfaces.Model.IAttribute)
 
                 ' Single quotes are doubled so the name stays inside the SQL string literal, e.g.
                 ' O'Neil becomes O''Neil.
@@ -96,11 +96,11 @@ Partial Public MustInherit Class DataManagerBase
                         ' generic, which holds only while SELECT * on j_attr keeps the same column
                         ' order. If the table is altered while the cache is alive, every later
                         ' read would map values to the wrong columns.
-                        If m_cache.TryGetValue(DataManagerCache.eCacheTables.AttributeGeneric, 0, cacheValue) Then
+                        If m_cache.TryGetValue(DataManagerCache.CacheType.AttributeGeneric, 0, cacheValue) Then
                             attributeOrdinals = DirectCast(cacheValue, Dictionary(Of String, Integer))
                         Else
                             attributeOrdinals = DataReaderFunctions.GetOrdinals(reader)
-                            m_cache.Add(DataManagerCache.eCacheTables.AttributeGeneric, 0, attributeOrdinals)
+                            m_cache.Add(DataManagerCache.CacheType.AttributeGeneric, 0, attributeOrdinals)
                         End If
                         genericItemNoOrdinal = DataReaderFunctions.GetOrdinal(attributeOrdinals, "generic_item_no")
                         attrNoOrdinal = DataReaderFunctions.GetOrdinal(attributeOrdinals, "attr_no")
@@ -185,7 +185,7 @@ Partial Public MustInherit Class DataManagerBase
 
                 ' An empty list is cached too, so a generic with no j_attr rows is not queried
                 ' again while the cache lives.
-                m_cache.Add(DataManagerCache.eCacheTables.AttributeGeneric, genericName, resultList)
+                m_cache.Add(DataManagerCache.CacheType.AttributeGeneric, genericName, resultList)
                 m_logger.Debug("Retrieved and cached {0} attribute records from the database for generic '{1}'.", resultList.Count, genericName)
             End If
         End SyncLock
@@ -195,19 +195,19 @@ Partial Public MustInherit Class DataManagerBase
 
 #Region " IDataManager Interface"
 
-    Private Function GetAttributeData(genericName As String) As List(Of IAttribute) Implements IDataManager.GetAttributeData
+    Private Function GetAttributeData(genericName As String) As List(Of Interfaces.Model.IAttribute) Implements IDataManager.GetAttributeData
         Try
             Dim masterGeneric As String = GetMasterGeneric(genericName)
             ' The master generic takes precedence. Attributes are loaded and cached under the
             ' master's name, so all generics that share a master share one cache entry.
             Dim resultGeneric As String = ComparisonFunctions.IfElse(Not String.IsNullOrEmpty(masterGeneric), masterGeneric, genericName)
 
-            Dim atts As List(Of IAttribute) = GetAttributeListByGeneric(resultGeneric)
+            Dim atts As List(Of Interfaces.Model.IAttribute) = GetAttributeListByGeneric(resultGeneric)
 
             ' This returns a new list so callers can add or remove entries without changing the
             ' cached list. The IAttribute objects themselves are still the cached instances, so
             ' changing one changes it for every later caller.
-            Return New List(Of IAttribute)(atts)
+            Return New List(Of Interfaces.Model.IAttribute)(atts)
         Catch ex As Exception
             m_logger.ErrorException("genericName=" & genericName, ex)
             Throw
@@ -488,7 +488,7 @@ Partial Public MustInherit Class DataManagerBase
                 SyncLock m_cache
                     ' The zip code is used as given, both as the cache key and as the query value.
                     ' It is not trimmed, so "12345" and " 12345" are separate entries.
-                    If m_cache.TryGetValue(DataManagerCache.eCacheTables.EnergyStarZones, zipCode, cacheValue) Then
+                    If m_cache.TryGetValue(DataManagerCache.CacheType.EnergyStarZones, zipCode, cacheValue) Then
                         estarZone = DirectCast(cacheValue, EstarZone)
                     Else
                         Using command As New DataManagerCommands.GetEnergyStarZoneData(Me.Connection, zipCode)
@@ -503,7 +503,7 @@ Partial Public MustInherit Class DataManagerBase
 
                         ' This also runs when no row was found, so the zip code is stored with
                         ' Nothing and the outcome is recorded for it.
-                        m_cache.Add(DataManagerCache.eCacheTables.EnergyStarZones, zipCode, estarZone)
+                        m_cache.Add(DataManagerCache.CacheType.EnergyStarZones, zipCode, estarZone)
                     End If
                 End SyncLock
             End If

@@ -477,7 +477,7 @@ Partial Public MustInherit Class DataManagerBase
         End Try
     End Function
 
-    Public Function SystemDriverDataExists(genericName As String) As Boolean
+    Public Function SystemDriverDataExists(genericName As String) As Boolean Implements IDataManager.SystemDriverDataExists
         Try
             Dim driverList = GetSystemDriverListByGeneric(genericName)
             ' This loads and caches the driver list as a side effect. An empty name gives False.

@@ -102,7 +102,7 @@ Partial Public MustInherit Class DataManagerBase
     Private m_cachedPriceValues As System.Collections.Generic.Dictionary(Of String, Double) = New Dictionary(Of String, Double)(System.StringComparer.OrdinalIgnoreCase)
 
     Private m_cacheCustomerHasPricDisc As Dictionary(Of String, Boolean) = New Dictionary(Of String, Boolean)(System.StringComparer.OrdinalIgnoreCase)
-    Private m_cachePricDiscRecords As Dictionary(Of String, PricDiscRecord) = New Dictionary(Of String, PricDiscRecord)(System.StringComparer.OrdinalIgnoreCase)
+    Private m_cachePricDiscRecords As Dictionary(Of String, PricDisc) = New Dictionary(Of String, PricDisc)(System.StringComparer.OrdinalIgnoreCase)
     Private m_cache As New DataManagerCache()
 
     Private m_catalogMidevioId As String = String.Empty

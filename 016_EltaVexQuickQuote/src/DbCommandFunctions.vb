@@ -218,7 +218,7 @@ Public NotInheritable Class DbCommandFunctions
         ' Get DataReaders registered with DataSets
         Dim refColFI As System.Reflection.FieldInfo
 
-        If TypeOf con Is Data.SqlClient.SqlConnection Then
+        If TypeOf con Is System.Data.SqlClient.SqlConnection Then
             ' For SqlConnection the reference collection field sits two base types above the inner
             ' connection's type; for other providers it sits one level up.
             refColFI = innerConType.BaseType.BaseType.GetField("_referenceCollection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
@@ -249,7 +249,7 @@ Public NotInheritable Class DbCommandFunctions
         Dim isAlive As Boolean
         Dim inUse As Boolean
         Dim text As Object
-        Dim targetCmd As Data.Common.DbCommand
+        Dim targetCmd As System.Data.Common.DbCommand
 
         ' The listing is stamped with local date and time so that successive dumps can be told
         ' apart.
@@ -269,17 +269,17 @@ Public NotInheritable Class DbCommandFunctions
                     i, inUse, text.GetType(), text.GetHashCode())
 
                 targetCmd = Nothing
-                If TypeOf text Is Data.Common.DbDataReader Then
-                    Dim targetDr As Data.Common.DbDataReader = TryCast(text, Data.Common.DbDataReader)
+                If TypeOf text Is System.Data.Common.DbDataReader Then
+                    Dim targetDr As System.Data.Common.DbDataReader = TryCast(text, System.Data.Common.DbDataReader)
                     Try
                         ' A reader's command comes from a non-public property; if that lookup
                         ' fails, the item is still reported, just without a Command element.
-                        targetCmd = TryCast(text.GetType.GetProperty("Command", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(text, Nothing), Data.Common.DbCommand)
+                        targetCmd = TryCast(text.GetType.GetProperty("Command", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(text, Nothing), System.Data.Common.DbCommand)
                     Catch
                         ' Ignore Error Here.
                     End Try
-                ElseIf TypeOf text Is Data.Common.DbCommand Then
-                    targetCmd = TryCast(text, Data.Common.DbCommand)
+                ElseIf TypeOf text Is System.Data.Common.DbCommand Then
+                    targetCmd = TryCast(text, System.Data.Common.DbCommand)
                 End If
 
                 If targetCmd IsNot Nothing Then

@@ -53,7 +53,7 @@ Public NotInheritable Class DiscountFunctions
         End If
 
         'Now get the persisted discount of that IDetail.
-        Dim catalog As ICatalog = detailFound.Catalog
+        Dim catalog As Interfaces.CatalogManager.ICatalog = detailFound.Catalog
         ' Customer and charge customer come from the detail's response string, not the license.
         ' The charge customer is not blanked here, but GetPersistedDiscount skips it when it
         ' equals the customer.
@@ -107,7 +107,7 @@ ErrorHandler:
     ''' </returns>
     Public Shared Function GetDiscountFactor(ByVal license As ILicense,
                                              ByVal detail As IDetail,
-                                             ByVal catalog As ICatalog) As Double
+                                             ByVal catalog As Interfaces.CatalogManager.ICatalog) As Double
         On Error GoTo ErrorHandler
 
         Dim dataManager As IDataManager = catalog.DataManager
@@ -196,8 +196,8 @@ ErrorHandler:
                                              ByVal dataManager As IDataManager) As Double
         On Error GoTo ErrorHandler
 
-        Dim catalog As ICatalog = lineItem.ProductCatalog
-        Dim attrib As IAttribute = Nothing
+        Dim catalog As Interfaces.CatalogManager.ICatalog = lineItem.ProductCatalog
+        Dim attrib As Interfaces.Attributer.IAttribute = Nothing
         Dim pricingGroup As String = String.Empty
         Dim chargeCust As String = Nothing
         Dim d As Double
@@ -269,7 +269,7 @@ ErrorHandler:
     ''' Returns the discount as a fraction, for example 0.25 for 25 percent, or zero when no
     ''' discount is found.
     ''' </summary>
-    Private Shared Function GetPersistedDiscount(ByVal catalog As ICatalog,
+    Private Shared Function GetPersistedDiscount(ByVal catalog As Interfaces.CatalogManager.ICatalog,
                                                  ByVal license As ILicense,
                                                  ByVal pricingGroup As String,
                                                  ByVal customerID As String,
@@ -286,7 +286,7 @@ ErrorHandler:
         Dim updated As Double = 0.0
         Dim pricDiscs As List(Of IPricDisc) = Nothing
 
-        Dim discountRepository As IDiscount = license.GetDiscounts(catalogEPCID)
+        Dim discountRepository As Interfaces.IDiscount = license.GetDiscounts(catalogEPCID)
         ' The backend is read when this customer's discount date is newer than the license's
         ' last-modified date, or when the license holds no discounts for this catalog yet.
         ' Otherwise the stored discounts are used, and only when the license is newer than the
@@ -378,8 +378,8 @@ ErrorHandler:
                                     New Object() {catalog, license, pricingGroup, customerID, chargeCustomerID, catalogEPCID}, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
-    Private Shared Function GetCompanyDiscount(ByVal customerDiscounts As IDiscount,
-                                               ByVal manufacturerDiscounts As IDiscount) As Double
+    Private Shared Function GetCompanyDiscount(ByVal customerDiscounts As Interfaces.IDiscount,
+                                               ByVal manufacturerDiscounts As Interfaces.IDiscount) As Double
         Dim companyDiscount As Double
         On Error GoTo ErrorHandler
 
@@ -413,8 +413,8 @@ ErrorHandler:
     ''' <param name="customerDiscounts">A dictionary of customer discounts.</param>
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <returns>The discount percentage.</returns>
-    Public Shared Function CalculateDiscountFromMarginPercent(ByVal customerDiscounts As IDiscount,
-                                                              ByVal manufacturerDiscounts As IDiscount) As Double
+    Public Shared Function CalculateDiscountFromMarginPercent(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                              ByVal manufacturerDiscounts As Interfaces.IDiscount) As Double
         On Error GoTo ErrorHandler
 
         Dim d As Double
@@ -450,8 +450,8 @@ ErrorHandler:
     ''' <param name="customerDiscounts">A dictionary of customer discounts.</param>
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <returns>The discount percentage.</returns>
-    Public Shared Function CalculateDiscountFromMarkupAmount(ByVal customerDiscounts As IDiscount,
-                                                             ByVal manufacturerDiscounts As IDiscount,
+    Public Shared Function CalculateDiscountFromMarkupAmount(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                             ByVal manufacturerDiscounts As Interfaces.IDiscount,
                                                              ByVal listPrice As Double) As Double
         On Error GoTo ErrorHandler
 
@@ -500,8 +500,8 @@ ErrorHandler:
     ''' <param name="customerDiscounts">A dictionary of customer discounts.</param>
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <returns>The Markup amount.</returns>
-    Public Shared Function CalculateMarkupAmount(ByVal customerDiscounts As IDiscount,
-                                                 ByVal manufacturerDiscounts As IDiscount,
+    Public Shared Function CalculateMarkupAmount(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                 ByVal manufacturerDiscounts As Interfaces.IDiscount,
                                                  ByVal listPrice As Double) As Double
         On Error GoTo ErrorHandler
 
@@ -543,8 +543,8 @@ ErrorHandler:
     ''' <param name="customerDiscounts">A dictionary of customer discounts.</param>
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <returns>The Manufacturer Discount Multiplier.</returns>
-    Public Shared Function CalculateCompanyDiscountMultiplier(ByVal customerDiscounts As IDiscount,
-                                                              ByVal manufacturerDiscounts As IDiscount) As Double
+    Public Shared Function CalculateCompanyDiscountMultiplier(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                              ByVal manufacturerDiscounts As Interfaces.IDiscount) As Double
         On Error GoTo ErrorHandler
 
         Dim multiplier As Double = GetCompanyDiscount(customerDiscounts, manufacturerDiscounts)
@@ -574,8 +574,8 @@ ErrorHandler:
     ''' <param name="customerDiscounts">A dictionary of customer discounts.</param>
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <returns>The discount percentage.</returns>
-    Public Shared Function CalculateDiscountFromMarkupPercent(ByVal customerDiscounts As IDiscount,
-                                                              ByVal manufacturerDiscounts As IDiscount) As Double
+    Public Shared Function CalculateDiscountFromMarkupPercent(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                              ByVal manufacturerDiscounts As Interfaces.IDiscount) As Double
         On Error GoTo ErrorHandler
 
         Dim netPrice As Double = 0.0
@@ -618,11 +618,11 @@ ErrorHandler:
     ''' <param name="customerDiscounts">A dictionary of customer discounts.</param>
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <returns>The discount percentage.</returns>
-    Public Shared Function GetDiscountPercentage(ByVal customerDiscounts As IDiscount,
-                                                 ByVal manufacturerDiscounts As IDiscount,
+    Public Shared Function GetDiscountPercentage(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                 ByVal manufacturerDiscounts As Interfaces.IDiscount,
                                                  ByVal license As ILicense,
                                                  ByVal detail As IDetail,
-                                                 ByVal catalog As ICatalog) As Double
+                                                 ByVal catalog As Interfaces.CatalogManager.ICatalog) As Double
         On Error GoTo ErrorHandler
 
         'if end customer type user then get discount factor based on end customer number
@@ -661,8 +661,8 @@ ErrorHandler:
     ''' <param name="customerDiscounts">A dictionary of customer discounts.</param>
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <returns>The discount percentage.</returns>
-    Public Shared Function GetDiscountPercentage(ByVal customerDiscounts As IDiscount,
-                                                 ByVal manufacturerDiscounts As IDiscount,
+    Public Shared Function GetDiscountPercentage(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                 ByVal manufacturerDiscounts As Interfaces.IDiscount,
                                                  ByVal license As ILicense,
                                                  ByVal lineitem As ILineItem,
                                                  ByVal dataManager As IDataManager,
@@ -706,8 +706,8 @@ ErrorHandler:
     ''' <param name="manufacturerDiscounts">A dictionary of manufacturer discounts.</param>
     ''' <param name="listPrice">The Base List Price.</param>
     ''' <returns>The Margin Discount.</returns>
-    Public Shared Function GetMarginDiscount(ByVal customerDiscounts As IDiscount,
-                                             ByVal manufacturerDiscounts As IDiscount,
+    Public Shared Function GetMarginDiscount(ByVal customerDiscounts As Interfaces.IDiscount,
+                                             ByVal manufacturerDiscounts As Interfaces.IDiscount,
                                              ByVal listPrice As Double) As Double
         Dim marginDiscount As Double = 0.0
         Dim componentValue As Double = Nothing
@@ -735,8 +735,8 @@ ErrorHandler:
     ''' <param name="factor">The Markup/Markdown factor.</param>
     ''' <param name="listPrice">Base List Price.</param>
     ''' <returns>The Discount Percent.</returns>
-    Public Shared Function CalculateDiscountPercentage(ByVal customerDiscounts As IDiscount,
-                                                       ByVal manufacturerDiscounts As IDiscount,
+    Public Shared Function CalculateDiscountPercentage(ByVal customerDiscounts As Interfaces.IDiscount,
+                                                       ByVal manufacturerDiscounts As Interfaces.IDiscount,
                                                        ByVal factor As Double,
                                                        ByVal listPrice As Double) As Double
         On Error GoTo ErrorHandler
@@ -828,7 +828,7 @@ ErrorHandler:
                                     New Object() {settings, section, keys, discounts}, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
-    Public Shared Sub SaveIniPersistedDiscounts(ByVal settings As ISettings, ByVal discount As IDiscount)
+    Public Shared Sub SaveIniPersistedDiscounts(ByVal settings As ISettings, ByVal discount As Interfaces.IDiscount)
         On Error GoTo ErrorHandler
 
         Dim mydiscounts As Dictionary(Of String, Double) = discount.DiscountDictionary

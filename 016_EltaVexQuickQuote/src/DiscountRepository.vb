@@ -70,7 +70,7 @@ Public Class DiscountRepository
     Public Function GetManufacturerDiscount(catalogID As Guid) As IDiscount Implements IDiscountRepository.GetManufacturerDiscount
         Dim value As IDiscount = Nothing
         If m_manufacturerDiscounts.TryGetValue(catalogID, value) = False Then
-            value = New Discount
+            value = New Core.Discount
         End If
 
         Return value
@@ -101,7 +101,7 @@ Public Class DiscountRepository
             discount.UpdateValue(key, value)
             returnValue = True
         Else
-            discount = New Discount
+            discount = New Core.Discount
             discount.Add(key, value)
             m_manufacturerDiscounts.Add(catalogID, discount)
         End If
@@ -137,7 +137,7 @@ Public Class DiscountRepository
         ' Each product line gets its own new Discount filled by CopyObject, so this repository
         ' does not hold the caller's Discount objects.
         For Each newProductLineKey As KeyValuePair(Of String, IDiscount) In discounts
-            productDiscounts = New Discount
+            productDiscounts = New Core.Discount
             productDiscounts.CopyObject(newProductLineKey.Value)
             newCatalogDictionary.Add(newProductLineKey.Key, productDiscounts)
         Next
@@ -149,7 +149,7 @@ Public Class DiscountRepository
         If Me.m_manufacturerDiscounts.ContainsKey(catalogID) Then
             Me.m_manufacturerDiscounts.Remove(catalogID)
         End If
-        Dim newDiscount As New Discount
+        Dim newDiscount As New Core.Discount
         newDiscount.CopyObject(discounts)
         Me.m_manufacturerDiscounts.Add(catalogID, newDiscount)
 
@@ -164,7 +164,7 @@ Public Class DiscountRepository
         Dim returnValue As Boolean = False
 
         ' The incoming discounts must be a Discount, or this cast throws InvalidCastException.
-        Dim disount As Discount = CType(discounts, Discount)
+        Dim disount As Core.Discount = CType(discounts, Core.Discount)
         Dim disountPerProductLine As Dictionary(Of String, IDiscount) = Nothing
 
         Dim productLineDiscount As IDiscount = Nothing
@@ -222,7 +222,7 @@ Public Class DiscountRepository
 
         For Each catalogKey As KeyValuePair(Of Guid, Dictionary(Of String, IDiscount)) In m_customerDiscounts
             For Each discountItem In catalogKey.Value
-                productLines = (CType(discountItem.Value, Discount)).DiscountDictionary
+                productLines = (CType(discountItem.Value, Core.Discount)).DiscountDictionary
                 For Each productLineEntry As KeyValuePair(Of String, Double) In productLines
 
                 Next
@@ -231,7 +231,7 @@ Public Class DiscountRepository
         Next
 
         For Each manufacturerKey As KeyValuePair(Of Guid, IDiscount) In m_manufacturerDiscounts
-            productLines = (CType(manufacturerKey.Value, Discount)).DiscountDictionary
+            productLines = (CType(manufacturerKey.Value, Core.Discount)).DiscountDictionary
             For Each productLineEntry As KeyValuePair(Of String, Double) In productLines
 
             Next
@@ -244,7 +244,7 @@ Public Class DiscountRepository
     ''' </summary>
     Public Function HasCustomerDiscounts() As Boolean Implements IDiscountRepository.HasCustomerDiscounts
         For Each discount As Dictionary(Of String, IDiscount) In m_customerDiscounts.Values
-            For Each discount2 As Discount In discount.Values
+            For Each discount2 As Core.Discount In discount.Values
                 If discount2.ContainsDiscounts Then Return True
             Next
         Next
@@ -256,7 +256,7 @@ Public Class DiscountRepository
     ''' Every stored value must be a Discount, or the loop throws InvalidCastException.
     ''' </summary>
     Public Function HasManufacturerDiscounts() As Boolean Implements IDiscountRepository.HasManufacturerDiscounts
-        For Each discount As Discount In m_manufacturerDiscounts.Values
+        For Each discount As Core.Discount In m_manufacturerDiscounts.Values
             If discount.ContainsDiscounts Then Return True
         Next
 

@@ -1,5 +1,5 @@
 Partial Public Class DotPAttribute
-    Inherits Attribute
+    Inherits System.Attribute
 
     ''' <summary>
     ''' No field has a setter, so every value is fixed once the attribute is constructed.
@@ -17,6 +17,20 @@ Partial Public Class DotPAttribute
         ' Only the name and type are given here. The rest get defaults: conversion type Full,
         ' converted by "DotpConverter", and Nothing or zero for everything else.
         Me.New(name, type, Nothing, 0, Nothing, 0, ConversionTypes.Full, "DotpConverter", 0)
+    End Sub
+    ''' <summary>
+    ''' The dates are given as ticks, since an attribute takes only constants.
+    ''' </summary>
+    Public Sub New(ByVal name As String, ByVal type As DotPTypes, ByVal description As String, ByVal modificationDate As Long, ByVal sourcePath As String, ByVal conversionDate As Long, ByVal conversionType As ConversionTypes, ByVal convertedBy As String, ByVal originalFileSize As Long)
+        m_name = name
+        m_type = type
+        m_description = description
+        m_modificationDate = New DateTime(modificationDate)
+        m_sourcePath = sourcePath
+        m_conversionDate = New DateTime(conversionDate)
+        m_conversionType = conversionType
+        m_convertedBy = convertedBy
+        m_originalFileSize = originalFileSize
     End Sub
     Public ReadOnly Property Name() As String
         Get

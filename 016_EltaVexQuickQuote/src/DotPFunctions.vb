@@ -798,12 +798,12 @@ Public NotInheritable Class DotPFunctions
             Dim factor As Integer = 0
 
             ' The factor is an Integer, so fractional factors cannot come from this lookup.
-            If Not dataManager.TryGetAskAttributeFormatInfo(genericName, attributeName, , factor) Then
+            If Not dataManager.TryGetAskAttributeFormatInfo(genericName, attributeName, Nothing, factor) Then
                 '   See if there is a master generic and use its lookup info:
                 Dim gen As Interfaces.Model.IGeneric = dataManager.GetGenericByName(genericName)
                 If (gen Is Nothing) OrElse String.IsNullOrEmpty(gen.MasterGenericName) OrElse
-                    (Not dataManager.TryGetAskAttributeFormatInfo(gen.MasterGenericName, attributeName, , factor)) Then
-                    If Not dataManager.TryGetAskAttributeFormatInfo("*", attributeName, , factor) Then _
+                    (Not dataManager.TryGetAskAttributeFormatInfo(gen.MasterGenericName, attributeName, Nothing, factor)) Then
+                    If Not dataManager.TryGetAskAttributeFormatInfo("*", attributeName, Nothing, factor) Then _
                         factor = 1
                 End If
             End If

@@ -139,7 +139,7 @@ Public NotInheritable Class DrawingFunctions
     ''' expressed. A unit keeps its current X and Y when its code is empty or does not follow the
     ''' previous code by exactly one column or one row.
     ''' </summary>
-    Public Shared Sub SetXYPositionsBasedOnMullPosition(ByVal catalog As ICatalog, ByVal parentUnit As ILineItem)
+    Public Shared Sub SetXYPositionsBasedOnMullPosition(ByVal catalog As Interfaces.CatalogManager.ICatalog, ByVal parentUnit As ILineItem)
 
         ' Gap in inches left between neighbouring units.
         Dim offset As Single = 0.1

@@ -475,7 +475,7 @@ ErrorHandler:
                         If Me.m_handle <> IntPtr.Zero Then
                             Dim success As Integer
 
-                            Dim iter As Integer
+                            Dim iter As IntPtr
 
                             Dim rdt As Type = GetType(EmailFunctions.MAPI.MapiRecipDescriptor)
 
@@ -568,7 +568,7 @@ ErrorHandler:
                         If Me.m_handle <> IntPtr.Zero Then
                             Dim fdt As Type = GetType(EmailFunctions.MAPI.MapiFileDescriptor)
                             Dim size As Integer = Marshal.SizeOf(fdt)
-                            Dim iter As Integer = Me.m_handle
+                            Dim iter As IntPtr = Me.m_handle
                             Dim success As Integer
 
                             For success = 0 To Me.m_count - 1

@@ -109,6 +109,40 @@ Partial Public NotInheritable Class FtpFunctions
 
   End Function
 
+  ''' <summary>
+  ''' Asks the server for the size of the file: a file that has one exists. Any failure is logged
+  ''' and reported as False, like RenameFile.
+  ''' </summary>
+  Public Shared Function FileExists(pathUri As String, _
+                                    fileName As String, _
+                                    username As String, _
+                                    password As String, _
+                                    proxyServer As String) As Boolean
+
+    Dim response As WebResponse = Nothing
+
+    Try
+
+      response = CreateFtpRequest(UriCombine(pathUri, fileName), username, password, proxyServer, WebRequestMethods.Ftp.GetFileSize).GetResponse()
+      Return True
+
+    Catch ex As WebException
+
+      m_logger.Debug(String.Format("The file '{0}' was not found at '{1}': {2}", fileName, pathUri, ex.Message))
+      Return False
+
+    Finally
+
+      If response IsNot Nothing Then
+
+        response.Close()
+
+      End If
+
+    End Try
+
+  End Function
+
   Public Shared Function CreatePathUriText(serverName As String, portNumber As Integer, remotePath As String) As String
 
     Dim ftpServerName As New System.Text.StringBuilder()

@@ -65,6 +65,38 @@ ErrorHandler:
   End Property
 #End Region
 
+  ''' <summary>
+  ''' Reads the named filter from the Filters section, in the order ToDataString writes its fields.
+  ''' A filter that is not there keeps the defaults. The filter is not dirty afterwards.
+  ''' </summary>
+  Public Sub Load(ByVal isFilterName As String, ByVal isINIFilePath As String)
+    On Error GoTo ErrorHandler
+
+    ClearFields()
+    msFilterName = isFilterName
+    Dim sData As String = IniFunctions.ReadIniString(mc_SECTION_FILTERS, isFilterName, String.Empty, isINIFilePath)
+    Dim fields() As String = Split(sData, mc_FLTR_SEP)
+    If fields.Length >= 10 Then
+      msCustomer = fields(0)
+      msReference = fields(1)
+      msSalesRep = fields(2)
+      msProject = fields(3)
+      meType = CType(CInt(fields(4)), FilterTypes)
+      msPONumber = fields(5)
+      mdtFromDate = Date.ParseExact(fields(6), "MMMM dd, yyyy", Globalization.CultureInfo.CurrentCulture)
+      mdtToDate = Date.ParseExact(fields(7), "MMMM dd, yyyy", Globalization.CultureInfo.CurrentCulture)
+      mgCatalogID = New Guid(fields(8))
+      m_constructionType = CType(CInt(fields(9)), OrderEngine.ConstructionTypes)
+      If fields.Length >= 11 Then m_BuildingType = CType(CInt(fields(10)), OrderEngine.BuildingTypes)
+    End If
+    mbIsDirty = False
+    Return
+
+ErrorHandler:
+    If HuntERR31.HuntERR31.ErrMustStop() Then Resume
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.Load(isFilterName,isINIFilePath)", New Object() {isFilterName, isINIFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+  End Sub
+
   Public Sub Save(ByVal isINIFilePath As String)
     On Error GoTo ErrorHandler
 
@@ -117,9 +149,9 @@ ErrorHandler:
     On Error GoTo ErrorHandler
 
     ' Field order is customer, reference, sales rep, project, type number, PO number, from date,
-    ' to date, catalog GUID, then construction type number. Format uses the current culture's
+    ' to date, catalog GUID, construction type number, then building type number. Format uses the current culture's
     ' month names, so the same date can be written differently on another machine.
-    sData = String.Format(Replace("{0};{1};{2};{3};{4};{5};{6};{7};{8};{9}", ";", mc_FLTR_SEP),
+    sData = String.Format(Replace("{0};{1};{2};{3};{4};{5};{6};{7};{8};{9};{10}", ";", mc_FLTR_SEP),
                           Me.msCustomer, Me.msReference, Me.msSalesRep, Me.msProject,
                            CStr(Me.meType), Me.msPONumber, Format(Me.mdtFromDate, "MMMM dd, yyyy"),
                            Format(Me.mdtToDate, "MMMM dd, yyyy"), Me.mgCatalogID, CInt(m_constructionType), CInt(m_BuildingType))

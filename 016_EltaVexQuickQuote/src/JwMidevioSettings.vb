@@ -1966,6 +1966,18 @@ Public Class JwMidevioSettings : Implements ISettings
     End Property
 
     ''' <summary>
+    ''' Points the settings at MIDEVIO.INI in the application data folder, brings over an older
+    ''' installation's file when there is none there yet, and loads the settings and filters.
+    ''' </summary>
+    ''' <param name="configuration">The configuration giving the application data folders.</param>
+    Public Sub InitializeObject(ByVal configuration As Interfaces.IConfiguration)
+        m_iniFilePath = System.IO.Path.Combine(configuration.ApplicationDataFolder, "MIDEVIO.INI")
+        If Not System.IO.File.Exists(m_iniFilePath) Then MigrateLegacySettings(configuration)
+        ReadEPCINI()
+        LoadFilters()
+    End Sub
+
+    ''' <summary>
     ''' Creates a default filter in the INI file.
     ''' </summary>
     Private Sub CreateDefaultFilter()

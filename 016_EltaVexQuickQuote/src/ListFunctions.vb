@@ -57,4 +57,11 @@ Public NotInheritable Class ListFunctions
 
         Return filteredLIst
     End Function
+
+    ''' <summary>
+    ''' The filter for a key that is not set: every item passes.
+    ''' </summary>
+    Public Shared Function NoMatchRequired(ByVal item As Object) As Boolean
+        Return True
+    End Function
 End Class

@@ -239,7 +239,7 @@ Public Class LsqLine
     ''' <summary>
     ''' Never empty, because the constructor replaces Nothing or "" with "*".
     ''' </summary>
-    ReadOnly Property Interfaces_Model_IPriceDriver_PriceVersion As String Implements Interfaces.Model.IPriceDriver.PriceVersion
+    ReadOnly Property Interfaces_Model_IPriceDriver_PriceVersion As String Implements Interfaces.Model.IPriceDriver.PriceVersion, Interfaces.Model.ILsqLine.PriceVersion
         Get
             Return m_priceVersion
         End Get

@@ -74,19 +74,19 @@ Public Class PriceDriver
 
     End Sub
 
-    Public ReadOnly Property AddDesc() As String
+    Public ReadOnly Property AddDesc() As String Implements IPriceDriver.AddDesc
         Get
             Return m_addDesc
         End Get
     End Property
 
-    Public ReadOnly Property Codes() As String
+    Public ReadOnly Property Codes() As String Implements IPriceDriver.Codes
         Get
             Return m_codes
         End Get
     End Property
 
-    Public ReadOnly Property Description() As String
+    Public ReadOnly Property Description() As String Implements IPriceDriver.Description
         Get
             ' A negative id means there is no description, and no lookup is made. Any other id
             ' queries the data manager on every read, because the result is not cached.
@@ -98,79 +98,79 @@ Public Class PriceDriver
         End Get
     End Property
 
-    Public ReadOnly Property MIDEVIOComponent() As Boolean
+    Public ReadOnly Property MIDEVIOComponent() As Boolean Implements IPriceDriver.MIDEVIOComponent
         Get
             Return m_midevioComponent
         End Get
     End Property
 
-    Public ReadOnly Property MIDEVIODescription() As String
+    Public ReadOnly Property MIDEVIODescription() As String Implements IPriceDriver.MIDEVIODescription
         Get
             Return m_midevioDescription
         End Get
     End Property
 
-    Public ReadOnly Property FormulaCode() As String
+    Public ReadOnly Property FormulaCode() As String Implements IPriceDriver.FormulaCode
         Get
             Return m_formulaCode
         End Get
     End Property
 
-    Public ReadOnly Property GenericItemID() As String
+    Public ReadOnly Property GenericItemID() As String Implements IPriceDriver.GenericItemID
         Get
             Return m_genericItemId
         End Get
     End Property
 
-    Public ReadOnly Property PriceCode() As String
+    Public ReadOnly Property PriceCode() As String Implements IPriceDriver.PriceCode
         Get
             Return m_priceCode
         End Get
     End Property
 
-    Public ReadOnly Property PriceType() As String
+    Public ReadOnly Property PriceType() As String Implements IPriceDriver.PriceType
         Get
             Return m_priceType
         End Get
     End Property
 
-    Public ReadOnly Property PriceVersion() As String
+    Public ReadOnly Property PriceVersion() As String Implements IPriceDriver.PriceVersion
         Get
             Return m_versionCode
         End Get
     End Property
 
-    Public ReadOnly Property PromoCode() As String
+    Public ReadOnly Property PromoCode() As String Implements IPriceDriver.PromoCode
         Get
             Return m_promoCode
         End Get
     End Property
 
-    Public ReadOnly Property SelMask() As String
+    Public ReadOnly Property SelMask() As String Implements IPriceDriver.SelMask
         Get
             Return m_selMask
         End Get
     End Property
 
-    Public ReadOnly Property SelType() As String
+    Public ReadOnly Property SelType() As String Implements IPriceDriver.SelType
         Get
             Return m_selType
         End Get
     End Property
 
-    Public ReadOnly Property ValidEntities() As String
+    Public ReadOnly Property ValidEntities() As String Implements IPriceDriver.ValidEntities
         Get
             Return m_validEntities
         End Get
     End Property
 
-    Public ReadOnly Property ValueCodeA() As String
+    Public ReadOnly Property ValueCodeA() As String Implements IPriceDriver.ValueCodeA
         Get
             Return m_valueCodeA
         End Get
     End Property
 
-    Public ReadOnly Property ValueCodeB() As String
+    Public ReadOnly Property ValueCodeB() As String Implements IPriceDriver.ValueCodeB
         Get
             Return m_valueCodeB
         End Get
@@ -180,7 +180,7 @@ Public Class PriceDriver
     ''' Requires a non-null generic item id. The result is computed once and reused on later
     ''' reads.
     ''' </summary>
-    Public ReadOnly Property GenericPattern() As String
+    Public ReadOnly Property GenericPattern() As String Implements IPriceDriver.GenericPattern
         Get
             If m_genericPattern Is Nothing Then
                 ' Turns SQL LIKE wildcards into glob wildcards and uppercases the text. For

@@ -12,9 +12,9 @@ Public MustInherit Class PriceFormulaBase
 
     Protected m_logger As NLog.Logger = NLog.LogManager.GetCurrentClassLogger
 
-    Protected m_lineitem As Attributer.ILineItem
+    Protected m_lineitem As Interfaces.Attributer.ILineItem
     Protected m_datamanager As DataManagerBase
-    Protected m_catalogInfo As ProductCatalogs.ICatalogInfo
+    Protected m_catalogInfo As Interfaces.ProductCatalogs.ICatalogInfo
     Protected m_dataFolderPath As String
     Protected s_generic_item_no As String
     Protected s_attr_str As String = String.Empty
@@ -26,7 +26,7 @@ Public MustInherit Class PriceFormulaBase
 
     Public MustOverride Function RunFormula(ByRef itemPrice As Double) As String
 
-    Protected Sub New(lineitem As Attributer.ILineItem, datamanager As DataManagerBase, catalogInfo As ProductCatalogs.ICatalogInfo)
+    Protected Sub New(lineitem As Interfaces.Attributer.ILineItem, datamanager As DataManagerBase, catalogInfo As Interfaces.ProductCatalogs.ICatalogInfo)
         m_lineitem = lineitem
         m_datamanager = datamanager
         m_catalogInfo = catalogInfo
@@ -51,7 +51,7 @@ Public MustInherit Class PriceFormulaBase
     ''' cleared, so repeated calls accumulate. Every string argument, including the description, is
     ''' padded without a null check, so a Nothing value ends in ErrorHandler.
     ''' </summary>
-    Public Shared Sub SetPricingReportData(lineitem As Attributer.ILineItem, ByVal priceCode As String, ByVal description As String, _
+    Public Shared Sub SetPricingReportData(lineitem As Interfaces.Attributer.ILineItem, ByVal priceCode As String, ByVal description As String, _
                                      ByVal priceType As String, ByVal addDesc As String, ByVal formulaCode As String, _
                                      ByVal valueCodeA As String, ByVal valueCodeB As String, ByVal addOn As Double)
         On Error GoTo ErrorHandler
@@ -245,11 +245,11 @@ ErrorHandler:
                                         entityId As String, _
                                         customerNumber As String, _
                                         transactionDate As Date, _
-                                        ByRef priceVersion As CatalogManager.IPriceVersion) _
+                                        ByRef priceVersion As Interfaces.CatalogManager.IPriceVersion) _
                                         As Boolean
 
         'condition#1 
-        Dim pricevers As IEnumerable(Of CatalogManager.IPriceVersion)
+        Dim pricevers As IEnumerable(Of Interfaces.CatalogManager.IPriceVersion)
         ' A Date of Nothing is Date.MinValue, which Findjpricever passes in the QuickQuote modes;
         ' in that case neither start nor end date is checked.
         If transactionDate = Nothing Then
@@ -456,7 +456,7 @@ ErrorHandler:
         ''' <summary>
         ''' Accepts every line item; no field of this driver is checked.
         ''' </summary>
-        Public Function IsValidForLineItem(lineitem As Attributer.ILineItem) As Boolean Implements Interfaces.Model.IPriceDriver.IsValidForLineItem
+        Public Function IsValidForLineItem(lineitem As Interfaces.Attributer.ILineItem) As Boolean Implements Interfaces.Model.IPriceDriver.IsValidForLineItem
             Return True
         End Function
 

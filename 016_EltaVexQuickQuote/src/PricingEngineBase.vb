@@ -402,4 +402,34 @@ ErrorHandler:
                     netExtPrice},
       43, Nothing, Nothing, Nothing, Nothing)
   End Sub
+
+  ''' <summary>
+  ''' The base engine gives no discount on the whole order; a catalog's engine overrides this.
+  ''' </summary>
+  Protected Overridable Function GetOrderDiscountFactor() As Double Implements IPricingEngine.GetOrderDiscountFactor
+    Return 0
+  End Function
+
+  ''' <summary>
+  ''' The base engine holds nothing to release; a catalog's engine overrides this to free its own.
+  ''' </summary>
+  Protected Overridable Sub Dispose(disposing As Boolean)
+  End Sub
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    Dispose(True)
+    GC.SuppressFinalize(Me)
+  End Sub
+
+  ''' <summary>
+  ''' The book code of the item being priced, once a catalog's engine has found one.
+  ''' </summary>
+  Protected mstrBookCodeID As String = String.Empty
+
+  ''' <summary>
+  ''' True when the item has a book code. A catalog's engine that looks the code up overrides this.
+  ''' </summary>
+  Protected Overridable Function LookupBookCode() As Boolean
+    Return Not String.IsNullOrEmpty(mstrBookCodeID)
+  End Function
 End Class

@@ -254,7 +254,7 @@ ErrorHandler:
       Protected Function GetResponseStringValue(ByVal attributeName As String) As String
           On Error GoTo ErrorHandler
 
-          Return Interfaces.Attributer.ResponseStringFunctions.GetResponseStringValue(moLineItem, attributeName)
+          Return ResponseStringFunctions.GetResponseStringValue(moLineItem, attributeName)
 
 ErrorHandler:
           If ErrMustStop() Then Resume
@@ -277,7 +277,7 @@ ErrorHandler:
               If attr IsNot Nothing Then
                   ' The attribute only has to be present. The returned text is read from
                   ' attributer.ResponseString, not from the attribute.
-                  value = Interfaces.Attributer.ResponseStringFunctions.GetResponseStringValue(attributer.ResponseString, attributeName)
+                  value = ResponseStringFunctions.GetResponseStringValue(attributer.ResponseString, attributeName)
               End If
           End If
 

@@ -3,9 +3,9 @@ Imports EltaVex.QuickQuote.Interfaces.ProductCatalogs
 Imports EltaVex.QuickQuote.HuntERR31
 
 Partial Public MustInherit Class ProductCatalogBase
-    Implements ICatalog
+    Implements Interfaces.ProductCatalogs.ICatalog
     Implements IDisposable
-    Implements IVersionCheck
+    Implements Interfaces.IVersionCheck
 
 #Region "Operations"
 
@@ -32,7 +32,7 @@ Partial Public MustInherit Class ProductCatalogBase
     ''' so each is rebuilt against the new paths and context.
     ''' </summary>
     Private Sub InitializeObject(ByVal databaseFilePath As String, ByVal drawingsFolderPath As String,
-                                 ByVal initializationContext As ICatalogInitializationContext) Implements ICatalog.InitializeObject
+                                 ByVal initializationContext As ICatalogInitializationContext) Implements Interfaces.ProductCatalogs.ICatalog.InitializeObject
 
         On Error GoTo ErrorHandler
 
@@ -104,8 +104,8 @@ ErrorHandler:
     ''' If CatalogInfo is Nothing or does not implement IVersionCheck, any core version is
     ''' accepted.
     ''' </summary>
-    Private Function CheckCoreVersion(coreVersion As Version) As Boolean Implements IVersionCheck.CheckCoreVersion
-        Dim verCheck = TryCast(Me.CatalogInfo, IVersionCheck)
+    Private Function CheckCoreVersion(coreVersion As Version) As Boolean Implements Interfaces.IVersionCheck.CheckCoreVersion
+        Dim verCheck = TryCast(Me.mrCatalogInfo, Interfaces.IVersionCheck)
 
         If verCheck Is Nothing Then Return True
 

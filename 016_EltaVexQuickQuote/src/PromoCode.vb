@@ -42,11 +42,7 @@ Public Class PromoCode
         End Get
     End Property
 
-    ''' <summary>
-    ''' This property is not mapped to IPromoCode. It is reachable only through the PromoCode
-    ''' type.
-    ''' </summary>
-    Public ReadOnly Property PromoCode() As String
+    Public ReadOnly Property PromoCode() As String Implements IPromoCode.PromoCode
         Get
             Return m_promoCode
         End Get

@@ -19,8 +19,9 @@ Public Class PropertyBag
         If Not Me.disposedValue Then
             If disposing Then
                 ' Released only on an explicit Dispose. With no finalizer, an undisposed instance
-                ' holds its reference until the runtime wrapper is collected.
-                Runtime.InteropServices.Marshal.ReleaseComObject(m_pb)
+                ' holds its reference until the runtime wrapper is collected. Where no COM is (the
+                ' stand-in is a plain object) there is nothing to release.
+                If Runtime.InteropServices.Marshal.IsComObject(m_pb) Then Runtime.InteropServices.Marshal.ReleaseComObject(m_pb)
             End If
         End If
         Me.disposedValue = True

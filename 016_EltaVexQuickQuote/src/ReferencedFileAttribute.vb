@@ -3,7 +3,7 @@
 ''' </summary>
 <AttributeUsage(AttributeTargets.All, Inherited:=False, AllowMultiple:=True)>
 Public Class ReferencedFileAttribute
-    Inherits Attribute
+    Inherits System.Attribute
 
     Public Sub New(ByVal filePath As String)
         Me.m_filePath = filePath

@@ -528,7 +528,7 @@ Public Class ResponseStringItem
 End Class
 
 Public Class ResponseStringItemCollection
-    Inherits Generic.Dictionary(Of String, ResponseStringItem)
+    Inherits Collections.Generic.Dictionary(Of String, ResponseStringItem)
 
     Friend Sub New()
         ' Names are keys that ignore case, so "QTY" and "Qty" are the same attribute.

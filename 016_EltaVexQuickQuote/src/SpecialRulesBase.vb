@@ -3,7 +3,6 @@ Imports EltaVex.QuickQuote.Interfaces.Attributer
 Imports EltaVex.QuickQuote.Interfaces.Graph
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
 Imports EltaVex.QuickQuote.Interfaces.ProductCatalogs
-Imports EltaVex.QuickQuote.Interfaces.ProductCatalogs.IMullValidationRules
 Imports EltaVex.Attributer.Common.Extensions
 
 
@@ -18,6 +17,13 @@ Public MustInherit Class SpecialRulesBase
 
 #Region "Monitors"
 
+
+    ''' <summary>
+    ''' Calls the public rule method of this catalog's rules that carries the given name.
+    ''' </summary>
+    Protected Overridable Function CallSpecialRule(ByVal ruleName As String, ByVal ParamArray ruleParams() As Object) As Object Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.CallSpecialRule
+        Return CallByName(Me, ruleName, CallType.Method, ruleParams)
+    End Function
 
     ''' <summary>
     ''' Every member here is Protected but implements an ISpecialRules member, so callers reach
@@ -476,7 +482,7 @@ ErrHandler:
         Return False
     End Function
 
-    Protected Overridable Function HideInstallationMaterials(ByVal generic As CatalogManager.IGeneric, ByVal attrib As Eltavex.OrderEntry.Services.Interfaces.Strategy.IAttributerStrategy) As Boolean _
+    Protected Overridable Function HideInstallationMaterials(ByVal generic As Interfaces.CatalogManager.IGeneric, ByVal attrib As Eltavex.OrderEntry.Services.Interfaces.Strategy.IAttributerStrategy) As Boolean _
         Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.HideInstallationMaterials
         Return False
     End Function
@@ -589,7 +595,7 @@ ErrHandler:
         Return 0.0
     End Function
 
-    Protected Overridable Function NetCustomColourCharge(ByVal quote As IQuote, license As CatalogManager.ILicense) As Double Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.NetCustomColourCharge
+    Protected Overridable Function NetCustomColourCharge(ByVal quote As IQuote, license As Interfaces.CatalogManager.ILicense) As Double Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.NetCustomColourCharge
         ' The charge is the value the quote's default indexer holds for this catalog's id,
         ' returned as Double.
         Return quote(Me.m_catalogId)
@@ -629,7 +635,7 @@ ErrHandler:
     End Function
 
 
-    Protected Overridable Function ProductGroupIsPermittedOnMullSubline(ByVal lineItem As ILineItem, ByVal productGroup As CatalogManager.IProductGroup) As Boolean Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ProductGroupIsPermittedOnMullSubline
+    Protected Overridable Function ProductGroupIsPermittedOnMullSubline(ByVal lineItem As ILineItem, ByVal productGroup As Interfaces.CatalogManager.IProductGroup) As Boolean Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ProductGroupIsPermittedOnMullSubline
         ' Nothing for either argument refuses the group. Otherwise the string overload decides
         ' using the group's ProductGroupID, so a catalog that overrides only that overload
         ' covers both.
@@ -738,7 +744,7 @@ ErrHandler:
         Return True
     End Function
 
-    Protected Overridable Function ShowProductGroupOnMullScreen(ByVal productGroup As CatalogManager.IProductGroup) As Boolean Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ShowProductGroupOnMullScreen
+    Protected Overridable Function ShowProductGroupOnMullScreen(ByVal productGroup As Interfaces.CatalogManager.IProductGroup) As Boolean Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ShowProductGroupOnMullScreen
         If productGroup Is Nothing Then Return False
         ' Mull product groups are never offered on the mull screen by default.
         ' ShowProductGroupOnQQLMullScreen uses this test in its filter.
@@ -747,7 +753,7 @@ ErrHandler:
     End Function
     ''Following overriddable function handles each of the sub line product group functionality
     ''Whether it is visible or enabled and returns the right  collection.
-    Protected Overridable Function ShowProductGroupOnQQLMullScreen(ByVal lineItem As ILineItem, ByVal productGroups As CatalogManager.IProductGroupCollection) As IEnumerable(Of CatalogManager.IProductGroup) Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ShowProductGroupOnQQLMullScreen
+    Protected Overridable Function ShowProductGroupOnQQLMullScreen(ByVal lineItem As ILineItem, ByVal productGroups As Interfaces.CatalogManager.IProductGroupCollection) As IEnumerable(Of Interfaces.CatalogManager.IProductGroup) Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ShowProductGroupOnQQLMullScreen
         ''Filter generic collections based on product group and then the products on the main line
         Dim prgrprodgroup = From prg In productGroups Where ShowProductGroupOnMullScreen(prg) = True AndAlso prg.ProductGroupSortKey > 0 AndAlso Not prg.IsAccessory
 
@@ -786,7 +792,7 @@ ErrHandler:
     End Function
 
 
-    Protected Overridable Function ShowQuoteReportMessages(ByVal quote As IQuote, ByVal customerNumber As String) As Generic.List(Of String) Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ShowQuoteReportMessages
+    Protected Overridable Function ShowQuoteReportMessages(ByVal quote As IQuote, ByVal customerNumber As String) As Collections.Generic.List(Of String) Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.ShowQuoteReportMessages
         Return Nothing
     End Function
 

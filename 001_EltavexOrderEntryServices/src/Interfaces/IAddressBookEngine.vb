@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     ''' <summary>
     ''' Records nest by parent Guid: consumer, then address, then contact information, then
     ''' discounts and taxes. Saves and deletes report their outcome as a Boolean.

@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 	''' <summary>
 	''' Mirrors IAddressBookEngine, except that the Save members are Subs. A save gives the caller
 	''' no success flag, while deletes still return Boolean.

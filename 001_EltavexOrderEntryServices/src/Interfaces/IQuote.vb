@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' Quote header with its line items, charges, taxes, discounts and settings; every member is
@@ -26,7 +26,7 @@ Namespace Interfaces
 
         Property ContractNumber As String
 
-        Property ConstructionType As Enums.ConstructionTypes
+        Property ConstructionType As Global.EltaVex.QuickQuote.OrderEngine.ConstructionTypes
 
         Property ProjectId As String
 
@@ -120,7 +120,7 @@ Namespace Interfaces
 
         Property ServiceOrder As IServiceOrder
 
-        Property ShippingMethod As Enums.ShippingMethods
+        Property ShippingMethod As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShippingMethod
 
         Property ShipTo As IConsumer
 
@@ -151,7 +151,7 @@ Namespace Interfaces
 
         Property TitanOrderNumber As String
 
-        Property Type As Enums.QuoteTypes
+        Property Type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes
 
         Property UseEndCustomerDiscount As Boolean
 

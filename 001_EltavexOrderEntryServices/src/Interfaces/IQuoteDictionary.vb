@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' Keyed by Guid, with an extra Integer indexer for positional access; unlike the favorite and

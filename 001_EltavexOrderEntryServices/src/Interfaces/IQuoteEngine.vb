@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' Persistence operations for quotes and their details, charges, taxes, notifications,
@@ -44,7 +44,7 @@ Namespace Interfaces
         ''' The quote type is part of the lookup, so one quote number can resolve differently per
         ''' type.
         ''' </summary>
-        Function GetQuoteByQuoteNumber(quoteNumber As String, type As Enums.QuoteTypes) As IQuote
+        Function GetQuoteByQuoteNumber(quoteNumber As String, type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes) As IQuote
 
         ''' <summary>
         ''' Returns a String rather than a Boolean; the result has to be read by its content.

@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     Public Interface IQuoteProject
 
@@ -19,7 +19,7 @@ Namespace Interfaces
 
         Property ASGNumber As String
 
-        Property BuildingType As Enums.BuildingTypes
+        Property BuildingType As Global.EltaVex.QuickQuote.OrderEngine.BuildingTypes
 
         Property Dirty As Boolean
 

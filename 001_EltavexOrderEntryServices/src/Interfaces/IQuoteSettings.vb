@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Flags
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' One settings object per Guid key in IQuote.QuoteSettings; nothing here ties that key to Id

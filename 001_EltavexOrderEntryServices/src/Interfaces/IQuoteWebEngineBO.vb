@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' Mirrors IQuoteEngine, but several members differ in name, arguments or return type; check
@@ -31,7 +31,7 @@ Namespace Interfaces
         ''' </summary>
         Function LoadQuote(quoteId As Guid) As IQuote
 
-        Function LoadQuoteByQuoteNumber(quoteNumber As String, type As Enums.QuoteTypes) As IQuote
+        Function LoadQuoteByQuoteNumber(quoteNumber As String, type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes) As IQuote
 
         Function LoadQuoteList(userList As List(Of String)) As IQuoteDictionary
 

@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' String-based forms of the web-engine calls: IDs, lists and objects travel as Strings whose

@@ -1,11 +1,17 @@
 Imports System.Linq.Expressions
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' This represents the repository pattern, specifically a repository
     ''' that encapsulates the all read access to a single type of data type.
     ''' </summary>
+    ''' <summary>
+    ''' What every repository has, whatever type it holds.
+    ''' </summary>
+    Public Interface IReadonlyRepository
+    End Interface
+
     Public Interface IReadonlyRepository(Of T)
         Inherits IReadonlyRepository
 

@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     ''' <summary>
     ''' Resolves a repository by its element type T, so one manager can serve every type.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' Forms a tree through Children; nothing here keeps each child's ParentId equal to its

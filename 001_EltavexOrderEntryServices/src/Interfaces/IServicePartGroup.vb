@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     ''' <summary>
     ''' ServicePartTypes is a mutable List, so callers can add or remove types in place.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     ''' <summary>
     ''' Every member is settable, so one instance can be changed while in use.
     ''' </summary>

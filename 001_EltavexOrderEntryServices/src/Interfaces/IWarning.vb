@@ -1,4 +1,4 @@
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
 
     ''' <summary>
     ''' Same Code and Description shape as IMessage, with no shared base type.

@@ -7,7 +7,7 @@ Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
 #Region "BusinessLogicWebEngineBO and Interfaces"
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     ''' <summary>
     ''' Ids and payloads here are Strings. Deletes return Boolean, while saves and loads return
     ''' String.
@@ -106,7 +106,7 @@ Namespace Interfaces
         ''' <summary>
         ''' type is the same Enums.QuoteTypes in both the native and BO forms.
         ''' </summary>
-        Function NativeLoadQuoteByQuoteNumber(ByVal quoteNumber As String, ByVal type As Enums.QuoteTypes) As String
+        Function NativeLoadQuoteByQuoteNumber(ByVal quoteNumber As String, ByVal type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes) As String
         Function NativeLoadQuoteList(ByVal userList As String) As String
         Function NativeLoadQuoteMinimal(ByVal quoteId As String) As String
         Function NativeVersionQuote(ByVal userId As String, ByVal quoteId As String) As String
@@ -210,7 +210,7 @@ Namespace Interfaces
 
         Function LoadDetail(ByVal detailId As Guid) As IDetail
         Function LoadQuote(ByVal quoteId As Guid) As IQuote
-        Function LoadQuoteByQuoteNumber(ByVal quoteNumber As String, ByVal type As Enums.QuoteTypes) As IQuote
+        Function LoadQuoteByQuoteNumber(ByVal quoteNumber As String, ByVal type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes) As IQuote
         Function LoadQuoteList(ByVal userList As List(Of String)) As IQuoteDictionary
         Function LoadQuoteMinimal(ByVal quoteId As Guid) As IQuote
         Function VersionQuote(ByVal userId As String, ByVal quoteId As Guid) As IQuote
@@ -222,7 +222,7 @@ Namespace Interfaces
         ''' String.
         ''' </summary>
         Function ProcessQuote(ByVal quoteId As Guid, ByVal saveQuote As Boolean, ByVal addInstallationMaterials As Boolean, ByVal repriceDetails As Boolean) As IQuoteStrategy
-        Function PriceItem(ByVal lineitem As ILineitemStrategy, ByVal quoteType As Enums.QuoteTypes, ByVal useEndCustomerNumber As Boolean, ByVal endCustomerNumber As String) As ILineitemStrategy
+        Function PriceItem(ByVal lineitem As ILineitemStrategy, ByVal quoteType As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes, ByVal useEndCustomerNumber As Boolean, ByVal endCustomerNumber As String) As ILineitemStrategy
         ''' <summary>
         ''' Discount changes arrive as a pre pair and a post pair, each made of a type list and a
         ''' separate value list. The lists are independent parameters, so nothing in the signature
@@ -252,7 +252,7 @@ Namespace Interfaces
         ''' constructionType is an enum here but an Integer in NativeConvertToOrder. Any Integer
         ''' passed there must map to a ConstructionTypes value.
         ''' </summary>
-        Function ConvertToOrder(ByVal quoteID As Guid, ByVal notifications As List(Of INotification), ByVal useDefaultCustomerPO As Boolean, ByVal constructionType As Enums.ConstructionTypes, ByVal customerPO As String, ByVal catalogSettings As Dictionary(Of Guid, ICatalogSettings)) As Guid
+        Function ConvertToOrder(ByVal quoteID As Guid, ByVal notifications As List(Of INotification), ByVal useDefaultCustomerPO As Boolean, ByVal constructionType As Global.EltaVex.QuickQuote.OrderEngine.ConstructionTypes, ByVal customerPO As String, ByVal catalogSettings As Dictionary(Of Guid, ICatalogSettings)) As Guid
 
         Function SaveTaxes(ByVal taxList As List(Of ITax), ByVal quoteId As Guid, ByVal callProcessQuote As Boolean) As IQuoteStrategy
         Function ActivateQuote(ByVal quoteId As Guid) As Boolean
@@ -280,7 +280,7 @@ End Namespace
 
 #Region "ConsumerDataAccessLayer and Interfaces"
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     Public Interface IConsumerDataAccessLayer
         Property ConnectionString() As String
         Function LoadConsumers(ByVal userId As String, ByVal name As String) As List(Of IConsumer)
@@ -317,7 +317,7 @@ Namespace Interfaces
         Property Name() As String
         Property PriceLevel() As Integer
         Property SalesmanName() As String
-        Property ShippingMethod() As Enums.ShippingMethods
+        Property ShippingMethod() As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShippingMethod
         Property Comment() As String
         Property CustomerPO() As String
         ''' <summary>
@@ -339,7 +339,7 @@ End Namespace
 
 #Region "DataAccessLayer"
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     Public Interface IDataAccessLayer
 
         ''' <summary>
@@ -355,7 +355,7 @@ Namespace Interfaces
 
         Function LoadQuoteList(ByVal userList As List(Of String)) As IQuoteDictionary
         Function LoadQuote(ByVal quoteId As Guid) As IQuote
-        Function LoadQuoteByQuoteNumber(ByVal quoteNumber As String, ByVal type As Enums.QuoteTypes) As IQuote
+        Function LoadQuoteByQuoteNumber(ByVal quoteNumber As String, ByVal type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes) As IQuote
         Function LoadQuoteMinimal(ByVal quoteId As Guid) As IQuote
 
         Function LoadDetails(ByVal quoteId As Guid) As IDetailDictionary
@@ -479,7 +479,7 @@ End Namespace
 
 #Region "DiscountEngine"
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     Public Interface IDiscountEngine
         Function GetDealerDiscount(ByVal catalogId As Guid,
                                   ByVal pricingGroup As String,
@@ -502,7 +502,7 @@ End Namespace
 
 #Region "CustomExport"
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     Public Interface IExportProvider
         Property Configuration As Dictionary(Of String, String)
         Sub SaveConfiguration()
@@ -534,7 +534,7 @@ End Namespace
 
 #Region "Containers"
 
-Namespace Interfaces
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces
     Public Interface IAttributeThatCanChange
         Property Description() As String
         Property Type() As String
@@ -598,7 +598,7 @@ Namespace Interfaces
         Property ModifiedDate() As DateTime
         Property Mull() As IDetailMull
         Property OrderData() As IOrderData
-        Property Pricing() As IPrice
+        Property Pricing() As Container.IPrice
         Property PricingGroup() As String
         Property PrintSizeLabel() As String
         Property PrintSizeDescription1() As String

@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     Public Class AdditionalCharge
         Implements IAdditionalCharge
 

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     Public Class Address
         Implements ICloneable
         Implements Interfaces.Container.IAddress

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 	''' <summary>
 	''' Unlike the other models here, this has no Clone, so a copy must be built through the
 	''' constructor and setters. Variables holding the same instance see each other's changes.

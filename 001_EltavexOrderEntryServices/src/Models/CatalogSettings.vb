@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   Public Class CatalogSettings
     Implements Interfaces.Container.ICatalogSettings, ICloneable
     Public Sub New(ByVal catalogId As Guid)

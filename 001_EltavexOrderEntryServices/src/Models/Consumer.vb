@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     Public Class Consumer
         Implements ICloneable
         Implements Interfaces.IConsumer
@@ -27,7 +27,7 @@ Namespace Models
 
         Public Property SalesmanName As String Implements Interfaces.IConsumer.SalesmanName
 
-        Public Property ShippingMethod As Enums.ShippingMethods Implements Interfaces.IConsumer.ShippingMethod
+        Public Property ShippingMethod As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShippingMethod Implements Interfaces.IConsumer.ShippingMethod
 
         Public Property Comment As String Implements Interfaces.IConsumer.Comment
 

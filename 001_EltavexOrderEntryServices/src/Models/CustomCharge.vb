@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Enums
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   Public Class CustomCharge
     Implements Interfaces.Container.ICustomCharge
 

@@ -5,7 +5,7 @@ Imports System.Xml.XPath
 Imports Eltavex.OrderEntry.Services.Interfaces
 Imports Eltavex.OrderEntry.Services.Common
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   Public Class CustomExportPackage
     Implements Interfaces.ICustomExportPackage
 

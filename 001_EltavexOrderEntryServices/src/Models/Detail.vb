@@ -2,7 +2,7 @@ Imports System.Collections.Generic
 Imports Eltavex.OrderEntry.Services.Interfaces
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 Public Class Detail
     Implements IDetail
     Implements ICloneable

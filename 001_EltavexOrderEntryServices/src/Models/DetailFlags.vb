@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   <Serializable()> _
     Public Class DetailFlags
     Implements IDetailFlags, ICloneable

@@ -1,7 +1,7 @@
 Imports System.Collections.Generic
 Imports Eltavex.OrderEntry.Services.Interfaces
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 ''' <summary>
 ''' &lt;Serializable()&gt; covers only this class's fields. Objects placed in Errors must also be of
 ''' serializable types, or serializing the header fails.

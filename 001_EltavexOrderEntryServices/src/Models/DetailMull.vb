@@ -4,7 +4,7 @@ Option Explicit On
 
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     <Serializable()> _
     Public Class DetailMull
         Implements IDetailMull, ICloneable

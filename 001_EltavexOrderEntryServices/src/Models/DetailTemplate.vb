@@ -1,6 +1,6 @@
 Imports System.Runtime.CompilerServices
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 Public Class DetailTemplate
     Implements Interfaces.IDetailTemplate
 

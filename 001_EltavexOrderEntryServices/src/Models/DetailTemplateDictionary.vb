@@ -1,6 +1,6 @@
 Imports System.Runtime.CompilerServices
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 Public Class DetailTemplateDictionary
     Implements Interfaces.IDetailTemplateDictionary
     Private m_dictionary As New Dictionary(Of Guid, List(Of Interfaces.IDetailTemplate))

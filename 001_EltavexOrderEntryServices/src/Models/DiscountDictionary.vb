@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 Public Class DiscountDictionary
     Implements Interfaces.IDiscountDictionary
     Implements ICloneable

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 ''' <summary>
 ''' Fault data that likely prevent a transaction from completing a successful update or insert into the database.
 ''' </summary>

@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 '''<summary>
 ''' Represents Favorite Item Information.
 '''</summary>

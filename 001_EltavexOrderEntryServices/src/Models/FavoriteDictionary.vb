@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     ''' <summary>
     ''' Guid-keyed favorites with add-if-absent behaviour and lookup and removal by position.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 ''' <summary>
 ''' Feedback data, which may contain Fault or Warning information.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   <Serializable()> _
     Public Class ImageData
     Implements Interfaces.Container.IImageData, System.ICloneable

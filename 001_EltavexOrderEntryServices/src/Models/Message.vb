@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 ''' <summary>
 ''' Message data that provide information to the user, but not necessary and error or warning.
 ''' </summary>

@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 
     <Serializable()> _
     Public Class OrderData

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     ''' <summary>
     ''' Read-only catalog part. Every value is fixed by the constructor and no member changes it
     ''' afterwards, so altering any field needs a new Part.

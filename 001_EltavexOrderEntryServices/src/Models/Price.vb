@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   <Serializable()>
   Public Class Price
     Implements Interfaces.Container.IPrice

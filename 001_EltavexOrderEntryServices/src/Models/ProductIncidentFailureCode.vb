@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     ''' <summary>
     ''' Code and description pair. Both are Nothing until assigned.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
     ''' <summary>
     ''' Product group with its description. No checks are made on either value.
     ''' </summary>

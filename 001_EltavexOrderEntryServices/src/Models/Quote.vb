@@ -5,7 +5,7 @@ Imports Eltavex.OrderEntry.Services.Flags
 Imports Eltavex.OrderEntry.Services.Interfaces
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 
 
     ''' <summary>
@@ -20,7 +20,7 @@ Namespace Models
         ''' <summary>
         ''' Creates a new instance of the Quote class
         ''' </summary>
-        Public Sub New(ByVal quoteID As Guid, ByVal quoteNumber As String, ByVal createdBy As String, ByVal modifiedBy As String, ByVal dateCreated As DateTime, ByVal dateModified As DateTime, ByVal customerNumber As String, ByVal type As QuoteTypes)
+        Public Sub New(ByVal quoteID As Guid, ByVal quoteNumber As String, ByVal createdBy As String, ByVal modifiedBy As String, ByVal dateCreated As DateTime, ByVal dateModified As DateTime, ByVal customerNumber As String, ByVal type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes)
 
             Me.QuoteID = quoteID
             Me.QuoteNumber = quoteNumber
@@ -36,7 +36,7 @@ Namespace Models
             QuoteSettings = New Dictionary(Of Guid, IQuoteSettings)
 
             Errors = New List(Of IError)
-            Notifications = New List(Of Container.INotification)
+            Notifications = New List(Of Interfaces.Container.INotification)
 
 
         End Sub
@@ -74,7 +74,7 @@ Namespace Models
             ' Taxes is not set by the constructor, so cloning before it is assigned throws.
             ' Building a new list means adding or removing taxes on the copy leaves the original's
             ' list alone.
-            q.Taxes = New List(Of Container.ITax)
+            q.Taxes = New List(Of Interfaces.Container.ITax)
             ' Each element must be the concrete Tax type, or the loop throws InvalidCastException.
             For Each cTax As Tax In Me.Taxes
                 q.Taxes.Add(cTax.Clone)
@@ -82,7 +82,7 @@ Namespace Models
 
             ' The copy gets its own notification list, so notifications raised on the copy do not
             ' appear on the original.
-            q.Notifications = New List(Of Container.INotification)
+            q.Notifications = New List(Of Interfaces.Container.INotification)
             For Each cNotification In Me.Notifications
                 q.Notifications.Add(cNotification.Clone)
             Next
@@ -107,7 +107,7 @@ Namespace Models
         Public Property ChargeCustomerNumber As String Implements IQuote.ChargeCustomerNumber
         Public Property Comments As String Implements IQuote.Comments
         Public Property ContractNumber As String Implements IQuote.ContractNumber
-        Public Property ConstructionType As ConstructionTypes Implements IQuote.ConstructionType
+        Public Property ConstructionType As Global.EltaVex.QuickQuote.OrderEngine.ConstructionTypes Implements IQuote.ConstructionType
         Public Property ProjectId As String Implements IQuote.ProjectId
         Public Property ProjectGuid As String Implements IQuote.ProjectGuid
         Public Property NumberOfFloors As Integer Implements IQuote.NumberOfFloors
@@ -141,12 +141,12 @@ Namespace Models
         Public Property LotNumber As String Implements IQuote.LotNumber
         Public Property Model As String Implements IQuote.Model
         Public Property ModifiedBy As String Implements IQuote.ModifiedBy
-        Public Property Notifications As List(Of Container.INotification) Implements IQuote.Notifications
+        Public Property Notifications As List(Of Interfaces.Container.INotification) Implements IQuote.Notifications
         Public Property OrderCode As String Implements IQuote.OrderCode
         Public Property OriginalQuoteNumber As String Implements IQuote.OriginalQuoteNumber
         Public Property OriginalVersion As Integer Implements IQuote.OriginalVersion
         Public Property Phase As String Implements IQuote.Phase
-        Public Property Pricing As Container.IPrice Implements IQuote.Pricing
+        Public Property Pricing As Interfaces.Container.IPrice Implements IQuote.Pricing
         Public Property Project As String Implements IQuote.Project
         Public Property QuoteExportErrors As QuoteErrors Implements IQuote.QuoteExportErrors
         Public Property QuoteHeaderExportErrors As QuoteHeaderErrors Implements IQuote.QuoteHeaderExportErrors
@@ -156,8 +156,8 @@ Namespace Models
         Public Property Reference As String Implements IQuote.Reference
         Public Property RequestedDate As Date Implements IQuote.RequestedDate
         Public Property Salesman As String Implements IQuote.Salesman
-        Public Property ServiceOrder As Container.IServiceOrder Implements IQuote.ServiceOrder
-        Public Property ShippingMethod As ShippingMethods Implements IQuote.ShippingMethod
+        Public Property ServiceOrder As Interfaces.Container.IServiceOrder Implements IQuote.ServiceOrder
+        Public Property ShippingMethod As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShippingMethod Implements IQuote.ShippingMethod
         Public Property ShipTo As IConsumer Implements IQuote.ShipTo
         Public Property ShipToId As Guid Implements IQuote.ShipToId
         Public Property SiteID As String Implements IQuote.SiteID
@@ -165,14 +165,14 @@ Namespace Models
         Public Property SoldToId As Guid Implements IQuote.SoldToId
         Public Property State As Integer Implements IQuote.State
         Public Property StoreNumber As String Implements IQuote.StoreNumber
-        Public Property Taxes As List(Of Container.ITax) Implements IQuote.Taxes
+        Public Property Taxes As List(Of Interfaces.Container.ITax) Implements IQuote.Taxes
         Public Property TitanOrderNumber As String Implements IQuote.TitanOrderNumber
         Public Property SDACode As String Implements IQuote.SDACode
-        Public Property Type As QuoteTypes Implements IQuote.Type
+        Public Property Type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes Implements IQuote.Type
         Public Property UseEndCustomerDiscount As Boolean Implements IQuote.UseEndCustomerDiscount
         Public Property UseDefaultPO As Boolean Implements IQuote.UseDefaultPO
         Public Property Version As Integer Implements IQuote.Version
-        Public Property MELRILIXOrderNumber As String Implements IQuote.MELRILIXOrderNumber
+        Public Property MELRILIXOrderNumber As String Implements IQuote.THDOrderNumber
 
 #End Region
 

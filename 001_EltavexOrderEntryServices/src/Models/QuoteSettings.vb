@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
 	<Serializable()>
 	Public Class QuoteSettings
 		Implements Interfaces.IQuoteSettings, ICloneable

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   Public Class ResponseString
     Implements Interfaces.IResponseString
     ''' <summary>

@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   <Serializable()>
   Public Class ServiceOrder
     Implements Interfaces.Container.IServiceOrder
@@ -22,7 +22,7 @@ Namespace Models
     Public Property Project As String Implements Interfaces.Container.IServiceOrder.Project
     Public Property QuoteId As Guid Implements Interfaces.Container.IServiceOrder.QuoteId
     Public Property ServiceOrderId As Guid Implements Interfaces.Container.IServiceOrder.ServiceOrderId
-    Public Property ShipTo As Enums.ServiceOrderShipTo Implements Interfaces.Container.IServiceOrder.ShipTo
+    Public Property ShipTo As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShipTo Implements Interfaces.Container.IServiceOrder.ShipTo
     Public Property StructureOwner As Interfaces.IConsumer Implements Interfaces.Container.IServiceOrder.StructureOwner
     Public Property StructureOwnerId As Guid Implements Interfaces.Container.IServiceOrder.StructureOwnerId
 

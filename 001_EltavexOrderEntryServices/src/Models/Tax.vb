@@ -1,4 +1,4 @@
-Namespace Models
+Namespace Global.Eltavex.OrderEntry.Services.Models
   Public Class Tax
     Implements Interfaces.Container.ITax
     Implements ICloneable

@@ -224,7 +224,7 @@ Namespace Data
         ''' in shared read/write mode with no password segment, whatever mode was used before. If a
         ''' step after the close throws, the connection is left closed.
         ''' </summary>
-        Public Function GetConnectionList() As List(Of String)
+        Public Function GetConnectionList() As List(Of String) Implements IJwDbConnection.GetConnectionList
 
             ' This function extracts all of the Microsoft Access
             ' DB instances that currently have the database open
@@ -275,11 +275,11 @@ Namespace Data
             rs.Close()
             ' Releasing the COM objects here, instead of waiting for garbage collection, keeps
             ' them from lingering before our connection is reopened.
-            Marshal.ReleaseComObject(rs)
+            If Marshal.IsComObject(rs) Then Marshal.ReleaseComObject(rs)
             rs = Nothing
 
             cn.Close()
-            Marshal.ReleaseComObject(cn)
+            If Marshal.IsComObject(cn) Then Marshal.ReleaseComObject(cn)
             cn = Nothing
 
             ' Reopen our connection
@@ -300,13 +300,13 @@ Namespace Data
             End Get
         End Property
 
-        Public ReadOnly Property DatabaseFormat() As DatabaseFormatTypes
+        Public ReadOnly Property DatabaseFormat() As DatabaseFormatTypes Implements IJwDbConnection.DatabaseFormat
             Get
                 Return DatabaseFormatTypes.Access
             End Get
         End Property
 
-        Public Sub CloseDb()
+        Public Sub CloseDb() Implements IJwDbConnection.CloseDb
             Me.CloseConnection()
         End Sub
 
@@ -314,7 +314,7 @@ Namespace Data
             Return Me.m_conn.CreateCommand()
         End Function
 
-        Public Function CreateCommand(ByVal commandText As String) As IDbCommand
+        Public Function CreateCommand(ByVal commandText As String) As IDbCommand Implements IJwDbConnection.CreateCommand
             Return CreateCommand(commandText, Nothing)
         End Function
 

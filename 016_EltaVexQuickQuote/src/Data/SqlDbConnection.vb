@@ -104,10 +104,10 @@ Namespace Data
             End If
         End Function
         Public Overridable Sub OpenConnection(ByVal serverName As String, ByVal databaseName As String, ByVal useWindowsAuth As Boolean _
-                    , ByVal username As String, ByVal password As String) Implements IJwDbConnection.OpenConnection
+                    , ByVal username As String, ByVal password As String)
             OpenConnection(CreateConnectionString(serverName, databaseName, useWindowsAuth, username, password))
         End Sub
-        Public Overridable Sub OpenConnection(ByVal connectionString As String) Implements IJwDbConnection.OpenConnection
+        Public Overridable Sub OpenConnection(ByVal connectionString As String)
             ' Both Nothing and an empty string are rejected before any connection is created.
             If String.IsNullOrEmpty(connectionString) Then
                 Throw New ArgumentOutOfRangeException("connectionString", "The connection string cannot be empty.")
@@ -219,7 +219,7 @@ Namespace Data
                 Threading.Thread.Sleep(m_reconnectTimeOut + New Random().Next(0, 100))
             End If
         End Sub
-        Public Sub CloseDb()
+        Public Sub CloseDb() Implements IJwDbConnection.CloseDb
             CloseConnection()
         End Sub
         ''' ------------------------------------------------------------------------------------------------------------------------
@@ -235,13 +235,13 @@ Namespace Data
                 Return m_conn
             End Get
         End Property
-        Public Function CreateCommand() As IDbCommand
+        Public Function CreateCommand() As IDbCommand Implements IJwDbConnection.CreateCommand
             Return m_conn.CreateCommand()
         End Function
-        Public Function CreateCommand(ByVal commandText As String) As IDbCommand
+        Public Function CreateCommand(ByVal commandText As String) As IDbCommand Implements IJwDbConnection.CreateCommand
             Return CreateCommand(commandText, Nothing)
         End Function
-        Public Function CreateCommand(ByVal commandText As String, ByVal transaction As IDbTransaction) As IDbCommand
+        Public Function CreateCommand(ByVal commandText As String, ByVal transaction As IDbTransaction) As IDbCommand Implements IJwDbConnection.CreateCommand
             Dim command As SqlCommand = m_conn.CreateCommand
             command.CommandText = commandText
             command.CommandType = CommandType.Text
@@ -250,7 +250,7 @@ Namespace Data
             Return command
         End Function
 
-        Public ReadOnly Property DatabaseFormat As DatabaseFormatTypes
+        Public ReadOnly Property DatabaseFormat As DatabaseFormatTypes Implements IJwDbConnection.DatabaseFormat
             Get
                 Return DatabaseFormatTypes.SQL
             End Get

@@ -124,6 +124,8 @@ Namespace Interfaces
         Property RequirePoForExportToJw() As Boolean
 
         Property SiteID() As String
+        Property TaxDescription(ByVal Index As Integer) As String
+        Property TaxRate(ByVal Index As Integer) As Double
 
         ''' <summary>
         ''' These are Integer counters. With the language's default overflow checking, an increment

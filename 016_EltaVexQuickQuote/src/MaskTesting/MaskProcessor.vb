@@ -7,13 +7,13 @@ Namespace MaskTesting
         ''' by their text ignoring case, so tokens that differ only in case share the first one
         ''' parsed. No entry is ever removed.
         ''' </summary>
-        Private m_maskCache As Generic.Dictionary(Of String, Generic.Dictionary(Of String, MaskBase))
-        Private m_maskTokenCache As Generic.Dictionary(Of String, BooleanMaskTokenBase)
+        Private m_maskCache As Collections.Generic.Dictionary(Of String, Collections.Generic.Dictionary(Of String, MaskBase))
+        Private m_maskTokenCache As Collections.Generic.Dictionary(Of String, BooleanMaskTokenBase)
         Private m_logger As NLog.Logger
 
         Public Sub New()
-            m_maskCache = New Generic.Dictionary(Of String, System.Collections.Generic.Dictionary(Of String, MaskBase))(StringComparer.OrdinalIgnoreCase)
-            m_maskTokenCache = New Generic.Dictionary(Of String, BooleanMaskTokenBase)(StringComparer.OrdinalIgnoreCase)
+            m_maskCache = New Collections.Generic.Dictionary(Of String, System.Collections.Generic.Dictionary(Of String, MaskBase))(StringComparer.OrdinalIgnoreCase)
+            m_maskTokenCache = New Collections.Generic.Dictionary(Of String, BooleanMaskTokenBase)(StringComparer.OrdinalIgnoreCase)
             m_logger = NLog.LogManager.GetCurrentClassLogger()
         End Sub
 
@@ -164,11 +164,11 @@ Namespace MaskTesting
                     If String.IsNullOrEmpty(maskType) Then
                         Continue For
                     End If
-                    Dim maskTextList As Generic.Dictionary(Of String, MaskBase) = Nothing
+                    Dim maskTextList As Collections.Generic.Dictionary(Of String, MaskBase) = Nothing
                     Dim mask As MaskBase = Nothing
                     SyncLock m_maskCache
                         If Not m_maskCache.TryGetValue(maskType, maskTextList) Then
-                            maskTextList = New Generic.Dictionary(Of String, MaskBase)(5)
+                            maskTextList = New Collections.Generic.Dictionary(Of String, MaskBase)(5)
                             m_maskCache.Add(maskType, maskTextList)
                         End If
                         ' When the mask is already cached, the cached instance is reused.

@@ -754,12 +754,12 @@ ErrHandler:
 		' Set with System precedence and HardAssign on every call, even when the type came back
 		' empty.
 		lineitem.SetAttribute(
-			attributeName:="DoorType",
-			attributeValue:=newDoorType,
+			name:="DoorType",
+			value:=newDoorType,
 			operatorType:=Attributer.OperatorTypes.HardAssign,
-			midevioValueSet:=Attributer.MIDEVIOValueSetBy.MIDEVIO,
-			prec:=Attributer.PrecedenceTypes.System,
-			source:="SetDoorType")
+			valueSetByType:=Attributer.MIDEVIOValueSetBy.MIDEVIO,
+			precedenceType:=Attributer.PrecedenceTypes.System,
+			sourceDescription:="SetDoorType")
 
 Done:
 		Exit Sub

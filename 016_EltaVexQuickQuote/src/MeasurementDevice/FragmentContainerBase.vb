@@ -102,9 +102,9 @@ errH:
             If fc Is Nothing Then
                 ' Without recognizable device data, the line item is marked not PerfectFit and
                 ' both message attributes are hard-assigned empty.
-                lineitem.SetAttribute("MIDEVIOPerfectFit", "NO", OperatorTypes.HardAssign)
-                lineitem.SetAttribute("MD-Message", String.Empty, OperatorTypes.HardAssign)
-                lineitem.SetAttribute("MDI-Message", String.Empty, OperatorTypes.HardAssign)
+                lineitem.SetAttribute("MIDEVIOPerfectFit", "NO", OperatorTypes.HardAssign, "UpdateLineItemFromMeasurementData")
+                lineitem.SetAttribute("MD-Message", String.Empty, OperatorTypes.HardAssign, "UpdateLineItemFromMeasurementData")
+                lineitem.SetAttribute("MDI-Message", String.Empty, OperatorTypes.HardAssign, "UpdateLineItemFromMeasurementData")
             Else
                 fc.UpdateLineItemFromMeasurementData(lineitem, detail.Symbol)
             End If

@@ -21,7 +21,7 @@ Namespace RulesProcessing
     ''' </summary>
     Public MustOverride Sub GetAttributeValue(name As String, ByRef value As Double)
     Public MustOverride Sub GetAttributeValue(name As String, ByRef value As String)
-    Public MustOverride Sub GetAttributeValue(name As String, ByRef value As String, ByRef sourceAttribute As IAttribute)
+    Public MustOverride Sub GetAttributeValue(name As String, ByRef value As String, ByRef sourceAttribute As Interfaces.Attributer.IAttribute)
 
   End Class
 End Namespace

@@ -45,7 +45,7 @@ Namespace RulesProcessing
       GetAttributeValue(name, value, Nothing)
     End Sub
 
-    Public Overrides Sub GetAttributeValue(name As String, ByRef value As String, ByRef sourceAttribute As IAttribute)
+    Public Overrides Sub GetAttributeValue(name As String, ByRef value As String, ByRef sourceAttribute As Interfaces.Attributer.IAttribute)
       ' A missing attribute gives empty text. Ask attributes use the response value; all others
       ' use the formatted value.
       sourceAttribute = DotPFunctions.GetAttribute(m_lineitem, name, False)

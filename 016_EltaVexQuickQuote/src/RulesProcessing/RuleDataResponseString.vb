@@ -54,7 +54,7 @@ Namespace RulesProcessing
       GetAttributeValue(name, value, Nothing)
     End Sub
 
-    Public Overrides Sub GetAttributeValue(name As String, ByRef value As String, ByRef sourceAttribute As IAttribute)
+    Public Overrides Sub GetAttributeValue(name As String, ByRef value As String, ByRef sourceAttribute As Interfaces.Attributer.IAttribute)
       value = ResponseStringFunctions.GetResponseStringValue(m_responseString, name)
       ' Always Nothing, since response-string values have no attribute object.
       sourceAttribute = Nothing

@@ -1,4 +1,4 @@
-Namespace Interfaces.Cache
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Cache
 
     ''' <summary>
     ''' Cached book-code record; its six flags repeat those on ICustomer, with nothing keeping the

@@ -1,4 +1,4 @@
-Namespace Interfaces.Cache
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Cache
 
     ''' <summary>
     ''' T is chosen per call; nothing here checks that GetItem asks for the type AddItem stored.

@@ -1,4 +1,4 @@
-Namespace Interfaces.Cache
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Cache
 
     ''' <summary>
     ''' Cached customer record; Catalogs holds several catalog names, where IBookcodeData carries a

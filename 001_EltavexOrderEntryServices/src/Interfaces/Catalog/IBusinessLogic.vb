@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     Public Interface IBusinessLogic
 
@@ -8,9 +8,9 @@ Namespace Interfaces.Catalog
 
         ReadOnly Property CatalogInfo As IInfo
 
-        ReadOnly Property DotPEngine As IDotP
+        ReadOnly Property DotPEngine As Global.EltaVex.QuickQuote.Interfaces.ProductCatalogs.IDotP
 
-        ReadOnly Property SpecialRules As ISpecialRules
+        ReadOnly Property SpecialRules As Global.EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules
 
 #End Region
 

@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     ''' <summary>
     ''' Read-only view of one loaded catalog; it exposes settings, lookups and collections, none of
@@ -10,7 +10,7 @@ Namespace Interfaces.Catalog
 
 #Region " Properties "
 
-        ReadOnly Property Configuration As IConfiguration
+        ReadOnly Property Configuration As Global.EltaVex.QuickQuote.Interfaces.IConfiguration
 
         ReadOnly Property Settings As ISettings
 

@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
     ''' <summary>
     ''' All members are read-only, so a price version cannot be changed through this interface.
     ''' StartDate and EndDate are non-nullable Date values.

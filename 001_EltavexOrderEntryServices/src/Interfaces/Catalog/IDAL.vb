@@ -1,6 +1,6 @@
 Imports System.Linq.Expressions
 
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     Public Interface IDAL(Of T)
 

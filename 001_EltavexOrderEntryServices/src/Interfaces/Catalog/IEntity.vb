@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     ''' <summary>
     ''' Read-only settings of one entity; no member here is settable.
@@ -55,7 +55,7 @@ Namespace Interfaces.Catalog
         ''' An enum variable can hold a number outside Enums.SweepTypes, so check the value before
         ''' branching on it.
         ''' </summary>
-        ReadOnly Property SweepType As Enums.SweepTypes
+        ReadOnly Property SweepType As Global.EltaVex.QuickQuote.Interfaces.Model.SweepTypes
 
         ReadOnly Property UseSystemBookcodes As Boolean
 

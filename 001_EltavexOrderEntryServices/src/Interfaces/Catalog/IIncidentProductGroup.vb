@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     ''' <summary>
     ''' Listed by ICatalog.IncidentProductGroups; each entry pairs a group code with its

@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     ''' <summary>
     ''' Catalog-wide settings and captions, all read-only; values that vary by entity are reached

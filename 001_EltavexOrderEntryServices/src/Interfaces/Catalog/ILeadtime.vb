@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     Public Interface ILeadtime
 

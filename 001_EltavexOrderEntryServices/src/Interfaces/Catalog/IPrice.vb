@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
 
     ''' <summary>
     ''' Shares Entity and CustomerPricingGroup with IQuoteSettings; nothing here keeps the two

@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
     ''' <summary>
     ''' Both members are settable, and Code is a String paired with its Description.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
     ''' <summary>
     ''' ProductGroup holds the group as a String, not as an IProductGroup object.
     ''' </summary>

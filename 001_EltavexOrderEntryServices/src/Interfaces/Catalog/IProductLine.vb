@@ -1,4 +1,4 @@
-Namespace Interfaces.Catalog
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Catalog
     ''' <summary>
     ''' Enabled and Visible are the only members callers can set; the rest are read-only here.
     ''' </summary>

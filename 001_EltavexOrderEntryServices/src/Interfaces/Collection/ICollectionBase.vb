@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Container
 
-Namespace Interfaces.Collection
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Collection
     ''' <summary>
     ''' Items can be fetched by position or by String id. Contains checks by id only, and there is
     ''' no remove.

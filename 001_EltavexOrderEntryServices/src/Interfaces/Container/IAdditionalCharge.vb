@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' ExtendedCharge is stored as its own member, not worked out from UnitCharge and Quantity by
     ''' this interface.

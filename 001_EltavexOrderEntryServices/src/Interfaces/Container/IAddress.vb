@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     Public Interface IAddress
         ''' <summary>
         ''' None is the first member and so has value 0; an address whose Type was never set reads

@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' Only one setting is exposed, and it is read-only. Clone gives each holder its own instance.
     ''' </summary>

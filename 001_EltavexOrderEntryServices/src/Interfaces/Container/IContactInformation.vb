@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' Taxes and Discounts are reference collections.
     ''' </summary>
@@ -16,7 +16,7 @@ Namespace Interfaces.Container
         Property Fax() As String
         Property LinkId() As Guid
         Property Taxes() As List(Of Interfaces.Container.ITax)
-        Property Discounts() As Interfaces.Container.IDiscountDictionary
+        Property Discounts() As Interfaces.IDiscountDictionary
         ''' <summary>
         ''' Active is a Byte, not a Boolean.
         ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     Public Interface IDetailFlags
         'quote detail flags
         Property CustomDrawingRequired() As Boolean

@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' ParentId and ParentLineNumber both refer to the parent line, one by Guid and one by number.
     ''' </summary>

@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' Each discount carries its own Entity and CatalogID alongside Type and Value.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     Public Interface IDrawingData
         ''' <summary>
         ''' Dimensions A to F are Strings, not numbers, so callers parse them before doing any math.

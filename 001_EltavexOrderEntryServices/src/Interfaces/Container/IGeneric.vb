@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' RuleCode and RuleCodes are separate members, and so are EndRuleCode and EndRuleCodes.
     ''' </summary>

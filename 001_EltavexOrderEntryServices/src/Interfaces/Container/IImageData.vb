@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' Factor is a Double, and URL holds the image location as text.
     ''' </summary>

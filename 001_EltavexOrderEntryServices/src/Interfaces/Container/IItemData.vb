@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' AttributeString and ResponseString are plain text. IAttributerStrategy and the line item
     ''' factory exchange the same strings.

@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' LeadTime is a String, not a number or a date.
     ''' </summary>

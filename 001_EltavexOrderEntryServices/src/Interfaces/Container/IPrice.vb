@@ -1,4 +1,4 @@
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' Money members are Decimal, while IAttributerStrategy carries prices as Double, so converting
     ''' between them can round.

@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Container
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Container
     ''' <summary>
     ''' StructureOwner, Builder and Contact each appear both as an IConsumer and as a Guid id.
     ''' </summary>
@@ -8,7 +8,7 @@ Namespace Interfaces.Container
         Property ServiceOrderId() As Guid
         Property QuoteId() As Guid
         Property Installed() As Boolean
-        Property ShipTo() As Enums.ServiceOrderShipTo
+        Property ShipTo() As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShipTo
         Property StructureOwner() As IConsumer
         Property StructureOwnerId() As Guid
         Property Project() As String

@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     ''' <summary>
     ''' Same methods as IDiscountProcessor, but quoteHeader and discounts arrive as Strings, so the
     ''' implementation reads them from text.

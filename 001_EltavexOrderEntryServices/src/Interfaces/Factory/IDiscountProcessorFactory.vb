@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     ''' <summary>
     ''' Hands out the string-based consumer, not the typed processor.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     Public Interface IJOAMassChangeProcessor
         Function GetAttributesThatCanChange(ByVal catalogId As String, ByVal lineitems As String) As String
         ''' <summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     ''' <summary>
     ''' Returns the consumer form, where mcData is passed by value.
     ''' </summary>

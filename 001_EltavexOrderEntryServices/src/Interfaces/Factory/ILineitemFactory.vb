@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     Public Interface ILineitemFactory
         ''' <summary>
         ''' Many arguments are Strings, so swapping two of them still compiles; keep this order

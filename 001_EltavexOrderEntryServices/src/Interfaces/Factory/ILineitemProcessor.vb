@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     ''' <summary>
     ''' PriceItem returns an attributer rather than nothing, so callers use the returned value.
     ''' </summary>

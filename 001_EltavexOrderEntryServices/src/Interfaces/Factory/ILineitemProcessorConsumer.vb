@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     ''' <summary>
     ''' Text form of ILineitemProcessor, where PriceItem takes and returns the attributer as a
     ''' String.

@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     Public Interface IQuoteProcessor
         Function SaveImportedQuote(ByVal quote As IQuoteStrategy, ByVal updateExisting As Boolean) As String
         Function CreateQuote(ByVal quote As IQuoteStrategy) As IQuoteStrategy

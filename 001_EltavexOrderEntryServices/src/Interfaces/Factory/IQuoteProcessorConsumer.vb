@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Strategy
 
-Namespace Interfaces.Factory
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Factory
     ''' <summary>
     ''' Every Guid and object argument is a String here, so ids and quotes travel as text.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Mirrors IAdditionalCharge but has no ApplyTax1 or ApplyTax2. Taxes are only the Guid list.
     ''' </summary>

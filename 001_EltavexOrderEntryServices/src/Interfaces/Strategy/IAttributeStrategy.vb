@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Typed form of IAttribute. Number is a String, and ValueSetBy, Precedence and Operand are
     ''' enums where IAttribute uses Int32.
@@ -28,9 +28,9 @@ Namespace Interfaces.Strategy
         Property MIDEVIOGroupNumber() As String
         Property Visible() As Boolean
         Property Valid() As Boolean
-        Property ValueSetBy() As Enums.MIDEVIOValueSetBy
-        Property Precedence() As Enums.PrecedenceTypes
-        Property Operand() As Enums.OperatorTypes
+        Property ValueSetBy() As Global.EltaVex.QuickQuote.Attributer.MIDEVIOValueSetBy
+        Property Precedence() As Global.EltaVex.QuickQuote.Attributer.PrecedenceTypes
+        Property Operand() As Global.EltaVex.QuickQuote.Attributer.OperatorTypes
         Property SourceDescription() As String
         Property Hidden() As Boolean
         Property Skipped() As Boolean

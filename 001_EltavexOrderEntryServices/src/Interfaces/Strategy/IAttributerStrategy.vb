@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Interfaces.Collection
 
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Forms a tree: Parent and Mainline are read-only links upward, and SubLineItems holds the
     ''' children.

@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Id and Code are read-only, so ClearCustomCharges is the only member here that acts.
     ''' </summary>

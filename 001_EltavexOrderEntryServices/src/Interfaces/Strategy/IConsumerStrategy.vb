@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Almost all members are read-only. Only AddressID, CustomerNumber, ConsumerID and LinkID can
     ''' be set.

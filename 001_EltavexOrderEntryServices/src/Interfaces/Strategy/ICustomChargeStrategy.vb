@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' SetupCatalog takes an id and a code, matching the two read-only members of
     ''' ICCCatalogStrategy.

@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Read-only customer view for exports. It has one Phone, where contacts keep several.
     ''' </summary>

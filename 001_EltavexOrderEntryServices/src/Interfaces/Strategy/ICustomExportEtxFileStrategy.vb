@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' A named text payload, with Contents held whole as one String.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Prices here are Double. Base and Qty list and net prices are separate read-only members.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' Read-only quote view used for exports.
     ''' </summary>
@@ -6,7 +6,7 @@ Namespace Interfaces.Strategy
         ReadOnly Property QuoteNumber() As String
         ReadOnly Property Created() As Date
         ReadOnly Property Modified() As Date
-        ReadOnly Property ConstructionType() As Enums.ConstructionTypes
+        ReadOnly Property ConstructionType() As Global.EltaVex.QuickQuote.OrderEngine.ConstructionTypes
         ReadOnly Property IsOrder() As Boolean
         ReadOnly Property IsReplacementOrder() As Boolean
         ReadOnly Property NetTotal() As Double

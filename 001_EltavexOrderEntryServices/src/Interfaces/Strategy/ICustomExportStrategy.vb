@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
     ''' <summary>
     ''' EtxFiles and Quotes are settable lists, while CustomerNumber is read-only.
     ''' </summary>

@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Enums
 
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 Public Interface IDiscountEngineStrategy
 
 	''' <summary>

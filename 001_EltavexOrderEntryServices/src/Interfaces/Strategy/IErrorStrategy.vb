@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' This Interface decsribes Errors that occur in OrderEntry.
 ''' </summary>

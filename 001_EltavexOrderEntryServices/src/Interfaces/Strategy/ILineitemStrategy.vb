@@ -2,7 +2,7 @@ Imports Eltavex.OrderEntry.Services.Enums
 Imports Eltavex.OrderEntry.Services.Models
 Imports Eltavex.OrderEntry.Services.Models.CatalogStrategies
 
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' This Interface describes a QuoteLineitem
 ''' </summary>

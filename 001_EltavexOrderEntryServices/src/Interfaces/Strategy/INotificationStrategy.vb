@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' Notifications store data about various contacts to send notifications to at a QuoteLevel.  They are copied to a
 ''' ServiceOrder.

@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' Every member is read-only. StartDate and EndDate are value-type Dates, so they are never
 ''' Nothing.

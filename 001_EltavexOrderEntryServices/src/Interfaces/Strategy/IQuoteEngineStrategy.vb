@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' SaveQuote reports its outcome only as a Boolean, while CreateQuote and LoadQuote return a quote.
 ''' </summary>

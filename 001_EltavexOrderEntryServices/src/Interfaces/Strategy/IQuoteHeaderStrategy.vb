@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Enums
 
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' The consumer objects and their Ids are set separately, and nothing here keeps each pair in step.
 ''' </summary>
@@ -14,7 +14,7 @@ Public Interface IQuoteHeaderStrategy
 	''' <summary>
 	''' Gets or sets the ConstructionType for this Quote.
 	''' </summary>
-	ReadOnly Property ConstructionType As ConstructionTypes
+	ReadOnly Property ConstructionType As Global.EltaVex.QuickQuote.OrderEngine.ConstructionTypes
 
 	''' <summary>
 	''' Maps a Guid to a list of discounts, the same shape that AddPriceVersions takes for price
@@ -47,7 +47,7 @@ Public Interface IQuoteHeaderStrategy
 	''' <summary>
 	''' Gets the ShippingMethod that was used to ship the this quoteheader on a quote to the Builder.
 	''' </summary>
-	ReadOnly Property ShippingMethod As ShippingMethods
+	ReadOnly Property ShippingMethod As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShippingMethod
 
 	''' <summary>
 	''' Gets or Sets the ShipTo Consumer object for this quote header.
@@ -89,7 +89,7 @@ Public Interface IQuoteHeaderStrategy
 	'''   4. Transfer Location
 	'''   5. Graded Building Location
 	''' </summary>
-	ReadOnly Property Type As QuoteTypes
+	ReadOnly Property Type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes
 
 	''' <summary>
 	''' Read-only, while EndCustomerNumber itself can be set.

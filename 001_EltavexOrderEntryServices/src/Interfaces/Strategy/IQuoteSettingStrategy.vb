@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' Every member is read-only, and the price version is held as a String code.
 ''' </summary>

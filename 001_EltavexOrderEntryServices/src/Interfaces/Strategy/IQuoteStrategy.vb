@@ -1,6 +1,6 @@
 Imports Eltavex.OrderEntry.Services.Enums
 
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' Inherits ICloneable and also declares a typed Clone, so implementers must provide both.
 ''' </summary>
@@ -95,7 +95,7 @@ Public Interface IQuoteStrategy
 	''' <summary>
 	''' Can be set here, while IQuoteHeaderStrategy.Type is read-only.
 	''' </summary>
-	Property Type As QuoteTypes
+	Property Type As Global.EltaVex.QuickQuote.DefaultNewQuoteTypes
 
 	Property Version As Integer
 

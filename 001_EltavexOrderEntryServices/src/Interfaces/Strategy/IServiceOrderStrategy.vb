@@ -1,7 +1,7 @@
 Imports Eltavex.OrderEntry.Services.Enums
 Imports Eltavex.OrderEntry.Services.Models
 
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 ''' <summary>
 ''' StructureOwner, Builder and Contact each have a settable object and Id, and nothing here keeps
 ''' each pair in step.
@@ -15,7 +15,7 @@ Public Interface IServiceOrderStrategy
 
 	ReadOnly Property Installed As Boolean
 
-	ReadOnly Property ShipTo As ServiceOrderShipTo
+	ReadOnly Property ShipTo As Global.EltaVex.QuickQuote.OrderEngine.EServiceOrderShipTo
 
 	Property StructureOwner As IConsumerStrategy
 

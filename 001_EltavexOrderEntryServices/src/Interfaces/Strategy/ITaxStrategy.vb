@@ -1,4 +1,4 @@
-Namespace Interfaces.Strategy
+Namespace Global.Eltavex.OrderEntry.Services.Interfaces.Strategy
 Public Interface ITaxStrategy
 
 	ReadOnly Property ID As Guid

@@ -1,4 +1,4 @@
-Namespace Models.Cache
+Namespace Global.Eltavex.OrderEntry.Services.Models.Cache
     ''' <summary>
     ''' Cached catalog settings for one bookcode. It carries the same six product-line flags as
     ''' Customer, each False until set.

@@ -1,4 +1,4 @@
-Namespace Models.Cache
+Namespace Global.Eltavex.OrderEntry.Services.Models.Cache
     ''' <summary>
     ''' Cached customer settings. Every property starts at its default: flags False, strings and
     ''' Catalogs Nothing.

@@ -21,6 +21,8 @@ Namespace Interfaces.Graph
 
         Function GetLeafNodes() As IEnumerable(Of ILineItemNodeBase)
 
+        Function Find(ByVal lineItemToFind As ILineItem) As ILineItemNodeBase
+
 
         ''' <summary>
         ''' Returns a sequence of paths, each of which is itself a sequence of nodes.

@@ -65,5 +65,6 @@ Namespace Interfaces.Model
         ''' Takes Attributer.ILineItem, not the CustomExport line item.
         ''' </summary>
         Function IsValidForLineItem(ByVal lineitem As Attributer.ILineItem) As Boolean
+        ReadOnly Property BookCode As String
     End Interface
 End Namespace

@@ -34,6 +34,7 @@ Namespace Interfaces.Model
         ''' </summary>
         Function GetFilteredList(ByVal dataManager As IDataManager, ByVal operatingMode As Global.EltaVex.QuickQuote.Attributer.OperatingModes, ByVal filters As IEnumerable(Of Predicate(Of IBookCode)), Optional ByVal bookCodeId As String = Nothing, Optional ByVal genericName As String = Nothing, Optional ByVal entityId As String = Nothing, Optional ByVal productGroupId As String = Nothing, Optional ByVal priceVersion As String = Nothing, Optional ByVal bookCodeIdPrefix As String = Nothing, Optional ByVal genericNameList As String = Nothing, Optional ByVal sizeVal1 As Double? = Nothing, Optional ByVal sizeVal1Min As Double? = Nothing, Optional ByVal sizeVal1Max As Double? = Nothing, Optional ByVal sizeVal2 As Double? = Nothing, Optional ByVal sizeVal2Min As Double? = Nothing, Optional ByVal sizeVal2Max As Double? = Nothing, Optional ByVal sizeVal3 As Double? = Nothing, Optional ByVal sizeVal3Min As Double? = Nothing, Optional ByVal sizeVal3Max As Double? = Nothing, Optional ByVal matchVal1 As String = Nothing, Optional ByVal matchVal2 As String = Nothing, Optional ByVal matchVal3 As String = Nothing, Optional ByVal checkVisibility As Boolean? = Nothing) As IBookCodeList
 
+        Function GetFilteredListByFilters( ByVal filters As IEnumerable(Of Predicate(Of Interfaces.Model.IBookCode)) ) As Interfaces.Model.IBookCodeList
     End Interface
 
 End Namespace

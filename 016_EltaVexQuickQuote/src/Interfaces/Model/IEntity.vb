@@ -43,6 +43,7 @@ Namespace Interfaces.Model
         ReadOnly Property UseSystemBookcodes() As Boolean
         ReadOnly Property UseTwoPassPricing() As Boolean
 
+        ReadOnly Property SweepFlag() As String
 #End Region
 
         ReadOnly Property SFTPHostIP As String

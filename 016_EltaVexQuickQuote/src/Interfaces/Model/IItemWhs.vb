@@ -33,5 +33,6 @@ Namespace Interfaces.Model
 		''' </summary>
 		ReadOnly Property IsAmount(index As Integer) As Boolean
 
+        ReadOnly Property Price(ByVal index As Integer) As Double
 	End Interface
 End Namespace

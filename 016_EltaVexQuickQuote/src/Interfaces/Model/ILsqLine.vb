@@ -9,6 +9,7 @@ Namespace Interfaces.Model
 
 		ReadOnly Property SetName() As String
 		ReadOnly Property SequenceNumber() As Integer
+		ReadOnly Property PriceVersion() As String
 		ReadOnly Property LsqCode() As String
 		ReadOnly Property FromQty() As Integer
 		ReadOnly Property ToQty() As Integer

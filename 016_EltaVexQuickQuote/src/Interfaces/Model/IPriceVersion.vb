@@ -11,6 +11,7 @@ Namespace Interfaces.Model
 		ReadOnly Property Description As String
 		ReadOnly Property Entity As String
 		ReadOnly Property CustomerPricingGroup As String
+		ReadOnly Property CustPricingGrp As String
 		ReadOnly Property MidevioValidCatalogs As String
 
 	End Interface

@@ -6,6 +6,7 @@ Namespace Interfaces.Model
 		''' <summary>
 		''' Plain Date values, not nullable.
 		''' </summary>
+		ReadOnly Property PromoCode As String
 		ReadOnly Property StartDate As Date
 		ReadOnly Property EndDate As Date
 

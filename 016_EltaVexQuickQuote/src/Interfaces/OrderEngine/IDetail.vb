@@ -73,7 +73,7 @@ Namespace Interfaces.OrderEngine
 		Property BLSubLine() As String
 		Property BLTotalLites() As String
 		Property BookCode() As String
-		ReadOnly Property Catalog() As ICatalog
+		ReadOnly Property Catalog() As CatalogManager.ICatalog
 		ReadOnly Property CatalogID() As Guid
 		Property CleanDrawing() As Boolean
 		Property Comments() As String

@@ -4,6 +4,16 @@ Namespace Interfaces.ProductCatalogs
     ''' (entityID, entityId), which Visual Basic ignores.
     ''' </summary>
     Public Interface ICatalogInfo
+        ReadOnly Property CatalogID As Guid
+        ReadOnly Property CatalogName As String
+        ReadOnly Property CompanyEPCID As String
+        ReadOnly Property DataFolderName As String
+        ReadOnly Property DrawingsFolderName As String
+        ReadOnly Property MIDEVIOEngineMDB As String
+        ReadOnly Property SupportsMultiLanguage As Boolean
+        ReadOnly Property DiscountStyle As Global.EltaVex.QuickQuote.CatalogManager.DiscountStyle
+        Function GetProperty(ByVal name As String) As String
+
         ''' <summary>
         ''' Determine if a catalog is entitled to show performance data.
         ''' This is different from CatalogInfo.ShowPerformanceData which is

@@ -1,4 +1,5 @@
 Imports EltaVex.QuickQuote.Attributer
+Imports EltaVex.QuickQuote.Interfaces.Model
 
 Namespace Interfaces.ProductCatalogs
     ''' <summary>
@@ -297,6 +298,102 @@ Namespace Interfaces.ProductCatalogs
         Function SystemDriverDataExists(ByVal genericName As String) As Boolean
 
         Function GetCustomerData(ByVal customerNumber As String) As Model.ICustomer
+
+        Function GetPickAttributeData(ByVal pickCodeList As String) As List(Of Interfaces.Model.IPickOption)
+
+        Function GetPriceValues(ByVal valueCode As String, ByVal priceVersion As String) As List(Of Interfaces.Model.IPriceValue)
+
+        Function GetPriceValues(ByVal valueCode As String, ByVal priceVersion As String, ByVal filters As List(Of Predicate(Of IPriceValue))) As List(Of Interfaces.Model.IPriceValue)
+
+        Function GetBookCodeById(operatingMode As OperatingModes, bookcodeId As String) As IBookCode
+
+        Function GetBookCodeById(operatingMode As OperatingModes, bookcodeId As String, priceVersion As String) As IBookCode
+
+        Function GetBookCode(operatingMode As OperatingModes, bookcodeId As String, genericName As String, priceVersion As String) As IBookCode
+
+        Function GetBookCode(operatingMode As OperatingModes, bookcodeId As String, genericName As String, priceVersion As String, checkVisibility As Boolean) As IBookCode
+
+        Function FindBookCode(operatingMode As OperatingModes, genericName As String, Optional bookcodeFragment As String = Nothing, Optional priceVersion As String = Nothing, Optional sizeVal1 As Nullable(Of Double) = Nothing, Optional sizeVal1Min As Nullable(Of Double) = Nothing, Optional sizeVal1Max As Nullable(Of Double) = Nothing, Optional sizeVal2 As Nullable(Of Double) = Nothing, Optional sizeVal2Min As Nullable(Of Double) = Nothing, Optional sizeVal2Max As Nullable(Of Double) = Nothing, Optional sizeVal3 As Nullable(Of Double) = Nothing, Optional sizeVal3Min As Nullable(Of Double) = Nothing, Optional sizeVal3Max As Nullable(Of Double) = Nothing, Optional matchVal1 As String = Nothing, Optional matchVal2 As String = Nothing, Optional matchVal3 As String = Nothing, Optional checkVisibility As Nullable(Of Boolean) = Nothing, Optional maskType As String = Nothing, Optional maskList As String = Nothing) As IBookCode
+
+        Function GetCertXref(ByVal accumNum As Integer, ByVal expirationDate As Date, ByVal jwCpdNum As String) As IDataReader
+
+        Function GetCfgSprList(ByVal entityId As String, ByVal decSize As Double) As List(Of ICfgSpr)
+
+        Function GetBookCodes(ByVal operatingMode As OperatingModes, genericName As String, ByVal Optional entityId As String = "*", ByVal Optional priceVersion As String = Nothing, ByVal Optional sizeVal1 As Double? = Nothing, ByVal Optional sizeVal1Min As Double? = Nothing, ByVal Optional sizeVal1Max As Double? = Nothing, ByVal Optional sizeVal2 As Double? = Nothing, ByVal Optional sizeVal2Min As Double? = Nothing, ByVal Optional sizeVal2Max As Double? = Nothing, ByVal Optional sizeVal3 As Double? = Nothing, ByVal Optional sizeVal3Min As Double? = Nothing, ByVal Optional sizeVal3Max As Double? = Nothing, ByVal Optional matchVal1 As String = Nothing, ByVal Optional matchVal2 As String = Nothing, ByVal Optional matchVal3 As String = Nothing, ByVal Optional orderBy1 As String = Nothing, ByVal Optional orderBy2 As String = Nothing, ByVal Optional orderBy3 As String = Nothing, ByVal Optional checkVisibility As Boolean = True) As IBookCodeList
+
+        Function GetCodexListByCodeIden(codeiden As String) As List(Of ICodex)
+
+        Function GetCodexDataByDescription(ByVal codeiden As String, ByVal description As String) As ICodex
+
+        Function GetCustomerData(ByVal customerNumber As String, ByVal chargeCustomerNumber As String) As ICustomer
+
+        Function GetDiscountData(ByVal discountCode As String) As Model.IDiscount
+
+        Function GetBookCodeAttributes(genericName As String) As IBookCodeAttributes
+
+        Function GetDiscountList(pricingGroup As String, customerNumber As String, startDateToCheck? As Date, endDateToCheck? As Date) As List(Of IPricDisc)
+
+        Function GetGenRefByBegins(lookupBegins As String) As IGenRef
+
+        Function GetGenRefByBeginsAndGE(lookupBegins As String, lookupGE As String) As IGenRef
+
+        Function GetJAttrPickRecord(pickCode As String, setCode As String) As JAttrPickData
+
+        Function GetJAttrPickRecordBySetting(pickCode As String, setting As String) As JAttrPickData
+
+        Function GetJAttrLineData(genericName As String, attrNo As Integer, setCode As String) As JAttrLineData
+
+        Function GetGenRefByExactMatch(lookup As String) As IGenRef
+
+        Function GetJNfrcControl(genericName As String) As IDataReader
+
+        Function GetPromoCode(customerNumber As String, promoCode As String) As IPromoCode
+
+        Function GetPromoCode(customerNumber As String, activeDate As Date, searchCustNoWithStar As Boolean) As IPromoCode
+
+        Function GetJShgcVlt(labelType As String, matchAttrVal1 As String, matchAttrVal2 As String, matchAttrVal3 As String, gridbarAttrVal As Double) As IJShgcVltList
+
+        Function GetGenRefListByBegins(lookupBegins As String) As List(Of IGenRef)
+
+        Function GetLsqLineData(ByVal entityId As String, ByVal customerNumber As String, ByVal genericName As String) As List(Of ILsqLine)
+
+        Function GetJUFactor(ByVal labelType As String, ByVal matchAttrVal1 As String, ByVal matchAttrVal2 As String, ByVal matchAttrVal3 As String, ByVal airspaceAttrVal As Double) As IJUFactorList
+
+        Function GetLsqLineData(ByVal entityId As String, ByVal customerNumber As String, ByVal genericName As String, ByVal priceVersion As String) As List(Of ILsqLine)
+
+        Function GetPriceByItem(ByVal entityId As String, ByVal itemId As String, ByVal whsCode As String, ByRef price As Double) As Boolean
+
+        Function GetValidPromoCodes(customerNumber As String, entityId As String) As String
+
+        Function GetPriceDriver(ByVal priceVersion As String, ByVal priceCode As String) As IPriceDriver
+
+        Function GetPriceDriverList(ByVal genericName As String, ByVal priceVersion As String, ByVal entityId As String, ByVal useGenericPattern As Boolean, ByVal promoCodes As String) As IPriceDriverList
+
+        Sub GetPricingDataByGeneric(ByVal genericName As String, ByRef priceFormula As String, ByRef genericAddOnPct As Double)
+
+        Function GetRawXRefItemByItemID(itemNumber As String) As String
+
+        Function GetRawXRefListByItemID(itemNumber As String) As List(Of Model.IJRawXRef)
+
+        Function GetRawXRefItemByGenericNameAndStartOfAttrStr(genericName As String, attributeStringStart As String) As List(Of IJRawXRef)
+
+        Function GetRawXRefItemByAttributeString(attributeString As String) As String
+
+        Function GetItemList(entityId As String, itemNumber As String) As List(Of Model.IItem)
+
+        Function GetItemList(entityId As String, itemNumber As String, type As String) As List(Of Model.IItem)
+
+        Function GetItemWhsList(entityId As String, itemNumber As String) As List(Of Model.IItemWhs)
+
+        Function GetPriceLevelByEntityItem(entityID As String, genericName As String) As IDataReader
+
+        Function GetRawXRefItemLikeAttributeString(attributeString As String) As List(Of Model.IJRawXRef)
+
+        Function GetBomRef(ByVal entityId As String, ByVal seriesName As String, ByVal config As String, ByVal codeName As String) As Interfaces.Model.IBomRef
+
+        Function GetBomRefListByMatchingStartOfConcat(ByVal startOfConcatField As String) As List(Of Interfaces.Model.IBomRef)
+
+        Function GetBomRefListByConcat(ByVal concat As String) As List(Of Interfaces.Model.IBomRef)
 
 #End Region
 

@@ -19,6 +19,11 @@ Namespace Interfaces.ProductCatalogs
         ''' </summary>
         Function CallSpecialRule(ByVal ruleName As String, ByVal ParamArray ruleParams() As Object) As Object
 
+        ReadOnly Property AlwaysShowFrontDescription As Boolean
+        ReadOnly Property ProtectedAttributes As String
+        ReadOnly Property UseMidevioVisibleRule As Boolean
+        ReadOnly Property UseJAttrPrintData As Boolean
+
         Function AllowCustomLocationEntry(ByVal lineitem As ILineItem) As Boolean
         ''' <summary>
         ''' AttributeIsEnabled and AttributeIsDisabled are separate members. An implementation may

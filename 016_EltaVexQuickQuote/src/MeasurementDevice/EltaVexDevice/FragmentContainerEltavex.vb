@@ -390,12 +390,12 @@ ErrHandler:
 
                 ' set the midevio values
                 lineitem.SetAttribute(
-                    NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOWide),
+                    NameOf(MIDEVIOAttributeNames.MIDEVIOWide),
                     width,
                     "FragmentReaderEltaVex.UpdateLineItemFromMeasurementData",
                     True)
                 lineitem.SetAttribute(
-                    NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOTall),
+                    NameOf(MIDEVIOAttributeNames.MIDEVIOTall),
                     height,
                     "FragmentReaderEltaVex.UpdateLineItemFromMeasurementData",
                     True)
@@ -403,12 +403,12 @@ ErrHandler:
                 midevioShortValue = GetMidevioShortValue(xPoints, doubleDoor)
 
                 lineitem.SetAttribute(
-                    NameOf([Enum].MIDEVIOAttributeNames.MIDEVIONarrow),
+                    NameOf(MIDEVIOAttributeNames.MIDEVIONarrow),
                     midevioNarrowValue,
                     "FragmentReaderEltaVex.UpdateLineItemFromMeasurementData",
                     True)
                 lineitem.SetAttribute(
-                    NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOShort),
+                    NameOf(MIDEVIOAttributeNames.MIDEVIOShort),
                     midevioShortValue,
                     "FragmentReaderEltaVex.UpdateLineItemFromMeasurementData",
                     True)
@@ -420,7 +420,7 @@ ErrHandler:
 
                 ' mark that the perfect fit was done
                 lineitem.SetAttribute(
-                    NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOPerfectFit),
+                    NameOf(MIDEVIOAttributeNames.MIDEVIOPerfectFit),
                     "YES",
                     "FragmentReaderEltaVex.UpdateLineItemFromMeasurementData",
                     True)
@@ -428,7 +428,7 @@ ErrHandler:
                 ' invalid data from te device or something changed,
                 ' so mark the work item as an invalid measurement data
                 lineitem.SetAttribute(
-                    NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOPerfectFit),
+                    NameOf(MIDEVIOAttributeNames.MIDEVIOPerfectFit),
                     "NO",
                     "FragmentReaderEltaVex.UpdateLineItemFromMeasurementData",
                     True)
@@ -679,7 +679,7 @@ ErrHandler:
 
                 '  so the question is "Did we intentionally set the value of the attribute to something other than 
                 ' the measY says" -or- "Did checkys rules change the value requested by the measY tool".
-                If valueSetBy = Enums.SettingChangedBy.MIDEVIONarrow OrElse String.Equals(setCode, checkysCode, StringComparison.OrdinalIgnoreCase) = False Then
+                If valueSetBy = Attributer.MIDEVIOValueSetBy.MIDEVIO OrElse String.Equals(setCode, checkysCode, StringComparison.OrdinalIgnoreCase) = False Then
 
                     ' we have tested both scenarios (MIDEVIO could have set the value or checkys rules could have changed what MIDEVIO
                     ' set the value to.  Either way we should check if the current value (based on checkys rules) is valid.
@@ -825,14 +825,14 @@ ErrHandler:
             SetValuePair(measurementNode, allValues, "HingeX4", "HingeY4")
 
             ' mark that the perfect fit was done
-            lineitem.SetAttribute(NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOPerfectFit),
+            lineitem.SetAttribute(NameOf(MIDEVIOAttributeNames.MIDEVIOPerfectFit),
                                "YES", "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
 
             ' we also set widht and height
-            lineitem.SetAttribute(NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOWide), width, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
-            lineitem.SetAttribute(NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOTall), height, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
-            lineitem.SetAttribute(NameOf([Enum].MIDEVIOAttributeNames.MIDEVIONarrow), width, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
-            lineitem.SetAttribute(NameOf([Enum].MIDEVIOAttributeNames.MIDEVIOShort), height, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
+            lineitem.SetAttribute(NameOf(MIDEVIOAttributeNames.MIDEVIOWide), width, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
+            lineitem.SetAttribute(NameOf(MIDEVIOAttributeNames.MIDEVIOTall), height, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
+            lineitem.SetAttribute(NameOf(MIDEVIOAttributeNames.MIDEVIONarrow), width, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
+            lineitem.SetAttribute(NameOf(MIDEVIOAttributeNames.MIDEVIOShort), height, "LineItemFunctionsEltaVex.CreateNonMeasurementData", True)
 
             Exit Sub
 

@@ -375,7 +375,7 @@ ErrorHandler:
                     changed_by = attribute.ValueSetBy
                 End If
 
-                If changed_by = eValueSetBy.CustomerValue OrElse Not String.Equals(currentSet, newSet, StringComparison.OrdinalIgnoreCase) Then
+                If changed_by = Attributer.MIDEVIOValueSetBy.User OrElse Not String.Equals(currentSet, newSet, StringComparison.OrdinalIgnoreCase) Then
                     valid = IsOptionValid(lineitem, attrName, newSet)
                 End If
             End If
