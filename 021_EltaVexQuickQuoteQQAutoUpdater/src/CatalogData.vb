@@ -142,4 +142,14 @@ Public Class AgentInAppDomain
         End Get
     End Property
 
+    ''' <summary>
+    ''' Loads the catalog into this object's domain and reads its version and its Guid attribute.
+    ''' </summary>
+    Public Sub LoadAssembly(ByVal assemblyPath As String)
+        Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(assemblyPath)
+        m_version = asm.GetName().Version
+        Dim guidAttribute As System.Runtime.InteropServices.GuidAttribute = CType(Attribute.GetCustomAttribute(asm, GetType(System.Runtime.InteropServices.GuidAttribute)), System.Runtime.InteropServices.GuidAttribute)
+        If guidAttribute IsNot Nothing Then m_assemblyGuid = New Guid(guidAttribute.Value)
+    End Sub
+
 End Class

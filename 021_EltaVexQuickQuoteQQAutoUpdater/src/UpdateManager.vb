@@ -375,7 +375,7 @@ Public Class UpdateManager
                     End If
 
                     m_logger.Trace("Using production url")
-                    upd.Url = "https://quickquoteupdate.example/QQUpdater.asmx"
+                    upd.Url = My.MySettings.Default.QuickQuote_Updater_QQUpdateWS_QQUpdater
 
                     versionString = Nothing
 
