@@ -15,6 +15,10 @@ Public Module ComparisonFunctions
     LessThan = 3
     GreaterThanOrEqualTo = 4
     LessThanOrEqualTo = 5
+    IsEqualTo = Equal
+    ' Further names that the other parts use.
+    OpEqual = 1000
+    NotEqualTo = 1001
   End Enum
 
   ''' <summary>

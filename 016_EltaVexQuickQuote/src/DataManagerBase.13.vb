@@ -51,6 +51,7 @@ Partial Public MustInherit Class DataManagerBase
         m_titanVisibleExists = m_conn.ColumnExists("j_book", "titanvisible")
         m_val_overrideExists = m_conn.TableExists("val_override")
         m_jPriceValInEntityExists = m_conn.ColumnExists("j_price_val", "in_entity")
+        m_custInfo = New CustInfoManager(m_catalogInfo, m_dbVersionDate, GetDiscountTypeDictionary())
     End Sub
 
 #End Region

@@ -549,7 +549,7 @@ Public MustInherit Class DotPBase
 											ByRef setFullDesc As String,
 											ByRef setShortDesc As String,
 											ByRef setBriefDesc As String,
-											ByRef setTagDesc As String)
+											ByRef setTagDesc As String) Implements Interfaces.ProductCatalogs.IDotP.RunSetFormula
 		' Cleared first, so a missing formula returns empty descriptions.
 		setFullDesc = String.Empty
 		setShortDesc = String.Empty

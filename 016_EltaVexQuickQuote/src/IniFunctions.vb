@@ -160,6 +160,11 @@ errHandler:
     Public Shared Function ReadIniString(ByVal sectionName As String, ByVal keyName As String, ByVal defaultValue As String, ByVal iniFilePath As String) As String
         On Error GoTo errHandler
         If String.IsNullOrEmpty(iniFilePath) Then Return defaultValue
+        ' Mono cannot hand Nothing to the API through a ByVal String of a Declare, so the key names
+        ' of a section are taken from its entries, in the API's null-separated form.
+        If keyName Is Nothing AndAlso sectionName IsNot Nothing Then
+            Return String.Concat(ReadIniSection(sectionName, iniFilePath).Select(Function(entry) Split(entry, "=")(0) & vbNullChar))
+        End If
         Dim ret As Integer = 0
         Dim value As String = String.Empty
         Dim length As Integer = 256
@@ -175,7 +180,7 @@ errHandler:
                 expectedLen = length - 1
             End If
 
-            ret = GetPrivateProfileString(sectionName, keyName, defaultValue, value, length, iniFilePath)
+            ret = GetPrivateProfileString(sectionName, keyName, If(defaultValue, String.Empty), value, length, iniFilePath)
             If ret < expectedLen Then
                 Exit Do
             End If

@@ -1973,6 +1973,8 @@ Public Class JwMidevioSettings : Implements ISettings
     Public Sub InitializeObject(ByVal configuration As Interfaces.IConfiguration)
         m_iniFilePath = System.IO.Path.Combine(configuration.ApplicationDataFolder, "MIDEVIO.INI")
         If Not System.IO.File.Exists(m_iniFilePath) Then MigrateLegacySettings(configuration)
+        ' A new installation starts from an empty file.
+        If Not System.IO.File.Exists(m_iniFilePath) Then System.IO.File.WriteAllText(m_iniFilePath, String.Empty)
         ReadEPCINI()
         LoadFilters()
     End Sub

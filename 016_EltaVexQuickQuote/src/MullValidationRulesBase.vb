@@ -433,7 +433,7 @@ ErrorHandler:
 
 #Region " Message "
 
-	Protected Overridable ReadOnly Property Message() As String
+	Protected Overridable ReadOnly Property Message() As String Implements IMullValidationRules.Message
 		Get
 			Return msMessage
 		End Get
@@ -479,7 +479,7 @@ ErrorHandler:
 
 #End Region
 
-	Protected Overridable Property ParentLineItem() As ILineItem
+	Protected Overridable Property ParentLineItem() As ILineItem Implements IMullValidationRules.ParentLineItem
 		Get
 
 			Return mrMainLineItem
@@ -520,7 +520,7 @@ ErrorHandler:
 
 #End Region
 
-	Protected Overridable ReadOnly Property WarningMessage() As String
+	Protected Overridable ReadOnly Property WarningMessage() As String Implements IMullValidationRules.WarningMessage
 		Get
 
 			Return msWarningMessage
@@ -528,7 +528,7 @@ ErrorHandler:
 		End Get
 	End Property
 
-	Protected Overridable ReadOnly Property WarningMessageCaption() As String
+	Protected Overridable ReadOnly Property WarningMessageCaption() As String Implements IMullValidationRules.WarningMessageCaption
 		Get
 
 			Return msWarningMessageCaption
@@ -536,7 +536,7 @@ ErrorHandler:
 		End Get
 	End Property
 
-	Protected Overridable ReadOnly Property WarningMessageIcon() As MsgBoxStyle
+	Protected Overridable ReadOnly Property WarningMessageIcon() As MsgBoxStyle Implements IMullValidationRules.WarningMessageIcon
 		Get
 
 			Return miWarningMessageIcon
@@ -904,7 +904,7 @@ ErrorHandler:
 		End Try
 	End Function
 
-	Protected Overridable ReadOnly Property AllowedGapDistance() As Double
+	Protected Overridable ReadOnly Property AllowedGapDistance() As Double Implements IMullValidationRules.AllowedGapDistance
 		Get
 			Return 0
 		End Get

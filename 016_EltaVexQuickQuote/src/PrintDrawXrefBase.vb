@@ -675,13 +675,13 @@ ErrorHandler:
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property PrintSizeDescription1 As String
+      Protected Overridable ReadOnly Property PrintSizeDescription1 As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.PrintSizeDescription1
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property PrintSizeDescription2 As String
+      Protected Overridable ReadOnly Property PrintSizeDescription2 As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.PrintSizeDescription2
           Get
               Return (String.Empty)
           End Get

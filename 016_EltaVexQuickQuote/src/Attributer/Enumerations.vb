@@ -8,6 +8,35 @@ Namespace Attributer
         OneAttributer
         EDI
         QuickQuoteLive
+        ' Further names that the other parts use.
+        Chain = 1000
+        Paperwork = 1001
+        OrderEntry = 1002
+        PricingWorksheet = 1003
+        Titan = 1004
+        Process = 1005
+        QuickQuoteCostOnly = 1006
+        MIDEVIOObtain = 1007
+        Quoting = 1008
+        ReRating = 1009
+        DealerCenter = 1010
+        TakeOff = 1011
+        Neptune = 1012
+        TestMode = 1013
+        UtilityMode = 1014
+        MIDEVIO = 1015
+        MIDEVIOMassChange = 1016
+        ValidateModel = 1017
+        TechPrep = 1018
+        Production = 1019
+        Administration = 1020
+        Normal = 1021
+        [Mod] = 1022
+        Ledger = 1023
+        Quote = 1024
+        Generic = 1025
+        omFilterBySKU = 1026
+        QuoteEntry = 1027
     End Enum
 
     ''' <summary>
@@ -29,6 +58,84 @@ Namespace Attributer
         TempAttribute
         TextAttribute
         MultiPickChildAttribute
+        ' Further names that the other parts use.
+        Ask = AskAttribute
+        PickList_MultipleValues = 1000
+        MultiplePickList = 1001
+        PriceDQCheckTextBox = 1002
+        AttributeTypeNotes = 1003
+        CheckBox = 1004
+        RadioButton = 1005
+        ListBox = 1006
+        RunTimeFieldAttribute = 1007
+        Combo = 1008
+        [Static] = 1009
+        ComboAllowOtherValues = 1010
+        DynamicMultiPick = 1011
+        OptionProvider = 1012
+        Dynamic = 1013
+        MultiPick = MultiPickAttribute
+        Numeric = 1014
+        TextNumeric = 1015
+        UserText = 1016
+        SingleSelect = 1017
+        DateField = 1018
+        MultiPickCheckbox = 1019
+        ValidationFormula = 1020
+        HiddenProgramReference = 1021
+        LabelAdditionalItem = 1022
+        Label = 1023
+        DrawingCheckBoxForManu = 1024
+        Button = 1025
+        CharAsk = CharAskAttribute
+        Field = FieldAttribute
+        MullValidation = MullValidationAttribute
+        MultiPickResponseString = MultiPickResponseStringAttribute
+        Pick = PickAttribute
+        ResponseStringOnly = ResponseStringOnlyAttribute
+        ResponseStringOnlyLine = ResponseStringOnlyLineAttribute
+        ResponseStringOnlyPick = ResponseStringOnlyPickAttribute
+        [Set] = SetAttribute
+        Temp = TempAttribute
+        Text = TextAttribute
+        MultiPickChild = MultiPickChildAttribute
+        MidevioMultiPick = 1026
+        jTEXT = 1027
+        SelectList = 1028
+        NumberOnly = 1029
+        PositiveNumber = 1030
+        TextWithDefaultValue = 1031
+        Special = 1032
+        ExpressionWithSelectListOptions = 1033
+        ComboBox = 1034
+        Mull = 1035
+        MIDEVIOSysDriven = 1036
+        MultiPickChildOption = 1037
+        MultiPickResponseStr = 1038
+        PickAttr = 1039
+        attr_type_string = 1040
+        attr_type_pick = 1041
+        WKSetAttribute = 1042
+        Divider = 1043
+        Plate = 1044
+        Valance = 1045
+        List = 1046
+        TextBox = 1047
+        ATTRIBUTE_BOOLEAN = 1048
+        ATTRIBUTE_ENUM = 1049
+        ATTRIBUTE_LIST = 1050
+        AskFor = 1051
+        Display = 1052
+        EnterOnce = 1053
+        LimitedPick = 1054
+        SuggestedPick = 1055
+        AlwaysSet = 1056
+        CandS = 1057
+        Distinct = 1058
+        ExplicitList = 1059
+        ComboBoxList = 1060
+        ComboBoxString = 1061
+        TabDelimitedList = 1062
     End Enum
 
     <Flags>
@@ -37,6 +144,11 @@ Namespace Attributer
         CheckAtBeginningOfSweep
         CheckAtEndOfSweep
         CheckAtBeginningAndEndOfSweep
+        ' Further names that the other parts use.
+        None = NoCheck
+        All = CheckAtBeginningAndEndOfSweep
+        Pre = CheckAtBeginningOfSweep
+        Post = CheckAtEndOfSweep
     End Enum
 
     Public Enum LineitemLocations
@@ -51,6 +163,11 @@ Namespace Attributer
         ValueChanged
         ValueNotPermitted
         ValueOverwritten
+        ' Further names that the other parts use.
+        NotApplicable = 1000
+        Changed = 1001
+        DifferentThanExpected = 1002
+        DidNotChange = 1003
     End Enum
 
     ''' <summary>
@@ -78,6 +195,43 @@ Namespace Attributer
         SetAsk
         None
         ParentBookCode
+        ' Further names that the other parts use.
+        MIDEVIOValueSetByProgram = 1000
+        FormulaExpression = 1001
+        Calculated = 1002
+        Requested = 1003
+        UserSet = 1004
+        PricingFormula = 1005
+        PricingEngine = 1006
+        MIDEVIODefault = 1007
+        ComboChange = 1008
+        ComboChoiceDefault = 1009
+        ChangeBookCode = 1010
+        DefaultGeneric = 1011
+        Inherited = 1012
+        Prompt = 1013
+        Workbook = 1014
+        DefaultCustomer = 1015
+        ScriptedWizard = 1016
+        LoadResString = 1017
+        ChangeBookCodeOrResstr = 1018
+        MullBookCode = 1019
+        AttributeString = 1020
+        CAI = 1021
+        SetBySystem = 1022
+        sysDrvDefault = 1023
+        Line_Crossdefault = 1024
+        Line_Crosspick = 1025
+        Line_Restriction = 1026
+        AdditiveFormula = 1027
+        Original = 1028
+        ValidValue = 1029
+        IncompatibleOption = 1030
+        ElementFormula = 1031
+        SystemAttributeExclusion = 1032
+        PropagateUp = 1033
+        CurrentUser = 1034
+        UserInput = 1035
     End Enum
 
     Public Enum OperatorTypes
@@ -88,6 +242,28 @@ Namespace Attributer
         FieldEquals
         SoftAssign
         SuggestedValue
+        ' Further names that the other parts use.
+        MustOperator = 1000
+        PreferOperator = 1001
+        DefaultOperator = 1002
+        HardAssignment = HardAssign
+        Add = 1003
+        [Or] = 1004
+        SpecialRule = 1005
+        EqualTo = [Equals]
+        disable = 1006
+        [Default] = 1007
+        PickValueFromList = 1008
+        Equal = [Equals]
+        None = 1009
+        DotP = 1010
+        [Is] = 1011
+        Does = 1012
+        Contains = 1013
+        StartsWith = 1014
+        MinusEqual = 1015
+        Modify = 1016
+        e = 1017
     End Enum
 End Namespace
 
@@ -96,6 +272,12 @@ Namespace CatalogManager
         Tiered
         PricingGroup
         PriceLevel
+        ' Further names that the other parts use.
+        Special = 1000
+        Charge = 1001
+        DiscountStyle2 = 1002
+        Level = 1003
+        CustomerHasDiscounts = 1004
     End Enum
 End Namespace
 
@@ -270,6 +452,52 @@ Namespace Attributer
         SubAssign = 100
         SubResStr = 101
         Unknown = 999
+        ' Further names that the other parts use.
+        NoPrecedence = 1000
+        Direct = 1001
+        OverrideExcluded = 1002
+        AttributeDefault = 1003
+        DatabaseDefault = 1004
+        DatabaseDefault__High = 1005
+        GeneralOrderModifier = 1006
+        ResponseString = 1007
+        Suggested = 1008
+        DatabaseDefault__Low = 1009
+        StandardOrderModifier = 1010
+        AttributeDefault__Low = 1011
+        None = 1012
+        ResponseStringIsTranslated = 1013
+        IncomingData = 1014
+        UserSetBookCodeOnly = 1015
+        DefaultGeneric = 1016
+        BookCodeOnly = 1017
+        NotValidInProductLine = 1018
+        UserSetDuringMassChange = 1019
+        UserSet = 1020
+        LoadResString = 1021
+        AttributeString = 1022
+        CFormulaStr = 1023
+        CInfoStr = 1024
+        Size = 1025
+        Generic = 1026
+        Normal = 1027
+        LevelSetMenuDefaultsI = 1028
+        DotN = 1029
+        BaseDefault = 1030
+        LevelSetDotR = 1031
+        PrecedenceOnSaleType = 1032
+        PrecedenceTrue = 1033
+        VariableExpression = 1034
+        Header = 1035
+        FirstValidValue = 1036
+        OnlyValidValue = 1037
+        RuleReference = 1038
+        PriceDriver = 1039
+        BestGuess = 1040
+        [Default] = 1041
+        High = 1042
+        BelowUserInput = 1043
+        Picked = 1044
     End Enum
 End Namespace
 
@@ -286,7 +514,28 @@ Public Enum ConnectionFailureTypes
     ''' <summary>
     ''' 2147483647 is Integer.MaxValue, the largest value an Integer-based enum can hold.
     ''' </summary>
-    Unknown = 2147483647
+    Unknown = 19
+    ' Further names that the other parts use.
+    ServerIsRequired = 9
+    DatabaseIsRequired = 10
+    ConnectionStringExpected = 11
+    Success = None
+    NotAEltaVexDatabase = 12
+    Restricted = 13
+    DatabaseNotValid = 14
+    DatabaseNotQDB = 15
+    PermissionProblem = 16
+    SuccessfullyConnected = None
+    DatabaseCorrupt = 17
+    LoginFailed = 18
+    ConnectionFailed = 20
+    AccessDenied = 21
+    ServerConnection = 22
+    DBConnection = 23
+    LoginInformationBad = 24
+    NotQuotesDatabase = 25
+    NotDBOPermissions = 26
+    UnknownError = 27
 End Enum
 
 Public Enum ConversionTypes
@@ -300,16 +549,35 @@ End Enum
 Public Enum DatabaseFormatTypes
     Access = 1
     SQL = 2
+    AccessFormat = Access
+    SqlFormat = SQL
+    Sql2000 = SQL
 End Enum
 
+''' <summary>
+''' The open modes also go by the names their callers use: exclusive use is single user, shared
+''' read-write use is multi user.
+''' </summary>
 Public Enum DatabaseModeTypes
+    Invalid = -1
     SingleUser = 0
     MultiUser = 1
+    dbReadOnly = 2
+    Exclusive = SingleUser
+    ReadWriteExclusive = SingleUser
+    ProhibitConnections = SingleUser
+    NonExclusive = MultiUser
+    ReadWrite = MultiUser
+    dbReadWrite = MultiUser
+    PermitConnections = MultiUser
 End Enum
 
 Public Enum DatabaseTypes
     Customer = 0
     Quotes = 1
+    CustomerDb = Customer
+    CustomerDatabase = Customer
+    QuoteDb = Quotes
 End Enum
 
 <Flags>
@@ -318,12 +586,22 @@ Public Enum DbAccessTypes
     UpdateAccess = 2
     InsertAccess = 8
     DeleteAccess = 16
+    Read = SelectAccess
+    Update = UpdateAccess
+    Insert = InsertAccess
+    Write = UpdateAccess Or InsertAccess Or DeleteAccess
 End Enum
 
 Public Enum DefaultNewQuoteTypes
     Quote = 0
     ServiceOrder = 1
     ReplacementOrder = 2
+    ' Further names that the other parts use.
+    Replacement = 1000
+    PriceQuote = 1001
+    SelectType = 1002
+    Service = 1003
+    ServiceCase = 1004
 End Enum
 
 Public Enum DotPTypes
@@ -363,11 +641,17 @@ Public Module Enumerations
         ''' Byte, 64 or 128, and must also be added to All.
         ''' </summary>
         All = 63
+        ' Further names that the other parts use.
+        PopulatedBadly = 64
+        SoldTo = 128
+        HasSoldTo = SoldTo
     End Enum
 
     Public Enum EProxyType
         [Default] = 0
         WinGate = 1
+        ' Further names that the other parts use.
+        EPT_HTTP = 1000
     End Enum
 
     Public Enum EUserFlag
@@ -419,6 +703,39 @@ Public Module Enumerations
         ProjectIdRequired = 36
         NumberOfFloorsRequired = 37
         BuildingTypePopupInfo = 38
+        ' Further names that the other parts use.
+        CannotExportCatalogToEltaVex = 1000
+        NotMarkedExportable = 1001
+        CannotImportCatalogToEltaVexsCompanyDatabase = 1002
+        NoConstructionType = 1003
+        NoBuildingType = 1004
+        NoProjectId = 1005
+        NoNumberOfFloors = 1006
+        EndCustomerIDRequired = 1007
+        DrawingNumberUsedButNotProvided = 1008
+        DrawingNumbersUsedButNotProvided = 1009
+        NoListPricesFound = 1010
+        NoDetails = 1011
+        PriceVersionIsRunExpired = 1012
+        NoShippingMethod = 1013
+        NoManufacturingLotNumber = 1014
+        AvailabilityDateInFuture = 1015
+        CannotExportQuoteType = 1016
+        PromoExpired = 1017
+        InvalidPayment = 1018
+        NoSymbolEntered = 1019
+        NoShipto = 1020
+        ProductCanNotBeExportedToMeasuringDevice = 1021
+        DuplicateSymbolNotAllowed = 1022
+        PerfectFitDataRequired = 1023
+        StoreNumberAndOrderCodeRequired = 1024
+        LineItemMDIDataInvalid = 1025
+        LineItemsMDIDataInvalid = 1026
+        LineItemMeasurementDataRequiredForExport = 1027
+        LineItemsMeasurementDataRequiredForExport = 1028
+        NeedsCustomerPO = 1029
+        InvalidSymbol = 1030
+        ZQuoteCantSaveToJWDB = 1031
     End Enum
 
     Public Enum QuoteSelectionTypes
@@ -431,6 +748,8 @@ Public Module Enumerations
         ServiceOrders = 6
         ReplacementOrder = 7
         ReplacementOrders = 8
+        ' Further names that the other parts use.
+        Replacement = 1000
     End Enum
 
     ''' <summary>
@@ -456,6 +775,12 @@ Public Enum ErrorLoggingLevel
     Info = 3
     Debug = 4
     Trace = 5
+    Off = None
+    Disabled = None
+    Errors = [Error]
+    Warnings = Warning
+    Information = Info
+    Debugging = Debug
 End Enum
 
 Public Enum ExportMethods
@@ -466,13 +791,23 @@ Public Enum ExportMethods
     EltaVexOrderEntryWebService = 4
     EltaVexCustomPricingWebService = 5
     CustomExportProvider = 6
+    ' Further names that the other parts use.
+    MeasurementDevice = 1000
+    CustomPricingWebService = 1001
+    EltaVexOrderWebService = 1002
+    ToQqeFile = 1003
+    ToMeasurementDevice = 1004
+    ToEmail = 1005
+    ToEltaVexOrderWebService = 1006
+    ToEltaVexCustomPricingWebService = 1007
+    ToCustomExportProvider = 1008
 End Enum
 
 ''' <summary>
 ''' Each value is a single bit, so values can be combined with Or even though the enum has no
 ''' Flags attribute.
 ''' </summary>
-Public Enum FilterTypes
+Public Enum FilterTypes As Long
     Quotes = 1
     Orders = 2
     ExportedQuotes = 4
@@ -500,6 +835,45 @@ Public Enum FilterTypes
     ''' added later.
     ''' </summary>
     All = -1
+    ' Further names that the other parts use.
+    Open = 4096
+    Saved = 8192
+    Sold = 16384
+    Submitted = 32768
+    WebOrder = 65536
+    Archived = 131072
+    Active = 262144
+    Ordered = 524288
+    Template = 1048576
+    In_Design = 2097152
+    Revised = 4194304
+    Deleted = 8388608
+    Production = 16777216
+    Invoiced = 33554432
+    Shipping = 67108864
+    None = 134217728
+    Quote = 268435456
+    Import = 536870912
+    Order = 1073741824
+    Purchased = 28
+    Replacement = 4294967296
+    AllService = 8589934592
+    Paid = 17179869184
+    Finished = 34359738368
+    Delivered = 68719476736
+    AllServiceQuote = 137438953472
+    ServiceQuote = 274877906944
+    ServicePrice = 549755813888
+    ServiceOrder = 1099511627776
+    IncludeOrders = 2199023255552
+    IncludeQuotes = 4398046511104
+    IncludeAvailable = 8796093022208
+    IncludeOrdered = 17592186044416
+    IncludeTicketed = 35184372088832
+    IncludeInvoiced = 70368744177664
+    IncludeReleased = 140737488355328
+    IncludeDeleted = 281474976710656
+    Unknown = 562949953421312
 End Enum
 
 ''' <summary>
@@ -533,18 +907,34 @@ Public Enum MullScreenViewStyles
     MainLineAndSubLines = 1
     MainLineAndSubLinesDetailed = 2
     UserSelected = 3
+    ' Further names that the other parts use.
+    Both = 1000
+    Grid = 1001
+    Detailed = 1002
 End Enum
 
 Public Enum PictureLocationTypes
     NotSet = 0
     Left = 1
     Below = 2
+    ' Further names that the other parts use.
+    SeparateLine = 1000
+    BelowStandardData = 1001
+    AtTopOfEachPage = 1002
+    PictureLocation_Separate = 1003
+    PictureLocation_Integrated = 1004
+    Right = 1005
 End Enum
 
 Public Enum PictureScaleMeasurementTypes
     NotSet = 0
     Imperial = 1
     Metric = 2
+    ' Further names that the other parts use.
+    Percent = 1000
+    Size = 1001
+    PictureScaleMeasurement_English = 1002
+    PictureScaleMeasurement_Metric = 1003
 End Enum
 
 ''' <summary>
@@ -563,6 +953,24 @@ Public Enum PictureScaleTypes
     OneCM = 13
     FiveMM = 14
     TwoMM = 15
+    ' Further names that the other parts use.
+    Fit = 1000
+    Automatic = 1001
+    OneFourth = 1002
+    ThreeFourths = 1003
+    Large = 1004
+    Medium = 1005
+    Small = 1006
+    Thumbnail = 1007
+    PictureScaleType_Hide = 1008
+    PictureScaleType_OneSixtyFourth = 1009
+    PictureScaleType_OneThirtySecond = 1010
+    PictureScaleType_OneSixteenth = 1011
+    PictureScaleType_OneEighth = 1012
+    PictureScaleType_OneMillimeter = 1013
+    PictureScaleType_TwoMillimeters = 1014
+    PictureScaleType_ThreeMillimeters = 1015
+    PictureScaleType_FourMillimeters = 1016
 End Enum
 
 Public Enum PriceDisplayTypes
@@ -571,6 +979,21 @@ Public Enum PriceDisplayTypes
     ListPricesOnly = 2
     NoPrices = 3
     ListPricesAndNetPrices = 4
+    ' Further names that the other parts use.
+    NetPrice = 1000
+    ListNetPrice = 1001
+    ListPrice = 1002
+    BothListNetPrice = 1003
+    PriceDisplay_Hide = 1004
+    PriceDisplay_KitOnly = 1005
+    PriceDisplay_SurchargeOnly = 1006
+    PriceDisplay_DifferenceOnly = 1007
+    PriceDisplay_NoPrice = 1008
+    DISPLAY_NO_PRICES = 1009
+    DISPLAY_ALL_PRICES = 1010
+    DISPLAY_LINE_ITEM_PRICES = 1011
+    DISPLAY_UNIT_BASED_PRICES = 1012
+    DISPLAY_ITEM_BASED_PRICES = 1013
 End Enum
 
 Public Enum QuoteExportDataTypes

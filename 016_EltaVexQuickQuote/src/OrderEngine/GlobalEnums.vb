@@ -10,6 +10,14 @@ Public Enum ApprovalStatusTypes
   Accepted
   Overridden
   AutoAccepted
+  ' Further names that the other parts use.
+  NotApplicable = 1000
+  NotApproved = 1001
+  PendingReview = 1002
+  Approved = 1003
+  NotSubmitted = 1004
+  WorkInProcess = 1005
+  Undefined = 1006
 End Enum
 End Namespace
 Namespace OrderEngine
@@ -23,6 +31,16 @@ Public Enum DatabaseActionResultTypes
   ''' Only CancelledByUser is explicit; the others run 0 to 4.
   ''' </summary>
   CancelledByUser = 9
+  ' Further names that the other parts use.
+  Success = 1000
+  EmptyOrInvalidZip = 1001
+  BackupFileDoesNotExist = 1002
+  NotValidDatabase = 1003
+  UserCanceled = 1004
+  NewDatabaseFileNotFound = 1005
+  NewDatabaseNotValid = 1006
+  DatabaseFileNotFound = 1007
+  NoUserNameAndOrPasswordEntered = 1008
 End Enum
 End Namespace
 Namespace MaskTesting
@@ -45,6 +63,13 @@ Public Enum SpecialColorWarningTypes
   Anodized
   Overhang
   Miniblinds
+  ' Further names that the other parts use.
+  CopperFinish = 1000
+  SilverFinish = 1001
+  TaldarixFinish = 1002
+  AnodizedAluminum = 1003
+  Metal_Linear = 1004
+  AddOnLakewoodWarrantyEndorsement = 1005
 End Enum
 End Namespace
 Namespace ProductCatalogs
@@ -52,11 +77,16 @@ Public Enum InstallationMaterialImplementations
   None
   Standard
   Beltevex
+  ' Further names that the other parts use.
+  StandardCatalog = 1000
+  TegralitePartNumbers = 1001
 End Enum
 End Namespace
 Namespace ProductCatalogs
 Public Enum SalesMessagesTypes
   FreeFSC
+  ' Further names that the other parts use.
+  FSCSalesMessage = 1000
 End Enum
 End Namespace
 Namespace RulesProcessing

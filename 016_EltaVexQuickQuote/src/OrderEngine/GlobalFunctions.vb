@@ -20,6 +20,85 @@ Public Enum ConstructionTypes
   ''' </summary>
   All = 57
   Unknown = 99
+  ' Further names that the other parts use.
+  CoilResSegment = 1000
+  CoilCommSegment = 1001
+  CommCoil = 1002
+  CommSegmental = 1003
+  ResCoil = 1004
+  ResSegmental = 1005
+  Framing = 1006
+  Door = 1007
+  Window = 1008
+  none = 1009
+  ConstructionTypeNone = 1010
+  PrimeAluminum = 1011
+  PrimeAluminumNewConstructionAU = 1012
+  PrimeVinyl = 1013
+  PrimeVinylNewConstructionAU = 1014
+  PrimeAluminumReplacementMarketAU = 1015
+  PrimeVinylReplacementMarketAU = 1016
+  OtherPrimeNonUSA = 1017
+  ReplacementAluminum = 1018
+  ReplacementVinyl = 1019
+  SelfStorage = 1020
+  SelfStorageResidential = 1021
+  SelfStorageOneStoryOrMultistory = 1022
+  Garage = 1023
+  ResGarage = 1024
+  OtherGarage = 1025
+  Remodel = 1026
+  ReplacementConstruction = 1027
+  FlushMountWoodJamb = 1028
+  FrameNCaseMetalJambWood = 1029
+  FloorToCeiling = 1030
+  FrameNCaseMetalClad = 1031
+  PreHangBifold = 1032
+  Other = 1033
+  NotApplicable = 1034
+  ctNoCallNoSketch = 1035
+  Repair = 1036
+  Replacement = 1037
+  Undefined = 1038
+  ctSingleStory = 1039
+  ctMultiStory = 1040
+  ctUnknown = 1041
+  UNSPECIFIED = 1042
+  NEW_CONSTRUCTION = 1043
+  MultiFamily = 1044
+  Commercial = 1045
+  LightCommercial = 1046
+  PreConstruction = 1047
+  Retrofit = 1048
+  Frame = 1049
+  NailUp = 1050
+  FingerJoint = 1051
+  FingerJointCanceled = 1052
+  G1 = 1053
+  Prefab = 1054
+  NoSelection = 1055
+  CommercialSwingDoor = 1056
+  Colonial = 1057
+  CommercialSlidingDoor = 1058
+  SingleHung = 1059
+  CommercialSwingDoor_Specialty = 1060
+  SlidingPatio_Specialty = 1061
+  SwingDoor = 1062
+  SlidingPatio = 1063
+  CustomDoors = 1064
+  CT_UNKNOWN = 1065
+  CT_ALL_TYPES = 1066
+  CT_ENTRY_DOOR = 1067
+  CT_PATIO = 1068
+  CT_NONE = 1069
+  AllTypes = 1070
+  WoodWithVinylSeals = 1071
+  WoodWithWoodSeals = 1072
+  Aluma = 1073
+  WoodWithFiberglassSeals = 1074
+  FiberglassWithLowEWindows = 1075
+  Wizard = 1076
+  LowEWindows = 1077
 End Enum
 End Namespace
 
@@ -34,6 +113,28 @@ Public Enum BuildingTypes
   ''' Differs from ConstructionTypes.All, which is 57.
   ''' </summary>
   All = 58
+  ' Further names that the other parts use.
+  Commercial = 1000
+  CommercialBuilding = 1001
+  none = 1002
+  NewConstruction = 1003
+  ReplacementMarket = 1004
+  OtherPrime = 1005
+  ConstructionTypeNone = 1006
+  NoneSelected = 1007
+  Multistory = 1008
+  CommercialAgricultural = 1009
+  ReplacementBuildingType = 1010
+  Industrial = 1011
+  Undefined = 1012
+  btSingle = 1013
+  btDuplex = 1014
+  btMultiUnit = 1015
+  Specialty = 1016
+  CSDALinking = 1017
+  SingleFamily = 1018
+  MultiFamily = 1019
+  Condo = 1020
 End Enum
 End Namespace
 
@@ -43,6 +144,16 @@ Public Enum EPasteInfo
   CanPaste
   CanPasteWithReprice
   CanNotPaste
+  ' Further names that the other parts use.
+  NoDetailsOnClipboard = 1000
+  CanPasteDetails = 1001
+  CannotPasteDetails = 1002
+  DifferentCatalog = 1003
+  Ok = 1004
+  ExistingCollision = 1005
+  Yes = 1006
+  PasteAsText = 1007
+  No = 1008
 End Enum
 End Namespace
 
@@ -55,6 +166,8 @@ Public Enum MeasurementDeviceTypes As Integer
   Unknown = -1
   EltaVex = 0
   HiMark = 1
+  ' Further names that the other parts use.
+  ITCThermolog = 1000
 End Enum
 End Namespace
 
@@ -116,6 +229,53 @@ Public Enum EExportError
   MissingBuildingType
   MissingProjectId
   MissingNumberOfFloors
+  ' Further names that the other parts use.
+  CannotExportOrderCode = 1000
+  NotMarkedExportable = 1001
+  IncompleteShipTo = 1002
+  CannotImportToCompanyDatabase = 1003
+  NoConstructionType = 1004
+  NoBuildingType = 1005
+  NoProjectId = 1006
+  NoNumberOfFloors = 1007
+  EndCustomerIDRequired = 1008
+  NoError = 1009
+  DrawingNumberUsedButNotProvided = 1010
+  NoListPricesFound = 1011
+  NoDetails = 1012
+  PriceVersionIsRunExpired = 1013
+  NoShippingMethod = 1014
+  NoManufacturingLotNumber = 1015
+  AvailabilityDateInFuture = 1016
+  CannotExportQuoteType = 1017
+  PromoExpired = 1018
+  InvalidPayment = 1019
+  NoSymbolEntered = 1020
+  NoShipTo = 1021
+  ProductCanNotBeExportedToMeasuringDevice = 1022
+  DuplicateSymbolNotAllowed = 1023
+  PerfectFitDataRequired = 1024
+  StoreNumberAndOrderCodeRequired = 1025
+  LineItemMDIDataInvalid = 1026
+  LineItemMeasurementDataRequiredForExport = 1027
+  CustomerPONeeded = 1028
+  InvalidSymbol = 1029
+  ZQuoteCantSaveToJWDB = 1030
+  CannotExportCommercial_NotApproved = 1031
+  CannotExportCommercial_PendingApproval = 1032
+  CannotExportCommercial_Approved = 1033
+  IncompleteSoldTo = 1034
+  NoProdIncForSvcCase = 1035
+  CNTDOWeb_DisabledInCatalog = 1036
+  MarvinGroupNotEnabled = 1037
+  CatalogError = 1038
+  MultiCatalog_DetailNotForCNTDOCustomer = 1039
+  ProjectNumberMissing = 1040
+  eEENone = 1041
+  [Nothing] = 1042
+  FailedCatalogExport_TransferEE = 1043
+  FailedCatalogExport_ManualOrder = 1044
+  FailedCatalogExport_LtBpMissingCatalog = 1045
 End Enum
 End Namespace
 
@@ -128,6 +288,16 @@ Public Enum EServiceOrderShipTo
   Customer = 0
   [Structure] = 1
   Other = 2
+  ' Further names that the other parts use.
+  OriginalCustomerShipTo = 1000
+  ServiceAddress = 1001
+  CustomerSite = 1002
+  EltaVexFactory = 1003
+  StructureSite = 1004
+  Unknown = 1005
+  Facility = 1006
+  owner = 1007
+  DifferentAddress = 1008
 End Enum
 End Namespace
 
@@ -136,5 +306,22 @@ Public Enum EServiceOrderShippingMethod
   NextDay = 0
   Priority = 1
   Ground = 2
+  ' Further names that the other parts use.
+  Undefined = 1000
+  Standard = 1001
+  Rush = 1002
+  GroundsNextTruck = 1003
+  TwoThirdDay = 1004
+  GroundNextTruck = 1005
+  TwoThreeDayPriority = 1006
+  GroundDelivery = 1007
+  OptStdMrchdiseLT = 1008
+  eNextDay = 1009
+  ePriority = 1010
+  eGround = 1011
+  SOSM_Ground = 1012
+  SOSM_NextDay = 1013
+  SOSM_Priority = 1014
+  StandardGround = 1015
 End Enum
 End Namespace

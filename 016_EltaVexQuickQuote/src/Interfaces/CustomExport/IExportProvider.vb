@@ -75,6 +75,13 @@ Namespace Interfaces.CustomExport
         ''' </summary>
         CustomExport
         JwDesignCenter
+        ' Further names that the other parts use.
+        MELNEZA = 1000
+        Windows = 1001
+        QuoteAndLineItem = 1002
+        DesignCenter = 1003
+        EltaVexProductSystems = 1004
+        Custom = 1005
     End Enum
 
     ''' <summary>
@@ -84,6 +91,15 @@ Namespace Interfaces.CustomExport
         Successful        ' The object was exported successfully.
         Failed            ' The object was not exported successfully.
         CancelledByUser   ' The user cancelled the export.
+        ' Further names that the other parts use.
+        Success = 1000
+        Failure = 1001
+        Cancel = 1002
+        SaveError = 1003
+        SuccessfulExport = 1004
+        CancelFailedExport = 1005
+        Cancelled = 1006
+        [Error] = 1007
     End Enum
 
     ''' <summary>
@@ -101,5 +117,32 @@ Namespace Interfaces.CustomExport
         QuoteExport = 7             ' Adds the 'Quote' button to generate ETX for Quote
         OrderExport = 8             ' Adds the 'Order' button to generate ETX for Order
         MultiCatalogQuotes = 9      ' Indicates if the export provider supports exporting multiple catalogs in a single batch (Quote Register)
+        ' Further names that the other parts use.
+        BillToCustomer = 1000
+        CalculatedMarkup = 1001
+        ExportEtx = 1002
+        ShipToCustomer = 1003
+        Server = 1004
+        File = 1005
+        UsesFTP = 1006
+        UsesCredentials = 1007
+        UsesProxy = 1008
+        QuickQuote = 1009
+        Participation = 1010
+        ExportableQuoteData = 1011
+        ExportableLineItemData = 1012
+        ExportableWindowData = 1013
+        ExportableAccessoryData = 1014
+        AcceptsCommentField = 1015
+        HonorsDRSBlankChargeLineInformation = 1016
+        RequiresManufacturersCatalog = 1017
+        HonorsAllSummarizationOptions = 1018
+        UsesEDIDetailIDs = 1019
+        MultiQuoteExport = 1020
+        AllowMultiCatalogPerQuote = 1021
+        ExportEtxFileLocally = 1022
+        ExportEtxFileViaEmail = 1023
+        ExportQuoteOrOrderViaCustomCatalogFtpSite = 1024
+        Configuration = 1025
     End Enum
 End Namespace

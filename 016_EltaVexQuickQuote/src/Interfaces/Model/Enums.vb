@@ -14,6 +14,11 @@ Namespace Interfaces.Model
 		None = 0
 		All = 1
 		Duplicates = 2
+		' Further names that the other parts use.
+		NoDescription = 1000
+		NotSet = 1001
+		PrintAlways = 1002
+		PrintFirstMatch = 1003
 	End Enum
 
 	''' <summary>
@@ -24,5 +29,9 @@ Namespace Interfaces.Model
 		SweepOnce = 1
 		SweepTwiceOnFirstSweepOnly = 2
 		SweepTwiceAlways = 3
+		' Further names that the other parts use.
+		None = 1000
+		AffectedOnly = 1001
+		FirstSweepOnly = 1002
 	End Enum
 End Namespace

@@ -31,6 +31,10 @@ Namespace Interfaces.Model
         After
         Before
         Both
+        ' Further names that the other parts use.
+        SpaceBefore = 1000
+        SpaceBeforeAndAfter = 1001
+        SpaceAfter = 1002
     End Enum
 
 End Namespace

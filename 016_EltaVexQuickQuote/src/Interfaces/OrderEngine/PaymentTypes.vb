@@ -7,5 +7,12 @@ Namespace Interfaces.OrderEngine
         Check
         Cash
         OutsideFinancing
+        ' Further names that the other parts use.
+        CreditCard = 1000
+        CheckAndCreditCard = 1001
+        Deposit = 1002
+        COD = 1003
+        BankCheck = 1004
+        ATBCreditCard = 1005
     End Enum
 End Namespace

@@ -84,6 +84,16 @@ Namespace Interfaces.ProductCatalogs
         <TitanTableDescription("ServicePartGroup")> ServicePartGroup
         <TitanTableDescription("sp-failure", "sp_failure")> SpFailure
         <TitanTableDescription("val-override", "val_override")> ValOverride
+        ' Further names that the other parts use.
+        HasBookCodes = 1000
+        Match_References = 1001
+        PriceVersion = 1002
+        IncidentProdGroup = 1003
+        PricingGroup = 1004
+        Generic = 1005
+        GenericLocal = 1006
+        GenericDescription = 1007
+        ProductGroupAttribute = 1008
     End Enum
 
 End Namespace

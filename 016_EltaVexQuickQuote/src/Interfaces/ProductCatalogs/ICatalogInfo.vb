@@ -12,6 +12,27 @@ Namespace Interfaces.ProductCatalogs
         ReadOnly Property MIDEVIOEngineMDB As String
         ReadOnly Property SupportsMultiLanguage As Boolean
         ReadOnly Property DiscountStyle As Global.EltaVex.QuickQuote.CatalogManager.DiscountStyle
+        ReadOnly Property CompanyDatabaseID As String
+        ReadOnly Property ProductName As String
+        ReadOnly Property TitanCatalogID As String
+        ReadOnly Property QuotePrefix As String
+        ReadOnly Property SmallIcon As System.Drawing.Icon
+        ReadOnly Property ItemScreenLocationCaption As String
+        ReadOnly Property ItemScreenDrawingNumberCaption As String
+        ReadOnly Property LocationMaxLength As Integer
+        ReadOnly Property CustomLocationCommentCode As String
+        ReadOnly Property CustomDrawingCommentCode As String
+        ReadOnly Property CustomPricingEmail As String
+        ReadOnly Property DrawingRequiredCaption As String
+        ReadOnly Property DrawingRequiredMessage As String
+        ReadOnly Property ProductGroupIDsAlwaysSwept As String
+        ReadOnly Property ChangeGenericOnlyPreservesUserSetValues As Boolean
+        ReadOnly Property DisableBookcodeLookupScreen As Boolean
+        ReadOnly Property DisableSublineEdit As Boolean
+        ReadOnly Property EnableMullAttributeCopying As Boolean
+        ReadOnly Property ExcludedAttributesInvisible As Boolean
+        ReadOnly Property RunSecondAttributeSweep As Boolean
+        ReadOnly Property ShowScale As Boolean
         Function GetProperty(ByVal name As String) As String
 
         ''' <summary>

@@ -24,5 +24,6 @@ Namespace Interfaces.ProductCatalogs
         Function RunValTextFormula(ByVal askForVal As String, ByVal valTextFormula As String, ByVal lineItem As Attributer.ILineItem) As String
         Function RunPricingFormula(ByVal lineitem As Attributer.ILineItem, ByVal priceFormula As String, ByRef price As Double) As Boolean
 
+        Sub RunSetFormula(ByVal setFormula As String, ByVal lineitem As Interfaces.Attributer.ILineItem, ByRef setFullDesc As String, ByRef setShortDesc As String, ByRef setBriefDesc As String, ByRef setTagDesc As String)
     End Interface
 End Namespace

@@ -47,5 +47,11 @@ Namespace Interfaces.ProductCatalogs
 
         Sub SpecialAttributeInheritance(ByVal MIDEVIOAttribute As Attributer.IAttribute)
 
+        ReadOnly Property Message() As String
+        Property ParentLineItem() As Attributer.ILineItem
+        ReadOnly Property WarningMessage() As String
+        ReadOnly Property WarningMessageCaption() As String
+        ReadOnly Property WarningMessageIcon() As MsgBoxStyle
+        ReadOnly Property AllowedGapDistance() As Double
     End Interface
 End Namespace

@@ -15,5 +15,7 @@ Namespace Interfaces.ProductCatalogs
         ''' </summary>
         Function GetProperty(ByVal PropertyName As String) As String
 
+        ReadOnly Property PrintSizeDescription1 As String
+        ReadOnly Property PrintSizeDescription2 As String
     End Interface
 End Namespace

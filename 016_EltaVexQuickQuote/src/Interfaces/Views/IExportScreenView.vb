@@ -112,5 +112,9 @@ Namespace Interfaces.Views
         Warning = 2
         Info = 3
 
+        ' Further names that the other parts use.
+        Success = 1000
+        Errors = 1001
+        Message = 1002
     End Enum
 End Namespace

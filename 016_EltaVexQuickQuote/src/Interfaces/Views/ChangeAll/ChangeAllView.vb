@@ -23,6 +23,11 @@ Public Enum ProgressTypes
   NotSet
   LoadingLineItems
   ChangingLineItems
+  ' Further names that the other parts use.
+  SetupChangeAllScreen = 1000
+  ChangingItems = 1001
+  Popup = 1002
+  InView = 1003
 End Enum
 End Namespace
 

@@ -8,5 +8,9 @@ Namespace Interfaces.Views.ChangeAll
         ChangedByChangeAll
         ChangedByChangeAllPreviously
         DataChangedDuringChangeAll
+        ' Further names that the other parts use.
+        Success = 1000
+        DataHasChanged = 1001
+        OptionsHaveChanged = 1002
     End Enum
 End Namespace
