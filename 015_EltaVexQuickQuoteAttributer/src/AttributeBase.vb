@@ -42,7 +42,7 @@ Partial Friend MustInherit Class AttributeBase
     Protected m_suggestedValueSourceName As String = String.Empty
     Protected m_exclMaskTypeCausingExclusion As String = String.Empty
     Protected m_exclMaskCausingExclusion As String = String.Empty
-    Private m_exclMaskTypeCausingExclusionIsFOrN As Boolean = False
+    Protected m_exclMaskTypeCausingExclusionIsFOrN As Boolean = False
     Protected m_excludedByString As String = String.Empty
 
     Protected m_isValid As Boolean = False
@@ -84,16 +84,20 @@ Partial Friend MustInherit Class AttributeBase
     Dim m_backDescription As String = String.Empty
     Dim m_displayGroupName As String = String.Empty
 
-    Dim m_fullDescription As String = String.Empty
-    Dim m_shortDescription As String = String.Empty
-    Dim m_briefDescription As String = String.Empty
-    Dim m_tagDescription As String = String.Empty
-    Dim m_customerDescription As String = String.Empty
+    Protected m_fullDescription As String = String.Empty
+    Protected m_shortDescription As String = String.Empty
+    Protected m_briefDescription As String = String.Empty
+    Protected m_tagDescription As String = String.Empty
+    Protected m_customerDescription As String = String.Empty
 
-    Private m_exclusionMasks As Generic.List(Of Data.ExclusionMask) = Nothing
-    Private m_hiddenMasks As Generic.List(Of Data.HiddenMask) = Nothing
+    Private m_exclusionMasks As List(Of MaskTesting.MaskBase) = Nothing
+    Private m_hiddenMasks As List(Of MaskTesting.MaskBase) = Nothing
 
     Protected m_isVisibleByOperatingMode As Boolean = False
+    Protected m_canPickFirstValue As Boolean
+    Protected m_canPickOnlyValue As Boolean
+    Friend Property MassChangePreviousValue As String = String.Empty
+    Friend Property MassChangeResult As MassChangeResultTypes
 
     Public HasBeenChecked As Boolean = False
 
@@ -297,7 +301,7 @@ Partial Friend MustInherit Class AttributeBase
         Return True
     End Function
 
-    Friend ReadOnly Property AttributeStringValue As String
+    Friend ReadOnly Property AttributeStringValue As String Implements IAttribute.AttributeStringValue
         Get
             Return m_attributeStringValue
         End Get
@@ -309,13 +313,13 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public ReadOnly Property ProductCatalog As Interfaces.CatalogManager.ICatalog
+    Public ReadOnly Property ProductCatalog As Interfaces.CatalogManager.ICatalog Implements IAttribute.ProductCatalog
         Get
             Return m_catalog
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ConvertedValue As Double
+    Public Overridable ReadOnly Property ConvertedValue As Double Implements IAttribute.ConvertedValue
         Get
             Return 0
         End Get
@@ -341,7 +345,7 @@ Partial Friend MustInherit Class AttributeBase
 
     Protected m_canAssignDefault As Boolean
 
-    Public Overridable ReadOnly Property DefinesStandardSize As Boolean
+    Public Overridable ReadOnly Property DefinesStandardSize As Boolean Implements IAttribute.DefinesStandardSize
         Get
             Return False
         End Get
@@ -359,67 +363,67 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property MIDEVIOGroupName As String
+    Public Overridable ReadOnly Property MIDEVIOGroupName As String Implements IAttribute.MIDEVIOGroupName
         Get
             Return m_displayGroupName
         End Get
     End Property
 
-    Public Overridable ReadOnly Property MIDEVIOGroupNo As Integer
+    Public Overridable ReadOnly Property MIDEVIOGroupNo As Integer Implements IAttribute.MIDEVIOGroupNo
         Get
             Return m_data.MidevioGroupNumber
         End Get
     End Property
 
-    Public Overridable ReadOnly Property MIDEVIOGroupSeq As Integer
+    Public Overridable ReadOnly Property MIDEVIOGroupSeq As Integer Implements IAttribute.MIDEVIOGroupSeq
         Get
             Return m_data.MidevioGroupSequence
         End Get
     End Property
 
-    Public ReadOnly Property MidevioDisplay As Boolean
+    Public ReadOnly Property MidevioDisplay As Boolean Implements IAttribute.MidevioDisplay
         Get
             Return m_isDisplayed
         End Get
     End Property
 
-    Public Overridable ReadOnly Property MIDEVIOVisible As Boolean
+    Public Overridable ReadOnly Property MIDEVIOVisible As Boolean Implements IAttribute.MIDEVIOVisible
         Get
             Return m_data.MidevioVisible
         End Get
     End Property
 
-    Public Overridable ReadOnly Property MIDEVIOIntelliType As Boolean
+    Public Overridable ReadOnly Property MIDEVIOIntelliType As Boolean Implements IAttribute.MIDEVIOIntelliType
         Get
             Return m_data.MidevioIntelliType
         End Get
     End Property
 
-    Public ReadOnly Property ErrorMessage As String
+    Public ReadOnly Property ErrorMessage As String Implements IAttribute.ErrorMessage
         Get
             Return m_errorMessage
         End Get
     End Property
 
-    Public ReadOnly Property ExcludedByString As String
+    Public ReadOnly Property ExcludedByString As String Implements IAttribute.ExcludedByString
         Get
             Return m_excludedByString
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ExclusionFormula As String
+    Public Overridable ReadOnly Property ExclusionFormula As String Implements IAttribute.ExclusionFormula
         Get
             Return m_data.ExclusionFormula
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ExclusionMask As String
+    Public Overridable ReadOnly Property ExclusionMask As String Implements IAttribute.ExclusionMask
         Get
             Return m_data.ExclusionMask
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ExclusionType As String
+    Public Overridable ReadOnly Property ExclusionType As String Implements IAttribute.ExclusionType
         Get
             Return m_data.ExclusionType
         End Get
@@ -443,7 +447,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Dim m_format As String = String.Empty
+    Protected m_format As String = String.Empty
 
     Public Overridable ReadOnly Property Format As String
         Get
@@ -456,7 +460,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property FormattedValue As String
+    Public Overridable ReadOnly Property FormattedValue As String Implements IAttribute.FormattedValue
         Get
             Return m_respStrValue
         End Get
@@ -468,19 +472,19 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public ReadOnly Property HasBeenSet As Boolean
+    Public ReadOnly Property HasBeenSet As Boolean Implements IAttribute.HasBeenSet
         Get
             Return m_hasBeenSet
         End Get
     End Property
 
-    Public Overridable ReadOnly Property HasDynamicLabel As Boolean
+    Public Overridable ReadOnly Property HasDynamicLabel As Boolean Implements IAttribute.HasDynamicLabel
         Get
             Return m_data.MidevioHasDynamicLabel
         End Get
     End Property
 
-    Public Overridable ReadOnly Property HelpFile As String
+    Public Overridable ReadOnly Property HelpFile As String Implements IAttribute.HelpFile
         Get
             Return m_data.MidevioHelpFile
         End Get
@@ -499,7 +503,7 @@ Partial Friend MustInherit Class AttributeBase
     End Property
 
 
-    Private ReadOnly Property IAttribute_MIDEVIOOptions As Interfaces.Attributer.IOptionCollection Implements IAttribute.MIDEVIOOptions
+    Protected Overridable ReadOnly Property IOptions As Interfaces.Attributer.IOptionCollection Implements IAttribute.MIDEVIOOptions
         Get
             Return Nothing
         End Get
@@ -517,7 +521,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property IsAMatchAttribute As Boolean
+    Public Overridable ReadOnly Property IsAMatchAttribute As Boolean Implements IAttribute.IsAMatchAttribute
         Get
             Try
                 ' A Static local in an instance property belongs to each instance. The match
@@ -547,19 +551,19 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public ReadOnly Property IsEnabled As Boolean
+    Public ReadOnly Property IsEnabled As Boolean Implements IAttribute.IsEnabled
         Get
             Return m_isEnabled
         End Get
     End Property
 
-    Public ReadOnly Property IsExcluded As Boolean
+    Public ReadOnly Property IsExcluded As Boolean Implements IAttribute.IsExcluded
         Get
             Return m_isExcluded
         End Get
     End Property
 
-    Public ReadOnly Property IsHidden As Boolean
+    Public ReadOnly Property IsHidden As Boolean Implements IAttribute.IsHidden
         Get
             Return m_isHidden
         End Get
@@ -569,7 +573,7 @@ Partial Friend MustInherit Class AttributeBase
     ''' Public requires the attribute to be active, visible in this operating mode, and in a
     ''' group numbered above 0.
     ''' </summary>
-    Public Overridable ReadOnly Property IsPublic As Boolean
+    Public Overridable ReadOnly Property IsPublic As Boolean Implements IAttribute.IsPublic
         Get
             If m_data.Active = False Then Return False
 
@@ -587,7 +591,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property IsSkipped As Boolean
+    Public Overridable ReadOnly Property IsSkipped As Boolean Implements IAttribute.IsSkipped
         Get
             Return m_isSkipped
         End Get
@@ -599,7 +603,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public ReadOnly Property IsVisible As Boolean
+    Public ReadOnly Property IsVisible As Boolean Implements IAttribute.IsVisible
         Get
             Return m_isVisible
         End Get
@@ -641,13 +645,18 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property Operand As OperatorTypes
+    Public Overridable ReadOnly Property Operand As OperatorTypes Implements IAttribute.Operand
         Get
             If m_currentValue Is Nothing Then Return CType(0, OperatorTypes)
 
             Return Me.m_currentValue.OperatorType
         End Get
     End Property
+
+    Public MustOverride ReadOnly Property AttributeType As String Implements IAttribute.AttributeType
+    Public MustOverride ReadOnly Property AttributeTypeValue As AttributeTypeValues Implements IAttribute.AttributeTypeValue
+    Public MustOverride Function TrySetValueSpecific(attrValue As AttributeValue) As Boolean
+    Public MustOverride Function Copy(newParent As LineItem) As AttributeBase
 
     Public Overridable ReadOnly Property Options As MIDEVIOOptions
         Get
@@ -673,7 +682,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property PermitInheritance As Boolean
+    Public Overridable ReadOnly Property PermitInheritance As Boolean Implements IAttribute.PermitInheritance
         Get
             Return m_data.MidevioPermitAttributeInheritance
         End Get
@@ -691,13 +700,13 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property PickListID As String
+    Public Overridable ReadOnly Property PickListID As String Implements IAttribute.PickListID
         Get
             Return String.Empty
         End Get
     End Property
 
-    Dim m_possibleValues As AttributeValueList = Nothing
+    Protected m_possibleValues As AttributeValueList = Nothing
     Public ReadOnly Property PossibleValues As AttributeValueList
         Get
             Return m_possibleValues
@@ -707,7 +716,7 @@ Partial Friend MustInherit Class AttributeBase
     ''' <summary>
     ''' With no current value this returns precedence 999 instead of throwing.
     ''' </summary>
-    Public Overridable ReadOnly Property PrecedenceType As PrecedenceTypes
+    Public Overridable ReadOnly Property PrecedenceType As PrecedenceTypes Implements IAttribute.PrecedenceType
         Get
             If m_currentValue Is Nothing Then
                 Return CType(999, PrecedenceTypes)
@@ -723,19 +732,19 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public ReadOnly Property MIDEVIOPrintLineNo As Integer
+    Public ReadOnly Property MIDEVIOPrintLineNo As Integer Implements IAttribute.MIDEVIOPrintLineNo
         Get
             Return m_printLineNumber
         End Get
     End Property
 
-    Public ReadOnly Property MIDEVIOPrintLineSeq As Integer
+    Public ReadOnly Property MIDEVIOPrintLineSeq As Integer Implements IAttribute.MIDEVIOPrintLineSeq
         Get
             Return m_printLineSequence
         End Get
     End Property
 
-    Public ReadOnly Property ResponseStringValue As String
+    Public ReadOnly Property ResponseStringValue As String Implements IAttribute.ResponseStringValue
         Get
             Return m_respStrValue
         End Get
@@ -745,7 +754,7 @@ Partial Friend MustInherit Class AttributeBase
     ''' <summary>
     ''' Loaded once on first use. An empty rule code gives an empty list.
     ''' </summary>
-    Protected ReadOnly Property RuleDetails As List(Of Interfaces.Model.IRuleHeader)
+    Protected ReadOnly Property RuleDetails As List(Of Interfaces.Model.IRuleHeader) Implements IAttribute.RuleDetails
         Get
             If m_ruleDetails Is Nothing Then
                 m_ruleDetails = GetRuleDetails()
@@ -755,7 +764,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property FormulaName As String
+    Public Overridable ReadOnly Property FormulaName As String Implements IAttribute.FormulaName
         Get
             Return String.Empty
         End Get
@@ -767,19 +776,19 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public ReadOnly Property SuggestedValue As String
+    Public ReadOnly Property SuggestedValue As String Implements IAttribute.SuggestedValue
         Get
             Return m_suggestedValue
         End Get
     End Property
 
-    Public ReadOnly Property SuggestedValueSetBy As MIDEVIOValueSetBy
+    Public ReadOnly Property SuggestedValueSetBy As MIDEVIOValueSetBy Implements IAttribute.SuggestedValueSetBy
         Get
             Return m_suggestedValueSourceType
         End Get
     End Property
 
-    Public ReadOnly Property SuggestedValueSetByString As String
+    Public ReadOnly Property SuggestedValueSetByString As String Implements IAttribute.SuggestedValueSetByString
         Get
             Return m_suggestedValueSourceName
         End Get
@@ -797,7 +806,7 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public Overridable ReadOnly Property ValidEntities As String Implements IAttribute.ValidEntities
+    Public Overridable ReadOnly Property ValidEntities As String
         Get
             Return m_data.ValidEntities
         End Get
@@ -831,14 +840,14 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    Public ReadOnly Property ValueSource As String
+    Public ReadOnly Property ValueSource As String Implements IAttribute.ValueSource
         Get
             If m_currentValue Is Nothing Then Return String.Empty
             Return m_currentValue.SourceDescription
         End Get
     End Property
 
-    Public ReadOnly Property WasDisabled As Boolean
+    Public ReadOnly Property WasDisabled As Boolean Implements IAttribute.WasDisabled
         Get
             Return m_wasDisabled
         End Get
@@ -1399,7 +1408,7 @@ Partial Friend MustInherit Class AttributeBase
 
     End Sub
 
-    Public Sub ClearPossibleValues()
+    Public Sub ClearPossibleValues() Implements IAttribute.ClearPossibleValues
         m_possibleValues.Clear()
     End Sub
 
@@ -1593,7 +1602,7 @@ Partial Friend MustInherit Class AttributeBase
         End Select
     End Function
 
-    Public Overridable Function GetFactorDescription() As String
+    Public Overridable Function GetFactorDescription() As String Implements IAttribute.GetFactorDescription
         Return String.Empty
     End Function
 
@@ -1750,7 +1759,7 @@ Partial Friend MustInherit Class AttributeBase
         Return m_catalog.GetDynamicLabel(m_parent, Me.Name)
     End Function
 
-    Public Overridable Function GetResponseStringFragment() As String
+    Public Overridable Function GetResponseStringFragment() As String Implements IAttribute.GetResponseStringFragment
         'The only attribute that returns a string is the design attribute, see WindowAttribute.
         Return String.Empty
     End Function
@@ -1991,7 +2000,7 @@ Partial Friend MustInherit Class AttributeBase
         CheckResStringPrecedence()
     End Sub
 
-    Public Sub RefreshTranslatableData()
+    Public Sub RefreshTranslatableData() Implements IAttribute.RefreshTranslatableData
         m_backDescription = String.Empty
         m_description = String.Empty
         m_displayGroupName = String.Empty
@@ -2032,7 +2041,7 @@ Partial Friend MustInherit Class AttributeBase
 
 #Region "Reset"
 
-    Public Sub Reset()
+    Public Sub Reset() Implements IAttribute.Reset
         '! attr.reset -> Attribute.Reset
         Reset(True)
     End Sub
@@ -2156,23 +2165,23 @@ Partial Friend MustInherit Class AttributeBase
 
 #Region "Double"
 
-    Public Sub SetValue(ByVal value As Double, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As Double, ByVal sourceDescription As String) Implements IAttribute.SetValue
         ' Short overloads default to Prefer, MIDEVIO and PrecedenceTypes.None, not forced, and
         ' stored as a possible value.
         SetValue(value, OperatorTypes.PreferOperator, MIDEVIOValueSetBy.MIDEVIO, PrecedenceTypes.None, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As Double, ByVal operatorType As OperatorTypes, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As Double, ByVal operatorType As OperatorTypes, ByVal sourceDescription As String) Implements IAttribute.SetValue
         SetValue(value, operatorType, MIDEVIOValueSetBy.MIDEVIO, PrecedenceTypes.None, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As Double, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As Double, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String) Implements IAttribute.SetValue
         ' Numbers are formatted with StandardCultureInfo, so the text does not depend on the
         ' thread culture.
         SetValue(value.ToString(ConversionFunctions.StandardCultureInfo), operatorType, valueSetByType, precedenceType, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As Double, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String, ByVal forceSet As Boolean)
+    Public Sub SetValue(ByVal value As Double, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String, ByVal forceSet As Boolean) Implements IAttribute.SetValue
         SetValue(value.ToString(ConversionFunctions.StandardCultureInfo), operatorType, valueSetByType, precedenceType, sourceDescription, forceSet, True)
     End Sub
 
@@ -2184,19 +2193,19 @@ Partial Friend MustInherit Class AttributeBase
 
 #Region "Integer"
 
-    Public Sub SetValue(ByVal value As Integer, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As Integer, ByVal sourceDescription As String) Implements IAttribute.SetValue
         SetValue(value, OperatorTypes.PreferOperator, MIDEVIOValueSetBy.MIDEVIO, PrecedenceTypes.None, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As Integer, ByVal operatorType As OperatorTypes, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As Integer, ByVal operatorType As OperatorTypes, ByVal sourceDescription As String) Implements IAttribute.SetValue
         SetValue(value, operatorType, MIDEVIOValueSetBy.MIDEVIO, PrecedenceTypes.None, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As Integer, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As Integer, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String) Implements IAttribute.SetValue
         SetValue(value.ToString(ConversionFunctions.StandardCultureInfo), operatorType, valueSetByType, precedenceType, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As Integer, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String, ByVal forceSet As Boolean)
+    Public Sub SetValue(ByVal value As Integer, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String, ByVal forceSet As Boolean) Implements IAttribute.SetValue
 
         SetValue(value.ToString(ConversionFunctions.StandardCultureInfo), operatorType, valueSetByType, precedenceType, sourceDescription, forceSet, True)
     End Sub
@@ -2210,11 +2219,11 @@ Partial Friend MustInherit Class AttributeBase
 
 #Region "String"
 
-    Public Sub SetValue(ByVal value As String, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As String, ByVal sourceDescription As String) Implements IAttribute.SetValue
         SetValue(value, OperatorTypes.PreferOperator, MIDEVIOValueSetBy.MIDEVIO, PrecedenceTypes.None, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal sourceDescription As String) Implements IAttribute.SetValue
         SetValue(value, operatorType, MIDEVIOValueSetBy.MIDEVIO, PrecedenceTypes.None, sourceDescription, False, True)
     End Sub
 
@@ -2222,11 +2231,11 @@ Partial Friend MustInherit Class AttributeBase
 
 #End Region
 
-    Public Sub SetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String)
+    Public Sub SetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String) Implements IAttribute.SetValue
         SetValue(value, operatorType, valueSetByType, precedenceType, sourceDescription, False, True)
     End Sub
 
-    Public Sub SetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String, ByVal forceSet As Boolean)
+    Public Sub SetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String, ByVal forceSet As Boolean) Implements IAttribute.SetValue
         SetValue(value, operatorType, valueSetByType, precedenceType, sourceDescription, forceSet, True)
     End Sub
 
@@ -2367,7 +2376,7 @@ Partial Friend MustInherit Class AttributeBase
     ''' Enabled is computed before visible because CheckIfVisibleSpecific reads IsEnabled.
     ''' Validity uses the response string refreshed first.
     ''' </summary>
-    Public Overridable Sub RefreshState(ByVal refreshResponseStringValue As Boolean, ByVal refreshFlags As Boolean, ByVal refreshAttributeStringValue As Boolean)
+    Public Overridable Sub RefreshState(ByVal refreshResponseStringValue As Boolean, ByVal refreshFlags As Boolean, ByVal refreshAttributeStringValue As Boolean) Implements IAttribute.RefreshState
 
         'Refresh the response string value if the value changed
         If refreshResponseStringValue Then m_respStrValue = GetResponseStringValue()
@@ -2399,14 +2408,14 @@ Partial Friend MustInherit Class AttributeBase
         End Get
     End Property
 
-    ReadOnly Property IsHiddenByMaskType As String
+    ReadOnly Property IsHiddenByMaskType As String Implements IAttribute.IsHiddenByMaskType
         Get
             Return m_isHiddenByMaskType
         End Get
     End Property
 
 
-    ReadOnly Property IsHiddenByMask As String
+    ReadOnly Property IsHiddenByMask As String Implements IAttribute.IsHiddenByMask
         Get
             Return m_isHiddenByMask
         End Get
@@ -2421,47 +2430,47 @@ Partial Friend MustInherit Class AttributeBase
     ''' <summary>
     ''' A skipped attribute contributes no Titan enhanced description of any kind.
     ''' </summary>
-    Public Overridable Function GetTitanEnhancedFullDescription() As String
+    Public Overridable Function GetTitanEnhancedFullDescription() As String Implements IAttribute.GetTitanEnhancedFullDescription
         If m_isSkipped Then Return String.Empty
         Return m_fullDescription
     End Function
 
-    Public Overridable Function GetTitanEnhancedShortDescription() As String
+    Public Overridable Function GetTitanEnhancedShortDescription() As String Implements IAttribute.GetTitanEnhancedShortDescription
         If m_isSkipped Then Return String.Empty
         Return m_shortDescription
     End Function
 
-    Public Overridable Function GetTitanEnhancedBriefDescription() As String
+    Public Overridable Function GetTitanEnhancedBriefDescription() As String Implements IAttribute.GetTitanEnhancedBriefDescription
         If m_isSkipped Then Return String.Empty
         Return m_briefDescription
     End Function
 
-    Public Overridable Function GetTitanEnhancedTagDescription() As String
+    Public Overridable Function GetTitanEnhancedTagDescription() As String Implements IAttribute.GetTitanEnhancedTagDescription
         If m_isSkipped Then Return String.Empty
         Return m_tagDescription
     End Function
-    Public Overridable Function GetTitanEnhancedCustomerDescription() As String
+    Public Overridable Function GetTitanEnhancedCustomerDescription() As String Implements IAttribute.GetTitanEnhancedCustomerDescription
         If m_isSkipped Then Return String.Empty
         Return m_customerDescription
     End Function
 
-    Public Overridable Sub UnSetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String)
+    Public Overridable Sub UnSetValue(ByVal value As String, ByVal operatorType As OperatorTypes, ByVal valueSetByType As MIDEVIOValueSetBy, ByVal precedenceType As PrecedenceTypes, ByVal sourceDescription As String) Implements IAttribute.UnSetValue
 
     End Sub
 
-    ReadOnly Property DefaultValue As IAttributeValue
+    ReadOnly Property DefaultValue As IAttributeValue Implements IAttribute.DefaultValue
         Get
             Return m_defaultValue
         End Get
     End Property
 
-    Public Overridable ReadOnly Property SublineDescriptionFlag As String Implements IAttribute.SublineDescriptionFlag
+    Public Overridable ReadOnly Property SublineDescriptionFlag As String
         Get
             Return m_data.SublineDescriptionFlag
         End Get
     End Property
 
-    Public Overridable ReadOnly Property SublineDescriptionFlagValue As Interfaces.Model.SublineAttributeDescriptionTypes Implements IAttribute.SublineDescriptionFlagValue
+    Public Overridable ReadOnly Property SublineDescriptionFlagValue As Interfaces.Model.SublineAttributeDescriptionTypes
         Get
             Return m_data.SublineDescriptionFlagValue
         End Get

@@ -173,14 +173,14 @@ Friend Class AttributeValueList
 	''' <summary>
 	''' Walks backwards so that RemoveAt does not shift items that have not been visited yet.
 	''' </summary>
-	Public Sub RemoveAll(ByVal precedenceType As PrecedenceTypes)
+	Public Overloads Sub RemoveAll(ByVal precedenceType As PrecedenceTypes)
 		For i As Integer = Me.Count - 1 To 0 Step -1
 			If Me.Item(i).PrecedenceType = precedenceType Then
 				Me.RemoveAt(i)
 			End If
 		Next
 	End Sub
-	Public Sub RemoveAll(ByVal operatorType As OperatorTypes, ByVal precedenceType As PrecedenceTypes)
+	Public Overloads Sub RemoveAll(ByVal operatorType As OperatorTypes, ByVal precedenceType As PrecedenceTypes)
 		For i As Integer = Me.Count - 1 To 0 Step -1
 			Dim av As AttributeValue = Me.Item(i)
 			If av.OperatorType = operatorType AndAlso av.PrecedenceType = precedenceType Then
@@ -189,7 +189,7 @@ Friend Class AttributeValueList
 			av = Nothing
 		Next
 	End Sub
-	Public Sub RemoveAll(ByVal valueSetBy As MIDEVIOValueSetBy)
+	Public Overloads Sub RemoveAll(ByVal valueSetBy As MIDEVIOValueSetBy)
 		For i As Integer = Me.Count - 1 To 0 Step -1
 			Dim av As AttributeValue = Me.Item(i)
 			If av.ValueSetByType = valueSetBy Then

@@ -83,7 +83,7 @@ ErrorHandler:
         Return MyBase.Contains(key)
     End Function
 
-    Shadows Function Contains(generic As EltaVex.QuickQuote.Interfaces.CatalogManager.IGeneric) As Boolean Implements EltaVex.QuickQuote.Interfaces.CatalogManager.IGenericCollection.Contains
+    Shadows Function Contains(generic As EltaVex.QuickQuote.Interfaces.CatalogManager.IGeneric) As Boolean
         ' Null is reported as absent instead of throwing.
         If generic Is Nothing Then
             Return False

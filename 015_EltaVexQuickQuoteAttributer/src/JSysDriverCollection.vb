@@ -13,6 +13,7 @@ Partial Friend Class JSysDriverCollection
   Private m_mullGenericID As String
   Private m_genericHasJSysDriverRecords As Boolean
   Private m_catalog As ICatalog
+  Private m_subLines As MullSubLines
   Private m_logger As Logger = LogManager.GetCurrentClassLogger
 #End Region
 
@@ -25,7 +26,7 @@ Partial Friend Class JSysDriverCollection
   End Sub
 #End Region
 
-  Public ReadOnly Property GenericHasJSysDriverRecords As Boolean
+  Public ReadOnly Property GenericHasJSysDriverRecords As Boolean Implements IJSysDriverCollection.GenericHasJSysDriverRecords
     Get
       Return m_genericHasJSysDriverRecords
     End Get
@@ -76,7 +77,7 @@ Partial Friend Class JSysDriverCollection
             ' characters) gives Mid(value, 2, 5) = "Width", which is looked up on the main line.
             Dim attributeName As String = (Mid(responseStringItem.Value, 2, Len(responseStringItem.Value) - 2)) ' remove '$' dot p text to get the attributeName name for the main line
 
-            Dim mullAttribute As IAttribute = DotPFunctions.GetAttribute(mullLine, attributeName, False)
+            Dim mullAttribute As Interfaces.Attributer.IAttribute = DotPFunctions.GetAttribute(mullLine, attributeName, False)
             If mullAttribute IsNot Nothing Then
               responseStringValueText = mullAttribute.ResponseStringValue
             End If
@@ -110,7 +111,7 @@ Partial Friend Class JSysDriverCollection
   End Function
 
   'This sub verifies whether one or more of the saved sublines within a given mull is invalid
-  Public Function MullSubLinesValid() As Boolean
+  Public Function MullSubLinesValid() As Boolean Implements IJSysDriverCollection.MullSubLinesValid
     Try
       'If the user is creating a new mull, there is nothing to check
       If m_subLines Is Nothing Then

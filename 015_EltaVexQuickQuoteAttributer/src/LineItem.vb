@@ -20,11 +20,11 @@ Friend Class LineItem
 
 #Region "Member Variables"
 
-    Private m_catalog As ICatalog = Nothing
-    Private m_generic As IGeneric = Nothing
-    Private m_entity As IEntity = Nothing
+    Private m_catalog As Interfaces.CatalogManager.ICatalog = Nothing
+    Private m_generic As Interfaces.CatalogManager.IGeneric = Nothing
+    Private m_entity As Interfaces.CatalogManager.IEntity = Nothing
     Private m_productGroup As IProductGroup = Nothing
-    Private m_priceVersion As IPriceVersion = Nothing
+    Private m_priceVersion As Interfaces.CatalogManager.IPriceVersion = Nothing
     Private m_dotpEngine As IDotP = Nothing
     Private m_pricingEngine As IPricingEngine = Nothing
     Private m_attributes As MIDEVIOAttributes = Nothing
@@ -238,7 +238,7 @@ Friend Class LineItem
     ''' generic and attributes later. m_orderDate is set only in the QuickQuote modes; otherwise
     ''' it stays at DateTime.MinValue until OrderDate is set.
     ''' </summary>
-    Public Sub New(catalog As ICatalog, entity As IEntity, priceVersion As IPriceVersion, energyStarZipCode As String, isQuote As Boolean,
+    Public Sub New(catalog As Interfaces.CatalogManager.ICatalog, entity As Interfaces.CatalogManager.IEntity, priceVersion As Interfaces.CatalogManager.IPriceVersion, energyStarZipCode As String, isQuote As Boolean,
                    customerNumber As String, chargeCustomerNumber As String, lineitemId As String, settings As IAttributerSettings)
         MyBase.New()
 
@@ -315,7 +315,7 @@ Friend Class LineItem
         End Set
     End Property
 
-    Public Property WarehouseCode As String
+    Public Property WarehouseCode As String Implements ILineItem.WarehouseCode
         Get
             Return m_warehouseCode
         End Get
@@ -431,7 +431,7 @@ Friend Class LineItem
     ''' Re-reads the entity from the catalog whenever the cached one is missing or its id
     ''' differs from m_entityId, ignoring case.
     ''' </summary>
-    ReadOnly Property Entity() As IEntity Implements ILineItem.Entity
+    ReadOnly Property Entity() As Interfaces.CatalogManager.IEntity Implements ILineItem.Entity
         Get
             Try
                 If m_entity Is Nothing Then
@@ -450,7 +450,7 @@ Friend Class LineItem
         End Get
     End Property
 
-    Public ReadOnly Property Generic() As IGeneric
+    Public ReadOnly Property Generic() As Interfaces.CatalogManager.IGeneric
         Get
             Return m_generic
         End Get
@@ -939,7 +939,7 @@ Friend Class LineItem
         End Set
     End Property
 
-    Public Property ChargeCustNumber() As String
+    Public Property ChargeCustNumber() As String Implements ILineItem.ChargeCustNumber
         Get
             Return m_chargeCustNo
         End Get
@@ -999,7 +999,7 @@ Friend Class LineItem
         End Set
     End Property
 
-    Public ReadOnly Property UseBookCodeValuesOnly() As Boolean
+    Public ReadOnly Property UseBookCodeValuesOnly() As Boolean Implements ILineItem.UseBookCodeValuesOnly
         Get
             If Not (m_generic Is Nothing) Then
                 Return m_generic.UseBookCodeOnly
@@ -1156,11 +1156,11 @@ Friend Class LineItem
         End Set
     End Property
 
-    Public Property PriceVersionObject As IPriceVersion Implements ILineItem.PriceVersionObject
+    Public Property PriceVersionObject As Interfaces.CatalogManager.IPriceVersion Implements ILineItem.PriceVersionObject
         Get
             Return m_priceVersion
         End Get
-        Set(value As IPriceVersion)
+        Set(value As Interfaces.CatalogManager.IPriceVersion)
             ' Writes version-code, which is empty for Nothing, and passes the same version to
             ' every sub-line. Reading MullSubLines below creates the sub-line collection for a
             ' mull that had none.
@@ -1281,11 +1281,11 @@ Friend Class LineItem
     End Property
 
 
-    Public Property ProductCatalog As ICatalog
+    Public Property ProductCatalog As Interfaces.CatalogManager.ICatalog
         Get
             Return m_catalog
         End Get
-        Set(value As ICatalog)
+        Set(value As Interfaces.CatalogManager.ICatalog)
             m_catalog = value
 
             If value Is Nothing Then
@@ -1437,20 +1437,20 @@ Friend Class LineItem
         End Set
     End Property
 
-    Property ManufacturerDiscounts As IDiscount Implements ILineItem.ManufacturerDiscounts
+    Property ManufacturerDiscounts As Interfaces.IDiscount Implements ILineItem.ManufacturerDiscounts
         Get
             Return m_manufacturerDiscounts
         End Get
-        Set(value As IDiscount)
+        Set(value As Interfaces.IDiscount)
             m_manufacturerDiscounts = CType(value, Core.Discount)
         End Set
     End Property
 
-    Property CustomerDiscounts As IDiscount Implements ILineItem.CustomerDiscounts
+    Property CustomerDiscounts As Interfaces.IDiscount Implements ILineItem.CustomerDiscounts
         Get
             Return m_customerDiscounts
         End Get
-        Set(value As IDiscount)
+        Set(value As Interfaces.IDiscount)
             m_customerDiscounts = CType(value, Core.Discount)
         End Set
     End Property
@@ -1659,7 +1659,7 @@ Friend Class LineItem
     ''' Sub-lines run their end programs before the parent does. Requires m_generic. The sweep
     ''' afterwards runs only when the entity sets SweepAfterEndProcessing.
     ''' </summary>
-    Public Sub RunEndPrograms() Implements ILineItem.RunEndPrograms
+    Public Sub RunEndPrograms()
         If Not m_sublines Is Nothing Then
             For Each sub1 As LineItem In m_sublines
                 sub1.RunEndPrograms()
@@ -1729,7 +1729,7 @@ Friend Class LineItem
     ''' price; and, for a mull, the sub-line arrangement validates. Any failure zeroes the four
     ''' price fields, clears the item number and the drawing flag, and returns False.
     ''' </summary>
-    Public Function RunPricing() As Boolean Implements ILineItem.RunPricing
+    Public Function RunPricing() As Boolean
         ' A non-positive quantity is rejected before any field is reset. The earlier prices
         ' stay in the fields while PriceIsValid becomes False.
         If m_quantity <= 0 Then
@@ -2360,10 +2360,10 @@ Friend Class LineItem
     ''' factor comes from the line's price level, else the license price level, else 0. Any
     ''' other order type leaves the factor unchanged.
     ''' </summary>
-    Public Sub SetDiscountFactorFromPriceLevel()
+    Public Sub SetDiscountFactorFromPriceLevel() Implements ILineItem.SetDiscountFactorFromPriceLevel
         ' Sets the Discount_Factor from the appropriate field based on attributer.dll.
         Dim LResult As Integer
-        Dim lineEntity As IEntity = Nothing
+        Dim lineEntity As Interfaces.CatalogManager.IEntity = Nothing
         Dim whsCode As String
 
         Try
@@ -2412,7 +2412,7 @@ Friend Class LineItem
     ''' "Std" entry, scaled to percent: 0.15 becomes 15. Otherwise the passed discounts are
     ''' copied, but only if they contain "Std". With no pricing engine the result is empty.
     ''' </summary>
-    Friend Function GetManufacturerDiscounts(manufacturerDiscounts As IDiscount) As IDiscount
+    Friend Function GetManufacturerDiscounts(manufacturerDiscounts As Interfaces.IDiscount) As Interfaces.IDiscount
         Dim manufacturerOrderDiscountFactor As Double
         Dim lineItemOrderType As String
 
@@ -2445,7 +2445,7 @@ Friend Class LineItem
         End Try
     End Function
 
-    Private Function ILineItem_GetManufacturerDiscounts(manufacturerDiscounts As IDiscount) As IDiscount Implements ILineItem.GetManufacturerDiscounts
+    Private Function ILineItem_GetManufacturerDiscounts(manufacturerDiscounts As Interfaces.IDiscount) As Interfaces.IDiscount Implements ILineItem.GetManufacturerDiscounts
         Return GetManufacturerDiscounts(manufacturerDiscounts)
     End Function
 
@@ -2454,8 +2454,8 @@ Friend Class LineItem
     ''' Uses the current list unit price, so call it after pricing. Without a pricing engine or
     ''' customer discounts, the factor is left as it was.
     ''' </summary>
-    Friend Sub SetMarginDiscountFactor(customerDiscounts As IDiscount,
-                                       manufacturerDiscounts As IDiscount)
+    Friend Sub SetMarginDiscountFactor(customerDiscounts As Interfaces.IDiscount,
+                                       manufacturerDiscounts As Interfaces.IDiscount)
 
 
         Try
@@ -2469,8 +2469,8 @@ Friend Class LineItem
         End Try
     End Sub
 
-    Private Sub ILineItem_SetMarginDiscountFactor(customerDiscounts As IDiscount,
-                                                  manufacturerDiscounts As IDiscount) Implements ILineItem.SetMarginDiscountFactor
+    Private Sub ILineItem_SetMarginDiscountFactor(customerDiscounts As Interfaces.IDiscount,
+                                                  manufacturerDiscounts As Interfaces.IDiscount) Implements ILineItem.SetMarginDiscountFactor
         Me.SetMarginDiscountFactor(customerDiscounts, manufacturerDiscounts)
     End Sub
 
@@ -2501,7 +2501,7 @@ Friend Class LineItem
         Next
     End Sub
 
-    Public Function RunDrawingFormula(isDrawingFormula As String) As String Implements ILineItem.RunDrawingFormula
+    Public Function RunDrawingFormula(isDrawingFormula As String) As String
         Dim drawingOverrideName As String = String.Empty
 
         If Not m_dotpEngine Is Nothing Then
@@ -2513,13 +2513,13 @@ Friend Class LineItem
     End Function
 
     Public Sub RunExclFormula(exclusionFormula As String,
-                              optnList As List(Of IOption)) Implements ILineItem.RunExclFormula
+                              optnList As List(Of IOption))
 
         m_dotpEngine.RunExclFormula(Me, exclusionFormula, optnList)
     End Sub
 
     Public Function RunPickFormula(pickFormula As String,
-                                   isActive As Boolean) As String Implements ILineItem.RunPickFormula
+                                   isActive As Boolean) As String
 
         ' 20180911 - Adding isActive parameter.
         Return m_dotpEngine.RunPickFormula(pickFormula,
@@ -2532,7 +2532,7 @@ Friend Class LineItem
                              ByRef setFullDesc As String,
                              ByRef setShortDesc As String,
                              ByRef setBriefDesc As String,
-                             ByRef setTagDesc As String) Implements ILineItem.RunSetFormula
+                             ByRef setTagDesc As String)
 
         m_dotpEngine.RunSetFormula(setFormula,
                                    Me,
@@ -2543,17 +2543,17 @@ Friend Class LineItem
     End Sub
 
     Public Function RunValFormula(askForVal As Double,
-                                  valFormula As String) As String Implements ILineItem.RunValFormula
+                                  valFormula As String) As String
 
         Return m_dotpEngine.RunValFormula(askForVal, valFormula, Me)
     End Function
 
     Public Function RunTextValidationFormulas(askForVal As String,
-                                              valTextFormula As String) As String Implements ILineItem.RunTextValidationFormulas
+                                              valTextFormula As String) As String
         Return m_dotpEngine.RunValTextFormula(askForVal, valTextFormula, Me)
     End Function
 
-    Public Sub RefreshAttributeStates() Implements ILineItem.RefreshAttributeStates
+    Public Sub RefreshAttributeStates()
         ' Refreshes the dirty attributes' state to see if the controls should be enabled/disabled
         ' or toggled visibility.
         Dim attr As AttributeBase
@@ -2568,7 +2568,7 @@ Friend Class LineItem
     ''' then runs the sub-lines' formulas, whose messages are not returned. The states of dirty
     ''' attributes are refreshed on every call, mull or not.
     ''' </summary>
-    Public Function RunMullValidationFormulas() As String Implements ILineItem.RunMullValidationFormulas
+    Public Function RunMullValidationFormulas() As String
         ' 20151113
         ' Expanded to handle JSYSDRV and MULLGRP conditions.
         Dim sRet As String = String.Empty
@@ -2655,7 +2655,7 @@ Friend Class LineItem
         End If
     End Sub
 
-    Public Sub UpdateStandardAttributeValues() Implements ILineItem.UpdateStandardAttributeValues
+    Public Sub UpdateStandardAttributeValues()
         If m_settings.OperatingMode = OperatingModes.QuickQuote OrElse m_settings.OperatingMode = OperatingModes.QuickQuoteCostOnly Then
             Me.SetAttribute("MIDEVIOEngineVersion", m_catalog.Version.ToString, String.Empty, True)
             Me.SetAttribute("EPCDBVersion", m_catalog.DBVersion, String.Empty, True)
@@ -2697,7 +2697,7 @@ Friend Class LineItem
     ''' generic, the attributes, the standard values again, and finally inheritance. Attributes
     ''' are not cleared here; ChangeGeneric clears them before calling.
     ''' </summary>
-    Public Sub LoadByGeneric(generic As IGeneric,
+    Public Sub LoadByGeneric(generic As Interfaces.CatalogManager.IGeneric,
                              itemsToInheritFrom As List(Of LineItem))
 
         If generic Is Nothing Then
@@ -2775,7 +2775,7 @@ Friend Class LineItem
     ''' returned by the catalog overrides it. Attributes are built only from the item's response
     ''' string, not by CreateAttributes, and nothing is inherited.
     ''' </summary>
-    Public Sub LoadByItemNumber(itemNumber As String) Implements ILineItem.LoadByItemNumber
+    Public Sub LoadByItemNumber(itemNumber As String)
         If String.IsNullOrEmpty(itemNumber) Then
             Throw New ApplicationException("An item number must be provided to create the item.")
         End If
@@ -3070,7 +3070,7 @@ Friend Class LineItem
         UpdateStandardAttributeValues()
     End Sub
 
-    Public Sub LoadByResponseString(generic As IGeneric,
+    Public Sub LoadByResponseString(generic As Interfaces.CatalogManager.IGeneric,
                                     responseString As String,
                                     isNewItem As Boolean,
                                     itemsToInheritFrom As List(Of LineItem))
@@ -3085,7 +3085,7 @@ Friend Class LineItem
     ''' after the response string so the stored values do not overwrite them, and inheritance
     ''' comes last.
     ''' </summary>
-    Public Sub LoadByResponseString(generic As IGeneric,
+    Public Sub LoadByResponseString(generic As Interfaces.CatalogManager.IGeneric,
                                     responseString As String,
                                     precedence As PrecedenceTypes,
                                     isNewItem As Boolean,
@@ -3123,7 +3123,7 @@ Friend Class LineItem
 
         Dim resStrGenericItemId As String
         Dim attrGenericItemNo As ResponseStringItem = Nothing
-        Dim fromResStr As IGeneric
+        Dim fromResStr As Interfaces.CatalogManager.IGeneric
 
         resStrGenericItemId = String.Empty
         fromResStr = Nothing
@@ -3275,7 +3275,7 @@ Friend Class LineItem
     ''' ArgumentNullException.
     ''' </summary>
     Public Sub ChangeGeneric(newGenericDescription As String) Implements ILineItem.ChangeGeneric
-        Dim newGeneric As IGeneric = m_catalog.FindGeneric(newGenericDescription)
+        Dim newGeneric As Interfaces.CatalogManager.IGeneric = m_catalog.FindGeneric(newGenericDescription)
         Me.ChangeGeneric(newGeneric)
     End Sub
 
@@ -3288,7 +3288,7 @@ Friend Class LineItem
     ''' even when the generic is unchanged; in that case the method then returns with nothing
     ''' changed.
     ''' </summary>
-    Public Sub ChangeGeneric(newGeneric As IGeneric) Implements ILineItem.ChangeGeneric
+    Public Sub ChangeGeneric(newGeneric As Interfaces.CatalogManager.IGeneric) Implements ILineItem.ChangeGeneric
 
         Try
             ' Step 1: Make a copy of the current attributes.
@@ -3623,7 +3623,7 @@ Friend Class LineItem
         End Get
     End Property
 
-    Private ReadOnly Property Generic1() As IGeneric Implements ILineItem.Generic
+    Private ReadOnly Property Generic1() As Interfaces.CatalogManager.IGeneric Implements ILineItem.Generic
         Get
             Return m_generic
         End Get
@@ -3699,7 +3699,7 @@ Friend Class LineItem
         End Get
     End Property
 
-    Private ReadOnly Property ProductCatalog1() As ICatalog Implements ILineItem.ProductCatalog
+    Private ReadOnly Property ProductCatalog1() As Interfaces.CatalogManager.ICatalog Implements ILineItem.ProductCatalog
         Get
             Return m_catalog
         End Get
@@ -3712,13 +3712,13 @@ Friend Class LineItem
     End Property
 
 
-    Private m_standardDiscounts As IDiscount
+    Private m_standardDiscounts As Interfaces.IDiscount
 
-    Private Property LicenseDiscounts As IDiscount Implements ILineItem.LicenseDiscounts
+    Private Property LicenseDiscounts As Interfaces.IDiscount Implements ILineItem.LicenseDiscounts
         Get
             Return m_standardDiscounts
         End Get
-        Set(value As IDiscount)
+        Set(value As Interfaces.IDiscount)
             m_standardDiscounts = value
         End Set
     End Property
@@ -4032,92 +4032,92 @@ Friend Class LineItem
 
 #Region "Overloads with the [value] and [sourceDescription] params"
 
-    Private Function SetAttribute1(name As String, value As Double, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute1(name As String, value As Double, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription)
     End Function
 
-    Private Function SetAttribute2(name As String, value As Integer, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute2(name As String, value As Integer, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription)
     End Function
 
-    Private Function SetAttribute3(name As String, value As String, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute3(name As String, value As String, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription)
     End Function
 
-    Private Function SetAttribute4(name As String, value As Double, sourceDescription As String, allowSingleValueOnly As Boolean) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute4(name As String, value As Double, sourceDescription As String, allowSingleValueOnly As Boolean) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription, allowSingleValueOnly, True)
     End Function
 
     ' 11/24/2015
 
     Private Function SetAttribute5(name As String, value As Double, sourceDescription As String, allowSingleValueOnly As Boolean,
-                                   storePossibleValue As Boolean) As IAttribute Implements ILineItem.SetAttribute
+                                   storePossibleValue As Boolean) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription, allowSingleValueOnly, storePossibleValue)
     End Function
 
 
-    Private Function SetAttribute6(name As String, value As Integer, sourceDescription As String, allowSingleValueOnly As Boolean) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute6(name As String, value As Integer, sourceDescription As String, allowSingleValueOnly As Boolean) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription, allowSingleValueOnly, True)
     End Function
 
     ' 11/24/2015
 
     Private Function SetAttribute7(name As String, value As Integer, sourceDescription As String, allowSingleValueOnly As Boolean,
-                                   storePossibleValue As Boolean) As IAttribute Implements ILineItem.SetAttribute
+                                   storePossibleValue As Boolean) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription, allowSingleValueOnly, storePossibleValue)
     End Function
 
     Private Function SetAttribute8(name As String, value As String, sourceDescription As String,
-                                   allowSingleValueOnly As Boolean) As IAttribute Implements ILineItem.SetAttribute
+                                   allowSingleValueOnly As Boolean) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription, allowSingleValueOnly, True)
     End Function
 
     ' 11/24/2015
 
     Private Function SetAttribute9(name As String, value As String, sourceDescription As String, allowSingleValueOnly As Boolean,
-                                   storePossibleValue As Boolean) As IAttribute Implements ILineItem.SetAttribute
+                                   storePossibleValue As Boolean) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, sourceDescription, allowSingleValueOnly, storePossibleValue)
     End Function
 
 #End Region
 
 #Region "Overloads without the [value] and [sourceDescription] params"
-    Private Function SetAttribute10(name As String, value As Double, operatorType As OperatorTypes, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute10(name As String, value As Double, operatorType As OperatorTypes, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, operatorType, sourceDescription)
     End Function
 
-    Private Function SetAttribute11(name As String, value As Integer, operatorType As OperatorTypes, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute11(name As String, value As Integer, operatorType As OperatorTypes, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, operatorType, sourceDescription)
     End Function
 
-    Private Function SetAttribute12(name As String, value As String, operatorType As OperatorTypes, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute12(name As String, value As String, operatorType As OperatorTypes, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, operatorType, sourceDescription)
     End Function
 
     Private Function SetAttribute13(name As String, value As Double, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy,
-                                    precedenceType As PrecedenceTypes) As IAttribute Implements ILineItem.SetAttribute
+                                    precedenceType As PrecedenceTypes) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, operatorType, valueSetByType, precedenceType)
     End Function
 
-    Private Function SetAttribute14(name As String, value As Integer, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute14(name As String, value As Integer, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, operatorType, valueSetByType, precedenceType)
     End Function
 
-    Private Function SetAttribute15(name As String, value As String, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute15(name As String, value As String, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, operatorType, valueSetByType, precedenceType)
     End Function
 
     Private Function SetAttribute16(name As String, value As Double, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy,
-                                    precedenceType As PrecedenceTypes, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+                                    precedenceType As PrecedenceTypes, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value.ToString(QuickQuote.ConversionFunctions.StandardCultureInfo), operatorType, valueSetByType, precedenceType, sourceDescription)
     End Function
 
-    Private Function SetAttribute17(name As String, value As Integer, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes, sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute17(name As String, value As Integer, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes, sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value.ToString(QuickQuote.ConversionFunctions.StandardCultureInfo), operatorType, valueSetByType, precedenceType, sourceDescription)
     End Function
 
     Private Function SetAttribute18(name As String, value As String, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes,
-                                    sourceDescription As String) As IAttribute Implements ILineItem.SetAttribute
+                                    sourceDescription As String) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, value, operatorType, valueSetByType, precedenceType, sourceDescription)
     End Function
 
@@ -4125,15 +4125,15 @@ Friend Class LineItem
 
 #Region "Overloads with the [attrType] param"
     Private Function SetAttribute19(name As String, attrType As AttributeTypeValues, value As Double, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy,
-                                    precedenceType As PrecedenceTypes) As IAttribute Implements ILineItem.SetAttribute
+                                    precedenceType As PrecedenceTypes) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, attrType, value, operatorType, valueSetByType, precedenceType)
     End Function
 
-    Private Function SetAttribute20(name As String, attrType As AttributeTypeValues, value As Integer, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute20(name As String, attrType As AttributeTypeValues, value As Integer, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, attrType, value, operatorType, valueSetByType, precedenceType)
     End Function
 
-    Private Function SetAttribute21(name As String, attrType As AttributeTypeValues, value As String, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As IAttribute Implements ILineItem.SetAttribute
+    Private Function SetAttribute21(name As String, attrType As AttributeTypeValues, value As String, operatorType As OperatorTypes, valueSetByType As MIDEVIOValueSetBy, precedenceType As PrecedenceTypes) As Interfaces.Attributer.IAttribute Implements ILineItem.SetAttribute
         Return SetAttribute(name, attrType, value, operatorType, valueSetByType, precedenceType)
     End Function
 

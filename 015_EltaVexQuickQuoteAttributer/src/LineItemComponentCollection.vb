@@ -2,7 +2,7 @@ Option Compare Text
 Imports EltaVex.QuickQuote.Interfaces.ProductCatalogs
 Imports EltaVex.QuickQuote.HuntERR31
 Friend Class LineItemComponentCollection
-   Inherits Generic.List(Of LineItemComponent)
+   Inherits List(Of LineItemComponent)
    Implements ILineItemComponentCollection
    ' ========================================================================================
    Friend Sub New()

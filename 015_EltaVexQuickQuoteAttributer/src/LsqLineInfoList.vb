@@ -12,7 +12,7 @@ Friend Class LsqLineInfoList
 	End Sub
 
 	Private m_total As Double = 0.0R
-	Public ReadOnly Property Total() As Double
+	Public ReadOnly Property Total() As Double Implements ILsqLineInfoList.Total
 		Get
 			Return Me.m_total
 		End Get
@@ -22,7 +22,7 @@ Friend Class LsqLineInfoList
 	''' Total counts only lines added through this overload. Lines added through the base list
 	''' methods are not included.
 	''' </summary>
-	Public Overloads Sub Add(ByVal lsqCode As String, ByVal lsqDescription As String, ByVal addOn As Double)
+	Public Overloads Sub Add(ByVal lsqCode As String, ByVal lsqDescription As String, ByVal addOn As Double) Implements ILsqLineInfoList.Add
 		MyBase.Add(New LsqLineInfo(lsqCode, lsqDescription, addOn))
 		Me.m_total += addOn
 	End Sub
@@ -30,7 +30,7 @@ Friend Class LsqLineInfoList
 	''' <summary>
 	''' Resets Total together with the lines, so the two stay in step.
 	''' </summary>
-	Public Overloads Sub Clear()
+	Public Overloads Sub Clear() Implements ILsqLineInfoList.Clear
 		Me.m_total = 0.0R
 		MyBase.Clear()
 	End Sub

@@ -43,7 +43,7 @@ Friend Class MCAttribDescr
         End Get
     End Property
 
-    Public Function GetAttributeNames() As Specialized.StringCollection Implements JP.IMassChangeAttributeDescription.GetAttributeNames
+    Public Function GetAttributeNames() As Specialized.StringCollection
         ' The catalog is read only on the first call. Later calls return the same cached
         ' collection, so later catalog changes are not seen.
         If m_nameList Is Nothing Then

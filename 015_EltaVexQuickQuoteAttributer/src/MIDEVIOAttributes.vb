@@ -577,7 +577,7 @@ errorhandler:
 
 #End Region
 
-    Public Overloads Function Contains(attrName As String) As Boolean
+    Public Overloads Function Contains(attrName As String) As Boolean Implements IAttributeCollection.Contains
         Return MyBase.ContainsKey(attrName)
     End Function
 
@@ -611,7 +611,7 @@ errorhandler:
         End Get
     End Property
 
-    Public Overloads Sub Remove(key As String)
+    Public Overloads Sub Remove(key As String) Implements IAttributeCollection.Remove
         ' Removing a missing key does nothing.
         MyBase.Remove(key)
     End Sub

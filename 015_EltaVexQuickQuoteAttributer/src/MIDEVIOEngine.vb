@@ -64,7 +64,7 @@ Public Class MIDEVIOEngine
         End Get
     End Property
 
-    Friend Property DebugMode As Boolean
+    Friend Property DebugMode As Boolean Implements IAttributerEngine.DebugMode
 
     Friend Property MassChangeIsActive As Boolean
 

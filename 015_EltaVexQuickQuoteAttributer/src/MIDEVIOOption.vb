@@ -248,7 +248,7 @@ Friend Class MIDEVIOOption
     End Get
   End Property
 
-  Public ReadOnly Property SequenceNumber As Integer
+  Public ReadOnly Property SequenceNumber As Integer Implements IOption.SequenceNumber
     Get
       Return m_seqNo
     End Get
@@ -284,7 +284,7 @@ Friend Class MIDEVIOOption
     End Get
   End Property
 
-  Private ReadOnly Property IOption_ParentAttribute As IAttribute Implements IOption.ParentAttribute
+  Private ReadOnly Property IOption_ParentAttribute As Interfaces.Attributer.IAttribute Implements IOption.ParentAttribute
     Get
       Return Me.ParentAttribute
     End Get
@@ -354,7 +354,7 @@ Friend Class MIDEVIOOption
   ''' in eDetailsDoor since around 2011-2014.
   ''' </summary>
   ''' <remarks></remarks>
-  Public Sub ForceEnabled() Implements IOption.ForceEnabled
+  Public Sub ForceEnabled()
     ' Only the "N" option of a multi-pick attribute is affected. Any later SetIsEnabled call
     ' recomputes the flag and overrides this.
     If ParentAttribute.AttributeTypeValue = AttributeTypeValues.MidevioMultiPick AndAlso
@@ -366,7 +366,7 @@ Friend Class MIDEVIOOption
   ''' <summary>
   ''' Should be an enabled pick.OR.No way to enable.
   ''' </summary>    
-  Public Sub SetIsEnabled() Implements IOption.SetIsEnabled
+  Public Sub SetIsEnabled()
 
     'initialize variables
     If Not m_doneIsEnabled Then
@@ -398,14 +398,14 @@ Friend Class MIDEVIOOption
   Private m_doneIsEnabled As Boolean
   Private m_isValidEntity As Boolean
 
-  Public Function Copy(newParent As AttributeBase) As MIDEVIOOption Implements IOption.Copy
+  Public Function Copy(newParent As AttributeBase) As MIDEVIOOption
     Return New MIDEVIOOption(newParent, Me)
   End Function
 
   ''' <summary>
   ''' Must run before SetIsEnabled for the mask result to affect IsEnabled.
   ''' </summary>
-  Public Sub SetIsDisabledByMask() Implements IOption.SetIsDisabledByMask
+  Public Sub SetIsDisabledByMask()
     m_isDisabledByMask = m_data.IsValidForLineItem(m_parent.ParentLineItem, m_disablingType, m_disablingMask)
   End Sub
 

@@ -23,6 +23,15 @@ Partial Friend Class MIDEVIOOptions
     Private ReadOnly m_enabledIOptions As New List(Of IOption)
     Private Shared ReadOnly m_logger As NLog.Logger = NLog.LogManager.GetCurrentClassLogger
 
+    ''' <summary>
+    ''' Where the options came from: the pick formula's JAttrPick rows or the JAttrLine records.
+    ''' </summary>
+    Public Enum PickListDataSourceType
+        NotSet
+        JAttrPick
+        JAttrLine
+    End Enum
+
     Private m_dataSourceType As PickListDataSourceType = PickListDataSourceType.[NotSet]
     Public ReadOnly Property DataSourceType() As PickListDataSourceType
         Get
@@ -34,7 +43,7 @@ Partial Friend Class MIDEVIOOptions
     ''' Checks set codes first, then falls back to a linear scan of Settings, so a key can match
     ''' either.
     ''' </summary>
-    Public Overloads Function ContainsKey(ByVal key As String) As Boolean
+    Public Overloads Function ContainsKey(ByVal key As String) As Boolean Implements IOptionCollection.ContainsKey
         Try
             If (MyBase.ContainsKey(key) = True) Then
                 Return True

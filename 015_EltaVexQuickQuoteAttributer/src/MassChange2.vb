@@ -381,7 +381,7 @@ ErrorHandler:
 							toValueList.Add("No")
 						End If
 					Case AttributeTypeValues.Special
-						For Each val In SpecialToValues(lineitem, attr)
+						For Each val As String In SpecialToValues(lineitem, attr)
 							If Not toValueList.Contains(val) Then
 								toValueList.Add(val)
 							End If

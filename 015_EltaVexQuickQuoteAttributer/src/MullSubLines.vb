@@ -15,7 +15,7 @@ Class MullSubLines
 
 #Region " Constructors "
 
-	Public Sub New(ByVal catalog As ICatalog, ByVal parent As LineItem)
+	Public Sub New(ByVal catalog As Interfaces.CatalogManager.ICatalog, ByVal parent As LineItem)
 		m_catalog = catalog
 		m_parent = parent
 		m_jSysDrivers = New JSysDriverCollection(catalog, Me)
@@ -46,13 +46,13 @@ Class MullSubLines
 	Private m_patternCode As String = String.Empty
 	Private m_patternDescription As String = String.Empty
 	Private m_jSysDrivers As JSysDriverCollection = Nothing
-	Private m_catalog As ICatalog = Nothing
+	Private m_catalog As Interfaces.CatalogManager.ICatalog = Nothing
 
 #End Region
 
 #Region " Properties "
 	<CLSCompliant(False)>
-	Public ReadOnly Property IsValid(Optional ByVal ibPricing As Boolean = False) As Boolean
+	Public ReadOnly Property IsValid(Optional ByVal ibPricing As Boolean = False) As Boolean Implements IMullSubLineCollection.IsValid
 		Get
 
 			On Error GoTo ErrorHandler
@@ -73,7 +73,7 @@ Class MullSubLines
 					' A missing or empty SetMullErrorMessageInFirstRun setting means False; a
 					' value that is not a Boolean makes Convert.ToBoolean throw, which lands
 					' in ErrorHandler and makes the unit invalid.
-					Dim lbTryErrorMessageFirst As Boolean = (Not String.IsNullOrEmpty(Convert.ToString(Configuration.ConfigurationManager.AppSettings("SetMullErrorMessageInFirstRun"))) AndAlso Convert.ToBoolean(Convert.ToString(Configuration.ConfigurationManager.AppSettings("SetMullErrorMessageInFirstRun"))))
+					Dim lbTryErrorMessageFirst As Boolean = (Not String.IsNullOrEmpty(Convert.ToString(System.Configuration.ConfigurationManager.AppSettings("SetMullErrorMessageInFirstRun"))) AndAlso Convert.ToBoolean(Convert.ToString(System.Configuration.ConfigurationManager.AppSettings("SetMullErrorMessageInFirstRun"))))
 
 					' In first-run mode the stored messages are neither cleared nor
 					' recomputed. Validity rests only on an "ERROR" prefix left by an earlier
@@ -231,7 +231,7 @@ ErrorHandler:
 			Return m_validationErrors
 		End Get
 	End Property
-	Public ReadOnly Property WarningMessage() As String
+	Public ReadOnly Property WarningMessage() As String Implements IMullSubLineCollection.WarningMessage
 		Get
 			' A warning from this collection takes precedence over one from the rules. Caption
 			' and icon follow the same precedence so all three stay consistent.
@@ -241,7 +241,7 @@ ErrorHandler:
 			Return m_validationRules.WarningMessage
 		End Get
 	End Property
-	Public ReadOnly Property WarningMessageCaption() As String
+	Public ReadOnly Property WarningMessageCaption() As String Implements IMullSubLineCollection.WarningMessageCaption
 		Get
 			If Not String.IsNullOrEmpty(m_validationWarning) Then
 				Return My.Resources.I18nMullSubLines.ValidationWarning
@@ -249,7 +249,7 @@ ErrorHandler:
 			Return m_validationRules.WarningMessageCaption
 		End Get
 	End Property
-	Public ReadOnly Property WarningMessageIcon() As Microsoft.VisualBasic.MsgBoxStyle
+	Public ReadOnly Property WarningMessageIcon() As Microsoft.VisualBasic.MsgBoxStyle Implements IMullSubLineCollection.WarningMessageIcon
 		Get
 			If Not String.IsNullOrEmpty(m_validationWarning) Then
 				Return Microsoft.VisualBasic.MsgBoxStyle.Exclamation
@@ -313,7 +313,7 @@ ErrorHandler:
 			lbLoadsAllGenerics = False
 		End If
 		Dim lsCustNum As String
-		Dim loGeneric As IGeneric
+		Dim loGeneric As Interfaces.CatalogManager.IGeneric
 		Dim loPermittedGenerics As New GenericCollection
 		Dim loTempGenerics As New GenericCollection
 
@@ -499,7 +499,7 @@ ErrorHandler:
 		Dim mbValid As Boolean = True
 		Dim mnowPnFmLstQty As Short
 		Dim mnowPnFmLstQtyChar As Short
-		Dim loGeneric As IGeneric
+		Dim loGeneric As Interfaces.CatalogManager.IGeneric
 		loGeneric = m_parent.Generic
 
 		msPatternCode = loGeneric.GenericItemID
@@ -559,7 +559,7 @@ ErrorHandler:
 
 	End Function
 
-	Public Function GetMullRules() As StringCollection
+	Public Function GetMullRules() As StringCollection Implements IMullSubLineCollection.GetMullRules
 		Try
 			Return MullValidationRules().GetMullRules()
 		Catch ex As Exception
@@ -568,7 +568,7 @@ ErrorHandler:
 		End Try
 	End Function
 
-	Public Sub SetCFormulaStr()
+	Public Sub SetCFormulaStr() Implements IMullSubLineCollection.SetCFormulaStr
 		Try
 			For Each item As LineItem In Me
 				item.MIDEVIOAttributes.SetCFormulaStrData()
@@ -598,7 +598,7 @@ ErrorHandler:
 		Dim msValidGenerics As String = String.Empty
 		Dim msDefaultGeneric As String = String.Empty
 		Dim msSetError As String = String.Empty
-		Dim loGeneric As IGeneric
+		Dim loGeneric As Interfaces.CatalogManager.IGeneric
 
 		loGeneric = m_parent.Generic
 
@@ -671,7 +671,7 @@ ErrorHandler:
 		End If
 	End Sub
 
-	Public Sub SetXYPositionsBasedOnTitan()
+	Public Sub SetXYPositionsBasedOnTitan() Implements IMullSubLineCollection.SetXYPositionsBasedOnTitan
 		Try
 			m_validationRules.SetXYPositionsBasedOnTitan()
 
@@ -834,7 +834,7 @@ ErrorHandler:
 			For Each loSysDriver As ISystemDriver In m_jSysDrivers
 
 				Dim loSubLine As LineItem = Nothing
-				Dim loGeneric As IGeneric = m_catalog.FindGeneric(loSysDriver.SubGenericName)
+				Dim loGeneric As Interfaces.CatalogManager.IGeneric = m_catalog.FindGeneric(loSysDriver.SubGenericName)
 				If (loGeneric Is Nothing) Then
 					' One missing generic aborts the remaining drivers, and sublines already
 					' added stay in the list.
@@ -892,7 +892,7 @@ ErrorHandler:
 	''' Adds the mull errors to the collection of mull errors.
 	''' </summary>
 	''' <param name="sMullErrorMsg">An ERROR or warning message to be added</param>
-	Public Sub AddMullValidationErrorMessage(ByVal sMullErrorMsg As String) Implements IMullSubLineCollection.AddMullValidationErrorMessage
+	Public Sub AddMullValidationErrorMessage(ByVal sMullErrorMsg As String)
 		Try
 			' Each call replaces both messages; IsValid's first-run mode reads what is stored
 			' here.

@@ -16,6 +16,7 @@ Friend Class MultiPickAttribute
 
 #Region "Private Fields"
     Protected m_pickListId As String = ""
+    Private m_options As MIDEVIOOptions = Nothing
 #End Region
 #End Region
 

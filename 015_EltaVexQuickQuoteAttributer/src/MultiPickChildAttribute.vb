@@ -233,7 +233,7 @@ Friend Class MultiPickChildAttribute
         Dim attrHasPOST As Boolean = False
 
         If possibleValues IsNot Nothing Then
-          attrHasPOST = possibleValues.Any(Function(x) x.PrecedenceType = PrecedenceTypes.PrecedenceOnSaleType OrElse x.PrecedenceType = PrecedenceTypes.PrecedenceTrue)
+          attrHasPOST = DirectCast(possibleValues, IEnumerable(Of AttributeValue)).Any(Function(x) x.PrecedenceType = PrecedenceTypes.PrecedenceOnSaleType OrElse x.PrecedenceType = PrecedenceTypes.PrecedenceTrue)
         End If
 
 
@@ -251,7 +251,7 @@ Friend Class MultiPickChildAttribute
             ' below.
             If allAttributeValues IsNot Nothing AndAlso allAttributeValues.Count > 0 Then
               For Each possibleValue In allAttributeValues
-                If possibleValue.OperatorType = OperatorTypes.DotP AndAlso possibleValues.Any(Function(x) x.PrecedenceType = PrecedenceTypes.PrecedenceOnSaleType OrElse x.PrecedenceType = PrecedenceTypes.PrecedenceTrue) Then
+                If possibleValue.OperatorType = OperatorTypes.DotP AndAlso DirectCast(possibleValues, IEnumerable(Of AttributeValue)).Any(Function(x) x.PrecedenceType = PrecedenceTypes.PrecedenceOnSaleType OrElse x.PrecedenceType = PrecedenceTypes.PrecedenceTrue) Then
                   attrHasPOST = True
                 End If
 

@@ -52,7 +52,7 @@ Friend Class PriceDriverInfoList
 	Public Function FindFirstOrDefault(ByVal priceCode As String, ByVal promoCode As String) As EltaVex.QuickQuote.Interfaces.Attributer.IPriceDriverInfo Implements EltaVex.QuickQuote.Interfaces.Attributer.IPriceDriverInfoList.FindFirstOrDefault
 		' Returns the earliest-added match, or Nothing. Ordinal ignore-case, so "ab" equals
 		' "AB"; two Nothing codes compare equal.
-		Return FirstOrDefault(Function(item) String.Equals(item.PriceDriver.PriceCode, priceCode, StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(item.PriceDriver.PromoCode, promoCode, StringComparison.OrdinalIgnoreCase))
+		Return DirectCast(Me, IEnumerable(Of PriceDriverInfo)).FirstOrDefault(Function(item) String.Equals(item.PriceDriver.PriceCode, priceCode, StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(item.PriceDriver.PromoCode, promoCode, StringComparison.OrdinalIgnoreCase))
 	End Function
 
 	Public Overloads Sub Remove(ByVal item As EltaVex.QuickQuote.Interfaces.Attributer.IPriceDriverInfo) Implements EltaVex.QuickQuote.Interfaces.Attributer.IPriceDriverInfoList.Remove

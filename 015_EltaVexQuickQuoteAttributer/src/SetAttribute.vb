@@ -14,7 +14,7 @@ Friend Class SetAttribute
         m_convertedValue = oldItem.m_convertedValue
     End Sub
 
-    Public Sub New(parent As LineItem, catalog As Interfaces.CatalogManager.ICatalog, data As IAttribute)
+    Public Sub New(parent As LineItem, catalog As Interfaces.CatalogManager.ICatalog, data As Interfaces.Model.IAttribute)
         MyBase.New(parent, catalog, data)
     End Sub
 

@@ -15,7 +15,7 @@ Friend Class TempAttribute
         m_convertedValue = oldItem.m_convertedValue
     End Sub
 
-    Public Sub New(parent As LineItem, catalog As Interfaces.CatalogManager.ICatalog, data As IAttribute)
+    Public Sub New(parent As LineItem, catalog As Interfaces.CatalogManager.ICatalog, data As Interfaces.Model.IAttribute)
         MyBase.New(parent, catalog, data)
     End Sub
 

@@ -17,7 +17,7 @@ Public Module ComparisonFunctions
     LessThanOrEqualTo = 5
     IsEqualTo = Equal
     ' Further names that the other parts use.
-    OpEqual = 1000
+    OpEqual = Equal
     NotEqualTo = 1001
   End Enum
 

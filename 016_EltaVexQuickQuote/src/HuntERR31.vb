@@ -63,7 +63,7 @@ Namespace HuntERR31
         Public Sub ErrorIn(ByVal location As String,
                            Optional ByVal params As Object = Nothing,
                            Optional ByVal errorAction As Integer = ENUM_ERROR_ACTION.EA_DEFAULT,
-                           Optional ByVal dbConnOrRs As Object = Nothing,
+                           Optional ByVal SqlDb As Object = Nothing,
                            Optional ByVal localNames As String = Nothing,
                            Optional ByVal localValues As Object = Nothing,
                            Optional ByVal reserved As Object = Nothing)

@@ -406,6 +406,23 @@ errHandler:
 
 #Region " CheckMullPositions "
 
+	' The steps of a mull check whose rules differ by catalog; a catalog overrides them to check
+	' its own layouts, totals and patterns. Here the layout has no further rule to fail.
+	Protected Overridable Function PutMullsInArray() As Boolean Implements IMullValidationRules.PutMullsInArray
+		Return True
+	End Function
+
+	Protected Overridable Function CalculateMullTotals(ByVal pricing As Boolean) As Boolean Implements IMullValidationRules.CalculateMullTotals
+		Return True
+	End Function
+
+	Protected Overridable Function CheckMullRules() As Boolean Implements IMullValidationRules.CheckMullRules
+		Return True
+	End Function
+
+	Protected Overridable Sub SetXYPositionsBasedOnTitan() Implements IMullValidationRules.SetXYPositionsBasedOnTitan
+	End Sub
+
 	Protected Overridable Function CheckMullPositions() As Boolean Implements IMullValidationRules.CheckMullPositions
 
 		On Error GoTo ErrorHandler

@@ -397,43 +397,43 @@ ErrorHandler:
       ''' are empty strings, LiteSpec and SmrSpec are "0", the types are "NONE", and
       ''' RadiusLitePattern is -1.
       ''' </summary>
-      Protected Overridable ReadOnly Property CustomBarPattern() As Boolean
+      Protected Overridable ReadOnly Property CustomBarPattern() As Boolean Implements Interfaces.ProductCatalogs.IPrintDrawXRef.CustomBarPattern
           Get
               Return (False)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property DimensionA() As String
+      Protected Overridable ReadOnly Property DimensionA() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DimensionA
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property DimensionB() As String
+      Protected Overridable ReadOnly Property DimensionB() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DimensionB
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property DimensionC() As String
+      Protected Overridable ReadOnly Property DimensionC() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DimensionC
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property DimensionD() As String
+      Protected Overridable ReadOnly Property DimensionD() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DimensionD
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property DimensionE() As String
+      Protected Overridable ReadOnly Property DimensionE() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DimensionE
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property DimensionF() As String
+      Protected Overridable ReadOnly Property DimensionF() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DimensionF
           Get
               Return (String.Empty)
           End Get
@@ -443,13 +443,13 @@ ErrorHandler:
   ''' Declared as Object but returns String.Empty by default, so callers must not assume a numeric
   ''' type.
   ''' </summary>
-  Protected Overridable ReadOnly Property DimensionV() As Object
+  Protected Overridable ReadOnly Property DimensionV() As Object Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DimensionV
       Get
           Return (String.Empty)
       End Get
   End Property
 
-  Protected Overridable ReadOnly Property DrawFlag() As Boolean
+  Protected Overridable ReadOnly Property DrawFlag() As Boolean Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DrawFlag
           Get
               On Error GoTo ErrorHandler
 
@@ -461,7 +461,7 @@ ErrorHandler:
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property DrawingName() As String
+      Protected Overridable ReadOnly Property DrawingName() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.DrawingName
           Get
 
               Dim sResult As String = String.Empty
@@ -486,176 +486,176 @@ ErrorHandler:
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property ExtractRailPanel() As Object
+      Protected Overridable ReadOnly Property ExtractRailPanel() As Object Implements Interfaces.ProductCatalogs.IPrintDrawXRef.ExtractRailPanel
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property ExtTrim() As String
+      Protected Overridable ReadOnly Property ExtTrim() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.ExtTrim
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property Glazing() As String
+      Protected Overridable ReadOnly Property Glazing() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.Glazing
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesHA() As String
+      Protected Overridable ReadOnly Property LitesHA() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesHA
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesHB() As String
+      Protected Overridable ReadOnly Property LitesHB() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesHB
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesHC() As String
+      Protected Overridable ReadOnly Property LitesHC() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesHC
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesHD() As String
+      Protected Overridable ReadOnly Property LitesHD() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesHD
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesHE() As String
+      Protected Overridable ReadOnly Property LitesHE() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesHE
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesHF() As String
+      Protected Overridable ReadOnly Property LitesHF() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesHF
           Get
               Return (String.Empty)
           End Get
       End Property
 
-  Protected Overridable ReadOnly Property LiteSpec() As String
+  Protected Overridable ReadOnly Property LiteSpec() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LiteSpec
       Get
           Return ("0")
       End Get
   End Property
 
-  Protected Overridable ReadOnly Property LitesWA() As String
+  Protected Overridable ReadOnly Property LitesWA() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesWA
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesWB() As String
+      Protected Overridable ReadOnly Property LitesWB() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesWB
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesWC() As String
+      Protected Overridable ReadOnly Property LitesWC() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesWC
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesWD() As String
+      Protected Overridable ReadOnly Property LitesWD() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesWD
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesWE() As String
+      Protected Overridable ReadOnly Property LitesWE() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesWE
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LitesWF() As String
+      Protected Overridable ReadOnly Property LitesWF() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LitesWF
           Get
               Return (String.Empty)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property LiteType() As String
+      Protected Overridable ReadOnly Property LiteType() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.LiteType
           Get
           Return ("NONE")
           End Get
       End Property
 
-  Protected Overridable ReadOnly Property SmrHA() As String
+  Protected Overridable ReadOnly Property SmrHA() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrHA
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrHB() As String
+  Protected Overridable ReadOnly Property SmrHB() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrHB
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrHC() As String
+  Protected Overridable ReadOnly Property SmrHC() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrHC
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrHD() As String
+  Protected Overridable ReadOnly Property SmrHD() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrHD
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrSpec() As String
+  Protected Overridable ReadOnly Property SmrSpec() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrSpec
     Get
           Return ("0")
       End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrWA() As String
+  Protected Overridable ReadOnly Property SmrWA() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrWA
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrWB() As String
+  Protected Overridable ReadOnly Property SmrWB() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrWB
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrWC() As String
+  Protected Overridable ReadOnly Property SmrWC() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrWC
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrWD() As String
+  Protected Overridable ReadOnly Property SmrWD() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrWD
     Get
       Return (String.Empty)
     End Get
   End Property
 
-  Protected Overridable ReadOnly Property SmrType() As String
+  Protected Overridable ReadOnly Property SmrType() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.SmrType
           Get
           Return ("NONE")
           End Get
       End Property
 
-  Protected Overridable ReadOnly Property ModifyDim As Boolean
+  Protected Overridable ReadOnly Property ModifyDim As Boolean Implements Interfaces.ProductCatalogs.IPrintDrawXRef.ModifyDim
       Get
           Dim bResult As Boolean = False
           Return bResult
       End Get
   End Property
 
-  Protected Overridable ReadOnly Property MullPosition() As String
+  Protected Overridable ReadOnly Property MullPosition() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.MullPosition
           Get
               On Error GoTo ErrorHandler
 
@@ -699,7 +699,7 @@ ErrorHandler:
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property PrintSizeLabel As String
+      Protected Overridable ReadOnly Property PrintSizeLabel As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.PrintSizeLabel
           Get
               Return (String.Empty)
           End Get
@@ -718,19 +718,19 @@ ErrorHandler:
           End Get
       End Property
 
-  Protected Overridable ReadOnly Property RadiusLitePattern() As Object
+  Protected Overridable ReadOnly Property RadiusLitePattern() As Object Implements Interfaces.ProductCatalogs.IPrintDrawXRef.RadiusLitePattern
       Get
           Return (-1)
       End Get
   End Property
 
-  Protected Overridable ReadOnly Property ROFlag() As Boolean
+  Protected Overridable ReadOnly Property ROFlag() As Boolean Implements Interfaces.ProductCatalogs.IPrintDrawXRef.ROFlag
           Get
               Return (False)
           End Get
       End Property
 
-      Protected Overridable ReadOnly Property TotalLights() As String
+      Protected Overridable ReadOnly Property TotalLights() As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.TotalLights
           Get
               Return (String.Empty)
           End Get

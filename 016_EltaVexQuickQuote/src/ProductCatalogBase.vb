@@ -96,6 +96,15 @@ ErrorHandler:
         End Get
     End Property
 
+    ' Each catalog builds these parts, keeping them in the fields below until InitializeObject.
+    Public MustOverride ReadOnly Property CatalogInfo As ICatalogInfo Implements Interfaces.ProductCatalogs.ICatalog.CatalogInfo
+    Public MustOverride ReadOnly Property DataManager As IDataManager Implements Interfaces.ProductCatalogs.ICatalog.DataManager
+    Public MustOverride ReadOnly Property DotPEngine As IDotP Implements Interfaces.ProductCatalogs.ICatalog.DotPEngine
+    Public MustOverride ReadOnly Property SpecialRules As ISpecialRules Implements Interfaces.ProductCatalogs.ICatalog.SpecialRules
+    Public MustOverride Function GetMullValidationRules(ByVal lineItem As Interfaces.Attributer.ILineItem) As IMullValidationRules Implements Interfaces.ProductCatalogs.ICatalog.GetMullValidationRules
+    Public MustOverride Function GetPricingEngine(ByVal lineItem As Interfaces.Attributer.ILineItem, ByVal operatingMode As Attributer.OperatingModes) As IPricingEngine Implements Interfaces.ProductCatalogs.ICatalog.GetPricingEngine
+    Public MustOverride Function GetPrintDrawXref(ByVal lineItem As Interfaces.Attributer.ILineItem) As IPrintDrawXRef Implements Interfaces.ProductCatalogs.ICatalog.GetPrintDrawXref
+
 #End Region
 
 #Region "Methods for Interface IVersionCheck"

@@ -60,17 +60,17 @@ Namespace Attributer
         MultiPickChildAttribute
         ' Further names that the other parts use.
         Ask = AskAttribute
-        PickList_MultipleValues = 1000
-        MultiplePickList = 1001
+        PickList_MultipleValues = MultiPickAttribute
+        MultiplePickList = MultiPickAttribute
         PriceDQCheckTextBox = 1002
         AttributeTypeNotes = 1003
         CheckBox = 1004
         RadioButton = 1005
         ListBox = 1006
-        RunTimeFieldAttribute = 1007
-        Combo = 1008
+        RunTimeFieldAttribute = FieldAttribute
+        Combo = PickAttribute
         [Static] = 1009
-        ComboAllowOtherValues = 1010
+        ComboAllowOtherValues = TextAttribute
         DynamicMultiPick = 1011
         OptionProvider = 1012
         Dynamic = 1013
@@ -82,8 +82,8 @@ Namespace Attributer
         DateField = 1018
         MultiPickCheckbox = 1019
         ValidationFormula = 1020
-        HiddenProgramReference = 1021
-        LabelAdditionalItem = 1022
+        HiddenProgramReference = ResponseStringOnlyAttribute
+        LabelAdditionalItem = MultiPickChildAttribute
         Label = 1023
         DrawingCheckBoxForManu = 1024
         Button = 1025
@@ -99,23 +99,23 @@ Namespace Attributer
         Temp = TempAttribute
         Text = TextAttribute
         MultiPickChild = MultiPickChildAttribute
-        MidevioMultiPick = 1026
-        jTEXT = 1027
-        SelectList = 1028
-        NumberOnly = 1029
-        PositiveNumber = 1030
-        TextWithDefaultValue = 1031
+        MidevioMultiPick = MultiPickAttribute
+        jTEXT = TextAttribute
+        SelectList = PickAttribute
+        NumberOnly = AskAttribute
+        PositiveNumber = AskAttribute
+        TextWithDefaultValue = TextAttribute
         Special = 1032
         ExpressionWithSelectListOptions = 1033
-        ComboBox = 1034
-        Mull = 1035
-        MIDEVIOSysDriven = 1036
-        MultiPickChildOption = 1037
-        MultiPickResponseStr = 1038
-        PickAttr = 1039
-        attr_type_string = 1040
-        attr_type_pick = 1041
-        WKSetAttribute = 1042
+        ComboBox = MultiPickChildAttribute
+        Mull = MullValidationAttribute
+        MIDEVIOSysDriven = MultiPickChildAttribute
+        MultiPickChildOption = MultiPickChildAttribute
+        MultiPickResponseStr = MultiPickResponseStringAttribute
+        PickAttr = PickAttribute
+        attr_type_string = CharAskAttribute
+        attr_type_pick = PickAttribute
+        WKSetAttribute = SetAttribute
         Divider = 1043
         Plate = 1044
         Valance = 1045
@@ -164,10 +164,10 @@ Namespace Attributer
         ValueNotPermitted
         ValueOverwritten
         ' Further names that the other parts use.
-        NotApplicable = 1000
-        Changed = 1001
-        DifferentThanExpected = 1002
-        DidNotChange = 1003
+        NotApplicable = NotSet
+        Changed = ValueChanged
+        DifferentThanExpected = ValueOverwritten
+        DidNotChange = ValueNotPermitted
     End Enum
 
     ''' <summary>
@@ -200,15 +200,15 @@ Namespace Attributer
         FormulaExpression = 1001
         Calculated = 1002
         Requested = 1003
-        UserSet = 1004
+        UserSet = User
         PricingFormula = 1005
-        PricingEngine = 1006
+        PricingEngine = Pricing
         MIDEVIODefault = 1007
         ComboChange = 1008
         ComboChoiceDefault = 1009
         ChangeBookCode = 1010
         DefaultGeneric = 1011
-        Inherited = 1012
+        Inherited = Inheritance
         Prompt = 1013
         Workbook = 1014
         DefaultCustomer = 1015
@@ -243,19 +243,19 @@ Namespace Attributer
         SoftAssign
         SuggestedValue
         ' Further names that the other parts use.
-        MustOperator = 1000
-        PreferOperator = 1001
-        DefaultOperator = 1002
+        MustOperator = HardAssign
+        PreferOperator = SoftAssign
+        DefaultOperator = SuggestedValue
         HardAssignment = HardAssign
         Add = 1003
         [Or] = 1004
         SpecialRule = 1005
-        EqualTo = [Equals]
+        EqualTo = Equals
         disable = 1006
-        [Default] = 1007
+        [Default] = SuggestedValue
         PickValueFromList = 1008
-        Equal = [Equals]
-        None = 1009
+        Equal = Equals
+        None = Unknown
         DotP = 1010
         [Is] = 1011
         Does = 1012
@@ -454,47 +454,47 @@ Namespace Attributer
         Unknown = 999
         ' Further names that the other parts use.
         NoPrecedence = 1000
-        Direct = 1001
-        OverrideExcluded = 1002
-        AttributeDefault = 1003
-        DatabaseDefault = 1004
-        DatabaseDefault__High = 1005
-        GeneralOrderModifier = 1006
-        ResponseString = 1007
-        Suggested = 1008
-        DatabaseDefault__Low = 1009
-        StandardOrderModifier = 1010
-        AttributeDefault__Low = 1011
-        None = 1012
-        ResponseStringIsTranslated = 1013
-        IncomingData = 1014
-        UserSetBookCodeOnly = 1015
-        DefaultGeneric = 1016
-        BookCodeOnly = 1017
-        NotValidInProductLine = 1018
-        UserSetDuringMassChange = 1019
-        UserSet = 1020
-        LoadResString = 1021
-        AttributeString = 1022
-        CFormulaStr = 1023
-        CInfoStr = 1024
-        Size = 1025
-        Generic = 1026
-        Normal = 1027
-        LevelSetMenuDefaultsI = 1028
-        DotN = 1029
-        BaseDefault = 1030
-        LevelSetDotR = 1031
-        PrecedenceOnSaleType = 1032
-        PrecedenceTrue = 1033
-        VariableExpression = 1034
-        Header = 1035
-        FirstValidValue = 1036
-        OnlyValidValue = 1037
-        RuleReference = 1038
-        PriceDriver = 1039
-        BestGuess = 1040
-        [Default] = 1041
+        Direct = User
+        OverrideExcluded = 14
+        AttributeDefault = 38
+        DatabaseDefault = 40
+        DatabaseDefault__High = 39
+        GeneralOrderModifier = 30
+        ResponseString = 17
+        Suggested = 37
+        DatabaseDefault__Low = 41
+        StandardOrderModifier = 31
+        AttributeDefault__Low = 42
+        None = 46
+        ResponseStringIsTranslated = 19
+        IncomingData = Inheritance
+        UserSetBookCodeOnly = 12
+        DefaultGeneric = 26
+        BookCodeOnly = 16
+        NotValidInProductLine = 28
+        UserSetDuringMassChange = 13
+        UserSet = User
+        LoadResString = 18
+        AttributeString = 20
+        CFormulaStr = 21
+        CInfoStr = 22
+        Size = 27
+        Generic = 25
+        Normal = 15
+        LevelSetMenuDefaultsI = 36
+        DotN = 32
+        BaseDefault = 43
+        LevelSetDotR = 35
+        PrecedenceOnSaleType = 34
+        PrecedenceTrue = 33
+        VariableExpression = 24
+        Header = 23
+        FirstValidValue = FirstValue
+        OnlyValidValue = OnlyValue
+        RuleReference = Rules
+        PriceDriver = 29
+        BestGuess = 44
+        [Default] = 45
         High = 1042
         BelowUserInput = 1043
         Picked = 1044
@@ -578,6 +578,10 @@ Public Enum DatabaseTypes
     CustomerDb = Customer
     CustomerDatabase = Customer
     QuoteDb = Quotes
+    Access = 2
+    OLEDB = 3
+    Sql = 4
+    SqlServer = Sql
 End Enum
 
 <Flags>

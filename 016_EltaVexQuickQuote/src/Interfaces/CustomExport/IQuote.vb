@@ -19,6 +19,7 @@ Namespace Interfaces.CustomExport
         ''' </summary>
         ReadOnly Property IsOrder() As Boolean
         ReadOnly Property IsReplacementOrder() As Boolean
+        ReadOnly Property IsServiceCase() As Boolean
         ReadOnly Property NetTotal() As Double
         ReadOnly Property SalesmanName() As String
         ReadOnly Property CustomerPO() As String

@@ -15,10 +15,10 @@ Namespace Interfaces.Model
 		All = 1
 		Duplicates = 2
 		' Further names that the other parts use.
-		NoDescription = 1000
-		NotSet = 1001
-		PrintAlways = 1002
-		PrintFirstMatch = 1003
+		NoDescription = None
+		NotSet = None
+		PrintAlways = All
+		PrintFirstMatch = Duplicates
 	End Enum
 
 	''' <summary>
@@ -31,7 +31,7 @@ Namespace Interfaces.Model
 		SweepTwiceAlways = 3
 		' Further names that the other parts use.
 		None = 1000
-		AffectedOnly = 1001
-		FirstSweepOnly = 1002
+		AffectedOnly = SweepTwiceAlways
+		FirstSweepOnly = SweepTwiceOnFirstSweepOnly
 	End Enum
 End Namespace

@@ -32,9 +32,9 @@ Namespace Interfaces.Model
         Before
         Both
         ' Further names that the other parts use.
-        SpaceBefore = 1000
-        SpaceBeforeAndAfter = 1001
-        SpaceAfter = 1002
+        SpaceBefore = Before
+        SpaceBeforeAndAfter = Both
+        SpaceAfter = After
     End Enum
 
 End Namespace

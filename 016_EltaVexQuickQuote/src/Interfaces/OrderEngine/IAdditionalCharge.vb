@@ -43,6 +43,7 @@ Namespace Interfaces.OrderEngine
 		Function Copy(ByVal quoteId As Integer) As IAdditionalChargeCollection
 		Sub Remove(ByVal index As Integer)
 		Sub Remove(ByVal chargeCode As String)
+		Sub Reload()
 		Sub Save()
 
 	End Interface

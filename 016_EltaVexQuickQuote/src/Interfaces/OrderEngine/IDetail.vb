@@ -232,6 +232,8 @@ Namespace Interfaces.OrderEngine
 	''' </summary>
 	Public Interface IDetailNotes
 
+		ReadOnly Property DetailItemID() As Integer
+		ReadOnly Property DetailNotesID() As Integer
 		Property Notes() As String
 
 		Sub Save()

@@ -9,9 +9,9 @@ Namespace Interfaces.OrderEngine
 		Function AddLongBinaryParameterToCommand(command As IDbCommand, parameterName As String) As IDataParameter
 		Function AddLongTextParameterToCommand(command As IDbCommand, parameterName As String) As IDataParameter
 		''' <summary>
-		''' size defaults to 0, direction to Input and isNullable to False.
+		''' dbType defaults to Int32, size to 0, direction to Input and isNullable to False.
 		''' </summary>
-		Function AddParameterToCommand(command As IDbCommand, parameterName As String, dbType As DbType, Optional size As Integer = 0, Optional direction As ParameterDirection = ParameterDirection.Input, Optional isNullable As Boolean = False) As IDataParameter
+		Function AddParameterToCommand(command As IDbCommand, parameterName As String, Optional dbType As DbType = DbType.Int32, Optional size As Integer = 0, Optional direction As ParameterDirection = ParameterDirection.Input, Optional isNullable As Boolean = False) As IDataParameter
 		Function Backup(backupPath As String, Optional compressBackup As Boolean = False) As Boolean
 		Function BeginTransaction() As IDbTransaction
 		Sub CloseDb()

@@ -32,6 +32,7 @@ Namespace Interfaces.OrderEngine
 
         Property AuthorizationNumber As String
 
+        Sub Reload()
         Sub Save()
 
     End Interface

@@ -5,6 +5,7 @@ Namespace Interfaces.OrderEngine
     Public Interface IQuoteNotes
 
         Property Notes As String
+        ReadOnly Property QuoteItemID As Integer
 
         Sub Save()
 

@@ -119,6 +119,7 @@ Namespace Interfaces.OrderEngine
         ''' </summary>
         Function IsComplete() As EExportError
 
+        Sub Reload()
         Sub Save()
 
     End Interface

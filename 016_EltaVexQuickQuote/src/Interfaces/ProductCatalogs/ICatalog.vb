@@ -9,6 +9,13 @@ Namespace Interfaces.ProductCatalogs
         Overloads Sub InitializeObject(ByVal databaseFilePath As String,
                                        ByVal drawingsFolderPath As String,
                                        ByVal initializationContext As CatalogManager.ICatalogInitializationContext)
+        ReadOnly Property CatalogInfo As ICatalogInfo
+        ReadOnly Property DataManager As IDataManager
+        ReadOnly Property DotPEngine As IDotP
+        ReadOnly Property SpecialRules As ISpecialRules
+        Function GetMullValidationRules(ByVal lineItem As Attributer.ILineItem) As IMullValidationRules
+        Function GetPricingEngine(ByVal lineItem As Attributer.ILineItem, ByVal operatingMode As Global.EltaVex.QuickQuote.Attributer.OperatingModes) As IPricingEngine
+        Function GetPrintDrawXref(ByVal lineItem As Attributer.ILineItem) As IPrintDrawXRef
 
     End Interface
 

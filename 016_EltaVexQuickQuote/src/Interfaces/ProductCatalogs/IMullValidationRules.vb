@@ -53,5 +53,9 @@ Namespace Interfaces.ProductCatalogs
         ReadOnly Property WarningMessageCaption() As String
         ReadOnly Property WarningMessageIcon() As MsgBoxStyle
         ReadOnly Property AllowedGapDistance() As Double
+        Function PutMullsInArray() As Boolean
+        Function CalculateMullTotals(ByVal pricing As Boolean) As Boolean
+        Function CheckMullRules() As Boolean
+        Sub SetXYPositionsBasedOnTitan()
     End Interface
 End Namespace

@@ -9,8 +9,8 @@ Namespace Interfaces.Views.ChangeAll
         ChangedByChangeAllPreviously
         DataChangedDuringChangeAll
         ' Further names that the other parts use.
-        Success = 1000
-        DataHasChanged = 1001
-        OptionsHaveChanged = 1002
+        Success = ChangedByChangeAll
+        DataHasChanged = DataChangedDuringChangeAll
+        OptionsHaveChanged = ChangedByChangeAllPreviously
     End Enum
 End Namespace

@@ -8,13 +8,13 @@ Public Enum ChangedLineItemStatusTypes
   CustomPricingIsRequired
   LineIsInvalid
   PricingFailed
-  ' Further names that the other parts use.
-  RevisedPrice = 1000
-  CustomPricingRequired = 1001
-  LineItemNotAvailableOnThisCatalogCode = 1002
-  LineItemIncomplete = 1003
-  FailedDueToNoCustomPricing = 1004
-  FailedDueToInvalidUnit = 1005
-  FailedDueToException = 1006
+  ' Further names that the other parts use: the change-all presenter (029) sets them, the screen (030) reads them.
+  RevisedPrice = ChangedSuccessfully
+  CustomPricingRequired = CustomPricingIsRequired
+  LineItemNotAvailableOnThisCatalogCode = PricingFailed
+  LineItemIncomplete = LineIsInvalid
+  FailedDueToNoCustomPricing = CustomPricingIsRequired
+  FailedDueToInvalidUnit = LineIsInvalid
+  FailedDueToException = PricingFailed
 End Enum
 End Namespace
