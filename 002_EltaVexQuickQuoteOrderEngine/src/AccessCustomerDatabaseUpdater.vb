@@ -87,7 +87,7 @@ Class AccessCustomerDatabaseUpdater
                 With New StringBuilder
                     If dbVersion < LATEST_DB_VERSION Then
                         .AppendFormat(My.Resources.I18nModDBUpdater.TheQuotesDatabaseLocatedAt_1_NeedsToBeUpdatedFromVersion_2_ToVersion_3_,
-                                      vbCrLf, dbPath, IfElse(dbVersion < 4, "3.0", dbVersion), LATEST_DB_VERSION)
+                                      vbCrLf, dbPath, IfElse(dbVersion < 4, "3.0", CStr(dbVersion)), LATEST_DB_VERSION)
                     ElseIf haveKeys OrElse indexesMissing Then
                         .AppendFormat(My.Resources.I18nModDBUpdater.TheQuotesDatabaseLocatedAt_1_NeedsToBeUpdatedToHelpImprovePerformance, vbCrLf, dbPath)
                     Else

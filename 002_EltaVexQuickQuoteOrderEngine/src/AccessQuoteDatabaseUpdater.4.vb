@@ -240,10 +240,10 @@ HandleErrors:
         End With
         ' The catalog holds the ADODB connection as its ActiveConnection, so it is released before
         ' that connection is closed and released.
-        Marshal.ReleaseComObject(cADOXCat)
+        If Marshal.IsComObject(cADOXCat) Then Marshal.ReleaseComObject(cADOXCat)
         cADOXCat = Nothing
         cADOXConn.Close()
-        Marshal.ReleaseComObject(cADOXConn)
+        If Marshal.IsComObject(cADOXConn) Then Marshal.ReleaseComObject(cADOXConn)
         cADOXConn = Nothing
         ' Re-open connection and transaction
         conn.Open()

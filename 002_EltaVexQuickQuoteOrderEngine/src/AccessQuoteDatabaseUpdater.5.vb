@@ -38,9 +38,8 @@ Partial Friend Class AccessQuoteDatabaseUpdater
     Const defAdoOLEDBProviderCLSID As String = "00000514-0000-0010-8000-00AA006D2EA4"
     Const defAdoOLEDBProviderProgID As String = "ADODB.Connection"
     Dim CLSID As New Guid(defAdoOLEDBProviderCLSID)
-    ' The ADODB.Connection is created late bound by COM activation from the CLSID constant, not
-    ' by ProgID.
-    Dim adoCon As ADODB.Connection = Activator.CreateInstance(Marshal.GetTypeFromCLSID(CLSID))
+    ' The ADODB.Connection is created late bound, from its ProgID.
+    Dim adoCon As ADODB.Connection = CreateObject(defAdoOLEDBProviderProgID)
 
     ' Copying the connection string makes the ADO session open the same database with the same
     ' provider settings as conn.
@@ -61,11 +60,11 @@ Partial Friend Class AccessQuoteDatabaseUpdater
 
     ' The catalog and the ADO connection are released and closed before conn.Open. This way the
     ' ADO session no longer holds the database when the OleDb connection reopens it.
-    Marshal.ReleaseComObject(cat)
+    If Marshal.IsComObject(cat) Then Marshal.ReleaseComObject(cat)
     cat = Nothing
     adoCon.Close()
 
-    Marshal.ReleaseComObject(adoCon)
+    If Marshal.IsComObject(adoCon) Then Marshal.ReleaseComObject(adoCon)
     adoCon = Nothing
 
     ' Reopen the OleDbConnection again to continue doing what we were intending.
@@ -252,7 +251,7 @@ errpt:
     Const defAdoOLEDBProviderCLSID As String = "00000514-0000-0010-8000-00AA006D2EA4"
     Const defAdoOLEDBProviderProgID As String = "ADODB.Connection"
     Dim CLSID As New Guid(defAdoOLEDBProviderCLSID)
-    Dim adoCon As ADODB.Connection = Activator.CreateInstance(Marshal.GetTypeFromCLSID(CLSID))
+    Dim adoCon As ADODB.Connection = CreateObject(defAdoOLEDBProviderProgID)
 
     adoCon.ConnectionString = conn.ConnectionString
     conn.Close()
@@ -268,11 +267,11 @@ errpt:
     col.Properties("Jet OLEDB:Column Validation Rule").Value = """A"" Or ""Q"" Or ""T"" Or ""I"" Or ""O"" Or ""R"" Or ""D"" Or ""X"" Or ""S"" Or ""W"" Or ""Y"" Or ""P"" Or ""F"" Or ""J"""
     col = Nothing
 
-    Marshal.ReleaseComObject(cat)
+    If Marshal.IsComObject(cat) Then Marshal.ReleaseComObject(cat)
     cat = Nothing
     adoCon.Close()
 
-    Marshal.ReleaseComObject(adoCon)
+    If Marshal.IsComObject(adoCon) Then Marshal.ReleaseComObject(adoCon)
     adoCon = Nothing
 
     ' Reopen the OleDbConnection again to continue doing what we were intending.

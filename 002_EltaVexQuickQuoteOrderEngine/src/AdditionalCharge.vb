@@ -32,7 +32,7 @@ Public Class AdditionalCharge
         m_quoteId = quoteId
     End Sub
 
-    Friend Property AdditionalCharge() As Double
+    Friend Property AdditionalCharge() As Double Implements IAdditionalCharge.AdditionalCharge
         Get
             AdditionalCharge = m_additionalCharge
         End Get
@@ -50,7 +50,7 @@ Public Class AdditionalCharge
         End Set
     End Property
 
-    Friend Property ChargeCode() As String
+    Friend Property ChargeCode() As String Implements IAdditionalCharge.ChargeCode
         Get
             ChargeCode = m_chargeCode
         End Get
@@ -59,7 +59,7 @@ Public Class AdditionalCharge
         End Set
     End Property
 
-    Friend Property Description() As String
+    Friend Property Description() As String Implements IAdditionalCharge.Description
         Get
             Description = m_description
         End Get
@@ -68,7 +68,7 @@ Public Class AdditionalCharge
         End Set
     End Property
 
-    Friend Property Dirty() As Boolean
+    Friend Property Dirty() As Boolean Implements IAdditionalCharge.Dirty
         Get
             Dirty = m_dirty
         End Get
@@ -77,7 +77,7 @@ Public Class AdditionalCharge
         End Set
     End Property
 
-    Friend Property AutoCalc() As Boolean
+    Friend Property AutoCalc() As Boolean Implements IAdditionalCharge.AutoCalc
         Get
             AutoCalc = m_autoCalc
         End Get
@@ -92,7 +92,7 @@ Public Class AdditionalCharge
         End Get
     End Property
 
-    Friend Property UnitCharge() As String
+    Friend Property UnitCharge() As String Implements IAdditionalCharge.UnitCharge
         Get
             UnitCharge = m_unitCharge
         End Get
@@ -101,7 +101,7 @@ Public Class AdditionalCharge
         End Set
     End Property
 
-    Friend Property UserInput() As String
+    Friend Property UserInput() As String Implements IAdditionalCharge.UserInput
         Get
             UserInput = m_userInput
         End Get

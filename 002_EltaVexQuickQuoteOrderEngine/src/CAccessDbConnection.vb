@@ -1,7 +1,6 @@
 Imports System.Data.OleDb
 Imports System.IO
 Imports CustomControls.TaskDialog
-Imports EltaVex.QuickQuote.Interfaces
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
 Imports EltaVex.QuickQuote.HuntERR31.HuntERR31
 
@@ -622,7 +621,7 @@ ErrHandler:
 
     Private Function IDbConnection_AddParameterToCommand(command As IDbCommand,
                                                          parameterName As String,
-                                                         dbType As DbType,
+                                                         Optional dbType As DbType = DbType.Int32,
                                                          Optional size As Integer = 0,
                                                          Optional direction As ParameterDirection = ParameterDirection.Input,
                                                          Optional isNullable As Boolean = False) As IDataParameter Implements IJwDbConnection.AddParameterToCommand
@@ -894,7 +893,7 @@ ErrHandler:
                     If cat IsNot Nothing Then
                         ' The COM object is released here so that the ADODB connection is not left
                         ' waiting for garbage collection.
-                        System.Runtime.InteropServices.Marshal.ReleaseComObject(cat)
+                        If System.Runtime.InteropServices.Marshal.IsComObject(cat) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(cat)
                         cat = Nothing
                     End If
                 End Try

@@ -2,7 +2,6 @@ Imports EltaVex.QuickQuote
 Imports System.Data.OleDb
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
 Imports System.Text
-Imports EltaVex.QuickQuote.Interfaces
 Imports EltaVex.QuickQuote.HuntERR31
 
 Partial Friend Class CDBDriver
@@ -442,17 +441,17 @@ Err_:
          PARAM_PRODINCIDENTID, prodIncident.ProductIncidentID,
          PARAM_QUOTEITEMID, prodIncident.QuoteId,
          PARAM_CATALOGID, prodIncident.CatalogID,
-         PARAM_PARTID, prodIncident.PartID.NullIfEmpty(),
-         PARAM_FAILURECODE, prodIncident.FailureCode.NullIfEmpty(),
-         PARAM_ORDERNUMBER, prodIncident.OrderNumber.NullIfEmpty(),
+         PARAM_PARTID, NullIfEmpty(prodIncident.PartID),
+         PARAM_FAILURECODE, NullIfEmpty(prodIncident.FailureCode),
+         PARAM_ORDERNUMBER, NullIfEmpty(prodIncident.OrderNumber),
          PARAM_LINENUMBER, prodIncident.LineNumber,
-         PARAM_PRODUCTGROUP, prodIncident.ProductGroup.NullIfEmpty(),
-         PARAM_INCIDENTMETHODID, prodIncident.IncidentMethodID.NullIfEmpty(),
-         PARAM_LOCATION, prodIncident.Location.NullIfEmpty(),
+         PARAM_PRODUCTGROUP, NullIfEmpty(prodIncident.ProductGroup),
+         PARAM_INCIDENTMETHODID, NullIfEmpty(prodIncident.IncidentMethodID),
+         PARAM_LOCATION, NullIfEmpty(prodIncident.Location),
          PARAM_INCIDENTQUANTITY, prodIncident.IncidentQuantity,
          PARAM_INSTALLATIONDATE, prodIncident.InstallationDate,
-         PARAM_ENTITY, prodIncident.Entity.NullIfEmpty(),
-         PARAM_COMMENTS, prodIncident.Comments.NullIfEmpty())
+         PARAM_ENTITY, NullIfEmpty(prodIncident.Entity),
+         PARAM_COMMENTS, NullIfEmpty(prodIncident.Comments))
 
       prodIncident.Dirty = False
 

@@ -97,7 +97,7 @@ Partial Friend Class CDBDriver
     Private Const PARAM_DRAWINGXML As String = "DrawingXml"
     Private Const PARAM_ELEVATION As String = "Elevation"
     Private Const PARAM_ENTITY As String = "Entity"
-    Private Const PARAM_EPCDBVERSION As String = "MidevioDbVersion"
+    Private Const PARAM_EPCDBVERSION As String = "EPCDBVersion"
     Private Const PARAM_FAILURECODE As String = "FailureCode"
     Private Const PARAM_GENERIC As String = "Generic"
     Private Const PARAM_GENERICCODE As String = "GenericCode"

@@ -166,6 +166,20 @@ ProcError:
   End Sub
 
   ''' <summary>
+  ''' Opens the connection and reports a failure through errorCode and errorDescription instead
+  ''' of raising it.
+  ''' </summary>
+  Private Sub SafeOpenConnection(ByVal connectionString As String, ByRef errorCode As ConnectionFailureTypes, ByRef errorDescription As String)
+    Try
+      MyBase.OpenConnection(connectionString)
+      errorCode = ConnectionFailureTypes.Success
+    Catch ex As Exception
+      errorCode = ConnectionFailureTypes.Unknown
+      errorDescription = ex.Message
+    End Try
+  End Sub
+
+  ''' <summary>
   ''' Always False. Nothing is written to isBackupPath, and ibZipFile is ignored.
   ''' </summary>
   Private Function IDbConnection_Backup(ByVal isBackupPath As String, Optional ByVal ibZipFile As Boolean = False) As Boolean Implements IJwDbConnection.Backup
@@ -321,7 +335,7 @@ ProcError:
   ''' <summary>
   ''' The defaults give an input parameter that is not nullable, with size 0.
   ''' </summary>
-  Private Function IDbConnection_AddParameterToCommand(ByVal command As IDbCommand, ByVal parameterName As String, ByVal dbType As DbType, Optional ByVal size As Integer = 0, Optional ByVal direction As ParameterDirection = ParameterDirection.Input, Optional ByVal isNullable As Boolean = False) As IDataParameter Implements IJwDbConnection.AddParameterToCommand
+  Private Function IDbConnection_AddParameterToCommand(ByVal command As IDbCommand, ByVal parameterName As String, Optional ByVal dbType As DbType = DbType.Int32, Optional ByVal size As Integer = 0, Optional ByVal direction As ParameterDirection = ParameterDirection.Input, Optional ByVal isNullable As Boolean = False) As IDataParameter Implements IJwDbConnection.AddParameterToCommand
     On Error GoTo ProcError
 
     Return MyBase.AddParameterToCommand(command, parameterName, dbType, size, direction, isNullable)

@@ -49,7 +49,7 @@ Friend Class Customer
             m_address = Value
         End Set
     End Property
-    Public Property CellPhone() As String
+    Public Property CellPhone() As String Implements Interfaces.OrderEngine.ICustomer.CellPhone
         Get
             Return m_cellPhone
         End Get
@@ -114,7 +114,7 @@ Friend Class Customer
             m_fax = Value
         End Set
     End Property
-    Public Property Footer() As String
+    Public Property Footer() As String Implements Interfaces.OrderEngine.ICustomer.Footer
         Get
             Return m_footer
         End Get
@@ -233,7 +233,7 @@ ErrorHandler:
             d = New Dictionary(Of String, IDiscount)(catalog.CatalogSettings.Discounts.GetCustomerDiscounts(catalog.CatalogConfig.CatalogID))
 
             For Each pl In catalog.ProductLines
-                Dim dRegLn As New Discount
+                Dim dRegLn As New Core.Discount
                 ' A product line is added only when TryLoadDiscounts reports a database row for
                 ' it.
                 If TryLoadDiscounts(CDBDriver.DiscountTableTypes._Min, ItemID, catalogID, pl.ProductLineID, pl.Description, dRegLn) Then
@@ -305,7 +305,7 @@ ErrorHandler:
                 End If
 
                 For Each pl In catalog.ProductLines
-                    Dim discount As New Discount
+                    Dim discount As New Core.Discount
                     TryLoadDiscounts(CDBDriver.DiscountTableTypes._Min, ItemID, catalogID, pl.ProductLineID, pl.Description, discount)
                     ' Only database rows that actually hold discounts override the defaults. The
                     ' old entry is removed first because Dictionary.Add raises on a key that is
@@ -329,7 +329,7 @@ ErrorHandler:
         Call HuntERR31.ErrorIn("Customer.LoadDiscounts")
     End Sub
 
-    Public Sub Clear()
+    Public Sub Clear() Implements Interfaces.OrderEngine.ICustomer.Clear
         m_itemID = 0
         m_name = String.Empty
         m_address = String.Empty

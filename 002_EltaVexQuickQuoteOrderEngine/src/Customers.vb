@@ -299,7 +299,7 @@ ErrorHandler:
         HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, New Object() {ItemID, Name, Contact, Phone, Address, City, State, Zip, Country, Fax, SoldToID}, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
-    Public Overloads Sub Remove(key As String)
+    Public Overloads Sub Remove(key As String) Implements ICustomerCollection.Remove
         Const METHOD_NAME As String = "Customers.ICustomerCollection_Remove(key)"
         On Error GoTo ErrorHandler
 

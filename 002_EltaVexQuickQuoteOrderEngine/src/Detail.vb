@@ -166,7 +166,8 @@ Partial Public Class Detail
     ''' <summary>
     ''' Set only through SetCatalogID, together with m_catalogId.
     ''' </summary>
-    Private m_catalog As ICatalog
+    Private m_catalog As Interfaces.CatalogManager.ICatalog
+    Private m_parentQuote As Quote
     Private m_usePricDiscOnly As Boolean
     Private m_notes As DetailNotes
     ''' <summary>
@@ -174,7 +175,7 @@ Partial Public Class Detail
     ''' </summary>
     Private m_itemKey As String
 
-    Public Property AttributeString() As String
+    Public Property AttributeString() As String Implements IDetail.AttributeString
         Get
             Return m_attrString
         End Get
@@ -188,7 +189,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property ModifiedDate() As DateTime
+    Public Property ModifiedDate() As DateTime Implements IDetail.ModifiedDate
         Get
             Return m_modifiedDate
         End Get
@@ -197,7 +198,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BaseListPrice() As Double
+    Public Property BaseListPrice() As Double Implements IDetail.BaseListPrice
         Get
             Return m_baseListPrice
         End Get
@@ -206,7 +207,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BaseNetPrice() As Double
+    Public Property BaseNetPrice() As Double Implements IDetail.BaseNetPrice
         Get
             Return m_baseNetPrice
         End Get
@@ -215,7 +216,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLDimensionA() As String
+    Public Property BLDimensionA() As String Implements IDetail.BLDimensionA
         Get
             Return m_blDimensionA
         End Get
@@ -226,7 +227,7 @@ Partial Public Class Detail
             m_blDimensionA = ConversionFunctions.ConvertValueToDecimal(value)
         End Set
     End Property
-    Public Property BLDimensionB() As String
+    Public Property BLDimensionB() As String Implements IDetail.BLDimensionB
         Get
             Return m_blDimensionB
         End Get
@@ -234,7 +235,7 @@ Partial Public Class Detail
             m_blDimensionB = ConversionFunctions.ConvertValueToDecimal(value)
         End Set
     End Property
-    Public Property BLDimensionC() As String
+    Public Property BLDimensionC() As String Implements IDetail.BLDimensionC
         Get
             Return m_blDimensionC
         End Get
@@ -242,7 +243,7 @@ Partial Public Class Detail
             m_blDimensionC = ConversionFunctions.ConvertValueToDecimal(value)
         End Set
     End Property
-    Public Property BLDimensionD() As String
+    Public Property BLDimensionD() As String Implements IDetail.BLDimensionD
         Get
             Return m_blDimensionD
         End Get
@@ -250,7 +251,7 @@ Partial Public Class Detail
             m_blDimensionD = ConversionFunctions.ConvertValueToDecimal(value)
         End Set
     End Property
-    Public Property BLDimensionE() As String
+    Public Property BLDimensionE() As String Implements IDetail.BLDimensionE
         Get
             Return m_blDimensionE
         End Get
@@ -258,7 +259,7 @@ Partial Public Class Detail
             m_blDimensionE = ConversionFunctions.ConvertValueToDecimal(value)
         End Set
     End Property
-    Public Property BLDimensionF() As String
+    Public Property BLDimensionF() As String Implements IDetail.BLDimensionF
         Get
             Return m_blDimensionF
         End Get
@@ -267,7 +268,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLDimensionV
+    Public Property BLDimensionV Implements IDetail.BLDimensionV
         Get
             Return m_blDimensionV
         End Get
@@ -276,7 +277,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLDrawFlag() As Boolean
+    Public Property BLDrawFlag() As Boolean Implements IDetail.BLDrawFlag
         Get
             Return m_blDrawFlag
         End Get
@@ -285,7 +286,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLDrawName() As String
+    Public Property BLDrawName() As String Implements IDetail.BLDrawName
         Get
             Return m_blDrawName
         End Get
@@ -294,7 +295,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLExtTrim() As String
+    Public Property BLExtTrim() As String Implements IDetail.BLExtTrim
         Get
             Return m_blExtTrim
         End Get
@@ -302,7 +303,7 @@ Partial Public Class Detail
             m_blExtTrim = value
         End Set
     End Property
-    Public Property BLGlazing() As String
+    Public Property BLGlazing() As String Implements IDetail.BLGlazing
         Get
             Return m_blGlazing
         End Get
@@ -311,7 +312,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLHanding1() As String
+    Public Property BLHanding1() As String Implements IDetail.BLHanding1
         Get
             Return m_blHanding1
         End Get
@@ -319,7 +320,7 @@ Partial Public Class Detail
             m_blHanding1 = value
         End Set
     End Property
-    Public Property BLHanding2() As String
+    Public Property BLHanding2() As String Implements IDetail.BLHanding2
         Get
             Return m_blHanding2
         End Get
@@ -327,7 +328,7 @@ Partial Public Class Detail
             m_blHanding2 = value
         End Set
     End Property
-    Public Property BLHanding3() As String
+    Public Property BLHanding3() As String Implements IDetail.BLHanding3
         Get
             Return m_blHanding3
         End Get
@@ -335,7 +336,7 @@ Partial Public Class Detail
             m_blHanding3 = value
         End Set
     End Property
-    Public Property BLHanding4() As String
+    Public Property BLHanding4() As String Implements IDetail.BLHanding4
         Get
             Return m_blHanding4
         End Get
@@ -343,7 +344,7 @@ Partial Public Class Detail
             m_blHanding4 = value
         End Set
     End Property
-    Public Property BLHanding5() As String
+    Public Property BLHanding5() As String Implements IDetail.BLHanding5
         Get
             Return m_blHanding5
         End Get
@@ -351,7 +352,7 @@ Partial Public Class Detail
             m_blHanding5 = value
         End Set
     End Property
-    Public Property BLHanding6() As String
+    Public Property BLHanding6() As String Implements IDetail.BLHanding6
         Get
             Return m_blHanding6
         End Get
@@ -359,7 +360,7 @@ Partial Public Class Detail
             m_blHanding6 = value
         End Set
     End Property
-    Public Property BLHanding7() As String
+    Public Property BLHanding7() As String Implements IDetail.BLHanding7
         Get
             Return m_blHanding7
         End Get
@@ -367,7 +368,7 @@ Partial Public Class Detail
             m_blHanding7 = value
         End Set
     End Property
-    Public Property BLHanding8() As String
+    Public Property BLHanding8() As String Implements IDetail.BLHanding8
         Get
             Return m_blHanding8
         End Get
@@ -376,7 +377,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLLitesHighA() As String
+    Public Property BLLitesHighA() As String Implements IDetail.BLLitesHighA
         Get
             ' An empty or Nothing value reads as "0", while the field keeps the empty value. Copy
             ' passes the field, not this getter.
@@ -390,7 +391,7 @@ Partial Public Class Detail
             m_blLitesHighA = value
         End Set
     End Property
-    Public Property BLLitesHighB() As String
+    Public Property BLLitesHighB() As String Implements IDetail.BLLitesHighB
         Get
             If Len(m_blLitesHighB) = 0 Then
                 Return "0"
@@ -402,7 +403,7 @@ Partial Public Class Detail
             m_blLitesHighB = value
         End Set
     End Property
-    Public Property BLLitesHighC() As String
+    Public Property BLLitesHighC() As String Implements IDetail.BLLitesHighC
         Get
             If Len(m_blLitesHighC) = 0 Then
                 Return "0"
@@ -414,7 +415,7 @@ Partial Public Class Detail
             m_blLitesHighC = value
         End Set
     End Property
-    Public Property BLLitesHighD() As String
+    Public Property BLLitesHighD() As String Implements IDetail.BLLitesHighD
         Get
             If Len(m_blLitesHighD) = 0 Then
                 Return "0"
@@ -426,7 +427,7 @@ Partial Public Class Detail
             m_blLitesHighD = value
         End Set
     End Property
-    Public Property BLLitesHighE() As String
+    Public Property BLLitesHighE() As String Implements IDetail.BLLitesHighE
         Get
             If Len(m_blLitesHighE) = 0 Then
                 Return "0"
@@ -439,7 +440,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLLitesHighF() As String
+    Public Property BLLitesHighF() As String Implements IDetail.BLLitesHighF
         Get
             If Len(m_blLitesHighF) = 0 Then
                 Return "0"
@@ -452,7 +453,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLSmrHighA() As String
+    Public Property BLSmrHighA() As String Implements IDetail.BLSmrHighA
         Get
             If Len(m_blSmrHighA) = 0 Then
                 Return "0"
@@ -464,7 +465,7 @@ Partial Public Class Detail
             m_blSmrHighA = value
         End Set
     End Property
-    Public Property BLSmrHighB() As String
+    Public Property BLSmrHighB() As String Implements IDetail.BLSmrHighB
         Get
             If Len(m_blSmrHighB) = 0 Then
                 Return "0"
@@ -476,7 +477,7 @@ Partial Public Class Detail
             m_blSmrHighB = value
         End Set
     End Property
-    Public Property BLSmrHighC() As String
+    Public Property BLSmrHighC() As String Implements IDetail.BLSmrHighC
         Get
             If Len(m_blSmrHighC) = 0 Then
                 Return "0"
@@ -488,7 +489,7 @@ Partial Public Class Detail
             m_blSmrHighC = value
         End Set
     End Property
-    Public Property BLSmrHighD() As String
+    Public Property BLSmrHighD() As String Implements IDetail.BLSmrHighD
         Get
             If Len(m_blSmrHighD) = 0 Then
                 Return "0"
@@ -501,7 +502,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLLiteSpec() As String
+    Public Property BLLiteSpec() As String Implements IDetail.BLLiteSpec
         Get
             Return m_blLiteSpec
         End Get
@@ -509,7 +510,7 @@ Partial Public Class Detail
             m_blLiteSpec = value
         End Set
     End Property
-    Public Property BLSmrSpec() As String
+    Public Property BLSmrSpec() As String Implements IDetail.BLSmrSpec
         Get
             Return m_blSmrSpec
         End Get
@@ -518,7 +519,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLLitesWideA() As String
+    Public Property BLLitesWideA() As String Implements IDetail.BLLitesWideA
         Get
             If Len(m_blLitesWideA) = 0 Then
                 Return "0"
@@ -530,7 +531,7 @@ Partial Public Class Detail
             m_blLitesWideA = value
         End Set
     End Property
-    Public Property BLLitesWideB() As String
+    Public Property BLLitesWideB() As String Implements IDetail.BLLitesWideB
         Get
             If Len(m_blLitesWideB) = 0 Then
                 Return "0"
@@ -542,7 +543,7 @@ Partial Public Class Detail
             m_blLitesWideB = value
         End Set
     End Property
-    Public Property BLLitesWideC() As String
+    Public Property BLLitesWideC() As String Implements IDetail.BLLitesWideC
         Get
             If Len(m_blLitesWideC) = 0 Then
                 Return "0"
@@ -554,7 +555,7 @@ Partial Public Class Detail
             m_blLitesWideC = value
         End Set
     End Property
-    Public Property BLLitesWideD() As String
+    Public Property BLLitesWideD() As String Implements IDetail.BLLitesWideD
         Get
             If Len(m_blLitesWideD) = 0 Then
                 Return "0"
@@ -566,7 +567,7 @@ Partial Public Class Detail
             m_blLitesWideD = value
         End Set
     End Property
-    Public Property BLLitesWideE() As String
+    Public Property BLLitesWideE() As String Implements IDetail.BLLitesWideE
         Get
             If Len(m_blLitesWideE) = 0 Then
                 Return "0"
@@ -579,7 +580,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLLitesWideF() As String
+    Public Property BLLitesWideF() As String Implements IDetail.BLLitesWideF
         Get
             If Len(m_blLitesWideF) = 0 Then
                 Return "0"
@@ -592,7 +593,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLSmrWideA() As String
+    Public Property BLSmrWideA() As String Implements IDetail.BLSmrWideA
         Get
             If Len(m_blSmrWideA) = 0 Then
                 Return "0"
@@ -604,7 +605,7 @@ Partial Public Class Detail
             m_blSmrWideA = value
         End Set
     End Property
-    Public Property BLSmrWideB() As String
+    Public Property BLSmrWideB() As String Implements IDetail.BLSmrWideB
         Get
             If Len(m_blSmrWideB) = 0 Then
                 Return "0"
@@ -616,7 +617,7 @@ Partial Public Class Detail
             m_blSmrWideB = value
         End Set
     End Property
-    Public Property BLSmrWideC() As String
+    Public Property BLSmrWideC() As String Implements IDetail.BLSmrWideC
         Get
             If Len(m_blSmrWideC) = 0 Then
                 Return "0"
@@ -628,7 +629,7 @@ Partial Public Class Detail
             m_blSmrWideC = value
         End Set
     End Property
-    Public Property BLSmrWideD() As String
+    Public Property BLSmrWideD() As String Implements IDetail.BLSmrWideD
         Get
             If Len(m_blSmrWideD) = 0 Then
                 Return "0"
@@ -640,7 +641,7 @@ Partial Public Class Detail
             m_blSmrWideD = value
         End Set
     End Property
-    Public Property BLLiteType() As String
+    Public Property BLLiteType() As String Implements IDetail.BLLiteType
         Get
             Return m_blLiteType
         End Get
@@ -648,7 +649,7 @@ Partial Public Class Detail
             m_blLiteType = value
         End Set
     End Property
-    Public Property BLSmrType() As String
+    Public Property BLSmrType() As String Implements IDetail.BLSmrType
         Get
             Return m_blSmrType
         End Get
@@ -659,7 +660,7 @@ Partial Public Class Detail
     ''' <summary>
     ''' Shares m_symbol with Symbol and with the ILineItem Location.
     ''' </summary>
-    Public Property BLLocation() As String
+    Public Property BLLocation() As String Implements IDetail.BLLocation
         Get
             Return m_symbol
         End Get
@@ -667,7 +668,7 @@ Partial Public Class Detail
             m_symbol = value
         End Set
     End Property
-    Public Property BLMetaFile() As String
+    Public Property BLMetaFile() As String Implements IDetail.BLMetaFile
         Get
             Return m_blMetaFile
         End Get
@@ -675,7 +676,7 @@ Partial Public Class Detail
             m_blMetaFile = value
         End Set
     End Property
-    Public Property BLModifyDim() As Boolean
+    Public Property BLModifyDim() As Boolean Implements IDetail.BLModifyDim
         Get
             Return m_blModifyDim
         End Get
@@ -684,7 +685,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLMullPosition() As String
+    Public Property BLMullPosition() As String Implements IDetail.BLMullPosition
         Get
             Return m_blMullPosition
         End Get
@@ -693,7 +694,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLQuoteLine() As String
+    Public Property BLQuoteLine() As String Implements IDetail.BLQuoteLine
         Get
             ' Returns the line number as text. The setter's CInt fails on text that is not a
             ' number.
@@ -703,7 +704,7 @@ Partial Public Class Detail
             m_lineNumber = CInt(value)
         End Set
     End Property
-    Public Property BLQuoteNumber() As String
+    Public Property BLQuoteNumber() As String Implements IDetail.BLQuoteNumber
         Get
             Return m_blQuoteNumber
         End Get
@@ -712,7 +713,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLQuoteRef() As String
+    Public Property BLQuoteRef() As String Implements IDetail.BLQuoteRef
         Get
             Return m_blQuoteRef
         End Get
@@ -720,7 +721,7 @@ Partial Public Class Detail
             m_blQuoteRef = value
         End Set
     End Property
-    Public Property BLRadiusLitesInfo() As Object
+    Public Property BLRadiusLitesInfo() As Object Implements IDetail.BLRadiusLitesInfo
         Get
             Return m_blRadiusLitesInfo
         End Get
@@ -738,7 +739,7 @@ Partial Public Class Detail
             m_blRadiusLitesInfo = value
         End Set
     End Property
-    Public Property BLRailArray() As Object
+    Public Property BLRailArray() As Object Implements IDetail.BLRailArray
         Get
             Return m_blRailArray
         End Get
@@ -752,7 +753,7 @@ Partial Public Class Detail
             End If
         End Set
     End Property
-    Public Property BLROFlag() As Boolean
+    Public Property BLROFlag() As Boolean Implements IDetail.BLROFlag
         Get
             Return m_blROFlag
         End Get
@@ -767,7 +768,7 @@ Partial Public Class Detail
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Property BLSubLine() As String
+    Public Property BLSubLine() As String Implements IDetail.BLSubLine
         Get
             ' Shares m_mullLineNumber with MullLineNumber. A value of 0 reads as an empty string,
             ' and text that is not an integer stores 0.
@@ -783,7 +784,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BLTotalLites() As String
+    Public Property BLTotalLites() As String Implements IDetail.BLTotalLites
         Get
             If Len(m_blTotalLites) = 0 Then
                 Return "0"
@@ -796,7 +797,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property BookCode() As String
+    Public Property BookCode() As String Implements IDetail.BookCode
         Get
             Return m_bookCode
         End Get
@@ -814,7 +815,7 @@ Partial Public Class Detail
     ''' This value is controlled by the CatalogID property and cannot be set independently.
     ''' Setting the value of CatalogID will also set the value of this property.
     ''' </remarks>
-    Public ReadOnly Property Catalog As ICatalog
+    Public ReadOnly Property Catalog As Interfaces.CatalogManager.ICatalog Implements IDetail.Catalog
         Get
             Return m_catalog
         End Get
@@ -825,7 +826,7 @@ Partial Public Class Detail
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property CatalogID As Guid
+    Public ReadOnly Property CatalogID As Guid Implements IDetail.CatalogID
         Get
             Return m_catalogId
         End Get
@@ -846,7 +847,7 @@ Partial Public Class Detail
         m_catalog = m_catalogManager.Catalogs(value)
     End Sub
 
-    Public Property CleanDrawing() As Boolean
+    Public Property CleanDrawing() As Boolean Implements IDetail.CleanDrawing
         Get
             Return m_cleanDrawing
         End Get
@@ -855,7 +856,7 @@ Partial Public Class Detail
         End Set
     End Property
 
-    Public Property Comments() As String
+    Public Property Comments() As String Implements IDetail.Comments
         Get
             Return m_comments
         End Get
@@ -888,7 +889,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property ProductLine() As IProductLine Implements ILineItem.ProductLine
+    Public Property ProductLine() As IProductLine Implements IDetail.ProductLine
         Get
             ' Resolved only when a parent quote is set, and cached only once found, so a Nothing
             ' result is tried again on the next read.
@@ -923,7 +924,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property CustomerNetPrice() As Double
+    Public Property CustomerNetPrice() As Double Implements IDetail.CustomerNetPrice
         Get
             Return m_customerNetPrice
         End Get
@@ -932,7 +933,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property CustomListPrice() As Double Implements ILineItem.CustomListPrice
+    Public Property CustomListPrice() As Double Implements IDetail.CustomListPrice
         Get
             Return m_customListPrice
         End Get
@@ -941,7 +942,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property CustomPriceExpirationDate() As DateTime Implements ILineItem.CustomPriceExpirationDate
+    Public Property CustomPriceExpirationDate() As DateTime Implements IDetail.CustomPriceExpirationDate
         Get
             Return m_customPriceExpirationDate
         End Get
@@ -949,7 +950,7 @@ ErrLabel:
             m_customPriceExpirationDate = value
         End Set
     End Property
-    Public Property PrintDetails() As String() Implements ILineItem.PrintDetails
+    Public Property PrintDetails() As String() Implements IDetail.PrintDetails
         Get
             Return m_printDetails
         End Get
@@ -968,10 +969,10 @@ ErrLabel:
     End Property
 
     ''' <summary>
-    ''' IDiscountable implementation.
+    ''' IDetail implementation.
     ''' </summary>
     ''' <value>The object implementing the IDiscountRepository interface.</value>
-    Public Property Discounts() As IDiscountRepository Implements IDiscountable.Discounts
+    Public Property Discounts() As IDiscountRepository Implements IDetail.Discounts
         Get
             On Error GoTo ErrLabel
 
@@ -991,7 +992,7 @@ ErrLabel:
                     ' side.
                     If m_parentQuote.IsQuote = False Then
                         Dim tdiscount As New Core.Discount("Std", m_catalogId)
-                        DiscountFunctions.TryLoadDiscounts(CDBDriver.DiscountTableTypes.LineItemDiscounts, m_itemID, m_catalogId, tdiscount.ProductLineID, tdiscount.ProductLineDescription, tdiscount)
+                        DiscountFunctions.TryLoadDiscounts(CDBDriver.DiscountTableTypes.LineItemDiscounts, m_itemID, m_catalogId, tdiscount.ProductLineID, tdiscount.ProductDescription, tdiscount)
 
                         m_discounts.CopyManufacturerDiscounts(m_catalogId, tdiscount)
                         m_discounts.CopyCustomerDiscounts(m_catalogId, m_catalog.CatalogSettings.Discounts.GetCustomerDiscounts(m_catalogId))
@@ -1022,7 +1023,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property DrawingNumber() As String Implements ILineItem.DrawingNumber
+    Public Property DrawingNumber() As String Implements IDetail.DrawingNumber
         Get
             Return m_drawingNumber
         End Get
@@ -1031,7 +1032,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property DrawingRequired() As Boolean Implements ILineItem.DrawingRequired
+    Public Property DrawingRequired() As Boolean Implements IDetail.DrawingRequired
         Get
             Return m_drawingRequired
         End Get
@@ -1039,7 +1040,7 @@ ErrLabel:
             m_drawingRequired = value
         End Set
     End Property
-    Public Property DrawingXml() As String
+    Public Property DrawingXml() As String Implements IDetail.DrawingXml
         Get
             Return m_drawingXml
         End Get
@@ -1048,7 +1049,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property Entity() As String Implements ILineItem.Entity
+    Public Property Entity() As String Implements IDetail.Entity
         Get
             Return m_entityId
         End Get
@@ -1057,7 +1058,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property EPCDBVersion() As Single
+    Public Property EPCDBVersion() As Single Implements IDetail.EPCDBVersion
         Get
             Return m_midevioDbVersion
         End Get
@@ -1072,7 +1073,7 @@ ErrLabel:
         End Get
     End Property
 
-    Public Property GenericCode() As String Implements ILineItem.GenericCode
+    Public Property GenericCode() As String Implements IDetail.GenericCode
         Get
             ' A blank or whitespace-only code falls back to the generic value in the response
             ' string. The setter stores exactly what it is given.
@@ -1086,7 +1087,7 @@ ErrLabel:
             m_genericCode = value
         End Set
     End Property
-    Public Property Generic() As String
+    Public Property Generic() As String Implements IDetail.Generic
         Get
             Return m_generic
         End Get
@@ -1095,7 +1096,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property IsAccessory() As Boolean Implements ILineItem.IsAccessory
+    Public Property IsAccessory() As Boolean Implements IDetail.IsAccessory
         Get
             Return m_isAccessory
         End Get
@@ -1104,7 +1105,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property IsMull() As Boolean
+    Public Property IsMull() As Boolean Implements IDetail.IsMull
         Get
             Return m_isMull
         End Get
@@ -1122,7 +1123,7 @@ ErrLabel:
         End Get
     End Property
 
-    Public Property ItemID() As Integer Implements ILineItem.ItemID
+    Public Property ItemID() As Integer Implements IDetail.ItemID
         Get
             Return m_itemID
         End Get
@@ -1131,7 +1132,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property ItemNumber() As String
+    Public Property ItemNumber() As String Implements IDetail.ItemNumber
         Get
             Return m_itemNumber
         End Get
@@ -1140,7 +1141,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property ItemType() As String Implements ILineItem.ItemType
+    Public Property ItemType() As String Implements IDetail.ItemType
         Get
             Return m_itemType
         End Get
@@ -1149,7 +1150,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property LeadTime() As Integer
+    Public Property LeadTime() As Integer Implements IDetail.LeadTime
         Get
             Return m_leadTime
         End Get
@@ -1158,7 +1159,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property LineNumber() As Integer
+    Public Property LineNumber() As Integer Implements IDetail.LineNumber
         Get
             Return m_lineNumber
         End Get
@@ -1166,7 +1167,7 @@ ErrLabel:
             m_lineNumber = value
         End Set
     End Property
-    Public Property LongDescription() As String
+    Public Property LongDescription() As String Implements IDetail.LongDescription
         Get
             Return m_longDescription
         End Get
@@ -1181,7 +1182,7 @@ ErrLabel:
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks>This value will be the value of the line number that this detail is mulled to.</remarks>
-    Public Property MullLineNumber() As Integer
+    Public Property MullLineNumber() As Integer Implements IDetail.MullLineNumber
         Get
             Return m_mullLineNumber
         End Get
@@ -1189,7 +1190,7 @@ ErrLabel:
             m_mullLineNumber = value
         End Set
     End Property
-    Public Property MullLocation() As String
+    Public Property MullLocation() As String Implements IDetail.MullLocation
         Get
             Return m_mullLocation
         End Get
@@ -1220,7 +1221,7 @@ ErrLabel:
         End Get
     End Property
 
-    Public Property MullPattern() As String
+    Public Property MullPattern() As String Implements IDetail.MullPattern
         Get
             Return m_mullPattern
         End Get
@@ -1229,7 +1230,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property ParentLineNumber() As Integer Implements ILineItem.ParentLineNumber
+    Public Property ParentLineNumber() As Integer Implements IDetail.ParentLineNumber
         Get
             Return m_parentLineNumber
         End Get
@@ -1238,13 +1239,13 @@ ErrLabel:
         End Set
     End Property
 
-    Public ReadOnly Property ParentQuote() As IQuote Implements IDetail.ParentQuote
+    Public ReadOnly Property ParentQuote() As Interfaces.OrderEngine.IQuote Implements IDetail.ParentQuote
         Get
             Return m_parentQuote
         End Get
     End Property
 
-    Public Property PerfectFitData() As String
+    Public Property PerfectFitData() As String Implements IDetail.PerfectFitData
         Get
             Return m_perfectFitData
         End Get
@@ -1253,7 +1254,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property PictureDXF() As Object Implements ILineItem.PictureDXF
+    Public Property PictureDXF() As Object Implements IDetail.PictureDXF
         Get
             Return m_pictureDXF
         End Get
@@ -1262,7 +1263,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property PictureWMF() As Object Implements ILineItem.PictureWMF
+    Public Property PictureWMF() As Object Implements IDetail.PictureWMF
         Get
             Return m_pictureWMF
         End Get
@@ -1272,7 +1273,7 @@ ErrLabel:
     End Property
 
     'Prowin stuff.
-    Public Property PictureX() As Double
+    Public Property PictureX() As Double Implements IDetail.PictureX
         Get
             Return m_pictureX
         End Get
@@ -1281,7 +1282,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property PictureY() As Double
+    Public Property PictureY() As Double Implements IDetail.PictureY
         Get
             Return m_pictureY
         End Get
@@ -1290,7 +1291,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property PriceValid() As Boolean
+    Public Property PriceValid() As Boolean Implements IDetail.PriceValid
         Get
             Return m_priceIsValid
         End Get
@@ -1308,7 +1309,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property CustPricingGrp() As String
+    Public Property CustPricingGrp() As String Implements IDetail.CustPricingGrp
         Get
             Return m_custPricingGrp
         End Get
@@ -1317,7 +1318,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property PrintSizeDescription1() As String
+    Public Property PrintSizeDescription1() As String Implements IDetail.PrintSizeDescription1
         Get
             Return m_printSizeDescription1
         End Get
@@ -1326,7 +1327,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property PrintSizeDescription2() As String
+    Public Property PrintSizeDescription2() As String Implements IDetail.PrintSizeDescription2
         Get
             Return m_printSizeDescription2
         End Get
@@ -1335,7 +1336,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property PrintSizeLabel() As String
+    Public Property PrintSizeLabel() As String Implements IDetail.PrintSizeLabel
         Get
             Return m_printSizeLabel
         End Get
@@ -1344,7 +1345,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property QtyListPrice() As Double
+    Public Property QtyListPrice() As Double Implements IDetail.QtyListPrice
         Get
             Return m_qtyListPrice
         End Get
@@ -1353,7 +1354,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property QtyNetPrice() As Double
+    Public Property QtyNetPrice() As Double Implements IDetail.QtyNetPrice
         Get
             Return m_qtyNetPrice
         End Get
@@ -1362,7 +1363,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property Quantity() As Integer
+    Public Property Quantity() As Integer Implements IDetail.Quantity
         Get
             Return m_quantity
         End Get
@@ -1415,7 +1416,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property ResponseString() As String
+    Public Property ResponseString() As String Implements IDetail.ResponseString
         Get
             Return m_resString
         End Get
@@ -1424,7 +1425,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property RoughOpening() As String
+    Public Property RoughOpening() As String Implements IDetail.RoughOpening
         Get
             Return m_roughOpening
         End Get
@@ -1433,7 +1434,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property SerialNumber() As String
+    Public Property SerialNumber() As String Implements IDetail.SerialNumber
         Get
             Return m_serialNumber
         End Get
@@ -1442,7 +1443,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property ShortDescription() As String
+    Public Property ShortDescription() As String Implements IDetail.ShortDescription
         Get
             Return m_shortDescription
         End Get
@@ -1451,7 +1452,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property StatusCode As String
+    Public Property StatusCode As String Implements IDetail.StatusCode
         Get
             Return m_statusCode
         End Get
@@ -1460,7 +1461,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property StockNumber() As String
+    Public Property StockNumber() As String Implements IDetail.StockNumber
         Get
             Return m_stockNumber
         End Get
@@ -1469,7 +1470,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property Symbol() As String
+    Public Property Symbol() As String Implements IDetail.Symbol
         Get
             Return m_symbol
         End Get
@@ -1478,7 +1479,7 @@ ErrLabel:
         End Set
     End Property
 
-    Public Property UnitOfMeasure() As String
+    Public Property UnitOfMeasure() As String Implements IDetail.UnitOfMeasure
         Get
             Return m_unitOfMeasure
         End Get
@@ -1495,7 +1496,7 @@ ErrLabel:
     ''' <remarks>
     ''' True indicates the line item's pricing is based on Custom Pricing and is not affected by the Book.
     ''' </remarks>
-    Public Property UsesCustomPricing() As Boolean Implements ILineItem.UsesCustomPricing
+    Public Property UsesCustomPricing() As Boolean Implements IDetail.UsesCustomPricing
         Get
             Return m_usesCustomPricing
         End Get
@@ -1510,7 +1511,7 @@ ErrLabel:
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks>When true, sales tax 1 on the line items will be calculated</remarks>
-    Public Property UsesTax1() As Boolean
+    Public Property UsesTax1() As Boolean Implements IDetail.UsesTax1
         Get
             Return m_usesTax1
         End Get
@@ -1526,7 +1527,7 @@ ErrLabel:
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks>When set to true, sales tax 2 on the line items will be calculated</remarks>
-    Public Property UsesTax2() As Boolean
+    Public Property UsesTax2() As Boolean Implements IDetail.UsesTax2
         Get
             Return m_usesTax2
         End Get
@@ -1675,7 +1676,7 @@ ErrLabel:
         End Get
     End Property
 
-    Public Property UsePricDiscOnly() As Boolean
+    Public Property UsePricDiscOnly() As Boolean Implements IDetail.UsePricDiscOnly
         Get
             Return m_usePricDiscOnly
         End Get
@@ -1907,7 +1908,7 @@ ErrLabel:
     '                    with the Detail.
     ' Parameters:        NONE
     ' Returns:           a boolean value (true/false)
-    Public Function Reload() As Boolean
+    Public Function Reload() As Boolean Implements IDetail.Reload
         Dim success As Boolean
         Dim tdetail As Detail
         Dim printDR As IDataReader
@@ -1925,7 +1926,6 @@ ErrLabel:
         End If
 
         printDR = g_rDBDriver.GetDetailByItemID(m_itemID)
-        Try
 
             ' When no row matches, the item keeps its current state and False is returned.
             If printDR IsNot Nothing AndAlso printDR.Read Then
@@ -1933,9 +1933,7 @@ ErrLabel:
             Else
                 success = False
             End If
-        Finally
             If printDR IsNot Nothing Then printDR.Dispose()
-        End Try
 
         Return success
 
@@ -2084,7 +2082,7 @@ ErrLabel:
         ErrorIn("Detail.IDetail_Reload(copy)", source, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
-    Public Sub Save()
+    Public Sub Save() Implements IDetail.Save
         On Error GoTo ErrLabel
 
         ' An ItemID of 0 marks an item that was never saved. The insert returns the new ID, and
@@ -2097,14 +2095,14 @@ ErrLabel:
 
         ' Insert the Discounts.
         If (Discounts IsNot Nothing) Then
-            Dim tdiscount As Discount = Nothing
+            Dim tdiscount As Core.Discount = Nothing
 
             ' tdiscount stays Nothing for a quote whose product line cannot be resolved, and it is
             ' passed on as Nothing.
             If (m_parentQuote.IsQuote = False) Then
-                tdiscount = DirectCast(m_discounts.GetManufacturerDiscount(CatalogID), Discount)
+                tdiscount = DirectCast(m_discounts.GetManufacturerDiscount(CatalogID), Core.Discount)
             ElseIf (ProductLine IsNot Nothing) Then
-                tdiscount = DirectCast(m_discounts.GetCustomerDiscounts(m_catalogId)(m_productLine.ProductLineID), Discount)
+                tdiscount = DirectCast(m_discounts.GetCustomerDiscounts(m_catalogId)(m_productLine.ProductLineID), Core.Discount)
             End If
 
             DiscountFunctions.TrySaveDiscounts(CDBDriver.DiscountTableTypes.LineItemDiscounts, m_itemID, tdiscount)
@@ -2138,7 +2136,7 @@ ErrLabel:
         Dim pArray() As String
         Dim vArray(,)
         Dim tstr As String
-        Dim tquote As IQuote
+        Dim tquote As Interfaces.OrderEngine.IQuote
         Dim tqs As IQuoteSettings
 
         On Error GoTo ErrLabel
@@ -2237,9 +2235,7 @@ ErrLabel:
         iCount = 0
         Dim tdt As New DataTable
 
-        Try
             Dim printDr As IDataReader = g_rDBDriver.GetPrintDetails(m_itemID)
-            Try
                 If printDr IsNot Nothing Then
                     'COST PLUS DATAREADER REWRITE
                     'Until we create a new method that calls a simple SELECT count(1) statement to get Print Detail counts,
@@ -2249,9 +2245,7 @@ ErrLabel:
                     'that would occur if we had to constantly redim the array.
                     tdt.Load(printDr)
                 End If
-            Finally
                 If printDr IsNot Nothing Then printDr.Dispose()
-            End Try
 
             ' A null reader leaves the table with no columns. Either way the result is an empty
             ' array rather than Nothing, which Copy and the IDetail Reload depend on when they
@@ -2269,9 +2263,7 @@ ErrLabel:
                     Loop
                 End Using
             End If
-        Finally
             If (tdt IsNot Nothing) Then tdt.Dispose()
-        End Try
 
         'ProWindow stuff.
         'BL DIMENSIONS
@@ -2502,7 +2494,6 @@ ErrLabel:
         nextByte = 0
 
         byteStream = New FileStream(DirectCast(data, String), FileMode.OpenOrCreate, FileAccess.Read)
-        Try
             ReDim buff(CInt(byteStream.Length))
 
             byteStream.Read(buff, 0, Convert.ToInt32(byteStream.Length))
@@ -2510,9 +2501,7 @@ ErrLabel:
 
             'Close stream so file is closed.
             byteStream.Close()
-        Finally
             If byteStream IsNot Nothing Then byteStream.Dispose()
-        End Try
 
         Return nextByte
 
@@ -2527,7 +2516,6 @@ ErrLabel:
         m_components = New LineItemComponentCollection
 
         Dim tldr As IDataReader = g_rDBDriver.GetDetailComponents(m_itemID)
-        Try
             If tldr IsNot Nothing Then
                 ' Column ordinals are looked up once, outside the loop.
                 Dim descIndex As Integer = GetOrdinalFromDataReader(tldr, "Description")
@@ -2538,9 +2526,7 @@ ErrLabel:
                     m_components.Add(GetStringFromDataReader(tldr, descIndex), GetValueFromDataReader(Of Double)(tldr, priceIndex, 0))
                 Loop
             End If
-        Finally
             If tldr IsNot Nothing Then tldr.Dispose()
-        End Try
 
         Exit Sub
 
@@ -2611,7 +2597,7 @@ ErrLabel:
         m_parentQuote = q
     End Sub
 
-    Public ReadOnly Property IsMullSubline As Boolean
+    Public ReadOnly Property IsMullSubline As Boolean Implements IDetail.IsMullSubline
         Get
             ' A nonzero MullLineNumber marks a mull subline.
             Return Not (m_mullLineNumber = 0)
@@ -2624,7 +2610,7 @@ ErrLabel:
         End Get
     End Property
 
-    Public Function GetFullLineNumber() As String
+    Public Function GetFullLineNumber() As String Implements ILineItem.GetFullLineNumber
         Dim parent As Detail
 
         parent = Me.MullParent

@@ -68,7 +68,7 @@ ErrSection:
         EltaVex.QuickQuote.HuntERR31.ErrorIn("DetailNotes.Reload")
     End Sub
 
-    Public Sub Save()
+    Public Sub Save() Implements IDetailNotes.Save
         On Error GoTo ErrSection
         ' Only try to save if this is being done after the initial save of the order...
         If (m_parentDetail.ItemID > 0 AndAlso m_parentDetail.ParentQuote IsNot Nothing AndAlso m_parentDetail.ParentQuote.IsReplacementOrder) Then

@@ -18,7 +18,7 @@ Public Class Details
 
 #Region "Private Members"
   Private m_parentQuote As Quote = Nothing
-  Private m_catalogManager As ICatalogManager = QQContainer.CatalogManager
+  Private m_catalogManager As Interfaces.CatalogManager.ICatalogManager = QQContainer.CatalogManager
   Private m_logger As Logger = LogManager.GetCurrentClassLogger()
 #End Region
 
@@ -253,7 +253,7 @@ PROC_ERR:
   ''' Reloads each of the linked Detail Objects individually.
   ''' </summary>
   ''' <remarks>For best performance, set MullLineNumber prior to Load or Reload</remarks>
-  Public Sub Reload()
+  Public Sub Reload() Implements IDetailCollection.Reload
     For Each detail As [Detail] In Me
       ' Only main lines are reloaded here, and sub-lines are skipped.
       If detail.MullLineNumber = 0 Then
@@ -265,7 +265,7 @@ PROC_ERR:
   ''' <summary>
   ''' Saves the changed details to the database.
   ''' </summary>
-  Public Sub Flush()
+  Public Sub Flush() Implements IDetailCollection.Flush
     Const THIS_METHOD As String = "Details.Flush"
 
     On Error GoTo PROC_ERR
@@ -437,7 +437,7 @@ PROC_ERR:
 
             If Not String.Equals(discounts.ProductLineID, "Standard Discounts", StringComparison.OrdinalIgnoreCase) Then
               Dim dPL As New Dictionary(Of String, Interfaces.IDiscount)
-              Dim d As Discount = New Discount
+              Dim d As Core.Discount = New Core.Discount
               d.CopyObject(discounts)
               'Set all Mull items to zero markup to prevent recalculation of Discount amount.
               If detailItem.IsMullSubline Then
@@ -455,7 +455,7 @@ PROC_ERR:
             End If
           ElseIf productLine IsNot Nothing AndAlso discounts IsNot Nothing Then
             Dim dPL As New Dictionary(Of String, Interfaces.IDiscount)
-            Dim d As Discount = New Discount
+            Dim d As Core.Discount = New Core.Discount
             d.CopyObject(discounts)
 
             ' --- Set all Mull items to zero markup to prevent recalculation of Discount amount. ---
@@ -537,7 +537,7 @@ PROC_ERR:
   End Sub
 
   ''' <param name="index">the index of the detail to remove</param>
-  Public Overloads Sub Remove(ByVal index As Integer)
+  Public Overloads Sub Remove(ByVal index As Integer) Implements IDetailCollection.Remove
     Const THIS_METHOD As String = "Details.Remove(index)"
     On Error GoTo PROC_ERR
 
@@ -553,7 +553,7 @@ PROC_ERR:
   End Sub
 
   ''' <param name="key">the Unique key of the detail to be removed</param>
-  Public Overloads Sub Remove(ByVal key As String)
+  Public Overloads Sub Remove(ByVal key As String) Implements IDetailCollection.Remove
     Const THIS_METHOD As String = "Details.Remove(key)"
     On Error GoTo PROC_ERR
 
@@ -568,7 +568,7 @@ PROC_ERR:
     GoTo PROC_EXIT
   End Sub
 
-  Public Function LastLineNumber() As Integer
+  Public Function LastLineNumber() As Integer Implements IDetailCollection.LastLineNumber
     Const THIS_METHOD As String = "Details.LastLineNumber"
     On Error GoTo PROC_ERR
 
@@ -592,7 +592,7 @@ PROC_ERR:
     GoTo PROC_EXIT
   End Function
 
-  Public Function GetLastMullLineNumber(ByVal mullParentKey As String) As Integer
+  Public Function GetLastMullLineNumber(ByVal mullParentKey As String) As Integer Implements IDetailCollection.GetLastMullLineNumber
     Const THIS_METHOD As String = "Details.GetLastMullLineNumber(mullParentKey)"
     On Error GoTo PROC_ERR
 
@@ -622,7 +622,7 @@ PROC_ERR:
     GoTo PROC_EXIT
   End Function
 
-  Public Function GetMullSubLineKeys(ByVal parentLineNumber As Integer) As String()
+  Public Function GetMullSubLineKeys(ByVal parentLineNumber As Integer) As String() Implements IDetailCollection.GetMullSubLineKeys
     Const THIS_METHOD As String = "Details.GetMullSubLines(parentLineNumber)"
     On Error GoTo PROC_ERR
 
@@ -688,7 +688,7 @@ PROC_ERR:
     Dim d As Detail = DirectCast(mullParent, [Detail])
     Dim mullSubs As List(Of [Detail]) = GetMullSubLinesByMullParent(d)
 
-    Dim iMullSubLines As New Generic.List(Of IDetail)
+    Dim iMullSubLines As New List(Of IDetail)
     If mullSubs IsNot Nothing Then
       For Each iDet As IDetail In mullSubs
         iMullSubLines.Add(iDet)
@@ -706,7 +706,7 @@ PROC_ERR:
     GoTo PROC_EXIT
   End Function
 
-  Public Sub ReOrderLineNumbers()
+  Public Sub ReOrderLineNumbers() Implements IDetailCollection.ReOrderLineNumbers
     Try
       Dim nextLine As Integer = 0
       For Each detail As [Detail] In Me
@@ -764,7 +764,7 @@ PROC_ERR:
 
   End Sub
 
-  Public Sub MoveLineItem(ByVal presentPosition As Integer, ByVal changePos As Integer)
+  Public Sub MoveLineItem(ByVal presentPosition As Integer, ByVal changePos As Integer) Implements IDetailCollection.MoveLineItem
     Const THIS_METHOD As String = "Details.MoveLineItem(presentPosition,changePos)"
     On Error GoTo PROC_ERR
 

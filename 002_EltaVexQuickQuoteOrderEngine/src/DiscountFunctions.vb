@@ -8,7 +8,7 @@ Friend NotInheritable Class DiscountFunctions
                      ByVal catalogID As Guid,
                            productLineID As String,
                            productLineDescription As String,
-                       ByRef discounts As Discount) As Boolean
+                       ByRef discounts As Core.Discount) As Boolean
         On Error GoTo ErrSection
         Dim pricing_Grp As String
         Dim retBool As Boolean = False
@@ -20,7 +20,7 @@ Friend NotInheritable Class DiscountFunctions
             If (reader IsNot Nothing) Then
 
                 ' These header fields are set even when the query returns no rows.
-                discounts.ProductLineDescription = productLineDescription
+                discounts.ProductDescription = productLineDescription
                 discounts.ProductLineID = productLineID
                 discounts.CatalogID = catalogID
 
@@ -57,7 +57,7 @@ ErrSection:
     End Function
     Public Shared Function TrySaveDiscounts(tableID As CDBDriver.DiscountTableTypes,
                            itemID As Integer,
-                           discounts As Discount) As Boolean
+                           discounts As Core.Discount) As Boolean
         On Error GoTo ErrSection
 
         If (Not discounts Is Nothing) Then

@@ -9,7 +9,7 @@ Imports EltaVex.QuickQuote.HuntERR31
 ''' Members are Private, so callers reach them only through the interface.
 ''' </summary>
 Friend Class LineItemComponentCollection
-    Inherits Generic.List(Of LineItemComponent)
+    Inherits List(Of LineItemComponent)
     Implements ILineItemComponentCollection
 
     Private Function AddComponent(ComponentDescription As String, ComponentPrice As Double) As ILineItemComponent Implements ILineItemComponentCollection.Add
@@ -44,7 +44,7 @@ Friend Class LineItemComponentCollection
         End Get
     End Property
 
-    Private Function colEnumerator() As Generic.IEnumerator(Of ILineItemComponent) Implements Generic.IEnumerable(Of ILineItemComponent).GetEnumerator
+    Private Function colEnumerator() As IEnumerator(Of ILineItemComponent) Implements IEnumerable(Of ILineItemComponent).GetEnumerator
         Return (MyBase.GetEnumerator)
     End Function
     Public Sub New()

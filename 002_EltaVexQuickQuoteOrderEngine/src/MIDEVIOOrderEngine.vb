@@ -2,7 +2,6 @@ Option Compare Text
 Option Explicit On
 
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
-Imports EltaVex.QuickQuote.Interfaces
 Imports System.IO
 Imports System.Data.SqlClient
 
@@ -96,7 +95,7 @@ Public Class MIDEVIOOrderEngine : Implements IOrderEngine
     ''' The items are copied rather than the list reference. Clearing or refilling
     ''' gcolCopiedDetails later leaves this cache untouched.
     ''' </summary>
-    Public Sub CacheCopiedDetails()
+    Public Sub CacheCopiedDetails() Implements IOrderEngine.CacheCopiedDetails
         m_copiedDetails.Clear()
         For Each info In gcolCopiedDetails
             m_copiedDetails.Add(info)
@@ -107,7 +106,7 @@ Public Class MIDEVIOOrderEngine : Implements IOrderEngine
     ''' Replaces the current copied items with the cached ones. Anything copied since
     ''' CacheCopiedDetails was called is discarded.
     ''' </summary>
-    Public Sub RestoreCopiedDetails()
+    Public Sub RestoreCopiedDetails() Implements IOrderEngine.RestoreCopiedDetails
         gcolCopiedDetails.Clear()
         For Each info In m_copiedDetails
             gcolCopiedDetails.Add(info)
@@ -834,7 +833,7 @@ ErrHandler:
     ''' The quote side is refreshed before the customer side. On each side, driver commands are
     ''' refreshed before the collections reload. Copied line items are cleared.
     ''' </summary>
-    Public Sub Refresh()
+    Public Sub Refresh() Implements IOrderEngine.Refresh
         On Error GoTo ErrHandler
 
         'Refresh State Collection, Zip Codes Collection, Salesmen Collection

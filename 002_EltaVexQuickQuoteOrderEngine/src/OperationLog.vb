@@ -45,7 +45,7 @@ Friend Class OperationLog : Implements IOperationLog
         End Get
     End Property
 
-    Public ReadOnly Property Key() As String
+    Public ReadOnly Property Key() As String Implements IOperationLog.Key
         Get
             ' For example, LogID 42 gives "#42", and an unsaved log gives "#-1".
             Return String.Format("#{0}", m_iLogID)

@@ -8,7 +8,7 @@ Imports EltaVex.QuickQuote.Interfaces.OrderEngine
 ''' Detail lines of an operation log. OperationLog casts its Details back to this type to add items.
 ''' </summary>
 Friend Class OperationLogDetailCollection
-    Inherits Generic.List(Of IOperationLogDetail)
+    Inherits List(Of IOperationLogDetail)
     Implements IOperationLogDetailCollection
 
     Private ReadOnly Property IMidevioOperationLogDetailCollection_Count() As Integer Implements IOperationLogDetailCollection.Count

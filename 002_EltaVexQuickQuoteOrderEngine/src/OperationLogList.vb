@@ -50,7 +50,7 @@ Friend Class OperationLogList
     ''' is the case before InitializeObject and after Dispose. Once the rows run out, Log still
     ''' holds the last row read.
     ''' </summary>
-    Public Function Read() As Boolean
+    Public Function Read() As Boolean Implements EltaVex.QuickQuote.Interfaces.OrderEngine.IOperationLogList.Read
 
         On Error GoTo eh
 

@@ -5,6 +5,7 @@ Partial Friend Class ProductIncident
     Implements ICloneable
     Implements IProductIncident
 
+    Private mParent As Quote
     Private m_dirty As Boolean
     Private m_installationDate As Date
     Private m_prodIncidentID As Integer

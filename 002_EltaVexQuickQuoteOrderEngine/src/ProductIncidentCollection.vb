@@ -69,7 +69,7 @@ ErrorHandler:
     ''' Deletes each incident's row, then empties the list. Shadows is not an override, so a
     ''' call made through a base-class reference clears the list without deleting rows.
     ''' </summary>
-    Public Shadows Sub Clear()
+    Public Shadows Sub Clear() Implements IProductIncidentCollection.Clear
         On Error GoTo ErrorHandler
         For Each incident As IProductIncident In Me
             g_rDBDriver.DeleteProdIncident(incident.ProductIncidentID)

@@ -5,7 +5,6 @@ Imports EltaVex.QuickQuote.HuntERR31
 Imports EltaVex.QuickQuote.Interfaces
 Imports EltaVex.QuickQuote.Interfaces.CatalogManager
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
-Imports EltaVex.QuickQuote.Interfaces.ProductCatalogs
 Imports EltaVex.QuickQuote.MeasurementDevice
 Imports NLog
 
@@ -23,7 +22,7 @@ Public Class Quote
   Private ReadOnly m_logger As Logger = LogManager.GetCurrentClassLogger()
 
   Private mrCatalogManager As ICatalogManager
-  Private mrSettings As CSISettings
+  Private mrSettings As ISettings
   Private msStatusDescription As String
 
   Private mbIsOrder As Boolean
@@ -332,7 +331,7 @@ ErrorHandler:
     End Set
   End Property
 
-  Public ReadOnly Property IsOrder() As Boolean Implements IQuote.IsOrder
+  Public ReadOnly Property IsOrder() As Boolean Implements IQuote.IsOrder, CustomExport.IQuote.IsOrder
     Get
       Return mbIsOrder
     End Get
@@ -346,7 +345,7 @@ ErrorHandler:
     End Get
   End Property
 
-  Public ReadOnly Property IsReplacementOrder() As Boolean Implements IQuote.IsReplacementOrder
+  Public ReadOnly Property IsReplacementOrder() As Boolean Implements IQuote.IsReplacementOrder, CustomExport.IQuote.IsReplacementOrder
     Get
       ' True when the status is P, F or J (replacement, exported replacement or imported
       ' replacement order), compared without case.
@@ -860,7 +859,7 @@ ErrorHandler:
     End Get
   End Property
 
-  Public Function CanPasteDetails() As EPasteInfo
+  Public Function CanPasteDetails() As EPasteInfo Implements IQuote.CanPasteDetails
     On Error GoTo ErrorHandler
     Dim rResult As EPasteInfo = EPasteInfo.NoDetailsOnClipboard
 
@@ -918,7 +917,7 @@ ErrorHandler:
     ErrorIn("Quote.CopyDetail(oldDetail)", oldDetail, 43, Nothing, Nothing, Nothing, Nothing)
   End Function
 
-  Public Sub CopyDetails(keys As List(Of String))
+  Public Sub CopyDetails(keys As List(Of String)) Implements IQuote.CopyDetails
     On Error GoTo ErrorHandler
     ' The shared clipboard is emptied first, so a call whose keys match nothing leaves it empty.
     ' Keys not found in Details are skipped, and the copied lines follow the order of keys.
@@ -939,7 +938,7 @@ ErrorHandler:
     ErrorIn("Quote.CopyDetails(keys)", keys, 43, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
-  Public Function CustomColourCheck() As Boolean
+  Public Function CustomColourCheck() As Boolean Implements IQuote.CustomColourCheck
     Dim rResult As Boolean = False
 
     Try
@@ -969,7 +968,7 @@ ErrorHandler:
   ''' manufacturer discounts of the catalog.
   ''' </summary>
   ''' <param name="catalogID">The catalog whose discounts are returned.</param>
-  Friend Property Discounts(catalogID As Guid) As IDiscountRepository
+  Friend Property Discounts(catalogID As Guid) As IDiscountRepository Implements IQuote.Discounts
     Get
       On Error GoTo ErrorHandler
       ' On first use the discounts are loaded from the catalogs and the stored quote discounts.
@@ -1007,7 +1006,7 @@ ErrorHandler:
     End Set
   End Property
 
-  Public Function GetExportErrorText(ieExportCode As EExportError) As String
+  Public Function GetExportErrorText(ieExportCode As EExportError) As String Implements IQuote.GetExportErrorText
     On Error GoTo ErrorHandler
     Dim sLineNumber As String = String.Empty
 
@@ -1235,7 +1234,7 @@ ErrorHandler:
     ErrorIn("Quote.GetExportErrorText(ieExportCode)", ieExportCode, 43, Nothing, Nothing, Nothing, Nothing)
   End Function
 
-  Public Function GetOrderCode() As String
+  Public Function GetOrderCode() As String Implements IQuote.GetOrderCode
     On Error GoTo ErrorHandler
     Select Case True
       Case IsServiceCase
@@ -1449,7 +1448,7 @@ ErrorHandler:
     ErrorIn("Quote.IQuote_IsExportableToMeasuringDevice", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
   End Function
 
-  Public Function IsMultiCatalogQuote() As Boolean
+  Public Function IsMultiCatalogQuote() As Boolean Implements IQuote.IsMultiCatalogQuote
     On Error GoTo ErrorHandler
     Dim rValue As Boolean = False
 
@@ -2060,7 +2059,7 @@ ErrorHandler:
   End Property
 
 
-  Public Function GetRequestedDate() As Date
+  Public Function GetRequestedDate() As Date Implements IQuote.GetRequestedDate
     On Error GoTo ErrorHandler
     Dim rDate As Date = Now
     Dim detail As IDetail
@@ -2103,7 +2102,7 @@ ErrorHandler:
     ErrorIn("Quote.GetRequestedDate", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
   End Function
 
-  Public Function GetEnergyStarZipCode() As String
+  Public Function GetEnergyStarZipCode() As String Implements IQuote.GetEnergyStarZipCode
     On Error GoTo ErrorHandler
     Dim sReturnZip As String = Nothing
 
@@ -2280,7 +2279,7 @@ ErrorHandler:
   End Function
 
   Public Sub UpdateEPCDBVersion(isEPCDBVersion As String,
-                                       Optional ibSaveQuoteAfterUpdate As Boolean = True)
+                                       Optional ibSaveQuoteAfterUpdate As Boolean = True) Implements IQuote.UpdateEPCDBVersion
     On Error GoTo ErrorHandler
     'EPCDBVersions are always in the format major.minor, e.g. 11.36.
     'Displayed EPCDBVersions are always in the format 11.3.6.

@@ -107,12 +107,12 @@ ErrorHandler:
     ''' parameters here shifts every value that call passes.
     ''' </summary>
     Public Overloads Function Add(Optional ByVal CatalogID As String = Nothing, Optional ByVal Entity As String = Nothing, Optional ByVal PriceVersion As String = Nothing, Optional ByVal QuoteNumber As String = Nothing, _
-      Optional ByVal QuoteDate As Date = #12/30/1899#, Optional ByVal Comments As String = Nothing, Optional ByVal ConstructionType As ConstructionTypes = ConstructionTypes.ConstructionTypeNone, Optional ByVal BuildingType As BuildingTypes = Nothing, _
+      Optional ByVal QuoteDate As Date = #12/30/1899#, Optional ByVal Comments As String = Nothing, Optional ByVal ConstructionType As ConstructionTypes = ConstructionTypes.NotSet, Optional ByVal BuildingType As BuildingTypes = Nothing, _
       Optional ByVal CustomerPO As String = Nothing, Optional ByVal Discounts As IDiscountRepository = Nothing, Optional ByVal InUseBy As String = Nothing, Optional ByVal ItemID As Integer = 0, Optional ByVal JobName As String = Nothing, _
       Optional ByVal ModifiedDate As Date = #12/30/1899#, Optional ByVal NetTotal As Double = 0.0, Optional ByVal Project As String = Nothing, Optional ByVal ProjectId As String = Nothing, Optional ByVal NumberofFloors As String = Nothing, Optional ByVal Reference As String = Nothing, Optional ByVal Salesman As String = Nothing, Optional ByVal ShipAddress As String = Nothing, Optional ByVal ShipCity As String = Nothing, Optional ByVal ShipContact As String = Nothing, Optional ByVal ShipCountry As String = Nothing, Optional ByVal ShipFax As String = Nothing, _
       Optional ByVal ShipName As String = Nothing, Optional ByVal ShipPhone As String = Nothing, Optional ByVal ShipState As String = Nothing, Optional ByVal ShipZip As String = Nothing, _
       Optional ByVal SoldAddress As String = Nothing, Optional ByVal SoldCity As String = Nothing, Optional ByVal SoldContact As String = Nothing, Optional ByVal SoldCountry As String = Nothing, Optional ByVal SoldFax As String = Nothing, Optional ByVal SoldFooter As String = Nothing, Optional ByVal SoldName As String = Nothing, Optional ByVal SoldPhone As String = Nothing, Optional ByVal SoldState As String = Nothing, Optional ByVal SoldZip As String = Nothing, Optional ByVal Status As String = Nothing, _
-      Optional ByVal SoldEndCustNo As String = Nothing, Optional ByVal Phase As String = Nothing, Optional ByVal Model As String = Nothing, Optional ByVal Elevation As String = Nothing, Optional ByVal LotNo As String = Nothing, Optional ByVal ContractNo As String = Nothing, Optional ByVal IsServiceCase As Boolean = False, Optional ByVal ShippingMethod As EServiceOrderShippingMethod = EServiceOrderShippingMethod.None, _
+      Optional ByVal SoldEndCustNo As String = Nothing, Optional ByVal Phase As String = Nothing, Optional ByVal Model As String = Nothing, Optional ByVal Elevation As String = Nothing, Optional ByVal LotNo As String = Nothing, Optional ByVal ContractNo As String = Nothing, Optional ByVal IsServiceCase As Boolean = False, Optional ByVal ShippingMethod As EServiceOrderShippingMethod = EServiceOrderShippingMethod.Ground, _
       Optional ByVal AvailabilityDate As Date = #12/30/1899#, Optional ByVal IsReplacementOrder As Boolean = False, _
       Optional ByVal ShipCellPhone As String = Nothing, Optional ByVal SoldCellPhone As String = Nothing, Optional ByVal StoreNumber As String = Nothing, Optional ByVal StoreDeposit As Double = 0.0, Optional ByVal TitanOrderNumber As String = Nothing, Optional ByVal THDOrderNumber As String = Nothing, Optional ByVal UseEndCustDiscount As Boolean = False, Optional ByVal RepriceQuote As Boolean = False, Optional ByVal QuoteProject As IQuoteProject = Nothing,
       Optional SDACode As String = Nothing) As IQuote Implements IQuoteCollection.Add
@@ -482,7 +482,7 @@ ErrorHandler:
 
         ' Settings already on the order are overwritten field by field. Missing catalogs are
         ' added.
-        For Each settings In rQuote.QuoteSettings
+        For Each settings As IQuoteSettings In rQuote.QuoteSettings
             If newOrderRetyped.QuoteSettings.Contains(settings.CatalogID) = False Then
                 newOrderRetyped.QuoteSettings.Add(settings.CatalogID, settings.TemplateItemKey, settings.Entity, settings.PriceVersion, settings.PriceLevel, settings.EPCDBVersion, settings.CustomColourCharge, settings.NetCustomColourCharge, settings.CustPricingGrp)
             Else

@@ -69,7 +69,7 @@ eh:
         HuntERR31.HuntERR31.ErrorIn("QuoteNotes.Reload", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
-    Public Sub Save()
+    Public Sub Save() Implements IQuoteNotes.Save
         On Error GoTo eh
         If mQuoteNotesID = 0 Then
             ' Keeping the returned id makes the next Save an update rather than another

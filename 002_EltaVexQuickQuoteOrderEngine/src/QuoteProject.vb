@@ -68,20 +68,20 @@ Public Class QuoteProject
         End Set
     End Property
 
-    Public Property ApprovalStatus() As Interfaces.OrderEngine.ApprovalStatusTypes Implements IQuoteProject.ApprovalStatus
+    Public Property ApprovalStatus() As ApprovalStatusTypes Implements IQuoteProject.ApprovalStatus
         Get
             Return m_ApprovalStatus
         End Get
-        Set(ByVal Value As Interfaces.OrderEngine.ApprovalStatusTypes)
+        Set(ByVal Value As ApprovalStatusTypes)
             m_ApprovalStatus = Value
         End Set
     End Property
 
-    Public Property BuildingType() As Interfaces.OrderEngine.BuildingTypes Implements IQuoteProject.BuildingType
+    Public Property BuildingType() As BuildingTypes Implements IQuoteProject.BuildingType
         Get
             Return m_BuildingType
         End Get
-        Set(ByVal Value As Interfaces.OrderEngine.BuildingTypes)
+        Set(ByVal Value As BuildingTypes)
             m_BuildingType = Value
         End Set
     End Property
@@ -160,7 +160,7 @@ ErrHandler:
     ''' a project GUID, and any other type needs a quote number. In VB string comparison a
     ''' Nothing QuoteNumber equals String.Empty, so both count as missing.
     ''' </summary>
-    Public Function IsValid() As Boolean
+    Public Function IsValid() As Boolean Implements EltaVex.QuickQuote.Interfaces.OrderEngine.IQuoteProject.IsValid
         If BuildingType = BuildingTypes.NoneSelected Then
             Return False
         ElseIf BuildingType = BuildingTypes.Multistory AndAlso QuoteNumber = String.Empty AndAlso ProjectGuid = Guid.Empty Then
@@ -204,7 +204,7 @@ ErrHandler:
     ''' Its insert, update or delete therefore never carries a project GUID, floor count or
     ''' project ID.
     ''' </summary>
-    Public Sub Save()
+    Public Sub Save() Implements EltaVex.QuickQuote.Interfaces.OrderEngine.IQuoteProject.Save
         On Error GoTo ErrHandler
 
         With Me
@@ -216,7 +216,7 @@ ErrHandler:
             ' ProjectUniqueId 0 marks a project not yet stored. Such a project is inserted
             ' with status NotSubmitted, whatever status it held before.
             If .ProjectUniqueId = 0 Then
-                .ApprovalStatus = Interfaces.OrderEngine.ApprovalStatusTypes.NotSubmitted
+                .ApprovalStatus = ApprovalStatusTypes.NotSubmitted
                 g_rDBDriver.InsertQuoteProject(Me)
             ElseIf Me.IsProjectTobeDeleted Then 'Multistory building changed to any other type of building, old record deleted.
                 ' The flag is cleared before the delete. ProjectUniqueId keeps its value
@@ -262,7 +262,7 @@ ErrHandler:
         Dim strApproval As String = GetStringFromDataReader(irRdr, "ApprovalStatus")
         ' An empty ApprovalStatus column maps to NotSubmitted.
         If strApproval = String.Empty Then
-            m_ApprovalStatus = Interfaces.OrderEngine.ApprovalStatusTypes.NotSubmitted
+            m_ApprovalStatus = ApprovalStatusTypes.NotSubmitted
         End If
         Dim strGuid As String = GetStringFromDataReader(irRdr, "OrderApprovalRequestGuid")
         ' An empty column leaves OrderApprovalRequestGuid at its current value rather than
@@ -655,7 +655,7 @@ ErrHandler:
     ''' Rows are inserted by IQuoteSettingsList_Add or already exist when loaded, so saving only
     ''' issues updates.
     ''' </summary>
-    Public Sub Save()
+    Public Sub Save() Implements EltaVex.QuickQuote.Interfaces.OrderEngine.IQuoteSettingsCollection.Save
         On Error GoTo ErrHandler
 
         Dim qSettings As IQuoteSettings

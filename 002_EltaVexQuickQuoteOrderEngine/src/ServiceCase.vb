@@ -43,6 +43,8 @@ Partial Friend Class ServiceCase
     Private m_structCountry As String
     Private m_inspectionRequested As Boolean
     Private m_ContactEMailAddress As String
+    Private m_parent As Quote
+    Private m_prodIncidents As ProductIncidentCollection
     '###########################################################################################################################
     Private ReadOnly Property Parent As IQuote Implements IServiceCase.Parent
         Get

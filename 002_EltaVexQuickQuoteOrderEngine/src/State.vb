@@ -89,7 +89,7 @@ PROC_ERR:
     End Get
   End Property
 
-  Default Public ReadOnly Overloads Property Item(index As Integer) As EltaVex.QuickQuote.Interfaces.OrderEngine.IState
+  Default Public ReadOnly Overloads Property Item(index As Integer) As EltaVex.QuickQuote.Interfaces.OrderEngine.IState Implements EltaVex.QuickQuote.Interfaces.OrderEngine.IStateCollection.Item
     Get
       On Error GoTo PROC_ERR
 

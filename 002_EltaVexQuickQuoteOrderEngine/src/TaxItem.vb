@@ -3,6 +3,7 @@ Class TaxItem
 
   Private Property Description As String Implements EltaVex.QuickQuote.Interfaces.OrderEngine.ITaxRate.Description
   Private Property Rate As Double Implements EltaVex.QuickQuote.Interfaces.OrderEngine.ITaxRate.Rate
+  Friend Property Index As Integer Implements EltaVex.QuickQuote.Interfaces.OrderEngine.ITaxRate.Index
   Public Sub New(description As String, rate As Double)
     Me.Description = description
     Me.Rate = rate

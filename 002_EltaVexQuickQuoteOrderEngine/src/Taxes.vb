@@ -14,6 +14,7 @@ Class Taxes
 
     ' The description is stored trimmed. Rate is stored as given, with no range check.
     Dim Tax As TaxItem = New TaxItem(Trim(Description), Rate)
+    Tax.Index = Count + 1
     MyBase.Add(Tax)
     Return Tax
 

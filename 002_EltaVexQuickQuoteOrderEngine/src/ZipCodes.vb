@@ -220,7 +220,7 @@ PROC_ERR:
     End Get
   End Property
 
-  Public Shadows Sub Remove(index As Integer)
+  Public Shadows Sub Remove(index As Integer) Implements IZipCodeCollection.Remove
     On Error GoTo PROC_ERR
 
     Dim nRetryCount As Integer
@@ -245,7 +245,7 @@ PROC_ERR:
     MyErrHandler.ErrorIn("ZipCodes.IZipCodeCollection_Remove(Index)", index, SqlDb:=mrOrderEngine.QuotesDbConnection.Connection)
   End Sub
 
-  Public Shadows Sub Remove(ZipCode As String)
+  Public Shadows Sub Remove(ZipCode As String) Implements IZipCodeCollection.Remove
     On Error GoTo PROC_ERR
 
     Dim nRetryCount As Integer

@@ -124,4 +124,14 @@ ProcError:
         Return dbVersion
     End Function
 
+    ''' <summary>
+    ''' The text of a quote message: the resource named for the message and the quote type where
+    ''' there is one, otherwise the one named for the message alone.
+    ''' </summary>
+    Friend Function GetUIString(message As Enumerations.QuoteMessages, type As Enumerations.QuoteSelectionTypes) As String
+        With My.Resources.I18nModPublic.ResourceManager
+            Return If(.GetString(message.ToString() & type.ToString()), .GetString(message.ToString()))
+        End With
+    End Function
+
 End Module

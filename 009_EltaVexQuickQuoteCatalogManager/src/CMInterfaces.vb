@@ -11,7 +11,7 @@ Friend Class ProductLineCollection
   Implements IProductLineCollection
 
 
-  Public Sub New(irCatalog As ICatalog, irDataManager As IDataManager)
+  Public Sub New(irCatalog As Interfaces.CatalogManager.ICatalog, irDataManager As IDataManager)
     On Error GoTo dataerror
     Dim lr As ProductLine
     Dim lfldDescription As Integer

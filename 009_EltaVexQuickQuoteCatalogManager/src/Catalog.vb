@@ -92,7 +92,7 @@ Friend Class Catalog
 #Region "Object Properties"
 
     ' Properties
-    Private ReadOnly Property CatalogConfig1() As ProductCatalogs.ICatalogInfo Implements ICatalog.CatalogConfig
+    Private ReadOnly Property CatalogConfig1() As Interfaces.ProductCatalogs.ICatalogInfo Implements ICatalog.CatalogConfig
         Get
 
             On Error GoTo ErrorHandler
@@ -147,7 +147,7 @@ ErrorHandler:
         End Get
     End Property
 
-    Private ReadOnly Property DotPEngine() As ProductCatalogs.IDotP Implements ICatalog.DotPEngine
+    Private ReadOnly Property DotPEngine() As Interfaces.ProductCatalogs.IDotP Implements ICatalog.DotPEngine
         Get
 
             Return m_productCatalog.DotPEngine
@@ -322,7 +322,7 @@ ErrorHandler:
 
     End Sub
 
-    Private ReadOnly Property SpecialRules() As ProductCatalogs.ISpecialRules Implements ICatalog.SpecialRules
+    Private ReadOnly Property SpecialRules() As Interfaces.ProductCatalogs.ISpecialRules Implements ICatalog.SpecialRules
         Get
 
             Return m_productCatalog.SpecialRules
@@ -396,21 +396,21 @@ ErrorHandler:
 
 #Region "Object Properties Not on Interface"
 
-    Public ReadOnly Property DataManager() As QuickQuote.Interfaces.ProductCatalogs.IDataManager
+    Public ReadOnly Property DataManager() As QuickQuote.Interfaces.ProductCatalogs.IDataManager Implements ICatalog.DataManager
         Get
 
             Return m_dataManager
         End Get
     End Property
 
-    Public ReadOnly Property CatalogConfig() As ProductCatalogs.ICatalogInfo
+    Public ReadOnly Property CatalogConfig() As Interfaces.ProductCatalogs.ICatalogInfo
         Get
 
             Return m_productCatalog.CatalogInfo
         End Get
     End Property
 
-    Public ReadOnly Property CacheManager() As ICacheManager
+    Public ReadOnly Property CacheManager() As ICacheManager Implements ICatalog.CacheManager
         Get
 
             Return m_cacheManager
@@ -448,7 +448,7 @@ ErrorHandler:
     ''' cleared first, then the data manager reference is dropped, and the product catalog is
     ''' disposed last. Support flags, settings, index and version are not reset.
     ''' </summary>
-    Public Sub Disconnect()
+    Public Sub Disconnect() Implements ICatalog.Disconnect
 
         m_enabled = False
         m_defaultGeneric = Nothing
@@ -493,7 +493,7 @@ ErrorHandler:
     ''' This object is handed back to the parent collection together with the context stored at
     ''' construction. The parent then recreates the inner product catalog.
     ''' </summary>
-    Public Sub Reconnect()
+    Public Sub Reconnect() Implements ICatalog.Reconnect
 
         '** Causes the parent Collection to recreate this child
         m_parentCatalogCollection.ResetInnerProductCatalog(Me, m_initializationContext)
@@ -1068,7 +1068,7 @@ ErrorHandler:
         Resume ErrorHandler_Exit
     End Function
 
-    Public Function GetChargeCustForCustNo(ByVal customerNumber As String, ByVal entity As String) As String
+    Public Function GetChargeCustForCustNo(ByVal customerNumber As String, ByVal entity As String) As String Implements ICatalog.GetChargeCustForCustNo
 
         On Error GoTo ErrorHandler
 
@@ -1121,7 +1121,7 @@ ErrorHandler:
     ''' </summary>
     Public Function GetCurrentPriceVersionByCustomerNumber(ByVal entityId As String, ByVal priceVersion As String, _
                                                                     ByVal customerNumber As String, ByVal checkDates As Boolean) _
-        As ICatalogManager.IPriceVersion
+        As ICatalogManager.IPriceVersion Implements ICatalog.GetCurrentPriceVersionByCustomerNumber
 
         Dim chargeCust As String = String.Empty
 
@@ -2022,7 +2022,7 @@ ErrorHandler:
     ''' <remarks></remarks>
     Private Function GetMeasurementDescriptionForMullScreen(ByVal LineItem As ILineItem) As String Implements ICatalog.GetMeasurementDescriptionForMullScreen
         Dim retval As String = String.Empty
-        Dim printDrawXRef As ProductCatalogs.IPrintDrawXRef = Nothing
+        Dim printDrawXRef As Interfaces.ProductCatalogs.IPrintDrawXRef = Nothing
 
         ' Any failure, including a line item with no cross-reference, is swallowed and an
         ' empty description returned.
@@ -2235,7 +2235,7 @@ ErrorHandler:
         Resume ErrorHandler_Exit
     End Sub
 
-    Private Function GetMullValidationRules(ByVal lineitem As ILineItem) As ProductCatalogs.IMullValidationRules Implements ICatalog.GetMullValidationRules
+    Private Function GetMullValidationRules(ByVal lineitem As ILineItem) As Interfaces.ProductCatalogs.IMullValidationRules Implements ICatalog.GetMullValidationRules
 
         On Error GoTo ErrorHandler
 
@@ -2269,12 +2269,12 @@ ErrorHandler:
         Resume ErrorHandler_Exit
     End Function
 
-    Private Function GetPricingEngine(ByVal lineitem As ILineItem, ByVal operatingMode As OperatingModes) As ProductCatalogs.IPricingEngine Implements ICatalog.GetPricingEngine
+    Private Function GetPricingEngine(ByVal lineitem As ILineItem, ByVal operatingMode As OperatingModes) As Interfaces.ProductCatalogs.IPricingEngine Implements ICatalog.GetPricingEngine
         Return m_productCatalog.GetPricingEngine(lineitem, operatingMode)
 
     End Function
 
-    Private Function GetPrintDrawXref(ByVal lineitem As ILineItem) As ProductCatalogs.IPrintDrawXRef Implements ICatalog.GetPrintDrawXref
+    Private Function GetPrintDrawXref(ByVal lineitem As ILineItem) As Interfaces.ProductCatalogs.IPrintDrawXRef Implements ICatalog.GetPrintDrawXref
 
         On Error GoTo ErrorHandler
 
@@ -2584,7 +2584,7 @@ ErrorHandler:
 
         ' Non-tiered catalogs get a fixed set of discount codes and a single "Std" label.
         ' Tiered catalogs collect each product line's pricing groups instead.
-        If m_productCatalog.CatalogInfo.DiscountStyle <> ProductCatalogs.DiscountStyle.Tiered Then
+        If m_productCatalog.CatalogInfo.DiscountStyle <> DiscountStyle.Tiered Then
 
 
             Discounts.Add("1")
@@ -2752,7 +2752,7 @@ ErrorHandler:
 
 #Region "Initialization Methods (For ICatalog)"
 
-    Friend Sub InitializeObject(ByVal index As Integer, ByVal catalog As ProductCatalogs.ICatalog, ByVal settings As QuickQuote.Interfaces.ISettings, ByVal customerInfoXml As String)
+    Friend Sub InitializeObject(ByVal index As Integer, ByVal catalog As Interfaces.ProductCatalogs.ICatalog, ByVal settings As QuickQuote.Interfaces.ISettings, ByVal customerInfoXml As String)
 
         On Error GoTo ErrorHandler
 
@@ -2932,7 +2932,7 @@ ErrorHandler:
     ''' <param name="catalog"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Private Function CheckCoreVersion(ByVal catalog As ProductCatalogs.ICatalog) As Boolean
+    Private Function CheckCoreVersion(ByVal catalog As Interfaces.ProductCatalogs.ICatalog) As Boolean
 
         On Error GoTo ErrorHandler
 
@@ -2940,7 +2940,7 @@ ErrorHandler:
 
         ' A catalog that does not implement IVersionCheck is treated as supported. The result
         ' is also stored for the Enabled setter and StatusDescription.
-        Dim vc As ProductCatalogs.IVersionCheck = TryCast(catalog, ProductCatalogs.IVersionCheck)
+        Dim vc As Interfaces.IVersionCheck = TryCast(catalog, Interfaces.IVersionCheck)
 
         If vc Is Nothing Then
             m_coreVersionSupported = True

@@ -10,6 +10,7 @@ Imports EltaVex.QuickQuote
 Imports EltaVex.QuickQuote.Interfaces
 Imports EltaVex.QuickQuote.Interfaces.CatalogManager
 Imports EltaVex.QuickQuote.Interfaces.Model
+Imports IEntity = EltaVex.QuickQuote.Interfaces.CatalogManager.IEntity
 
 ''' <summary>
 ''' Loads the catalog plug-ins named in the initialization context, switches them on per
@@ -295,7 +296,7 @@ errHandler:
 		Call HuntERR31.ErrorIn("CatalogManager.ICatalogManager_LoadCustomerInfo")
 	End Sub
 
-	Public ReadOnly Property CustomerInfoXml As String Implements ICatalogManager.CustomerInfoXml
+	Public ReadOnly Property CustomerInfoXml As String
 		Get
 			Return m_customerInfoXml
 		End Get

@@ -64,7 +64,7 @@ Friend Class CatalogSettings
   Private msDrawingsFolder As String
   Private msEntity As String
   Private msMIDEVIOEngineDB As String
-  Private m_catalog As ICatalog
+  Private m_catalog As Interfaces.ProductCatalogs.ICatalog
   Private m_priceVersion As String
   Private m_printEndNotes As Boolean
   Dim mbSaveLineItemCommentsWithConvertToOrder As Boolean
@@ -259,7 +259,7 @@ ErrorHandler:
 
 #Region " Class Constructors "
 
-  Public Sub New(ByVal irMIDEVIOSettings As ISettings, ByVal irCatalog As ICatalog)
+  Public Sub New(ByVal irMIDEVIOSettings As ISettings, ByVal irCatalog As Interfaces.ProductCatalogs.ICatalog)
     MyBase.New()
 
     On Error GoTo ErrorHandler

@@ -234,7 +234,7 @@ Friend Class Generic
         End Get
     End Property
 
-    Private ReadOnly Property IGeneric_Drawing(ByVal drawingsFolder As String) As String Implements Interfaces.CatalogManager.IGeneric.Drawing
+    Private ReadOnly Property IGeneric_Drawing(ByVal drawingsFolder As String) As String Implements Interfaces.CatalogManager.IGeneric.GraphicFileName
         Get
 
             Try
@@ -345,7 +345,7 @@ Friend Class Generic
 
     End Sub
 
-    Public Sub RefreshAlternateDescription() Implements Interfaces.CatalogManager.IGeneric.RefreshAlternateDescription
+    Public Sub RefreshAlternateDescription()
 
         ' Uses the catalog's current entity.
         RefreshAlternateDescription(m_catalog.CatalogSettings.Entity)
@@ -371,7 +371,7 @@ Friend Class Generic
 
     End Sub
 
-    Public Sub RefreshMidevioVisible() Implements Interfaces.CatalogManager.IGeneric.RefreshMidevioVisible
+    Public Sub RefreshMidevioVisible()
 
         ' Uses the catalog's current entity.
         RefreshMidevioVisible(m_catalog.CatalogSettings.Entity)

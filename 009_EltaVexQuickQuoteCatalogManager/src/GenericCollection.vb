@@ -41,7 +41,7 @@ Friend Class GenericCollection
         End Get
     End Property
 
-    Default Public Overloads ReadOnly Property Item(ByVal index As Integer) As EltaVex.QuickQuote.Interfaces.CatalogManager.IGeneric
+    Default Public Overloads ReadOnly Property Item(ByVal index As Integer) As EltaVex.QuickQuote.Interfaces.CatalogManager.IGeneric Implements Interfaces.CatalogManager.IGenericCollection.Item
         Get
             ' An out-of-range index returns Nothing instead of throwing as the base indexer
             ' does.

@@ -161,7 +161,7 @@ ERROR_HANDLER:
         Dim nlt As XmlNodeList = Nothing
         Dim pricingGroup As String = String.Empty
         Dim discount As Single = 0
-        ILicense_GetDiscounts = New Discount
+        ILicense_GetDiscounts = New Core.Discount
         Dim pricelevel As Integer = 0
         path = String.Format("//license[@titanCustomerNumber=""{0}""]//catalog[@catalogCode=""{1}""]//pricingGroup", UCase(m_currentCustomerNumber), LCase(catalogCode))
         nlt = m_domLicense.SelectNodes(path)
@@ -180,7 +180,7 @@ ERROR_HANDLER:
                         discount = 0
                     End If
                     nleDiscount = Nothing
-                    CType(ILicense_GetDiscounts, Discount).Add(pricingGroup, discount)
+                    CType(ILicense_GetDiscounts, Core.Discount).Add(pricingGroup, discount)
                 End If
             Next
         Else
@@ -195,7 +195,7 @@ ERROR_HANDLER:
                     discount = 0
                 End If
                 nleDiscount = Nothing
-                CType(ILicense_GetDiscounts, Discount).Add(pricingGroup, discount)
+                CType(ILicense_GetDiscounts, Core.Discount).Add(pricingGroup, discount)
             Next
         End If
         Exit Function

@@ -150,7 +150,7 @@ Friend Class PriceVersionCollection
     ''' List(Of PriceVersion) cannot be cast to List(Of IPriceVersion).
     ''' </summary>
     Private Function GetValidPriceVersionsByCustomerAndEntity(ByVal customerNumber As String, ByVal entityId As String, ByVal exactMatch As Boolean) As List(Of Interfaces.CatalogManager.IPriceVersion) Implements IPriceVersionCollection.GetValidPriceVersionsByCustomerAndEntity
-        Dim filters As New Generic.List(Of Predicate(Of PriceVersion))
+        Dim filters As New Collections.Generic.List(Of Predicate(Of PriceVersion))
         filters.Add(Function(itm) As Boolean
                         Return itm.IsValidForCustomerAndEntityToday(entityId, customerNumber, exactMatch)
                     End Function)

@@ -185,7 +185,7 @@ ErrorHandler:
     ''' </summary>
     Public Function ShouldBeVisibleToUser(ByVal customerNumber As String,
                                           ByVal entityId As String,
-                                          ByVal priceVersion As String) As Boolean
+                                          ByVal priceVersion As String) As Boolean Implements Interfaces.CatalogManager.IProductGroup.ShouldBeVisibleToUser
         Const METHOD_NAME As String = "ProductGroup.ShouldBeVisibleToUser(customerNumber,entityId,priceVersion)"
 
         On Error GoTo ErrorHandler

@@ -103,8 +103,8 @@ ErrorHandler:
         HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
-    Private Function GetEnumerator1() As Generic.IEnumerator(Of Interfaces.CatalogManager.IProductGroup) _
-    Implements Generic.IEnumerable(Of Interfaces.CatalogManager.IProductGroup).GetEnumerator
+    Private Function GetEnumerator1() As Collections.Generic.IEnumerator(Of Interfaces.CatalogManager.IProductGroup) _
+    Implements Collections.Generic.IEnumerable(Of Interfaces.CatalogManager.IProductGroup).GetEnumerator
         ' IEnumerator(Of ProductGroup) converts to IEnumerator(Of IProductGroup) through
         ' covariance.
         Return Me.GetEnumerator()

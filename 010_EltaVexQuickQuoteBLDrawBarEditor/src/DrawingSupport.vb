@@ -19,10 +19,10 @@ Public Class DrawingSupport
 
 #Region " Class Variables "
 
-    Private m_objQuote As OrderEngine.IQuote
+    Private m_objQuote As Interfaces.OrderEngine.IQuote
 
-    Private m_objDetails As OrderEngine.IDetailCollection
-    Private m_objDetail As OrderEngine.IDetail
+    Private m_objDetails As Interfaces.OrderEngine.IDetailCollection
+    Private m_objDetail As Interfaces.OrderEngine.IDetail
     Private m_objDXFDetail As Object
     Private m_DimA As Double
     Private m_DimB As Double
@@ -43,8 +43,8 @@ Public Class DrawingSupport
     ''' <summary>
     ''' Nothing clears both the quote and its details.
     ''' </summary>
-    Public WriteOnly Property QuoteInfo() As OrderEngine.IQuote
-        Set(ByVal ioQuote As OrderEngine.IQuote)
+    Public WriteOnly Property QuoteInfo() As Interfaces.OrderEngine.IQuote
+        Set(ByVal ioQuote As Interfaces.OrderEngine.IQuote)
             If ioQuote Is Nothing Then
                 m_objQuote = Nothing
                 m_objDetails = Nothing
@@ -92,7 +92,7 @@ Error_Handler:
         Resume Error_Handler_Exit
     End Sub
 
-    Public Sub RefreshBLDraw(ByVal detail As OrderEngine.IDetail, ByVal scale As Double, ByVal forceRefresh As Boolean)
+    Public Sub RefreshBLDraw(ByVal detail As Interfaces.OrderEngine.IDetail, ByVal scale As Double, ByVal forceRefresh As Boolean)
         On Error GoTo Error_Handler
         ' Re-entry guard: a call made while a refresh is still running does nothing, because
         ' segFlag stays True until the outer call finishes.
@@ -139,7 +139,7 @@ Error_Handler:
         Resume Error_Handler_Exit
     End Sub
 
-    Private Function ValidInfo(ByVal objDetail As OrderEngine.IDetail) As Boolean
+    Private Function ValidInfo(ByVal objDetail As Interfaces.OrderEngine.IDetail) As Boolean
         On Error GoTo Error_Handler
 
         ValidInfo = True
@@ -170,7 +170,7 @@ Error_Handler:
 
         With Globals.goBLDraw.LineItems
             .LineID = sLineID
-            If (.Item() Is Nothing) Then
+            If (.Item("") Is Nothing) Then
                 BLExists = False
             Else
                 BLExists = True
@@ -195,7 +195,7 @@ Error_Handler:
         Resume Error_Handler_Exit
     End Function
 
-    Private Sub CreateNew(ByVal irDetail As OrderEngine.IDetail)
+    Private Sub CreateNew(ByVal irDetail As Interfaces.OrderEngine.IDetail)
         On Error GoTo Error_Handler
 
         ' Sets the sub-line on the detail itself, before it is copied into the new line item.
@@ -242,7 +242,7 @@ Error_Handler:
         Resume Error_Handler_Exit
     End Sub
 
-    Private Sub DrawBLDrawing(detail As OrderEngine.IDetail, ByVal scale As Double, key As String)
+    Private Sub DrawBLDrawing(detail As Interfaces.OrderEngine.IDetail, ByVal scale As Double, key As String)
         On Error GoTo Error_Handler
 
         'Quick Fix for "n/a"
@@ -319,7 +319,7 @@ Error_Handler:
     ''' Returns B for the listed ranges and door types, D for PA and SL, and otherwise the largest
     ''' of B, C and D. For example, B 48, C 60 and D 36 gives 60. Non-numeric dimensions read as 0.
     ''' </summary>
-    Public Function GetMaxHeight(detail As OrderEngine.IDetail) As Double
+    Public Function GetMaxHeight(detail As Interfaces.OrderEngine.IDetail) As Double
         On Error GoTo Error_Handler
 
         Dim iMax As Double = 0
@@ -365,14 +365,14 @@ Error_Handler:
         Resume Error_Handler_Exit
     End Function
 
-    Private Function IsValueChanged(ByVal detail As OrderEngine.IDetail, itemID As String) As Boolean 'Formerly ItemKey
+    Private Function IsValueChanged(ByVal detail As Interfaces.OrderEngine.IDetail, itemID As String) As Boolean 'Formerly ItemKey
         On Error GoTo Error_Handler
         Dim detailBL As BLInterfaces.IBLLineItem = Nothing
         Dim name As String
         Dim value As Double
         With Globals.goBLDraw.LineItems
             .LineID = itemID
-            detailBL = .Item()
+            detailBL = .Item("")
         End With
         If (detailBL IsNot Nothing) Then
             With detail

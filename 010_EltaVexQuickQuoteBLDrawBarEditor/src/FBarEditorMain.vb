@@ -1010,12 +1010,14 @@ ErrHandler:
                     ElseIf uxDrawSegmentBarToolStripButton.Checked Then
                         DrawBars(WorkControlTypes.wkSETBAR, BarWorkTypes.SEGHORBAR)
                     End If
+                    goBLDraw.LineItems(g_sCurrLine).DirtyFlag = True
                 ElseIf uxDrawVerticalBarToolStripButton.Checked Then
                     If uxDrawFullBarToolStripButton.Checked Then
                         DrawBars(WorkControlTypes.wkSETBAR, BarWorkTypes.FULLVERTICALBAR)
                     ElseIf uxDrawSegmentBarToolStripButton.Checked Then
                         DrawBars(WorkControlTypes.wkSETBAR, BarWorkTypes.SEGVERTICALBAR)
                     End If
+                    goBLDraw.LineItems(g_sCurrLine).DirtyFlag = True
                 ElseIf uxDrawOffsetBarToolStripButton.Checked Then
 
                     If uxDrawFullBarToolStripButton.Checked Then

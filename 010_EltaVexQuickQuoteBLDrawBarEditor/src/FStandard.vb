@@ -54,7 +54,7 @@ ErrHandler:
         End If
         Dim msMsg As String = kmsModuleName & "uxTopDownLitesDistanceFromTopRadioButton_CheckedChanged(sender,e)"
         HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
     Private Sub uxCancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxCancelButton.Click
@@ -146,7 +146,7 @@ ErrHandler:
         End If
         Dim msMsg As String = kmsModuleName & "uxOkButton_Click(sender,e)"
         HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
     Private Shared Sub SetLiteValue(txtBox As TextBox, value As Double)
@@ -206,7 +206,7 @@ ErrHandler:
         End If
         Dim msMsg As String = kmsModuleName & "Load(sender,e)"
         HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
     Private Sub OnTextBoxEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxLitesWATextBox.Enter, uxLitesWCTextBox.Enter, uxLitesWBTextBox.Enter, uxLitesWDTextBox.Enter, uxLitesHDTextBox.Enter, uxLitesHCTextBox.Enter, uxLitesHBTextBox.Enter, uxLitesHATextBox.Enter
@@ -221,7 +221,7 @@ ErrHandler:
         End If
         Dim msMsg As String = kmsModuleName & "OnTextBoxEnter(sender,e)"
         HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
     Private Sub OnTextBoxKeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles uxLitesWATextBox.KeyPress, uxLitesWCTextBox.KeyPress, uxLitesWBTextBox.KeyPress, uxLitesWDTextBox.KeyPress, uxLitesHDTextBox.KeyPress, uxLitesHCTextBox.KeyPress, uxLitesHBTextBox.KeyPress, uxLitesHATextBox.KeyPress
@@ -242,7 +242,7 @@ ErrHandler:
         End If
         Dim msMsg As String = kmsModuleName & "OnTextBoxKeyPress(sender,e)"
         HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
 
@@ -260,6 +260,6 @@ ErrHandler:
         End If
         Dim msMsg As String = kmsModuleName & "OnTextBoxValidating(sender,e)"
         HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 End Class

@@ -166,4 +166,13 @@ Module modGlobalConstants
 #End Region
 #End Region
 
+    ''' <summary>
+    ''' The help views that the Help menu asks HelpFunctions.ShowHelp for: its mode 0 opens the
+    ''' contents and 2 the index.
+    ''' </summary>
+    Public Enum HelpTypes
+        HELP_FINDER = 0
+        HELP_INDEX = 2
+    End Enum
+
 End Module

@@ -115,7 +115,7 @@ ErrorHandler:
             ' them here as well would print them twice.
             If detail.IsMullSubline Then Continue For
             Dim lineitem As ILineItem = CreateLineItemFromDetail(m_quote, Nothing, detail)
-            Dim catalog As ICatalog = m_catalogManager.Catalogs(detail.CatalogID)
+            Dim catalog As Interfaces.CatalogManager.ICatalog = m_catalogManager.Catalogs(detail.CatalogID)
             Dim gotMull As Boolean
             Dim quoteSettings As IQuoteSettings = m_quote.QuoteSettings(detail.CatalogID)
             ' Worked out once per top-level line and reused for every mull subline and
@@ -167,13 +167,13 @@ ErrorHandler:
             m_quote.Status = "O"
 
             For Each charge As IAdditionalCharge In m_quote.AdditionalCharges
-                Dim oFormulaCatalog As ICatalog = Nothing
+                Dim oFormulaCatalog As Interfaces.CatalogManager.ICatalog = Nothing
                 Dim oAdditChargeFormulaIDOverride As String = Nothing
 
                 ' The first catalog with a replacement order group whose charge list has a row
                 ' matching the charge code (case-insensitive), the quote's entity and the
                 ' price version wins. Later catalogs are not searched.
-                For Each catalog As ICatalog In QQContainer.CatalogManager.Catalogs
+                For Each catalog As Interfaces.CatalogManager.ICatalog In QQContainer.CatalogManager.Catalogs
                     If catalog.HasReplacementOrderGroup Then
                         Dim additChargeList = catalog.GetAdditChargeList
                         Try
@@ -251,7 +251,7 @@ ErrorHandler:
         ' A missing or placeholder detail adds no row and nothing to the totals.
         If detail Is Nothing OrElse ProductGroups.IsPlaceholder(detail) Then Return
 
-        Dim catalog As ICatalog
+        Dim catalog As Interfaces.CatalogManager.ICatalog
         Dim netPrice As Double
         Dim Desc As String
         Dim ItemNo As String
@@ -359,7 +359,7 @@ ErrorHandler:
     ''' licensed customer level. If neither is above 0, the discount is 0. Other styles use the
     ''' manufacturer discount summary. Callers here never pass priceLevel.
     ''' </summary>
-    Private Function GetPriceDiscount(ByVal catalog As ICatalog, ByVal detail As IDetail, ByVal lineitem As ILineItem, Optional ByVal priceLevel As Integer = 0) As Double
+    Private Function GetPriceDiscount(ByVal catalog As Interfaces.CatalogManager.ICatalog, ByVal detail As IDetail, ByVal lineitem As ILineItem, Optional ByVal priceLevel As Integer = 0) As Double
         On Error GoTo ErrorHandler
         Dim prcdisc As Double = 0
         If catalog.CatalogConfig.DiscountStyle = DiscountStyle.Special Then

@@ -25,7 +25,7 @@ Public Class PrintQuoteReportBuilder
         End Get
     End Property
 
-    Sub New(ByVal progressBarParentForm As Form, quote As IQuote, detailsToPrint As List(Of IDetail), pictureScaleMeasurementType As Reports.PictureScaleMeasurementTypes, pictureScale As PictureScaleTypes, pricesToPrint As PriceDisplayTypes, printMullSubLines As Boolean, printMullSubPictures As Boolean, printMullSubPrices As Boolean, printAnyPictures As Boolean,
+    Sub New(ByVal progressBarParentForm As Form, quote As IQuote, detailsToPrint As List(Of IDetail), pictureScaleMeasurementType As PictureScaleMeasurementTypes, pictureScale As PictureScaleTypes, pricesToPrint As PriceDisplayTypes, printMullSubLines As Boolean, printMullSubPictures As Boolean, printMullSubPrices As Boolean, printAnyPictures As Boolean,
                   printLineItemPrices As Boolean, printAsSummary As Boolean, _
                   printComponents As Boolean, suppressSizeInfo As Boolean, condenseSublineDescription As Boolean, printPerformanceData As Boolean, printBuilderAgreement As Boolean, paperKind As PaperKind, showTaxes As Boolean, pictureLocation As PictureLocationTypes)
         MyBase.New()

@@ -168,7 +168,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.FetchData()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
     ''' <summary>
@@ -243,7 +243,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.PageFooter_Format()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
     Private Sub ReportHeader_Format(ByVal eltaVexLogo As System.Drawing.Image)
@@ -325,7 +325,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.ReportHeader_Format()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
-        ErrorFunctions.HandleError(True, Nothing)
+        UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
     Public Sub SetupParameters()

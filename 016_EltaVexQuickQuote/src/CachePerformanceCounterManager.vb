@@ -33,6 +33,7 @@ Public Class CachePerformanceCounterManager
         PricDisc
         PriceValues
         PriceVersionCollection
+        pcsIncidentProductGroupCollection
     End Enum
 
     Public Enum CacheActionType
@@ -41,6 +42,11 @@ Public Class CachePerformanceCounterManager
         Hit
         Miss
     End Enum
+
+    ' The names that the catalog manager's collections give the actions.
+    Public Const CacheAdd As CacheActionType = CacheActionType.Add
+    Public Const CacheHIT As CacheActionType = CacheActionType.Hit
+    Public Const CacheMISS As CacheActionType = CacheActionType.Miss
 
     Private Shared ReadOnly m_instance As New CachePerformanceCounterManager()
 

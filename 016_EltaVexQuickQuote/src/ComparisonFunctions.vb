@@ -18,7 +18,7 @@ Public Module ComparisonFunctions
     IsEqualTo = Equal
     ' Further names that the other parts use.
     OpEqual = Equal
-    NotEqualTo = 1001
+    NotEqualTo = NotEqual
   End Enum
 
   ''' <summary>

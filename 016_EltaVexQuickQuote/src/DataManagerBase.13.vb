@@ -469,54 +469,56 @@ Public Class DataManagerCache
 
     ''' <summary>
     ''' The categories of the cache, one a table or a kind of query result. The pieces of
-    ''' DataManagerBase name this enum under several names (see the project's imports).
+    ''' DataManagerBase name this enum under several names (see the project's imports), some
+    ''' by the number of their DataCategoryTypes table (21, 22, 31), and ClearCache casts a
+    ''' DataCategoryTypes to it: so each category has its table's number.
     ''' </summary>
     Public Enum CacheType
-        AdditCharge_Midevio
-        AttributeGeneric
-        BomRef
-        BookCode
-        BookCodeAddCharge
-        BookCodeAttributes
-        CfgSpr
-        Codex
-        CustEnt
-        CustInfo
-        Customer
-        discount
-        EnergyStarZones
-        EntityResults
-        GenericsByGroupResults
-        GenRef
-        Item
-        ItemCust
-        ItemWhs
-        j_askattr
-        j_rawxref
-        j_rules_hdr
-        JAControl
-        JAskAttrStd
-        JAttrDtl
-        JAttrPick
-        JCostCtsk
-        JDrwgReq
-        JMullSub
-        JPricePromo
-        JShgcVlt
-        JUFactors
-        LanguageIndex
-        LanguageXref
-        LineAttributeResults
-        LsqLines
-        PricDisc
-        PriceDrivers
-        PriceValues
-        PriceVersions
-        RulesDetail
-        RulesHeader
-        RulesValue
-        Skus
-        SystemDriverResults
+        AdditCharge_Midevio = DataCategoryTypes.AddItChargeMidevio
+        AttributeGeneric = DataCategoryTypes.JAttr
+        BomRef = DataCategoryTypes.BomRef
+        BookCode = DataCategoryTypes.JBook
+        BookCodeAddCharge = DataCategoryTypes.JBookAdd
+        BookCodeAttributes = DataCategoryTypes.JBookAttr
+        CfgSpr = DataCategoryTypes.CfgSpr
+        Codex = DataCategoryTypes.Codex
+        CustEnt = DataCategoryTypes.CustEnt
+        CustInfo = 2000
+        Customer = DataCategoryTypes.Customer
+        discount = DataCategoryTypes.Discount
+        EnergyStarZones = DataCategoryTypes.EStarZones
+        EntityResults = DataCategoryTypes.Entity
+        GenericsByGroupResults = DataCategoryTypes.JGenProd
+        GenRef = DataCategoryTypes.GenRef
+        Item = DataCategoryTypes.Item
+        ItemCust = DataCategoryTypes.ItemCust
+        ItemWhs = DataCategoryTypes.ItemWhs
+        j_askattr = DataCategoryTypes.JAskAttr
+        j_rawxref = DataCategoryTypes.JRawXref
+        j_rules_hdr = DataCategoryTypes.JRulesHdr
+        JAControl = DataCategoryTypes.JAControl
+        JAskAttrStd = DataCategoryTypes.JAskAttrStd
+        JAttrDtl = DataCategoryTypes.JAttrDtl
+        JAttrPick = DataCategoryTypes.JAttrPick
+        JCostCtsk = DataCategoryTypes.JCostCtsk
+        JDrwgReq = DataCategoryTypes.JDrwgReq
+        JMullSub = DataCategoryTypes.JMullSub
+        JPricePromo = DataCategoryTypes.JPricePromo
+        JShgcVlt = DataCategoryTypes.JShgcVlt
+        JUFactors = DataCategoryTypes.JUFactor
+        LanguageIndex = DataCategoryTypes.LanguageIndex
+        LanguageXref = DataCategoryTypes.LanguageXref
+        LineAttributeResults = DataCategoryTypes.JAttrLine
+        LsqLines = DataCategoryTypes.LsqLine
+        PricDisc = DataCategoryTypes.PricDisc
+        PriceDrivers = DataCategoryTypes.JPriceDrv
+        PriceValues = DataCategoryTypes.JPriceVal
+        PriceVersions = DataCategoryTypes.JPriceVersion
+        RulesDetail = DataCategoryTypes.JRulesDtl
+        RulesHeader = DataCategoryTypes.JRulesHdr
+        RulesValue = DataCategoryTypes.JRulesVal
+        Skus = 2001
+        SystemDriverResults = DataCategoryTypes.JSysDrv
     End Enum
 
 #Region " Initialize Cache "

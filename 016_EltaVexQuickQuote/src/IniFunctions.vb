@@ -40,6 +40,11 @@ Public NotInheritable Class IniFunctions
         ByVal stringToWrite As String,
         ByVal fileName As String) As Integer
 
+    ' Mono cannot hand Nothing to the API through a ByVal String of a Declare: this form of the
+    ' same call deletes a key, with IntPtr.Zero as its value.
+    Private Declare Ansi Function DeletePrivateProfileKey Lib "kernel32" Alias "WritePrivateProfileStringA" _
+        (ByVal sectionName As String, ByVal keyName As String, ByVal noValue As IntPtr, ByVal fileName As String) As Integer
+
     ''' <summary>
     ''' Any nonzero integer reads as True, and CInt turns a True default into -1. A missing file
     ''' returns the default without calling the API.
@@ -236,12 +241,11 @@ errHandler:
             value = value.Trim()
         End If
 
-        Dim noValue As String = Nothing
-        ' Writing Nothing deletes the key before the new value is written. Only the second call's
-        ' result is returned, so a failed delete goes unreported; a Nothing value deletes the key
-        ' twice.
-        WritePrivateProfileString(sectionName, keyName, noValue, iniFilePath)
+        ' The key is deleted before the new value is written. Only the second call's result is
+        ' returned, so a failed delete goes unreported; a Nothing value deletes the key twice.
+        DeletePrivateProfileKey(sectionName, keyName, IntPtr.Zero, iniFilePath)
 
+        If value Is Nothing Then Return DeletePrivateProfileKey(sectionName, keyName, IntPtr.Zero, iniFilePath)
         Return WritePrivateProfileString(sectionName, keyName, value, iniFilePath)
     End Function
 End Class

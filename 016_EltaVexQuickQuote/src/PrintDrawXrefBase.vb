@@ -760,7 +760,7 @@ ErrorHandler:
           Throw New NotImplementedException()
       End Function
 
-  Protected Overridable ReadOnly Property MullScreenMeasurementDescription As String
+  Protected Overridable ReadOnly Property MullScreenMeasurementDescription As String Implements Interfaces.ProductCatalogs.IPrintDrawXRef.MullScreenMeasurementDescription
     Get
       Return String.Empty
     End Get

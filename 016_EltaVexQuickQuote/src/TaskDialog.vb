@@ -68,11 +68,25 @@ Namespace Global.CustomControls.TaskDialog
         Public Property DefaultButton As Integer
         Public Property AllowDialogCancellation As Boolean
         ''' <summary>The width of the text area in dialog units; 0 lets the dialog choose.</summary>
-        Public Property Width As Integer
+        Public Property Width As UInteger
+        Public Property Footer As String
+        ''' <summary>Further text, shown under the content, or in the footer with ExpandFooterArea.</summary>
+        Public Property ExpandedInformation As String
+        Public Property ExpandFooterArea As Boolean
+        ''' <summary>A check box under the buttons (such as "Don't show this again") and its state.</summary>
+        Public Property VerificationText As String
+        Public Property VerificationFlagChecked As Boolean
 
         ''' <summary>Shows a message the way MsgBox does, with the same buttons, icon and result.</summary>
         Public Shared Function Show(text As String, Optional buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional title As String = Nothing) As MsgBoxResult
+            Return Show(text, buttons, title, Nothing, False)
+        End Function
+
+        ''' <summary>As MsgBox, with a check box of the given text whose state comes back in verificationChecked.</summary>
+        Public Shared Function Show(text As String, buttons As MsgBoxStyle, title As String, verificationText As String, ByRef verificationChecked As Boolean) As MsgBoxResult
             Dim td As New TaskDialog()
+            td.VerificationText = verificationText
+            td.VerificationFlagChecked = verificationChecked
             td.WindowTitle = If(title, Application.ProductName)
             td.Content = text
             Select Case buttons And &H70
@@ -93,7 +107,9 @@ Namespace Global.CustomControls.TaskDialog
             Dim defaultIndex As Integer = (buttons And &H300) \ &H100
             If defaultIndex < ids.Length Then td.DefaultButton = ids(defaultIndex)
             td.AllowDialogCancellation = Array.IndexOf(ids, CInt(TaskDialogResult.Cancel)) >= 0 OrElse ids.Length = 1
-            Return CType(td.Show(), MsgBoxResult)
+            Dim result As MsgBoxResult = CType(td.Show(), MsgBoxResult)
+            verificationChecked = td.VerificationFlagChecked
+            Return result
         End Function
 
         Public Function Show() As Integer
@@ -114,7 +130,7 @@ Namespace Global.CustomControls.TaskDialog
                 form.AutoSizeMode = AutoSizeMode.GrowAndShrink
                 form.ControlBox = AllowDialogCancellation OrElse (CommonButtons And TaskDialogCommonButtons.Cancel) <> 0
 
-                Dim textWidth As Integer = If(Width > 0, Width * 3 \ 2, 360)
+                Dim textWidth As Integer = If(Width > 0UI, CInt(Width) * 3 \ 2, 360)
                 Dim layout As New TableLayoutPanel With {.AutoSize = True, .ColumnCount = 2, .Padding = New Padding(10)}
                 Dim icon As Icon = Nothing
                 Select Case MainIcon
@@ -132,6 +148,9 @@ Namespace Global.CustomControls.TaskDialog
                 End If
                 If Not String.IsNullOrEmpty(Content) Then
                     texts.Controls.Add(New Label With {.Text = Content, .AutoSize = True, .MaximumSize = New Size(textWidth, 0)})
+                End If
+                If Not String.IsNullOrEmpty(ExpandedInformation) AndAlso Not ExpandFooterArea Then
+                    texts.Controls.Add(New Label With {.Text = ExpandedInformation, .AutoSize = True, .MaximumSize = New Size(textWidth, 0)})
                 End If
 
                 Dim all As New List(Of TaskDialogButton)
@@ -173,6 +192,15 @@ Namespace Global.CustomControls.TaskDialog
                 If commandLinks.Controls.Count > 0 Then texts.Controls.Add(commandLinks)
                 layout.Controls.Add(texts, 1, 0)
                 layout.Controls.Add(pushButtons, 1, 1)
+                Dim verification As CheckBox = Nothing
+                If Not String.IsNullOrEmpty(VerificationText) Then
+                    verification = New CheckBox With {.Text = VerificationText, .AutoSize = True, .Checked = VerificationFlagChecked}
+                    layout.Controls.Add(verification, 1, 2)
+                End If
+                Dim footerText As String = String.Join(Environment.NewLine, {Footer, If(ExpandFooterArea, ExpandedInformation, Nothing)}.Where(Function(t) Not String.IsNullOrEmpty(t)))
+                If footerText.Length > 0 Then
+                    layout.Controls.Add(New Label With {.Text = footerText, .AutoSize = True, .MaximumSize = New Size(textWidth, 0)}, 1, 3)
+                End If
                 form.Controls.Add(layout)
                 If form.AcceptButton Is Nothing AndAlso all.Count > 0 Then
                     Dim first = If(pushButtons.Controls.Count > 0, pushButtons.Controls(0), commandLinks.Controls(0))
@@ -180,6 +208,7 @@ Namespace Global.CustomControls.TaskDialog
                 End If
 
                 If form.ShowDialog(owner) <> DialogResult.OK Then result = TaskDialogResult.Cancel
+                If verification IsNot Nothing Then VerificationFlagChecked = verification.Checked
             End Using
             Return result
         End Function

@@ -7,7 +7,7 @@ Imports EltaVex.QuickQuote.Interfaces.Graph
 ''' whose items sit at the same index under different parents compare equal.
 ''' </summary>
 Public Class LineItemNodeBase
-    Implements ILineItemNodeBase
+    Implements ILineItemNodeBase, IEqualityComparer
 
 
     Private m_lineItem As Interfaces.Attributer.ILineItem
@@ -110,6 +110,19 @@ Public NotInheritable Class HelpFunctions
     Private Sub New()
 
     End Sub
+
+    ''' <summary>The modes of ShowHelp, under the names the screens use.</summary>
+    Public Enum enmHelpType
+        HELP_CONTENT = 0
+        HELP_SEARCH = 1
+        HELP_INDEX = 2
+    End Enum
+
+    Public Enum ShowFormHelp
+        enumHelpShowContents = enmHelpType.HELP_CONTENT
+        enumHelpShowSearch = enmHelpType.HELP_SEARCH
+        enumHelpShowIndex = enmHelpType.HELP_INDEX
+    End Enum
 
     ''' <summary>
     ''' Displays the help in the specified <paramref name="mode" /> for the Interview Editor

@@ -31,7 +31,7 @@ Public Class LineItemDirectedGraph
     ''' </summary>
     ''' <param name="parentLineItem"></param>
     ''' <remarks></remarks>
-    Public Sub BuildNewGraph(ByVal parentLineItem As ILineItem)
+    Public Sub BuildNewGraph(ByVal parentLineItem As ILineItem) Implements ILineItemDirectedGraph.BuildNewGraph
         ' This only adds edges between nodes that are already present, so nodes must be added
         ' before it is called.
         For Each liNodeId In MyBase.Nodes.Keys

@@ -156,7 +156,7 @@ ErrorHandler:
             serviceDiscount = New EltaVex.QuickQuote.Core.Discount(lineItem.ManufacturerDiscounts.ProductLineID, detail.CatalogID)
             lineItem.ManufacturerDiscounts = serviceDiscount
             serviceDiscount = New EltaVex.QuickQuote.Core.Discount(lineItem.CustomerDiscounts.ProductLineID, detail.CatalogID)
-            serviceDiscount.ProductLineDescription = lineItem.CustomerDiscounts.ProductDescription
+            serviceDiscount.ProductDescription = lineItem.CustomerDiscounts.ProductDescription
             serviceDiscount.UpdateValue("1", 100)
             lineItem.CustomerDiscounts = serviceDiscount
         End If

@@ -73,7 +73,7 @@ Partial Public Module QuoteFunctions
         ' whole call return True.
         If lineItem.IsMull Then
             For Each subLine In lineItem.MullSubLines
-                Dim detailKey As String = FormatItemKey(subLine.LineItemID)
+                Dim detailKey As String = StringFunctions.FormatItemKey(subLine.LineItemID)
                 Dim detail2 As IDetail = _quote.Details(detailKey)
                 If CheckForDiscountChange(subLine, detail2, True) Then
                     changeMade = True
@@ -214,7 +214,7 @@ L0:
     ''' <param name="responseString">The response string which will be used to populate attributes on the lineitem.</param>
     ''' <param name="itemsToInheritFrom">A list of lineitems which will have their attributes used to create this lineitem.</param>
     ''' <param name="parentLineItem">Used to assign the parent of the lineitem in the case of creating a accessory item.</param>
-    Public Function CreateLineItem(catalog As ICatalog, entityId As String, priceVersionCode As String, energyStarZipCode As String, isQuote As Boolean, customerNumber As String, chargeCustomerNumber As String, lineitemId As String, genericDescription As String, itemNumber As String, responseString As String, stockNumber As String, bookcode As String, itemsToInheritFrom As List(Of ILineItem), parentLineItem As ILineItem, mullLocation As String, positionX As Single, positionY As Single) As ILineItem
+    Public Function CreateLineItem(catalog As ICatalog, entityId As String, priceVersionCode As String, energyStarZipCode As String, isQuote As Boolean, customerNumber As String, chargeCustomerNumber As String, lineitemId As String, genericDescription As String, itemNumber As String, responseString As String, stockNumber As String, bookcode As String, Optional itemsToInheritFrom As List(Of ILineItem) = Nothing, Optional parentLineItem As ILineItem = Nothing, Optional mullLocation As String = "", Optional positionX As Single = 0, Optional positionY As Single = 0) As ILineItem
         Dim entity As IEntity = catalog.Entities(entityId)
         Dim priceVersion As IPriceVersion = catalog.GetCurrentPriceVersionByCustomerNumber(entityId, priceVersionCode, customerNumber)
         Dim generic As IGeneric = catalog.FindGeneric(genericDescription)
@@ -311,7 +311,7 @@ L0:
             Dim subGeneric As IGeneric = parentLineitem.ProductCatalog.FindGeneric(subLine.GenericCode)
             ' Catalog, entity, price version, zip code and customer come from the parent line
             ' item. Only the item identity and position come from the sub detail.
-            Dim subLineItem As ILineItem = CreateLineItem(parentLineitem.ProductCatalog, parentLineitem.Entity, parentLineitem.PriceVersionObject, parentLineitem.EnergyStarZipCode, quote.IsQuote, parentLineitem.CustomerID, parentLineitem.ChargeCustNumber, subLine.ItemKey, subGeneric, subLine.ItemNumber, subLine.ResponseString, subLine.StockNumber, subLine.BookCode, Nothing, parentLineitem, subLine.MullLocation, subLine.PictureX, subLine.PictureY)
+            Dim subLineItem As ILineItem = CreateLineItem(parentLineitem.ProductCatalog, parentLineitem.Entity, parentLineitem.PriceVersionObject, parentLineitem.EnergyStarZipCode, quote.IsQuote, parentLineitem.CustomerID, parentLineitem.ChargeCustNumber, subLine.ItemKey, subGeneric, subLine.ItemNumber, subLine.ResponseString, subLine.StockNumber, subLine.BookCode, Nothing, parentLineitem, subLine.MullLocation, CSng(subLine.PictureX), CSng(subLine.PictureY))
 
             If lineitems IsNot Nothing Then
                 lineitems.Item(subLine) = subLineItem
@@ -360,7 +360,7 @@ L0:
 
             ' One Discount built from the parent's customer discount for this product line is
             ' passed to every sub detail created below.
-            Dim newDiscounts As New Discount(productLineId, catalogId)
+            Dim newDiscounts As New Core.Discount(productLineId, catalogId)
             newDiscounts.CopyObject(parentDetail.Discounts.GetCustomerDiscounts(catalogId).Item(productLineId))
 
             Dim existingSubDetails As List(Of IDetail) = quote.Details.GetMullSubLinesByMullParent(parentDetail)
@@ -402,7 +402,7 @@ L0:
     ''' Creates and adds one sub detail for a j-sysdrv subline, and recurses into nested mulls.
     ''' Each nested level numbers its sublines from 1 under the new detail.
     ''' </summary>
-    Private Function CreateDetailFromJSysDrvSubline(quote As IQuote, lineitems As Dictionary(Of IDetail, ILineItem), jSysDrvSubLine As ILineItem, lineNumber As Integer, parentDetail As IDetail, newDiscounts As Discount) As IDetail
+    Private Function CreateDetailFromJSysDrvSubline(quote As IQuote, lineitems As Dictionary(Of IDetail, ILineItem), jSysDrvSubLine As ILineItem, lineNumber As Integer, parentDetail As IDetail, newDiscounts As Core.Discount) As IDetail
         ' The sub detail takes the parent's item key, line number, catalog, entity and product
         ' line. The subline supplies only the position number and generic.
         Dim detail As IDetail = quote.Details.NewDetail(parentDetail.ItemKey, parentDetail.LineNumber, parentDetail.LineNumber, lineNumber, parentDetail.CatalogID, parentDetail.Entity, parentDetail.ProductLine, newDiscounts, "X", jSysDrvSubLine.Generic.Description, jSysDrvSubLine.Generic.GenericItemID)
@@ -435,7 +435,7 @@ L0:
         Return detail
     End Function
 
-    Private Sub CreateDetailsFromJSysDrvSublines(quote As IQuote, lineitems As Dictionary(Of IDetail, ILineItem), parentLineitem As ILineItem, parentDetail As IDetail, newDiscounts As Discount)
+    Private Sub CreateDetailsFromJSysDrvSublines(quote As IQuote, lineitems As Dictionary(Of IDetail, ILineItem), parentLineitem As ILineItem, parentDetail As IDetail, newDiscounts As Core.Discount)
         'for each lineitem, create a detail
         For i As Integer = 0 To parentLineitem.MullSubLines.Count - 1
             Dim jSysDrvSubLine As ILineItem = parentLineitem.MullSubLines.Item(i)
@@ -448,7 +448,7 @@ L0:
     ''' Matched details are reused, missing ones are created, and leftover ones are deleted from
     ''' the quote.
     ''' </summary>
-    Private Sub UpdateJSysDrvSublinesFromDetails(quote As IQuote, lineitems As Dictionary(Of IDetail, ILineItem), parentLineitem As ILineItem, parentDetail As IDetail, newDiscounts As Discount)
+    Private Sub UpdateJSysDrvSublinesFromDetails(quote As IQuote, lineitems As Dictionary(Of IDetail, ILineItem), parentLineitem As ILineItem, parentDetail As IDetail, newDiscounts As Core.Discount)
         Dim subDetails As List(Of IDetail) = quote.Details.GetMullSubLinesByMullParent(parentDetail)
         Dim lineNumber As Integer = subDetails.Count
 

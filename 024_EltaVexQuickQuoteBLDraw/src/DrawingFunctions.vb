@@ -20,6 +20,13 @@ Public NotInheritable Class DrawingFunctions
 	Private Sub New()
 	End Sub
 
+	' Window type numbers that the handing code names; each name carries its number.
+	Public Const TYP_3_CLAD_AWNING As Integer = 3
+	Public Const TYP_4_CLAD_CASEMENT As Integer = 4
+	Public Const TYP_5_CLAD_DBL_HUNG As Integer = 5
+	Public Const TYP_408_COMMERCIAL_DOOR As Integer = 408
+	Public Const TYP_922_SLIDING_PATIO_DOOR As Integer = 922
+
 	''' <summary>
 	''' make all of our layers active
 	''' </summary>

@@ -551,8 +551,8 @@ Partial Friend Class clsBus_BarRules
                         eA = .EndAngle
                     End With
 
-                    ent1 = g_cTGData.CreateArc(xC, yC - d, sA, eA, rD)
-                    ent2 = g_cTGData.CreateArc(xC, yC - d - g_dCurrentBarSize, sA, eA, rD)
+                    ent1 = g_cTGData.CreateArc(xC, yC - d, sA, eA, rD, True)
+                    ent2 = g_cTGData.CreateArc(xC, yC - d - g_dCurrentBarSize, sA, eA, rD, True)
                     ' The two arcs are registered as one bar pair, so their entity handles must be
                     ' the ones that CreateArc just returned.
                     g_cTGData.SaveBarPartnership(ent1, ent2)
@@ -843,9 +843,9 @@ Partial Friend Class clsBus_BarRules
                 ' comes out zero or negative.
                 rD = (rent2 - rent1) / 2.0
                 ' Both arcs span angles 0 to Math.PI around the same centre.
-                ent1 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD)
+                ent1 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD, True)
                 rD = (rD - g_dCurrentBarSize)
-                ent2 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD)
+                ent2 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD, True)
                 g_cTGData.SaveBarPartnership(ent1, ent2)
 
                 ' The two vertical segments run from m_dLightBottom up to the start Y of section
@@ -872,8 +872,8 @@ Partial Friend Class clsBus_BarRules
                     yC = CType(.Center, WW.Math.Point3D).Y
                 End With
 
-                ent1 = g_cTGData.CreateArc(xC, yC - 3.0, sA, eA, rD)
-                ent2 = g_cTGData.CreateArc(xC, yC - 3.0 - g_dCurrentBarSize, sA, eA, rD)
+                ent1 = g_cTGData.CreateArc(xC, yC - 3.0, sA, eA, rD, True)
+                ent2 = g_cTGData.CreateArc(xC, yC - 3.0 - g_dCurrentBarSize, sA, eA, rD, True)
 
                 Exit Sub
                 '-----------------------------------------------
@@ -920,9 +920,9 @@ Partial Friend Class clsBus_BarRules
                 End If
                 ' The outer and inner arcs are both drawn for either path, and the inner one is
                 ' always one bar size smaller.
-                ent1 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD)
+                ent1 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD, True)
                 rD = (rD - g_dCurrentBarSize)
-                ent2 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD)
+                ent2 = g_cTGData.CreateArc(xC, yC, 0.0, Math.PI, rD, True)
                 g_cTGData.SaveBarPartnership(ent1, ent2)
 
 

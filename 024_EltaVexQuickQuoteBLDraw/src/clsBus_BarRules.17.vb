@@ -16,7 +16,7 @@ Partial Friend Class clsBus_BarRules
 #End Region
 
 #Region "ClassFunctions"
-    Private Sub BF_TopBar(ByVal dlo As Integer, ByVal offset As Boolean)
+    Private Sub BF_TopBar(ByVal dlo As Integer, Optional ByVal offset As Boolean = False)
         On Error GoTo ErrHandle
         '*******************************************
         'Date: 7/26/04
@@ -109,7 +109,7 @@ ErrHandle:
         ErrorIn("clsBus_BarRules.BF_TopBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
-    Private Sub BF_LeftBar(ByVal dlo As Integer, ByVal offset As Boolean,
+    Private Sub BF_LeftBar(ByVal dlo As Integer, Optional ByVal offset As Boolean = False,
                            Optional ByRef specialType As String = Nothing)
         On Error GoTo ErrHandle
 
@@ -159,7 +159,7 @@ ErrHandle:
         ErrorIn("clsBus_BarRules.BF_LeftBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
-    Private Sub BF_BottomBar(ByVal dlo As Integer, ByVal offset As Boolean,
+    Private Sub BF_BottomBar(ByVal dlo As Integer, Optional ByVal offset As Boolean = False,
                              Optional ByRef specialType As String = Nothing)
         On Error GoTo ErrHandle
         '*******************************************
@@ -213,7 +213,7 @@ ErrHandle:
         ErrorIn("clsBus_BarRules.BF_BottomBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
-    Private Sub BF_RightBar(ByVal dlo As Integer, ByVal offset As Boolean,
+    Private Sub BF_RightBar(ByVal dlo As Integer, Optional ByVal offset As Boolean = False,
                             Optional ByRef specialType As String = Nothing)
         On Error GoTo ErrHandle
         '*******************************************

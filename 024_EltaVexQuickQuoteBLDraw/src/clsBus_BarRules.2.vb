@@ -2,6 +2,10 @@ Imports EltaVex.QuickQuote.Interfaces.BLDraw
 
 Partial Class clsBus_BarRules
 
+    ' The lights of a two-light unit by index, left first.
+    Private Const LEFT_SIDE As Integer = 0
+    Private Const MIDDLE_SIDE As Integer = 1
+
     ''' <summary>
     ''' Places a horizontal bar at height tmpMouseValue and finds where that height meets the
     ''' outline of light dlo. The results go into m_dLightLeft and m_dLightRight. The return value

@@ -664,7 +664,7 @@ derp:
 
         If ErrMustStop() Then Resume
 
-        ErrorIn("clsBus_BarRules.DrawGothicHalfRndPattern(irHalfRndEntity,iiLitesHigh,iiLitesWide)", Array(halfRndEntity, litesHigh, litesWide))
+        ErrorIn("clsBus_BarRules.DrawGothicHalfRndPattern(irHalfRndEntity,iiLitesHigh,iiLitesWide)", New Object() {halfRndEntity, litesHigh, litesWide})
     End Sub
 
     ''' <summary>

@@ -221,7 +221,7 @@ ErrHandler:
         dlo = Nothing
 
         ''BLDRAW_ClientRectangle
-        SetCurrDLO(iDLO:=0)
+        SetCurrDLO(dloIndex:=0)
 
         dLightLeft = m_dLightLeft
         dLightRight = m_dLightRight
@@ -370,7 +370,7 @@ ErrHandler:
         ''------------------------------------------
         DoSectorHorizontalBars = False
 
-        SetCurrDLO(iDLO:=0)
+        SetCurrDLO(dloIndex:=0)
         With g_DLOData.Item(0)
             hubRight = .ptr_Right
             hubRight2 = .ptr_Right2

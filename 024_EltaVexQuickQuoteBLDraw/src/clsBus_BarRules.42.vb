@@ -553,10 +553,10 @@ FUNC_ERROR:
                 ' Everything after the first underscore is passed on;
                 ' "CanadianExtendedFacingRadiusGrids_ABC" gives "ABC", and with no underscore
                 ' IndexOf returns -1, so the whole name is passed.
-                CanadianExtendedFacingRadiusGrids(liteType:=barType.Substring(barType.IndexOf("_") + 1))
+                CanadianExtendedFacingRadiusGrids(patternString:=barType.Substring(barType.IndexOf("_") + 1))
                 Exit Sub
             Case barType.StartsWith("CanadianExtendedHalfRoundRadiusGrids", StringComparison.OrdinalIgnoreCase)
-                CanadianExtendedHalfRoundRadiusGrids(liteType:=barType.Substring(barType.IndexOf("_") + 1))
+                CanadianExtendedHalfRoundRadiusGrids(patternString:=barType.Substring(barType.IndexOf("_") + 1))
                 Exit Sub
             Case String.Equals(barType, "31H", StringComparison.OrdinalIgnoreCase),
                 String.Equals(barType, "31CH", StringComparison.OrdinalIgnoreCase),

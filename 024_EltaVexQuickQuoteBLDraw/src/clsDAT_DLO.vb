@@ -126,6 +126,17 @@ Class clsDat_DLO
             m_ptrTop2 = value
         End Set
     End Property
+
+    ''' <summary>
+    ''' The lines that meet at the opening's corners. The top-left line is the left rail, or the
+    ''' top rail where the left rail is not a line.
+    ''' </summary>
+    Public Function DetermineDirectionalCorners() As clsDat_GlassTG_DirectionalCornerValues
+        Dim values As New clsDat_GlassTG_DirectionalCornerValues()
+        values.TopLeftCadLine = TryCast(g_oDXFReader.Entities(ptr_Left), WW.Cad.Model.Entities.DxfLine)
+        If values.TopLeftCadLine Is Nothing Then values.TopLeftCadLine = TryCast(g_oDXFReader.Entities(ptr_Top), WW.Cad.Model.Entities.DxfLine)
+        Return values
+    End Function
 End Class
 
 ''' <summary>
@@ -133,7 +144,7 @@ End Class
 ''' range.
 ''' </summary>
 Class clsDat_DLOs
-    Inherits Generic.List(Of clsDat_DLO)
+    Inherits List(Of clsDat_DLO)
 
     Private Const MOD_NAME As String = "[clsDat_DLOs."
 

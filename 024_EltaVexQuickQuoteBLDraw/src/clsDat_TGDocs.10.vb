@@ -13,7 +13,7 @@ Imports EltaVex.QuickQuote.Interfaces.CompUtils
 Imports EltaVex.QuickQuote.Interfaces.DrawEntity
 
 Partial Friend Class clsDat_TGDocs
-    Inherits KeyedCollection(Of String, clsDat_TGDoc)
+    Inherits ObjectModel.KeyedCollection(Of String, clsDat_TGDoc)
 
 #Region "GetDloExtents"
     'This function will obtain windows dimensions from the line entities

@@ -331,7 +331,7 @@ derp:
     End Function
 
 
-    Private Sub Load_Lines(ByRef vDLO As TempEntityInfo(), ByRef vZero As TempEntityInfo())
+    Private Sub Load_Lines(ByRef vDLO As TempEntityInfo(), Optional ByRef vZero As TempEntityInfo() = Nothing)
         Load_Lines(vDLO, "DLO", vZero)
     End Sub
 

@@ -355,7 +355,7 @@ ERROR_HANDLER:
 	''' Entry point called from frames to create each of the bar solids one at a time.
 	Function CreateBarsHVA(ByVal dP1x As Double, ByVal dP1y As Double, ByVal dP2x As Double, ByVal dP2y As Double, _
 	 ByVal dP3x As Double, ByVal dP3y As Double, ByVal dP4x As Double, ByVal dP4y As Double, _
-	 ByVal eBarType As BarWorkTypes) As Integer
+	 Optional ByVal eBarType As BarWorkTypes = BarWorkTypes.bwNone) As Integer
 
 		' This overload always draws on BARLAYER. Use the other overload to choose the layer.
 		On Error GoTo ERROR_HANDLER

@@ -1,4 +1,3 @@
-Imports EltaVex.QuickQuote.BLDraw.clsDat_TGDocs.BarPartners
 Imports EltaVex.QuickQuote.HuntERR31.HuntERR31
 Imports EltaVex.QuickQuote.Interfaces.BLDraw
 Imports WW.Cad.Model
@@ -187,7 +186,7 @@ ProcErr:
         oBLLineItem = g_clsLineItems(key)
 
         'Activate the needed layers for the current style/shape
-        ActivateLayers(g_oDXFReader, oBLLineItem, g_WinType)
+        DrawingFunctions.ActivateLayers(g_oDXFReader, oBLLineItem, g_WinType)
 
         If Not oBLLineItem Is Nothing Then 'redraw image on form
 
@@ -208,12 +207,12 @@ ProcErr:
 
             oImg = New Bitmap(oPicBox.ClientSize.Width, oPicBox.ClientSize.Height)
 
-            DrawToImage(g_oDXFReader, oImg)
+            DrawingFunctions.DrawToImage(g_oDXFReader, oImg)
             oPicBox.Image = oImg
 
             If bSaveFile Then
                 ' The drawing is saved under the loaded file's name, placed in the temp folder.
-                SaveDxf(g_oDXFReader, IO.Path.Combine(g_sTempDir, IO.Path.GetFileName(oDocs.FileLoadName)))
+                DrawingFunctions.SaveDxf(g_oDXFReader, IO.Path.Combine(g_sTempDir, IO.Path.GetFileName(oDocs.FileLoadName)))
             End If
         End If
 

@@ -152,15 +152,12 @@ Friend Class clsNW_DHSec_Win
 
         hArcvb = ArcFrom3Points(sngScaleFactor, sngLStartX, x1, y1, x, y)
 
-        ' The temporary arc only supplies the new radius and centre. It is released even if
-        ' reading them fails.
-        Try
+        ' The temporary arc only supplies the new radius and centre. It is released once
+        ' they are read.
             tARC.NewRadius = hArcvb.Radius
             tARC.NewCenterX = hArcvb.Center.X
             tARC.NewCenterY = hArcvb.Center.Y
-        Finally
             If hArcvb IsNot Nothing Then DirectCast(hArcvb, IDisposable).Dispose()
-        End Try
 
         m_vaOuterArcInfo.Add(tARC)
 

@@ -148,13 +148,10 @@ ByRef wAnchor() As Anchor)
     ' of 12 over a half-chord of 18, radius (18² + 12²) / 24 = 19.5, and centre (18, 72.5).
     wOuterArcR = ArcFrom3Points(wX3, wY3, wX2, wY2, wX1, wY1)
 
-    Try
         wOuterArcInfoType.NewRadius = wOuterArcR.Radius
         wOuterArcInfoType.NewCenterX = wOuterArcR.Center.X
         wOuterArcInfoType.NewCenterY = wOuterArcR.Center.Y
-    Finally
         If wOuterArcR IsNot Nothing Then wOuterArcR.Dispose()
-    End Try
     m_vaOuterArcInfo.Add(wOuterArcInfoType)
 
     Exit Sub

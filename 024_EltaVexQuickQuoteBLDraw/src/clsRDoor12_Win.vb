@@ -149,13 +149,10 @@ ByRef wAnchor() As Anchor)
     ' 56.2).
     wOuterArcR = ArcFrom3Points(wX3, wY3, wX2, wY2, wX1, wY1)
 
-    Try
         wOuterArcInfoType.NewRadius = wOuterArcR.Radius
         wOuterArcInfoType.NewCenterX = wOuterArcR.Center.X
         wOuterArcInfoType.NewCenterY = wOuterArcR.Center.Y
-    Finally
         If wOuterArcR IsNot Nothing Then wOuterArcR.Dispose()
-    End Try
     m_vaOuterArcInfo.Add(wOuterArcInfoType)
 
     Exit Sub

@@ -123,13 +123,10 @@ ByRef wAnchor() As Anchor)
     ' 96 gives a rise of 14.4, radius (324 + 207.36) / 28.8 = 18.45, and centre (18, 77.55).
     wOuterArcR = ArcFrom3Points(wX3, wY3, wX2, wY2, wX1, wY1)
 
-    Try
         wOuterArcInfoType.NewRadius = wOuterArcR.Radius
         wOuterArcInfoType.NewCenterX = wOuterArcR.Center.X
         wOuterArcInfoType.NewCenterY = wOuterArcR.Center.Y
-    Finally
         If wOuterArcR IsNot Nothing Then wOuterArcR.Dispose()
-    End Try
     m_vaOuterArcInfo.Add(wOuterArcInfoType)
 
     Exit Sub

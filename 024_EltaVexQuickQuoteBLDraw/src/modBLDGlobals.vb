@@ -19,6 +19,10 @@ Module modBLDGlobals
     Public g_bCopyDLO As Boolean
     Public g_BarWork As BarWorkTypes
     Public g_WinType As WindowTypes
+    ' The arc and line entities of a half-round template, cleared before its anchors are found.
+    Public g_ArcLineEntityHandles() As ULong
+    Public g_ArcLineEntities() As DxfEntity
+    Public g_ArcLineEntitieIndex() As Integer
     Public g_PrintDate As Boolean
     Public g_ExportDXF As Boolean
     Public g_bDimC As Boolean

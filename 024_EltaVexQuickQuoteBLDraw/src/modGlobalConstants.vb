@@ -54,6 +54,14 @@ Public Module modGlobalConstants
     Public Const ARROW_UP As Integer = 3
     Public Const ARROW_DOWN As Integer = 4
 
+    ''' <summary>
+    ''' The line styles that DrawBarSegment takes for a mullion. A mullion line is a segment
+    ''' along Y at a fixed X, the form DrawBarSegment draws for BreakHorz.
+    ''' </summary>
+    Public Enum MullionStyleTypes
+        mywMullionStyleLine = Interfaces.BLDraw.BarWorkTypes.BreakHorz
+    End Enum
+
 #End Region
 
 #Region "Structures and User Defined Types"

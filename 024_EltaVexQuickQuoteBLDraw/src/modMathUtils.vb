@@ -361,15 +361,12 @@ RoutineError:
 
             ' Return computes the rounded Y before the Finally runs, so the point is disposed only
             ' after it has been read. The caller owns each DxfPoint from ArcCoord.
-            Try
                 If Not pt Is Nothing Then
                     Return RndDbl(pt.Position.Y, MAX_DEC)
                 End If
-            Finally
                 If Not pt Is Nothing Then
                     pt.Dispose()
                 End If
-            End Try
         End If
 
         Return 0.0#
@@ -783,14 +780,11 @@ RoutineError:
         If oArcEntity.EntityType = "ARC" Then
             Dim arc As WW.Cad.Model.Entities.DxfArc = CType(oArcEntity, WW.Cad.Model.Entities.DxfArc)
             Dim pt As DxfPoint = ArcCoord(arc.Center.X, arc.Center.Y, arc.Radius, arc.StartAngle)
-            Try
                 dVal = RndDbl(pt.Position.Y, MAX_DEC)
                 dStartArcX = RndDbl(pt.Position.X, MAX_DEC)
-            Finally
                 If Not pt Is Nothing Then
                     pt.Dispose()
                 End If
-            End Try
         End If
 
         Return dVal
@@ -845,14 +839,11 @@ RoutineError:
             Dim arc As WW.Cad.Model.Entities.DxfArc = CType(oArcEntity, WW.Cad.Model.Entities.DxfArc)
             Dim pt As DxfPoint = ArcCoord(arc.Center.X, arc.Center.Y, arc.Radius, arc.EndAngle)
 
-            Try
                 dVal = RndDbl(pt.Position.Y, MAX_DEC)
                 dEndArcX = RndDbl(pt.Position.X, MAX_DEC)
-            Finally
                 If Not pt Is Nothing Then
                     pt.Dispose()
                 End If
-            End Try
         End If
 
         Return dVal
@@ -903,7 +894,7 @@ ROUTINE_ERROR:
     ''             It does not always round accurately. In the case of
     ''             10.28*100=1028 and rounded becomes x.x8
     '------------------------------------------------------------------------------
-    Public Function RndDbl(ByVal dX As Double, ByVal dPlaces As Double) As Double
+    Public Function RndDbl(ByVal dX As Double, Optional ByVal dPlaces As Double = 4) As Double
 
         On Error GoTo ROUTINE_ERROR
         ' Int takes the floor, so this truncates rather than rounds, and negative values move away
@@ -1458,13 +1449,10 @@ ROUTINE_ERROR:
         On Error GoTo ROUTINE_ERROR
 
         Dim pt As DxfPoint = EllipseCoord(ellipse, ellipse.StartParameter)
-        Try
             Return RndDbl(pt.Position.X, MAX_DEC)
-        Finally
             If Not pt Is Nothing Then
                 pt.Dispose()
             End If
-        End Try
 
         Exit Function
 
@@ -1506,13 +1494,10 @@ ROUTINE_ERROR:
 
         Dim pt As DxfPoint = EllipseCoord(ellipse, ellipse.EndParameter)
 
-        Try
             Return RndDbl(pt.Position.X, MAX_DEC)
-        Finally
             If Not pt Is Nothing Then
                 pt.Dispose()
             End If
-        End Try
 
         Exit Function
 
@@ -1553,13 +1538,10 @@ ROUTINE_ERROR:
         On Error GoTo ROUTINE_ERROR
 
         Dim pt As DxfPoint = EllipseCoord(ellipse, ellipse.StartParameter)
-        Try
             Return RndDbl(pt.Position.Y, MAX_DEC)
-        Finally
             If Not pt Is Nothing Then
                 pt.Dispose()
             End If
-        End Try
 
         Exit Function
 
@@ -1599,13 +1581,10 @@ ROUTINE_ERROR:
         On Error GoTo ROUTINE_ERROR
 
         Dim pt As DxfPoint = EllipseCoord(ellipse, ellipse.EndParameter)
-        Try
             Return RndDbl(pt.Position.Y, MAX_DEC)
-        Finally
             If Not pt Is Nothing Then
                 pt.Dispose()
             End If
-        End Try
 
         Exit Function
 

@@ -93,7 +93,7 @@ Partial Module modUtils
                             ' Joins the two handings into one key, for example "S" and "R" give
                             ' "SR".
                             sCombined = sHand1 & sHand2
-                            Select Case g_WinType
+                            Select Case CInt(g_WinType)
                                 ' Types 330 to 373 and 59, and types 50 to 55, choose opposite
                                 ' sections for the same pair. "SR" uses section 1 here and section
                                 ' 2 below, and "LS" uses section 2 here and section 1 below. Any

@@ -88,7 +88,7 @@ Partial Friend Module modUtils
             ' Nothing else is drawn for this window.
             DoSpecial_Handing()
         Else
-            Select Case g_WinType
+            Select Case CInt(g_WinType)
                 Case DrawingFunctions.TYP_408_COMMERCIAL_DOOR, DrawingFunctions.TYP_922_SLIDING_PATIO_DOOR
                     Comm_Door_Handing()
 

@@ -213,7 +213,7 @@ ERROR_HANDLER:
     ''' <param name="dTest">the value to test against</param>
     ''' <returns>boolean</returns>
     ''' <remarks></remarks>
-    Public Function CompareEQ(ByVal dpnt As Double, ByVal dTest As Double, ByVal dTOL As Double) As Boolean
+    Public Function CompareEQ(ByVal dpnt As Double, ByVal dTest As Double, Optional ByVal dTOL As Double = 0.05) As Boolean
         ' Both ends of the band are inclusive, e.g. CompareEQ(9.97, 10, 0.05) is True. A negative
         ' dTOL makes this always False.
         If dpnt >= dTest - dTOL And dpnt <= dTest + dTOL Then

@@ -700,6 +700,14 @@ Partial Public MustInherit Class AttributeItemBase
         End If
     End Sub
 
+    Protected Overridable Sub OnUpdateTimerElapsed(sender As Object, e As ElapsedEventArgs)
+        StopUpdateTimer()
+    End Sub
+
+    Protected Overridable Function GetComboBoxItemList() As List(Of String)
+        Return New List(Of String)
+    End Function
+
     Protected Sub UpdateAttribute(newValue As String)
         Me.UpdateAttribute(newValue, False)
     End Sub
@@ -805,7 +813,7 @@ Partial Public MustInherit Class AttributeItemBase
                 RaiseEvent ShowHelpRequest(Me, New ShowHelpRequestEventArgs(m_attr))
             End If
         Catch ex As Exception
-            ex.HandleException()
+            HandleException(ex)
         End Try
     End Sub
 
@@ -815,7 +823,7 @@ Partial Public MustInherit Class AttributeItemBase
 
             ctrlTextBox.SelectAll()
         Catch ex As Exception
-            ex.HandleException()
+            HandleException(ex)
         End Try
     End Sub
 
@@ -825,7 +833,7 @@ Partial Public MustInherit Class AttributeItemBase
 
             ctrlTextBox.Select(0, 0)
         Catch ex As Exception
-            ex.HandleException()
+            HandleException(ex)
         End Try
     End Sub
 
@@ -840,7 +848,7 @@ Partial Public MustInherit Class AttributeItemBase
                 ctrlTextBox.Select(0, 0)
             End If
         Catch ex As Exception
-            ex.HandleException()
+            HandleException(ex)
         End Try
     End Sub
 
@@ -852,7 +860,7 @@ Partial Public MustInherit Class AttributeItemBase
         Try
             PositionControls()
         Catch ex As Exception
-            ex.HandleException()
+            HandleException(ex)
         End Try
     End Sub
 

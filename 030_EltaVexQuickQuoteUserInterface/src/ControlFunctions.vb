@@ -213,7 +213,7 @@ ErrorHandler:
 			includeSpacer = True
 		End If
 
-		Dim catalog As CatalogManager.ICatalog
+		Dim catalog As Interfaces.CatalogManager.ICatalog
 
 		For Each catalog In QQContainer.CatalogManager.Catalogs
 			If catalog.Enabled Then
@@ -376,7 +376,7 @@ ErrorHandler:
 		On Error GoTo ErrorHandler
 
 		Dim currentCountry As String
-		Dim country As OrderEngine.ICountry
+		Dim country As Interfaces.OrderEngine.ICountry
 
 		' The text is read before Items.Clear, which clears the current selection.
 		currentCountry = combo.Text
@@ -406,12 +406,12 @@ ErrorHandler:
 	Public Sub PopulateStateComboBox(ByVal cboState As ComboBox, ByVal cboCountry As ComboBox)
 		On Error GoTo ErrorHandler
 
-		Dim country As OrderEngine.ICountry = Nothing
-		Dim state As OrderEngine.IState
+		Dim country As Interfaces.OrderEngine.ICountry = Nothing
+		Dim state As Interfaces.OrderEngine.IState
 		Dim currentState As String = String.Empty
 
 		If QQContainer.OrderEngine.Countries.Contains(cboCountry.Text) Then
-			country = CType(QQContainer.OrderEngine.Countries(cboCountry.Text), OrderEngine.ICountry)
+			country = CType(QQContainer.OrderEngine.Countries(cboCountry.Text), Interfaces.OrderEngine.ICountry)
 		End If
 
 		If cboState.Enabled Then
@@ -457,7 +457,7 @@ ErrorHandler:
 	Public Sub PopulateZipCodeComboBox(ByVal combo As ComboBox)
 		On Error GoTo ErrorHandler
 
-		Dim zip As OrderEngine.IZipCode
+		Dim zip As Interfaces.OrderEngine.IZipCode
 		Dim currentZip As String = combo.Text
 
 		combo.BeginUpdate()
@@ -485,7 +485,7 @@ ErrorHandler:
 																		 ByVal defaultStateCaption As String, ByVal defaultZipCaption As String)
 		On Error GoTo ErrorHandler
 
-		Dim country As OrderEngine.ICountry = Nothing
+		Dim country As Interfaces.OrderEngine.ICountry = Nothing
 		' "USA" in any letter case is mapped to the "UNITED STATES" entry before the country
 		' lookup.
 		If StrComp(cboCountry.Text, "USA", CompareMethod.Text) = 0 Then
@@ -499,7 +499,7 @@ ErrorHandler:
 		' An empty country leaves both captions unchanged but still reloads the state list.
 		If Not String.IsNullOrEmpty(cboCountry.Text) Then
 			If QQContainer.OrderEngine.Countries.Contains(cboCountry.Text) Then
-				country = CType(QQContainer.OrderEngine.Countries(cboCountry.Text), OrderEngine.ICountry)
+				country = CType(QQContainer.OrderEngine.Countries(cboCountry.Text), Interfaces.OrderEngine.ICountry)
 			End If
 
 			If country Is Nothing Then
@@ -771,6 +771,7 @@ ErrorHandler:
 	''' Calls must be paired, False before a batch of changes and True after, or the control is
 	''' left without redrawing.
 	''' </summary>
+	<System.Runtime.CompilerServices.Extension>
 	Public Sub SetControlRepaint(ByVal control As Control, ByVal allowRepaint As Boolean)
 		On Error GoTo ErrorHandler
 

@@ -175,7 +175,7 @@ Friend Class FCommercialProjectList
 
         For Each i As ListViewItem In uxProjectListView.SelectedItems
             If i.Selected Then
-                SelectedProject = New Presenters.ProjectPresenter.ProjectResponse
+                SelectedProject = New ProjectResponse
                 SelectedProject.ProjectId = i.SubItems(EProjectListViewColumns.ProjectId).Text
                 SelectedProject.Title = i.SubItems(EProjectListViewColumns.ProjectTitle).Text
                 ' Parses the text written by LoadProjectList. This only works if those three

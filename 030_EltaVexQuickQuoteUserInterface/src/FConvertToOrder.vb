@@ -210,7 +210,7 @@ ErrorHandler:
                 quote.Convert = True
                 quote.NewPO = conversionData.OrderPO
 
-                uxProgressLabel.Text = String.Format(GetUIString(Enumerations.EQuoteMessages.CreatingOrder, conversionType))
+                uxProgressLabel.Text = String.Format(GetUIString(UIManager.Enumerations.EQuoteMessages.CreatingOrder, conversionType))
                 IncrementProgress()
 
                 ' ConvertToOrder fills this dictionary. The loop below reads each key as the
@@ -724,12 +724,14 @@ ErrorHandler:
             Dim comboBox As ComboBox = TryCast(e.Control, ComboBox)
             If comboBox IsNot Nothing Then
                 RemoveHandler comboBox.SelectedIndexChanged, AddressOf OnComboBoxSelectedIndexChanged
-                AddHandler comboBox.SelectedIndexChanged, AddressOf OnComboBoxSelectedIndexChanged
+                RemoveHandler comboBox.SelectedIndexChanged, AddressOf OnBuildingComboBoxSelectedIndexChanged
+                AddHandler comboBox.SelectedIndexChanged, AddressOf OnBuildingComboBoxSelectedIndexChanged
             End If
         End If
         If uxDataGridView.CurrentCell.ColumnIndex = uxConstructionTypeColumn.Index Then
             Dim comboBox As ComboBox = TryCast(e.Control, ComboBox)
             If comboBox IsNot Nothing Then
+                RemoveHandler comboBox.SelectedIndexChanged, AddressOf OnBuildingComboBoxSelectedIndexChanged
                 RemoveHandler comboBox.SelectedIndexChanged, AddressOf OnComboBoxSelectedIndexChanged
                 AddHandler comboBox.SelectedIndexChanged, AddressOf OnComboBoxSelectedIndexChanged
             End If

@@ -49,7 +49,7 @@ Friend Class FConvertToOrder_NU
     ''' Keyed by detail and passed into every reprice. It is never cleared, so entries build up
     ''' across all quotes in a run.
     ''' </summary>
-    Private m_lineitems As New Generic.Dictionary(Of Interfaces.OrderEngine.IDetail, Interfaces.Attributer.ILineItem)
+    Private m_lineitems As New System.Collections.Generic.Dictionary(Of Interfaces.OrderEngine.IDetail, Interfaces.Attributer.ILineItem)
     Public Property bConverted As Boolean = False
 #End Region
 
@@ -125,7 +125,7 @@ errHandler:
             Refresh()
 
             Dim total As Integer = 0
-            For Each data In m_quotesToConvert
+            For Each data As MyConversionData In m_quotesToConvert
                 total += data.Quote.Details.Count
             Next
 
@@ -170,7 +170,7 @@ errHandler:
 
                 ' ConvertToOrder receives this dictionary. Afterwards it is read as quote detail
                 ' mapped to order detail.
-                Dim lineItemLUT As New Generic.Dictionary(Of Interfaces.OrderEngine.IDetail, Interfaces.OrderEngine.IDetail)
+                Dim lineItemLUT As New System.Collections.Generic.Dictionary(Of Interfaces.OrderEngine.IDetail, Interfaces.OrderEngine.IDetail)
 
                 Dim converted = QQContainer.OrderEngine.Quotes.ConvertToOrder(quote, QQContainer.Settings.UserName, m_convertToReplacementOrder, lineItemLUT)
 
@@ -296,7 +296,7 @@ errHandler:
             Dim selectedData As MyConversionData = Nothing
             If selectedRow IsNot Nothing Then selectedData = selectedRow.Tag
             .Rows.Clear()
-            For Each data In m_quotesToConvert
+            For Each data As MyConversionData In m_quotesToConvert
                 Dim idx As Integer = .Rows.Add()
                 Dim datagridviewrow As DataGridViewRow = .Rows(idx)
                 datagridviewrow.Tag = data

@@ -50,7 +50,7 @@ Friend Class FCustomerEdit
     ''' </summary>
     Public Sub New(ByVal initialCustomerName As String)
         Me.New(Nothing, Guid.Empty, ECustomerEditPropPgs.pgAddress, initialCustomerName, String.Empty, String.Empty, String.Empty, _
-            String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
+            String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
     End Sub
 
     ''' <summary>

@@ -296,7 +296,7 @@ Err_:
         HuntERR31.ErrorIn("FDebug.LoadAttributerTab(lineitem)", lineitem, 43)
     End Sub
 
-    Private Sub LoadBLDrawTab(catalog As ICatalog, pdxRef As IPrintDrawXRef)
+    Private Sub LoadBLDrawTab(catalog As Interfaces.CatalogManager.ICatalog, pdxRef As IPrintDrawXRef)
         On Error GoTo Err_
         Dim Handings() As String
         Dim DrawingName As String
@@ -404,7 +404,7 @@ Err_:
 
     Private Sub LoadComponentsTab()
         On Error GoTo Err_
-        Dim catalog As ICatalog
+        Dim catalog As Interfaces.CatalogManager.ICatalog
         Dim sb As New System.Text.StringBuilder(1000)
 
         For Each catalog In MyQuickQuoteContainerProperty.QQContainer.CatalogManager.Catalogs
@@ -762,7 +762,7 @@ Err_:
         End If
     End Sub
 
-    Private Sub LoadMiscellaneousTab(catalog As ICatalog, detail As IDetail, lineitem As ILineItem)
+    Private Sub LoadMiscellaneousTab(catalog As Interfaces.CatalogManager.ICatalog, detail As IDetail, lineitem As ILineItem)
         '*** Update Miscellaneous Tab
         Dim maskType As String = String.Empty
         Dim mask As String = String.Empty
@@ -816,7 +816,7 @@ Err_:
             Dim tempCBI As LineItemComboData
             Dim lineItem As ILineItem
             Dim pdxRef As IPrintDrawXRef
-            Dim catalog As ICatalog
+            Dim catalog As Interfaces.CatalogManager.ICatalog
 
             tempCBI = CType(uxCurrentLineComboBox.SelectedItem, LineItemComboData)
             lineItem = tempCBI.LineItem
@@ -1013,7 +1013,7 @@ Err_:
 
         Dim tempCBI As LineItemComboData
         Dim lineitem As ILineItem
-        Dim catalog As ICatalog
+        Dim catalog As Interfaces.CatalogManager.ICatalog
         Dim detail As IDetail
         Dim rb As ItemPriceReportBuilder
 

@@ -42,7 +42,7 @@ Public Class FDoorCodeHelper
 #End Region
 
 #Region "Constructors"
-    Public Sub New(quote As OrderEngine.IQuote, doorcode As String)
+    Public Sub New(quote As Interfaces.OrderEngine.IQuote, doorcode As String)
         InitializeComponent()
         'Should use whatever DoorCode is passed in
         If String.IsNullOrEmpty(doorcode) Then

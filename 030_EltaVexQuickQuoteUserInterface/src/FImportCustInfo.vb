@@ -358,7 +358,7 @@ ErrorHandler:
 
     Else
       Select Case e.Status
-        Case Enumerations.EHttpRequestStatus.Done
+        Case UIManager.Enumerations.EHttpRequestStatus.Done
           'The file download is complete
 
           'Retrieve cust info data
@@ -395,7 +395,7 @@ ErrorHandler:
           RemoveHandler m_webRequest.StatusUpdate, AddressOf OnWebRequestStatusUpdate
           ' Clearing the request makes the block below restore the form.
           m_webRequest = Nothing
-        Case Enumerations.EHttpRequestStatus.Starting
+        Case UIManager.Enumerations.EHttpRequestStatus.Starting
           statusMessage = e.Description
 
           'Set the form to indicate web request is active
@@ -412,7 +412,7 @@ ErrorHandler:
           cmdCancel.Enabled = False
           cmdOK.Enabled = False
           optCustomerInfoLocation_File.Enabled = False
-        Case Enumerations.EHttpRequestStatus.InProgress
+        Case UIManager.Enumerations.EHttpRequestStatus.InProgress
           'Report the status of the file transfer
           statusMessage = e.Description
         Case Else
@@ -693,7 +693,7 @@ ErrorHandler:
             End With
             With optCustomerInfoLocation_Portal
               ' Builds a new font from the current one with only the style changed.
-              .Font = New Drawing.Font(.Font, FontStyle.Bold)
+              .Font = New System.Drawing.Font(.Font, FontStyle.Bold)
             End With
             With panCustomerInfoParams_Portal
               .Enabled = True
@@ -702,7 +702,7 @@ ErrorHandler:
             cmdOptionBorderRaised_File.Visible = True
             picOptionBorderSunken_File.Visible = False
             With optCustomerInfoLocation_File
-              .Font = New Drawing.Font(.Font, FontStyle.Regular)
+              .Font = New System.Drawing.Font(.Font, FontStyle.Regular)
             End With
             With panCustomerInfoParams_File
               .Enabled = False
@@ -727,14 +727,14 @@ ErrorHandler:
               .Visible = False
             End With
             With optCustomerInfoLocation_Portal
-              .Font = New Drawing.Font(.Font, FontStyle.Regular)
+              .Font = New System.Drawing.Font(.Font, FontStyle.Regular)
             End With
             panCustomerInfoParams_Portal.Enabled = False
             panCustomerInfoParams_Portal.Visible = False
             cmdOptionBorderRaised_File.Visible = False
             picOptionBorderSunken_File.Visible = True
             With optCustomerInfoLocation_File
-              .Font = New Drawing.Font(.Font, FontStyle.Bold)
+              .Font = New System.Drawing.Font(.Font, FontStyle.Bold)
             End With
             panCustomerInfoParams_File.Enabled = True
             panCustomerInfoParams_File.Visible = True

@@ -201,7 +201,7 @@ ErrorHandler:
         If m_importManager.QuoteList.Count > 0 Then
             If m_importManager.InvalidFiles.Count > 0 Then
                 Dim invalidFilesMessage As String = String.Format(My.Resources.I18nFImportWizard.TheFollowingFilesCouldNotBeImported, vbNewLine, Join(m_importManager.InvalidFiles.ToArray(), vbNewLine))
-                TaskDialog.TaskDialog.Show(invalidFilesMessage, MsgBoxStyle.OkOnly)
+                CustomControls.TaskDialog.TaskDialog.Show(invalidFilesMessage, MsgBoxStyle.OkOnly)
             End If
 
             GridInit()

@@ -13,15 +13,6 @@ Partial Friend Class FItem
 
 #Region "Constants"
 
-    ''' <summary>
-    ''' Widths are in pixels. The description column is later auto-sized to its content.
-    ''' </summary>
-    Private Const kmnSPDescriptionColumnPxWidth As Integer = 175
-    Private Const kmnSPItemNoColumnPxWidth As Integer = 60
-    Private Const kmnSPUOMColumnPxWidth As Integer = 40
-    Private Const kmnSPLeadTimeColumnPxWidth As Integer = 43
-    Private Const kmnSPPriceColumnPxWidth As Integer = 55
-
 #End Region
 
 #Region "Member Variables"
@@ -685,7 +676,7 @@ Present:
     Private Sub uxItemPropertiesMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxItemPropertiesMenuItem.Click
         On Error GoTo Present
 
-        EditItemProperties(Enumerations.ELineItemPropertyPages.AdditionalInformationPage)
+        EditItemProperties(UIManager.Enumerations.ELineItemPropertyPages.AdditionalInformationPage)
 
         Exit Sub
 
@@ -819,7 +810,7 @@ Present:
     Private Sub uxCommentsToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxCommentsToolStripButton.Click
         On Error GoTo Present
 
-        EditItemProperties(Enumerations.ELineItemPropertyPages.AdditionalInformationPage)
+        EditItemProperties(UIManager.Enumerations.ELineItemPropertyPages.AdditionalInformationPage)
 
         Exit Sub
 

@@ -12,7 +12,7 @@ Imports EltaVex.QuickQuote.UIManager.ErrorFunctions
 Partial Friend Class FItem
 	Inherits System.Windows.Forms.Form
 	
-	Private ReadOnly m_config As EltaVex.Configuration.IConfiguration = MyQuickQuoteContainerProperty.QQContainer.Configuration
+	Private ReadOnly m_config As Interfaces.IConfiguration = MyQuickQuoteContainerProperty.QQContainer.Configuration
 
 #Region "Form-level Variables"
 	'These references are common data/objects related to the quote being constructed/managed
@@ -67,7 +67,7 @@ Partial Friend Class FItem
 	Private m_previousCboPartNumberValue As String = String.Empty
 
 	Dim m_isLoading As Boolean = True
-	Dim m_logger As NLog.ILogger = NLog.LogManager.GetCurrentClassLogger()
+	Dim m_logger As NLog.Logger = NLog.LogManager.GetCurrentClassLogger()
 #End Region
 
 	Public Sub New(ByVal catalog As EltaVex.QuickQuote.Interfaces.CatalogManager.ICatalog,

@@ -1,8 +1,6 @@
 Partial Friend Class FItem
     Inherits Form
 
-    Private Const kmnSPLeadTimeColumnPxWidth As Integer = 43
-
     Private Sub uxPartNumberComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles uxPartNumberComboBox.SelectedIndexChanged
         On Error GoTo ErrorHandler
 

@@ -12,7 +12,6 @@ Partial Friend Class FItem
     Inherits System.Windows.Forms.Form
 
 #Region " Constants "
-    Private Const kmnSPLeadTimeColumnPxWidth As Integer = 43
 #End Region
 
 #Region " Private Member Variables "
@@ -229,7 +228,7 @@ L0:
 
         ' GetPartNumberList must return a list, because Count is read without a Nothing check.
         ' If the lookup raises an error, the handler makes this function return False.
-        Dim partNumberList As IPartNumberList = GetPartNumberList(genericDescription)
+        Dim partNumberList As ISkuList = GetPartNumberList(genericDescription)
 
         Return (partNumberList.Count > 0)
 L0:

@@ -21,8 +21,6 @@ Imports NLog
 Partial Friend Class FItem
     Inherits Form
 
-    Private Const kmnSPLeadTimeColumnPxWidth As Integer = 43
-
 #Region " Local Method "
     ''' <summary>
     ''' Shows a mulled sub-item and decides whether its line item can be kept, must change generic

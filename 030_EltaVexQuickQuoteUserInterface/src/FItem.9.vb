@@ -12,7 +12,6 @@ Imports Attributer = EltaVex.QuickQuote.Attributer
 Imports Common = EltaVex.QuickQuote.Attributer.Common
 Imports Configurator = EltaVex.QuickQuote.Configurator
 Imports ControlFunctions = EltaVex.QuickQuote.UIManager.ControlFunctions
-Imports CustomControls = EltaVex.CustomControls
 Imports I18nFunctions = EltaVex.QuickQuote.UIManager.I18nFunctions
 Imports EltaVex.CustomControls.TaskDialog
 Imports EltaVex.QuickQuote.UIManager.ErrorFunctions
@@ -399,7 +398,7 @@ L0:
       settings = QQContainer.Settings
       ' The calculator flag is stored as "1" or "0". RestoreFormUISettings shows the calculator
       ' only for 1.
-      settings.WriteProgramSetting(formName, "ShowCalculator", EltaVex.QuickQuote.UIManager.ComparisonFunctions.IfElse(uxCalculatorToolStripButton.Checked, "1", "0"))
+      settings.WriteProgramSetting(formName, "ShowCalculator", ComparisonFunctions.IfElse(uxCalculatorToolStripButton.Checked, "1", "0"))
       settings = Nothing
 
     End If

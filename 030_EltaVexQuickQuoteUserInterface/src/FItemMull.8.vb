@@ -266,7 +266,7 @@ ErrorHandler:
     End Sub
 
     Private Sub uxPerformanceDataToolStripButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxPerformanceDataToolStripButton.Click
-        EditItemProperties(Enumerations.ELineItemPropertyPages.DoorPerformance)
+        EditItemProperties(UIManager.Enumerations.ELineItemPropertyPages.DoorPerformance)
     End Sub
 
     Private Function GetSelectedGeneric() As IGeneric

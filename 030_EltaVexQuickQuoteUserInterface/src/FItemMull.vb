@@ -16,10 +16,9 @@ Partial Friend Class FItemMull
     Private WithEvents _mnuHelpReleaseNotes_0 As System.Windows.Forms.ToolStripMenuItem
 
     ''' <summary>
-    ''' Being Private, only this class can raise or handle this event. RaiseEvent does nothing when
-    ''' no handler is attached.
+    ''' Hands a warning to the quote screen. RaiseEvent does nothing when no handler is attached.
     ''' </summary>
-    Private Event ShowUserWarning As ShowUserWarningEventHandler
+    Public Event ShowUserWarning As ShowUserWarningEventHandler
 
     ''collections
     Private m_lineItems As Dictionary(Of IDetail, ILineItem)

@@ -33,6 +33,13 @@ Friend Class FItemTemplates
     End Enum
 
     ''' <summary>
+    ''' The first item of a list.
+    ''' </summary>
+    Private Enum EIndices
+        FirstItemIndex = 0
+    End Enum
+
+    ''' <summary>
     ''' The item template container. New and copied details are added and saved here at once, so
     ''' Cancel does not remove them.
     ''' </summary>

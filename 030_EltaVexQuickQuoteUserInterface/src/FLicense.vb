@@ -409,7 +409,7 @@ ERROR_HANDLER:
 
             '  update the UI
             Select Case e.Status
-                Case Enumerations.EHttpRequestStatus.Requested
+                Case UIManager.Enumerations.EHttpRequestStatus.Requested
                     ' Decrypt retrieved license info
                     lsLicense = Encryption.EnDeCrypt(e.Data, "ENCRYPTION_KEY_PLACEHOLDER")
 
@@ -436,7 +436,7 @@ ERROR_HANDLER:
                     RemoveHandler m_webRequest.StatusUpdate, AddressOf OnWebRequestStatusUpdate
                     m_webRequest = Nothing
 
-                Case Enumerations.EHttpRequestStatus.Requesting
+                Case UIManager.Enumerations.EHttpRequestStatus.Requesting
                     lsStatus = e.Description
 
                     '  disable the Portal textboxes
@@ -452,7 +452,7 @@ ERROR_HANDLER:
                     cmdOK.Enabled = False
                     optLicenseInfoLocation_File.Enabled = False
 
-                Case Enumerations.EHttpRequestStatus.Working
+                Case UIManager.Enumerations.EHttpRequestStatus.Working
                     lsStatus = e.Description
 
                 Case Else

@@ -63,7 +63,7 @@ Partial Friend Class FLineItemProperties
         Dim unitPrice As String = Nothing
         Dim showComments As Boolean
         Dim maxLocationLength As Integer
-        Dim perfDataList As New Generic.Dictionary(Of String, String)
+        Dim perfDataList As New System.Collections.Generic.Dictionary(Of String, String)
 
         ' The return value decides whether the performance tab is kept, and perfDataList
         ' supplies the label and value pairs shown on it.

@@ -38,7 +38,7 @@ Public Class FLogin
       If String.IsNullOrEmpty(userName) Then
         retVal = False
         If Not silent Then
-          MsgBox( My.Resources.I18nFLogin.PleaseEnterAUserNameOrSelectOneFromTheList, MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, My.Resources.I18nFLogin.NoUserName)
+          MsgBox( My.Resources.I18nFLogin.PleaseEnterAUserNameOrSelectOneFromTheList, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, My.Resources.I18nFLogin.NoUserName)
           If Me.uxUserNameComboBox.CanFocus Then uxUserNameComboBox.Focus()
         End If
       ElseIf Len(userName) > 20 Then

@@ -153,7 +153,7 @@ errHandler:
         If enabled = True Then
             ctrl.Enabled = True
             ' The back color is set along with Enabled so a disabled box looks inactive.
-            ctrl.BackColor = Drawing.Color.White
+            ctrl.BackColor = System.Drawing.Color.White
         Else
             ctrl.Enabled = False
             ctrl.BackColor = System.Drawing.SystemColors.Control

@@ -50,7 +50,7 @@ Partial Class FMassChange
         Me.uxCurrentValueColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.uxNewValueColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
         Me.uxStatusColumn = New System.Windows.Forms.DataGridViewTextBoxColumn()
-        Me.uxPanel = New EltaVex.CustomControls.ExtendedPanel()
+        Me.uxPanel = New ExtendedPanel()
         Me.uxCatalogComboBox = New System.Windows.Forms.ComboBox()
         Me.uxCatalogLabel = New System.Windows.Forms.Label()
         Me.uxTableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
@@ -421,7 +421,7 @@ Partial Class FMassChange
     Private WithEvents uxChangeAllButton As System.Windows.Forms.Button
     Private WithEvents uxPreviewButton As System.Windows.Forms.Button
     Private WithEvents uxPrintButton As System.Windows.Forms.Button
-    Private WithEvents uxPanel As EltaVex.CustomControls.ExtendedPanel
+    Private WithEvents uxPanel As ExtendedPanel
     Private WithEvents uxTableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Private WithEvents uxValueToChangeToPanel As Panel
     Private WithEvents uxTableLayoutPanel2 As TableLayoutPanel

@@ -975,7 +975,7 @@ errexit:
 
     Private Sub IChangeAllView_ShowMessageToUser(ByVal caption As String, ByVal message As String) Implements IChangeAllView.ShowMessageToUser
         Try
-            TaskDialog.TaskDialog.Show(message, MsgBoxStyle.Information, caption)
+            CustomControls.TaskDialog.TaskDialog.Show(message, MsgBoxStyle.Information, caption)
         Catch ex As Exception
             ' The caption and message are logged so the failed notice can be traced.
             m_logger.ErrorException(String.Format("caption={0}, message={1}", caption, message), ex)

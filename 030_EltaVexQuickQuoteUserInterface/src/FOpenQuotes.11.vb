@@ -388,6 +388,8 @@ ErrHandler:
         Else
             fileLocation = Path.Combine(creationLoc, "QQLMigration_" & fileNameIncrementer & ".qqe")
         End If
+        AddHandler QqeExporter.QuoteListLoaded, AddressOf QqeExporterLoadCatalogEventHandler
+        AddHandler QqeExporter.ExtFileCreated, AddressOf ExtFileCreatedEventHandler
         Try
             Try
                 _progressForm._progressText.Text = "loading catalog data for quotes to export...."
@@ -411,6 +413,8 @@ ErrHandler:
                 m_logger.Fatal(msg)
             End Try
         Finally
+            RemoveHandler QqeExporter.QuoteListLoaded, AddressOf QqeExporterLoadCatalogEventHandler
+            RemoveHandler QqeExporter.ExtFileCreated, AddressOf ExtFileCreatedEventHandler
         End Try
     End Sub
 

@@ -90,9 +90,9 @@ ERROR_HANDLER:
         'any of the quotes
         'Fix Issue #2078
         '----------------------------------------------------------------------
-        Dim quoteNumberList As Generic.List(Of String)
-        Dim invalidNumberList As New Generic.List(Of String)
-        Dim validNumberList As New Generic.List(Of String)
+        Dim quoteNumberList As System.Collections.Generic.List(Of String)
+        Dim invalidNumberList As New System.Collections.Generic.List(Of String)
+        Dim validNumberList As New System.Collections.Generic.List(Of String)
         Dim msg As String = String.Empty
         Dim abort As Boolean
 
@@ -583,7 +583,7 @@ ERROR_HANDLER:
 
         ' The Tag holds the catalog whose contacts are shown. A menu item without a catalog in its
         ' Tag does nothing.
-        Dim selectedCatalog As CatalogManager.ICatalog = CType(CType(sender, ToolStripMenuItem).Tag, CatalogManager.ICatalog)
+        Dim selectedCatalog As Interfaces.CatalogManager.ICatalog = CType(CType(sender, ToolStripMenuItem).Tag, Interfaces.CatalogManager.ICatalog)
         If selectedCatalog IsNot Nothing Then
             Using salesSupport As FSalesSupportContacts = New FSalesSupportContacts()
                 salesSupport.InitializeObject(selectedCatalog)

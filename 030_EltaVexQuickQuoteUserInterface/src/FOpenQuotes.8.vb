@@ -239,7 +239,7 @@ ErrorHandler:
 
         Dim quoteNumber As String
 
-        Dim selectionType As Enumerations.EQuoteSelectionTypes
+        Dim selectionType As UIManager.Enumerations.EQuoteSelectionTypes
 
         Dim oplog As EltaVex.QuickQuote.Interfaces.OrderEngine.IOperationLog
 
@@ -263,31 +263,31 @@ ErrorHandler:
         ' mixed. The counts come from IsOrder on each quote.
         If selectedWorkOrderCount = quoteList.Count Then
             If quoteList.Count = 1 Then
-                selectionType = Enumerations.EQuoteSelectionTypes.SingleOrder
+                selectionType = UIManager.Enumerations.EQuoteSelectionTypes.SingleOrder
             Else
-                selectionType = Enumerations.EQuoteSelectionTypes.MultipleOrders
+                selectionType = UIManager.Enumerations.EQuoteSelectionTypes.MultipleOrders
             End If
         ElseIf selectedQuoteCount = quoteList.Count Then
             If quoteList.Count = 1 Then
-                selectionType = Enumerations.EQuoteSelectionTypes.SingleQuote
+                selectionType = UIManager.Enumerations.EQuoteSelectionTypes.SingleQuote
             Else
-                selectionType = Enumerations.EQuoteSelectionTypes.MultipleQuotes
+                selectionType = UIManager.Enumerations.EQuoteSelectionTypes.MultipleQuotes
             End If
         Else
-            selectionType = Enumerations.EQuoteSelectionTypes.MixedOrderAndQuotes
+            selectionType = UIManager.Enumerations.EQuoteSelectionTypes.MixedOrderAndQuotes
         End If
 
         Dim quoteOrQuoteDescription As String
         ' More than 10 quotes shows only the count. From 2 to 10, each number goes on its own
         ' line. A single quote shows its number.
         If quoteList.Count > 10 Then
-            quoteOrQuoteDescription = String.Format(QuoteFunctions.GetUIString(Enumerations.EQuoteMessages.ConfirmQuoteDeletionMany, selectionType), CStr(quoteList.Count))
+            quoteOrQuoteDescription = String.Format(QuoteFunctions.GetUIString(UIManager.Enumerations.EQuoteMessages.ConfirmQuoteDeletionMany, selectionType), CStr(quoteList.Count))
         ElseIf quoteList.Count > 1 AndAlso quoteList.Count <= 10 Then
             quoteOrQuoteDescription = _
-                String.Format(QuoteFunctions.GetUIString(Enumerations.EQuoteMessages.ConfirmQuoteDeletion, selectionType), vbCrLf, Join(quoteList.ToArray(), vbCrLf))
+                String.Format(QuoteFunctions.GetUIString(UIManager.Enumerations.EQuoteMessages.ConfirmQuoteDeletion, selectionType), vbCrLf, Join(quoteList.ToArray(), vbCrLf))
         Else
             'Only show the quote number
-            quoteOrQuoteDescription = String.Format(QuoteFunctions.GetUIString(Enumerations.EQuoteMessages.ConfirmSingleQuoteDeletion, selectionType), quoteList(0))
+            quoteOrQuoteDescription = String.Format(QuoteFunctions.GetUIString(UIManager.Enumerations.EQuoteMessages.ConfirmSingleQuoteDeletion, selectionType), quoteList(0))
         End If
 
 

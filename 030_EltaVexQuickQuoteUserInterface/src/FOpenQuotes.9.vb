@@ -366,11 +366,11 @@ ErrHandler:
         ' Red (in use or locked) wins over blue (imported but not yet opened), which wins over the
         ' default color.
         If Not String.IsNullOrEmpty(quote.InUseBy) OrElse QuoteFunctions.IsLockQuote(quote) Then
-            foreColor = Drawing.Color.Red
+            foreColor = System.Drawing.Color.Red
         ElseIf m_importedUnopenedQuoteNumbers.Contains(quote.QuoteNumber) Then
-            foreColor = Drawing.Color.Blue
+            foreColor = System.Drawing.Color.Blue
         Else
-            foreColor = Drawing.SystemColors.WindowText
+            foreColor = System.Drawing.SystemColors.WindowText
         End If
 
         'replacement customer
@@ -476,6 +476,31 @@ ErrHandler:
         ' Passing Nothing as the number together with a quote type selects the new-quote path of
         ' the two-argument overload.
         ShowQuote(Nothing, newQuoteType)
+    End Sub
+
+    ''' <summary>
+    ''' Opens the quote window beside this list: FQuote_NU outside the USA, FQuote otherwise. With no
+    ''' quote number the window starts a new quote of newQuoteType. Its closing refreshes this list.
+    ''' </summary>
+    Private Sub ShowQuote(ByVal quoteNumber As String, ByVal newQuoteType As DefaultNewQuoteTypes)
+        On Error GoTo ErrHandler
+
+        Dim quote As IQuote = Nothing
+        If Not String.IsNullOrEmpty(quoteNumber) Then quote = m_quotes(quoteNumber)
+
+        Dim quoteForm As Form
+        If m_settings.nonUSA Then
+            quoteForm = New FQuote_NU(quote, newQuoteType)
+        Else
+            quoteForm = New FQuote(quote, newQuoteType)
+        End If
+        AddHandler quoteForm.FormClosing, AddressOf OnFQuoteFormClosing
+        quoteForm.MdiParent = Me.MdiParent
+        quoteForm.Show()
+        Exit Sub
+ErrHandler:
+        If HuntERR31.HuntERR31.ErrMustStop() Then Resume
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ShowQuote(quoteNumber,newQuoteType)", New Object() {quoteNumber, newQuoteType}, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

@@ -196,7 +196,7 @@ EH:
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
 		On Error GoTo EH
 
-		DialogResult = Windows.Forms.DialogResult.Cancel
+		DialogResult = System.Windows.Forms.DialogResult.Cancel
 		Me.Close()
 		Exit Sub
 
@@ -221,7 +221,7 @@ EH:
 			Else
 				.SelectedPath = My.Application.Info.DirectoryPath
 			End If
-			If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+			If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 				txtDrawings.Text = .SelectedPath
 			End If
 		End With
@@ -252,7 +252,7 @@ EH:
 				.InitialDirectory = My.Application.Info.DirectoryPath
 			End If
 
-			If .ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+			If .ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
 				txtPricingDatabase.Text = .FileName
 				' Puts the caret at the end so the file name stays visible in a long path.
 				txtPricingDatabase.SelectionStart = Len(.FileName)
@@ -285,7 +285,7 @@ EH:
 				' InitializeObject.
 				msDrawingsFolder = txtDrawings.Text
 				msMIDEVIOEngineDB = txtPricingDatabase.Text
-				DialogResult = Windows.Forms.DialogResult.OK
+				DialogResult = System.Windows.Forms.DialogResult.OK
 				Me.Close()
 		End Select
 

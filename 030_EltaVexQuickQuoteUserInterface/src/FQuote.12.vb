@@ -254,7 +254,7 @@ L0:
 
 #Region "Menu Events"
 
-    Private Sub uxHelpCatalogSupportMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxHelpCatalogSupportMenuItem.Click
+    Private Sub uxHelpCatalogSupportMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Using frm As New FSalesSupportContacts
             frm.InitializeObject(m_activeCatalog)
             frm.ShowDialog()

@@ -42,7 +42,7 @@ Partial Friend Class FQuote
     Private m_isSavingPdfOrXmlOrder As Boolean
     Private m_catalogManager As ICatalogManager = MyQuickQuoteContainerProperty.QQContainer.CatalogManager
     Private m_orderEngine As IOrderEngine = MyQuickQuoteContainerProperty.QQContainer.OrderEngine
-    Private m_settings As IQuickQuoteSettings = MyQuickQuoteContainerProperty.QQContainer.Settings
+    Private m_settings As ISettings = MyQuickQuoteContainerProperty.QQContainer.Settings
     Private m_logger As Logger = LogManager.GetCurrentClassLogger()
     Private m_lineItemsOriginalQuantity As IDictionary
     Private m_headerChangedInfo As Boolean = False
@@ -147,7 +147,7 @@ Partial Friend Class FQuote
                                 '20140212 - Add code to replace an incorrect or missing entity
                                 If currentCatalog.Visible Then
                                     Dim entityID As String = detail.Entity
-                                    Dim entity As CatalogManager.IEntity = currentCatalog.Entities(entityID)
+                                    Dim entity As Interfaces.CatalogManager.IEntity = currentCatalog.Entities(entityID)
                                     If entity IsNot Nothing Then
                                         If Not entity.IsEnabled AndAlso Not String.IsNullOrEmpty(entity.ConvertTo) Then
                                             entityID = entity.ConvertTo

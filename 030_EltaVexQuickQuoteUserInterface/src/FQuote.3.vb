@@ -439,18 +439,13 @@ ErrorHandler:
         ' Images read back from an ImageList are copies, so the button keeps its bitmap after the
         ' list is disposed. The list is only used to apply 24-bit depth, 16x16 size and magenta
         ' transparency to the resource.
-        Dim buttonImageList As New ImageList
-        Try
+        Using buttonImageList As New ImageList
             buttonImageList.ColorDepth = ColorDepth.Depth24Bit
             buttonImageList.ImageSize = New Size(16, 16)
             buttonImageList.TransparentColor = Color.Magenta
             buttonImageList.Images.Add(My.Resources.Magnify_16x16_8Bit)
             uxSoldToCustomerLookupButton.Image = buttonImageList.Images(0)
-        Finally
-            If buttonImageList IsNot Nothing Then
-                buttonImageList.Dispose()
-            End If
-        End Try
+        End Using
 
         ' Read-only customer files also disable phone entry and the discounts view.
         If m_orderEngine.Customers.IsReadOnly Then

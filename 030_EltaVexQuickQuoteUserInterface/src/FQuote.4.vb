@@ -70,13 +70,13 @@ Partial Class FQuote
                 ' The read-only look is reset on each refresh, whatever colour the box had
                 ' before.
                 With uxListTotalTextBox
-                    .BackColor = Drawing.SystemColors.Control
+                    .BackColor = System.Drawing.SystemColors.Control
                     .Text = ConvertToCurrency(listTotal)
                 End With
 
                 With uxNetTotalTextBox
                     .Text = ConvertToCurrency(m_quote.NetTotal)
-                    .BackColor = Drawing.SystemColors.Control
+                    .BackColor = System.Drawing.SystemColors.Control
                 End With
 
                 'STP12307 all replacement orders show payment 
@@ -163,7 +163,7 @@ Partial Class FQuote
                 Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.Active,
                      InstallationMaterialsBeltevexImplementation.EInstMatStatus.ActiveCommercial
                     uxInstallationMaterialsButton.Enabled = True
-                    uxInstallationMaterialsButton.BackColor = Drawing.Color.Lime
+                    uxInstallationMaterialsButton.BackColor = System.Drawing.Color.Lime
             End Select
 
             'display the installation materials button only if required

@@ -176,7 +176,7 @@ ErrorHandler:
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
-        Private Sub OnHelpSalesSupportClick(sender As Object, e As EventArgs) Handles uxHelpWarrantyMenuItem.Click
+        Private Sub OnHelpSalesSupportClick(sender As Object, e As EventArgs) Handles uxHelpCatalogSupportMenuItem.Click
             On Error GoTo ErrorHandler
 
             Using dlg As New FSalesSupportContacts

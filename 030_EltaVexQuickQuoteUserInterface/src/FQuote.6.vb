@@ -648,35 +648,5 @@ HandleError:
 
 #End Region
 
-#Region "Interface"
-
-#Region "IMDIChildToolStrip"
-
-#Region "Access Properties"
-
-    ''' <summary>
-    ''' Exposes the product group pictures, which are keyed by ProductGroupID plus "Z".
-    ''' </summary>
-    Public ReadOnly Property ImageList() As System.Windows.Forms.ImageList Implements IMdiChildToolStrip.ImageList
-        Get
-            Return ilsProductGroupGraphics
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Exposes the product group toolbar, the same strip whose buttons are rebuilt in
-    ''' RefreshProductGroupToolBar.
-    ''' </summary>
-    Public ReadOnly Property ToolStrip() As System.Windows.Forms.ToolStrip Implements IMdiChildToolStrip.ToolStrip
-        Get
-            Return uxProductGroupsToolBar
-        End Get
-    End Property
-
-#End Region
-
-#End Region
-
-#End Region
 
 End Class

@@ -319,7 +319,7 @@ End Sub
 Private Sub OnViewCommentsClick(sender As Object, e As EventArgs) Handles uxToolBarCommentsButton.Click
     On Error GoTo ErrHandler
 
-    EditQuoteHeader(Enumerations.EQuoteHeaderPropertyPages.comments)
+    EditQuoteHeader(UIManager.Enumerations.EQuoteHeaderPropertyPages.comments)
     SetCommentsIcon(m_quote)
 
     Exit Sub
@@ -528,7 +528,7 @@ End Sub
 
 #Region "Need to invoke form to edit quote header"
 
-Private Sub EditQuoteHeader(Optional iePage As Enumerations.EQuoteHeaderPropertyPages = CType(Nothing, Enumerations.EQuoteHeaderPropertyPages))
+Private Sub EditQuoteHeader(Optional iePage As UIManager.Enumerations.EQuoteHeaderPropertyPages = CType(Nothing, UIManager.Enumerations.EQuoteHeaderPropertyPages))
     On Error GoTo ErrHandler
 
     ' Ensure we copy any potential changes from the minheader before we invoke

@@ -356,7 +356,7 @@ ErrorHandler:
             Case SendMenuItems.SendPDF
                 ' Only lines with a positive line number go into the PDF.
                 Dim details As List(Of Interfaces.OrderEngine.IDetail) = quote.Details.Where(Function(d) d.LineNumber > 0).ToList()
-                Dim fileName As String = ReportFunctions.ExportToPdf(Me, quote, details, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, Interfaces.Settings.QuoteLineOptionsType.Bold = m_settings.LineOptions, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), Drawing.Printing.PaperKind.Custom, True, PictureLocationTypes.Right, Nothing, Me)
+                Dim fileName As String = ReportFunctions.ExportToPdf(Me, quote, details, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, Interfaces.Settings.QuoteLineOptionsType.Bold = m_settings.LineOptions, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), System.Drawing.Printing.PaperKind.Custom, True, PictureLocationTypes.Right, Nothing, Me)
 
                 ' A failed or cancelled export adds no attachment, but the e-mail is still
                 ' sent.
@@ -366,7 +366,7 @@ ErrorHandler:
                 ' In the combined case the export file is attached before the PDF.
                 filePaths.Add(BuildQuoteQQE())
                 Dim details As List(Of Interfaces.OrderEngine.IDetail) = quote.Details.Where(Function(d) d.LineNumber > 0).ToList()
-                Dim fileName As String = ReportFunctions.ExportToPdf(Me, quote, details, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, Interfaces.Settings.QuoteLineOptionsType.Bold = m_settings.LineOptions, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), Drawing.Printing.PaperKind.Custom, True, PictureLocationTypes.Right, Nothing, Me)
+                Dim fileName As String = ReportFunctions.ExportToPdf(Me, quote, details, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, Interfaces.Settings.QuoteLineOptionsType.Bold = m_settings.LineOptions, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), System.Drawing.Printing.PaperKind.Custom, True, PictureLocationTypes.Right, Nothing, Me)
 
                 If Not String.IsNullOrEmpty(fileName) AndAlso IO.File.Exists(fileName) Then filePaths.Add(fileName)
 

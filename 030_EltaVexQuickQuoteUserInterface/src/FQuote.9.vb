@@ -90,7 +90,7 @@ Partial Class FQuote
                     End If
 
                     ' Add the items to the listview
-                    item = uxLineItemsListView.Items.Add("S" & detail.ItemKey, detail.LineNumber, String.Empty)
+                    item = uxLineItemsListView.Items.Add("S" & detail.ItemKey, CStr(detail.LineNumber), String.Empty)
 
                     ' Type
                     ControlFunctions.UpdateListViewSubItemText(item, uxLineItemsListViewTypeColumnHeader.Index, QuoteFunctions.LineItemProductGroupShortDescription(detail))
@@ -601,10 +601,10 @@ L0:
             ' copied, then the quote is repriced, then the list is redrawn, so the list shows the
             ' new prices.
             If targetQuote.Details.Count > 0 Then
-                Dim UpdateLineItemMessage As String = QuoteFunctions.GetUIString(Enumerations.EQuoteMessages.UpdateLineItemDiscountsOnApply, targetQuote)
+                Dim UpdateLineItemMessage As String = QuoteFunctions.GetUIString(UIManager.Enumerations.EQuoteMessages.UpdateLineItemDiscountsOnApply, targetQuote)
                 If TaskDialog.Show(UpdateLineItemMessage, MsgBoxStyle.Question Or MsgBoxStyle.YesNo, My.Resources.I18nFQuote.UpdateLineItemDiscounts) = DialogResult.Yes Then
                     'Update the line item discounts
-                    QuoteFunctions.UpdateLineItemDiscounts(targetQuote, Enumerations.ELineItemDiscountChangeModes.DiscountCopying)
+                    QuoteFunctions.UpdateLineItemDiscounts(targetQuote, UIManager.Enumerations.ELineItemDiscountChangeModes.DiscountCopying)
                     targetQuote.UpdatePrice()
                     RefreshLineItems()
                 End If

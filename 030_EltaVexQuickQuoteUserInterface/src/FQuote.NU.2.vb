@@ -320,7 +320,7 @@ ErrorHandler:
 
     End Sub
 
-    Private Sub uxHelpCatalogSupportMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles uxHelpCatalogSupportMenuItem.Click
+    Private Sub uxHelpCatalogSupportMenuItem_Click(sender As System.Object, e As System.EventArgs)
         Using dlg As New FSalesSupportContacts
             dlg.InitializeObject(m_activeCatalog)
             dlg.ShowDialog()

@@ -14,9 +14,6 @@ Partial Friend Class FQuote_NU
 
 #Region " Properties "
 
-    Private Property uxLineItemsListView As ListView
-    Private Property uxSoldToCustomerNameComboBox As ComboBox
-    Private Property uxSoldToCustomerNameLabel As Label
     Private ToolTip1 As ToolTip
     Private WithEvents uxViewProductPicturesLargeToolStripMenuItem As ToolStripMenuItem
     Private m_quote As IQuote
@@ -97,7 +94,7 @@ ErrorHandler:
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
-    Private Sub OnHelpSalesSupportClick(ByVal sender As Object, ByVal e As EventArgs) Handles uxHelpWarrantyMenuItem.Click
+    Private Sub OnHelpSalesSupportClick(ByVal sender As Object, ByVal e As EventArgs) Handles uxHelpCatalogSupportMenuItem.Click
         ' -------------------------------------------------------------------------------
         ' OnHelpSalesSupportClick
         ' -------------------------------------------------------------------------------

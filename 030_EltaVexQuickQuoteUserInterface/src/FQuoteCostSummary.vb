@@ -176,11 +176,11 @@ ErrorHandler:
         ' designer label text.
         If m_quote.IsOrder AndAlso m_quote.Payments IsNot Nothing AndAlso m_quote.Payments.DepositAmount > 0 Then
             netBalance = m_netTotal - m_quote.Payments.DepositAmount
-            Dim paymentText As String = I18nRptLineItems.DepositPaid
+            Dim paymentText As String = Reports.My.Resources.I18nRptLineItems.DepositPaid
             If m_quote.Payments.PaymentType = PaymentTypes.CreditCard Then
-                paymentText = String.Format("{0} - {1}", System.Enum.GetName(GetType(CardTypes), m_quote.Payments.CardType), I18nRptLineItems.DepositPaid)
+                paymentText = String.Format("{0} - {1}", System.Enum.GetName(GetType(CardTypes), m_quote.Payments.CardType), Reports.My.Resources.I18nRptLineItems.DepositPaid)
             Else
-                paymentText = String.Format("{0} - {1}", System.Enum.GetName(GetType(PaymentTypes), m_quote.Payments.PaymentType), I18nRptLineItems.DepositPaid)
+                paymentText = String.Format("{0} - {1}", System.Enum.GetName(GetType(PaymentTypes), m_quote.Payments.PaymentType), Reports.My.Resources.I18nRptLineItems.DepositPaid)
             End If
 
             uxDepositTextBox.Text = I18nFunctions.ConvertToCurrency(m_quote.Payments.DepositAmount)

@@ -14,8 +14,8 @@ Partial Friend Class FQuoteHeader
     Private cntBuildingSelectionChanged As Integer = 0
     Private ReadOnly m_catalogManager As ICatalogManager = MyQuickQuoteContainerProperty.QQContainer.CatalogManager
     Private ReadOnly m_settings As ISettings = MyQuickQuoteContainerProperty.QQContainer.Settings
-    Private ReadOnly m_customers As ICustomers = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Customers
-    Private ReadOnly m_states As IStates = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States
+    Private ReadOnly m_customers As ICustomerCollection = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Customers
+    Private ReadOnly m_states As IStateCollection = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States
 
     Public InitialLoadCompleted As Boolean = False
     Private m_boldFont As New Font(MyBase.Font, FontStyle.Bold)
@@ -24,7 +24,7 @@ Partial Friend Class FQuoteHeader
     ''' Fills the dialog's fixed lists, opens the requested page and remembers the starting end
     ''' customer ID so ApplyChanges can tell whether it changed.
     ''' </summary>
-    Public Sub New(ByVal quote As IQuote, ByVal lineitems As Dictionary(Of IDetail, ILineItem), ByVal activeCatalog As ICatalog, ByVal initialPropPage As Enumerations.EQuoteHeaderPropertyPages)
+    Public Sub New(ByVal quote As IQuote, ByVal lineitems As Dictionary(Of IDetail, ILineItem), ByVal activeCatalog As ICatalog, ByVal initialPropPage As UIManager.Enumerations.EQuoteHeaderPropertyPages)
         MyBase.New()
 
         'This call is required by the Windows Form Designer.
@@ -50,25 +50,25 @@ Partial Friend Class FQuoteHeader
 
         'display property page passed in.
         Select Case initialPropPage
-            Case Enumerations.EQuoteHeaderPropertyPages.eqhpSoldToAddress
+            Case UIManager.Enumerations.EQuoteHeaderPropertyPages.eqhpSoldToAddress
                 uxTabControl.SelectTab(uxSoldToAddressTabPage)
 
-            Case Enumerations.EQuoteHeaderPropertyPages.eqhpShipToAddress
+            Case UIManager.Enumerations.EQuoteHeaderPropertyPages.eqhpShipToAddress
                 uxTabControl.SelectTab(uxShipToAddressTabPage)
 
-            Case Enumerations.EQuoteHeaderPropertyPages.eqhpDiscountsAndTaxes
+            Case UIManager.Enumerations.EQuoteHeaderPropertyPages.eqhpDiscountsAndTaxes
                 uxTabControl.SelectTab(uxDiscountsTaxesTabPage)
 
-            Case Enumerations.EQuoteHeaderPropertyPages.eqhpCharges
+            Case UIManager.Enumerations.EQuoteHeaderPropertyPages.eqhpCharges
                 uxTabControl.SelectTab(uxChargesTabPage)
 
-            Case Enumerations.EQuoteHeaderPropertyPages.eqhpPayments
+            Case UIManager.Enumerations.EQuoteHeaderPropertyPages.eqhpPayments
                 uxTabControl.SelectTab(uxPaymentsTabPage)
 
-            Case Enumerations.EQuoteHeaderPropertyPages.eqhpComments
+            Case UIManager.Enumerations.EQuoteHeaderPropertyPages.eqhpComments
                 uxTabControl.SelectTab(uxCommentsTabPage)
 
-            Case Enumerations.EQuoteHeaderPropertyPages.eqhpMiscellaneous
+            Case UIManager.Enumerations.EQuoteHeaderPropertyPages.eqhpMiscellaneous
                 uxTabControl.SelectTab(uxMiscellaneousTabPage)
 
             ' Any unlisted page value opens the sold-to page.
@@ -113,7 +113,7 @@ Block_Err:
         Dim newCustomer As ICustomer = Nothing
         Dim existingShiptoCustomerNumber As String = String.Empty
         Dim updatedCatalogList As List(Of Guid)
-        Dim linitemDiscountChangemode As Enumerations.ELineItemDiscountChangeModes
+        Dim linitemDiscountChangemode As UIManager.Enumerations.ELineItemDiscountChangeModes
         Dim isDirty As Boolean
         Dim currentLineItemCnt As Integer
 
@@ -203,7 +203,7 @@ Block_Err:
             linitemDiscountChangemode = MiscFunctions.AskToUpdateAllDiscounts
             Select Case linitemDiscountChangemode
 
-                Case Enumerations.ELineItemDiscountChangeModes.EldcYes
+                Case UIManager.Enumerations.ELineItemDiscountChangeModes.EldcYes
                     For Each lineitem As IDetail In m_quote.Details
                         If updatedCatalogList.Contains(lineitem.CatalogID) Then
                             ' Reprice is needed only if at least one line item belongs to a
@@ -223,7 +223,7 @@ Block_Err:
                         QuoteFunctions.UpdateLineItemDiscounts(m_quote, linitemDiscountChangemode, Nothing, catid)
                     Next
 
-                Case Enumerations.ELineItemDiscountChangeModes.eldcNo
+                Case UIManager.Enumerations.ELineItemDiscountChangeModes.eldcNo
                     m_needsReprice = False
 
                     For Each cat As ICatalog In m_catalogManager.Catalogs

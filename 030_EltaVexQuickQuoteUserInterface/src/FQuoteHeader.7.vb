@@ -293,16 +293,16 @@ ErrorHandler:
         ' same order as the enum values, starting at 1.
         Select Case uxPaymentTypeComboBox.SelectedIndex + 1
 
-            Case PaymentTypes.CreditCard, PaymentTypes.Deposit
+            Case Interfaces.OrderEngine.PaymentTypes.CreditCard, Interfaces.OrderEngine.PaymentTypes.Deposit
                 uxCreditDetailsGroupBox.Visible = True
                 uxBankDetailsGroupBox.Visible = False
-            Case PaymentTypes.Check
+            Case Interfaces.OrderEngine.PaymentTypes.Check
                 uxCreditDetailsGroupBox.Visible = False
                 uxBankDetailsGroupBox.Visible = True
                 ' The check group takes the credit group's position so both appear in the same
                 ' spot.
                 uxBankDetailsGroupBox.Location = uxCreditDetailsGroupBox.Location
-            Case PaymentTypes.COD
+            Case Interfaces.OrderEngine.PaymentTypes.COD
                 uxBankDetailsGroupBox.Visible = False
                 uxCreditDetailsGroupBox.Visible = False
         End Select
@@ -442,8 +442,8 @@ ErrorHandler:
         On Error GoTo ErrorHandler
         Dim lTreeNode As DiscountTreeNode = CType(uxCatalogTreeView.SelectedNode, DiscountTreeNode)
         If uxMarkupControl.ValueChanged Then
-            Dim lCustomerDiscounts As Discount
-            Dim lManufacturerDiscounts As Discount
+            Dim lCustomerDiscounts As Core.Discount
+            Dim lManufacturerDiscounts As Core.Discount
             ' Edits are written back only for catalogs already in m_discounts. Customer
             ' discounts are updated only for a product line already present, so none are added
             ' here.
@@ -451,7 +451,7 @@ ErrorHandler:
                 ' Handle customer Discounts
                 If m_discounts.GetCustomerDiscounts(lTreeNode.CatalogID).ContainsKey(lTreeNode.ProductLineID) _
                     Then
-                    lCustomerDiscounts = New Discount(lTreeNode.ProductLineID, lTreeNode.CatalogID)
+                    lCustomerDiscounts = New Core.Discount(lTreeNode.ProductLineID, lTreeNode.CatalogID)
                     lCustomerDiscounts.CopyObject(uxMarkupControl.GetCustomerDiscounts())
                     lTreeNode.CustomerDiscounts.CopyObject(lCustomerDiscounts)
                     m_discounts.UpdateCustomerProductLineDiscounts(lTreeNode.CatalogID, lTreeNode.ProductLineID,
@@ -459,7 +459,7 @@ ErrorHandler:
                 End If
                 ' Handle manufacturer Discounts
                 If m_discounts.GetManufacturerDiscount(lTreeNode.CatalogID) IsNot Nothing Then
-                    lManufacturerDiscounts = New Discount(lTreeNode.ProductLineID, lTreeNode.CatalogID)
+                    lManufacturerDiscounts = New Core.Discount(lTreeNode.ProductLineID, lTreeNode.CatalogID)
                     lManufacturerDiscounts.CopyObject(uxMarkupControl.GetManufacturerDiscount())
                     lTreeNode.ManufacturerDiscounts.CopyObject(lManufacturerDiscounts)
                     Dim lKey As String

@@ -20,12 +20,12 @@ Partial Class FQuoteHeader
             ' BuildingType keeps its last value.
             If (uxBuildingTypeComboBox.SelectedItem Is Nothing) Then
                 m_quote.ConstructionType = 0
-                uxBuildingTypeLabel.ForeColor = Drawing.Color.Red
+                uxBuildingTypeLabel.ForeColor = System.Drawing.Color.Red
                 ToolTip1.SetToolTip(uxConstructionTypeComboBox, String.Empty)
 
             Else
                 m_quote.QuoteProject.BuildingType = DirectCast(uxBuildingTypeComboBox.SelectedItem, BuildingTypeComboBoxItem).Value
-                uxBuildingTypeLabel.ForeColor = Drawing.SystemColors.ControlText
+                uxBuildingTypeLabel.ForeColor = System.Drawing.SystemColors.ControlText
                 ' With no construction type chosen, the quote keeps its previous
                 ' ConstructionType.
                 If uxConstructionTypeComboBox.SelectedItem IsNot Nothing Then

@@ -2,7 +2,6 @@ Imports EltaVex.QuickQuote.CrossCutting
 
 Imports QuickQuote.CommonMethods
 Imports NLog
-Imports AttributerLineItem = EltaVex.QuickQuote.Attributer.LineItem
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Friend Class FQuoteHeader

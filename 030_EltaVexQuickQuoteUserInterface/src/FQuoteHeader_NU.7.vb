@@ -113,7 +113,7 @@ ErrorHandler:
             ' shortcuts still work.
             Case 8, 24, 3, 22 'backspace, ctrl+x, ctrl+c, ctrl+v
             ' vbKey0 to vbKey9 are 48 to 57, the same codes as the characters '0' to '9'.
-            Case vbKey0 To vbKey9
+            Case Keys.D0 To Keys.D9
             Case 46 'decimal point
                 ' Only one decimal point is allowed. A second "." is rejected when the text
                 ' already holds one, e.g. "12.5".
@@ -151,7 +151,7 @@ ErrorHandler:
 
         Select Case keyAscii
             Case 8, 24, 3, 22 'backspace, ctrl+x, ctrl+c, ctrl+v
-            Case vbKey0 To vbKey9
+            Case Keys.D0 To Keys.D9
             Case Else
                 keyAscii = 0
         End Select
@@ -388,14 +388,14 @@ ErrorHandler:
                 ' Customer discounts are written back only when the product line already exists
                 ' for the catalog. Lines not yet in the repository are not added.
                 If m_discounts.GetCustomerDiscounts(node.CatalogID).ContainsKey(node.ProductLineID) Then
-                    Dim custDiscounts As Discount = New Core.Discount(node.ProductLineID, node.CatalogID)
+                    Dim custDiscounts As Core.Discount = New Core.Discount(node.ProductLineID, node.CatalogID)
                     custDiscounts.CopyObject(uxMarkupControl.GetCustomerDiscounts())
                     node.CustomerDiscounts.CopyObject(custDiscounts)
                     m_discounts.UpdateCustomerProductLineDiscounts(node.CatalogID, node.ProductLineID, custDiscounts)
                 End If
 
                 If m_discounts.GetManufacturerDiscount(node.CatalogID) IsNot Nothing Then
-                    Dim mfgDiscounts As Discount = New Core.Discount(node.ProductLineID, node.CatalogID)
+                    Dim mfgDiscounts As Core.Discount = New Core.Discount(node.ProductLineID, node.CatalogID)
                     Dim key As String
                     mfgDiscounts.CopyObject(uxMarkupControl.GetManufacturerDiscount())
                     node.ManufacturerDiscounts.CopyObject(mfgDiscounts)

@@ -53,20 +53,20 @@ Partial Friend Class FQuoteHeader_NU
     Private m_shipToSameAsSold As Boolean
     Private m_endCustomerIdChanged As Boolean
     Private m_activeCatalog As ICatalog
-    Private m_quote As OrderEngine.IQuote
+    Private m_quote As Interfaces.OrderEngine.IQuote
     Private m_prevSelectedItem As String
     Private m_chargesInfoChanged As Boolean
-    Private m_catalogManager As CatalogManager.ICatalogManager
+    Private m_catalogManager As Interfaces.CatalogManager.ICatalogManager
     Private m_settings As ISettings
-    Private m_customers As OrderEngine.ICustomerCollection
-    Private m_states As OrderEngine.IStateCollection
+    Private m_customers As Interfaces.OrderEngine.ICustomerCollection
+    Private m_states As Interfaces.OrderEngine.IStateCollection
 
     ''' <summary>
     ''' Keys compare with IDetail's own Equals and GetHashCode, which is reference identity unless
     ''' the implementing type overrides them. Each detail maps to at most one line item, and Add
     ''' with an existing key throws.
     ''' </summary>
-    Private m_lineitems As Dictionary(Of OrderEngine.IDetail, ILineItem)
+    Private m_lineitems As Dictionary(Of Interfaces.OrderEngine.IDetail, ILineItem)
     Private m_previousCustomerId As String
     Private m_previousPaymentType As Integer
     Private m_useEndCustDiscountChanged As Boolean

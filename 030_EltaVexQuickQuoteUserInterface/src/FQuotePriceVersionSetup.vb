@@ -172,6 +172,31 @@ L0:
     End Sub
 
 
+    ''' <summary>
+    ''' Lists the catalog's price versions that the license names for the catalog's company.
+    ''' </summary>
+    Private Sub PopulatePriceVersionListByLicense(ByVal customerNumber As String, ByVal catalog As ICatalog, ByVal priceVersions As MyPriceVersionInfoCollection)
+
+        On Error GoTo L0
+
+        Dim licensedCodes As List(Of String) = QQContainer.CatalogManager.License.GetPriceVersions(catalog.CatalogConfig.CompanyEPCID)
+
+        For Each priceVersion As IPriceVersion In catalog.PriceVersions
+            If licensedCodes.Contains(priceVersion.VersionCode, StringComparer.OrdinalIgnoreCase) AndAlso
+               Not priceVersions.Contains(priceVersion.VersionCode.ToLower()) Then
+                priceVersions.Add(New MyPriceVersionInfo(priceVersion, priceVersion.Description, catalog))
+            End If
+        Next
+
+        Exit Sub
+
+L0:
+        If ErrMustStop() Then Resume
+        ErrorIn("FQuotePriceVersionSetup.PopulatePriceVersionListByLicense(customerNumber,catalog,priceVersions)", New Object() {customerNumber, catalog, priceVersions}, 43, Nothing, Nothing, Nothing, Nothing)
+
+    End Sub
+
+
     Private Sub uxCancelButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxCancelButton.Click
 
         On Error GoTo L0

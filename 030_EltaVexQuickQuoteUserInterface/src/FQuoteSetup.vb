@@ -48,7 +48,7 @@ ErrorHandler:
         Dim lnDefault As Integer
         Dim lrLicense As ILicense
         lrLicense = QQContainer.CatalogManager.License
-        Using lrGraphics As Drawing.Graphics = CreateGraphics()
+        Using lrGraphics As System.Drawing.Graphics = CreateGraphics()
             For Each lrCatalog As Interfaces.CatalogManager.ICatalog In QQContainer.CatalogManager.GetCatalogsByQuoteType(mrQuote.IsServiceCase, mrQuote.IsReplacementOrder)
                 ' Catalogs whose supplier is already fixed by the license get no row, so the
                 ' user can only choose for catalogs the license leaves open.
@@ -60,7 +60,7 @@ ErrorHandler:
                         .Text = Replace(lrCatalog.CatalogConfig.CatalogName, "&", "&&")
                         .Visible = True
                         .Font = Font
-                        .TextAlign = Drawing.ContentAlignment.MiddleLeft
+                        .TextAlign = System.Drawing.ContentAlignment.MiddleLeft
                     End With
                     llWidth = lrGraphics.MeasureString(lrLabel.Text, lrLabel.Font).ToSize.Width
                     If llWidth > llLeftBase Then llLeftBase = llWidth

@@ -15,13 +15,11 @@ Partial Friend Class FQuote_NU
     Private Sub uxConstructionTypeComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxConstructionTypeComboBox.SelectedIndexChanged
         On Error GoTo error_handler
 
-        ' A cleared selection stores 0 as "no construction type" and turns the construction type,
-        ' order number and date labels red. This branch returns without setting Dirty.
+        ' A cleared selection stores 0 as "no construction type" and turns the construction type
+        ' label red. This branch returns without setting Dirty.
         If uxConstructionTypeComboBox.SelectedItem Is Nothing Then
             m_quote.ConstructionType = 0
             uxConstructionTypeLabel.ForeColor = Color.Red
-            UxOrderNumberLabel.ForeColor = Color.Red
-            UxDateLabel.ForeColor = Color.Red
             ToolTip1.SetToolTip(uxConstructionTypeComboBox, String.Empty)
             Return
         End If
@@ -31,8 +29,6 @@ Partial Friend Class FQuote_NU
         m_quote.ConstructionType = CType(uxConstructionTypeComboBox.SelectedItem, ConstructionTypeComboBoxItem).Value
         m_quote.Dirty = True
         uxConstructionTypeLabel.ForeColor = SystemColors.ControlText
-        UxOrderNumberLabel.ForeColor = SystemColors.ControlText
-        UxDateLabel.ForeColor = SystemColors.ControlText
         ToolTip1.SetToolTip(uxConstructionTypeComboBox, uxConstructionTypeComboBox.SelectedItem.ToString())
 
         Exit Sub

@@ -76,7 +76,7 @@ ErrorHandler:
 				fileList.Add(BuildQuoteQQE())
 			Case SendMenuItems.SendPDF
 				' System-generated line items are left out of the PDF.
-				Dim pdfPath = ReportFunctions.ExportToPdf(Me, quote, quote.Details.Where(Function(d) Not d.IsSystemGeneratedLineItem).ToList, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, m_settings.LineOptions = 0, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), Nothing, True, CType(1, PictureLocationTypes), Nothing, Me)
+				Dim pdfPath = ReportFunctions.ExportToPdf(Me, quote, quote.Details.Where(Function(d) d.LineNumber > 0).ToList, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, m_settings.LineOptions = 0, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), Nothing, True, CType(1, PictureLocationTypes), Nothing, Me)
 				' If the export returns no path or no file exists, the e-mail still goes out
 				' without the PDF.
 				If Not String.IsNullOrEmpty(pdfPath) AndAlso File.Exists(pdfPath) Then
@@ -84,7 +84,7 @@ ErrorHandler:
 				End If
 			Case SendMenuItems.SendPDFETX
 				fileList.Add(BuildQuoteQQE())
-				Dim pdfPath = ReportFunctions.ExportToPdf(Me, quote, quote.Details.Where(Function(d) Not d.IsSystemGeneratedLineItem).ToList, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, m_settings.LineOptions = 0, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), Nothing, True, CType(1, PictureLocationTypes), Nothing, Me)
+				Dim pdfPath = ReportFunctions.ExportToPdf(Me, quote, quote.Details.Where(Function(d) d.LineNumber > 0).ToList, m_settings.PictureScaleMeasurementType, m_settings.PictureScaleType, m_settings.PriceOptions, m_settings.MullSubPictures, m_settings.MullSubPrices, m_settings.LineItemPictures, m_settings.LineOptions = 0, m_settings.MullSubs, m_settings.PrintSummaryOnly, m_settings.PrintComponentPrices, False, False, False, m_settings.PrintPerformanceData, False, FormFunctions.ShowPrintBuilderAgreement(quote), Nothing, True, CType(1, PictureLocationTypes), Nothing, Me)
 				If Not String.IsNullOrEmpty(pdfPath) AndAlso File.Exists(pdfPath) Then
 					fileList.Add(pdfPath)
 				End If
@@ -177,7 +177,7 @@ ErrorHandler:
 		If Not String.IsNullOrEmpty(lineItemID) Then
 			' Builds the same "S"-prefixed name the rebuilt rows get, so the requested item can be
 			' found and selected again after the list is rebuilt.
-			fullDescription = "S" & FormatItemKey(lineItemID)
+			fullDescription = "S" & StringFunctions.FormatItemKey(lineItemID)
 		Else
 			' With several rows selected, the last one in the loop wins, and its index is the
 			' fallback if its name is gone after the rebuild.
@@ -208,7 +208,7 @@ ErrorHandler:
 			' the discount at 0 and avoids dividing by zero.
 			If detail.BaseNetPrice > 0 Then discount = Math.Round((detail.BaseListPrice - detail.BaseNetPrice) / detail.BaseNetPrice * 100, 2)
 
-			lvi = uxLineItemsListView.Items.Add("S" & detail.ItemKey, detail.LineNumber, String.Empty)
+			lvi = uxLineItemsListView.Items.Add("S" & detail.ItemKey, CStr(detail.LineNumber), String.Empty)
 			UpdateListViewSubItemText(lvi, uxLineItemsListViewTypeColumnHeader.Index, LineItemProductGroupShortDescription(detail))
 			If Not String.IsNullOrEmpty(detail.StockNumber) Then
 				lineBookCode = $"SKU-{detail.StockNumber}"
@@ -449,7 +449,7 @@ ErrorHandler:
 		Else
 
 			thisCustomer = New FCustomerEdit(screenName)
-			Try
+			Using thisCustomer
 
 				' The combo box is refilled before selecting, so a customer just created in the
 				' dialog is in the list.
@@ -461,10 +461,7 @@ ErrorHandler:
 					m_quote.SoldTo.Name = screenName
 					m_quote.Dirty = True
 				End If
-			Finally
-				' The dialog is disposed even when an error occurs inside the Try.
-				thisCustomer.Dispose()
-			End Try
+			End Using
 
 		End If
 

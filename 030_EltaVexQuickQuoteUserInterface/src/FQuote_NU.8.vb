@@ -132,11 +132,11 @@ Partial Friend Class FQuote_NU
         ' The prompt appears only when there are lines to change. An empty quote takes the new
         ' discounts without asking.
         If discountsChanged AndAlso quote.Details.Count > 0 Then
-            msg = QuoteFunctions.GetUIString(Enumerations.EQuoteMessages.UpdateLineItemDiscounts, quote)
+            msg = QuoteFunctions.GetUIString(UIManager.Enumerations.EQuoteMessages.UpdateLineItemDiscounts, quote)
             If MsgBoxResult.Yes = TaskDialog.Show(msg, MsgBoxStyle.Question Or MsgBoxStyle.YesNo, My.Resources.I18nFQuote.UpdateLineItemDiscounts) Then
 
                 ' Go thru any line items and update the discounts.
-                QuoteFunctions.UpdateLineItemDiscounts(quote, Enumerations.ELineItemDiscountChangeModes.AllLineItemsUseQuoteLevelDiscounts)
+                QuoteFunctions.UpdateLineItemDiscounts(quote, UIManager.Enumerations.ELineItemDiscountChangeModes.AllLineItemsUseQuoteLevelDiscounts)
 
                 ' Has to reprice the whole quote if we get this far
                 quote.UpdatePrice()

@@ -38,7 +38,7 @@ Partial Friend Class FQuote_NU
         Dim lQuotes As New List(Of IQuote)
         lQuotes.Add(m_quote)
         ' Only the validation decides export; the True set above is always overwritten.
-        bEnableExport = ValidationFunctions.QuotesAreValidForExport(lQuotes)
+        bEnableExport = QuoteExport.ValidationFunctions.QuotesAreValidForExport(lQuotes)
 
         For Each lQuoteDetail In m_quote.Details
             If lQuoteDetail.UsesCustomPricing Then

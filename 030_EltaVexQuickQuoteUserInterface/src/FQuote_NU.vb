@@ -48,6 +48,7 @@ Partial Friend Class FQuote_NU
     ''' sets it.
     ''' </summary>
     Private m_formLoaded As Boolean
+    Private m_toolbarsInitialized As Boolean
     Private m_orderEngine As EltaVex.QuickQuote.Interfaces.OrderEngine.IOrderEngine
     Private m_logger As NLog.Logger
     ''' <summary>

@@ -233,6 +233,25 @@ ErrPanel:
 
   End Sub
 
+  ''' <summary>
+  ''' Reads back what SaveRegistrationValues stored in the settings.
+  ''' </summary>
+  Private Sub ReadRegistartionValues()
+    Try
+      If Not Guid.TryParse(QQContainer.Settings.RegistrationId, m_registrationId) Then m_registrationId = Guid.Empty
+      m_dealerName = QQContainer.Settings.DealerName
+      m_lastVersion = QQContainer.Settings.LastVersion
+      m_userName = QQContainer.Settings.RegistredUserName
+      m_title = QQContainer.Settings.UserTitle
+      m_email = QQContainer.Settings.Email
+      m_dateLastChecked = QQContainer.Settings.DateLastChecked
+      m_marketcommunication = QQContainer.Settings.MarketCommunication
+      m_isRegistered = QQContainer.Settings.IsRegistered
+    Catch ex As Exception
+      m_logger.ErrorException("An unexpected error occurred reading registry values.", ex)
+    End Try
+  End Sub
+
 #Region "Methods"
 
 #Region "Utility"
@@ -276,7 +295,7 @@ ErrPanel:
       'check status
       Select Case e.Status
         'done
-        Case Enumerations.EHttpRequestStatus.Finished
+        Case UIManager.Enumerations.EHttpRequestStatus.Finished
           '-determine if the data returned was successful
           If Microsoft.VisualBasic.InStr(1, e.Data, "status=""OK""", CompareMethod.Text) > 0 Then
             mssg = My.Resources.I18nFRegistrationInfo.YourRegistrationInformationHasBeenSentSuccessfully
@@ -297,11 +316,11 @@ ErrPanel:
           ' Only Finished and the error statuses release the request. Initializing and Connecting
           ' keep m_webRequest, so the block below runs only once the request has ended.
           m_webRequest = Nothing
-        Case Enumerations.EHttpRequestStatus.Initializing
+        Case UIManager.Enumerations.EHttpRequestStatus.Initializing
           mssg = My.Resources.I18nFRegistrationInfo.Initializing
-        Case Enumerations.EHttpRequestStatus.Connecting
+        Case UIManager.Enumerations.EHttpRequestStatus.Connecting
           mssg = My.Resources.I18nFRegistrationInfo.Connecting
-        Case Enumerations.EHttpRequestStatus.DataInvalid
+        Case UIManager.Enumerations.EHttpRequestStatus.DataInvalid
           m_logger.Error("The response from the web service was not recognized.")
           m_logger.Error("e.Data:{0}", e.Data)
           mssg = String.Format(My.Resources.I18nFRegistrationInfo.AnUnexpectedProblemWasEncounteredWhenSendingYourRegistrationInformation, QQContainer.Configuration.ProductName)
@@ -310,7 +329,7 @@ ErrPanel:
           m_webRequest = Nothing
           uxStatusLabel.ForeColor = Color.Red
 
-        Case Enumerations.EHttpRequestStatus.DataNotReturned
+        Case UIManager.Enumerations.EHttpRequestStatus.DataNotReturned
           m_logger.Error("No data was returned in the response from the web service.")
           m_logger.Error("e.Data:{0}", e.Data)
           mssg = String.Format(My.Resources.I18nFRegistrationInfo.AnUnexpectedProblemWasEncounteredWhenSendingYourRegistrationInformation, QQContainer.Configuration.ProductName)
@@ -319,7 +338,7 @@ ErrPanel:
           m_webRequest = Nothing
           uxStatusLabel.ForeColor = Color.Red
 
-        Case Enumerations.EHttpRequestStatus.Exception
+        Case UIManager.Enumerations.EHttpRequestStatus.Exception
           m_logger.Error("Unable to send request to the web service.")
           m_logger.Error("e.Data:{0}", e.Data)
           mssg = String.Format(My.Resources.I18nFRegistrationInfo.AnUnexpectedProblemWasEncounteredWhenSendingYourRegistrationInformation, QQContainer.Configuration.ProductName)
@@ -327,7 +346,7 @@ ErrPanel:
           RemoveHandler m_webRequest.StatusUpdate, AddressOf OnWebRequestStatusUpdate
           m_webRequest = Nothing
           uxStatusLabel.ForeColor = Color.Red
-        Case Enumerations.EHttpRequestStatus.HostNotFound
+        Case UIManager.Enumerations.EHttpRequestStatus.HostNotFound
           m_logger.Error("Unable to locate the web service.")
           m_logger.Error("e.Data:{0}", e.Data)
           mssg = String.Format(My.Resources.I18nFRegistrationInfo.AnUnexpectedProblemWasEncounteredWhenSendingYourRegistrationInformation, QQContainer.Configuration.ProductName)
@@ -335,7 +354,7 @@ ErrPanel:
           RemoveHandler m_webRequest.StatusUpdate, AddressOf OnWebRequestStatusUpdate
           m_webRequest = Nothing
           uxStatusLabel.ForeColor = Color.Red
-        Case Enumerations.EHttpRequestStatus.NameResolutionFailure
+        Case UIManager.Enumerations.EHttpRequestStatus.NameResolutionFailure
           m_logger.Error("Unable to reach the web service.")
           m_logger.Error("e.Data:{0}", e.Data)
           mssg = String.Format(My.Resources.I18nFRegistrationInfo.AnUnexpectedProblemWasEncounteredWhenSendingYourRegistrationInformation, QQContainer.Configuration.ProductName)
@@ -357,15 +376,10 @@ ErrPanel:
       If Not String.IsNullOrEmpty(mssg) Then
         uxStatusLabel.Text = mssg
         uxStatusLabel.Visible = True
-        Dim gr As Graphics = Me.CreateGraphics
         Dim amountOfHeightNeededForLabel As Single
-        Try
+        Using gr As Graphics = Me.CreateGraphics
           amountOfHeightNeededForLabel = gr.MeasureString(uxStatusLabel.Text, uxStatusLabel.Font, uxStatusLabel.ClientRectangle.Width).Height
-        Finally
-          If gr IsNot Nothing Then
-            DirectCast(gr, IDisposable).Dispose()
-          End If
-        End Try
+        End Using
         ' The label only grows to fit the measured text height; it never shrinks. The form then
         ' grows to match the panel.
         If amountOfHeightNeededForLabel > uxStatusLabel.ClientRectangle.Height Then

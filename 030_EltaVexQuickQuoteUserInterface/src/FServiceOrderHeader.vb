@@ -48,7 +48,7 @@ Friend Class FServiceOrderHeader
     ''' <summary>
     ''' The dialog edits quote.ServiceCase in place rather than a copy held by this form.
     ''' </summary>
-    Public Sub New(ByVal quote As IQuote, ByVal lineitems As Generic.Dictionary(Of IDetail, Interfaces.Attributer.ILineItem))
+    Public Sub New(ByVal quote As IQuote, ByVal lineitems As System.Collections.Generic.Dictionary(Of IDetail, Interfaces.Attributer.ILineItem))
 
         ' This call is required by the Windows Form Designer.
         Me.InitializeComponent()

@@ -46,7 +46,7 @@ Partial Public Class FSetup
 
 				Dim supplierList As New List(Of MyEntityListData)
 				Dim myExistingEntity As MyEntityListData = Nothing
-				Dim entityText As String = masSelectedEntities.Item(catalog.Index)
+				Dim entityText As String = masSelectedEntities(catalog.Index)
 				Dim companyID As String = String.Empty
 
 				Dim myEntityData As MyEntityListData = Nothing

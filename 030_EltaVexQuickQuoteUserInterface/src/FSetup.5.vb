@@ -190,13 +190,13 @@ procError:
             uxPortalLinkLabel.BorderStyle = BorderStyle.None
 
             Select Case e.Status
-                Case Enumerations.EHttpRequestStatus.RequestCancelled
+                Case UIManager.Enumerations.EHttpRequestStatus.RequestCancelled
                     errorMessage = e.Description
                     portal = String.Empty
-                Case Enumerations.EHttpRequestStatus.ExitThread
+                Case UIManager.Enumerations.EHttpRequestStatus.ExitThread
                     errorMessage = e.Description
                     portal = String.Empty
-                Case Enumerations.EHttpRequestStatus.Complete
+                Case UIManager.Enumerations.EHttpRequestStatus.Complete
 
                     uxGetLicenseFromPortalButton.Text = CStr(uxGetLicenseFromPortalButton.Tag)
                     uxGetLicenseFromPortalButton.Tag = String.Empty
@@ -240,7 +240,7 @@ procError:
                             "{0}{1}({2})", _
                             errorMessage, Environment.NewLine, e.Data)
                     End If
-                    If e.Status = Enumerations.EHttpRequestStatus.FileDownloadFailed Then
+                    If e.Status = UIManager.Enumerations.EHttpRequestStatus.FileDownloadFailed Then
                         portal = mrConfig.ProductURL
                     End If
 

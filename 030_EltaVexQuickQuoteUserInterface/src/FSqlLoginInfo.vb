@@ -158,9 +158,9 @@ ErrorHandler:
 
         txtBox.Enabled = isEnabled
         If isEnabled Then
-            txtBox.BackColor = Drawing.SystemColors.Window
+            txtBox.BackColor = System.Drawing.SystemColors.Window
         Else
-            txtBox.BackColor = Drawing.SystemColors.Control
+            txtBox.BackColor = System.Drawing.SystemColors.Control
         End If
 
         Exit Sub

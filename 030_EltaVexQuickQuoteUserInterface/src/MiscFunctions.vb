@@ -244,7 +244,7 @@ L0:
         Dim sNewDBPath As String = String.Empty
         Dim sMsg As String = String.Empty
         Dim oOrderEngine As IOrderEngine = QQContainer.OrderEngine
-        Dim oQQDb As IJwDbConnection
+        Dim oQQDb As Interfaces.OrderEngine.IJwDbConnection
 
         ' Make sure the user has permission to repair and compact the database
         If Not oOrderEngine.QuotesDbConnection.CanCompact Then
@@ -310,7 +310,7 @@ L0:
     ''' Check for other connections to the Db and set the database mode to prohibt connections (exclusive mode)
     ''' </summary>
     ''' <returns>boolean indicating success and returns an error message if connections exist</returns>
-    Public Function TrySetDatabaseMode(ByVal connection As IJwDbConnection, ByVal mode As DatabaseModeTypes, Optional ByRef connectedUsers As String = Nothing) As Boolean
+    Public Function TrySetDatabaseMode(ByVal connection As Interfaces.OrderEngine.IJwDbConnection, ByVal mode As DatabaseModeTypes, Optional ByRef connectedUsers As String = Nothing) As Boolean
         Try
             connection.DatabaseMode = mode
             connectedUsers = Nothing

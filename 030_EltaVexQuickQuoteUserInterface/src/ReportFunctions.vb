@@ -31,7 +31,7 @@ Public Module ReportFunctions
   ''' <summary>
   ''' Collects the distinct warranty texts of the quote's details for the report.
   ''' </summary>
-  Private Function AddWarrantyInfo(ByVal quote As OrderEngine.IQuote) As List(Of String)
+  Private Function AddWarrantyInfo(ByVal quote As Interfaces.OrderEngine.IQuote) As List(Of String)
 
     On Error GoTo L0
 
@@ -44,7 +44,7 @@ Public Module ReportFunctions
     Dim reportText As String = String.Empty
 
 
-    For Each d As OrderEngine.IDetail In quote.Details
+    For Each d As Interfaces.OrderEngine.IDetail In quote.Details
 
       ' Only details with no item number and an item type other than "Z", in any case, are asked
       ' for a warranty; mull sublines are skipped below.
@@ -92,7 +92,7 @@ L0:
   ''' Collects the distinct protection levels of the quote's details, with the same filtering and
   ''' case-insensitive de-duplication as the warranty list.
   ''' </summary>
-  Private Function AddProtectionInfo(ByVal quote As OrderEngine.IQuote) As List(Of String)
+  Private Function AddProtectionInfo(ByVal quote As Interfaces.OrderEngine.IQuote) As List(Of String)
 
     On Error GoTo L0
 
@@ -105,7 +105,7 @@ L0:
     Dim reportText As String = String.Empty
 
 
-    For Each d As OrderEngine.IDetail In quote.Details
+    For Each d As Interfaces.OrderEngine.IDetail In quote.Details
 
       If String.IsNullOrEmpty(d.ItemNumber) AndAlso Not String.Equals(d.ItemType, "Z", StringComparison.OrdinalIgnoreCase) Then
         warrantyCatalogID = d.CatalogID
@@ -145,7 +145,7 @@ L0:
   ''' flags are set, and the energy-efficiency logo depends on every detail's entity and on the UI
   ''' culture.
   ''' </summary>
-  Public Function CreateQuoteReport(ByVal progressBarParentForm As Form, ByVal frmPrg As IProgressIndicator, ByVal quote As OrderEngine.IQuote, ByVal detailsToPrint As List(Of OrderEngine.IDetail), ByVal pictureScaleMeasurementType As PictureScaleMeasurementTypes, ByVal pictureScale As PictureScaleTypes, ByVal pricesToPrint As PriceDisplayTypes, ByVal printMullSubLines As Boolean, ByVal printMullSubPictures As Boolean, ByVal printMullSubPrices As Boolean, ByVal printAnyPictures As Boolean, ByVal printLineItemPrices As Boolean, ByVal printAsSummary As Boolean, ByVal printComponents As Boolean, ByVal suppressSizeInfo As Boolean, ByVal condenseSublineDescription As Boolean, ByVal printWarranty As Boolean, ByVal printPerformanceData As Boolean, ByVal printappropriateProtectiondata As Boolean, ByVal printBuilderAgreement As Boolean, ByVal paperKind As PaperKind, ByVal showTaxes As Boolean, ByVal pictureLocation As PictureLocationTypes) As PrintQuoteReportBuilder
+  Public Function CreateQuoteReport(ByVal progressBarParentForm As Form, ByVal frmPrg As IProgressIndicator, ByVal quote As Interfaces.OrderEngine.IQuote, ByVal detailsToPrint As List(Of Interfaces.OrderEngine.IDetail), ByVal pictureScaleMeasurementType As PictureScaleMeasurementTypes, ByVal pictureScale As PictureScaleTypes, ByVal pricesToPrint As PriceDisplayTypes, ByVal printMullSubLines As Boolean, ByVal printMullSubPictures As Boolean, ByVal printMullSubPrices As Boolean, ByVal printAnyPictures As Boolean, ByVal printLineItemPrices As Boolean, ByVal printAsSummary As Boolean, ByVal printComponents As Boolean, ByVal suppressSizeInfo As Boolean, ByVal condenseSublineDescription As Boolean, ByVal printWarranty As Boolean, ByVal printPerformanceData As Boolean, ByVal printappropriateProtectiondata As Boolean, ByVal printBuilderAgreement As Boolean, ByVal paperKind As PaperKind, ByVal showTaxes As Boolean, ByVal pictureLocation As PictureLocationTypes) As PrintQuoteReportBuilder
     QQContainer.BLDrawManager.Reset(quote)
 
     Dim rptBuilder As PrintQuoteReportBuilder = New PrintQuoteReportBuilder(progressBarParentForm, quote, detailsToPrint, pictureScaleMeasurementType, pictureScale, pricesToPrint, printMullSubLines, printMullSubPictures, printMullSubPrices, printAnyPictures, printLineItemPrices, printAsSummary, printComponents, suppressSizeInfo, condenseSublineDescription, printPerformanceData, printBuilderAgreement, paperKind, showTaxes, pictureLocation)
@@ -167,7 +167,7 @@ L0:
     QQContainer.BLDrawManager.Reset(Nothing)
 
     ' the energy star logo is shown only when every detail belongs to one of these entities
-    For Each detail As OrderEngine.IDetail In quote.Details
+    For Each detail As Interfaces.OrderEngine.IDetail In quote.Details
       ' This shared setting ends True only if every detail's entity passes Can_Do against the
       ' listed codes; the first detail that fails sets it False and ends the loop.
       If ComparisonFunctions.Can_Do("DF,WW,UW,HE", detail.Entity) Then
@@ -205,7 +205,7 @@ L0:
   ''' If this parameter is defined, then the ownerForm parameter should also be defined if the effect of modal dialogs is desired before starting the pdf export.</param>
   ''' <param name="ownerForm">Optional: The owner form used to show the progress form.</param>
   ''' <returns>The full path of the export file.</returns>
-  Public Function ExportToPdf(ByVal parentForm As Form, ByVal quote As OrderEngine.IQuote, ByVal detailsToPrint As List(Of OrderEngine.IDetail), ByVal pictureScaleMeasurementType As PictureScaleMeasurementTypes, ByVal pictureScale As PictureScaleTypes, ByVal pricesToPrint As PriceDisplayTypes, ByVal printMullSubPictures As Boolean, ByVal printMullSubPrices As Boolean, ByVal printAnyPictures As Boolean, ByVal printLineItemPrices As Boolean, ByVal printMullSubLines As Boolean, ByVal printAsSummary As Boolean, ByVal printComponents As Boolean, ByVal suppressSizeInfo As Boolean, ByVal condenseSublineDescription As Boolean, ByVal printWarranty As Boolean, ByVal printPerformanceData As Boolean, ByVal appropriateProtectiondata As Boolean, ByVal printBuildAgreement As Boolean, ByVal paperKind As PaperKind, ByVal showTaxes As Boolean, ByVal pictureLocation As PictureLocationTypes, Optional pdfFilePath As String = Nothing, Optional ownerForm As Form = Nothing) As String
+  Public Function ExportToPdf(ByVal parentForm As Form, ByVal quote As Interfaces.OrderEngine.IQuote, ByVal detailsToPrint As List(Of Interfaces.OrderEngine.IDetail), ByVal pictureScaleMeasurementType As PictureScaleMeasurementTypes, ByVal pictureScale As PictureScaleTypes, ByVal pricesToPrint As PriceDisplayTypes, ByVal printMullSubPictures As Boolean, ByVal printMullSubPrices As Boolean, ByVal printAnyPictures As Boolean, ByVal printLineItemPrices As Boolean, ByVal printMullSubLines As Boolean, ByVal printAsSummary As Boolean, ByVal printComponents As Boolean, ByVal suppressSizeInfo As Boolean, ByVal condenseSublineDescription As Boolean, ByVal printWarranty As Boolean, ByVal printPerformanceData As Boolean, ByVal appropriateProtectiondata As Boolean, ByVal printBuildAgreement As Boolean, ByVal paperKind As PaperKind, ByVal showTaxes As Boolean, ByVal pictureLocation As PictureLocationTypes, Optional pdfFilePath As String = Nothing, Optional ownerForm As Form = Nothing) As String
 
     Dim pdfNamePath As String
     If Not String.IsNullOrEmpty(pdfFilePath) Then
@@ -252,7 +252,7 @@ L0:
 
   End Function
 
-  Public Function OKToPrintQuote(ByVal quote As OrderEngine.IQuote) As Boolean
+  Public Function OKToPrintQuote(ByVal quote As Interfaces.OrderEngine.IQuote) As Boolean
     On Error GoTo L0
     ' A quote with no details is refused unless it is a service case, or a replacement order that
     ' has notes.
@@ -275,7 +275,7 @@ L0:
   ''' <summary>
   ''' Prints a single quote by the chosen method after checking that it has something to print.
   ''' </summary>
-  Public Sub PrintQuote(ByVal ownerForm As Form, ByVal quote As OrderEngine.IQuote, ByVal printMethod As EPrintMethods)
+  Public Sub PrintQuote(ByVal ownerForm As Form, ByVal quote As Interfaces.OrderEngine.IQuote, ByVal printMethod As EPrintMethods)
 
     On Error GoTo L1
 
@@ -310,12 +310,12 @@ L1:
   ''' <summary>
   ''' Prints several quotes in one print form. Each quote is saved and reloaded first.
   ''' </summary>
-  Public Sub PrintQuotes(ByVal ownerForm As Form, ByVal quotes As List(Of OrderEngine.IQuote), ByVal printMethod As EPrintMethods)
+  Public Sub PrintQuotes(ByVal ownerForm As Form, ByVal quotes As List(Of Interfaces.OrderEngine.IQuote), ByVal printMethod As EPrintMethods)
 
     'Save, flush and reload the details list before opening the print form, otherwise the print form opens a blank report (print preview)
     On Error GoTo L1
 
-    For Each quote As OrderEngine.IQuote In quotes
+    For Each quote As Interfaces.OrderEngine.IQuote In quotes
       'make sure the details are updated in the database
       quote.Save()
       quote.Details.Flush()

@@ -40,7 +40,7 @@ Friend Class ctlMullBuilder
     Private m_picDrawMouseDownY As Integer
     Private m_lineitem As ILineItem = Nothing
     Private m_quote As IQuote = Nothing
-    Private m_catalog As ICatalog = Nothing
+    Private m_catalog As Interfaces.CatalogManager.ICatalog = Nothing
     Private m_lineitems As Dictionary(Of IDetail, ILineItem) = Nothing
     Private m_mullIsValid As Boolean
 
@@ -101,7 +101,7 @@ ErrorHandler:
     ''' Sets m_factor to 2 pixels per unit; until then SaveDrawingPositions writes nothing. Must be
     ''' called before LineItem or ReDoDrawings.
     ''' </summary>
-    Public Sub InitializeObject(ByVal catalog As ICatalog, ByVal quote As IQuote, ByVal lineitems As Dictionary(Of IDetail, ILineItem))
+    Public Sub InitializeObject(ByVal catalog As Interfaces.CatalogManager.ICatalog, ByVal quote As IQuote, ByVal lineitems As Dictionary(Of IDetail, ILineItem))
         On Error GoTo ErrorHandler
         m_pictures = New List(Of PictureBox)
         m_subPictures = New List(Of PictureBox)

@@ -338,7 +338,7 @@ ErrorHandler:
             .Enabled = blnEnable,
             .Visible = True,
             .Font = MyBase.Font,
-            .TextAlign = Drawing.ContentAlignment.MiddleLeft,
+            .TextAlign = System.Drawing.ContentAlignment.MiddleLeft,
             .TabIndex = Me.Controls.Count,
             .Margin = New System.Windows.Forms.Padding(1, 1, 1, 0)
         }

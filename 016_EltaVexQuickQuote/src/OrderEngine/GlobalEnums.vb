@@ -78,8 +78,8 @@ Public Enum InstallationMaterialImplementations
   Standard
   Beltevex
   ' Further names that the other parts use.
-  StandardCatalog = 1000
-  TegralitePartNumbers = 1001
+  StandardCatalog = Standard
+  TegralitePartNumbers = Beltevex
 End Enum
 End Namespace
 Namespace ProductCatalogs

@@ -114,16 +114,16 @@ Public Enum BuildingTypes
   ''' </summary>
   All = 58
   ' Further names that the other parts use.
-  Commercial = 1000
-  CommercialBuilding = 1001
-  none = 1002
+  Commercial = CommercialMultiFamily
+  CommercialBuilding = CommercialMultiFamily
+  none = NotSet
   NewConstruction = 1003
   ReplacementMarket = 1004
   OtherPrime = 1005
   ConstructionTypeNone = 1006
   NoneSelected = 1007
   Multistory = 1008
-  CommercialAgricultural = 1009
+  CommercialAgricultural = CommercialMultiFamily
   ReplacementBuildingType = 1010
   Industrial = 1011
   Undefined = 1012

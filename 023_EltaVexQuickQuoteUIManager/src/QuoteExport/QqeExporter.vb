@@ -12,7 +12,7 @@ Namespace QuoteExport
         Private m_siteIdUpper As String = String.Empty
         Private m_siteIdLower As String = String.Empty
 
-        Private ReadOnly m_catalogManager As CatalogManager.ICatalogManager = QQContainer.CatalogManager
+        Private ReadOnly m_catalogManager As Interfaces.CatalogManager.ICatalogManager = QQContainer.CatalogManager
 
         Public Shared Event QuoteListLoaded As EventHandler
         Public Shared Event ExtFileCreated As EventHandler
@@ -187,7 +187,7 @@ Namespace QuoteExport
 
             For Each kvp In m_quoteData
                 ' Every key in m_quoteData came from this catalog list in the constructor.
-                Dim c As CatalogManager.ICatalog = m_catalogManager.Catalogs(kvp.Key)
+                Dim c As Interfaces.CatalogManager.ICatalog = m_catalogManager.Catalogs(kvp.Key)
                 ' The second condition keeps installed service cases out of the catalog files,
                 ' since they were already written with the CE prefix.
                 etxList.AddRange(ExportToEtxFile(kvp.Value, folderPath, exportToEltaVex, includeDxfFiles, c.CatalogConfig.QuotePrefix, {AddressOf CanExportQuoteWithNonEltaVexItemsOnly, AddressOf CanExportNonInstalledServiceOrdersOnly}))
@@ -259,7 +259,7 @@ Namespace QuoteExport
             End If
 
             For Each kvp In m_quoteData
-                Dim c As CatalogManager.ICatalog = m_catalogManager.Catalogs(kvp.Key)
+                Dim c As Interfaces.CatalogManager.ICatalog = m_catalogManager.Catalogs(kvp.Key)
                 Dim etxString As String = String.Empty
                 If TryExportToEtxString(kvp.Value, exportToEltaVex, {AddressOf CanExportQuoteWithNonEltaVexItemsOnly, AddressOf CanExportNonInstalledServiceOrdersOnly}, etxString) Then
                     etxList.Add(etxString)

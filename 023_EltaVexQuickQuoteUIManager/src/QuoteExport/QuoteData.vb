@@ -333,9 +333,9 @@ Public Class QuoteData
         ' Rates are written as "description,rate" pairs joined by ";", as in
         ' "desc1,rate1;desc2,rate2". The field is empty when there are no taxes.
         Dim taxBuilder As New Text.StringBuilder
-        For Each rate In m_quote.Taxes
+        For Each taxRate In m_quote.Taxes
             If taxBuilder.Length > 0 Then taxBuilder.Append(";"c)
-            Dim rateString As String = rate.Description & "," & FormatFunctions.FormatDoubleToString(rate.Rate)
+            Dim rateString As String = taxRate.Description & "," & FormatFunctions.FormatDoubleToString(taxRate.Rate)
             taxBuilder.Append(rateString)
         Next
         array(41) = taxBuilder.ToString
@@ -582,8 +582,8 @@ Public Class QuoteData
 
         Dim dxfList As New List(Of String)
         If m_detailDataList.Count > 0 Then
-            For Each data In m_detailDataList
-                dxfList.AddRange(data.GetCustomDxfFiles)
+            For Each detailItem In m_detailDataList
+                dxfList.AddRange(detailItem.GetCustomDxfFiles)
             Next
         End If
         Return dxfList
@@ -626,8 +626,8 @@ Public Class QuoteData
             lineList.Add(GetHDC())
             lineList.Add(GetHDN())
             lineList.Add(GetHDS)
-            For Each data In m_detailDataList
-                lineList.AddRange(data.GetEtxLines())
+            For Each detailItem In m_detailDataList
+                lineList.AddRange(detailItem.GetEtxLines())
             Next
             If m_quote.IsServiceCase Then
                 lineList.AddRange(GetProductIncidentLines())

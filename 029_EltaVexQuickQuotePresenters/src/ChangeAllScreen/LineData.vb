@@ -92,7 +92,7 @@ Namespace ChangeAllScreen
             End Get
         End Property
 
-        Friend ReadOnly Property Detail As IDetail
+        Friend ReadOnly Property Detail As IDetail Implements ILineData.Detail
             Get
                 Return m_detail
             End Get

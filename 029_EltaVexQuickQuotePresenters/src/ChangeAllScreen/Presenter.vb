@@ -220,7 +220,7 @@ Namespace ChangeAllScreen
         ''' <summary>
         ''' Set the catalog used for the screen
         ''' </summary>
-        Public Sub OnCatalogSelectionChanged(selectedCatalog As CatalogManager.ICatalog)
+        Public Sub OnCatalogSelectionChanged(selectedCatalog As Interfaces.CatalogManager.ICatalog)
             ' RefreshViewData and the filter below dereference CatalogConfig, so the selected
             ' catalog must not be Nothing here.
             m_selectedCatalog = selectedCatalog

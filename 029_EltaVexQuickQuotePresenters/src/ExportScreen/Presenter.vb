@@ -126,7 +126,7 @@ Namespace ExportScreen
                                     qd.Status = StatusTypes.AwaitingResult
                                 Case OrderEngine.ApprovalStatusTypes.Declined
                                     qd.Status = StatusTypes.Declined
-                                Case OrderEngine.ApprovalStatusTypes.WorkInProcess
+                                Case OrderEngine.ApprovalStatusTypes.WorkInProgress
                                     qd.Status = StatusTypes.WorkInProcess
                             End Select
 
@@ -1106,7 +1106,7 @@ Namespace ExportScreen
                                     qd.Status = StatusTypes.AwaitingResult
                                 Case OrderEngine.ApprovalStatusTypes.Declined
                                     qd.Status = StatusTypes.Declined
-                                Case OrderEngine.ApprovalStatusTypes.WorkInProcess
+                                Case OrderEngine.ApprovalStatusTypes.WorkInProgress
                                     qd.Status = StatusTypes.WorkInProcess
                             End Select
                         Next

@@ -37,7 +37,7 @@ Partial Class CatalogsOptionsPanel
         Me.uxManufacturerDiscountLabel = New System.Windows.Forms.Label()
         Me.uxProductLineLabel = New System.Windows.Forms.Label()
         Me.uxProductLineComboBox = New System.Windows.Forms.ComboBox()
-        Me.uxMarkupControl = New EltaVex.QuickQuote.UserInterface.Controls.MarkupControl()
+        Me.uxMarkupControl = New EltaVex.QuickQuote.UserInterface.MarkupControl()
         Me.uxOrderTransferSettingsLabel = New System.Windows.Forms.Label()
         Me.uxCatalogsLineLabel = New System.Windows.Forms.Label()
         Me.uxProductLinesListView = New System.Windows.Forms.ListView()
@@ -186,7 +186,7 @@ Partial Class CatalogsOptionsPanel
         'uxMarkupControl
         '
         resources.ApplyResources(Me.uxMarkupControl, "uxMarkupControl")
-        Me.uxMarkupControl.ManufacturerDiscountStyle = EltaVex.QuickQuote.UserInterface.Controls.ManufacturerDiscountStyle.None
+        Me.uxMarkupControl.ManufacturerDiscountStyle = EltaVex.QuickQuote.UserInterface.ManufacturerDiscountStyle.None
         Me.uxMarkupControl.Name = "uxMarkupControl"
         Me.uxMarkupControl.StandardDiscountVisible = False
         Me.uxMarkupControl.UpdateDiscounts = False

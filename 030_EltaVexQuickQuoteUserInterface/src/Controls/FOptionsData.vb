@@ -160,7 +160,7 @@ Namespace Controls
         Private _PromptForConstructionTypeOnCreate As Boolean
         Private _ProxyType As Int32
         Private _ProxyServer As String
-        Private _PaperSize As Drawing.Printing.PaperKind
+        Private _PaperSize As System.Drawing.Printing.PaperKind
         Private _QuoteVerifySuppliersOnOpen As Boolean
         Private _QuoteScreenAutoShowHeader As Boolean
         Private _RequireCustomerInformationOnQuotes As Boolean

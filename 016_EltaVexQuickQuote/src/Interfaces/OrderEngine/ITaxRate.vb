@@ -8,5 +8,10 @@ Namespace Interfaces.OrderEngine
         ''' </summary>
         Property Rate As Double
 
+        ''' <summary>
+        ''' The tax's 1-based place in the list it was added to.
+        ''' </summary>
+        ReadOnly Property Index As Integer
+
     End Interface
 End Namespace

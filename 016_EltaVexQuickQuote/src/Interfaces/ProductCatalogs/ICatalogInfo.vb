@@ -17,6 +17,8 @@ Namespace Interfaces.ProductCatalogs
         ReadOnly Property TitanCatalogID As String
         ReadOnly Property QuotePrefix As String
         ReadOnly Property SmallIcon As System.Drawing.Icon
+        ReadOnly Property Icon As System.Drawing.Icon
+        ReadOnly Property Version As Version
         ReadOnly Property ItemScreenLocationCaption As String
         ReadOnly Property ItemScreenDrawingNumberCaption As String
         ReadOnly Property LocationMaxLength As Integer

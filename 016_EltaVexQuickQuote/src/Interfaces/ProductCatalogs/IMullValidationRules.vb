@@ -10,6 +10,8 @@ Namespace Interfaces.ProductCatalogs
         Enum MeasurementUnits
             Inches = 0
             Millimeters = 1
+            ' The mull builder's picture units.
+            Drawing = 2
         End Enum
 
         Function CheckMullPositions() As Boolean

@@ -60,5 +60,6 @@ Namespace Interfaces.ProductCatalogs
         ReadOnly Property SmrWC As String
         ReadOnly Property SmrWD As String
         ReadOnly Property TotalLights As String
+        ReadOnly Property MullScreenMeasurementDescription As String
     End Interface
 End Namespace

@@ -1,0 +1,68 @@
+Namespace My.Resources
+
+    '''<summary>
+    '''  A strongly-typed resource class, for looking up localized strings, etc.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0"), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Friend Class I18nImportActionsText
+
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+
+        Friend Sub New()
+            MyBase.New()
+        End Sub
+
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    resourceMan = New Global.System.Resources.ResourceManager("EltaVex.QuickQuote.UIManager.I18nImportActionsText", GetType(I18nImportActionsText).Assembly)
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set(ByVal value As Global.System.Globalization.CultureInfo)
+                resourceCulture = value
+            End Set
+        End Property
+
+        Friend Shared ReadOnly Property AlreadyAdded() As String
+            Get
+                Return ResourceManager.GetString("AlreadyAdded", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CreateQuote() As String
+            Get
+                Return ResourceManager.GetString("CreateQuote", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property Import() As String
+            Get
+                Return ResourceManager.GetString("Import", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property OverwriteQuote() As String
+            Get
+                Return ResourceManager.GetString("OverwriteQuote", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property Skip() As String
+            Get
+                Return ResourceManager.GetString("Skip", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace

@@ -1,0 +1,70 @@
+Option Strict On
+Option Explicit On
+
+Namespace My.Resources
+
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")> _
+    Friend Class I18nExceptions
+
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+
+        Friend Sub New()
+            MyBase.New()
+        End Sub
+
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("EltaVex.QuickQuote.UserInterface.I18nExceptions", GetType(I18nExceptions).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set(ByVal value As Global.System.Globalization.CultureInfo)
+                resourceCulture = value
+            End Set
+        End Property
+
+        Friend Shared ReadOnly Property GenericNotFoundException() As String
+            Get
+                Return ResourceManager.GetString("GenericNotFoundException", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property GenericNotFoundTitle() As String
+            Get
+                Return ResourceManager.GetString("GenericNotFoundTitle", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property InvalidItemNumber() As String
+            Get
+                Return ResourceManager.GetString("InvalidItemNumber", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property TheEnteredItemNumberDoesNotExist() As String
+            Get
+                Return ResourceManager.GetString("TheEnteredItemNumberDoesNotExist", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property TheItemNumber_0_NoLongerExistsDeleteTheItemAndRecreate() As String
+            Get
+                Return ResourceManager.GetString("TheItemNumber_0_NoLongerExistsDeleteTheItemAndRecreate", resourceCulture)
+            End Get
+        End Property
+
+    End Class
+End Namespace

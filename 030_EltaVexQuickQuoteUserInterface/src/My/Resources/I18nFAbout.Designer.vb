@@ -1,0 +1,88 @@
+Option Strict On
+Option Explicit On
+
+Namespace My.Resources
+
+    <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "4.0.0.0")> _
+    Friend Class I18nFAbout
+
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+
+        Friend Sub New()
+            MyBase.New()
+        End Sub
+
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("EltaVex.QuickQuote.UserInterface.I18nFAbout", GetType(I18nFAbout).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set(ByVal value As Global.System.Globalization.CultureInfo)
+                resourceCulture = value
+            End Set
+        End Property
+
+        Friend Shared ReadOnly Property About() As String
+            Get
+                Return ResourceManager.GetString("About", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property AddressBookLastUpdated() As String
+            Get
+                Return ResourceManager.GetString("AddressBookLastUpdated", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property AddressBookVersion() As String
+            Get
+                Return ResourceManager.GetString("AddressBookVersion", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property CoreProgramVersion() As String
+            Get
+                Return ResourceManager.GetString("CoreProgramVersion", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property SystemInformationIsUnavailableAtThisTime() As String
+            Get
+                Return ResourceManager.GetString("SystemInformationIsUnavailableAtThisTime", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property UnauthorizedReproductionOrDistributionOfThisProgramOrAnyPortionOfItMayResultIn() As String
+            Get
+                Return ResourceManager.GetString("UnauthorizedReproductionOrDistributionOfThisProgramOrAnyPortionOfItMayResultIn", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property VersionBuild() As String
+            Get
+                Return ResourceManager.GetString("VersionBuild", resourceCulture)
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property WarningThisComputerProgramIsProtectedByCopyrightLawAndInternationalTreaties() As String
+            Get
+                Return ResourceManager.GetString("WarningThisComputerProgramIsProtectedByCopyrightLawAndInternationalTreaties", resourceCulture)
+            End Get
+        End Property
+
+    End Class
+End Namespace

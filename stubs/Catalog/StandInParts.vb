@@ -1,0 +1,116 @@
+' Stand-in for a product catalog (see StandInCatalog.vb): the catalog's data manager, formula
+' engine, special rules, pricing engine, mull rules and print cross-reference, each on its 016
+' base.
+
+''' <summary>
+''' Reads the catalog database through 016's DataManagerBase, which holds all the queries.
+''' </summary>
+Public Class StandInDataManager
+    Inherits DataManagerBase
+
+    Public Sub New(catalogInfo As ICatalogInfo, databasePath As String)
+        MyBase.New(catalogInfo, databasePath)
+    End Sub
+
+    Public Sub New(catalogInfo As ICatalogInfo, initializationContext As Interfaces.CatalogManager.ICatalogInitializationContext)
+        MyBase.New(catalogInfo, initializationContext)
+    End Sub
+
+End Class
+
+''' <summary>
+''' Runs the formulas of this assembly (the classes marked DotP) by name.
+''' </summary>
+Public Class StandInDotP
+    Inherits DotPBase
+
+    Public Sub New(dataManager As IDataManager, catalogInfo As ICatalogInfo)
+        MyBase.New(dataManager, catalogInfo)
+        InitializeDotPLists()
+    End Sub
+
+End Class
+
+Public Class StandInSpecialRules
+    Inherits SpecialRulesBase
+
+    Public Sub New(catalogId As Guid, dataManager As IDataManager)
+        MyBase.New(catalogId, dataManager)
+    End Sub
+
+End Class
+
+Public Class StandInMullValidationRules
+    Inherits MullValidationRulesBase
+
+    Public Sub New(dataManager As IDataManager, specialRules As ISpecialRules, lineItem As ILineItem)
+        MyBase.New(dataManager, specialRules)
+        mrMainLineItem = lineItem
+    End Sub
+
+End Class
+
+Public Class StandInPrintDrawXref
+    Inherits PrintDrawXrefBase
+
+    Public Sub New(lineItem As ILineItem)
+        MyBase.New(lineItem)
+    End Sub
+
+End Class
+
+''' <summary>
+''' Prices a unit: the generic's price formula gives the list price from the price drivers, the
+''' generic's add-on percentage is added, and 016's PriceUnit applies the discounts. A generic
+''' without a price formula (an accessory) is priced by its item number.
+''' </summary>
+Public Class StandInPricingEngine
+    Inherits PricingEngineBase
+
+    Private ReadOnly m_lineItem As ILineItem
+    Private ReadOnly m_dataManager As IDataManager
+
+    Public Sub New(lineItem As ILineItem, dataManager As IDataManager)
+        m_lineItem = lineItem
+        m_dataManager = dataManager
+    End Sub
+
+    Protected Overrides Function LookupBookCode() As Boolean
+        mstrBookCodeID = m_lineItem.BookCodeID
+        Return MyBase.LookupBookCode()
+    End Function
+
+    Protected Overrides Function PriceItem(componentCollection As ILineItemComponentCollection) As Boolean
+        Dim priceFormula As String = String.Empty
+        Dim addOnPercent As Double
+        m_dataManager.GetPricingDataByGeneric(m_lineItem.GenericItemID, priceFormula, addOnPercent)
+
+        Dim listUnitPrice, listExtPrice, netUnitPrice, netExtPrice As Double
+        If String.IsNullOrEmpty(priceFormula) Then
+            If Not PriceAccessory(DirectCast(m_dataManager, DataManagerBase), m_lineItem, m_lineItem.PriceVersion, String.Empty, listUnitPrice, listExtPrice, netUnitPrice, netExtPrice) Then Return False
+            SetPrices(listUnitPrice, listExtPrice, netUnitPrice, netExtPrice)
+            Return True
+        End If
+
+        Dim price As Double
+        SetPricingReportHeaders(m_lineItem)
+        If Not m_lineItem.ProductCatalog.DotPEngine.RunPricingFormula(m_lineItem, priceFormula, price) Then
+            If String.IsNullOrEmpty(m_lineItem.PricingErrors) Then m_lineItem.PricingErrors = String.Format("The price formula '{0}' gave no price.", priceFormula)
+            Return False
+        End If
+        price += RoundIt(price * addOnPercent / 100.0, 2)
+        SetPricingReportFooters(m_lineItem, price)
+
+        PriceUnit(m_lineItem.Settings.OperatingMode, price, m_lineItem, m_dataManager, String.Empty, listUnitPrice, listExtPrice, netUnitPrice, netExtPrice)
+        SetPrices(listUnitPrice, listExtPrice, netUnitPrice, netExtPrice)
+        Return True
+    End Function
+
+    Private Sub SetPrices(listUnitPrice As Double, listExtPrice As Double, netUnitPrice As Double, netExtPrice As Double)
+        m_lineItem.ListUnitPrice = listUnitPrice
+        m_lineItem.ListExtPrice = listExtPrice
+        m_lineItem.NetUnitPrice = netUnitPrice
+        m_lineItem.NetExtPrice = netExtPrice
+    End Sub
+
+End Class

@@ -1,0 +1,141 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports EltaVex.QuickQuote.Interfaces.Attributer
+Imports EltaVex.QuickQuote.Interfaces.OrderEngine
+Imports EltaVex.QuickQuote.Interfaces.BLDraw
+Imports WW.Cad.IO
+Imports WW.Cad.Model
+Imports WW.Cad.Model.Entities
+Imports Xunit
+
+''' <summary>
+''' The drawing manager as StartUp creates it and the item form uses it: a catalog folder holding
+''' a window template, a temporary folder, and one 36 by 48 item drawn from the template.
+''' </summary>
+Public Class DrawingManagerTests
+    Implements IDisposable
+
+    Private ReadOnly m_root As String = Path.Combine(Path.GetTempPath(), "qqdraw-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_catalog As String = Path.Combine(m_root, "catalog")
+    Private ReadOnly m_temp As String = Path.Combine(m_root, "temp")
+    Private ReadOnly m_export As String = Path.Combine(m_root, "export")
+    Private ReadOnly m_manager As IBLDrawManager
+    Private ReadOnly m_item As TestDetail
+
+    Public Sub New()
+        Directory.CreateDirectory(m_catalog)
+        Directory.CreateDirectory(m_temp)
+        Directory.CreateDirectory(m_export)
+        ' Window type 1 is the standard rectangular window.
+        TestDetail.WriteTemplate(Path.Combine(m_catalog, "standard.dxf"), 1)
+        m_item = New TestDetail("Q1-1", Path.Combine(m_catalog, "standard.dxf"), "36", "48")
+
+        m_manager = New EltaVex.QuickQuote.Drawing.DrawingManager()
+        m_manager.SetCatalogDrawingFolders({m_catalog})
+        m_manager.SetTemporaryFolder(m_temp)
+        m_manager.SetImageSize(300, 300)
+        m_manager.AddDetail(m_item.Detail)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(m_root, True)
+    End Sub
+
+    ''' <summary>
+    ''' The lines of a layer as (min X, min Y, max X, max Y).
+    ''' </summary>
+    Private Shared Function Extents(ByVal model As DxfModel, ByVal layer As String) As Double()
+        Dim lines = model.Entities.OfType(Of DxfLine)().Where(Function(l) l.Layer.Name = layer).ToList()
+        Return {lines.Min(Function(l) Math.Min(l.Start.X, l.End.X)), lines.Min(Function(l) Math.Min(l.Start.Y, l.End.Y)),
+                lines.Max(Function(l) Math.Max(l.Start.X, l.End.X)), lines.Max(Function(l) Math.Max(l.Start.Y, l.End.Y))}
+    End Function
+
+    <Fact>
+    Public Sub DrawsTheItemFromItsTemplateAtItsSize()
+        ' Three lites wide and two high, evenly spaced.
+        m_item.Values("BLLiteType") = "Even"
+        m_item.Values("BLLitesWideA") = "3"
+        m_item.Values("BLLitesHighA") = "2"
+        m_manager.AddDetail(m_item.Detail)
+        m_manager.RefreshDrawing(m_item.Detail, False, True)
+
+        Assert.Equal(WindowTypes.wtStandard, m_manager.CurrentDrawingEnumeration)
+        ' The drawing keeps the item's proportions, 36 wide to 48 high.
+        Dim shown As System.Drawing.Image = m_manager.Image
+        Assert.InRange(shown.Width / shown.Height, 0.72, 0.78)
+
+        ' The preview is a PNG at 96 pixels an inch for scale 1.
+        Dim preview As String = m_manager.CreateMetaFile(m_item.Detail, m_catalog, 1.0)
+        Using picture As New System.Drawing.Bitmap(preview)
+            Assert.Equal(36 * 96, picture.Width)
+            Assert.Equal(48 * 96, picture.Height)
+        End Using
+
+        Dim exported As String = Path.Combine(m_export, "item.dxf")
+        m_manager.SaveDxfFileAs(m_item.Detail, exported, m_temp)
+        Dim model As DxfModel = DxfReader.Read(exported)
+        Assert.Equal({0.0, 0.0, 36.0, 48.0}, Extents(model, "0"))
+        ' The opening keeps its inch of frame around it.
+        Assert.Equal({1.0, 1.0, 35.0, 47.0}, Extents(model, "DLO"))
+        ' Two upright bars and one across, inside the opening.
+        Dim bars = model.Entities.OfType(Of DxfSolid)().ToList()
+        Assert.Equal(3, bars.Count)
+        Assert.All(bars.SelectMany(Function(b) b.Points), Sub(p) Assert.InRange(p.Y, 1.0, 47.0))
+    End Sub
+
+    <Fact>
+    Public Sub BarEditorSavesTheBarDrawnIntoTheOpening()
+        ' Bars are edited by hand only in a drawing whose lites are "Uneven" or "Special".
+        m_item.Values("BLLiteType") = "Uneven"
+        m_manager.AddDetail(m_item.Detail)
+        m_manager.RefreshDrawing(m_item.Detail, False, True)
+        Dim engine As IBEBarEditorEngine = m_manager.GetBarEditor(TestDetail.Create(Of IQuote)(), m_item.Detail,
+                                                                TestDetail.Create(Of ILineItem)("LineItemID", "Q1-1"), m_export)
+        Dim renamed As IBEBarEditorEngineEventArgs = Nothing
+        AddHandler engine.DrawingNameChanged, Sub(sender, e) renamed = e
+
+        ' Once the editor shows, a click on the middle of the drawing with the full horizontal
+        ' bar tool, then OK.
+        Dim clicker As New Timer With {.Interval = 200}
+        AddHandler clicker.Tick,
+            Sub()
+                Dim editor As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "FBarEditorMain")
+                If editor Is Nothing Then Exit Sub
+                clicker.Stop()
+                Dim member = Function(name As String) editor.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor)
+                DirectCast(member("uxDrawHorizontalBarToolStripButton"), ToolStripButton).PerformClick()
+                DirectCast(member("uxDrawFullBarToolStripButton"), ToolStripButton).PerformClick()
+                Dim picture As PictureBox = DirectCast(member("m_picDraw"), PictureBox)
+                Dim click As New MouseEventArgs(MouseButtons.Left, 1, picture.Width \ 2, picture.Height \ 2, 0)
+                editor.GetType().GetMethod("m_picDraw_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, {picture, click})
+                editor.GetType().GetMethod("m_picDraw_MouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, {picture, click})
+                DirectCast(member("uxOkButton"), Button).PerformClick()
+            End Sub
+        clicker.Start()
+        engine.ShowEditor()
+
+        Dim saved As String = Path.Combine(m_export, "Q1-1.dxf")
+        Assert.False(renamed.Cancelled)
+        Assert.Equal(saved, m_item.Detail.BLDrawName)
+        Dim bar As DxfSolid = DxfReader.Read(saved).Entities.OfType(Of DxfSolid)().Single()
+        Assert.Equal("BARLAYER", bar.Layer.Name)
+        ' The bar runs across the opening from side to side, at its middle.
+        Assert.Equal(1.0, bar.Points.Min(Function(p) p.X), 3)
+        Assert.Equal(35.0, bar.Points.Max(Function(p) p.X), 3)
+        Assert.InRange(bar.Points.Average(Function(p) p.Y), 20.0, 28.0)
+    End Sub
+
+    <Fact>
+    Public Sub ShowsTheNoticeForAnItemWithoutDrawing()
+        Dim noDrawing As New TestDetail("Q1-2", "N/A", "36", "48")
+        m_manager.AddDetail(noDrawing.Detail)
+
+        m_manager.RefreshDrawing(noDrawing.Detail, False, True)
+
+        Assert.Equal(New System.Drawing.Size(250, 100), m_manager.Image.Size)
+        ' Without a drawing file there is nothing to export, and without a width nothing to draw.
+        Assert.Null(m_manager.CreateDxfFile(New TestDetail("Q1-3", Path.Combine(m_catalog, "missing.dxf"), "36", "48").Detail, m_catalog))
+        Assert.False(m_manager.IsDrawingInfoValid(New TestDetail("Q1-4", "", "0", "48").Detail))
+    End Sub
+End Class
