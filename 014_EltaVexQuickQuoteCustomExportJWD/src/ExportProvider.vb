@@ -269,7 +269,7 @@ Public Class ExportProvider
 
     End Sub
 
-    Public Sub AddEtxFileForJwExport(etxFilePath As String, jwFtpServerName As String, jwFtpServerPort As Integer, jwFtpRemotePath As String, jwFtpUserName As String, jwFtpPassword As String, proxyServer As String)
+    Public Sub AddEtxFileForJwExport(etxFilePath As String, jwFtpServerName As String, jwFtpServerPort As Integer, jwFtpRemotePath As String, jwFtpUserName As String, jwFtpPassword As String, proxyServer As String) Implements IExportProvider.AddEtxFileForJwExport
         m_etxInfo.Add(New EtxInfo(etxFilePath, jwFtpServerName, jwFtpServerPort, jwFtpRemotePath, jwFtpUserName, jwFtpPassword, proxyServer))
     End Sub
 
@@ -277,7 +277,7 @@ Public Class ExportProvider
     ''' Numbers shorter than six characters are padded with leading zeros, so "51797" matches
     ''' "051797". Longer numbers are looked up as given.
     ''' </summary>
-    Public Function IsVisibleToCustomer(customerNumber As String) As Boolean
+    Public Function IsVisibleToCustomer(customerNumber As String) As Boolean Implements IExportProvider.IsVisibleToCustomer
         If String.IsNullOrEmpty(customerNumber) Then
             Return False
         End If

@@ -359,8 +359,7 @@ RoutineError:
                 pt = ArcCoord(.Center.X, .Center.Y, .Radius, dAngle)
             End With
 
-            ' Return computes the rounded Y before the Finally runs, so the point is disposed only
-            ' after it has been read. The caller owns each DxfPoint from ArcCoord.
+            ' The caller owns each DxfPoint from ArcCoord.
                 If Not pt Is Nothing Then
                     Return RndDbl(pt.Position.Y, MAX_DEC)
                 End If

@@ -539,8 +539,9 @@ Public Class FImportContacts
                 ' The combo column lets the user change a record's action. Each cell gets its own
                 ' list of actions when the row is filled.
                 m_selectedActionColumn = DataGridViewFunctions.CreateDataGridViewComboBoxColumn(ActionColumn_Name, ActionColumn_HeaderText1, 120)
-                ' This clears the import style that a previous import view left on the grid.
-                .DefaultCellStyle = Nothing
+                ' This clears the import style that a previous import view left on the grid. (Mono
+                ' keeps a Nothing style instead of going back to the default, so the default is given.)
+                .DefaultCellStyle = New DataGridView().DefaultCellStyle
             End If
 
             .Columns.Add(m_indexColumn)

@@ -499,12 +499,12 @@ ErrorHandler:
                 End Select
             End If
 
-            If quoteData.ImportState = ImportManager.ImportStates.Failed Then
+            If quoteData.ImportState = ImportManager.ImportStates.ImportFailed Then
                 gridRow.DefaultCellStyle = DataGridViewFunctions.ErrorStyle
-                img = DataGridViewFunctions.GetDataGridViewImage(DataGridViewFunctions.DataGridViewImages.ErrorImage)
+                img = DataGridViewFunctions.GetDataGridViewImage(DataGridViewFunctions.DataGridViewImages.YellowTriangleExclamation)
             Else
                 gridRow.DefaultCellStyle = DataGridViewFunctions.ImportStyle
-                img = DataGridViewFunctions.GetDataGridViewImage(DataGridViewFunctions.DataGridViewImages.QuoteImage)
+                img = DataGridViewFunctions.GetDataGridViewImage(DataGridViewFunctions.DataGridViewImages.GreenCircleCheck)
             End If
 #End Region
 
@@ -604,14 +604,14 @@ ErrorHandler:
         For Each row As DataGridViewRow In uxImportDataGridView.Rows
             Select Case CStr(row.Cells(ActionColumn_Name).Value)
                 Case ImportManager.ImportActionsText.Import
-                    importAction = ImportManager.ImportActions.Import
+                    importAction = ImportManager.ImportActions.UseOldQuoteNumber
                 Case ImportManager.ImportActionsText.Skip
-                    importAction = ImportManager.ImportActions.Skip
+                    importAction = ImportManager.ImportActions.SkipQuote
                 ' AlreadyAdded is imported the same way as CreateQuote.
                 Case ImportManager.ImportActionsText.CreateQuote, ImportManager.ImportActionsText.AlreadyAdded
-                    importAction = ImportManager.ImportActions.CreateQuote
+                    importAction = ImportManager.ImportActions.UseNewQuoteNumber
                 Case ImportManager.ImportActionsText.OverwriteQuote
-                    importAction = ImportManager.ImportActions.OverwriteQuote
+                    importAction = ImportManager.ImportActions.OverwriteCurrentQuote
                 Case Else
                     importAction = -1
             End Select
@@ -620,7 +620,7 @@ ErrorHandler:
                 Dim quote As ImportManager.QuoteData = CType(row.Tag, ImportManager.QuoteData)
                 ' The row is marked Importing and the grid redrawn before the import call, so the
                 ' grid shows which quote is in progress.
-                quote.ImportState = ImportManager.ImportStates.Importing
+                quote.ImportState = ImportManager.ImportStates.Processing
                 GridRefresh()
                 ' A fresh customer dialog is created for each quote and disposed once that quote's
                 ' import returns.

@@ -352,7 +352,7 @@ L0:
       ToolTip1.SetToolTip(uxDrawingPanel, My.Resources.I18nFItem.DoubleClickToOpenBarEditor)
     End If
 
-    uxPerformanceDataToolStripButton.Enabled = QuoteFunctions.GetPerformanceData(m_lineItem)
+    uxPerformanceDataToolStripButton.Enabled = QuoteFunctions.GetPerformanceData(m_lineItem, 0, 0, 0, 0, 0, String.Empty)
 
     Exit Sub
 L0:

@@ -320,7 +320,7 @@ ERROR_HANDLER:
     Private Sub OnHelpContentsClick(sender As Object, e As EventArgs) Handles uxToolBarHelpButton.Click, uxHelpContentsMenuItem.Click
         On Error GoTo ERROR_HANDLER
 
-        ShowHelp(Me, HelpType.Contents)
+        ShowHelp(Me, HelpFunctions.enmHelpType.HELP_CONTENT)
 
         Exit Sub
 
@@ -339,7 +339,7 @@ ERROR_HANDLER:
     Private Sub OnHelpSearchClick(sender As Object, e As EventArgs) Handles uxHelpSearchMenuItem.Click
         On Error GoTo ERROR_HANDLER
 
-        ShowHelp(Me, HelpType.Topic)
+        ShowHelp(Me, HelpFunctions.enmHelpType.HELP_SEARCH)
 
         Exit Sub
 

@@ -137,7 +137,7 @@ error_trap:
                     scDetails.Add(dtl)
 
                     'oddly, a call to RepriceDetails with every detail in m_quote.Details messes things up, but this works.
-                    RepriceDetails(m_quote, scDetails, m_lineItems)
+                    RepriceDetails(m_quote, scDetails, m_lineItems, False, False, True, Nothing, False)
                 End If
 
                 ' The detail is saved before the quote total is recomputed and the quote saved.
@@ -201,7 +201,7 @@ error_trap:
                 ' runs.
                 RefreshLineItems()
                 Using scForm As New FProgress(ParentForm)
-                    RepriceDetails(m_quote, details, m_lineItems, True, True, True, scForm)
+                    RepriceDetails(m_quote, details, m_lineItems, True, True, True, scForm, False)
                 End Using
             End If
             RefreshLineItems() 'refresh everything now

@@ -483,18 +483,18 @@ ErrorHandler:
 
     Dim status = InstallationMaterialsProcessor.GetInstallationMaterialStatus(m_quote, m_lineItems)
 
-    ' NotCalculated and MaterialsNotDetermined leave message empty, so no prompt appears and
+    ' HasNoStatus and HasNoInstMat_NoUpdateNeeded leave message empty, so no prompt appears and
     ' nothing is added.
     Select Case status
-      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.NotCalculated
+      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoStatus
         'Don't allow the installation materials calculation to proceed until prices have been retrieved from the backend.
-      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.QuoteChanged
+      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_UpdateNeeded
         message = String.Format(My.Resources.I18nFQuote.YouHaveMadeChangesToYourQuoteWhichMayAffectTheInstallationMaterialQuantities, Environment.NewLine)
 
-      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.MaterialsNotDetermined
+      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoInstMat_NoUpdateNeeded
         'If the conditions are not met, don't display any confirmation.
 
-      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.MaterialsRecommended
+      Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoInstMat_UpdateNeeded
         message = String.Format(My.Resources.I18nFQuote.WeRecommendThatYouAddInstallationMaterialsToThisOrder, Environment.NewLine)
 
     End Select
@@ -528,7 +528,7 @@ ErrorHandler:
 
         ' This follow-up notice appears only for the recommended case, not after a QuoteChanged
         ' confirmation.
-        If status = InstallationMaterialsBeltevexImplementation.EInstMatStatus.MaterialsRecommended Then
+        If status = InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoInstMat_UpdateNeeded Then
           TaskDialog.TaskDialog.Show(My.Resources.I18nFQuote.QuickQuoteApplicatorGunSpam, MsgBoxStyle.OkOnly)
         End If
 

@@ -155,13 +155,13 @@ Partial Class FQuote
             Select Case InstallationMaterialsProcessor.GetInstallationMaterialStatus(m_quote, m_lineItems)
                 ' Only these four states change the button; any other status leaves its
                 ' enabled state and colour as they were.
-                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.Disabled,
-                     InstallationMaterialsBeltevexImplementation.EInstMatStatus.DisabledCommercial
+                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoInstMat_NoUpdateNeeded,
+                     InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_NoUpdateNeeded
                     uxInstallationMaterialsButton.Enabled = False
                     uxInstallationMaterialsButton.BackColor = System.Drawing.SystemColors.Control
                     uxInstallationMaterialsButton.UseVisualStyleBackColor = True
-                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.Active,
-                     InstallationMaterialsBeltevexImplementation.EInstMatStatus.ActiveCommercial
+                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoInstMat_UpdateNeeded,
+                     InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_UpdateNeeded
                     uxInstallationMaterialsButton.Enabled = True
                     uxInstallationMaterialsButton.BackColor = System.Drawing.Color.Lime
             End Select

@@ -30,15 +30,15 @@ Partial Friend Class FQuote_NU
         Dim msg As String = Nothing
         Dim partNumbersNotFound As String = String.Empty
         Dim instMatStatus As EInstMatStatus = InstallationMaterialsProcessor.GetInstallationMaterialStatus(m_quote, m_lineItems)
-        ' VB Case branches never fall through. RaisedFromPending and Pending leave msg as Nothing,
+        ' VB Case branches never fall through. HasNoStatus and HasInstMat_NoUpdateNeeded leave msg as Nothing,
         ' so for those states no prompt is shown and nothing is added.
         Select Case instMatStatus
-            Case EInstMatStatus.RaisedFromPending
-            Case EInstMatStatus.AddAnyway
+            Case EInstMatStatus.HasNoStatus
+            Case EInstMatStatus.HasInstMat_UpdateNeeded
                 msg = String.Format(My.Resources.I18nFQuote.YouHaveMadeChangesToYourQuoteWhichMayAffectTheInstallationMaterialQuantities, Environment.NewLine)
 
-            Case EInstMatStatus.Pending
-            Case EInstMatStatus.NotPending
+            Case EInstMatStatus.HasInstMat_NoUpdateNeeded
+            Case EInstMatStatus.HasNoInstMat_UpdateNeeded
                 'Order is not pending and has no materials added.
                 msg = String.Format(My.Resources.I18nFQuote.WeRecommendThatYouAddInstallationMaterialsToThisOrder, Environment.NewLine)
 
@@ -71,8 +71,8 @@ Partial Friend Class FQuote_NU
                 ' The button is hidden when ButtonCaption returns an empty caption.
                 uxInstallationMaterialsButton.Visible = Not String.IsNullOrEmpty(uxInstallationMaterialsButton.Text)
                 ' The extra notice appears only when materials were added for the first time
-                ' (NotPending).
-                If instMatStatus = EInstMatStatus.NotPending Then CustomControls.TaskDialog.TaskDialog.Show(My.Resources.I18nFQuote.QuickQuoteApplicatorGunSpam, MsgBoxStyle.OkOnly)
+                ' (HasNoInstMat_UpdateNeeded).
+                If instMatStatus = EInstMatStatus.HasNoInstMat_UpdateNeeded Then CustomControls.TaskDialog.TaskDialog.Show(My.Resources.I18nFQuote.QuickQuoteApplicatorGunSpam, MsgBoxStyle.OkOnly)
             End If
         End If
         Cursor = Cursors.Default

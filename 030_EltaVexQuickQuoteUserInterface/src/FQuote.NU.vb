@@ -42,7 +42,7 @@ Partial Friend Class FQuote_NU
         Const csFunctionName As String = "FQuote.OnHelpContentsClick(sender,e)"
 
         On Error GoTo ErrorHandler
-        HelpFunctions.ShowHelp(Me, HelpID.Contents)
+        HelpFunctions.ShowHelp(Me, HelpFunctions.enmHelpType.HELP_CONTENT)
         Exit Sub
 
 ErrorHandler:
@@ -61,7 +61,7 @@ ErrorHandler:
         Const csFunctionName As String = "FQuote.OnHelpSearchClick(sender,e)"
 
         On Error GoTo ErrorHandler
-        HelpFunctions.ShowHelp(Me, HelpID.Search)
+        HelpFunctions.ShowHelp(Me, HelpFunctions.enmHelpType.HELP_SEARCH)
         Exit Sub
 
 ErrorHandler:

@@ -260,7 +260,7 @@ L0:
                     ' catalog.
                     If lstDetails.Count > 0 Then
                         Using progress As New FProgress(Me)
-                            m_quote.RepriceDetails(lstDetails, m_lineItems, False, True, True, progress, False)
+                            QuoteFunctions.RepriceDetails(m_quote, lstDetails, m_lineItems, False, True, True, progress, False)
                         End Using
                     End If
                 End If

@@ -739,12 +739,12 @@ CatchError:
             ' installation materials button
             '----------------------------
             Select Case InstallationMaterialsProcessor.GetInstallationMaterialStatus(m_quote, m_lineItems)
-                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.NotApplicable, InstallationMaterialsBeltevexImplementation.EInstMatStatus.Added
+                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoInstMat_NoUpdateNeeded, InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_NoUpdateNeeded
                     uxInstallationMaterialsButton.Enabled = False
                     uxInstallationMaterialsButton.BackColor = SystemColors.Control
                     ' Restores the normal look after the Lime highlight.
                     uxInstallationMaterialsButton.UseVisualStyleBackColor = True
-                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.Required, InstallationMaterialsBeltevexImplementation.EInstMatStatus.UpdateRequired
+                Case InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasNoInstMat_UpdateNeeded, InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_UpdateNeeded
                     uxInstallationMaterialsButton.Enabled = True
                     uxInstallationMaterialsButton.BackColor = Color.Lime
             End Select

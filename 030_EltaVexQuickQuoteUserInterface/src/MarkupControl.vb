@@ -937,6 +937,7 @@ ErrorHandler:
         uxMarkupAmountTextBox.Text = lFormatString
         uxMarginPercentageTextBox.Text = lFormatString
         uxEltavexDiscountTextBox.Text = lFormatString
+        uxStandardDiscountTextBox.Text = lFormatString
         If Not uxEnterDiscountsRadioButton.Checked Then
             uxDiscountsPanel.Visible = True
             uxEnterDiscountsRadioButton.Checked = True

@@ -96,24 +96,32 @@ Public Class DrawingManagerTests
         AddHandler engine.DrawingNameChanged, Sub(sender, e) renamed = e
 
         ' Once the editor shows, a click on the middle of the drawing with the full horizontal
-        ' bar tool, then OK.
+        ' bar tool, then OK. Should the editor fail, it is closed, so that the test cannot hang.
+        Dim failure As Exception = Nothing
         Dim clicker As New Timer With {.Interval = 200}
         AddHandler clicker.Tick,
             Sub()
                 Dim editor As Form = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "FBarEditorMain")
                 If editor Is Nothing Then Exit Sub
                 clicker.Stop()
-                Dim member = Function(name As String) editor.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor)
-                DirectCast(member("uxDrawHorizontalBarToolStripButton"), ToolStripButton).PerformClick()
-                DirectCast(member("uxDrawFullBarToolStripButton"), ToolStripButton).PerformClick()
-                Dim picture As PictureBox = DirectCast(member("m_picDraw"), PictureBox)
-                Dim click As New MouseEventArgs(MouseButtons.Left, 1, picture.Width \ 2, picture.Height \ 2, 0)
-                editor.GetType().GetMethod("m_picDraw_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, {picture, click})
-                editor.GetType().GetMethod("m_picDraw_MouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, {picture, click})
-                DirectCast(member("uxOkButton"), Button).PerformClick()
+                Try
+                    Dim member = Function(name As String) editor.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor)
+                    DirectCast(member("uxDrawHorizontalBarToolStripButton"), ToolStripButton).PerformClick()
+                    DirectCast(member("uxDrawFullBarToolStripButton"), ToolStripButton).PerformClick()
+                    Dim picture As PictureBox = DirectCast(member("m_picDraw"), PictureBox)
+                    Dim click As New MouseEventArgs(MouseButtons.Left, 1, picture.Width \ 2, picture.Height \ 2, 0)
+                    editor.GetType().GetMethod("m_picDraw_MouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, {picture, click})
+                    editor.GetType().GetMethod("m_picDraw_MouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(editor, {picture, click})
+                    DirectCast(member("uxOkButton"), Button).PerformClick()
+                Catch ex As Exception
+                    failure = ex
+                    editor.Close()
+                End Try
             End Sub
         clicker.Start()
         engine.ShowEditor()
+        clicker.Dispose()
+        If failure IsNot Nothing Then Throw failure
 
         Dim saved As String = Path.Combine(m_export, "Q1-1.dxf")
         Assert.False(renamed.Cancelled)
@@ -124,6 +132,30 @@ Public Class DrawingManagerTests
         Assert.Equal(1.0, bar.Points.Min(Function(p) p.X), 3)
         Assert.Equal(35.0, bar.Points.Max(Function(p) p.X), 3)
         Assert.InRange(bar.Points.Average(Function(p) p.Y), 20.0, 28.0)
+    End Sub
+
+    <Fact>
+    Public Sub StitchesTheMullPartsIntoOnePicture()
+        ' Two parts side by side, each 10 by 10 at scale 0.5: 480 pixels square.
+        Dim files(1) As String
+        For i As Integer = 0 To 1
+            files(i) = Path.Combine(m_temp, "part" & i & ".png")
+            Using part As New System.Drawing.Bitmap(20, 20)
+                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(part)
+                    g.Clear(If(i = 0, System.Drawing.Color.Red, System.Drawing.Color.Blue))
+                End Using
+                part.Save(files(i), System.Drawing.Imaging.ImageFormat.Png)
+            End Using
+        Next
+
+        Dim mull As String = m_manager.StitchPicture(m_temp, 0.5, 20, 10, 0, 0, {0.0, 10.0}, {0.0, 0.0}, {10.0, 10.0}, {10.0, 10.0}, files)
+
+        Assert.Equal(Path.Combine(m_temp, "MULL.PNG"), mull)
+        Using picture As New System.Drawing.Bitmap(mull)
+            Assert.Equal(New System.Drawing.Size(960, 480), picture.Size)
+            Assert.Equal(System.Drawing.Color.Red.ToArgb(), picture.GetPixel(240, 240).ToArgb())
+            Assert.Equal(System.Drawing.Color.Blue.ToArgb(), picture.GetPixel(720, 240).ToArgb())
+        End Using
     End Sub
 
     <Fact>

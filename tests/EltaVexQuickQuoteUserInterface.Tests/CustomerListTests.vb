@@ -36,7 +36,7 @@ Public Class CustomerListTests
         Dim settings As New JwMidevioSettings()
         settings.InitializeObject(configuration)
         QQContainer.AddSettingsObject(settings)
-        Dim catalogManager As New CatalogManager.CatalogManager(New CatalogManagerInitializationContext(settings))
+        Dim catalogManager As Interfaces.CatalogManager.ICatalogManager = New CatalogManager.CatalogManager(New CatalogManagerInitializationContext(settings))
         catalogManager.InitializeObject(settings, Nothing)
         QQContainer.AddCatalogManagerObject(catalogManager)
         m_engine = New OrderEngine.MIDEVIOOrderEngine()
@@ -59,11 +59,14 @@ Public Class CustomerListTests
         Directory.Delete(m_home, True)
     End Sub
 
-    ''' <summary>The customer list window in its edit mode, shown.</summary>
+    ''' <summary>The customer list window in its edit mode, shown over a main window as the program opens it.</summary>
     Private Function ShowCustomerList() As Form
+        Dim main As New Form()
+        main.Show()
         Dim list As Form = CType(Activator.CreateInstance(m_forms.GetType("EltaVex.QuickQuote.UserInterface.FCustomerList")), Form)
         CObj(list).InitializeObject(0)
-        list.Show()
+        list.Show(main)
+        Application.DoEvents()
         Return list
     End Function
 

@@ -43,7 +43,7 @@ Namespace My
             Try
                 With QQContainer.OrderEngine.QuotesDbConnection
                     If .ShouldCompact = True Then
-                        .DatabaseMode = EltaVex.QuickQuote.Interfaces.OrderEngine.DatabaseModeTypes.ReadWrite
+                        .DatabaseMode = EltaVex.QuickQuote.DatabaseModeTypes.ReadWrite
                         .Compact(False, 3)
                     End If
                 End With
@@ -140,7 +140,7 @@ Namespace My
 
             'Intitializing the data access layers (enterprise, control file, and user data file
             'depends on User Settings
-            If StartUp.InitializeContainer(aDebugLevel, aDebugMode, aApplicationMaintenanceCheck, aAttributerTestScriptFile, aAttributerTestReportFolder,
+            If Global.EltaVex.QuickQuote.StartUp.InitializeContainer(aDebugLevel, aDebugMode, aApplicationMaintenanceCheck, aAttributerTestScriptFile, aAttributerTestReportFolder,
                                            aSaveRelationshipDefinitions, aSaveFormulaDefinitions, aSaveDrawings, aSavePrices, aSavePriceFilesAndRestootLastConfiguration) = False Then
                 ' Cancelling Startup ends the application without creating a main form or running
                 ' the message loop.

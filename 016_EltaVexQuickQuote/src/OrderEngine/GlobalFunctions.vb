@@ -298,6 +298,8 @@ Public Enum EServiceOrderShipTo
   Facility = 1006
   owner = 1007
   DifferentAddress = 1008
+  ' The purchasing company is the customer: the ship-to fields stay empty, as in the ETX record.
+  PURCHASING_COMPANY = Customer
 End Enum
 End Namespace
 

@@ -17,6 +17,9 @@ Namespace QuoteExport
         Public Enum DateTimeFormats
             DefaultDateTime = 0
             ShortDate
+            MMddyy
+            ' The standard culture's date and time, as DefaultDateTime.
+            StandardFormat = DefaultDateTime
         End Enum
 #End Region
 
@@ -35,6 +38,8 @@ Namespace QuoteExport
                     Return dateValue.ToString(ConversionFunctions.StandardCultureInfo.DateTimeFormat)
                 Case DateTimeFormats.ShortDate
                     Return dateValue.ToString("d", ConversionFunctions.StandardCultureInfo)
+                Case DateTimeFormats.MMddyy
+                    Return dateValue.ToString("MMddyy", ConversionFunctions.StandardCultureInfo)
                 Case Else
                     Return String.Empty
             End Select

@@ -521,7 +521,8 @@ Namespace Interfaces.BLDraw
 
         ''' <summary>
         ''' The shapes below are the names that the drawing engine (024, 005, 010) tests for. A name
-        ''' that is an older member without its wt or dt prefix stands for that member. Every other
+        ''' given as another member stands for it: the older members without their wt or dt prefix,
+        ''' the Dr* doors, and Undefined, which is the unknown 0. Every other
         ''' one carries its own explicit number from 2000 upward, in the order in which the engine's
         ''' files first name it; new names take the next free number at the end. A DXF template
         ''' states its shape by holding that number as its first numeric TEXT or MTEXT entity (read
@@ -1860,7 +1861,7 @@ Namespace Interfaces.BLDraw
         T3x0_Sq_Sq_Ar_Vert = 3322
         T3x0_Vert_Sq_Sq_Ar = 3323
         T1x0_Sq_Ar_Vert = 3324
-        Undefined = 3325
+        Undefined = wtUnknown
         Profile = 3326
         WET_Transom = 3327
         WET_SidelightRight = 3328
@@ -1944,27 +1945,27 @@ Namespace Interfaces.BLDraw
         WNPictDblSlide = 3406
         WNDblSlider = 3407
         WNPictDblSlider = 3408
-        ActiveDoor = 3409
-        DrSL10 = 3410
-        DrSL12 = 3411
-        DrSL14 = 3412
+        ActiveDoor = dtDoor
+        DrSL10 = dtDoorSL_10
+        DrSL12 = dtDoorSL_12
+        DrSL14 = dtDoorSL_14
         cwFrenchDrSL10 = 3413
-        DrSR10 = 3414
-        DrSR12 = 3415
-        DrSR14 = 3416
+        DrSR10 = dtDoorSR_10
+        DrSR12 = dtDoorSR_12
+        DrSR14 = dtDoorSR_14
         cwFrenchDrSR10 = 3417
-        DrSB10 = 3418
-        DrSB12 = 3419
-        DrSB14 = 3420
-        DrDbl = 3421
+        DrSB10 = dtDoorSB_10
+        DrSB12 = dtDoorSB_12
+        DrSB14 = dtDoorSB_14
+        DrDbl = dtDblDoor
         DrDblHingeOnly = 3422
         PF_DrDblPatioDoor = 3423
-        DrDblSB10 = 3424
-        DrDblSB12 = 3425
-        DrDblSB14 = 3426
-        DrTrip = 3427
+        DrDblSB10 = dtDblDoorSB_10
+        DrDblSB12 = dtDblDoorSB_12
+        DrDblSB14 = dtDblDoorSB_14
+        DrTrip = dtTripDoor
         PF_DrTripPatioDoor = 3428
-        DrQuad = 3429
+        DrQuad = dtQuadDoor
         PF_DrQuadPatioDoor = 3430
         cwDrQuad2A_2O2 = 3431
         cwDrQuad1A_3O1 = 3432

@@ -75,13 +75,17 @@ Namespace Interfaces.CustomExport
         ''' </summary>
         CustomExport
         JwDesignCenter
-        ' Further names that the other parts use.
-        MELNEZA = 1000
-        Windows = 1001
-        QuoteAndLineItem = 1002
-        DesignCenter = 1003
-        EltaVexProductSystems = 1004
-        Custom = 1005
+        ' Further names that the other parts use. The host takes the ETX file list to Custom
+        ' providers and AddEtxFileForJwExport to EltaVexProductSystems providers.
+        Custom = CustomExport
+        MELNEZA = CustomExport
+        Windows = CustomExport
+        DesignCenter = CustomExport
+        XML_ONLY = CustomExport
+        EltaVexProductSystems = JwDesignCenter
+        QuoteAndLineItem = JwDesignCenter
+        ClientApplication = 1000
+        InternalProvider = 1001
     End Enum
 
     ''' <summary>
@@ -91,15 +95,20 @@ Namespace Interfaces.CustomExport
         Successful        ' The object was exported successfully.
         Failed            ' The object was not exported successfully.
         CancelledByUser   ' The user cancelled the export.
-        ' Further names that the other parts use.
-        Success = 1000
-        Failure = 1001
-        Cancel = 1002
-        SaveError = 1003
-        SuccessfulExport = 1004
-        CancelFailedExport = 1005
-        Cancelled = 1006
-        [Error] = 1007
+        ' Further names that the other parts use, each the same as the result it stands for.
+        Success = Successful
+        SuccessfulExport = Successful
+        Normal = Successful
+        OK = Successful
+        VALID = Successful
+        [Error] = Failed
+        Failure = Failed
+        SaveError = Failed
+        CancelFailedExport = Failed
+        Aborted = Failed
+        Cancelled = CancelledByUser
+        Cancel = CancelledByUser
+        Declined = CancelledByUser
     End Enum
 
     ''' <summary>
@@ -117,32 +126,45 @@ Namespace Interfaces.CustomExport
         QuoteExport = 7             ' Adds the 'Quote' button to generate ETX for Quote
         OrderExport = 8             ' Adds the 'Order' button to generate ETX for Order
         MultiCatalogQuotes = 9      ' Indicates if the export provider supports exporting multiple catalogs in a single batch (Quote Register)
-        ' Further names that the other parts use.
-        BillToCustomer = 1000
-        CalculatedMarkup = 1001
-        ExportEtx = 1002
-        ShipToCustomer = 1003
-        Server = 1004
-        File = 1005
-        UsesFTP = 1006
-        UsesCredentials = 1007
-        UsesProxy = 1008
-        QuickQuote = 1009
-        Participation = 1010
-        ExportableQuoteData = 1011
-        ExportableLineItemData = 1012
-        ExportableWindowData = 1013
-        ExportableAccessoryData = 1014
-        AcceptsCommentField = 1015
-        HonorsDRSBlankChargeLineInformation = 1016
-        RequiresManufacturersCatalog = 1017
-        HonorsAllSummarizationOptions = 1018
-        UsesEDIDetailIDs = 1019
-        MultiQuoteExport = 1020
-        AllowMultiCatalogPerQuote = 1021
-        ExportEtxFileLocally = 1022
-        ExportEtxFileViaEmail = 1023
-        ExportQuoteOrOrderViaCustomCatalogFtpSite = 1024
-        Configuration = 1025
+        ' Further names that the other parts use, each plug-in's own names standing for the host's
+        ' options that it answers.
+        Configuration = ConfigureUI
+        MultiQuoteExport = MultipleQuotes
+        AllowMultiCatalogPerQuote = MultiCatalogQuotes
+        ExportEtxFileLocally = AllowETXFile
+        ExportEtxFileViaEmail = AllowEMail
+        ExportQuoteOrOrderViaCustomCatalogFtpSite = AllowELTAVEXInternet
+        CalculatedMarkup = ConfigureUI
+        BillToCustomer = MultipleQuotes
+        ExportEtx = AllowETXFile
+        ShipToCustomer = QuoteExport
+        QuickQuote = ConfigureUI
+        Participation = MultiCatalogQuotes
+        Server = MultipleQuotes
+        File = AllowETXFile
+        UsesCredentials = AllowEMail
+        UsesFTP = AllowELTAVEXInternet
+        UsesProxy = QuoteExport
+        ExportableQuoteData = MultipleQuotes
+        ExportableLineItemData = AllowETXFile
+        ExportableWindowData = AllowEMail
+        ExportableAccessoryData = AllowELTAVEXInternet
+        AcceptsCommentField = QuoteExport
+        HonorsDRSBlankChargeLineInformation = AllowETXFile
+        RequiresManufacturersCatalog = AllowEMail
+        HonorsAllSummarizationOptions = AllowELTAVEXInternet
+        UsesEDIDetailIDs = OrderExport
+        SupportsQuotes = QuoteExport
+        SupportsOrders = OrderExport
+        QuoteHeader = QuoteExport
+        SupportsTemplates = 1000
+        SupportsSchedules = 1001
+        SupportsReplacements = 1002
+        LineItemPrices = 1003
+        LineItemProperties = 1004
+        QuoteProperties = 1005
+        QuotePrices = 1006
+        LinearFeet = 1007
+        QuantitySquareFeet = 1008
     End Enum
 End Namespace
