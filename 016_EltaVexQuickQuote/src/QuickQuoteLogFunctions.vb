@@ -43,7 +43,7 @@ Public NotInheritable Class QuickQuoteLogFunctions
 
     If fileTarget IsNot Nothing Then
       ' for the purposes of this naive function, we'll just assume the logger name is "*"
-      logFilePath = SimpleLayout.Evaluate(fileTarget.FileName.ToString())
+      logFilePath = fileTarget.FileName.Render(LogEventInfo.CreateNullEvent())
     End If
 
     Return logFilePath

@@ -217,16 +217,16 @@ Namespace Enumerations
         InvalidData
         UnexpectedError
         FileDownloadFailed
-        ExitThread
         Starting = Initializing
         Requesting = Initializing
         Connecting = Loading
         InProgress = Loading
         Working = Loading
+        ExitThread = Loading
         Finished = Complete
         Done = Complete
         Requested = Complete
-        RequestCancelled = UserAborted
+        RequestCancelled = Initializing
         HostNotFound = UrlNotLocated
         NameResolutionFailure = UrlNotLocated
         DataNotReturned = NoDataReturned

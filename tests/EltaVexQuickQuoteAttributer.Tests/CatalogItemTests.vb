@@ -50,7 +50,7 @@ Public Class CatalogItemTests
     Private Function Casement(width As String, height As String, Optional glass As String = "LOE") As ILineItem
         Dim engine As IAttributerEngine = MIDEVIOEngine.Default
         Dim item As ILineItem = engine.NewLineItemByGeneric(m_catalog, "SI", "STD", "", True, "C1001", "", "1", "Casement Window",
-                                                                          Nothing, Nothing, "", 0, 0, New AttributerSettings(True, True, True, OperatingModes.QuickQuote))
+                                                            Nothing, Nothing, "", 0, 0, New AttributerSettings(True, True, True, OperatingModes.QuickQuote))
         item.SetAttribute("WIDTH", width, "test")
         item.SetAttribute("HEIGHT", height, "test")
         item.SetAttribute("COLOR", "BRZ", "test")

@@ -123,7 +123,7 @@ Namespace Attributer
         TextBox = 1047
         ATTRIBUTE_BOOLEAN = 1048
         ATTRIBUTE_ENUM = 1049
-        ATTRIBUTE_LIST = 1050
+        ATTRIBUTE_LIST = PickAttribute
         AskFor = 1051
         Display = 1052
         EnterOnce = 1053
@@ -195,43 +195,44 @@ Namespace Attributer
         SetAsk
         None
         ParentBookCode
-        ' Further names that the other parts use.
-        MIDEVIOValueSetByProgram = 1000
-        FormulaExpression = 1001
-        Calculated = 1002
-        Requested = 1003
+        ' Further names that the other parts use, numbered on from ParentBookCode: GetResponseString
+        ' writes each value as the letter Chr(65 + value), read back as ASCII.
+        MIDEVIOValueSetByProgram = 20
+        FormulaExpression = 21
+        Calculated = 22
+        Requested = 23
         UserSet = User
-        PricingFormula = 1005
+        PricingFormula = 25
         PricingEngine = Pricing
-        MIDEVIODefault = 1007
-        ComboChange = 1008
-        ComboChoiceDefault = 1009
-        ChangeBookCode = 1010
-        DefaultGeneric = 1011
+        MIDEVIODefault = 27
+        ComboChange = 28
+        ComboChoiceDefault = 29
+        ChangeBookCode = 30
+        DefaultGeneric = 31
         Inherited = Inheritance
-        Prompt = 1013
-        Workbook = 1014
-        DefaultCustomer = 1015
-        ScriptedWizard = 1016
-        LoadResString = 1017
-        ChangeBookCodeOrResstr = 1018
-        MullBookCode = 1019
-        AttributeString = 1020
-        CAI = 1021
-        SetBySystem = 1022
-        sysDrvDefault = 1023
-        Line_Crossdefault = 1024
-        Line_Crosspick = 1025
-        Line_Restriction = 1026
-        AdditiveFormula = 1027
-        Original = 1028
-        ValidValue = 1029
-        IncompatibleOption = 1030
-        ElementFormula = 1031
-        SystemAttributeExclusion = 1032
-        PropagateUp = 1033
-        CurrentUser = 1034
-        UserInput = 1035
+        Prompt = 33
+        Workbook = 34
+        DefaultCustomer = 35
+        ScriptedWizard = 36
+        LoadResString = 37
+        ChangeBookCodeOrResstr = 38
+        MullBookCode = 39
+        AttributeString = 40
+        CAI = 41
+        SetBySystem = 42
+        sysDrvDefault = 43
+        Line_Crossdefault = 44
+        Line_Crosspick = 45
+        Line_Restriction = 46
+        AdditiveFormula = 47
+        Original = 48
+        ValidValue = 49
+        IncompatibleOption = 50
+        ElementFormula = 51
+        SystemAttributeExclusion = 52
+        PropagateUp = 53
+        CurrentUser = 54
+        UserInput = 55
     End Enum
 
     Public Enum OperatorTypes
@@ -276,7 +277,8 @@ Namespace CatalogManager
         Special = 1000
         Charge = 1001
         DiscountStyle2 = 1002
-        Level = 1003
+        ' 025 asks for Level where 007 asks for PriceLevel, with the same price-level discounting.
+        Level = PriceLevel
         CustomerHasDiscounts = 1004
     End Enum
 End Namespace
