@@ -995,7 +995,6 @@ Partial Class FOpenQuotes
         '
         'uxToolStripPanel
         '
-        Me.uxToolStripPanel.BackColor = System.Drawing.Color.Transparent
         Me.uxToolStripPanel.Controls.Add(Me.uxToolBar)
         resources.ApplyResources(Me.uxToolStripPanel, "uxToolStripPanel")
         Me.uxToolStripPanel.Name = "uxToolStripPanel"

@@ -34,17 +34,7 @@ Partial Public Class CatalogQuoteTests
         Directory.CreateDirectory(m_home)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_home)
         File.Copy(Path.Combine(m_app, "qqdata.proto"), m_quotesDb)
-        ' The stand-in catalog, on a copy of its database that names Color as an attribute Change All may change.
-        Dim catalogDb As String = Path.Combine(m_home, "QQSI.mdb")
-        File.Copy(Path.Combine(m_app, "QQSI", "QQSI.mdb"), catalogDb)
-        Using connection As New OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & catalogDb), command As OleDb.OleDbCommand = connection.CreateCommand()
-            connection.Open()
-            For Each sql As String In {"CREATE TABLE j_attr_trans (AttributeName TEXT(20), CurrentAttributeValue TEXT(20), ProposedNewAttributeValue TEXT(20), TransformedAttributeValue TEXT(20))", "INSERT INTO j_attrdesc VALUES ('Color', 22, 'Pick', 1)", "INSERT INTO j_attrdesc_line VALUES ('Color', 22, 'COLOR', 1)"}
-                command.CommandText = sql
-                command.ExecuteNonQuery()
-            Next
-        End Using
-        File.WriteAllText(m_catalogsIni, File.ReadAllText(Path.Combine(m_app, "Catalogs.ini")).Replace(Path.Combine(m_app, "QQSI", "QQSI.mdb"), catalogDb))
+        File.Copy(Path.Combine(m_app, "Catalogs.ini"), m_catalogsIni, True)
         Start()
         Using done As New ManualResetEvent(False), updater As IDatabaseUpdater = m_engine.GetQuoteDbUpdater()
             AddHandler updater.StatusCompleted, Sub(sender, e) done.Set()

@@ -259,6 +259,10 @@ CREATE TABLE discount (disc_code TEXT(10), disc_type TEXT(5), [percent] DOUBLE, 
 CREATE TABLE MatchReference (MatchReferenceID LONG, Description TEXT(50));
 CREATE TABLE j_attrdesc (AttributeDescription TEXT(50), AttributeDescription_lx_id LONG, AttributeType TEXT(20), SeqNo LONG);
 CREATE TABLE j_attrdesc_line (AttributeDescription TEXT(50), AttributeDescription_lx_id LONG, AttributeName TEXT(20), SeqNo LONG);
+CREATE TABLE j_attr_trans (AttributeName TEXT(20), CurrentAttributeValue TEXT(20), ProposedNewAttributeValue TEXT(20), TransformedAttributeValue TEXT(20));
+-- Change All may change the colour (lx 22 = 'Color').
+INSERT INTO j_attrdesc VALUES ('Color', 22, 'Pick', 1);
+INSERT INTO j_attrdesc_line VALUES ('Color', 22, 'COLOR', 1);
 CREATE TABLE j_mullsub (generic_item_no TEXT(20), match_val1 TEXT(20), match_val2 TEXT(20), match_val3 TEXT(20), valid_generic TEXT(100), num_subln LONG);
 CREATE TABLE Mull_Rules (Pattern_Code TEXT(20), Seq_No LONG, In_Entity TEXT(10), Mull_Rule TEXT(100), ValidGeneric TEXT(100));
 CREATE TABLE sp_failure (fail_code TEXT(10), description TEXT(50));
