@@ -1,5 +1,4 @@
 Imports EltaVex.Drawing
-Imports EltaVex.Drawing.Geometry
 Imports Xunit
 
 Public Class DrawingXmlTests
@@ -15,49 +14,22 @@ Public Class DrawingXmlTests
         "<dlo><position>Right</position><openingWidth>18</openingWidth><openingHeight>48</openingHeight><barType>None</barType><directionType>None</directionType><measurementUnits>inch</measurementUnits></dlo>" &
         "</dloList></drawing>"
 
-    ' Records what a drawing puts on its surface. It stands where 023's DrawImplPicBox draws
-    ' onto a Bitmap, until 023 builds.
-    Private Class RecordingSurface
-        Implements IDraw
-        Public Extents As RectangleF
-        Public ReadOnly Rectangles As New List(Of String)
-        Public Property ForeColor As System.Drawing.Color Implements IDraw.ForeColor
-        Public Sub CloseDrawing() Implements IDraw.CloseDrawing
-        End Sub
-        Public Sub DrawCircle(centerX As Double, centerY As Double, radius As Double) Implements IDraw.DrawCircle
-        End Sub
-        Public Sub DrawCircleArc(centerX As Double, centerY As Double, radius As Double, startAngle As Double, sweepAngle As Double) Implements IDraw.DrawCircleArc
-        End Sub
-        Public Sub DrawEllipse(centerX As Double, centerY As Double, radiusA As Double, radiusB As Double) Implements IDraw.DrawEllipse
-        End Sub
-        Public Sub DrawEllipseArc(centerX As Double, centerY As Double, radiusA As Double, radiusB As Double, startAngle As Double, sweepAngle As Double) Implements IDraw.DrawEllipseArc
-        End Sub
-        Public Sub DrawLineByPoints(p0 As PointF, p1 As PointF) Implements IDraw.DrawLineByPoints
-        End Sub
-        Public Sub DrawLine(x0 As Double, y0 As Double, x1 As Double, y1 As Double) Implements IDraw.DrawLine
-        End Sub
-        Public Sub DrawRectangle(rectangle As RectangleF) Implements IDraw.DrawRectangle
-            Rectangles.Add(String.Format("{0},{1},{2},{3}", rectangle.X, rectangle.Y, rectangle.Width, rectangle.Height))
-        End Sub
-        Public Sub OpenDrawing() Implements IDraw.OpenDrawing
-        End Sub
-        Public Sub SetDrawingExtents(rectangle As RectangleF) Implements IDraw.SetDrawingExtents
-            Extents = rectangle
-        End Sub
-    End Class
-
     <Fact>
     Public Sub TwoLiteWindowDrawsFrameAndLitesWhereItsSizePutsThem()
-        Dim info As DrawingInfoBase = EltaVex.Drawing.XmlDrawingInfo.XmlDrawingInfo.CreateDrawingInfo(TwoLiteXml)
-        Dim drawing As Drawing = New DrawingFactory().CreateDrawing(info)
-        Dim surface As New RecordingSurface()
-        drawing.Draw(surface)
+        ' A box wider than high: 200 pixels for the 48 inches of height, so 36 inches are 150.
+        Using box As New System.Windows.Forms.PictureBox With {.Width = 300, .Height = 200}
+            Assert.True(EltaVex.QuickQuote.UIManager.QQDrawFunctions.DrawXmlToPictureBox(box, TwoLiteXml))
 
-        Assert.Equal(36.0, drawing.Width)
-        Assert.Equal(48.0, surface.Extents.Height)
-        ' Each lite is 18 wide less half the mullion and the frame, 44 high inside the frame;
-        ' then the outer and inner frame.
-        Assert.Equal(New String() {"2,2,15.5,44", "18.5,2,15.5,44", "0,0,36,48", "2,2,32,44"}, surface.Rectangles.ToArray())
+            Dim picture As System.Drawing.Bitmap = DirectCast(box.Image, System.Drawing.Bitmap)
+            Assert.Equal(New System.Drawing.Size(151, 201), picture.Size)
+            Dim drawn = Function(inchX As Double, inchY As Double) picture.GetPixel(CInt(inchX * 200 / 48), CInt(200 - inchY * 200 / 48)).A <> 0
+            ' The outer frame on the bitmap's edges, the inner frame 2 inches in, the mullion
+            ' in the middle; the lites are empty inside.
+            Assert.True(drawn(0, 24)) : Assert.True(drawn(36, 24)) : Assert.True(drawn(18, 0)) : Assert.True(drawn(18, 48))
+            Assert.True(drawn(2, 24)) : Assert.True(drawn(34, 24)) : Assert.True(drawn(9, 46))
+            Assert.True(drawn(17.5, 24)) : Assert.True(drawn(18.5, 24))
+            Assert.False(drawn(9, 24)) : Assert.False(drawn(27, 24)) : Assert.False(drawn(1, 24))
+        End Using
     End Sub
 
     <Fact>

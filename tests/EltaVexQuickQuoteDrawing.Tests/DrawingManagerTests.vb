@@ -85,6 +85,29 @@ Public Class DrawingManagerTests
     End Sub
 
     <Fact>
+    Public Sub DrawsTheStandInCatalogsCasementFromItsOwnTemplate()
+        ' The catalog's drawing folder as the build lays it into build/app; its casement
+        ' template is 24 by 36, drawn here at that size.
+        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(folder, "build", "app", "QQSI", "Drawings"))
+            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Dim drawings As String = Path.Combine(folder, "build", "app", "QQSI", "Drawings")
+        Dim casement As New TestDetail("Q1-5", Path.Combine(drawings, "CSMT.DXF"), "24", "36")
+        m_manager.SetCatalogDrawingFolders({drawings})
+        m_manager.AddDetail(casement.Detail)
+
+        m_manager.RefreshDrawing(casement.Detail, False, True)
+
+        Assert.Equal(WindowTypes.wtStandard, m_manager.CurrentDrawingEnumeration)
+        Dim exported As String = Path.Combine(m_export, "casement.dxf")
+        m_manager.SaveDxfFileAs(casement.Detail, exported, m_temp)
+        Dim model As DxfModel = DxfReader.Read(exported)
+        Assert.Equal({0.0, 0.0, 24.0, 36.0}, Extents(model, "0"))
+        Assert.Equal({3.0, 3.0, 21.0, 33.0}, Extents(model, "DLO"))
+    End Sub
+
+    <Fact>
     Public Sub BarEditorSavesTheBarDrawnIntoTheOpening()
         ' Bars are edited by hand only in a drawing whose lites are "Uneven" or "Special".
         m_item.Values("BLLiteType") = "Uneven"
