@@ -289,15 +289,12 @@ Public Enum RoundItFormatTypes
 End Enum
 
 ''' <summary>Turns objects into JSON and back (the web services' format).</summary>
-Public NotInheritable Class JsonHelper
-    Private Sub New()
-    End Sub
-
-    Public Shared Function JsonSerializer(Of T)(value As T) As String
+Public Module JsonHelper
+    Public Function JsonSerializer(Of T)(value As T) As String
         Return New System.Web.Script.Serialization.JavaScriptSerializer().Serialize(value)
     End Function
 
-    Public Shared Function JsonDeserialize(Of T)(json As String) As T
+    Public Function JsonDeserialize(Of T)(json As String) As T
         Return New System.Web.Script.Serialization.JavaScriptSerializer().Deserialize(Of T)(json)
     End Function
-End Class
+End Module
