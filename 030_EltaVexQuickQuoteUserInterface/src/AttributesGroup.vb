@@ -75,7 +75,7 @@ Friend Class AttributesGroup : Inherits UserControl
         Me.uxTableLayoutPanel.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 50))
         Me.uxTableLayoutPanel.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 50))
         Me.uxTableLayoutPanel.RowStyles.Clear()
-        Me.uxTableLayoutPanel.RowStyles.Add(New ColumnStyle(SizeType.AutoSize, 0))
+        Me.uxTableLayoutPanel.RowStyles.Add(New RowStyle(SizeType.AutoSize, 0))
 
         ' GroupBox
         Me.uxGroupBox.Name = "uxGroupBox"

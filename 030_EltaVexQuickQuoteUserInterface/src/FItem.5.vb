@@ -467,6 +467,7 @@ ErrorHandler:
             m_filterComboBoxes = Nothing
         End If
 
+        If m_attrChangedTimer IsNot Nothing Then m_attrChangedTimer.Enabled = False
         m_lineItem = Nothing
         m_quote = Nothing
         m_parentLineItem = Nothing
