@@ -221,7 +221,7 @@ MainErr:
         ' Set the name of the INI file to look for, and the
         ' folder to look in.
         If Not String.IsNullOrEmpty(strSystemDrive) Then
-            Dim sAppData As String = System.IO.Path.Combine(strSystemDrive, "ELTAVEX\Quick Quote 2")
+            Dim sAppData As String = System.IO.Path.Combine(strSystemDrive, "Northwind\Quick Quote 2")
 
             If System.IO.Directory.Exists(sAppData) Then
                 sINIPath = System.IO.Path.Combine(sAppData, "MIDEVIO.INI")
@@ -246,7 +246,7 @@ FindINIFileErr:
         Dim sTemp As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
 
         If Not String.IsNullOrEmpty(sTemp) Then
-            Dim sAppData As String = System.IO.Path.Combine(sTemp, "ELTAVEX\Quick Quote 2")
+            Dim sAppData As String = System.IO.Path.Combine(sTemp, "Northwind\Quick Quote 2")
 
             If System.IO.Directory.Exists(sAppData) Then
                 ' Matches every QuickQuote*.log in the folder. Directory.GetFiles does not

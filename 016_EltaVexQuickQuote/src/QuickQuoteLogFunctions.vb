@@ -59,7 +59,7 @@ Public NotInheritable Class QuickQuoteLogFunctions
     Dim appDataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
 
     If Not String.IsNullOrEmpty(appDataFolder) Then
-      Dim logFolder As String = Path.Combine(appDataFolder, "ELTAVEX\Quick Quote 2")
+      Dim logFolder As String = Path.Combine(appDataFolder, "Northwind\Quick Quote 2")
 
       If Directory.Exists(logFolder) Then
         result.AddRange(Directory.GetFiles(logFolder, "QuickQuote*.log"))

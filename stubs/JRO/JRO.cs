@@ -11,7 +11,7 @@ namespace JRO
     {
         public void CompactDatabase(string SourceConnection, string Destconnection)
         {
-            string dest = new OleDbConnectionStringBuilder(Destconnection).DataSource;
+            string dest = OleDbConnection.FilePath(new OleDbConnectionStringBuilder(Destconnection).DataSource);
             if (File.Exists(dest)) throw new OleDbException("Database already exists.", -2147217897);
             using (var conn = new OleDbConnection(SourceConnection))
             using (var cmd = new OleDbCommand("VACUUM INTO ?", conn))

@@ -49,11 +49,16 @@ namespace System.Data.OleDb
 
         void Open(bool mustBeOpen) { if (mustBeOpen && Inner == null) throw new InvalidOperationException("The connection is closed."); }
 
+        // A Data Source written with backslashes, as the code builds Windows paths, names a file here.
+        internal static string FilePath(string dataSource)
+        {
+            return Path.DirectorySeparatorChar == '/' ? dataSource.Replace('\\', '/') : dataSource;
+        }
+
         public override void Open()
         {
             if (Inner != null) throw new InvalidOperationException("The connection is already open.");
-            string path = DataSource;
-            if (Path.DirectorySeparatorChar == '/') path = path.Replace('\\', '/');
+            string path = FilePath(DataSource);
             if (path.Length == 0) throw new ArgumentException("The connection string has no Data Source.");
             if (!File.Exists(path)) throw new OleDbException("Could not find file '" + path + "'.", -2147467259);
             var inner = new SqliteConnection("Data Source=" + path + ";Version=3");

@@ -16,12 +16,14 @@ Public Class OrderEngineTests
 
     Private ReadOnly m_home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Private ReadOnly m_oldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-    Private ReadOnly m_quotesDb As String = Path.Combine(m_home, "qqdata.mdb")
+    Private ReadOnly m_quotesDb As String
     Private m_engine As IOrderEngine
 
     Public Sub New()
         Directory.CreateDirectory(m_home)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_home)
+        ' The program keeps its quotes database in its own folder, a path written with a backslash.
+        m_quotesDb = Path.Combine(New JwMidevioConfig().ApplicationDataFolder, "qqdata.mdb")
         Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(folder, "build", "app", "qqdata.proto"))
             folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
@@ -116,6 +118,22 @@ Public Class OrderEngineTests
         Assert.Equal(2, again.Details.Count)
         Assert.Equal({2, 3}, again.Details.Select(Function(d) d.Quantity).OrderBy(Function(q) q))
         Assert.Equal({100.0, 200.0}, again.Details.Select(Function(d) d.QtyListPrice).OrderBy(Function(p) p))
+    End Sub
+
+    <Fact>
+    Public Sub CompactingTheQuotesDatabaseWritesTheCompactedDatabase()
+        Dim engine As IOrderEngine = Start()
+        Assert.True(Update(engine).UpdateCompletedSuccessfully)
+        engine.Quotes.Add(SoldName:="Ann Smith").Save()
+
+        ' Single-user mode, as Tools > Compact takes it, then the compaction that shutdown runs.
+        engine.QuotesDbConnection.DatabaseMode = DatabaseModeTypes.ProhibitConnections
+        Assert.True(engine.QuotesDbConnection.Compact(False, 3))
+
+        Assert.False(File.Exists(Path.ChangeExtension(m_quotesDb, ".tmp")))
+        Assert.False(File.Exists(Path.ChangeExtension(m_quotesDb, ".bak")))
+        engine.Quotes.LoadQuotes()
+        Assert.Equal("Ann Smith", Assert.Single(engine.Quotes).SoldTo.Name)
     End Sub
 
     <Fact>

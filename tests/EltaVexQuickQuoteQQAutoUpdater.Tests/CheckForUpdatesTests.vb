@@ -46,7 +46,7 @@ Public Class CheckForUpdatesTests
         m_serviceFolder = Path.Combine(run, "service")
         m_updateFolder = Path.Combine(run, "updates")
         Directory.CreateDirectory(m_serviceFolder)
-        Dim iniFolder As String = Path.Combine(m_configHome, "ELTAVEX", "Quick Quote 2")
+        Dim iniFolder As String = Path.Combine(m_configHome, "Northwind", "Quick Quote 2")
         Directory.CreateDirectory(iniFolder)
         File.WriteAllText(Path.Combine(iniFolder, "MIDEVIO.INI"), "[Transfer]" & vbCrLf & "UpdateFolder=" & m_updateFolder & vbCrLf)
 

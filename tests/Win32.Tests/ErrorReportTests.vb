@@ -27,6 +27,8 @@ Public Class ErrorReportTests
         ' its own search for the INI and the logs looks in this user's application data
         info.EnvironmentVariables("HOME") = m_folder.Root
         info.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(m_folder.Root, ".config")
+        ' as README runs it: its folder names are written with backslashes
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using p As Process = Process.Start(info)
             Dim deadline As Date = Now.AddSeconds(60)
             Do While m_folder.Mails().Length = 0 AndAlso Not p.HasExited AndAlso Now < deadline
@@ -61,6 +63,21 @@ Public Class ErrorReportTests
 
         Assert.Contains("Subject: Log File for ELTAVEX Quick Quote - Customer " & vbCrLf, eml)
         Assert.Equal({"QuickQuote.log"}, MailFolder.Attachments(eml).Keys.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub WithoutSwitchesSendsTheProgramsIniAndLog()
+        Dim folder As String = Path.Combine(m_folder.Root, ".config", "Northwind", "Quick Quote 2")
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "MIDEVIO.INI"), "[Company Info]" & vbCrLf & "CustNum=C-1234" & vbCrLf)
+        File.WriteAllText(Path.Combine(folder, "QuickQuote.exe.log"), "log line")
+
+        Dim eml As String = RunAndGetMail(String.Empty)
+
+        Assert.Contains("Subject: Log File for ELTAVEX Quick Quote - Customer C-1234" & vbCrLf, eml)
+        Dim files As Dictionary(Of String, String) = MailFolder.Attachments(eml)
+        Assert.Equal({"MIDEVIO.INI", "QuickQuote.exe.log"}, files.Keys.ToArray())
+        Assert.Equal("log line", files("QuickQuote.exe.log"))
     End Sub
 
 End Class

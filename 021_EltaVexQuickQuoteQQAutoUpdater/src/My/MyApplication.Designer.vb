@@ -108,7 +108,7 @@ Namespace My
                 e.Cancel = True
                 Return
             Else
-                m_userQQDirectory = "\ELTAVEX\Quick Quote 2\"
+                m_userQQDirectory = "\Northwind\Quick Quote 2\"
             End If
 
 
