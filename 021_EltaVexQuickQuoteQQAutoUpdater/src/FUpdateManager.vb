@@ -269,7 +269,7 @@ Public Class FUpdateManager
   ''' Closing the window ends the whole application rather than hiding it.
   ''' </summary>
   Private Sub FUpdateManager_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-    Application.Exit()
+    If e.CloseReason <> CloseReason.ApplicationExitCall Then Application.Exit()
   End Sub
 
   Friend Sub ShowUpdateManager(ByVal toTop As Boolean)
