@@ -7,7 +7,7 @@ Imports Xunit
 
 ''' <summary>
 ''' With no licence the setup wizard of the start asks the licence portal, through the web proxy
-''' where the licence server stand-in listens: the refusal reaches the wizard, and the start goes
+''' where the web host stand-in listens: the refusal reaches the wizard, and the start goes
 ''' no further.
 ''' </summary>
 Public Class LicencePortalTests
@@ -27,7 +27,17 @@ Public Class LicencePortalTests
         Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
         listener.Stop()
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", port)
-        m_server = Process.Start(New ProcessStartInfo("mono", "LicenseServer.exe " & port) With {.UseShellExecute = False, .WorkingDirectory = StartTests.ProgramFolder()})
+        m_server = Process.Start(New ProcessStartInfo("mono", "WebHost.exe " & port) With {.UseShellExecute = False, .WorkingDirectory = StartTests.ProgramFolder()})
+        ' The stand-in listens once it has made its certificate.
+        Do
+            Try
+                Using client As New Sockets.TcpClient("127.0.0.1", port)
+                End Using
+                Exit Do
+            Catch ex As Sockets.SocketException When Not m_server.HasExited
+                Threading.Thread.Sleep(200)
+            End Try
+        Loop
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -66,7 +76,7 @@ Public Class LicencePortalTests
                                    Else
                                        status = find("uxPortalStatusLabel").Text
                                        nextEnabled = find("uxNavigationNextButton").Enabled
-                                       If status.Length > 0 OrElse tick > 600 Then
+                                       If status.Contains("(403)") OrElse tick > 600 Then
                                            timer.Stop()
                                            wizard.Close()
                                        End If
@@ -76,7 +86,7 @@ Public Class LicencePortalTests
 
         Assert.False(New UserInterface.FSetup().RunWizard())
         timer.Dispose()
-        Assert.NotEqual(String.Empty, status)
+        Assert.Contains("(403) Forbidden", status)
         Assert.False(nextEnabled)
     End Sub
 

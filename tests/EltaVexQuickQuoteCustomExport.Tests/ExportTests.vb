@@ -9,20 +9,22 @@ Imports Xunit
 ''' <summary>
 ''' The program as the export screen finds it: the quotes database (a fresh copy of
 ''' build/app/qqdata.proto) with one saved order from the stand-in catalog, its ETX file written by
-''' the QqeExporter, the plug-ins in CustomExport\ beside the program, and on this machine the
-''' order-entry stand-in and an FTP server, reached through WebRequest's prefix setting.
+''' the QqeExporter, the plug-ins in CustomExport\ beside the program, and on this machine the web
+''' host stand-in, reached through the web proxy as QuickQuote.exe.config names it, and an FTP
+''' server, reached through WebRequest's prefix setting.
 ''' </summary>
 Public Class ExportFixture
     Implements IDisposable
 
     Public ReadOnly Home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Public ReadOnly ProgramFolder As String = AppDomain.CurrentDomain.BaseDirectory
-    Public ReadOnly Orders As String = Path.Combine(Home, "orders")
+    Public ReadOnly WebHostFolder As String = Path.Combine(Home, "webhost")
+    Public ReadOnly Orders As String = Path.Combine(WebHostFolder, "orders")
     Public ReadOnly FtpRoot As String = Path.Combine(Home, "ftp")
     Public ReadOnly FtpPort As Integer = FreePort()
     Public ReadOnly Quote As Interfaces.OrderEngine.IQuote
     Public ReadOnly EtxFiles As List(Of String)
-    Private ReadOnly m_service As OrderEntryService.Server
+    Private ReadOnly m_service As WebHost.Server
     Private ReadOnly m_ftp As Process
     Private ReadOnly m_engine As Interfaces.OrderEngine.IOrderEngine
 
@@ -82,12 +84,10 @@ Public Class ExportFixture
 
         ' The stand-ins on this machine, where the code's addresses lead.
         Dim servicePort As Integer = FreePort()
-        m_service = New OrderEntryService.Server(servicePort, Orders)
+        m_service = New WebHost.Server(servicePort, WebHostFolder)
+        WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", servicePort)
         Directory.CreateDirectory(Path.Combine(FtpRoot, "xa"))
         m_ftp = Process.Start("/usr/bin/python3", String.Format("""{0}"" {1} ""{2}""", Path.Combine(ProgramFolder, "ftpserver.py"), FtpPort, FtpRoot))
-        For Each prefix As String In {"https://ws.quotes.example/", "https://ws.vendor.example/"}
-            WebRequest.RegisterPrefix(prefix, New Redirect("http://127.0.0.1:" & servicePort))
-        Next
         For Each prefix As String In {"ftp://ftp.example/", "ftp://ftp.orders.example/"}
             WebRequest.RegisterPrefix(prefix, New Redirect("ftp://127.0.0.1:" & FtpPort))
         Next
@@ -155,8 +155,8 @@ Public Class ExportFixture
         Return {quoteResult, provider.EndExport()}
     End Function
 
-    ''' <summary>Answers the dialogs that the job shows with the given button, as a user would.</summary>
-    Public Shared Function Answering(Of T)(reply As String, job As Func(Of T), Optional folder As String = Nothing) As T
+    ''' <summary>Answers the dialogs that the job shows with the given button, as a user would; shown gets their texts.</summary>
+    Public Shared Function Answering(Of T)(reply As String, job As Func(Of T), Optional folder As String = Nothing, Optional shown As List(Of String) = Nothing) As T
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick, Sub()
                                        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
@@ -168,7 +168,9 @@ Public Class ExportFixture
                                                DirectCast(dialog, FolderBrowserDialog).SelectedPath = folder
                                            End If
                                            Dim button As Button = controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply)
-                                           If button IsNot Nothing Then button.PerformClick()
+                                           If button Is Nothing Then Continue For
+                                           shown?.AddRange(controls.OfType(Of Label)().Select(Function(l) l.Text))
+                                           button.PerformClick()
                                        Next
                                    End Sub
             timer.Start()
@@ -185,7 +187,7 @@ Public Class ExportFixture
         Return all
     End Function
 
-    ''' <summary>The orders that the order-entry stand-in has taken.</summary>
+    ''' <summary>The orders that the order entry of the web host stand-in has taken.</summary>
     Public Function Received() As String()
         If Not Directory.Exists(Orders) Then Return {}
         Return Directory.GetFiles(Orders).Select(Function(f) File.ReadAllText(f)).ToArray()
@@ -230,6 +232,25 @@ Public Class ExportTests
         Assert.Equal(etx, File.ReadAllText(Path.Combine(folder, "051797_" & Path.GetFileName(m.EtxFiles.Single()))))
         Assert.Equal(sent + 1, m.Received().Length)
         Assert.Contains(etx, m.Received())
+    End Sub
+
+    <Fact>
+    Public Sub ABlockedCustomersOrderIsNotSentToTheOrderEntry()
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(m.Home, "blocked")).FullName
+        Dim blocked As String = Path.Combine(m.WebHostFolder, "blocked.txt")
+        File.WriteAllText(blocked, "051797|2024-03-01|Orders are on hold: please call the credit desk." & vbLf)
+        Dim sent As Integer = m.Received().Length
+        Dim shown As New List(Of String)
+
+        Try
+            ExportFixture.Answering("OK", Function() m.Export(m.Provider("WeldeRio", "EltaVex.QuickQuote.CustomExport.WeldeRio.SW84ExportProvider"),
+                                                              New StringDictionary From {{"DalverenExportPath", folder}}), shown:=shown)
+        Finally
+            File.Delete(blocked)
+        End Try
+
+        Assert.Equal(sent, m.Received().Length)
+        Assert.Contains("The file could not be sent to EltaVex.", shown)
     End Sub
 
     <Fact>
