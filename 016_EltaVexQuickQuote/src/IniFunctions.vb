@@ -44,6 +44,9 @@ Public NotInheritable Class IniFunctions
     ' same call deletes a key, with IntPtr.Zero as its value.
     Private Declare Ansi Function DeletePrivateProfileKey Lib "kernel32" Alias "WritePrivateProfileStringA" _
         (ByVal sectionName As String, ByVal keyName As String, ByVal noValue As IntPtr, ByVal fileName As String) As Integer
+    ' ... and this one a whole section, with IntPtr.Zero as its key and value.
+    Private Declare Ansi Function DeletePrivateProfileSection Lib "kernel32" Alias "WritePrivateProfileStringA" _
+        (ByVal sectionName As String, ByVal noKey As IntPtr, ByVal noValue As IntPtr, ByVal fileName As String) As Integer
 
     ''' <summary>
     ''' Any nonzero integer reads as True, and CInt turns a True default into -1. A missing file
@@ -233,6 +236,8 @@ errHandler:
     ''' key; a Nothing key deletes the whole section.
     ''' </summary>
     Public Shared Function WriteIniString(ByVal sectionName As String, ByVal keyName As String, ByVal value As String, ByVal iniFilePath As String) As Integer
+        If keyName Is Nothing Then Return DeletePrivateProfileSection(sectionName, IntPtr.Zero, IntPtr.Zero, iniFilePath)
+        If value Is Nothing Then Return DeletePrivateProfileKey(sectionName, keyName, IntPtr.Zero, iniFilePath)
         Return WritePrivateProfileString(sectionName, keyName, value, iniFilePath)
     End Function
 

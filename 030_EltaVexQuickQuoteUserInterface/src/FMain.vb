@@ -161,8 +161,8 @@ ErrorHandler:
         End With
 
         ' Undo the previous child's merge before merging the next one, or items from several
-        ' children would build up on the main tool strip.
-        ToolStripManager.RevertMerge(uxToolStrip)
+        ' children would build up on the main tool strip. Mono throws where nothing was merged.
+        If m_childToolStrip IsNot Nothing AndAlso m_childToolStrip.ToolStrip IsNot Nothing Then ToolStripManager.RevertMerge(uxToolStrip)
         uxToolStrip.ImageList = Nothing
 
         If Not ActiveMdiChild Is Nothing Then

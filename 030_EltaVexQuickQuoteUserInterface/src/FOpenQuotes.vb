@@ -108,21 +108,21 @@ Partial Friend Class FOpenQuotes
 
 #Region "Interfaces "
 
-    Public m_catalogManager As EltaVex.QuickQuote.Interfaces.CatalogManager.ICatalogManager
-    Private m_config As EltaVex.QuickQuote.Interfaces.IConfiguration
-    Private m_currentUICulture As String
-    Private m_customers As EltaVex.QuickQuote.Interfaces.OrderEngine.ICustomerCollection
-    Private m_orderEngine As EltaVex.QuickQuote.Interfaces.OrderEngine.IOrderEngine
-    Private m_quotes As EltaVex.QuickQuote.Interfaces.OrderEngine.IQuoteCollection
-    Private m_settings As EltaVex.QuickQuote.Interfaces.ISettings
-    Private m_logger As Logger
+    Public m_catalogManager As EltaVex.QuickQuote.Interfaces.CatalogManager.ICatalogManager = MyQuickQuoteContainerProperty.QQContainer.CatalogManager
+    Private m_config As EltaVex.QuickQuote.Interfaces.IConfiguration = MyQuickQuoteContainerProperty.QQContainer.Configuration
+    Private m_currentUICulture As String = String.Empty
+    Private m_customers As EltaVex.QuickQuote.Interfaces.OrderEngine.ICustomerCollection = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Customers
+    Private m_orderEngine As EltaVex.QuickQuote.Interfaces.OrderEngine.IOrderEngine = MyQuickQuoteContainerProperty.QQContainer.OrderEngine
+    Private m_quotes As EltaVex.QuickQuote.Interfaces.OrderEngine.IQuoteCollection = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Quotes
+    Private m_settings As EltaVex.QuickQuote.Interfaces.ISettings = MyQuickQuoteContainerProperty.QQContainer.Settings
+    Private m_logger As Logger = LogManager.GetCurrentClassLogger()
 
 #End Region
 
 #Region "Control variables "
 
     'new controls
-    Private m_importedUnopenedQuoteNumbers As List(Of String)
+    Private m_importedUnopenedQuoteNumbers As New List(Of String)
 
 #End Region
 

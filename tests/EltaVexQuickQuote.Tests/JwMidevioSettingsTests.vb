@@ -65,4 +65,21 @@ Public Class JwMidevioSettingsTests
         Assert.Equal(OrderEngine.BuildingTypes.Residential, again.BuildingType)
     End Sub
 
+    <Fact>
+    Public Sub WritingNoKeyRemovesTheWholeSectionAndLeavesTheOthers()
+        Dim configuration As New JwMidevioConfig()
+        Dim iniPath As String = Path.Combine(configuration.ApplicationDataFolder, "MIDEVIO.INI")
+        File.WriteAllText(iniPath, "[Company Info]" & vbLf & "Company=Acme Windows" & vbLf & "[SessionState]" & vbLf & "Open=J00001" & vbLf & "[Print]" & vbLf & "Copies=2" & vbLf)
+        Dim settings As ISettings = Start(configuration)
+
+        settings.WriteProgramSetting("SessionState", "Open", Nothing)
+        Assert.DoesNotContain("Open=", File.ReadAllText(iniPath))
+        settings.WriteProgramSetting("SessionState", Nothing, Nothing)
+
+        Dim ini As String = File.ReadAllText(iniPath)
+        Assert.DoesNotContain("[SessionState]", ini)
+        Assert.Contains("Company=Acme Windows", ini)
+        Assert.Contains("Copies=2", ini)
+    End Sub
+
 End Class
