@@ -22,6 +22,9 @@ Public Class ProgramSession
     Public ReadOnly CatalogManager As ICatalogManager
     Public ReadOnly OrderEngine As IOrderEngine
     Public Main As Form
+    ''' <summary>The web host stand-in (stubs/WebHost) and its folder: orders, blocked.txt, prices.txt …</summary>
+    Public ReadOnly WebHost As Global.WebHost.Server
+    Public ReadOnly WebHostFolder As String = Path.Combine(Home, "webhost")
     ''' <summary>What the start steps returned (False: the start stopped).</summary>
     Public Started As Boolean
     Private ReadOnly m_oldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
@@ -41,6 +44,18 @@ Public Class ProgramSession
         Directory.CreateDirectory(Home)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Home)
         File.Copy(Path.Combine(App, "Catalogs.ini"), m_catalogsIni, True)
+
+        ' The web hosts that the program calls, through the proxy that QuickQuote.exe.config names:
+        ' the stand-in, here on a port of its own; the process-wide settings of InitializeContainer.
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        WebHost = New Global.WebHost.Server(port, WebHostFolder)
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
+        Net.ServicePointManager.MaxServicePointIdleTime = 0
+        Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11 Or Net.SecurityProtocolType.Tls12
+        Net.ServicePointManager.ServerCertificateValidationCallback = CType([Delegate].CreateDelegate(GetType(Net.Security.RemoteCertificateValidationCallback), m_startUp.GetMethod("AcceptAllCertifications")), Net.Security.RemoteCertificateValidationCallback)
 
         Dim configuration As New JwMidevioConfig()
         QQContainer.AddConfigObject(configuration)
@@ -140,6 +155,7 @@ Public Class ProgramSession
             open.Dispose()
         Next
         DirectCast(OrderEngine, IDisposable).Dispose()
+        WebHost.Dispose()
         DirectCast(CatalogManager, IDisposable).Dispose()
         File.Delete(m_catalogsIni)
         NLog.LogManager.Configuration = Nothing
