@@ -939,8 +939,8 @@ Public Enum PictureScaleMeasurementTypes
     ' Further names that the other parts use.
     Percent = 1000
     Size = 1001
-    PictureScaleMeasurement_English = 1002
-    PictureScaleMeasurement_Metric = 1003
+    PictureScaleMeasurement_English = Imperial
+    PictureScaleMeasurement_Metric = Metric
 End Enum
 
 ''' <summary>

@@ -30,7 +30,7 @@ Public Enum ConstructionTypes
   Framing = 1006
   Door = 1007
   Window = 1008
-  none = 1009
+  none = NotSet
   ConstructionTypeNone = 1010
   PrimeAluminum = 1011
   PrimeAluminumNewConstructionAU = 1012
@@ -239,7 +239,7 @@ Public Enum EExportError
   NoProjectId = 1006
   NoNumberOfFloors = 1007
   EndCustomerIDRequired = 1008
-  NoError = 1009
+  NoError = None
   DrawingNumberUsedButNotProvided = 1010
   NoListPricesFound = 1011
   NoDetails = 1012
