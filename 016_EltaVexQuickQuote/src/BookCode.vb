@@ -410,11 +410,10 @@ Public Class BookCode
         If m_masks Is Nothing AndAlso Not String.IsNullOrEmpty(m_maskList) Then
             m_masks = MaskTestFunctions.GetMaskList(m_maskType, m_maskList)
         End If
-        ' When no masks were parsed, the mask text alone decides. Empty or whitespace-only
-        ' text gives False, and any other text gives True. For example, a code with maskList
-        ' "" is rejected for every non-Nothing line item.
+        ' When no masks were parsed, the mask text alone decides, as for a price driver: a code
+        ' with no mask text is valid for every line item, text that parses to no masks for none.
         If m_masks Is Nothing OrElse m_masks.Count = 0 Then
-            Return Not String.IsNullOrWhiteSpace(m_maskList)
+            Return String.IsNullOrWhiteSpace(m_maskList)
         End If
         Return MaskTestFunctions.MaskMatches(lineitem, m_masks)
     End Function
