@@ -231,8 +231,8 @@ Namespace Attributer
         ElementFormula = 51
         SystemAttributeExclusion = 52
         PropagateUp = 53
-        CurrentUser = 54
-        UserInput = 55
+        CurrentUser = User
+        UserInput = User
     End Enum
 
     Public Enum OperatorTypes
@@ -522,22 +522,22 @@ Public Enum ConnectionFailureTypes
     DatabaseIsRequired = 10
     ConnectionStringExpected = 11
     Success = None
-    NotAEltaVexDatabase = 12
-    Restricted = 13
+    NotAEltaVexDatabase = InvalidDatabase
+    Restricted = InvalidPermissions
     DatabaseNotValid = 14
-    DatabaseNotQDB = 15
-    PermissionProblem = 16
+    DatabaseNotQDB = InvalidDatabase
+    PermissionProblem = InvalidPermissions
     SuccessfullyConnected = None
     DatabaseCorrupt = 17
-    LoginFailed = 18
+    LoginFailed = AuthenticationFailed
     ConnectionFailed = 20
-    AccessDenied = 21
-    ServerConnection = 22
-    DBConnection = 23
-    LoginInformationBad = 24
-    NotQuotesDatabase = 25
-    NotDBOPermissions = 26
-    UnknownError = 27
+    AccessDenied = InvalidPermissions
+    ServerConnection = ServerNotFound
+    DBConnection = DatabaseNotFound
+    LoginInformationBad = AuthenticationFailed
+    NotQuotesDatabase = InvalidDatabase
+    NotDBOPermissions = InvalidPermissions
+    UnknownError = Unknown
 End Enum
 
 Public Enum ConversionTypes
@@ -557,20 +557,21 @@ Public Enum DatabaseFormatTypes
 End Enum
 
 ''' <summary>
-''' The open modes also go by the names their callers use: exclusive use is single user, shared
-''' read-write use is multi user.
+''' The open modes also go by the names their callers use: exclusive read-write use, which a
+''' restore or a compaction takes, is single user; shared use, left "read-only" to the others, is
+''' multi user.
 ''' </summary>
 Public Enum DatabaseModeTypes
     Invalid = -1
     SingleUser = 0
     MultiUser = 1
-    dbReadOnly = 2
+    dbReadOnly = MultiUser
     Exclusive = SingleUser
     ReadWriteExclusive = SingleUser
     ProhibitConnections = SingleUser
     NonExclusive = MultiUser
-    ReadWrite = MultiUser
-    dbReadWrite = MultiUser
+    ReadWrite = SingleUser
+    dbReadWrite = SingleUser
     PermitConnections = MultiUser
 End Enum
 
@@ -603,11 +604,11 @@ Public Enum DefaultNewQuoteTypes
     ServiceOrder = 1
     ReplacementOrder = 2
     ' Further names that the other parts use.
-    Replacement = 1000
-    PriceQuote = 1001
+    Replacement = ReplacementOrder
+    PriceQuote = Quote
     SelectType = 1002
-    Service = 1003
-    ServiceCase = 1004
+    Service = ServiceOrder
+    ServiceCase = ServiceOrder
 End Enum
 
 Public Enum DotPTypes
@@ -755,7 +756,7 @@ Public Module Enumerations
         ReplacementOrder = 7
         ReplacementOrders = 8
         ' Further names that the other parts use.
-        Replacement = 1000
+        Replacement = ReplacementOrder
     End Enum
 
     ''' <summary>
@@ -798,15 +799,15 @@ Public Enum ExportMethods
     EltaVexCustomPricingWebService = 5
     CustomExportProvider = 6
     ' Further names that the other parts use.
-    MeasurementDevice = 1000
-    CustomPricingWebService = 1001
-    EltaVexOrderWebService = 1002
-    ToQqeFile = 1003
-    ToMeasurementDevice = 1004
-    ToEmail = 1005
-    ToEltaVexOrderWebService = 1006
-    ToEltaVexCustomPricingWebService = 1007
-    ToCustomExportProvider = 1008
+    MeasurementDevice = MeasurementDeviceFile
+    CustomPricingWebService = EltaVexCustomPricingWebService
+    EltaVexOrderWebService = EltaVexOrderEntryWebService
+    ToQqeFile = QqeFile
+    ToMeasurementDevice = MeasurementDeviceFile
+    ToEmail = EMail
+    ToEltaVexOrderWebService = EltaVexOrderEntryWebService
+    ToEltaVexCustomPricingWebService = EltaVexCustomPricingWebService
+    ToCustomExportProvider = CustomExportProvider
 End Enum
 
 ''' <summary>
@@ -914,9 +915,9 @@ Public Enum MullScreenViewStyles
     MainLineAndSubLinesDetailed = 2
     UserSelected = 3
     ' Further names that the other parts use.
-    Both = 1000
-    Grid = 1001
-    Detailed = 1002
+    Both = MainLineAndSubLines
+    Grid = MainLineOnly
+    Detailed = MainLineAndSubLinesDetailed
 End Enum
 
 Public Enum PictureLocationTypes
@@ -924,11 +925,11 @@ Public Enum PictureLocationTypes
     Left = 1
     Below = 2
     ' Further names that the other parts use.
-    SeparateLine = 1000
-    BelowStandardData = 1001
+    SeparateLine = Below
+    BelowStandardData = Below
     AtTopOfEachPage = 1002
-    PictureLocation_Separate = 1003
-    PictureLocation_Integrated = 1004
+    PictureLocation_Separate = Below
+    PictureLocation_Integrated = Left
     Right = 1005
 End Enum
 
@@ -962,7 +963,7 @@ Public Enum PictureScaleTypes
     ' Further names that the other parts use.
     Fit = 1000
     Automatic = 1001
-    OneFourth = 1002
+    OneFourth = OneQuarter
     ThreeFourths = 1003
     Large = 1004
     Medium = 1005
@@ -970,11 +971,11 @@ Public Enum PictureScaleTypes
     Thumbnail = 1007
     PictureScaleType_Hide = 1008
     PictureScaleType_OneSixtyFourth = 1009
-    PictureScaleType_OneThirtySecond = 1010
-    PictureScaleType_OneSixteenth = 1011
-    PictureScaleType_OneEighth = 1012
+    PictureScaleType_OneThirtySecond = OneThirtySecond
+    PictureScaleType_OneSixteenth = OneSixteenth
+    PictureScaleType_OneEighth = OneEighth
     PictureScaleType_OneMillimeter = 1013
-    PictureScaleType_TwoMillimeters = 1014
+    PictureScaleType_TwoMillimeters = TwoMM
     PictureScaleType_ThreeMillimeters = 1015
     PictureScaleType_FourMillimeters = 1016
 End Enum
@@ -986,17 +987,17 @@ Public Enum PriceDisplayTypes
     NoPrices = 3
     ListPricesAndNetPrices = 4
     ' Further names that the other parts use.
-    NetPrice = 1000
-    ListNetPrice = 1001
-    ListPrice = 1002
-    BothListNetPrice = 1003
+    NetPrice = NetPricesOnly
+    ListNetPrice = ListPricesAndNetTotal
+    ListPrice = ListPricesOnly
+    BothListNetPrice = ListPricesAndNetPrices
     PriceDisplay_Hide = 1004
     PriceDisplay_KitOnly = 1005
     PriceDisplay_SurchargeOnly = 1006
     PriceDisplay_DifferenceOnly = 1007
-    PriceDisplay_NoPrice = 1008
-    DISPLAY_NO_PRICES = 1009
-    DISPLAY_ALL_PRICES = 1010
+    PriceDisplay_NoPrice = NoPrices
+    DISPLAY_NO_PRICES = NoPrices
+    DISPLAY_ALL_PRICES = ListPricesAndNetPrices
     DISPLAY_LINE_ITEM_PRICES = 1011
     DISPLAY_UNIT_BASED_PRICES = 1012
     DISPLAY_ITEM_BASED_PRICES = 1013

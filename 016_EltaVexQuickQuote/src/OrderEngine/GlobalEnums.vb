@@ -15,9 +15,9 @@ Public Enum ApprovalStatusTypes
   NotApproved = 1001
   PendingReview = 1002
   Approved = 1003
-  NotSubmitted = 1004
-  WorkInProcess = 1005
-  Undefined = 1006
+  NotSubmitted = NotSet
+  WorkInProcess = WorkInProgress
+  Undefined = NotSet
 End Enum
 End Namespace
 Namespace OrderEngine
@@ -32,15 +32,15 @@ Public Enum DatabaseActionResultTypes
   ''' </summary>
   CancelledByUser = 9
   ' Further names that the other parts use.
-  Success = 1000
-  EmptyOrInvalidZip = 1001
+  Success = Successful
+  EmptyOrInvalidZip = InvalidFile
   BackupFileDoesNotExist = 1002
-  NotValidDatabase = 1003
-  UserCanceled = 1004
+  NotValidDatabase = InvalidDatabase
+  UserCanceled = CancelledByUser
   NewDatabaseFileNotFound = 1005
-  NewDatabaseNotValid = 1006
+  NewDatabaseNotValid = ConnectionFailureTypes.DatabaseNotValid
   DatabaseFileNotFound = 1007
-  NoUserNameAndOrPasswordEntered = 1008
+  NoUserNameAndOrPasswordEntered = ConnectionFailureTypes.LoginFailed
 End Enum
 End Namespace
 Namespace MaskTesting
@@ -64,11 +64,11 @@ Public Enum SpecialColorWarningTypes
   Overhang
   Miniblinds
   ' Further names that the other parts use.
-  CopperFinish = 1000
-  SilverFinish = 1001
-  TaldarixFinish = 1002
-  AnodizedAluminum = 1003
-  Metal_Linear = 1004
+  CopperFinish = Copper
+  SilverFinish = Silver
+  TaldarixFinish = TaldarixMetallicsWarning
+  AnodizedAluminum = Anodized
+  Metal_Linear = Miniblinds
   AddOnLakewoodWarrantyEndorsement = 1005
 End Enum
 End Namespace
@@ -86,7 +86,7 @@ Namespace ProductCatalogs
 Public Enum SalesMessagesTypes
   FreeFSC
   ' Further names that the other parts use.
-  FSCSalesMessage = 1000
+  FSCSalesMessage = FreeFSC
 End Enum
 End Namespace
 Namespace RulesProcessing

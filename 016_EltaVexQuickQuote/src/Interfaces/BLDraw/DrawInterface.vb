@@ -2486,7 +2486,7 @@ Namespace Interfaces.BLDraw
 #End Region
 
         ' Further names that the other parts use.
-        None = 3936
+        None = wtUnknown
     End Enum
 
     Public Enum WorkControlTypes

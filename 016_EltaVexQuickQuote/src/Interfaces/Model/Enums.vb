@@ -30,7 +30,7 @@ Namespace Interfaces.Model
 		SweepTwiceOnFirstSweepOnly = 2
 		SweepTwiceAlways = 3
 		' Further names that the other parts use.
-		None = 1000
+		None = NotSet
 		AffectedOnly = SweepTwiceAlways
 		FirstSweepOnly = SweepTwiceOnFirstSweepOnly
 	End Enum

@@ -8,7 +8,7 @@ Namespace Interfaces.OrderEngine
         Cash
         OutsideFinancing
         ' Further names that the other parts use.
-        CreditCard = 1000
+        CreditCard = Credit
         CheckAndCreditCard = 1001
         Deposit = 1002
         COD = 1003

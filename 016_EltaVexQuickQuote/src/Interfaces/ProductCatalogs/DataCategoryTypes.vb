@@ -86,10 +86,10 @@ Namespace Interfaces.ProductCatalogs
         <TitanTableDescription("val-override", "val_override")> ValOverride
         ' Further names that the other parts use.
         HasBookCodes = 1000
-        Match_References = 1001
-        PriceVersion = 1002
+        Match_References = MatchReference
+        PriceVersion = JPriceVersion
         IncidentProdGroup = 1003
-        PricingGroup = 1004
+        PricingGroup = PrGroup
         Generic = 1005
         GenericLocal = 1006
         GenericDescription = 1007

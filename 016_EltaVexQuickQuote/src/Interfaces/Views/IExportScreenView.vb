@@ -113,8 +113,8 @@ Namespace Interfaces.Views
         Info = 3
 
         ' Further names that the other parts use.
-        Success = 1000
-        Errors = 1001
-        Message = 1002
+        Success = Info
+        Errors = [Error]
+        Message = Info
     End Enum
 End Namespace

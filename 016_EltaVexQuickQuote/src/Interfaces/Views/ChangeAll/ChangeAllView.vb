@@ -24,10 +24,10 @@ Public Enum ProgressTypes
   LoadingLineItems
   ChangingLineItems
   ' Further names that the other parts use.
-  SetupChangeAllScreen = 1000
-  ChangingItems = 1001
-  Popup = 1002
-  InView = 1003
+  SetupChangeAllScreen = LoadingLineItems
+  ChangingItems = ChangingLineItems
+  Popup = LoadingLineItems
+  InView = ChangingLineItems
 End Enum
 End Namespace
 
