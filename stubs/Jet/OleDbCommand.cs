@@ -324,7 +324,15 @@ namespace System.Data.OleDb
             return n;
         }
         public override IEnumerator GetEnumerator() { return new DbEnumerator(this); }
-        public override DataTable GetSchemaTable() { return inner.GetSchemaTable(); }
+        // SQLite describes each column as its base table declares it; the rows of a join may leave
+        // the columns of an outer-joined table empty and repeat a table's key, as Jet reports them.
+        public override DataTable GetSchemaTable()
+        {
+            DataTable schema = inner.GetSchemaTable();
+            if (schema.Rows.Cast<DataRow>().Select(r => r["BaseTableName"]).Distinct().Count() > 1)
+                foreach (DataRow row in schema.Rows) { row["AllowDBNull"] = true; row["IsUnique"] = false; row["IsKey"] = false; }
+            return schema;
+        }
 
         public override void Close()
         {
