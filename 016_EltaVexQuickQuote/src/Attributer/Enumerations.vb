@@ -991,16 +991,18 @@ Public Enum PriceDisplayTypes
     ListNetPrice = ListPricesAndNetTotal
     ListPrice = ListPricesOnly
     BothListNetPrice = ListPricesAndNetPrices
-    PriceDisplay_Hide = 1004
-    PriceDisplay_KitOnly = 1005
-    PriceDisplay_SurchargeOnly = 1006
-    PriceDisplay_DifferenceOnly = 1007
-    PriceDisplay_NoPrice = NoPrices
+    ' FPrint's five choices, kept as the PriceOptions setting and handed to the report, which
+    ' reads the five members above; ReportFunctions.ExportToPdf lets the five DISPLAY_ names pass.
+    PriceDisplay_Hide = NoPrices
+    PriceDisplay_KitOnly = NetPricesOnly
+    PriceDisplay_SurchargeOnly = ListPricesOnly
+    PriceDisplay_DifferenceOnly = ListPricesAndNetPrices
+    PriceDisplay_NoPrice = ListPricesAndNetTotal
     DISPLAY_NO_PRICES = NoPrices
     DISPLAY_ALL_PRICES = ListPricesAndNetPrices
-    DISPLAY_LINE_ITEM_PRICES = 1011
-    DISPLAY_UNIT_BASED_PRICES = 1012
-    DISPLAY_ITEM_BASED_PRICES = 1013
+    DISPLAY_LINE_ITEM_PRICES = NetPricesOnly
+    DISPLAY_UNIT_BASED_PRICES = ListPricesAndNetTotal
+    DISPLAY_ITEM_BASED_PRICES = ListPricesOnly
 End Enum
 
 Public Enum QuoteExportDataTypes
