@@ -59,6 +59,7 @@ Public Class PdfPrintSummaryReportBuilder
     Sub New()
         On Error GoTo errHandler
 
+        SetPaperSize(MyQuickQuoteContainerProperty.QQContainer.Settings.PaperSize)
         ' 25 slots, 0 to 24, one per ParamIndexes member.
         ReDim m_params(24)
         Return
@@ -84,9 +85,9 @@ errHandler:
 
         ' Removes rows from an earlier call so the table holds only this call's quotes.
         m_dataSet.Tables(DataSourceTableName).Clear()
-        m_report.DisplayName = $"{oConfig.CompanyShortName} {oConfig.ProductName} - {My.Resources.I18nRptMassChange.ChangeAllReport}"
 
         SetupReportParameters()
+        m_report.DisplayName = $"{oConfig.CompanyShortName} {oConfig.ProductName} - {m_params(ParamIndexes.lblHeader).Values(0)}"
         marQuotes = quotes
         mbNetIncluded = netIncluded
         mbListIncluded = listIncluded

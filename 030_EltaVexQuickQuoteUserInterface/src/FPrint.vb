@@ -12,7 +12,7 @@ Partial Friend Class FPrint
     ''' Prefix of the summary PDF name. The handlers append a timestamp in "yy-MMM-dd hhmm" form and
     ''' then ".PDF".
     ''' </summary>
-    Private Const kmsPrintSummaryFileName As String = "\Summary"
+    Private Const kmsPrintSummaryFileName As String = "Summary"
 
     Private m_logger As Logger = LogManager.GetCurrentClassLogger()
     Private m_quotes As List(Of IQuote)

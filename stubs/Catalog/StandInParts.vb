@@ -57,6 +57,11 @@ Public Class StandInPrintDrawXref
         MyBase.New(lineItem)
     End Sub
 
+    ''' <summary>The print lines of a unit (the quote report's description): its full description, a line each.</summary>
+    Protected Overrides Function GetDetails() As String()
+        Return moLineItem.GetLongDescription().Split({Environment.NewLine}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
 End Class
 
 ''' <summary>
