@@ -259,6 +259,7 @@ ErrHandler:
 
         selectedQuotes = New List(Of IQuote)
         m_logger.Info("Sorted Quotes: " + sortedQuote.Count.ToString())
+        _progressForm = New ProgressForm()
         Using FMain As New FMain
             ' Integer conversion rounds to even, so 2500/1000 gives 2 and 3500/1000 gives 4. Fewer
             ' than qm/2 quotes gives 0.

@@ -324,7 +324,14 @@ namespace System.Data.OleDb
             return n;
         }
         public override IEnumerator GetEnumerator() { return new DbEnumerator(this); }
-        public override DataTable GetSchemaTable() { return inner.GetSchemaTable(); }
+        // OLE DB names key columns only when asked for CommandBehavior.KeyInfo, and a column that an
+        // outer join may leave empty is nullable; SQLite's schema takes both from the tables.
+        public override DataTable GetSchemaTable()
+        {
+            DataTable schema = inner.GetSchemaTable();
+            foreach (DataRow row in schema.Rows) { row["IsKey"] = false; row["IsUnique"] = false; row["AllowDBNull"] = true; }
+            return schema;
+        }
 
         public override void Close()
         {

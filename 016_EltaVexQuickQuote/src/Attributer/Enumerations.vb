@@ -558,19 +558,20 @@ End Enum
 
 ''' <summary>
 ''' The open modes also go by the names their callers use: exclusive use is single user, shared
-''' read-write use is multi user.
+''' read-write use is multi user; the restore takes the database read-write (dbReadWrite) for
+''' itself alone and hands it back to the others as dbReadOnly.
 ''' </summary>
 Public Enum DatabaseModeTypes
     Invalid = -1
     SingleUser = 0
     MultiUser = 1
-    dbReadOnly = 2
+    dbReadOnly = MultiUser
     Exclusive = SingleUser
     ReadWriteExclusive = SingleUser
     ProhibitConnections = SingleUser
     NonExclusive = MultiUser
     ReadWrite = MultiUser
-    dbReadWrite = MultiUser
+    dbReadWrite = SingleUser
     PermitConnections = MultiUser
 End Enum
 

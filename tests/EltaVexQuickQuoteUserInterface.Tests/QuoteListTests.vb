@@ -1,0 +1,135 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+Imports EltaVex.QuickQuote.Interfaces.OrderEngine
+Imports EltaVex.QuickQuote.MyQuickQuoteContainerProperty
+Imports EltaVex.QuickQuote.OrderEngine
+Imports EltaVex.QuickQuote.UserInterface.Tests.ProgramSession
+Imports Xunit
+
+''' <summary>
+''' The quote list (FOpenQuotes) that FMain opens, on the session as the start builds it, with two
+''' quotes saved through the order engine before FMain shows: Harbor Homes's with its building and
+''' construction type, and Pine Ridge's without a building type, so that it has no project row and
+''' the list's join reads that row's columns empty. Each job starts from the list's menus.
+''' </summary>
+Public Class QuoteListTests
+
+    Private m_harbor As String
+    Private m_pine As String
+
+    Private Function SessionWithTwoQuotes() As ProgramSession
+        Return New ProgramSession(register:=
+            Sub(window)
+                Dim quotes As IQuoteCollection = QQContainer.OrderEngine.Quotes
+                m_harbor = quotes.Add(SoldName:="Harbor Homes", ConstructionType:=ConstructionTypes.NewConstruction, BuildingType:=BuildingTypes.Residential).QuoteNumber
+                m_pine = quotes.Add(SoldName:="Pine Ridge").QuoteNumber
+                Find(Of Button)(window, "uxCloseButton").PerformClick()
+            End Sub)
+    End Function
+
+    Private Shared Function QuoteList(session As ProgramSession) As Form
+        Return session.Main.MdiChildren.Single(Function(child) child.GetType().Name = "FOpenQuotes")
+    End Function
+
+    ''' <summary>Clicks the quote's row as a user does: it alone is selected, then the mouse is let go.</summary>
+    Private Shared Sub ClickQuote(list As Form, quoteNumber As String)
+        Dim quotes As ListView = Find(Of ListView)(list, "uxQuotesListView")
+        quotes.SelectedItems.Clear()
+        quotes.Items("#" & quoteNumber).Selected = True
+        quotes.FocusedItem = quotes.Items("#" & quoteNumber)
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(quotes, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    End Sub
+
+    ''' <summary>Clicks the list's menu item, in FMain's menu where the list's menu is merged into it.</summary>
+    Private Shared Sub ClickMenu(list As Form, name As String)
+        Dim item As ToolStripItem = If(MenuItem(list.MdiParent.MainMenuStrip.Items, name), MenuItem(list.MainMenuStrip.Items, name))
+        item.PerformClick()
+    End Sub
+
+    Private Shared Function MenuItem(items As ToolStripItemCollection, name As String) As ToolStripItem
+        For Each item As ToolStripItem In items
+            Dim found As ToolStripItem = If(item.Name = name, item, If(TypeOf item Is ToolStripDropDownItem, MenuItem(CType(item, ToolStripDropDownItem).DropDownItems, name), Nothing))
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub TheListShowsBothQuotes()
+        Using session As ProgramSession = SessionWithTwoQuotes()
+            Dim quotes As ListView = Find(Of ListView)(QuoteList(session), "uxQuotesListView")
+            Assert.Equal({m_harbor, m_pine}.OrderBy(Function(n) n), quotes.Items.Cast(Of ListViewItem)().Select(Function(row) row.Text).OrderBy(Function(n) n))
+            Assert.Equal("Pine Ridge", quotes.Items("#" & m_pine).SubItems(2).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OpenShowsTheQuoteInFQuote()
+        Using session As ProgramSession = SessionWithTwoQuotes()
+            Dim list As Form = QuoteList(session)
+            ClickQuote(list, m_harbor)
+            ClickMenu(list, "uxFileOpenMenuItem")
+            Dim quote As Form = session.Main.MdiChildren.Single(Function(child) child.GetType().Name = "FQuote")
+            Assert.Contains(m_harbor, quote.Text)
+            Assert.Equal("Harbor Homes", Find(Of ComboBox)(quote, "uxSoldToCustomerNameComboBox").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheQuoteFromTheDatabase()
+        Using session As ProgramSession = SessionWithTwoQuotes()
+            Dim list As Form = QuoteList(session)
+            ClickQuote(list, m_pine)
+            WhenShown("Yes", Sub(question) ButtonWithText(question, "Yes").PerformClick())
+            ClickMenu(list, "uxFileDeleteMenuItem")
+            session.OrderEngine.Quotes.LoadQuotes()
+            Assert.False(session.OrderEngine.Quotes.Contains(m_pine))
+            Assert.True(session.OrderEngine.Quotes.Contains(m_harbor))
+            Assert.False(Find(Of ListView)(list, "uxQuotesListView").Items.ContainsKey("#" & m_pine))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheQuotesAreExportedToAQqeFile()
+        Using session As ProgramSession = SessionWithTwoQuotes()
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", session.Home)
+            Dim done As String = Nothing
+            WhenShown("FExportQQEFile", Sub(window)
+                                            WhenShown("MessageBoxForm", Sub(box)
+                                                                            done = MessageText(box)
+                                                                            box.Close()
+                                                                        End Sub)
+                                            Try
+                                                Find(Of Button)(window, "btnExportQuotes").PerformClick()
+                                            Catch ex As ArgumentException When ex.Message = "Cannot find the specified file"
+                                                ' Showing the folder in Windows Explorer (explorer.exe) is all that this machine lacks.
+                                            End Try
+                                        End Sub)
+            ClickMenu(QuoteList(session), "uxHelpExportToQQL")
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
+            Assert.Equal("Creation of QQL Migration file complete!", done)
+            Assert.True(File.Exists(Path.Combine(session.Home, "QQMigrationToQQL", "QQLMigration.qqe")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TechSupportMailCarriesThisRunsLogAndSettings()
+        Using session As ProgramSession = SessionWithTwoQuotes()
+            Dim mailDir As String = Path.Combine(session.Home, "mail")
+            Directory.CreateDirectory(mailDir)
+            Environment.SetEnvironmentVariable("QQ_MAIL_DIR", mailDir)
+            ClickMenu(QuoteList(session), "uxHelpTechSupportSendEmailMenuItem")
+            Environment.SetEnvironmentVariable("QQ_MAIL_DIR", Nothing)
+
+            Dim attached As New Dictionary(Of String, String)
+            For Each part As Match In Regex.Matches(File.ReadAllText(Directory.GetFiles(mailDir, "*.eml").Single()), "filename=""([^""]*)""\r\nContent-Transfer-Encoding: base64\r\n\r\n([A-Za-z0-9+/=\r\n]*)")
+                attached(part.Groups(1).Value) = Text.Encoding.UTF8.GetString(Convert.FromBase64String(part.Groups(2).Value))
+            Next
+            Dim log As String = Path.Combine(session.Home, "Northwind", "Quick Quote 2", "QuickQuote.exe.log")
+            Assert.StartsWith(File.ReadLines(log).First(), attached("QuickQuote.exe.log"))
+            Assert.Contains("---------------- Starting MIDEVIO -------------", attached("QuickQuote.exe.log"))
+            Assert.Contains("UserName=Tester", attached("MIDEVIO.INI"))
+        End Using
+    End Sub
+
+End Class
