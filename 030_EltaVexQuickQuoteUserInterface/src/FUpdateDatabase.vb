@@ -200,12 +200,14 @@ ErrorHandler:
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
+    ' The updater raises these on its own thread. The form's handle decides: under Mono a hidden
+    ' control that has no handle yet answers that no invoke is required.
     Private Sub OnProgressIncrement(ByVal sender As Object, ByVal e As EventArgs)
         On Error GoTo ErrorHandler
-        If uxProgressBar.InvokeRequired Then
+        If InvokeRequired Then
             ' Updater events can arrive on a worker thread. Invoke runs this same method on the UI
             ' thread and waits for it to finish.
-            uxProgressBar.Invoke(New DatabaseUpdateProgressIncrementDelegate(AddressOf OnProgressIncrement), sender, e)
+            Invoke(New DatabaseUpdateProgressIncrementDelegate(AddressOf OnProgressIncrement), sender, e)
             Exit Sub
         End If
         ' Increments past the step count are ignored, because a ProgressBar throws when Value
@@ -223,8 +225,8 @@ ErrorHandler:
 
     Private Sub OnUpdateStatusCompleted(ByVal sender As Object, ByVal e As IDatabaseUpdaterStatusChangedEventArgs)
         On Error GoTo ErrorHandler
-        If uxStatusTextBox.InvokeRequired Then
-            uxStatusTextBox.Invoke(New DatabaseUpdateStatusChangedDelegate(AddressOf OnUpdateStatusCompleted), sender, e)
+        If InvokeRequired Then
+            Invoke(New DatabaseUpdateStatusChangedDelegate(AddressOf OnUpdateStatusCompleted), sender, e)
             Exit Sub
         End If
         AddToStatusText(String.Format("{0}{1}", Environment.NewLine, e.StatusMessage))
@@ -255,8 +257,8 @@ ErrorHandler:
 
     Private Sub OnUpdateStatusError(ByVal sender As Object, ByVal e As IDatabaseUpdaterStatusChangedEventArgs)
         On Error GoTo ErrorHandler
-        If uxStatusTextBox.InvokeRequired Then
-            uxStatusTextBox.Invoke(New DatabaseUpdateStatusChangedDelegate(AddressOf OnUpdateStatusError), sender, e)
+        If InvokeRequired Then
+            Invoke(New DatabaseUpdateStatusChangedDelegate(AddressOf OnUpdateStatusError), sender, e)
             Exit Sub
         End If
         AddToStatusText(String.Format("{0}{1}", Environment.NewLine, e.StatusMessage))
@@ -277,8 +279,8 @@ ErrorHandler:
 
     Private Sub OnUpdateStatusUpdate(ByVal sender As Object, ByVal e As IDatabaseUpdaterStatusChangedEventArgs)
         On Error GoTo ErrorHandler
-        If uxStatusTextBox.InvokeRequired Then
-            uxStatusTextBox.Invoke(New DatabaseUpdateStatusChangedDelegate(AddressOf OnUpdateStatusUpdate), sender, e)
+        If InvokeRequired Then
+            Invoke(New DatabaseUpdateStatusChangedDelegate(AddressOf OnUpdateStatusUpdate), sender, e)
             Exit Sub
         End If
         AddToStatusText(e.StatusMessage)
