@@ -38,6 +38,9 @@ Public Class LicencePortalTests
                 Threading.Thread.Sleep(200)
             End Try
         Loop
+        ' Mono keeps the certificate store that the process used first (an earlier test's session):
+        ' the stand-in's authority is trusted there too, as the stand-in trusts it in its own.
+        Mono.Security.X509.X509StoreManager.NewCurrentUser.TrustedRoot.Import(New Mono.Security.X509.X509Certificate(File.ReadAllBytes(Path.Combine(m_home, "WebHost", "ca.cer"))))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
