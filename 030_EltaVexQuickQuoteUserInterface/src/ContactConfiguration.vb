@@ -44,12 +44,11 @@ Public Class ContactConfiguration
     End Function
 
     ''' <summary>
-    ''' Reads Contacts.json from the application's base directory. LocalJsonString and WriteFeed use
-    ''' the ApplicationData folder instead.
+    ''' Reads Contacts.json from the ApplicationData folder, where WriteFeed keeps it.
     ''' </summary>
     Public Function LocalFeed() As List(Of Plants)
         Dim JsonString As String = String.Empty
-        Dim path As String = IO.Path.Combine(System.AppDomain.CurrentDomain.BaseDirectory, "Contacts.json")
+        Dim path As String = IO.Path.Combine(GetApplicationDataFolder(), "Contacts.json")
         If File.Exists(path) Then
             JsonString = File.ReadAllText(path)
             Return GetPlants(JsonString)

@@ -1,5 +1,6 @@
 // Stand-in for the web hosts that the program calls (the licence portal, the order entry, the
-// customer block check, custom pricing, registration), which can't be had here. QuickQuote.exe.config
+// customer block check, custom pricing, registration, commercial projects, agreements, sales support
+// contacts), which can't be had here. QuickQuote.exe.config
 // sends every web request of the program through the proxy 127.0.0.1:47081; this stand-in is that
 // proxy and answers for the hosts itself:
 //   WebHost.exe [port] [folder]

@@ -7,11 +7,18 @@
 //   orders/            each order that the order entry took, as <customer>_<n>.etx
 //   pricing/           each custom pricing request, as <customer>_<quote>.xml
 //   registrations/     each registration, as <id>.xml
+//   projects/          each commercial project, as <guid>.json
+//   signed.txt         each signing of an agreement: <reference>|<user>|<signed, UTC>|<guid of the signing>
+// and the data that the stand-in ships beside WebHost.exe (a file of that name in the folder comes first):
+//   agreement.txt      the agreement: <reference>|<days a signing holds>|<title>, then its text
+//   contacts.txt       the sales support contacts, a plant a line:
+//                      <plant>|<e-mail>|<phone>|<fax>|<name>|<street 1>|<street 2>|<city>|<state>|<post code>
 using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
 using System.Linq;
+using System.Security.Cryptography;
 using System.Text;
 using System.Web;
 using System.Web.Script.Serialization;
@@ -36,6 +43,10 @@ namespace WebHost
                 { "ws.quotes.example/sales/GetCustomQuote", CustomPrices },
                 // 030 FRegistrationInfo.
                 { "ws.registration.example/sales/QQRegistration", Registration },
+                // 030 ProjectApiClient; the agreement clients; ContactConfiguration.
+                { "projects.vendor.example/api/Projects/", Projects },
+                { "agreements.vendor.example/api/agreements/", Agreements },
+                { "contacts-host.example/api/SupportContacts", SupportContacts },
             };
         }
 
@@ -44,10 +55,21 @@ namespace WebHost
             return new Answer(status, "text/plain", body);
         }
 
+        private static Answer Json(object answer)
+        {
+            return new Answer(200, "application/json; charset=utf-8", new JavaScriptSerializer().Serialize(answer));
+        }
+
         private string[] DataLines(string name)
         {
-            string file = Path.Combine(m_folder, name);
-            return File.Exists(file) ? File.ReadAllLines(file) : new string[0];
+            string file = new[] { m_folder, Path.GetDirectoryName(GetType().Assembly.Location) }.Select(folder => Path.Combine(folder, name)).FirstOrDefault(File.Exists);
+            return file != null ? File.ReadAllLines(file) : new string[0];
+        }
+
+        /// <summary>The path of the request after the route's first segments, unescaped.</summary>
+        private static string[] Segments(Request request, int skip)
+        {
+            return request.Url.Segments.Skip(skip).Select(segment => Uri.UnescapeDataString(segment.TrimEnd('/'))).ToArray();
         }
 
         private string DataFolder(string name)
@@ -94,7 +116,7 @@ namespace WebHost
                 answer["BlockDate"] = DateTime.Parse(block[1], CultureInfo.InvariantCulture);
                 answer["Message"] = block[2];
             }
-            return new Answer(200, "application/json; charset=utf-8", new JavaScriptSerializer().Serialize(answer));
+            return Json(answer);
         }
 
         /// <summary>
@@ -140,6 +162,109 @@ namespace WebHost
                 return new Answer(200, "text/xml", "<registrationinfo status=\"Error\" message=\"The registration has no id.\"/>");
             registration.Save(Path.Combine(folder, id + ".xml"));
             return new Answer(200, "text/xml", "<registrationinfo status=\"OK\" id=\"" + id + "\"/>");
+        }
+
+        /// <summary>A commercial project as the project service keeps and answers it (023/030 ProjectResponse).</summary>
+        public sealed class Project
+        {
+            public string ProjectId, Title, DealerContactEmail, CustomerNumber, Guid;
+            public int ConstructionType, ProjectType, NumFloors;
+        }
+
+        /// <summary>
+        /// The commercial projects of the dealers, each kept as projects/&lt;guid&gt;.json. POST
+        /// createsimple/ makes a project (030 Project) with a number that the dealer has not used
+        /// (400 otherwise; none given: the next free one), POST updatesimple/ changes the project of
+        /// its guid (030 ProjectUpdate); GET byDealerAndCriteria/&lt;dealer&gt;[/&lt;part of the number
+        /// or title&gt;] lists the dealer's projects, byDealerAndProjectNo/&lt;dealer&gt;/&lt;number&gt; and
+        /// &lt;guid&gt; answer one project, or 404.
+        /// </summary>
+        private Answer Projects(Request request)
+        {
+            var json = new JavaScriptSerializer();
+            string folder = DataFolder("projects");
+            List<Project> projects = Directory.GetFiles(folder, "*.json").Select(file => json.Deserialize<Project>(File.ReadAllText(file))).ToList();
+            string[] path = Segments(request, 3);
+            string action = path.FirstOrDefault() ?? string.Empty;
+            Func<string, string, bool> same = (a, b) => string.Equals(a, b, StringComparison.OrdinalIgnoreCase);
+            if (request.Method == "POST")
+            {
+                var asked = json.Deserialize<Dictionary<string, object>>(request.Body);
+                Func<string, string> text = name => Convert.ToString(asked.ContainsKey(name) ? asked[name] : null, CultureInfo.InvariantCulture).Trim();
+                Func<string, int> number = name => asked.ContainsKey(name) ? Convert.ToInt32(asked[name], CultureInfo.InvariantCulture) : 0;
+                Project project = action == "createsimple" ? new Project { Guid = System.Guid.NewGuid().ToString(), CustomerNumber = text("CustomerNumber") }
+                                : action == "updatesimple" ? projects.FirstOrDefault(p => same(p.Guid, text("Guid"))) : null;
+                if (project == null || project.CustomerNumber.Length == 0)
+                    return Text("No such project or dealer.", 404);
+                List<Project> others = projects.Where(p => same(p.CustomerNumber, project.CustomerNumber) && !same(p.Guid, project.Guid)).ToList();
+                string projectId = text("ProjectId").Length > 0 ? text("ProjectId")
+                                 : Enumerable.Range(others.Count + 1, others.Count + 1).Select(n => n.ToString(CultureInfo.InvariantCulture)).First(n => !others.Any(p => same(p.ProjectId, n)));
+                if (others.Any(p => same(p.ProjectId, projectId)))
+                    return Text("The dealer already has a project " + projectId + ".", 400);
+                project.ProjectId = projectId;
+                project.Title = text("ProjectTitle");
+                project.ConstructionType = number("ConstructionType");
+                project.ProjectType = number(action == "createsimple" ? "ProjectType" : "BuildingType");
+                project.NumFloors = number("NumberOfFloors");
+                project.DealerContactEmail = text("DealerContactEmail");
+                File.WriteAllText(Path.Combine(folder, project.Guid + ".json"), json.Serialize(project));
+                return Json(project);
+            }
+            if (action == "byDealerAndCriteria" && path.Length > 1)
+                return Json(projects.Where(p => same(p.CustomerNumber, path[1]) && (path.Length < 3 || new[] { p.ProjectId, p.Title }.Any(t => t.IndexOf(path[2], StringComparison.OrdinalIgnoreCase) >= 0)))
+                                    .OrderBy(p => p.ProjectId).ToList());
+            Project found = action == "byDealerAndProjectNo" && path.Length == 3 ? projects.FirstOrDefault(p => same(p.CustomerNumber, path[1]) && same(p.ProjectId, path[2]))
+                                                                                : projects.FirstOrDefault(p => same(p.Guid, action));
+            return found != null ? Json(found) : Text("No such project.", 404);
+        }
+
+        /// <summary>
+        /// The agreement of agreement.txt and its signings. GET &lt;reference&gt; answers the
+        /// agreement; GET sign/&lt;agreement guid&gt;/&lt;user&gt;/0 records the user's signing in
+        /// signed.txt; GET execexists/&lt;reference&gt;/&lt;user&gt; answers the user's latest signing
+        /// while it holds, or 404.
+        /// </summary>
+        private Answer Agreements(Request request)
+        {
+            string[] agreement = DataLines("agreement.txt");
+            string[] head = (agreement.FirstOrDefault() ?? string.Empty).Split(new[] { '|' }, 3);
+            if (head.Length < 3)
+                return Text("No agreement is kept here.", 404);
+            string reference = head[0];
+            int days = int.Parse(head[1], CultureInfo.InvariantCulture);
+            string guid;
+            using (var md5 = MD5.Create())
+                guid = new Guid(md5.ComputeHash(Encoding.UTF8.GetBytes(reference))).ToString();
+            string[] path = Segments(request, 3);
+            if (path.Length == 1 && path[0] == reference)
+                return Json(new Dictionary<string, object> { { "Referenceid", reference }, { "Title", head[2] }, { "Body", string.Join("\r\n", agreement.Skip(1)) },
+                                                             { "ExpirationDays", days.ToString(CultureInfo.InvariantCulture) }, { "ExecuteUntil", DateTime.Today.AddDays(days).ToString("yyyy-MM-dd") }, { "Guid", guid } });
+            if (path.Length == 4 && path[0] == "sign" && path[1] == guid)
+            {
+                string signing = Guid.NewGuid().ToString();
+                File.AppendAllText(Path.Combine(m_folder, "signed.txt"), reference + "|" + path[2] + "|" + DateTime.UtcNow.ToString("o") + "|" + signing + Environment.NewLine);
+                return Json(new Dictionary<string, object> { { "UserGuid", signing }, { "AgreementGuid", guid }, { "AcceptedVia", path[3] } });
+            }
+            if (path.Length == 3 && path[0] == "execexists" && path[1] == reference)
+            {
+                string[] signed = DataLines("signed.txt").Select(line => line.Split('|')).Where(fields => fields.Length == 4 && string.Equals(fields[1], path[2], StringComparison.OrdinalIgnoreCase))
+                                                         .LastOrDefault(fields => DateTime.Parse(fields[2], null, DateTimeStyles.RoundtripKind).AddDays(days) > DateTime.UtcNow);
+                if (signed != null)
+                    return Json(new Dictionary<string, object> { { "referenceId", reference }, { "userId", signed[1] }, { "acceptedVia", "0" }, { "invocationtDateTime", signed[2] },
+                                                                 { "expiresDateTime", DateTime.Parse(signed[2], null, DateTimeStyles.RoundtripKind).AddDays(days).ToString("o") },
+                                                                 { "agreementGuid", guid }, { "state", "Executed" }, { "isValid", "true" }, { "guid", signed[3] } });
+            }
+            return Text("No such agreement or signing.", 404);
+        }
+
+        /// <summary>The sales support contacts: a plant for each line of contacts.txt (030 Plants).</summary>
+        private Answer SupportContacts(Request request)
+        {
+            return Json(DataLines("contacts.txt").Select(line => line.Split('|')).Where(fields => fields.Length == 10).Select(fields => new Dictionary<string, object>
+            {
+                { "Plant", new Dictionary<string, object> { { "Code", fields[0] } } }, { "Email", fields[1] }, { "Phone", fields[2] }, { "Fax", fields[3] },
+                { "Address", new Dictionary<string, object> { { "Name", fields[4] }, { "Street1", fields[5] }, { "Street2", fields[6] }, { "City", fields[7] }, { "State", fields[8] }, { "PostCode", fields[9] } } }
+            }).ToList());
         }
     }
 }

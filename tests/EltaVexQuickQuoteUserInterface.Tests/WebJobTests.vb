@@ -55,7 +55,7 @@ Public Class WebJobTests
     End Function
 
     ''' <summary>The quote list's menu item of that name (merged into FMain's menu while the list is active).</summary>
-    Private Shared Function MenuItem(session As ProgramSession, name As String) As ToolStripItem
+    Friend Shared Function MenuItem(session As ProgramSession, name As String) As ToolStripItem
         Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
         Return {session.Main.MainMenuStrip, list.MainMenuStrip}.SelectMany(Function(m) Items(m.Items)).First(Function(i) i.Name = name)
     End Function
