@@ -70,6 +70,8 @@ Public Class CsPlugInTests
 
     ''' <summary>Types the file name into the save dialog that the job shows, and saves.</summary>
     Private Shared Function SavingAs(Of T)(fileName As String, job As Func(Of T)) As T
+        ' Mono's file dialogs remember their folder and recent names across runs (~/.mono/mwf_config): forgotten here.
+        GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig").GetMethod("RemoveClass").Invoke(Nothing, {"FileDialog"})
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick, Sub()
                                        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()

@@ -43,6 +43,8 @@ Public Class ProgramSession
         m_startUp = Assembly.LoadFrom(Path.Combine(App, "QuickQuote.exe")).GetType("EltaVex.QuickQuote.StartUp")
         Directory.CreateDirectory(Home)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Home)
+        ' Mono's file dialogs remember their folder and recent names across runs (~/.mono/mwf_config).
+        GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig").GetMethod("RemoveClass").Invoke(Nothing, {"FileDialog"})
         File.Copy(Path.Combine(App, "Catalogs.ini"), m_catalogsIni, True)
 
         ' The web hosts that the program calls, through the proxy that QuickQuote.exe.config names:
