@@ -8,18 +8,14 @@ Imports EltaVex.QuickQuote.UIManager
 Partial Friend Class FItemMull
 
   ''' <summary>
-  ''' A double-click on the builder's empty area adds a sub-line: of the one group that may be
-  ''' added, or of the group that the user picks from the New menu.
+  ''' A double-click on the builder's empty area adds a sub-line of the first group that may be
+  ''' added, as that group's tool bar button does.
   ''' </summary>
   Private Sub ctlMullBuilder_AddNewSubLine(sender As Object, e As EventArgs) Handles ctlMullBuilder.AddNewSubLine
     On Error GoTo ErrHandler
     If Not uxItemNewMenuItem.Enabled Then Exit Sub
-    Dim groups As List(Of ToolStripButton) = m_addSubLineButtons.Where(Function(b) b.Enabled).ToList()
-    If groups.Count = 1 Then
-      AddSubLineItem(DirectCast(groups(0).Tag, IProductGroup))
-    ElseIf groups.Count > 1 Then
-      uxContextMenuStrip.Show(MousePosition)
-    End If
+    Dim first As ToolStripButton = m_addSubLineButtons.FirstOrDefault(Function(b) b.Enabled)
+    If first IsNot Nothing Then AddSubLineItem(DirectCast(first.Tag, IProductGroup))
     Exit Sub
 
 ErrHandler:
@@ -53,8 +49,8 @@ ErrHandler:
   End Sub
 
   Private Sub uxBookCodeComboBox_Enter(sender As Object, e As EventArgs) Handles uxBookCodeComboBox.Enter
-    ' Entering the box stops any pending lookup; KeyDown, Validating and SelectedIndexChanged arm
-    ' it again at 250 ms.
+    ' Entering the box stops any pending lookup; KeyDown, Leave and SelectedIndexChanged arm it
+    ' again at 250 ms.
     m_bookCodeTimer.Enabled = False
     m_bookCodeTimer.Interval = 15000
   End Sub
@@ -71,8 +67,9 @@ ErrHandler:
     m_bookCodeTimer.Interval = 250
   End Sub
 
-  Private Sub uxBookCodeComboBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles uxBookCodeComboBox.Validating
-    ' Restarts the 250 ms countdown; OK waits for the lookup.
+  Private Sub uxBookCodeComboBox_Leave(sender As Object, e As EventArgs) Handles uxBookCodeComboBox.Leave
+    ' Restarts the 250 ms countdown; OK waits for the lookup. (Leave, not Validating: closing the
+    ' form validates its controls again after FormClosed has let the timer go.)
     m_bookCodeTimer.Enabled = False
     m_bookCodeTimer.Interval = 250
     m_bookCodeTimer.Enabled = True
@@ -158,6 +155,10 @@ ErrHandler:
     On Error GoTo ErrHandler
 
     Cursor = Cursors.WaitCursor
+    ' A code that the lookup refused stays in the box for the user to see; the mull keeps the
+    ' code that it took.
+    m_bookCodeTimer.Enabled = False
+    If m_lineitem IsNot Nothing Then uxBookCodeComboBox.Text = m_lineitem.BookCodeID
     If SaveThisMullLineItem() Then
       m_lineItems(m_detail) = m_lineitem
       CheckForDrawingRequired()

@@ -106,7 +106,7 @@ Public Class CatalogManagerTests
 
         Dim line As IProductLine = Assert.Single(catalog.ProductLines)
         Assert.Equal("SIW", line.ProductLineID)
-        Assert.Equal({"W", "D", "A"}, line.ProductGroups.Select(Function(group) group.ProductGroupID))
+        Assert.Equal({"F", "W", "D", "A", "M"}, line.ProductGroups.Select(Function(group) group.ProductGroupID))
         Assert.Equal({"CSMT", "DHNG"}, line.ProductGroups("W").Generics.Select(Function(generic) generic.GenericItemID))
         Assert.Equal("Double-Hung Window", catalog.FindGeneric("DHNG").Description)
         Assert.Equal("SI", Assert.Single(catalog.Entities).EntityID)

@@ -11,7 +11,7 @@ Namespace DataManagerCommands
                        ByVal description1 As String, ByVal description2 As String, ByVal itemNo As String, cultureName As String)
             MyBase.New(connection, GetQueryText(languageXrefTableExists, itemLeadTime, itemStatusCodeExists, itemMidevioExists))
 
-            AddParameterWithValue("product_group_id", productGroupId)
+            ' OLE DB binds the parameters by position, in the order in which the query names them.
             AddParameterWithValue("entity_id", entityId)
             AddParameterWithValue("whs_code", whsCode)
             AddParameterWithValue("generic_item_no", genericItemId)
@@ -21,6 +21,7 @@ Namespace DataManagerCommands
             ' Only the translated query refers to @culture_name, so the parameter is added only in
             ' that case.
             If (languageXrefTableExists) Then AddParameterWithValue("culture_name", cultureName)
+            AddParameterWithValue("product_group_id", productGroupId)
         End Sub
 
         Private Shared Function GetQueryText(languageXrefTableExists As Boolean, itemLeadTime As Boolean, itemStatusCodeExists As Boolean, itemMidevioExists As Boolean) As String

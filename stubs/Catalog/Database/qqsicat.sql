@@ -270,3 +270,37 @@ CREATE TABLE pr_group (prod_group TEXT(10), description TEXT(50));
 CREATE TABLE addit_charge (charge_code TEXT(10), description TEXT(50), sort_seq LONG);
 CREATE TABLE GenericMassChangeRules (FromGenericID TEXT(20), FromGenericType TEXT(10), ToGenericID TEXT(20), ToGenericType TEXT(10));
 CREATE TABLE DynamicLabel (Generic TEXT(20), Attribute TEXT(20), Label TEXT(50));
+
+-- Item jobs: mulled units, item templates and accessories by part number.
+-- Mulled units (product group M): the generic MULL joins casement and double-hung windows (its
+-- j_mullsub row), side by side; its pattern (the item's pattern_code, the generic's first item)
+-- names the rules that the mull builder shows (Mull_Rules); joining adds 20 to the price.
+INSERT INTO LanguageXref VALUES (4, 1, 'Mulled Units');
+INSERT INTO LanguageXref VALUES (14, 1, 'Mulled Unit');
+INSERT INTO LanguageXref VALUES (65, 1, 'Mull joining');
+INSERT INTO LanguageXref VALUES (66, 1, 'Side-by-side unit');
+INSERT INTO ProductGroup VALUES ('M', 'SIW', 4, 4, 'Mulled Units', True, False);
+INSERT INTO j_genprod VALUES ('MULL', 'Mulled Unit', 14, 'M', 1, '*', 'Mulled Unit', 14, 'M', 1, '*', 'Price/Window', 0, False, '', '', '', 0, 0);
+INSERT INTO j_price_drv VALUES ('STD', 'MULL', 'MULL', 'A', 'B', 'BASE', 65, 'MULL-BASE', '', '', '', '', 'Mull', False, '', '');
+INSERT INTO j_price_val VALUES ('MULL-BASE', 'STD', '', '', 20, '', 65);
+ALTER TABLE item ADD COLUMN pattern_code TEXT(20);
+INSERT INTO item (item_no, in_entity, generic_item_no, pattern_code, uom_code, description1, description1_lx_id, description2_lx_id, pricing_grp, prod_group, type, active, mull, sort_name) VALUES ('MULL-SBS', 'SI', 'MULL', 'SBS', 'EA', 'Side-by-side unit', 66, -1, 'SIW', 'M', 'G', True, True, 'MULL-SBS');
+INSERT INTO j_mullsub VALUES ('MULL', '', '', '', 'CSMT,DHNG', 4);
+INSERT INTO Mull_Rules VALUES ('SBS', 1, '*', 'Up to four windows side by side.', '*');
+INSERT INTO Mull_Rules VALUES ('SBS', 2, '*', 'Casement and double-hung windows only.', '*');
+INSERT INTO Mull_Rules VALUES ('SBS', 3, '*', 'A unit costs its windows and the joining.', '*');
+-- Item templates: the first generic of product group F is the template of every new item; its
+-- colour and glass are inherited by the items made from a saved template. The group's negative
+-- sort key keeps it off the new-item buttons.
+INSERT INTO LanguageXref VALUES (15, 1, 'Default Options');
+INSERT INTO ProductGroup VALUES ('F', 'SIW', -1, 15, 'Default Options', False, False);
+INSERT INTO j_genprod VALUES ('DEFAULTS', 'Default Options', 15, 'F', 1, '*', 'Default Options', 15, 'F', 1, '*', '', 0, False, '', '', '', 0, 0);
+INSERT INTO j_attr VALUES ('DEFAULTS', 1, 'COLOR', 'Pick', 'Color', 22, 3, 1, 'B', True, 'WHT', 0, 0, 'COLOR', '', '', '', '', '', '', '', '*', True, True, True, True, True, 'Options', 2, 1, 2, 1, True, True, '', '', 'A', '*');
+INSERT INTO j_attr VALUES ('DEFAULTS', 2, 'GLASS', 'Pick', 'Glass', 23, 3, 2, 'B', True, 'CLR', 0, 0, 'GLASS', '', 'Excl/Glass', '', '', '', '', '', '*', True, True, True, True, True, 'Options', 2, 2, 2, 2, True, True, '', '', 'A', '*');
+-- Accessories by part number: the part list joins both descriptions of an item and the language
+-- of the program's culture, the invariant one included.
+INSERT INTO LanguageIndex VALUES ('', 1);
+INSERT INTO LanguageXref VALUES (72, 1, 'Fits the casement windows');
+INSERT INTO LanguageXref VALUES (73, 1, 'Fits the double-hung windows');
+UPDATE item SET description2_lx_id = 72 WHERE item_no = 'SCR-CSMT';
+UPDATE item SET description2_lx_id = 73 WHERE item_no = 'SCR-DHNG';

@@ -1,0 +1,279 @@
+Imports EltaVex.QuickQuote
+Imports EltaVex.QuickQuote.Interfaces.Attributer
+Imports EltaVex.QuickQuote.Interfaces.OrderEngine
+Imports EltaVex.QuickQuote.UserInterface.Tests.ProgramSession
+Imports Xunit
+
+''' <summary>
+''' The item jobs on the stand-in catalog's own data, on a new quote that FMain's quote list opens:
+''' item templates and accessories by part number. The item windows are driven from timers on the
+''' message loop of the dialog that is open; MullBuilderTests drives the mull builder the same way.
+''' </summary>
+Public Class CatalogDataTests
+
+    ''' <summary>The windows that showed up unasked (errors, warnings), with their text.</summary>
+    Private ReadOnly m_unexpected As New List(Of String)
+
+    ''' <summary>
+    ''' A new quote from the quote list's File menu, a residential one in the construction-type
+    ''' window that a new quote asks for; its window once it has its product buttons.
+    ''' </summary>
+    Friend Shared Function NewQuote(session As ProgramSession) As Form
+        Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
+        WhenShown("FQuoteSetupConstructionType",
+                  Sub(setup)
+                      Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
+                      Find(Of ComboBox)(setup, "uxConstructionTypeComboBox").SelectedIndex = 0
+                      Find(Of Button)(setup, "uxOkButton").PerformClick()
+                  End Sub)
+        MenuItem(session, list, "uxFileNewQuoteMenuItem").PerformClick()
+        Dim quote As Form = Nothing
+        Assert.True(WaitFor(Function()
+                                quote = session.Main.MdiChildren.FirstOrDefault(Function(f) f.GetType().Name = "FQuote")
+                                Return quote IsNot Nothing AndAlso Find(Of ToolStrip)(quote, "uxProductGroupsToolBar").Items.Count > 1
+                            End Function))
+        Return quote
+    End Function
+
+    ''' <summary>A menu item of an MDI child, whose menus are merged into FMain's while it is the active window.</summary>
+    Friend Shared Function MenuItem(session As ProgramSession, child As Form, name As String) As ToolStripMenuItem
+        Return If(MenuItem(child.MainMenuStrip.Items, name), MenuItem(session.Main.MainMenuStrip.Items, name))
+    End Function
+
+    Private Shared Function MenuItem(items As ToolStripItemCollection, name As String) As ToolStripMenuItem
+        For Each item As ToolStripMenuItem In items.OfType(Of ToolStripMenuItem)()
+            Dim found As ToolStripMenuItem = If(item.Name = name, item, MenuItem(item.DropDownItems, name))
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The lines of the quote in the window as the quotes database holds them, in line order.</summary>
+    Friend Shared Function SavedLines(session As ProgramSession, quoteWindow As Form) As DataRow()
+        Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & session.Settings.MIDEVIOOrderEngineMDB),
+              command As New System.Data.OleDb.OleDbCommand("SELECT LineItem.* FROM LineItem INNER JOIN Quote ON LineItem.QuoteItemID = Quote.ItemID WHERE Quote.QuoteNumber = ? ORDER BY LineItem.LineNumber, LineItem.MullLineNumber", connection)
+            command.Parameters.AddWithValue("QuoteNumber", CType(Member(quoteWindow, "m_quote"), IQuote).QuoteNumber)
+            connection.Open()
+            Dim lines As New DataTable()
+            lines.Load(command.ExecuteReader())
+            Return lines.Select()
+        End Using
+    End Function
+
+    Friend Shared Function Member(form As Object, name As String) As Object
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+        Dim prop As Reflection.PropertyInfo = form.GetType().GetProperty(name, flags)
+        Return If(prop IsNot Nothing, prop.GetValue(form), form.GetType().GetField(name, flags).GetValue(form))
+    End Function
+
+    Friend Shared Function Shown(typeName As String) As Form
+        Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = typeName)
+    End Function
+
+    Friend Shared Iterator Function Controls(parent As Control) As IEnumerable(Of Control)
+        For Each child As Control In parent.Controls
+            Yield child
+            For Each inner As Control In Controls(child)
+                Yield inner
+            Next
+        Next
+    End Function
+
+    ''' <summary>Raises a protected event method of a control, as the user's mouse or keyboard does.</summary>
+    Friend Shared Sub Raise(target As Control, method As String, e As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
+    ''' <summary>
+    ''' Runs the steps in turn from timers on the message loop that is running (a dialog that a step
+    ''' opens runs the next ones): each step gives its action once its window is ready, Nothing
+    ''' before; after the last, a timer waits for the first of the windows to close. Any other
+    ''' dialog that shows meanwhile is noted and answered OK; after two minutes the dialogs close.
+    ''' </summary>
+    Friend Shared Sub Drive(steps As IList(Of Func(Of Action)), windows As String(), unexpected As List(Of String), Optional index As Integer = 0, Optional deadline As Date = Nothing)
+        If deadline = Nothing Then deadline = Date.Now.AddMinutes(2)
+        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                ' Once the window is gone, the timer stops before it touches another window.
+                If Shown(windows(0)) Is Nothing AndAlso index > 0 Then
+                    timer.Stop()
+                    timer.Dispose()
+                    Return
+                End If
+                For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    If open.Visible AndAlso open.Modal AndAlso Not windows.Contains(open.GetType().Name) Then
+                        unexpected.Add(open.GetType().Name & ": " & MessageText(open) & " " & String.Join(" ", Controls(open).OfType(Of Label)().Select(Function(l) l.Text)))
+                        open.DialogResult = DialogResult.OK
+                    End If
+                Next
+                Dim act As Action = Nothing
+                ' A step whose window is not there yet (or no longer) is not ready.
+                Try
+                    If Date.Now <= deadline AndAlso index < steps.Count Then act = steps(index)()
+                Catch ex As NullReferenceException
+                End Try
+                If Date.Now > deadline Then
+                    ' This timer goes on answering and closing until the window is gone.
+                    If Not unexpected.Contains("timed out at step " & index) Then unexpected.Add("timed out at step " & index)
+                    For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).Reverse().ToList()
+                        open.Close()
+                    Next
+                ElseIf act IsNot Nothing Then
+                    timer.Stop()
+                    timer.Dispose()
+                    Drive(steps, windows, unexpected, index + 1, deadline)
+                    act()
+                End If
+            End Sub
+        timer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' The steps of the item window once it is open: generic, book code, the pick lists that have
+    ''' no value yet, OK.
+    ''' </summary>
+    Friend Shared Iterator Function ItemSteps(generic As String, bookCode As String) As IEnumerable(Of Func(Of Action))
+        Yield Function()
+                  Dim item As Form = Shown("FItem")
+                  If item Is Nothing OrElse CBool(Member(item, "m_isLoading")) OrElse CType(Member(item, "m_startupTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                  Dim generics As ToolStripComboBox = CType(Member(item, "uxGenericComboBox"), ToolStripComboBox)
+                  Return Sub() generics.SelectedIndex = generics.FindStringExact(generic)
+              End Function
+        ' The book code: chosen from its list (which fills when it drops down) and Enter pressed, as
+        ' often as the box has not taken it once its lookup is over.
+        Yield Function()
+                  Dim item As Form = Shown("FItem")
+                  If Member(item, "m_lineItem") Is Nothing OrElse CType(Member(item, "m_genericTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                  If CType(Member(item, "m_lineItem"), ILineItem).BookCodeID = bookCode Then Return Sub() Return
+                  If CType(Member(item, "m_bookCodeTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                  Dim bookCodes As ComboBox = CType(Member(item, "uxBookCodeComboBox"), ToolStripComboBox).ComboBox
+                  If bookCodes.FindStringExact(bookCode) < 0 Then
+                      bookCodes.DroppedDown = True
+                  Else
+                      bookCodes.SelectedIndex = bookCodes.FindStringExact(bookCode)
+                      bookCodes.DroppedDown = False
+                      Raise(bookCodes, "OnKeyDown", New KeyEventArgs(Keys.Return))
+                  End If
+                  Return Nothing
+              End Function
+        ' The item screen's pick lists take no default: each is dropped down and its first value
+        ' chosen, as the user does (again where a choice has not taken after a second).
+        Dim choice As ComboBox = Nothing, picked As Date
+        For pick As Integer = 1 To 6
+            Yield Function()
+                      Dim item As Form = Shown("FItem")
+                      If item Is Nothing OrElse Not CType(Member(item, "uxOkButton"), Button).Enabled OrElse CType(Member(item, "m_attrChangedTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                      If choice IsNot Nothing AndAlso choice.Text = String.Empty AndAlso Date.Now < picked.AddSeconds(1) Then Return Nothing
+                      choice = Controls(item).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.Name.StartsWith("uxComboBox-") AndAlso c.Visible AndAlso c.Enabled AndAlso c.Text = String.Empty)
+                      Return Sub() If choice IsNot Nothing Then choice.DroppedDown = True
+                  End Function
+            Yield Function()
+                      If choice Is Nothing Then Return Sub() Return
+                      If choice.Items.Count = 0 Then Return Nothing
+                      Return Sub()
+                                 choice.SelectedIndex = 0
+                                 Raise(choice, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                 choice.DroppedDown = False
+                                 picked = Date.Now
+                             End Sub
+                  End Function
+        Next
+        Yield Function()
+                  Dim item As Form = Shown("FItem")
+                  If item Is Nothing OrElse Not CType(Member(item, "uxOkButton"), Button).Enabled Then Return Nothing
+                  Dim lineItem As ILineItem = CType(Member(item, "m_lineItem"), ILineItem)
+                  If lineItem.BookCodeID <> bookCode OrElse Not lineItem.VisibleAttributesHaveValues Then Return Nothing
+                  Return Sub() CType(Member(item, "uxOkButton"), Button).PerformClick()
+              End Function
+    End Function
+
+    <Fact>
+    Public Sub AnItemSavedAsATemplateMakesANewItem()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            ' A new template in the item templates window, bronze, saved with OK.
+            Dim color As ComboBox = Nothing
+            Dim steps As New List(Of Func(Of Action))
+            steps.Add(Function()
+                          Dim templates As Form = Shown("FItemTemplates")
+                          If templates Is Nothing Then Return Nothing
+                          Return Sub() Find(Of Button)(templates, "uxNewButton").PerformClick()
+                      End Function)
+            steps.Add(Function()
+                          color = Controls(Shown("FItemTemplates")).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.Name.StartsWith("uxComboBox-COLOR") AndAlso c.Visible)
+                          If color Is Nothing Then Return Nothing
+                          Return Sub() color.DroppedDown = True
+                      End Function)
+            steps.Add(Function()
+                          If color.FindStringExact("Bronze") < 0 Then Return Nothing
+                          Return Sub()
+                                     color.SelectedIndex = color.FindStringExact("Bronze")
+                                     Raise(color, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                     color.DroppedDown = False
+                                 End Sub
+                      End Function)
+            steps.Add(Function()
+                          Dim templates As Form = Shown("FItemTemplates")
+                          Dim listed As ListView = Find(Of ListView)(templates, "uxTemplatesListView")
+                          ' Image 1: changed.
+                          If listed.Items(0).ImageIndex <> 1 Then Return Nothing
+                          Return Sub() Find(Of Button)(templates, "uxOkButton").PerformClick()
+                      End Function)
+            Drive(steps, {"FItemTemplates"}, m_unexpected)
+            MenuItem(session, quoteWindow, "uxToolsItemTemplatesMenuItem").PerformClick()
+
+            ' The template chosen on the quote (after the entry for none), a casement window from it:
+            ' its pick lists that the template leaves empty take their first value.
+            Find(Of ComboBox)(quoteWindow, "uxItemTemplateComboBox").SelectedIndex = 1
+            Drive(ItemSteps("Casement Window", "CS2436").ToList(), {"FItem"}, m_unexpected)
+            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("W").PerformClick()
+
+            Assert.Empty(m_unexpected)
+            Dim lines As DataRow() = SavedLines(session, quoteWindow)
+            Assert.Equal({"CSMT"}, lines.Select(Function(l) CStr(l("GenericCode"))))
+            Assert.Contains("COLOR=BRZ", CStr(lines(0)("ResString")))
+            ' 185 + 2.50 x 60 united inches, bronze 45.
+            Assert.Equal(380.0, CDbl(lines(0)("QtyListPrice")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnAccessoryFoundByItsPartNumberIsAddedToTheQuote()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            Dim steps As New List(Of Func(Of Action))
+            ' The accessory window lists the part numbers of its product with their descriptions.
+            steps.Add(Function()
+                          Dim item As Form = Shown("FItem")
+                          If item Is Nothing OrElse CBool(Member(item, "m_isLoading")) OrElse CType(Member(item, "m_startupTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                          Dim parts As ComboBox = Find(Of ComboBox)(item, "uxPartNumberComboBox")
+                          If Not parts.Visible OrElse parts.FindStringExact("SCR-CSMT - Casement screen") < 0 Then Return Nothing
+                          Return Sub() parts.SelectedIndex = parts.FindStringExact("SCR-CSMT - Casement screen")
+                      End Function)
+            ' A new accessory is added with Add (the window stays open for the next one), then Close.
+            steps.Add(Function()
+                          Dim item As Form = Shown("FItem")
+                          Dim lineItem As ILineItem = CType(Member(item, "m_lineItem"), ILineItem)
+                          Dim add As Button = Find(Of Button)(item, "uxAddButton")
+                          If lineItem Is Nothing OrElse lineItem.ItemID <> "SCR-CSMT" OrElse Not add.CanSelect Then Return Nothing
+                          Return Sub() add.PerformClick()
+                      End Function)
+            steps.Add(Function()
+                          Dim item As Form = Shown("FItem")
+                          Dim close As Button = Find(Of Button)(item, "uxCancelButton")
+                          If Not close.CanSelect OrElse CBool(Member(item, "m_isLoading")) OrElse CType(Member(item, "m_partNumberTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                          Return Sub() close.PerformClick()
+                      End Function)
+            Drive(steps, {"FItem"}, m_unexpected)
+            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("A").PerformClick()
+
+            Assert.Empty(m_unexpected)
+            Dim lines As DataRow() = SavedLines(session, quoteWindow)
+            Assert.Equal({"SCR-CSMT"}, lines.Select(Function(l) CStr(l("ItemNumber"))))
+            Assert.True(CBool(lines(0)("IsAccessory")))
+            Assert.Equal(24.5, CDbl(lines(0)("QtyListPrice")))
+        End Using
+    End Sub
+
+End Class
