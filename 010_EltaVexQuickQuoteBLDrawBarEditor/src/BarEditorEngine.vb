@@ -80,8 +80,8 @@ Public Class BarEditorEngine
 
     ''' <summary>
     ''' Saves the drawing as it now stands, bars included, as &lt;item key&gt;.dxf in ExportDir and
-    ''' makes that file the detail's drawing. Returns the path written, or Nothing where the
-    ''' drawing could not be written there.
+    ''' makes that file the detail's drawing, its bytes the detail's PictureDXF (which the quote
+    ''' keeps). Returns the path written, or Nothing where the drawing could not be written there.
     ''' </summary>
     Private Function SaveDrawing() As String
         Dim sPath As String = Path.Combine(m_exportDir, m_detail.ItemKey & ".dxf")
@@ -96,6 +96,7 @@ Public Class BarEditorEngine
         m_bldraw.LineItems(m_detail.ItemKey).DrawName = sPath
         m_bldraw.LineItems(m_detail.ItemKey).DirtyFlag = False
         m_detail.BLDrawName = sPath
+        m_detail.PictureDXF = File.ReadAllBytes(sPath)
         Return sPath
     End Function
 

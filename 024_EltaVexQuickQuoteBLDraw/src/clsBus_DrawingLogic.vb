@@ -763,6 +763,8 @@ ErrHnd:
                         g_BarWork = BarWorkTypes.Recreate_Existing_Bar
                         g_lCurrentBar = g_cBusBars.MirrorBars(nBarIndex, eBarEdit)
                         g_bUpdate = False
+                    Case BarWorkTypes.DraggedBar
+                        g_cTGData.EditBar(nBarIndex, m_MouseX, m_MouseY)
                     Case BarWorkTypes.Complex_Bar
                         g_BarWork = BarWorkTypes.Recreate_Existing_Bar
                         ' A complex-bar edit rebuilds only full bars and grill bars. Other

@@ -60,7 +60,7 @@ Public Class StandInCatalog
     End Function
 
     Public Overrides Function GetPrintDrawXref(lineItem As ILineItem) As IPrintDrawXRef
-        Return New StandInPrintDrawXref(lineItem)
+        Return New StandInPrintDrawXref(lineItem, DirectCast(DataManager, StandInDataManager))
     End Function
 
 End Class

@@ -16,6 +16,21 @@ Public Class StandInDataManager
         MyBase.New(catalogInfo, initializationContext)
     End Sub
 
+    ''' <summary>
+    ''' The print and drawing cross-reference rows of a generic (print_draw_xref), those that
+    ''' match on an attribute value first.
+    ''' </summary>
+    Public Function GetPrintDrawXrefData(genericItemId As String) As DataTable
+        Dim table As New DataTable
+        Using command As IDbCommand = Connection.CreateCommand("SELECT dim_a_attr, dim_b_attr, match_attr, match_value, lite_type, lite_spec, lites_wide, lites_high, custom_bars FROM print_draw_xref WHERE generic_item_no = @generic_item_no ORDER BY match_attr DESC")
+            Connection.AddParameterWithValueToCommand(command, "generic_item_no", genericItemId)
+            Using reader As IDataReader = Connection.ExecuteReader(command)
+                If reader IsNot Nothing Then table.Load(reader)
+            End Using
+        End Using
+        Return table
+    End Function
+
 End Class
 
 ''' <summary>
@@ -50,12 +65,70 @@ Public Class StandInMullValidationRules
 
 End Class
 
+''' <summary>
+''' The drawing values of a unit from the catalog's print_draw_xref: the attributes that give the
+''' drawing's width (dimension A) and height (B), which also let the drawing name be looked up,
+''' and the lites that the drawing engine draws. The first row whose attribute matches the unit's
+''' value holds the lites, or the row that matches on none; a generic without rows keeps the
+''' base's values (no dimensions, so no drawing).
+''' </summary>
 Public Class StandInPrintDrawXref
     Inherits PrintDrawXrefBase
 
-    Public Sub New(lineItem As ILineItem)
+    Private ReadOnly m_xref As DataRow
+
+    Public Sub New(lineItem As ILineItem, dataManager As StandInDataManager)
         MyBase.New(lineItem)
+        For Each row As DataRow In dataManager.GetPrintDrawXrefData(lineItem.GenericItemID).Rows
+            Dim matchAttribute As String = If(IsDBNull(row("match_attr")), String.Empty, CStr(row("match_attr")))
+            If String.IsNullOrEmpty(matchAttribute) OrElse String.Equals(GetResponseStringValue(matchAttribute), CStr(row("match_value")), StringComparison.OrdinalIgnoreCase) Then
+                m_xref = row
+                Exit For
+            End If
+        Next
     End Sub
+
+    Protected Overrides ReadOnly Property DimensionA As String
+        Get
+            Return If(m_xref Is Nothing, MyBase.DimensionA, GetDimension(CStr(m_xref("dim_a_attr")), True))
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property DimensionB As String
+        Get
+            Return If(m_xref Is Nothing, MyBase.DimensionB, GetDimension(CStr(m_xref("dim_b_attr")), True))
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property LiteType As String
+        Get
+            Return If(m_xref Is Nothing, MyBase.LiteType, CStr(m_xref("lite_type")))
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property LiteSpec As String
+        Get
+            Return If(m_xref Is Nothing, MyBase.LiteSpec, CStr(m_xref("lite_spec")))
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property LitesWA As String
+        Get
+            Return If(m_xref Is Nothing, MyBase.LitesWA, CStr(m_xref("lites_wide")))
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property LitesHA As String
+        Get
+            Return If(m_xref Is Nothing, MyBase.LitesHA, CStr(m_xref("lites_high")))
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property CustomBarPattern As Boolean
+        Get
+            Return m_xref IsNot Nothing AndAlso CBool(m_xref("custom_bars"))
+        End Get
+    End Property
 
 End Class
 

@@ -248,6 +248,20 @@ INSERT INTO j_drwg_drv VALUES ('DOOR', 'rectangle-1w-1h', 'barType', 'Center', '
 INSERT INTO j_drwg_drv VALUES ('DOOR', 'rectangle-1w-1h', 'directionType', 'Center', 'C', 'None');
 INSERT INTO j_drwg_drv VALUES ('DOOR', 'rectangle-1w-1h', 'measurementUnits', 'Center', 'C', 'inch');
 
+-- Print and drawing cross-reference (read by the catalog's StandInPrintDrawXref): the attributes
+-- that give a unit's width (dimension A) and height (B) for its drawing, and the lites that the
+-- drawing engine draws: lite type, bar width (lite_spec), lites wide and high in each opening,
+-- and whether the bar editor may change the bars (custom_bars). A row with a match_attr holds
+-- for units whose attribute has match_value; the row without one holds for the others.
+-- "Uneven" lites are the user's own: the drawing has no bars until they are placed in the bar
+-- editor, whose standard patterns start from the lites wide and high.
+CREATE TABLE print_draw_xref (generic_item_no TEXT(20), dim_a_attr TEXT(20), dim_b_attr TEXT(20), match_attr TEXT(20), match_value TEXT(20), lite_type TEXT(20), lite_spec DOUBLE, lites_wide LONG, lites_high LONG, custom_bars BIT);
+INSERT INTO print_draw_xref VALUES ('CSMT', 'WIDTH', 'HEIGHT', '', '', 'NONE', 0, 0, 0, False);
+INSERT INTO print_draw_xref VALUES ('DHNG', 'WIDTH', 'HEIGHT', '', '', 'NONE', 0, 0, 0, False);
+INSERT INTO print_draw_xref VALUES ('DHNG', 'WIDTH', 'HEIGHT', 'GRILLE', 'EvenLites', 'Uneven', 0.75, 3, 2, True);
+INSERT INTO print_draw_xref VALUES ('DHNG', 'WIDTH', 'HEIGHT', 'GRILLE', 'Prairie', 'Prairie', 0.75, 0, 0, False);
+INSERT INTO print_draw_xref VALUES ('DOOR', 'WIDTH', 'HEIGHT', '', '', 'NONE', 0, 0, 0, False);
+
 -- Tables that the program reads for every catalog; this one holds no rows in them.
 CREATE TABLE j_sysdrv (generic_item_no TEXT(20), seq_no LONG, loc_seq LONG, mull_location TEXT(10), mandatory BIT, sel_type TEXT(5), sel_mask TEXT(50), sub_generic TEXT(20), rule_code TEXT(20), def_resstr TEXT(255), attrib_list TEXT(100), desc_attr_list TEXT(100));
 CREATE TABLE j_rules_hdr (hdr_id TEXT(20), rule_id LONG, rule_cat TEXT(20), rule_desc TEXT(50), key1 TEXT(20), key2 TEXT(20), key3 TEXT(20), key4 TEXT(20), key5 TEXT(20));
