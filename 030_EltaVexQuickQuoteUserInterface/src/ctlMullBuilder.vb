@@ -913,6 +913,8 @@ ErrorHandler:
 
             m_bldrawManager.RefreshDrawing(detail, True, False)
             picBox.Image = m_bldrawManager.Image
+            ' An AutoSize box takes the drawing's size at once, before the units are placed by it.
+            If picBox.SizeMode = PictureBoxSizeMode.AutoSize AndAlso picBox.Image IsNot Nothing Then picBox.Size = picBox.Image.Size
 
         End If
         Exit Sub
