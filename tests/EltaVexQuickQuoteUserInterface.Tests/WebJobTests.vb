@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Drawing
-Imports System.Reflection
 Imports EltaVex.QuickQuote
 Imports EltaVex.QuickQuote.Interfaces.Attributer
 Imports EltaVex.QuickQuote.Interfaces.CatalogManager
@@ -10,25 +9,18 @@ Imports Xunit
 
 ''' <summary>
 ''' The program's web jobs from FMain, against the web host stand-in at the proxy address
-''' (session.WebHost): an order sent from the quote list's Export through the export wizard, and the
-''' registration that the reminder at the start opens.
+''' (session.WebHost): an order sent from the quote list's Export through the export wizard by the
+''' dealer's custom export, and the registration that the reminder at the start opens.
 ''' </summary>
 Public Class WebJobTests
 
     ''' <summary>
     ''' An order of two casements of the stand-in catalog, a residential new construction, as the
-    ''' quote and item screens save it. Behind the licence check, the licence lets the catalog's
-    ''' orders go to EltaVex (its catalog's transferToEltaVex), as one that permits it does.
+    ''' quote and item screens save it.
     ''' </summary>
     Private Shared Function SaveOrder(session As ProgramSession) As IQuote
         Dim catalog As ICatalog = session.CatalogManager.Catalogs(0)
         Dim catalogId As Guid = catalog.CatalogConfig.CatalogID
-        Dim license As Object = session.CatalogManager.License
-        Dim field = Function(name As String) license.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
-        CType(field("m_domLicense").GetValue(license), Xml.XmlDocument).LoadXml(String.Format("<license titanCustomerNumber=""{0}""><catalog catalogCode=""{1}"" transferToEltaVex=""1""/></license>",
-                                                                                             session.Settings.CustNum, catalog.CatalogConfig.CompanyEPCID.ToLower()))
-        field("m_currentCustomerNumber").SetValue(license, session.Settings.CustNum)
-
         Dim order As IQuote = session.OrderEngine.Quotes.Add(SoldName:="Ann Smith", Reference:="Kitchen")
         order.Status = "O"
         order.ConstructionType = OrderEngine.ConstructionTypes.NewConstruction
@@ -72,9 +64,23 @@ Public Class WebJobTests
     End Function
 
     ''' <summary>
-    ''' Refreshes the quote list, selects the order's row and exports it: the wizard offers the
-    ''' order entry for an order; Export, and answer takes the question whether to proceed. Returns
-    ''' the wizard's status of the order when the export is done, and closes the wizard.
+    ''' The dealer's custom export as Options (ROE transfer) saves it when the plug-in is chosen from
+    ''' the program's CustomExport folder: DORVIMEX (027), which sends the ETX to the order entry
+    ''' when the user agrees, with nothing to configure (it uploads to the dealer's FTP server only
+    ''' when its INI names one). Options' OK itself validates the customer number against the
+    ''' licence, which refuses it behind the licence check.
+    ''' </summary>
+    Private Shared Sub UseCustomExport(session As ProgramSession)
+        session.Settings.UseCustomExportMethod = True
+        session.Settings.CustomExportProviderName = "DORVIMEX"
+        session.Settings.CustomExportProviderPath = Path.Combine(session.App, "CustomExport", "QuickQuote.CustomExport.DALTETEC.dll")
+        session.Settings.CustomExportProviderType = "EltaVex.QuickQuote.CustomExport.DALTETEC.DALTETECExportProvider"
+    End Sub
+
+    ''' <summary>
+    ''' Refreshes the quote list, selects the order's row and exports it through the custom export:
+    ''' answer takes the provider's question whether to send the file to EltaVex. Returns the
+    ''' wizard's status of the order when the export is done, and closes the wizard.
     ''' </summary>
     Private Shared Function ExportFromList(session As ProgramSession, order As IQuote, answer As Action(Of Form)) As String
         Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
@@ -94,11 +100,12 @@ Public Class WebJobTests
                End Sub
         WhenShown("FExportWizard",
                   Sub(wizard)
-                      WhenShown("Proceed",
+                      WhenShown("Yes",
                                 Sub(ask)
                                     WhenShown("FExportWizard", done)
                                     answer(ask)
                                 End Sub)
+                      Find(Of RadioButton)(wizard, "uxExportToCustomRadioButton").PerformClick()
                       Find(Of Button)(wizard, "uxExportButton").PerformClick()
                   End Sub)
         MenuItem(session, "uxFileExportMenuItem").PerformClick()
@@ -115,10 +122,11 @@ Public Class WebJobTests
     Public Sub AnOrderOfTwoItemsIsSentFromTheQuoteListToTheOrderEntry()
         Using session As New ProgramSession()
             Dim order As IQuote = SaveOrder(session)
+            UseCustomExport(session)
 
-            Dim status As String = ExportFromList(session, order, Sub(ask) ButtonWithText(ask, "Proceed").PerformClick())
+            Dim status As String = ExportFromList(session, order, Sub(ask) ButtonWithText(ask, "Yes").PerformClick())
 
-            Assert.Equal("Transferred", status)
+            Assert.Equal("Exported", status)
             Dim records As String() = Orders(session).Single().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
             Assert.StartsWith("FHD|||" & session.Settings.CustNum & "|", records(0))
             Assert.Contains("|" & order.QuoteNumber & "|", records.Single(Function(r) r.StartsWith("HDR|")))
@@ -130,26 +138,35 @@ Public Class WebJobTests
     Public Sub ABlockedCustomersOrderIsRefusedWithTheBlockMessage()
         Using session As New ProgramSession()
             Dim order As IQuote = SaveOrder(session)
+            UseCustomExport(session)
             File.WriteAllText(Path.Combine(session.WebHostFolder, "blocked.txt"), session.Settings.CustNum & "|2024-03-01|Orders are on hold: please call the credit desk." & vbLf)
             Dim shown As String = Nothing
+            Dim refused As Action(Of Form) = Nothing
+            refused = Sub(message)
+                          Dim texts As New List(Of String)
+                          Dim pending As New Queue(Of Control)({message})
+                          Do While pending.Count > 0
+                              Dim control As Control = pending.Dequeue()
+                              If TypeOf control Is Label Then texts.Add(control.Text)
+                              control.Controls.Cast(Of Control)().ToList().ForEach(AddressOf pending.Enqueue)
+                          Loop
+                          ' The question whether to send may show a moment longer; the refusal follows it.
+                          If texts.Contains("Would you like to send the file to EltaVex?") Then
+                              WhenShown("No", refused)
+                              Return
+                          End If
+                          shown = String.Join(" ", texts)
+                          ButtonWithText(message, "No").PerformClick()
+                      End Sub
 
-            Dim status As String = ExportFromList(session, order,
-                                                  Sub(ask)
-                                                      WhenShown("OK",
-                                                                Sub(message)
-                                                                    Dim pending As New Queue(Of Control)({message})
-                                                                    Do While pending.Count > 0
-                                                                        Dim control As Control = pending.Dequeue()
-                                                                        If TypeOf control Is Label Then shown &= control.Text & " "
-                                                                        control.Controls.Cast(Of Control)().ToList().ForEach(AddressOf pending.Enqueue)
-                                                                    Loop
-                                                                    ButtonWithText(message, "OK").PerformClick()
-                                                                End Sub)
-                                                      ButtonWithText(ask, "Proceed").PerformClick()
-                                                  End Sub)
+            ExportFromList(session, order,
+                           Sub(ask)
+                               WhenShown("No", refused)
+                               ButtonWithText(ask, "Yes").PerformClick()
+                           End Sub)
 
-            Assert.Equal("Export failed", status)
-            Assert.Contains("Orders are on hold: please call the credit desk.", shown)
+            Assert.Contains("Sending the file to EltaVex failed.", shown)
+            Assert.Contains("Orders are on hold: please call the credit desk.", File.ReadAllText(Path.Combine(session.Home, "Northwind", "Quick Quote 2", "QuickQuote.exe.log")))
             Assert.Empty(Orders(session))
         End Using
     End Sub
