@@ -47,16 +47,15 @@ Public Class CommercialProjectTests
         Answer(WebJobTests.MenuItem(session, "uxFileNewQuoteMenuItem"), {("FQuoteSetupConstructionType", commercial)}.Concat(steps).ToArray())
     End Sub
 
-    ''' <summary>The first commercial quote: the agreement is checked, the staff's e-mail asked, the agreement shown; agreement takes it.</summary>
-    Private Shared Sub FirstCommercialQuote(session As ProgramSession, agreement As Action(Of Form), project As Action(Of Form))
+    ''' <summary>The first commercial quote: the agreement is checked, the staff's e-mail asked, the agreement shown; agreement takes it, and projects each project window that follows.</summary>
+    Private Shared Sub FirstCommercialQuote(session As ProgramSession, agreement As Action(Of Form), ParamArray projects As Action(Of Form)())
         NewCommercialQuote(session,
-                           ("Form", Sub(notice) ButtonWithText(notice, "OK").PerformClick()),
-                           ("FDealerStaffEmail", Sub(window)
-                                                     Find(Of TextBox)(window, "txtUserEmail").Text = Email
-                                                     Find(Of Button)(window, "uxOkButton").PerformClick()
-                                                 End Sub),
-                           ("FCommercialAgreement", agreement),
-                           ("FCommercialProject", project))
+                           {("Form", Sub(notice) ButtonWithText(notice, "OK").PerformClick()),
+                            ("FDealerStaffEmail", Sub(window)
+                                                      Find(Of TextBox)(window, "txtUserEmail").Text = Email
+                                                      Find(Of Button)(window, "uxOkButton").PerformClick()
+                                                  End Sub),
+                            ("FCommercialAgreement", agreement)}.Concat(projects.Select(Function(project) ("FCommercialProject", project))).ToArray())
     End Sub
 
     Private Shared Function Quote(session As ProgramSession) As Form
@@ -67,22 +66,24 @@ Public Class CommercialProjectTests
     Public Sub TheAgreementIsShownSignedAndNotAskedAgain()
         Using session As New ProgramSession()
             Dim shown As String = Nothing
-            Dim projectAsked As Boolean = False
+            Dim projectsAsked As Integer = 0
+            Dim cancel As Action(Of Form) = Sub(project)
+                                                projectsAsked += 1
+                                                Find(Of Button)(project, "uxCancelButton").PerformClick()
+                                            End Sub
 
+            ' A cancelled project is asked again: once as the building type is taken, once as the quote is shown.
             FirstCommercialQuote(session,
                                  Sub(agreement)
                                      shown = Find(Of Label)(agreement, "uxCommercialAgreementHeaderLabel").Text & ": " & Find(Of TextBox)(agreement, "uxCommercialAgreementBodyText").Text
                                      Find(Of Button)(agreement, "uxOkButton").PerformClick()
                                  End Sub,
-                                 Sub(project) Find(Of Button)(project, "uxCancelButton").PerformClick())
+                                 cancel, cancel)
             ' The next commercial quote goes straight to its project.
-            NewCommercialQuote(session, ("FCommercialProject", Sub(project)
-                                                                   projectAsked = True
-                                                                   Find(Of Button)(project, "uxCancelButton").PerformClick()
-                                                               End Sub))
+            NewCommercialQuote(session, ("FCommercialProject", cancel), ("FCommercialProject", cancel))
 
             Assert.StartsWith("Commercial project tracking agreement: The dealer registers each commercial project", shown)
-            Assert.True(projectAsked)
+            Assert.Equal(4, projectsAsked)
             Assert.StartsWith("CPTINITIALAGMT|" & Email & "|", File.ReadAllLines(Path.Combine(session.WebHostFolder, "signed.txt")).Single())
             Assert.Equal(Email, session.Settings.DealerStaffAgreementUserEmail)
         End Using
