@@ -48,14 +48,16 @@ Public Class ProgramSession
         File.Copy(Path.Combine(App, "Catalogs.ini"), m_catalogsIni, True)
 
         ' The web hosts that the program calls, through the proxy that QuickQuote.exe.config names:
-        ' the stand-in, here on a port of its own; the process-wide settings of InitializeContainer.
+        ' the stand-in, here on a port of its own; the process-wide settings of InitializeContainer,
+        ' but for its idle time of 0, on which Mono's connection scheduler of each session's proxy
+        ' keeps spinning (three cores after a few sessions, so that later tests time out).
         Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         probe.Start()
         Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
         probe.Stop()
         WebHost = New Global.WebHost.Server(port, WebHostFolder)
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
-        Net.ServicePointManager.MaxServicePointIdleTime = 0
+        Net.ServicePointManager.MaxServicePointIdleTime = 5000
         Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11 Or Net.SecurityProtocolType.Tls12
         Net.ServicePointManager.ServerCertificateValidationCallback = CType([Delegate].CreateDelegate(GetType(Net.Security.RemoteCertificateValidationCallback), m_startUp.GetMethod("AcceptAllCertifications")), Net.Security.RemoteCertificateValidationCallback)
 
