@@ -44,11 +44,15 @@ Public Class ReportJobTests
         MenuItem(session.Main, "uxViewRefreshMenuItem").PerformClick()
         Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
         Dim rows As ListView = Find(Of ListView)(list, "uxQuotesListView")
-        For Each row As ListViewItem In rows.Items
-            row.Selected = quotes.Any(Function(q) row.Name.Contains(q.QuoteNumber))
-            If row.Selected Then row.Focused = True
-        Next
-        Application.DoEvents()
+        ' Mono's list view may drop a selection made while it is busy: selected until it holds them all.
+        Assert.True(WaitFor(Function()
+                                For Each row As ListViewItem In rows.Items
+                                    row.Selected = quotes.Any(Function(q) row.Name.Contains(q.QuoteNumber))
+                                    If row.Selected Then row.Focused = True
+                                Next
+                                Application.DoEvents()
+                                Return rows.SelectedItems.Count = quotes.Length
+                            End Function, 10))
     End Sub
 
     ''' <summary>An item of the window's menu and tool strips, by name.</summary>
