@@ -20,12 +20,7 @@ Public Class CatalogDataTests
     ''' </summary>
     Friend Shared Function NewQuote(session As ProgramSession) As Form
         Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
-        WhenShown("FQuoteSetupConstructionType",
-                  Sub(setup)
-                      Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
-                      Find(Of ComboBox)(setup, "uxConstructionTypeComboBox").SelectedIndex = 0
-                      Find(Of Button)(setup, "uxOkButton").PerformClick()
-                  End Sub)
+        WhenConstructionTypeAsked()
         MenuItem(session, list, "uxFileNewQuoteMenuItem").PerformClick()
         Dim quote As Form = Nothing
         Assert.True(WaitFor(Function()
@@ -35,12 +30,22 @@ Public Class CatalogDataTests
         Return quote
     End Function
 
+    ''' <summary>Answers the construction-type window that a new quote asks for when it shows: the first building and construction type, OK.</summary>
+    Friend Shared Sub WhenConstructionTypeAsked()
+        WhenShown("FQuoteSetupConstructionType",
+                  Sub(setup)
+                      Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
+                      Find(Of ComboBox)(setup, "uxConstructionTypeComboBox").SelectedIndex = 0
+                      Find(Of Button)(setup, "uxOkButton").PerformClick()
+                  End Sub)
+    End Sub
+
     ''' <summary>A menu item of an MDI child, whose menus are merged into FMain's while it is the active window.</summary>
     Friend Shared Function MenuItem(session As ProgramSession, child As Form, name As String) As ToolStripMenuItem
         Return If(MenuItem(child.MainMenuStrip.Items, name), MenuItem(session.Main.MainMenuStrip.Items, name))
     End Function
 
-    Private Shared Function MenuItem(items As ToolStripItemCollection, name As String) As ToolStripMenuItem
+    Friend Shared Function MenuItem(items As ToolStripItemCollection, name As String) As ToolStripMenuItem
         For Each item As ToolStripMenuItem In items.OfType(Of ToolStripMenuItem)()
             Dim found As ToolStripMenuItem = If(item.Name = name, item, MenuItem(item.DropDownItems, name))
             If found IsNot Nothing Then Return found

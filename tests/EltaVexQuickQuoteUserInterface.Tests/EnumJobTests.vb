@@ -4,6 +4,7 @@ Imports EltaVex.QuickQuote.Interfaces.Attributer
 Imports EltaVex.QuickQuote.Interfaces.CatalogManager
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
 Imports EltaVex.QuickQuote.UserInterface.Tests.ProgramSession
+Imports EltaVex.QuickQuote.UserInterface.Tests.QuoteListTests
 Imports Xunit
 
 ''' <summary>
@@ -11,16 +12,6 @@ Imports Xunit
 ''' driven from FMain's windows on the program as the start builds it (ProgramSession).
 ''' </summary>
 Public Class EnumJobTests
-
-    Private Shared Function QuoteList(session As ProgramSession) As Form
-        Return session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
-    End Function
-
-    ''' <summary>Clicks a menu item of the quote list (merged into FMain's menu while it is active).</summary>
-    Private Shared Sub ClickMenu(window As Form, name As String)
-        Dim item = window.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        CType(item.GetValue(window), ToolStripItem).PerformClick()
-    End Sub
 
     <Fact>
     Public Sub ANewQuoteAsksForItsConstructionTypeWhenOptionsSaySo()

@@ -1,7 +1,7 @@
 Imports System.IO
-Imports System.Reflection
 Imports EltaVex.QuickQuote.Interfaces.Attributer
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
+Imports EltaVex.QuickQuote.UserInterface.Tests.CatalogDataTests
 Imports EltaVex.QuickQuote.UserInterface.Tests.ProgramSession
 Imports WW.Cad.IO
 Imports WW.Cad.Model
@@ -18,20 +18,9 @@ Public Class ItemDrawingTests
 
     Private m_timedOut As String
 
-    Private Shared Function Member(target As Object, name As String) As Object
-        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-        Dim prop As PropertyInfo = target.GetType().GetProperty(name, flags)
-        Return If(prop IsNot Nothing, prop.GetValue(target), target.GetType().GetField(name, flags).GetValue(target))
-    End Function
-
     Private Shared Function Shown(typeName As String) As Form
         Return Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.GetType().Name = typeName)
     End Function
-
-    ''' <summary>Raises an event of a control as the user's click, drag or choice there does.</summary>
-    Private Shared Sub Raise(target As Control, eventName As String, e As EventArgs)
-        target.GetType().GetMethod("On" & eventName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {e})
-    End Sub
 
     ''' <summary>
     ''' Runs the steps in turn, each once it gives its action, from a timer of its own on the
@@ -96,12 +85,7 @@ Public Class ItemDrawingTests
         Dim list As Form = session.Main.MdiChildren.First(Function(f) f.GetType().Name = "FOpenQuotes")
         Dim all As New List(Of Func(Of Action)) From {
             Function() Sub()
-                           WhenShown("FQuoteSetupConstructionType",
-                                     Sub(setup)
-                                         Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
-                                         Find(Of ComboBox)(setup, "uxConstructionTypeComboBox").SelectedIndex = 0
-                                         Find(Of Button)(setup, "uxOkButton").PerformClick()
-                                     End Sub)
+                           WhenConstructionTypeAsked()
                            CType(Member(list, "uxFileNewQuoteMenuItem"), ToolStripMenuItem).PerformClick()
                        End Sub,
             Function()
@@ -122,7 +106,7 @@ Public Class ItemDrawingTests
                 Dim bookCodes As ComboBox = CType(Member(item, "uxBookCodeComboBox"), ToolStripComboBox).ComboBox
                 Return Sub()
                            bookCodes.Text = bookCode
-                           Raise(bookCodes, "KeyDown", New KeyEventArgs(Keys.Enter))
+                           Raise(bookCodes, "OnKeyDown", New KeyEventArgs(Keys.Enter))
                        End Sub
             End Function}
         For i As Integer = 0 To picks.Length - 1 Step 2
@@ -138,7 +122,7 @@ Public Class ItemDrawingTests
                         If choice.FindStringExact(text) < 0 Then Return Nothing
                         Return Sub()
                                    choice.SelectedIndex = choice.FindStringExact(text)
-                                   Raise(choice, "SelectionChangeCommitted", EventArgs.Empty)
+                                   Raise(choice, "OnSelectionChangeCommitted", EventArgs.Empty)
                                    choice.DroppedDown = False
                                End Sub
                     End Function)
@@ -238,13 +222,13 @@ Public Class ItemDrawingTests
                                    Dim x As Integer = picture.Width \ 2, y As Integer = picture.Height \ 4
                                    CType(Member(editor, "uxDrawHorizontalBarToolStripButton"), ToolStripButton).PerformClick()
                                    CType(Member(editor, "uxDrawFullBarToolStripButton"), ToolStripButton).PerformClick()
-                                   Raise(picture, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
-                                   Raise(picture, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
-                                   Raise(picture, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+                                   Raise(picture, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+                                   Raise(picture, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+                                   Raise(picture, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
                                    Dim selected As Object() = CType(Member(editor, "m_selectedEntityInfo"), Object())
                                    drawnAt = (CDbl(selected(3)) + CDbl(selected(5))) / 2
-                                   Raise(picture, "MouseMove", New MouseEventArgs(MouseButtons.Left, 1, x, y - 50, 0))
-                                   Raise(picture, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y - 50, 0))
+                                   Raise(picture, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 1, x, y - 50, 0))
+                                   Raise(picture, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, x, y - 50, 0))
                                    CType(Member(editor, "uxOkButton"), Button).PerformClick()
                                End Sub
                     End Function)

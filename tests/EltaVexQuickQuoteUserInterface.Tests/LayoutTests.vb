@@ -1,4 +1,5 @@
 Imports EltaVex.QuickQuote.Interfaces.Attributer
+Imports EltaVex.QuickQuote.UserInterface.Tests.CatalogDataTests
 Imports EltaVex.QuickQuote.UserInterface.Tests.ProgramSession
 Imports Xunit
 
@@ -28,10 +29,6 @@ Public Class LayoutTests
         Return Nothing
     End Function
 
-    Private Shared Function Member(window As Object, name As String) As Object
-        Return window.GetType().GetField(name, Flags).GetValue(window)
-    End Function
-
     ''' <summary>A mouse click on a strip's button: under Mono only the strip's mouse-up raises ItemClicked.</summary>
     Private Shared Sub Click(button As ToolStripItem)
         Dim x As Integer = button.Bounds.Left + button.Width \ 2, y As Integer = button.Bounds.Top + button.Height \ 2
@@ -40,19 +37,6 @@ Public Class LayoutTests
             GetType(Control).GetMethod(stage, Flags).Invoke(button.Owner, {New MouseEventArgs(pressed, 1, x, y, 0)})
         Next
     End Sub
-
-    ''' <summary>A new quote from the quote list's File menu (merged into FMain's), its construction type chosen.</summary>
-    Private Shared Function NewQuote(session As ProgramSession) As Form
-        WhenShown("FQuoteSetupConstructionType",
-                  Sub(setup)
-                      Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
-                      Find(Of ComboBox)(setup, "uxConstructionTypeComboBox").SelectedIndex = 0
-                      Find(Of Button)(setup, "uxOkButton").PerformClick()
-                  End Sub)
-        Dim newQuoteItem As ToolStripItem = If(Item(session.Main.MdiChildren.First(), "uxFileNewQuoteMenuItem"), Item(session.Main, "uxFileNewQuoteMenuItem"))
-        newQuoteItem.PerformClick()
-        Return session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FQuote")
-    End Function
 
     ''' <summary>
     ''' Opens the item window with the quote's Windows button, chooses the casement generic and

@@ -27,7 +27,7 @@ Public Class QuoteListTests
             End Sub)
     End Function
 
-    Private Shared Function QuoteList(session As ProgramSession) As Form
+    Friend Shared Function QuoteList(session As ProgramSession) As Form
         Return session.Main.MdiChildren.Single(Function(child) child.GetType().Name = "FOpenQuotes")
     End Function
 
@@ -41,18 +41,10 @@ Public Class QuoteListTests
     End Sub
 
     ''' <summary>Clicks the list's menu item, in FMain's menu where the list's menu is merged into it.</summary>
-    Private Shared Sub ClickMenu(list As Form, name As String)
-        Dim item As ToolStripItem = If(MenuItem(list.MdiParent.MainMenuStrip.Items, name), MenuItem(list.MainMenuStrip.Items, name))
+    Friend Shared Sub ClickMenu(list As Form, name As String)
+        Dim item As ToolStripItem = If(CatalogDataTests.MenuItem(list.MdiParent.MainMenuStrip.Items, name), CatalogDataTests.MenuItem(list.MainMenuStrip.Items, name))
         item.PerformClick()
     End Sub
-
-    Private Shared Function MenuItem(items As ToolStripItemCollection, name As String) As ToolStripItem
-        For Each item As ToolStripItem In items
-            Dim found As ToolStripItem = If(item.Name = name, item, If(TypeOf item Is ToolStripDropDownItem, MenuItem(CType(item, ToolStripDropDownItem).DropDownItems, name), Nothing))
-            If found IsNot Nothing Then Return found
-        Next
-        Return Nothing
-    End Function
 
     <Fact>
     Public Sub TheListShowsBothQuotes()

@@ -92,12 +92,7 @@ Public Class ReportJobTests
             Dim quote As IQuote = QuoteWithTwoItems(session, "Kitchen")
             SelectInList(session, quote)
             ' The quote has no construction type yet: the quote window asks for it first.
-            WhenShown("FQuoteSetupConstructionType",
-                      Sub(setup)
-                          Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
-                          Find(Of ComboBox)(setup, "uxConstructionTypeComboBox").SelectedIndex = 0
-                          Find(Of Button)(setup, "uxOkButton").PerformClick()
-                      End Sub)
+            CatalogDataTests.WhenConstructionTypeAsked()
             MenuItem(session.Main, "uxFileOpenMenuItem").PerformClick()
             Assert.True(WaitFor(Function() session.Main.MdiChildren.Any(Function(f) f.GetType().Name = "FQuote")))
             Dim pdf As String = Path.Combine(session.Settings.ExportFolder, quote.QuoteNumber & ".PDF")

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports EltaVex.QuickQuote.Interfaces.OrderEngine
 Imports EltaVex.QuickQuote.UserInterface.Tests.ProgramSession
+Imports EltaVex.QuickQuote.UserInterface.Tests.QuoteListTests
 Imports Xunit
 
 ''' <summary>
@@ -8,15 +9,6 @@ Imports Xunit
 ''' FMain's quote list as a user starts them; and every resource key used as a filter.
 ''' </summary>
 Public Class ResourceStringTests
-
-    Private Shared Function QuoteList(session As ProgramSession) As Form
-        Return session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
-    End Function
-
-    ''' <summary>Clicks the list's menu item (merged into FMain's menu bar).</summary>
-    Private Shared Sub ClickMenu(list As Form, name As String)
-        CType(list.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(list), ToolStripMenuItem).PerformClick()
-    End Sub
 
     ''' <summary>
     ''' Saves under the suggested file name into the folder: types the path into the file dialog

@@ -49,18 +49,7 @@ Public Class WebJobTests
     ''' <summary>The quote list's menu item of that name (merged into FMain's menu while the list is active).</summary>
     Friend Shared Function MenuItem(session As ProgramSession, name As String) As ToolStripItem
         Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
-        Return {session.Main.MainMenuStrip, list.MainMenuStrip}.SelectMany(Function(m) Items(m.Items)).First(Function(i) i.Name = name)
-    End Function
-
-    Private Shared Iterator Function Items(collection As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
-        For Each item As ToolStripItem In collection
-            Yield item
-            If TypeOf item Is ToolStripDropDownItem Then
-                For Each inner As ToolStripItem In Items(CType(item, ToolStripDropDownItem).DropDownItems)
-                    Yield inner
-                Next
-            End If
-        Next
+        Return CatalogDataTests.MenuItem(session, list, name)
     End Function
 
     ''' <summary>
