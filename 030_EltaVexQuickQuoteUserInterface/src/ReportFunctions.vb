@@ -241,7 +241,7 @@ L0:
     Using frmPrg As New FProgress(ownerForm)
       'Show progress indicator
 
-      Print = CreateQuoteReport(parentForm, frmPrg, quote, detailsToPrint, pictureScaleMeasurementType, pictureScale, pricesToPrint, printMullSubLines, printMullSubPictures, printMullSubPrices, printAnyPictures, printLineItemPrices, printAsSummary, printComponents, suppressSizeInfo, condenseSublineDescription, printWarranty, printPerformanceData, appropriateProtectiondata, printBuildAgreement, QQContainer.Settings.PaperSize, showTaxes, pictureLocation)
+      Print = CreateQuoteReport(parentForm, frmPrg, quote, detailsToPrint, pictureScaleMeasurementType, pictureScale, pricesToPrint, printMullSubLines, printMullSubPictures, printMullSubPrices, printAnyPictures, printLineItemPrices, printAsSummary, printComponents, suppressSizeInfo, condenseSublineDescription, printWarranty, printPerformanceData, appropriateProtectiondata, printBuildAgreement, paperKind, showTaxes, pictureLocation)
 
       'Export the pdf.
       Print.ExportToPdf(pdfNamePath)

@@ -93,11 +93,15 @@ Public Class ResourceStringTests
     End Sub
 
     <Fact>
-    Public Sub FPrintsExportPdfWritesAPdf()
+    Public Sub FPrintsExportPdfWritesAPdfOnThePaperChosen()
         Using session As New ProgramSession()
             SelectNewQuote(session)
             Dim pdf As String = Nothing
             WhenPrintShown(Sub(print)
+                               Dim paper As ComboBox = Find(Of ComboBox)(print, "uxPaperSizeComboBox")
+                               ' With no printer, the paper check shows the error window again.
+                               If System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count = 0 Then WhenShown("FException", Sub(problem) Find(Of Button)(problem, "uxContinueButton").PerformClick())
+                               paper.SelectedItem = paper.Items.Cast(Of Object)().Single(Function(i) CInt(i.GetType().GetProperty("Value").GetValue(i)) = System.Drawing.Printing.PaperKind.A4)
                                WhenShown("DialogForm", Sub(dialog) pdf = SaveInto(dialog, session.Settings.ExportFolder))
                                Find(Of Button)(print, "uxExportPdfButton").PerformClick()
                            End Sub)
@@ -106,6 +110,7 @@ Public Class ResourceStringTests
 
             Assert.True(pdf IsNot Nothing AndAlso File.Exists(pdf))
             Assert.StartsWith("%PDF", File.ReadAllText(pdf))
+            Assert.Matches("/MediaBox\[0 0 595(\.\d+)? 84[12]", File.ReadAllText(pdf))
         End Using
     End Sub
 
