@@ -253,15 +253,20 @@ Public Class CatalogDataTests
                           Dim item As Form = Shown("FItem")
                           If item Is Nothing OrElse CBool(Member(item, "m_isLoading")) OrElse CType(Member(item, "m_startupTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
                           Dim parts As ComboBox = Find(Of ComboBox)(item, "uxPartNumberComboBox")
-                          If Not parts.Visible OrElse parts.FindStringExact("SCR-CSMT - Casement screen") < 0 Then Return Nothing
-                          Return Sub() parts.SelectedIndex = parts.FindStringExact("SCR-CSMT - Casement screen")
+                          If Not parts.Visible OrElse parts.FindStringExact("SCR-DHNG - Double-hung screen") < 1 Then Return Nothing
+                          Return Sub() parts.SelectedIndex = parts.FindStringExact("SCR-DHNG - Double-hung screen")
                       End Function)
-            ' A new accessory is added with Add (the window stays open for the next one), then Close.
+            ' Two of the second part of the list, added with Add (the window stays open for the next one), then Close.
             steps.Add(Function()
                           Dim item As Form = Shown("FItem")
                           Dim lineItem As ILineItem = CType(Member(item, "m_lineItem"), ILineItem)
                           Dim add As Button = Find(Of Button)(item, "uxAddButton")
-                          If lineItem Is Nothing OrElse lineItem.ItemID <> "SCR-CSMT" OrElse Not add.CanSelect Then Return Nothing
+                          If lineItem Is Nothing OrElse lineItem.ItemID <> "SCR-DHNG" OrElse Not add.CanSelect Then Return Nothing
+                          ' The quantity typed first; Add once the line has taken it.
+                          If lineItem.Quantity <> 2 Then
+                              Find(Of TextBox)(item, "uxQuantityTextBox").Text = "2"
+                              Return Nothing
+                          End If
                           Return Sub() add.PerformClick()
                       End Function)
             steps.Add(Function()
@@ -275,9 +280,11 @@ Public Class CatalogDataTests
 
             Assert.Empty(m_unexpected)
             Dim lines As DataRow() = SavedLines(session, quoteWindow)
-            Assert.Equal({"SCR-CSMT"}, lines.Select(Function(l) CStr(l("ItemNumber"))))
+            Assert.Equal({"SCR-DHNG"}, lines.Select(Function(l) CStr(l("ItemNumber"))))
             Assert.True(CBool(lines(0)("IsAccessory")))
-            Assert.Equal(24.5, CDbl(lines(0)("QtyListPrice")))
+            Assert.Equal({"Double-hung screen Fits the double-hung windows", "Double-hung screen Fits the double-hung windows"}, {CStr(lines(0)("ShortDescription")), CStr(lines(0)("LongDescription"))})
+            ' 2 x 31.75.
+            Assert.Equal(63.5, CDbl(lines(0)("QtyListPrice")))
         End Using
     End Sub
 

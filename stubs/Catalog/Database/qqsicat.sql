@@ -152,10 +152,11 @@ INSERT INTO gen_ref VALUES (3, 'MAXAREA-DOOR', '', 27);
 INSERT INTO gen_ref VALUES (4, 'EXCLGLASS-BRZ', 'OBS', 0);
 INSERT INTO gen_ref VALUES (5, 'GRILLE-MINWIDTH', '', 24);
 
--- Items: the screens, sold by item number at their warehouse price.
+-- Items: the screens, sold by item number at their warehouse price; each has its own attribute
+-- string, since a priced line finds its item again by generic and attribute string.
 CREATE TABLE item (item_no TEXT(20), in_entity TEXT(10), generic_item_no TEXT(20), attr_str TEXT(100), res_str TEXT(255), uom_code TEXT(5), description1 TEXT(50), description2 TEXT(50), description1_lx_id LONG, description2_lx_id LONG, pricing_grp TEXT(10), prod_group TEXT(10), type TEXT(5), active BIT, mull BIT, status_code TEXT(5), sort_name TEXT(30));
-INSERT INTO item VALUES ('SCR-CSMT', 'SI', 'SCREEN', '', '', 'EA', 'Casement screen', '', 70, -1, 'SIW', 'A', 'A', True, False, 'A', 'SCR-CSMT');
-INSERT INTO item VALUES ('SCR-DHNG', 'SI', 'SCREEN', '', '', 'EA', 'Double-hung screen', '', 71, -1, 'SIW', 'A', 'A', True, False, 'A', 'SCR-DHNG');
+INSERT INTO item VALUES ('SCR-CSMT', 'SI', 'SCREEN', 'CSMT', '', 'EA', 'Casement screen', '', 70, -1, 'SIW', 'A', 'A', True, False, 'A', 'SCR-CSMT');
+INSERT INTO item VALUES ('SCR-DHNG', 'SI', 'SCREEN', 'DHNG', '', 'EA', 'Double-hung screen', '', 71, -1, 'SIW', 'A', 'A', True, False, 'A', 'SCR-DHNG');
 CREATE TABLE item_whs (item_no TEXT(20), in_entity TEXT(10), whs_code TEXT(10), amt_pct TEXT(10), price01 DOUBLE, price02 DOUBLE, price03 DOUBLE, price04 DOUBLE, price05 DOUBLE, price06 DOUBLE, price07 DOUBLE, price08 DOUBLE, price09 DOUBLE, price10 DOUBLE);
 INSERT INTO item_whs VALUES ('SCR-CSMT', 'SI', 'MAIN', 'AAAAAAAAAA', 24.5, 0, 0, 0, 0, 0, 0, 0, 0, 0);
 INSERT INTO item_whs VALUES ('SCR-DHNG', 'SI', 'MAIN', 'AAAAAAAAAA', 31.75, 0, 0, 0, 0, 0, 0, 0, 0, 0);
