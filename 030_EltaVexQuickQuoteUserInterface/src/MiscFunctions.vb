@@ -870,7 +870,9 @@ L0:
         ' error handler, so a missing file throws to the caller.
         For Each sourceFile As String In New String() {"QQAutoUpdate.exe", "QQAutoUpdate.exe.config",
                                                  "Infralution.Localization.dll", "NLog.config", "NLog.dll",
-                                                 "System.Net.BITS.dll"}
+                                                 "System.Net.BITS.dll", "System.Resources.Extensions.dll", "System.Memory.dll",
+                                                 "System.Buffers.dll", "System.Numerics.Vectors.dll",
+                                                 "System.Runtime.CompilerServices.Unsafe.dll", "libkernel32.so"}
             System.IO.File.Copy(System.IO.Path.Combine(sourceFolder, sourceFile),
                                 System.IO.Path.Combine(autoUpdateFolderPath, sourceFile), True)
         Next
@@ -895,9 +897,9 @@ L0:
                 ' String.Contains is ordinal and case-sensitive, so only satellite files whose
                 ' full path contains "QQAutoUpdate" in this exact case are copied.
                 If psFullPath.Contains(autoUpdateExe) Then
-                    ' The last segment after splitting on backslashes is the bare file name,
-                    ' which is copied into the matching culture folder.
-                    psThisPass = psFullPath.Split("\"c)
+                    ' The last segment after splitting on backslashes or slashes is the bare
+                    ' file name, which is copied into the matching culture folder.
+                    psThisPass = psFullPath.Split("\"c, "/"c)
                     iUpper = psThisPass.GetUpperBound(0)
                     System.IO.File.Copy(psFullPath, System.IO.Path.Combine(resourceDestinationPath, psThisPass(iUpper)), True)
                 End If

@@ -124,4 +124,23 @@ Public Class QuoteListTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TheStartsCheckAndCheckForUpdatesRunTheUpdatersCopy()
+        ' A new user's update check, under the machine's culture (the invariant one here).
+        Using session As New ProgramSession()
+            Dim list As Form = QuoteList(session)
+            Dim log As String = Path.Combine(session.Home, "QQAutoUpdate.exe.log")
+            ' The start's check (/check) asks the service, finds nothing on the proxy's port and ends.
+            Assert.True(WaitFor(Function() Updaters().Length = 0 AndAlso File.Exists(log) AndAlso File.ReadAllText(log).Contains("Checking for updates[end]")))
+            Assert.True(session.Main.Visible AndAlso list.Visible)
+
+            ClickMenu(list, "uxHelpCheckForUpdatesMenuItem")
+            Assert.True(WaitFor(Function() File.ReadAllText(log).Contains("OnMainFormShown[show window?]")))
+            Dim updater As Process = Updaters().Single()
+            Assert.DoesNotContain(" FATAL ", File.ReadAllText(log))
+            Assert.False(updater.HasExited)
+            updater.Kill()
+        End Using
+    End Sub
+
 End Class

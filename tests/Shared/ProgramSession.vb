@@ -28,6 +28,7 @@ Public Class ProgramSession
     ''' <summary>What the start steps returned (False: the start stopped).</summary>
     Public Started As Boolean
     Private ReadOnly m_oldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+    Private ReadOnly m_oldRegistry As String = Environment.GetEnvironmentVariable("MONO_REGISTRY_PATH")
     Private ReadOnly m_catalogsIni As String = Path.Combine(Path.GetDirectoryName(GetType(CatalogManagerInitializationContext).Assembly.Location), "Catalogs.ini")
     Private ReadOnly m_startUp As Type
 
@@ -94,8 +95,12 @@ Public Class ProgramSession
         Settings.ImportFolder = Path.Combine(Home, "Import")
         Settings.CustNum = "C1001"
         Settings.SiteID = "ST1"
-        ' As a user turns it off in Options: no updater is started beside the tests.
-        Settings.AutoCheckForUpdates = False
+        ' The installer's key, where the updater that the program starts finds the install folder:
+        ' in Mono's registry of the session (MONO_REGISTRY_PATH, read by the processes it starts).
+        Dim installKey As String = Path.Combine(Home, "registry", "LocalMachine", "software", "wow6432node", "eltavex", "quick quote 2")
+        Directory.CreateDirectory(installKey)
+        File.WriteAllText(Path.Combine(installKey, "values.xml"), New XElement("values", New XElement("value", New XAttribute("name", "InstallPath"), New XAttribute("type", "string"), App)).ToString())
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", Path.Combine(Home, "registry"))
         For Each catalog As ICatalog In CatalogManager.Catalogs
             catalog.GetType().GetProperty("Enabled", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(catalog, True)
             CallByName(catalog, "InitializeProductLines", CallType.Method, CatalogManager.License)
@@ -163,9 +168,36 @@ Public Class ProgramSession
         DirectCast(CatalogManager, IDisposable).Dispose()
         File.Delete(m_catalogsIni)
         NLog.LogManager.Configuration = Nothing
+        ' The updaters that the program started, ended by their process ids, and what they leave:
+        ' the copy in the temp folder and, when ended so, the pipe of their single instance (Mono's
+        ' Visual Basic run-time: CoreFxPipe_<user><module version id, its first ten digits>).
+        For Each updater As Process In Updaters()
+            Try
+                updater.Kill()
+            Catch ex As ComponentModel.Win32Exception
+            End Try
+            updater.WaitForExit()
+        Next
+        File.Delete(Path.Combine(Path.GetTempPath(), "CoreFxPipe_" & Environment.UserName & Assembly.LoadFrom(Path.Combine(App, "QQAutoUpdate.exe")).ManifestModule.ModuleVersionId.ToString("N").Substring(0, 10)))
+        If Directory.Exists(Path.Combine(Path.GetTempPath(), "QQAutoUpdate")) Then Directory.Delete(Path.Combine(Path.GetTempPath(), "QQAutoUpdate"), True)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_oldConfigHome)
+        Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", m_oldRegistry)
         Directory.Delete(Home, True)
     End Sub
+
+    ''' <summary>The updaters (QQAutoUpdate.exe) that the program started from this process.</summary>
+    Public Shared Function Updaters() As Process()
+        Dim own As Integer = Process.GetCurrentProcess().Id
+        Return Process.GetProcesses().Where(
+            Function(running)
+                Try
+                    Dim stat As String = File.ReadAllText($"/proc/{running.Id}/stat")
+                    Return CInt(stat.Substring(stat.LastIndexOf(")"c) + 2).Split(" "c)(1)) = own AndAlso File.ReadAllText($"/proc/{running.Id}/cmdline").Contains("QQAutoUpdate.exe")
+                Catch ex As IOException
+                    Return False
+                End Try
+            End Function).ToArray()
+    End Function
 
     ''' <summary>
     ''' Runs answer on the window of the given type name (or with a button of that text) as soon as
