@@ -43,7 +43,10 @@ Namespace Enumerations
         SelectionTypeMixed = Items
     End Enum
 
-    ''' <summary>The prompts, menu entries and task pane links that GetUIString words.</summary>
+    ''' <summary>
+    ''' The prompts, menu entries and task pane links that GetUIString words. A name that stands for
+    ''' another member's text is an alias of it; the member after each alias keeps its value.
+    ''' </summary>
     Public Enum EQuoteMessages
         AddComments
         AddNotes
@@ -51,47 +54,47 @@ Namespace Enumerations
         CanExport
         CanPrint
         CanTransfer
-        ChangeCustomer
-        Comments
-        CommentsText
-        ConfirmChangeCustomer
-        ConfirmQuoteDeletion
-        ConfirmQuoteDeletionMany
-        ConfirmSingleQuoteDeletion
-        Converting
-        CreatingOrder
-        CustomOptionAddChargeChanged
+        ChangeCustomer = ConfirmChangeCustomer
+        Comments = EditComments
+        CommentsText = EditComments
+        ConfirmChangeCustomer = 9
+        ConfirmQuoteDeletion = TypeLT10GT1
+        ConfirmQuoteDeletionMany = TypeGT10
+        ConfirmSingleQuoteDeletion = TypeSingle
+        Converting = 13
+        CreatingOrder = Converting
+        CustomOptionAddChargeChanged = 15
         Delete
         DiscountsHaveChanged
         EditComments
         EditNotes
-        EditQuoteDiscounts
-        EditQuoteHeader
-        Export
-        ExportQuote
-        FlaggingQuoteAsOrder
-        LockedByUser
-        NoComments
-        NoCommentsText
-        NoConvertNonJWOnly
+        EditQuoteDiscounts = QuoteToolbarDiscounts
+        EditQuoteHeader = QuoteToolbarHeader
+        Export = 22
+        ExportQuote = QuoteToolbarExport
+        FlaggingQuoteAsOrder = Converting
+        LockedByUser = 25
+        NoComments = AddComments
+        NoCommentsText = AddComments
+        NoConvertNonJWOnly = 28
         NoExport
         NoExportLocked
-        NoneText
-        NoNotes
-        NoPrint
+        NoneText = AddNotes
+        NoNotes = AddNotes
+        NoPrint = 33
         NoPrintLocked
         NoPrintNoLines
-        Notes
-        NotesText
-        NoTransfer
+        Notes = EditNotes
+        NotesText = EditNotes
+        NoTransfer = 38
         NoTransferCatalog
         NoTransferLicense
         NoTransferNonJWOnly
-        Opened
-        PreviewQuote
-        Print
-        PrintQuote
-        QuoteToolbarDiscounts
+        Opened = LockedByUser
+        PreviewQuote = QuoteToolbarPreview
+        Print = 44
+        PrintQuote = QuoteToolbarPrint
+        QuoteToolbarDiscounts = 46
         QuoteToolbarExport
         QuoteToolbarHeader
         QuoteToolbarPreview
@@ -105,45 +108,45 @@ Namespace Enumerations
         TaskPaneOpen
         TaskPanePrint
         TaskPaneUnlock
-        tmContextRepriceText
-        tmFileDeleteText
-        tmFileExportText
-        tmFilePrintText
-        tmToolsArchiveText
-        tmToolsRepriceText
-        tmToolsUnlockText
-        ToolStripDiscountPreview
-        ToolStripExportOptions
-        ToolStripOrderHeader
-        ToolStripOrderPreview
-        ToolStripPriceCalcSettings
-        tsContextCloneText
-        tsContextConvertText
-        tsContextDeleteText
-        tsContextExportText
-        tsContextOpenText
-        tsContextPrintText
-        tsContextUnlockText
-        tsNoExportDetailsText
-        tsNoExportInUseDetailsText
-        tsNoExportText
-        tsNoPrintDetailsText
-        tsNoPrintEmptyQuoteDetailsText
-        tsNoPrintInUseDetailsText
-        tsNoPrintText
-        tsNoTransferDetailsText
-        tsNoTransferForMultipleDetailsText
+        tmContextRepriceText = RepriceFromContextMenu
+        tmFileDeleteText = Delete
+        tmFileExportText = Export
+        tmFilePrintText = Print
+        tmToolsArchiveText = Archive
+        tmToolsRepriceText = RepriceFromToolsMenu
+        tmToolsUnlockText = Unlock
+        ToolStripDiscountPreview = QuoteToolbarDiscounts
+        ToolStripExportOptions = QuoteToolbarExport
+        ToolStripOrderHeader = QuoteToolbarHeader
+        ToolStripOrderPreview = QuoteToolbarPreview
+        ToolStripPriceCalcSettings = QuoteToolbarPrint
+        tsContextCloneText = TaskPaneClone
+        tsContextConvertText = TaskPaneConvert
+        tsContextDeleteText = TaskPaneDelete
+        tsContextExportText = TaskPaneExport
+        tsContextOpenText = TaskPaneOpen
+        tsContextPrintText = TaskPanePrint
+        tsContextUnlockText = TaskPaneUnlock
+        tsNoExportDetailsText = NoExport
+        tsNoExportInUseDetailsText = NoExportLocked
+        tsNoExportText = CanExport
+        tsNoPrintDetailsText = NoPrint
+        tsNoPrintEmptyQuoteDetailsText = NoPrintNoLines
+        tsNoPrintInUseDetailsText = NoPrintLocked
+        tsNoPrintText = CanPrint
+        tsNoTransferDetailsText = NoTransfer
+        tsNoTransferForMultipleDetailsText = 87
         tsNoTransferForSingleEEDetailsText
         tsNoTransferForSingleLegacyDetailsText
-        tsNoTransferText
-        Type
+        tsNoTransferText = CanTransfer
+        Type = 91
         TypeGT10
         TypeLT10GT1
         TypeSingle
         Unlock
-        UpdateLineItemDiscounts
-        UpdateLineItemDiscountsOnApply
-        UserChangingQuoteCustomer
+        UpdateLineItemDiscounts = DiscountsHaveChanged
+        UpdateLineItemDiscountsOnApply = DiscountsHaveChanged
+        UserChangingQuoteCustomer = ConfirmChangeCustomer
     End Enum
 
     ''' <summary>The page the quote header dialog opens on.</summary>

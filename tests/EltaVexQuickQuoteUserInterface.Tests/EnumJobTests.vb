@@ -44,7 +44,7 @@ Public Class EnumJobTests
     ''' made through the order engine as the quote and item screens make it (new detail, line item,
     ''' pricing, save), before the quote list shows it.
     ''' </summary>
-    Private Shared Function QuoteWithTwoCasements(session As ProgramSession) As IQuote
+    Friend Shared Function QuoteWithTwoCasements(session As ProgramSession) As IQuote
         Dim catalog As ICatalog = session.CatalogManager.Catalogs.Item(0)
         Dim catalogId As Guid = catalog.CatalogConfig.CatalogID
         Dim quote As IQuote = session.OrderEngine.Quotes.Add(SoldName:="Ann Smith", Reference:="Kitchen",

@@ -68,12 +68,32 @@ Public Class QuoteListTests
     End Sub
 
     <Fact>
-    Public Sub DeleteRemovesTheQuoteFromTheDatabase()
+    Public Sub DeleteAsksForTheQuotesAndRemovesTheQuoteFromTheDatabase()
         Using session As ProgramSession = SessionWithTwoQuotes()
             Dim list As Form = QuoteList(session)
+            Dim question As String = Nothing
+            Dim answer As Func(Of String, Action(Of Form)) =
+                Function(button) Sub(box)
+                                     question = String.Join(" ", CatalogDataTests.Controls(box).OfType(Of Label)().Select(Function(l) l.Text))
+                                     ButtonWithText(box, button).PerformClick()
+                                 End Sub
+            ' Both quotes: the question lists their numbers, and No keeps them.
             ClickQuote(list, m_pine)
-            WhenShown("Yes", Sub(question) ButtonWithText(question, "Yes").PerformClick())
+            Find(Of ListView)(list, "uxQuotesListView").Items("#" & m_harbor).Selected = True
+            Application.DoEvents()
+            WhenShown("Yes", answer("No"))
             ClickMenu(list, "uxFileDeleteMenuItem")
+            Assert.Contains(m_pine, question)
+            Assert.Contains(m_harbor, question)
+
+            ClickQuote(list, m_pine)
+            For Each name As String In {"uxFileExportMenuItem", "uxFilePrintMenuItem", "uxFileDeleteMenuItem", "uxToolsArchiveMenuItem", "uxToolsUnlockMenuItem", "uxToolsRepriceMenuItem"}
+                Assert.NotEmpty(If(CatalogDataTests.MenuItem(list.MdiParent.MainMenuStrip.Items, name), CatalogDataTests.MenuItem(list.MainMenuStrip.Items, name)).Text)
+            Next
+            WhenShown("Yes", answer("Yes"))
+            ClickMenu(list, "uxFileDeleteMenuItem")
+            Assert.Contains(m_pine, question)
+            Assert.DoesNotContain(m_harbor, question)
             session.OrderEngine.Quotes.LoadQuotes()
             Assert.False(session.OrderEngine.Quotes.Contains(m_pine))
             Assert.True(session.OrderEngine.Quotes.Contains(m_harbor))

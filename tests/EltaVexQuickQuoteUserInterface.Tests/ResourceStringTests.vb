@@ -135,6 +135,36 @@ Public Class ResourceStringTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheExportWizardsEmailSubjectKeepsTheQuoteNumbersApart()
+        Dim mail As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(mail)
+        Environment.SetEnvironmentVariable("QQ_MAIL_DIR", mail)
+        Try
+            Using session As New ProgramSession()
+                Dim numbers As String() = {EnumJobTests.QuoteWithTwoCasements(session).QuoteNumber, EnumJobTests.QuoteWithTwoCasements(session).QuoteNumber}
+                Dim list As Form = QuoteList(session)
+                ClickMenu(list, "uxViewRefreshMenuItem")
+                For Each number As String In numbers
+                    Find(Of ListView)(list, "uxQuotesListView").Items("#" & number).Selected = True
+                Next
+                WhenShown("FExportWizard", Sub(wizard)
+                                               Find(Of RadioButton)(wizard, "uxExportToEmailRadioButton").PerformClick()
+                                               Find(Of Button)(wizard, "uxExportButton").PerformClick()
+                                               WaitFor(Function() Directory.GetFiles(mail).Length > 0, 20)
+                                               Find(Of Button)(wizard, "uxCloseButton").PerformClick()
+                                           End Sub)
+                ClickMenu(list, "uxFileExportMenuItem")
+
+                Dim subject As String = File.ReadAllLines(Directory.GetFiles(mail).Single()).First(Function(l) l.StartsWith("Subject: "))
+                Assert.All(numbers, Sub(number) Assert.Contains(" " & number, subject))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("QQ_MAIL_DIR", Nothing)
+            Directory.Delete(mail, True)
+        End Try
+    End Sub
+
     ''' <summary>Every resource text that the code hands to a file dialog as its filter (the keys named …Filter), its placeholders filled.</summary>
     <Fact>
     Public Sub EveryFilterResourceIsAFilterThatAFileDialogAccepts()
