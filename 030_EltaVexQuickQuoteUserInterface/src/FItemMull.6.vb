@@ -162,6 +162,7 @@ Err_Renamed:
         'Remove all mull line details from memory
         For Each det In dets
             RemoveDetailAndSubDetails(det)
+            m_quote.Details.Remove(det)
         Next
 
         ' With its sub lines gone, the mull is invalid until new ones are built, and the toolbar

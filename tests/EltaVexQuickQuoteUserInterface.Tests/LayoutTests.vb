@@ -30,7 +30,7 @@ Public Class LayoutTests
     End Function
 
     ''' <summary>A mouse click on a strip's button: under Mono only the strip's mouse-up raises ItemClicked.</summary>
-    Private Shared Sub Click(button As ToolStripItem)
+    Friend Shared Sub Click(button As ToolStripItem)
         Dim x As Integer = button.Bounds.Left + button.Width \ 2, y As Integer = button.Bounds.Top + button.Height \ 2
         For Each stage As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
             Dim pressed As MouseButtons = If(stage = "OnMouseMove", MouseButtons.None, MouseButtons.Left)

@@ -9,7 +9,7 @@ Imports Xunit
 ''' </summary>
 Public Class MullBuilderTests
 
-    ''' <summary>The step that opens the item window on the mull builder once it holds the given number of sub-lines.</summary>
+    ''' <summary>The step that acts on the mull builder (opens the item window, the lookup) once it is ready and holds the given number of sub-lines.</summary>
     Private Shared Function OpenSubLine(subLines As Integer, openItem As Action(Of Form)) As Func(Of Action)
         Return Function()
                    Dim mull As Form = Shown("FItemMull")
@@ -64,6 +64,55 @@ Public Class MullBuilderTests
             Assert.Equal({"CS2436", "DH3048"}, lines.Skip(1).Select(Function(l) CStr(l("Bookcode"))))
             Assert.Contains("WIDTH=24", CStr(lines(1)("ResString")))
             Assert.Equal({690.5, 335.0, 335.5}, lines.Select(Function(l) CDbl(l("QtyListPrice"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AMulledUnitTakesItsBookCodeFromTheListAndFromTheLookup()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            Dim unexpected As New List(Of String), listed As New List(Of String)
+            Dim steps As New List(Of Func(Of Action))
+            ' A code chosen from the list (which fills when it drops down) builds its unit.
+            steps.Add(Function()
+                          Dim mull As Form = Shown("FItemMull")
+                          If mull Is Nothing OrElse CBool(Member(mull, "m_isLoading")) OrElse Member(mull, "m_lineitem") Is Nothing OrElse Not CType(Member(mull, "uxOkButton"), Button).Enabled Then Return Nothing
+                          Dim codes As ComboBox = CType(Member(mull, "uxBookCodeComboBox"), ComboBox)
+                          If codes.FindStringExact("MX6660") < 0 Then
+                              codes.DroppedDown = True
+                              Return Nothing
+                          End If
+                          Return Sub()
+                                     codes.SelectedIndex = codes.FindStringExact("MX6660")
+                                     codes.DroppedDown = False
+                                 End Sub
+                      End Function)
+            ' Another through the lookup, which lists the units' sizes, builds its unit instead.
+            steps.Add(OpenSubLine(2, Sub(mull) CType(Member(mull, "uxBookCodeLookupButton"), Button).PerformClick()))
+            steps.Add(Function()
+                          Dim lookup As Form = Shown("FBookCodeLookup")
+                          If lookup Is Nothing Then Return Nothing
+                          Dim buttons As List(Of ToolStripItem) = Find(Of Panel)(lookup, "uxToolStripPanel").Controls.OfType(Of ToolStrip)().SelectMany(Function(strip) strip.Items.Cast(Of ToolStripItem)()).ToList()
+                          listed.AddRange(buttons.Select(Function(button) button.Name & " " & button.Text))
+                          Return Sub() LayoutTests.Click(buttons.Single(Function(button) button.Name = "MX5448"))
+                      End Function)
+            steps.Add(Function()
+                          Dim mull As Form = Shown("FItemMull")
+                          Dim ok As Button = CType(Member(mull, "uxOkButton"), Button)
+                          If CType(Member(mull, "m_lineitem"), ILineItem).BookCodeID <> "MX5448" OrElse Not ok.Enabled Then Return Nothing
+                          Return Sub() ok.PerformClick()
+                      End Function)
+            Drive(steps, {"FItemMull", "FBookCodeLookup"}, unexpected)
+            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
+
+            Assert.Empty(unexpected)
+            Assert.Equal({"MX5448 54 x 48", "MX6660 66 x 60"}, listed)
+            ' The unit keeps the code of the lookup, and only the windows of that code, priced
+            ' as in the test above without the bronze.
+            Dim lines As DataRow() = SavedLines(session, quoteWindow)
+            Assert.Equal({"MX5448", "CS2436", "DH3048"}, lines.Select(Function(l) CStr(l("Bookcode"))))
+            Assert.Equal({690.5, 335.0, 335.5}, lines.Select(Function(l) CDbl(l("QtyListPrice"))))
+            Assert.Contains(",BookCode=MX5448,", CStr(lines(0)("ResString")))
         End Using
     End Sub
 

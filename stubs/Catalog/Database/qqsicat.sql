@@ -300,6 +300,15 @@ INSERT INTO j_price_val VALUES ('MULL-BASE', 'STD', '', '', 20, '', 65);
 ALTER TABLE item ADD COLUMN pattern_code TEXT(20);
 INSERT INTO item (item_no, in_entity, generic_item_no, pattern_code, uom_code, description1, description1_lx_id, description2_lx_id, pricing_grp, prod_group, type, active, mull, sort_name) VALUES ('MULL-SBS', 'SI', 'MULL', 'SBS', 'EA', 'Side-by-side unit', 66, -1, 'SIW', 'M', 'G', True, True, 'MULL-SBS');
 INSERT INTO j_mullsub VALUES ('MULL', '', '', '', 'CSMT,DHNG', 4);
+-- Its book codes, each a whole unit: its size (the windows' widths side by side, the tallest
+-- height), which the book-code lookup shows, and its windows by mull position (j_book_sub).
+INSERT INTO j_book_attr VALUES ('MULL', 'WIDTH', 'HEIGHT', '', '', '', '', '', '', '', False);
+INSERT INTO j_book VALUES ('MX5448', 'MULL', 'STD', 54, 48, NULL, '', '', '', '', 1, True, True, '', '', '*', '', '');
+INSERT INTO j_book VALUES ('MX6660', 'MULL', 'STD', 66, 60, NULL, '', '', '', '', 2, True, True, '', '', '*', '', '');
+INSERT INTO j_book_sub VALUES ('MX5448', 'A1', 'CS2436');
+INSERT INTO j_book_sub VALUES ('MX5448', 'A2', 'DH3048');
+INSERT INTO j_book_sub VALUES ('MX6660', 'A1', 'CS3048');
+INSERT INTO j_book_sub VALUES ('MX6660', 'A2', 'DH3660');
 INSERT INTO Mull_Rules VALUES ('SBS', 1, '*', 'Up to four windows side by side.', '*');
 INSERT INTO Mull_Rules VALUES ('SBS', 2, '*', 'Casement and double-hung windows only.', '*');
 INSERT INTO Mull_Rules VALUES ('SBS', 3, '*', 'A unit costs its windows and the joining.', '*');
