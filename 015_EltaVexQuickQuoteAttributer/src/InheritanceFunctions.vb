@@ -221,9 +221,9 @@ Friend NotInheritable Class InheritanceFunctions
         Try
             Select Case attrTo.AttributeTypeValue
                 Case AttributeTypeValues.Combo, AttributeTypeValues.Static ' verify for a valid match.
-                    ' The value is copied as is, with no mapping. InheritAttributes runs
-                    ' CheckAttribute on it afterwards.
-                    attrTo.SetValue(attrFrom.Value, ovt, MIDEVIOValueSetBy.User, PrecedenceTypes.IncomingData, "InheritThisAttributeValue")
+                    ' The code (not a pick's display text) is copied as is, with no mapping.
+                    ' InheritAttributes runs CheckAttribute on it afterwards.
+                    attrTo.SetValue(attrFrom.ResponseStringValue, ovt, MIDEVIOValueSetBy.User, PrecedenceTypes.IncomingData, "InheritThisAttributeValue")
                     Return True
                 Case AttributeTypeValues.MultiPick,
                    AttributeTypeValues.Numeric,

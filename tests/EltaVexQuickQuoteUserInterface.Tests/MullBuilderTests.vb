@@ -26,9 +26,20 @@ Public Class MullBuilderTests
             Dim unexpected As New List(Of String)
             Dim rules As New List(Of String)
             Dim steps As New List(Of Func(Of Action))
-            ' The first sub-line through the Windows button, the second by a double-click on the builder.
+            ' The first sub-line through the Windows button, made bronze before OK; the second by
+            ' a double-click on the builder.
             steps.Add(OpenSubLine(0, Sub(mull) CType(Member(mull, "uxToolBar"), ToolStrip).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = "Windows").PerformClick()))
-            steps.AddRange(ItemSteps("Casement Window", "CS2436"))
+            Dim casement As List(Of Func(Of Action)) = ItemSteps("Casement Window", "CS2436").ToList()
+            casement.Insert(casement.Count - 1, Function()
+                                                    Dim item As Form = Shown("FItem")
+                                                    If Not CType(Member(item, "uxOkButton"), Button).Enabled OrElse CType(Member(item, "m_attrChangedTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                                                    Dim color As ComboBox = CatalogDataTests.Controls(item).OfType(Of ComboBox)().Single(Function(c) c.Name.StartsWith("uxComboBox-COLOR") AndAlso c.Visible)
+                                                    If color.Text = "Bronze" Then Return Sub() Return
+                                                    color.SelectedIndex = color.FindStringExact("Bronze")
+                                                    Raise(color, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                                    Return Nothing
+                                                End Function)
+            steps.AddRange(casement)
             steps.Add(OpenSubLine(1, Sub(mull) Raise(Find(Of Control)(mull, "uxPicturesPanel"), "OnDoubleClick", EventArgs.Empty)))
             steps.AddRange(ItemSteps("Double-Hung Window", "DH3048"))
             ' The rules of the mull's pattern, from the View menu.
@@ -58,12 +69,14 @@ Public Class MullBuilderTests
             Assert.Equal({"Rules for a Side-by-side unit", "Up to four windows side by side.", "Casement and double-hung windows only.", "A unit costs its windows and the joining."}, rules)
             Dim lines As DataRow() = SavedLines(session, quoteWindow)
             ' The unit, then its sub-lines: casement 185 + 2.50 x 60 united inches, double-hung
-            ' 160 + 2.25 x 78, joined for 20.
+            ' 160 + 2.25 x 78, each with 45 for the bronze, which the double-hung inherits as its
+            ' code; joined for 20.
             Assert.Equal({"MULL", "CSMT", "DHNG"}, lines.Select(Function(l) CStr(l("GenericCode"))))
             Assert.True(CBool(lines(0)("IsMull")))
             Assert.Equal({"CS2436", "DH3048"}, lines.Skip(1).Select(Function(l) CStr(l("Bookcode"))))
             Assert.Contains("WIDTH=24", CStr(lines(1)("ResString")))
-            Assert.Equal({690.5, 335.0, 335.5}, lines.Select(Function(l) CDbl(l("QtyListPrice"))))
+            Assert.Contains("COLOR=BRZ,", CStr(lines(2)("ResString")))
+            Assert.Equal({780.5, 380.0, 380.5}, lines.Select(Function(l) CDbl(l("QtyListPrice"))))
         End Using
     End Sub
 
