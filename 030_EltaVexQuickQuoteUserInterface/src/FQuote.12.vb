@@ -554,6 +554,7 @@ L0:
                 ToolTip1.SetToolTip(uxConstructionTypeComboBox, String.Empty)
             Else
                 Me.uxConstructionTypeLabel.ForeColor = SystemColors.ControlText
+                If m_quote.ConstructionType <> DirectCast(uxConstructionTypeComboBox.SelectedItem, ConstructionTypeComboBoxItem).Value Then m_quote.Dirty = True
                 m_quote.ConstructionType = DirectCast(uxConstructionTypeComboBox.SelectedItem, ConstructionTypeComboBoxItem).Value
 
                 ' m_QuoteHeaderActionPerformed bypasses the agreement flow for one change. It only

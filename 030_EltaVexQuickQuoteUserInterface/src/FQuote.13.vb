@@ -140,6 +140,7 @@ Partial Friend Class FQuote
                 uxBuildingTypeLabel.ForeColor = Color.Red
                 Me.ToolTip1.SetToolTip(Me.uxConstructionTypeComboBox, String.Empty)
             Else
+                If m_quote.QuoteProject.BuildingType <> CType(uxBuildingTypeComboBox.SelectedItem, BuildingTypeComboBoxItem).Value Then m_quote.Dirty = True
                 m_quote.QuoteProject.BuildingType = CType(uxBuildingTypeComboBox.SelectedItem, BuildingTypeComboBoxItem).Value
 
                 uxBuildingTypeLabel.ForeColor = SystemColors.ControlText

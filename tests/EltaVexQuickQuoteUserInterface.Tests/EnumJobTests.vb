@@ -39,6 +39,41 @@ Public Class EnumJobTests
         End Using
     End Sub
 
+    ''' <summary>The construction and building type of the quote as the quotes database holds them.</summary>
+    Private Shared Function SavedTypes(session As ProgramSession, quoteNumber As String) As Integer()
+        Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & session.Settings.MIDEVIOOrderEngineMDB),
+              command As New System.Data.OleDb.OleDbCommand("SELECT Quote.ConstructionType, QuoteProject.BuildingType FROM Quote INNER JOIN QuoteProject ON QuoteProject.QuoteNum = Quote.QuoteNumber WHERE Quote.QuoteNumber = ?", connection)
+            command.Parameters.AddWithValue("QuoteNumber", quoteNumber)
+            connection.Open()
+            Using reader As System.Data.IDataReader = command.ExecuteReader()
+                Assert.True(reader.Read(), "The quote has no project row.")
+                Return {CInt(reader(0)), CInt(reader(1))}
+            End Using
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TheHeaderKeepsTheQuotesTypesAndATypeChosenOnTheQuoteIsSavedAsItCloses()
+        Using session As New ProgramSession()
+            ' New construction for a residence, as the construction-type window answers.
+            Dim quoteWindow As Form = CatalogDataTests.NewQuote(session)
+            Dim quoteNumber As String = CType(CatalogDataTests.Member(quoteWindow, "m_quote"), IQuote).QuoteNumber
+            WhenShown("FQuoteHeader",
+                      Sub(header)
+                          Find(Of TextBox)(header, "uxJobNameTextBox").Text = "Kitchen"
+                          Find(Of Button)(header, "uxOkButton").PerformClick()
+                      End Sub)
+            CatalogDataTests.MenuItem(session, quoteWindow, "uxViewHeaderMenuItem").PerformClick()
+            Assert.Equal({CInt(OrderEngine.ConstructionTypes.NewConstruction), CInt(OrderEngine.BuildingTypes.Residential)}, SavedTypes(session, quoteNumber))
+
+            ' Replacement, chosen on the quote screen; the quote closed from its menu.
+            Find(Of ComboBox)(quoteWindow, "uxConstructionTypeComboBox").SelectedIndex = 1
+            CatalogDataTests.MenuItem(session, quoteWindow, "uxQuoteCloseMenuItem").PerformClick()
+            Assert.True(quoteWindow.IsDisposed)
+            Assert.Equal({CInt(OrderEngine.ConstructionTypes.ReplacementAndRemodel), CInt(OrderEngine.BuildingTypes.Residential)}, SavedTypes(session, quoteNumber))
+        End Using
+    End Sub
+
     ''' <summary>
     ''' A quote of the stand-in catalog with two casements, a new construction for a residence,
     ''' made through the order engine as the quote and item screens make it (new detail, line item,

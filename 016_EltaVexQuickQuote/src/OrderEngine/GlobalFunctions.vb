@@ -60,8 +60,8 @@ Public Enum ConstructionTypes
   Repair = ReplacementAndRemodel
   Replacement = ReplacementAndRemodel
   Undefined = NotSet
-  ctSingleStory = 1039
-  ctMultiStory = 1040
+  ctSingleStory = NewConstruction
+  ctMultiStory = ReplacementAndRemodel
   ctUnknown = Unknown
   UNSPECIFIED = NotSet
   NEW_CONSTRUCTION = NewConstruction
@@ -127,9 +127,9 @@ Public Enum BuildingTypes
   ReplacementBuildingType = 1010
   Industrial = 1011
   Undefined = NotSet
-  btSingle = 1013
-  btDuplex = 1014
-  btMultiUnit = 1015
+  btSingle = Residential
+  btDuplex = Unknown
+  btMultiUnit = CommercialMultiFamily
   Specialty = 1016
   CSDALinking = 1017
   SingleFamily = Residential
