@@ -88,7 +88,7 @@ Public Class QuoteListTests
 
             ClickQuote(list, m_pine)
             For Each name As String In {"uxFileExportMenuItem", "uxFilePrintMenuItem", "uxFileDeleteMenuItem", "uxToolsArchiveMenuItem", "uxToolsUnlockMenuItem", "uxToolsRepriceMenuItem"}
-                Assert.NotEmpty(If(CatalogDataTests.MenuItem(list.MdiParent.MainMenuStrip.Items, name), CatalogDataTests.MenuItem(list.MainMenuStrip.Items, name)).Text)
+                Assert.NotEmpty(CatalogDataTests.MenuItem(session, list, name).Text)
             Next
             WhenShown("Yes", answer("Yes"))
             ClickMenu(list, "uxFileDeleteMenuItem")

@@ -40,7 +40,7 @@ Public Class ReportJobTests
     End Function
 
     ''' <summary>Refreshes the quote list and selects these quotes in it.</summary>
-    Private Shared Sub SelectInList(session As ProgramSession, ParamArray quotes As IQuote())
+    Friend Shared Sub SelectInList(session As ProgramSession, ParamArray quotes As IQuote())
         MenuItem(session.Main, "uxViewRefreshMenuItem").PerformClick()
         Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
         Dim rows As ListView = Find(Of ListView)(list, "uxQuotesListView")

@@ -142,22 +142,18 @@ Public Class ResourceStringTests
         Environment.SetEnvironmentVariable("QQ_MAIL_DIR", mail)
         Try
             Using session As New ProgramSession()
-                Dim numbers As String() = {EnumJobTests.QuoteWithTwoCasements(session).QuoteNumber, EnumJobTests.QuoteWithTwoCasements(session).QuoteNumber}
-                Dim list As Form = QuoteList(session)
-                ClickMenu(list, "uxViewRefreshMenuItem")
-                For Each number As String In numbers
-                    Find(Of ListView)(list, "uxQuotesListView").Items("#" & number).Selected = True
-                Next
+                Dim quotes As IQuote() = {EnumJobTests.QuoteWithTwoCasements(session), EnumJobTests.QuoteWithTwoCasements(session)}
+                ReportJobTests.SelectInList(session, quotes)
                 WhenShown("FExportWizard", Sub(wizard)
                                                Find(Of RadioButton)(wizard, "uxExportToEmailRadioButton").PerformClick()
                                                Find(Of Button)(wizard, "uxExportButton").PerformClick()
                                                WaitFor(Function() Directory.GetFiles(mail).Length > 0, 20)
                                                Find(Of Button)(wizard, "uxCloseButton").PerformClick()
                                            End Sub)
-                ClickMenu(list, "uxFileExportMenuItem")
+                ClickMenu(QuoteList(session), "uxFileExportMenuItem")
 
                 Dim subject As String = File.ReadAllLines(Directory.GetFiles(mail).Single()).First(Function(l) l.StartsWith("Subject: "))
-                Assert.All(numbers, Sub(number) Assert.Contains(" " & number, subject))
+                Assert.All(quotes, Sub(quote) Assert.Contains(" " & quote.QuoteNumber, subject))
             End Using
         Finally
             Environment.SetEnvironmentVariable("QQ_MAIL_DIR", Nothing)

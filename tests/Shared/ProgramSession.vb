@@ -179,7 +179,8 @@ Public Class ProgramSession
             updater.WaitForExit()
         Next
         File.Delete(Path.Combine(Path.GetTempPath(), "CoreFxPipe_" & Environment.UserName & Assembly.LoadFrom(Path.Combine(App, "QQAutoUpdate.exe")).ManifestModule.ModuleVersionId.ToString("N").Substring(0, 10)))
-        If Directory.Exists(Path.Combine(Path.GetTempPath(), "QQAutoUpdate")) Then Directory.Delete(Path.Combine(Path.GetTempPath(), "QQAutoUpdate"), True)
+        Dim copy As String = Path.Combine(Path.GetTempPath(), "QQAutoUpdate")
+        If Directory.Exists(copy) Then Directory.Delete(copy, True)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_oldConfigHome)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", m_oldRegistry)
         Directory.Delete(Home, True)
