@@ -1,6 +1,7 @@
 // Stand-in for System.Data.OleDb with the Microsoft Jet OLE DB provider (Windows-only): the
 // connection, transaction, connection string, error and schema types that the code calls. The
-// database file named by Data Source is an SQLite file, opened through Mono.Data.Sqlite.
+// database file named by Data Source is an SQLite file, opened through Mono.Data.Sqlite. A
+// database password, as Jet keeps it, is the one row of the file's table MSysPassword.
 using System.Collections.Generic;
 using System.Data.Common;
 using System.IO;
@@ -62,19 +63,22 @@ namespace System.Data.OleDb
             if (path.Length == 0) throw new ArgumentException("The connection string has no Data Source.");
             if (!File.Exists(path)) throw new OleDbException("Could not find file '" + path + "'.", -2147467259);
             var inner = new SqliteConnection("Data Source=" + path + ";Version=3");
+            string password;
             try
             {
                 inner.Open();
-                using (var check = inner.CreateCommand())
-                {
-                    check.CommandText = "SELECT count(*) FROM sqlite_master";
-                    check.ExecuteScalar();
-                }
+                var rows = JetSchema.Query(inner, "SELECT name FROM sqlite_master WHERE name = 'MSysPassword'");
+                password = rows.Count == 0 ? null : JetSchema.Query(inner, "SELECT Password FROM MSysPassword")[0][0];
             }
             catch (SqliteException ex)
             {
                 inner.Dispose();
                 throw new OleDbException("Unrecognized database format '" + path + "'. " + ex.Message, -2147467259);
+            }
+            if (password != null && password != Setting("Jet OLEDB:Database Password"))
+            {
+                inner.Dispose();
+                throw new OleDbException("Not a valid password.", -2147217843);
             }
             Inner = inner;
             OnStateChange(new StateChangeEventArgs(ConnectionState.Closed, ConnectionState.Open));

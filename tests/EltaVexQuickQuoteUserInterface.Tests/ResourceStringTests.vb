@@ -15,6 +15,15 @@ Public Class ResourceStringTests
     ''' (Mono's CommonDialog form) and clicks Save. Returns the path.
     ''' </summary>
     Private Shared Function SaveInto(dialog As Form, folder As String) As String
+        Dim name As ComboBox = FileNameBox(dialog)
+        name.Text = Path.Combine(folder, Path.GetFileName(name.Text))
+        Dim saved As String = name.Text
+        ButtonWithText(dialog, "Save").PerformClick()
+        Return saved
+    End Function
+
+    ''' <summary>The file dialog's box of the file name, once it shows the suggested name.</summary>
+    Friend Shared Function FileNameBox(dialog As Form) As ComboBox
         Dim name As ComboBox = Nothing
         WaitFor(Function()
                     Dim controls As New List(Of Control)({dialog})
@@ -25,10 +34,7 @@ Public Class ResourceStringTests
                     name = controls.Where(Function(c) c.GetType() Is GetType(ComboBox)).Cast(Of ComboBox)().FirstOrDefault(Function(c) Path.HasExtension(c.Text) AndAlso Not c.Text.Contains("*"))
                     Return name IsNot Nothing
                 End Function, 10)
-        name.Text = Path.Combine(folder, Path.GetFileName(name.Text))
-        Dim saved As String = name.Text
-        ButtonWithText(dialog, "Save").PerformClick()
-        Return saved
+        Return name
     End Function
 
     ''' <summary>A quote with one line of the user's own (as the quote window's non-catalog item adds it), shown selected in the list after View > Refresh.</summary>
