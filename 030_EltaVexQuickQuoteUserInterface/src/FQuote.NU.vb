@@ -27,9 +27,9 @@ Partial Friend Class FQuote_NU
     ''' FMassChange, FItem and FItemMull, so those forms work on the same dictionary as this
     ''' screen.
     ''' </summary>
-    Private m_lineItems As Dictionary(Of IDetail, ILineItem)
-    Private m_catalogManager As ICatalogManager
-    Private m_settings As ISettings
+    Private m_lineItems As New Dictionary(Of IDetail, ILineItem)
+    Private m_catalogManager As ICatalogManager = MyQuickQuoteContainerProperty.QQContainer.CatalogManager
+    Private m_settings As ISettings = MyQuickQuoteContainerProperty.QQContainer.Settings
 
 #End Region
 

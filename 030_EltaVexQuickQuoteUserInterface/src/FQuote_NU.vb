@@ -49,8 +49,8 @@ Partial Friend Class FQuote_NU
     ''' </summary>
     Private m_formLoaded As Boolean
     Private m_toolbarsInitialized As Boolean
-    Private m_orderEngine As EltaVex.QuickQuote.Interfaces.OrderEngine.IOrderEngine
-    Private m_logger As NLog.Logger
+    Private m_orderEngine As EltaVex.QuickQuote.Interfaces.OrderEngine.IOrderEngine = MyQuickQuoteContainerProperty.QQContainer.OrderEngine
+    Private m_logger As NLog.Logger = NLog.LogManager.GetCurrentClassLogger()
     ''' <summary>
     ''' Like the other Boolean fields, these flags all start False.
     ''' </summary>
