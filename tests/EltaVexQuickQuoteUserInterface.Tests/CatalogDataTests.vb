@@ -16,25 +16,26 @@ Public Class CatalogDataTests
 
     ''' <summary>
     ''' A new quote from the quote list's File menu, a residential one in the construction-type
-    ''' window that a new quote asks for; its window once it has its product buttons.
+    ''' window that a new quote asks for (FQuote, or FQuote_NU with the suffix _NU outside the USA);
+    ''' its window once it has its product buttons.
     ''' </summary>
-    Friend Shared Function NewQuote(session As ProgramSession) As Form
+    Friend Shared Function NewQuote(session As ProgramSession, Optional suffix As String = "") As Form
         Dim list As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FOpenQuotes")
-        WhenConstructionTypeAsked()
+        WhenConstructionTypeAsked(suffix)
         MenuItem(session, list, "uxFileNewQuoteMenuItem").PerformClick()
         Dim quote As Form = Nothing
         Assert.True(WaitFor(Function()
-                                quote = session.Main.MdiChildren.FirstOrDefault(Function(f) f.GetType().Name = "FQuote")
+                                quote = session.Main.MdiChildren.FirstOrDefault(Function(f) f.GetType().Name = "FQuote" & suffix)
                                 Return quote IsNot Nothing AndAlso Find(Of ToolStrip)(quote, "uxProductGroupsToolBar").Items.Count > 1
                             End Function))
         Return quote
     End Function
 
-    ''' <summary>Answers the construction-type window that a new quote asks for when it shows: the first building and construction type, OK.</summary>
-    Friend Shared Sub WhenConstructionTypeAsked()
-        WhenShown("FQuoteSetupConstructionType",
+    ''' <summary>Answers the construction-type window that a new quote asks for when it shows: the first building (none outside the USA) and construction type, OK.</summary>
+    Friend Shared Sub WhenConstructionTypeAsked(Optional suffix As String = "")
+        WhenShown("FQuoteSetupConstructionType" & suffix,
                   Sub(setup)
-                      Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
+                      If suffix = "" Then Find(Of ComboBox)(setup, "uxBuildingTypeComboBox").SelectedIndex = 0
                       Find(Of ComboBox)(setup, "uxConstructionTypeComboBox").SelectedIndex = 0
                       Find(Of Button)(setup, "uxOkButton").PerformClick()
                   End Sub)

@@ -35,7 +35,8 @@ Public Class ProgramSession
     ''' <param name="login">Answers the login window that the start shows.</param>
     ''' <param name="showMain">Goes on past the start to the registration reminder and FMain.</param>
     ''' <param name="register">Answers the registration window that the reminder opens.</param>
-    Public Sub New(Optional login As Action(Of Form) = Nothing, Optional register As Action(Of Form) = Nothing, Optional showMain As Boolean = True)
+    ''' <param name="ini">The user's MIDEVIO.INI as it stands before the start reads it.</param>
+    Public Sub New(Optional login As Action(Of Form) = Nothing, Optional register As Action(Of Form) = Nothing, Optional showMain As Boolean = True, Optional ini As String = Nothing)
         Dim folder As String = Path.GetDirectoryName(GetType(ProgramSession).Assembly.Location)
         Do Until File.Exists(Path.Combine(folder, "build", "app", "QuickQuote.exe"))
             folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
@@ -63,6 +64,7 @@ Public Class ProgramSession
         Net.ServicePointManager.ServerCertificateValidationCallback = CType([Delegate].CreateDelegate(GetType(Net.Security.RemoteCertificateValidationCallback), m_startUp.GetMethod("AcceptAllCertifications")), Net.Security.RemoteCertificateValidationCallback)
 
         Dim configuration As New JwMidevioConfig()
+        If ini IsNot Nothing Then File.WriteAllText(Path.Combine(configuration.ApplicationDataFolder, "MIDEVIO.INI"), ini)
         QQContainer.AddConfigObject(configuration)
         Dim midevio As New JwMidevioSettings()
         midevio.InitializeObject(configuration)
