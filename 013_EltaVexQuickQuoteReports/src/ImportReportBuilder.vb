@@ -75,9 +75,9 @@ ErrorHandler:
     ' Cleared first so a reused builder does not carry rows from an earlier call.
     m_dataSet.Tables(DataSourceTableName).Clear()
 
-    SetupReportParameters()
     m_isImport = isImport
     m_reportHdr = isReportHdr
+    SetupReportParameters()
     GetReportData(data)
 
     m_dataSource.Name = DataSourceName

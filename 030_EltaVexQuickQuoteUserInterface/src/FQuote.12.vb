@@ -24,14 +24,11 @@ Partial Friend Class FQuote
     Private Sub ImportMeasurementDeviceData()
         On Error GoTo L0
 
-        Const PROGRAM_SETTINGS_SECTION As String = "FExportWizard"
-        Const LAST_DEVICE_EXPORT_LOCATION_KEY As String = "LastDeviceExportLocation"
-
         Dim lastDeviceExportLocation As String = String.Empty
         Dim filePath As String = String.Empty
-        ' The start folder is read from the FExportWizard section. This method only reads it and
-        ' never stores the folder chosen here.
-        MyQuickQuoteContainerProperty.QQContainer.Settings.ReadProgramSetting(PROGRAM_SETTINGS_SECTION, LAST_DEVICE_EXPORT_LOCATION_KEY, lastDeviceExportLocation)
+        ' The start folder is the one the export wizard kept for the device. This method only
+        ' reads it and never stores the folder chosen here.
+        lastDeviceExportLocation = MyQuickQuoteContainerProperty.QQContainer.Settings.LastMeasurementDeviceExportFolder
 
         Using fop As New OpenFileDialog
             fop.Title = I18nFQuote.ImportPerfectFitMeasurementFile

@@ -113,7 +113,7 @@ ErrorHandler:
         Dim materialPathDefault As String = String.Empty
         Dim materialPath As String = String.Empty
         ' The last device export location becomes the dialog's start folder.
-        QQContainer.Settings.ReadProgramSetting("FExportWizard", "LastDeviceExportLocation", materialPathDefault)
+        materialPathDefault = QQContainer.Settings.LastMeasurementDeviceExportFolder
 
         'Prompt the user for a file to import
         Using ofd As New OpenFileDialog

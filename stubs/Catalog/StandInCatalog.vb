@@ -144,9 +144,10 @@ Public Class StandInCatalogInfo
         End Get
     End Property
 
+    ''' <summary>The catalog ID that 009 grants the replacement orders (and their door codes) to.</summary>
     Public ReadOnly Property TitanCatalogID As String Implements ICatalogInfo.TitanCatalogID
         Get
-            Return "QQSI"
+            Return "JWDR"
         End Get
     End Property
 

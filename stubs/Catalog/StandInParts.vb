@@ -53,6 +53,18 @@ Public Class StandInSpecialRules
         MyBase.New(catalogId, dataManager)
     End Sub
 
+    ''' <summary>A measured door takes the measured width and height as its size; its price follows them.</summary>
+    Protected Overrides Sub UpdateLineItemFromMeasurementData(lineitem As ILineItem, doorcode As String, measuredWidth As Double, measuredHeight As Double, narrowestWidth As Double, shortestHeight As Double, Optional hingeXValues As Dictionary(Of String, Double) = Nothing, Optional strikeXValues As Dictionary(Of String, Double) = Nothing, Optional doorXValues As Dictionary(Of String, Double) = Nothing, Optional swing As String = Nothing)
+        If lineitem.GenericItemID <> "DOOR" Then Return
+        lineitem.SetAttribute("WIDTH", measuredWidth, OperatorTypes.HardAssign, "StandInSpecialRules.UpdateLineItemFromMeasurementData")
+        lineitem.SetAttribute("HEIGHT", measuredHeight, OperatorTypes.HardAssign, "StandInSpecialRules.UpdateLineItemFromMeasurementData")
+    End Sub
+
+    ''' <summary>What the device file tells of a door to be measured: its swing (the door's handing).</summary>
+    Protected Overrides Function GetMeasurementDeviceDataForExport(detail As Interfaces.OrderEngine.IDetail, doorCode As String) As Dictionary(Of String, String)
+        Return New Dictionary(Of String, String) From {{"Swing", ResponseStringFunctions.GetResponseStringValue(detail.ResponseString, "HANDING")}}
+    End Function
+
 End Class
 
 Public Class StandInMullValidationRules

@@ -178,18 +178,18 @@ Namespace ExportScreen
                 End If
 
                 ' The measurement device option needs exactly one quote that reports no device
-                ' error. Every non-accessory detail whose door type requires device data must also
-                ' carry PerfectFitData; one missing value disables the option.
+                ' error, and a non-accessory detail whose door type requires device data and
+                ' carries no PerfectFitData yet: the doors still to be measured, which the device
+                ' file holds.
                 If m_quoteDataList.Count = 1 Then
                     'Check if we can export to a measurement device
                     Dim quote As Interfaces.OrderEngine.IQuote = m_quoteDataList(0).Quote
                     If quote.IsExportableToMeasuringDevice = OrderEngine.EExportError.None Then
-                        m_enableExportToMeasurementDevice = True
                         For Each detail As Interfaces.OrderEngine.IDetail In quote.Details
                             If Not detail.IsAccessory Then
                                 If MeasurementDevice.DoorCodeFunctions.DoorTypeRequiresMeasurementDataForDevice(detail.Symbol) Then
                                     If String.IsNullOrEmpty(detail.PerfectFitData) Then
-                                        m_enableExportToMeasurementDevice = False
+                                        m_enableExportToMeasurementDevice = True
                                         Exit For
                                     End If
                                 End If

@@ -132,8 +132,8 @@ INSERT INTO j_askattr VALUES ('CSMT', 'WIDTH', '##0.00', 1);
 INSERT INTO j_askattr VALUES ('CSMT', 'HEIGHT', '##0.00', 1);
 INSERT INTO j_askattr VALUES ('DHNG', 'WIDTH', '##0.00', 1);
 INSERT INTO j_askattr VALUES ('DHNG', 'HEIGHT', '##0.00', 1);
-INSERT INTO j_askattr VALUES ('DOOR', 'WIDTH', '##0.00', 1);
-INSERT INTO j_askattr VALUES ('DOOR', 'HEIGHT', '##0.00', 1);
+INSERT INTO j_askattr VALUES ('DOOR', 'WIDTH', '##0.00', 16);
+INSERT INTO j_askattr VALUES ('DOOR', 'HEIGHT', '##0.00', 16);
 -- Standard sizes offered for the size attributes of every generic.
 CREATE TABLE AskAttributeStandardValues (GenericItemID TEXT(20), AttributeName TEXT(20), SeqNo LONG, StandardValue TEXT(20));
 INSERT INTO AskAttributeStandardValues VALUES ('*', 'WIDTH', 1, '24');
@@ -283,6 +283,7 @@ CREATE TABLE Mull_Rules (Pattern_Code TEXT(20), Seq_No LONG, In_Entity TEXT(10),
 CREATE TABLE sp_failure (fail_code TEXT(10), description TEXT(50));
 CREATE TABLE pr_group (prod_group TEXT(10), description TEXT(50));
 CREATE TABLE addit_charge (charge_code TEXT(10), description TEXT(50), sort_seq LONG);
+INSERT INTO addit_charge VALUES ('HAUL', 'Haul away the old doors', 1);
 CREATE TABLE GenericMassChangeRules (FromGenericID TEXT(20), FromGenericType TEXT(10), ToGenericID TEXT(20), ToGenericType TEXT(10));
 CREATE TABLE DynamicLabel (Generic TEXT(20), Attribute TEXT(20), Label TEXT(50));
 
