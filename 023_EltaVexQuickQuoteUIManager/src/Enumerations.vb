@@ -173,15 +173,18 @@ Namespace Enumerations
         eqhpMiscellaneous = Miscellaneous
     End Enum
 
-    ''' <summary>The page the line item properties dialog opens on.</summary>
+    ''' <summary>
+    ''' The page the line item properties dialog opens on, as its tab position (General is 0).
+    ''' A name for another page is an alias of the tab that shows it.
+    ''' </summary>
     Public Enum ELineItemPropertyPages
-        DiscountPage
+        DiscountPage = 1
         CustomPricingPage
         CommentsPage
         PerformanceDataPage
-        AdditionalInformationPage
-        Glass
-        DoorPerformance
+        AdditionalInformationPage = CommentsPage
+        Glass = PerformanceDataPage
+        DoorPerformance = PerformanceDataPage
         Discount = DiscountPage
         eSurchargeAndDiscount = DiscountPage
         eComment = CommentsPage

@@ -193,6 +193,27 @@ Public Class CatalogDataTests
               End Function
     End Function
 
+    ''' <summary>
+    ''' The steps that open the line item properties from the window once it is ready and note the
+    ''' tab they open on; a comment, when given, is typed there and kept with OK, else Cancel.
+    ''' </summary>
+    Friend Shared Iterator Function PropertiesSteps(window As String, ready As Func(Of Form, Boolean), open As Action(Of Form), pages As List(Of String), Optional comment As String = Nothing) As IEnumerable(Of Func(Of Action))
+        Yield Function()
+                  Dim owner As Form = Shown(window)
+                  If owner Is Nothing OrElse Shown("FLineItemProperties") IsNot Nothing OrElse Not ready(owner) Then Return Nothing
+                  Return Sub() open(owner)
+              End Function
+        Yield Function()
+                  Dim properties As Form = Shown("FLineItemProperties")
+                  If properties Is Nothing Then Return Nothing
+                  Return Sub()
+                             pages.Add(Find(Of TabControl)(properties, "uxTabControl").SelectedTab.Name)
+                             If comment IsNot Nothing Then Find(Of TextBox)(properties, "uxCommentsTextBox").Text = comment
+                             Find(Of Button)(properties, If(comment Is Nothing, "uxCancelButton", "uxOkButton")).PerformClick()
+                         End Sub
+              End Function
+    End Function
+
     <Fact>
     Public Sub AnItemSavedAsATemplateMakesANewItem()
         Using session As New ProgramSession()
@@ -285,6 +306,29 @@ Public Class CatalogDataTests
             Assert.Equal({"Double-hung screen Fits the double-hung windows", "Double-hung screen Fits the double-hung windows"}, {CStr(lines(0)("ShortDescription")), CStr(lines(0)("LongDescription"))})
             ' 2 x 31.75.
             Assert.Equal(63.5, CDbl(lines(0)("QtyListPrice")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ThePropertiesOfAPricedItemOpenOnTheTabTheirButtonAsksFor()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            Dim pages As New List(Of String)
+            ' Price instead of OK, then Comments (a comment typed, OK), Discounts, Item > Properties, OK.
+            Dim steps As List(Of Func(Of Action)) = ItemSteps("Casement Window", "CS2436").ToList()
+            Dim ok As Func(Of Action) = steps.Last()
+            steps(steps.Count - 1) = Function() If(ok() Is Nothing, Nothing, Sub() Find(Of Button)(Shown("FItem"), "uxPriceButton").PerformClick())
+            Dim priced As Func(Of Form, Boolean) = Function(item) CType(Member(item, "uxDiscountsToolStripButton"), ToolStripButton).Enabled AndAlso Not CType(Member(item, "m_attrChangedTimer"), System.Windows.Forms.Timer).Enabled
+            steps.AddRange(PropertiesSteps("FItem", priced, Sub(item) CType(Member(item, "uxCommentsToolStripButton"), ToolStripButton).PerformClick(), pages, "Left of the door"))
+            steps.AddRange(PropertiesSteps("FItem", priced, Sub(item) CType(Member(item, "uxDiscountsToolStripButton"), ToolStripButton).PerformClick(), pages))
+            steps.AddRange(PropertiesSteps("FItem", priced, Sub(item) CType(Member(item, "uxItemPropertiesMenuItem"), ToolStripMenuItem).PerformClick(), pages))
+            steps.Add(ok)
+            Drive(steps, {"FItem", "FLineItemProperties"}, m_unexpected)
+            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("W").PerformClick()
+
+            Assert.Empty(m_unexpected)
+            Assert.Equal({"uxCommentsTabPage", "uxDiscountsTabPage", "uxCommentsTabPage"}, pages)
+            Assert.Equal("Left of the door", CStr(SavedLines(session, quoteWindow).Single()("Comments")))
         End Using
     End Sub
 

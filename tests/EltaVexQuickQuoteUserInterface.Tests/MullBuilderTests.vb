@@ -24,7 +24,7 @@ Public Class MullBuilderTests
         Using session As New ProgramSession()
             Dim quoteWindow As Form = NewQuote(session)
             Dim unexpected As New List(Of String)
-            Dim rules As New List(Of String)
+            Dim rules As New List(Of String), pages As New List(Of String)
             Dim steps As New List(Of Func(Of Action))
             ' The first sub-line through the Windows button, made bronze before OK; the second by
             ' a double-click on the builder.
@@ -57,15 +57,18 @@ Public Class MullBuilderTests
                                      Find(Of Button)(window, "uxOkButton").PerformClick()
                                  End Sub
                       End Function)
+            ' Comments, which opens the unit's properties on their Comments tab.
+            steps.AddRange(PropertiesSteps("FItemMull", Function(mull) Shown("FMullRules") Is Nothing, Sub(mull) CType(Member(mull, "uxCommentsToolStripButton"), ToolStripButton).PerformClick(), pages))
             steps.Add(Function()
                           Dim ok As Button = CType(Member(Shown("FItemMull"), "uxOkButton"), Button)
                           If Shown("FMullRules") IsNot Nothing OrElse Not ok.Enabled Then Return Nothing
                           Return Sub() ok.PerformClick()
                       End Function)
-            Drive(steps, {"FItemMull", "FItem", "FMullRules"}, unexpected)
+            Drive(steps, {"FItemMull", "FItem", "FMullRules", "FLineItemProperties"}, unexpected)
             Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
 
             Assert.Empty(unexpected)
+            Assert.Equal({"uxCommentsTabPage"}, pages)
             Assert.Equal({"Rules for a Side-by-side unit", "Up to four windows side by side.", "Casement and double-hung windows only.", "A unit costs its windows and the joining."}, rules)
             Dim lines As DataRow() = SavedLines(session, quoteWindow)
             ' The unit, then its sub-lines: casement 185 + 2.50 x 60 united inches, double-hung
