@@ -247,6 +247,10 @@ ErrorHandler:
 
 			'We must always be able to revert back to the correct original information/not leave any manipulated information behind.
 			Me.Cursor = Cursors.WaitCursor
+			' Removing a sub-line from its mull disposes it, so the panels let it go before the form
+			' closes and validates them.
+			uxLeftAttributesPanel.Clear()
+			uxRightAttributesPanel.Clear()
 			If (m_lineItem IsNot Nothing) Then
 				' A new or edited item under a mull must come off the parent's sublines, and its
 				' drawing-name handler must be detached, so the canceled state does not stay in

@@ -294,6 +294,8 @@ ErrHandler:
             m_quote.UpdatePrice()
             m_quote.Save()
             If String.IsNullOrEmpty(m_detail.Symbol) Then IsValidDoorCode()
+            ' Once saved, the mull is no longer new: a later Cancel keeps it, as the item window does.
+            m_isNewLineItem = False
         End If
 
         Return success

@@ -302,6 +302,8 @@ ErrHandler:
     Static done As Boolean = False
     If done Then Exit Sub
     done = True
+    ' The panels go first, so that closing raises no attribute change for removed sub-lines.
+    ClearAttributePanels()
 
     If m_detail IsNot Nothing Then
       If m_isNewLineItem Then

@@ -28,7 +28,8 @@ Public Class MullBuilderTests
             Dim steps As New List(Of Func(Of Action))
             ' The first sub-line through the Windows button, made bronze before OK; the second by
             ' a double-click on the builder.
-            steps.Add(OpenSubLine(0, Sub(mull) CType(Member(mull, "uxToolBar"), ToolStrip).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = "Windows").PerformClick()))
+            Dim windowsButton As Action(Of Form) = Sub(mull) CType(Member(mull, "uxToolBar"), ToolStrip).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = "Windows").PerformClick()
+            steps.Add(OpenSubLine(0, windowsButton))
             Dim casement As List(Of Func(Of Action)) = ItemSteps("Casement Window", "CS2436").ToList()
             casement.Insert(casement.Count - 1, Function()
                                                     Dim item As Form = Shown("FItem")
@@ -59,12 +60,38 @@ Public Class MullBuilderTests
                       End Function)
             ' Comments, which opens the unit's properties on their Comments tab.
             steps.AddRange(PropertiesSteps("FItemMull", Function(mull) Shown("FMullRules") Is Nothing, Sub(mull) CType(Member(mull, "uxCommentsToolStripButton"), ToolStripButton).PerformClick(), pages))
+            ' Price, then the first sub-line opened with Edit and closed; Mull > Save, and Mull > Close
+            ' answered No.
             steps.Add(Function()
-                          Dim ok As Button = CType(Member(Shown("FItemMull"), "uxOkButton"), Button)
-                          If Shown("FMullRules") IsNot Nothing OrElse Not ok.Enabled Then Return Nothing
-                          Return Sub() ok.PerformClick()
+                          Dim price As Button = CType(Member(Shown("FItemMull"), "uxPriceButton"), Button)
+                          If Shown("FLineItemProperties") IsNot Nothing OrElse Not price.Enabled Then Return Nothing
+                          Return Sub() price.PerformClick()
                       End Function)
-            Drive(steps, {"FItemMull", "FItem", "FMullRules", "FLineItemProperties"}, unexpected)
+            steps.Add(OpenSubLine(2, Sub(mull)
+                                         CType(Member(mull, "uxSubLinesListView"), ListView).Items(0).Selected = True
+                                         CType(Member(mull, "uxEditToolStripButton"), ToolStripButton).PerformClick()
+                                     End Sub))
+            steps.Add(Function()
+                          Dim item As Form = Shown("FItem")
+                          If item Is Nothing OrElse CBool(Member(item, "m_isLoading")) Then Return Nothing
+                          Return Sub() Find(Of Button)(item, "uxCancelButton").PerformClick()
+                      End Function)
+            steps.Add(OpenSubLine(2, Sub(mull)
+                                         CType(Member(mull, "uxMullSaveMenuItem"), ToolStripMenuItem).PerformClick()
+                                         CType(Member(mull, "uxMullCloseMenuItem"), ToolStripMenuItem).PerformClick()
+                                     End Sub))
+            steps.Add(Function()
+                          Dim question As Form = Shown("MessageBoxForm")
+                          If question Is Nothing Then Return Nothing
+                          Return Sub() ButtonWithText(question, "No").PerformClick()
+                      End Function)
+            Drive(steps, {"FItemMull", "FItem", "FMullRules", "FLineItemProperties", "MessageBoxForm"}, unexpected)
+            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
+            ' A new unit with a casement, cancelled.
+            Dim cancelled As New List(Of Func(Of Action)) From {OpenSubLine(0, windowsButton)}
+            cancelled.AddRange(ItemSteps("Casement Window", "CS2436"))
+            cancelled.Add(OpenSubLine(1, Sub(mull) CType(Member(mull, "uxCancelButton"), Button).PerformClick()))
+            Drive(cancelled, {"FItemMull", "FItem"}, unexpected)
             Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
 
             Assert.Empty(unexpected)
