@@ -30,6 +30,8 @@ Public Class QuoteNonUsaTests
             ReportJobTests.SelectInList(session, quote)
             QuoteListTests.ClickMenu(QuoteListTests.QuoteList(session), "uxFileOpenMenuItem")
             Dim opened As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FQuote_NU")
+            ' Its work after loading is over before the session ends (its timer outlives the window).
+            Assert.True(WaitFor(Function() CBool(Member(opened, "m_formLoaded"))))
             Assert.Equal({"CS2436"}, Find(Of ListView)(opened, "uxLineItemsListView").Items.Cast(Of ListViewItem)().Select(Function(row) row.SubItems(2).Text))
             Assert.Equal(I18nFunctions.ConvertToCurrency(CDbl(lines(0)("QtyNetPrice"))), Find(Of TextBox)(opened, "uxNetTotalTextBox").Text)
         End Using
