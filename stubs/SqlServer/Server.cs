@@ -116,7 +116,6 @@ namespace SqlServerStandIn
                     }
                     // SMUX: SYN opens a session, FIN ends it, DATA carries one TDS packet, ACK moves the window.
                     byte[] smux = Read(16);
-                    if (Environment.GetEnvironmentVariable("TDS_TRACE") != null) Console.WriteLine("smux " + BitConverter.ToString(smux));
                     int sid = BitConverter.ToUInt16(smux, 2);
                     byte[] payload = Read(BitConverter.ToInt32(smux, 4) - 16);
                     Session session;
@@ -153,7 +152,6 @@ namespace SqlServerStandIn
         // Collects the packets of one message; the last one (status EOM) has it answered.
         void Packet(Session session, byte[] packet)
         {
-            if (Environment.GetEnvironmentVariable("TDS_TRACE") != null) Console.WriteLine("tds " + BitConverter.ToString(packet, 0, Math.Min(40, packet.Length)));
             if (session.Message.Length == 0) session.Type = packet[0];
             session.Message.Write(packet, 8, packet.Length - 8);
             if ((packet[1] & 0x01) == 0) return;
