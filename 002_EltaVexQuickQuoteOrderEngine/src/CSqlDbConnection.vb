@@ -173,6 +173,11 @@ ProcError:
     Try
       MyBase.OpenConnection(connectionString)
       errorCode = ConnectionFailureTypes.Success
+    Catch ex As SqlException
+      ' The server's login failure (18456), an unknown database (4060) and a connection-level
+      ' error (class 20 and above: no server answers) get the codes that the callers tell apart.
+      errorCode = If(ex.Number = 18456, ConnectionFailureTypes.LoginFailed, If(ex.Number = 4060, ConnectionFailureTypes.DatabaseNotFound, If(ex.Class >= 20, ConnectionFailureTypes.ServerNotFound, ConnectionFailureTypes.Unknown)))
+      errorDescription = ex.Message
     Catch ex As Exception
       errorCode = ConnectionFailureTypes.Unknown
       errorDescription = ex.Message
