@@ -53,9 +53,9 @@ Public Class CatalogDataTests
         Return Nothing
     End Function
 
-    ''' <summary>The lines of the quote in the window as the quotes database holds them, in line order.</summary>
-    Friend Shared Function SavedLines(session As ProgramSession, quoteWindow As Form) As DataRow()
-        Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & session.Settings.MIDEVIOOrderEngineMDB),
+    ''' <summary>The lines of the quote in the window as the quotes database (or the given database file) holds them, in line order.</summary>
+    Friend Shared Function SavedLines(session As ProgramSession, quoteWindow As Form, Optional database As String = Nothing) As DataRow()
+        Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & If(database, session.Settings.MIDEVIOOrderEngineMDB)),
               command As New System.Data.OleDb.OleDbCommand("SELECT LineItem.* FROM LineItem INNER JOIN Quote ON LineItem.QuoteItemID = Quote.ItemID WHERE Quote.QuoteNumber = ? ORDER BY LineItem.LineNumber, LineItem.MullLineNumber", connection)
             command.Parameters.AddWithValue("QuoteNumber", CType(Member(quoteWindow, "m_quote"), IQuote).QuoteNumber)
             connection.Open()

@@ -32,7 +32,7 @@ Public Class QuoteListTests
     End Function
 
     ''' <summary>Clicks the quote's row as a user does: it alone is selected, then the mouse is let go.</summary>
-    Private Shared Sub ClickQuote(list As Form, quoteNumber As String)
+    Friend Shared Sub ClickQuote(list As Form, quoteNumber As String)
         Dim quotes As ListView = Find(Of ListView)(list, "uxQuotesListView")
         quotes.SelectedItems.Clear()
         quotes.Items("#" & quoteNumber).Selected = True

@@ -16,7 +16,7 @@ Imports EltaVex.QuickQuote.MyQuickQuoteContainerProperty
 Public Class ProgramSession
     Implements IDisposable
 
-    Public ReadOnly Home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Public ReadOnly Home As String
     Public ReadOnly App As String
     Public ReadOnly Settings As Interfaces.ISettings
     Public ReadOnly CatalogManager As ICatalogManager
@@ -24,7 +24,9 @@ Public Class ProgramSession
     Public Main As Form
     ''' <summary>The web host stand-in (stubs/WebHost) and its folder: orders, blocked.txt, prices.txt …</summary>
     Public ReadOnly WebHost As Global.WebHost.Server
-    Public ReadOnly WebHostFolder As String = Path.Combine(Home, "webhost")
+    Public ReadOnly WebHostFolder As String
+    ''' <summary>Leaves Home in place at the end, for the program started again in it.</summary>
+    Public KeepHome As Boolean
     ''' <summary>What the start steps returned (False: the start stopped).</summary>
     Public Started As Boolean
     Private ReadOnly m_oldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
@@ -35,7 +37,10 @@ Public Class ProgramSession
     ''' <param name="login">Answers the login window that the start shows.</param>
     ''' <param name="showMain">Goes on past the start to the registration reminder and FMain.</param>
     ''' <param name="register">Answers the registration window that the reminder opens.</param>
-    Public Sub New(Optional login As Action(Of Form) = Nothing, Optional register As Action(Of Form) = Nothing, Optional showMain As Boolean = True)
+    ''' <param name="earlierHome">The Home of an earlier session: the program started again with its settings and local quotes database.</param>
+    Public Sub New(Optional login As Action(Of Form) = Nothing, Optional register As Action(Of Form) = Nothing, Optional showMain As Boolean = True, Optional earlierHome As String = Nothing)
+        Home = If(earlierHome, Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
+        WebHostFolder = Path.Combine(Home, "webhost")
         Dim folder As String = Path.GetDirectoryName(GetType(ProgramSession).Assembly.Location)
         Do Until File.Exists(Path.Combine(folder, "build", "app", "QuickQuote.exe"))
             folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
@@ -52,10 +57,7 @@ Public Class ProgramSession
         ' the stand-in, here on a port of its own; the process-wide settings of InitializeContainer,
         ' but for its idle time of 0, on which Mono's connection scheduler of each session's proxy
         ' keeps spinning (three cores after a few sessions, so that later tests time out).
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        Dim port As Integer = FreePort()
         WebHost = New Global.WebHost.Server(port, WebHostFolder)
         Net.WebRequest.DefaultWebProxy = New Net.WebProxy("127.0.0.1", port)
         Net.ServicePointManager.MaxServicePointIdleTime = 5000
@@ -85,7 +87,7 @@ Public Class ProgramSession
         ' Behind the licence check: what the finished setup wizard leaves, and the catalogs enabled
         ' as CatalogManager.EnableCatalogs enables the ones that a licence permits.
         Dim quotesDb As String = Path.Combine(configuration.ApplicationDataFolder, "qqdata.mdb")
-        File.Copy(Path.Combine(App, "qqdata.proto"), quotesDb, True)
+        If earlierHome Is Nothing Then File.Copy(Path.Combine(App, "qqdata.proto"), quotesDb, True)
         Settings.MIDEVIOOrderEngineMDB = quotesDb
         For Each name As String In {"Archive", "Export", "Import"}
             Directory.CreateDirectory(Path.Combine(Home, name))
@@ -183,8 +185,16 @@ Public Class ProgramSession
         If Directory.Exists(copy) Then Directory.Delete(copy, True)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_oldConfigHome)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", m_oldRegistry)
-        Directory.Delete(Home, True)
+        If Not KeepHome Then Directory.Delete(Home, True)
     End Sub
+
+    ''' <summary>A port of this machine that nothing listens on.</summary>
+    Public Shared Function FreePort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+    End Function
 
     ''' <summary>The updaters (QQAutoUpdate.exe) that the program started from this process.</summary>
     Public Shared Function Updaters() As Process()
