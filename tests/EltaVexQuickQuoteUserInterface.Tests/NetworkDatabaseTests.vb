@@ -119,6 +119,7 @@ Public Class NetworkDatabaseTests
             ClickMenu(list, "uxFileOpenMenuItem")
             Dim reopened As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FQuote")
             Assert.Equal(1, CType(CatalogDataTests.Member(reopened, "m_quote"), IQuote).Details.Count)
+            Assert.True(WaitFor(Function() CBool(CatalogDataTests.Member(reopened, "m_formLoaded"))))
         End Using
     End Sub
 
