@@ -85,6 +85,11 @@ Public Class CatalogDataTests
         Next
     End Function
 
+    ''' <summary>The texts of a window's labels, as the program's own message windows show their message.</summary>
+    Friend Shared Function LabelText(window As Control) As String
+        Return String.Join(" ", Controls(window).OfType(Of Label)().Select(Function(l) l.Text))
+    End Function
+
     ''' <summary>Raises a protected event method of a control, as the user's mouse or keyboard does.</summary>
     Friend Shared Sub Raise(target As Control, method As String, e As EventArgs)
         target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
@@ -109,7 +114,7 @@ Public Class CatalogDataTests
                 End If
                 For Each open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                     If open.Visible AndAlso open.Modal AndAlso Not windows.Contains(open.GetType().Name) Then
-                        unexpected.Add(open.GetType().Name & ": " & MessageText(open) & " " & String.Join(" ", Controls(open).OfType(Of Label)().Select(Function(l) l.Text)))
+                        unexpected.Add(open.GetType().Name & ": " & MessageText(open) & " " & LabelText(open))
                         open.DialogResult = DialogResult.OK
                     End If
                 Next

@@ -74,7 +74,7 @@ Public Class QuoteListTests
             Dim question As String = Nothing
             Dim answer As Func(Of String, Action(Of Form)) =
                 Function(button) Sub(box)
-                                     question = String.Join(" ", CatalogDataTests.Controls(box).OfType(Of Label)().Select(Function(l) l.Text))
+                                     question = CatalogDataTests.LabelText(box)
                                      ButtonWithText(box, button).PerformClick()
                                  End Sub
             ' Both quotes: the question lists their numbers, and No keeps them.

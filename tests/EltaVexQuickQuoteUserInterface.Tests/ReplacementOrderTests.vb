@@ -55,7 +55,7 @@ Public Class ReplacementOrderTests
                                     WhenShown(If(refused, "Form", "FReportViewerSRS"),
                                               Sub(shown)
                                                   If refused Then
-                                                      answer(1) = String.Join(" ", CatalogDataTests.Controls(shown).OfType(Of Label)().Select(Function(l) l.Text))
+                                                      answer(1) = LabelText(shown)
                                                       ButtonWithText(shown, "OK").PerformClick()
                                                   Else
                                                       Dim report As Object = CType(shown.Controls.Find("uxReportViewer", True).Single(), Object).LocalReport
@@ -97,7 +97,7 @@ Public Class ReplacementOrderTests
                           folder.Text = Path.Combine(session.Home, "missing")
                           Raise(folder, "OnValidated", EventArgs.Empty)
                           WhenShown("Form", Sub(message)
-                                                refused = String.Join(" ", CatalogDataTests.Controls(message).OfType(Of Label)().Select(Function(l) l.Text))
+                                                refused = LabelText(message)
                                                 ButtonWithText(message, "OK").PerformClick()
                                             End Sub)
                           Find(Of Button)(wizard, "uxExportButton").PerformClick()
