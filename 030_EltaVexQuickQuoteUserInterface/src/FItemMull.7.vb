@@ -426,7 +426,7 @@ ErrorHandler:
 
 		' Starts at row 1, so row 0 is left in the table. Only column 0 of each later row is
 		' checked.
-		For r As Integer = 1 To uxTableLayoutPanel.RowCount - 1
+		For r As Integer = 1 To uxTableLayoutPanel.RowCount
 			Dim subLineAttributePanel As AttributesPanel = uxTableLayoutPanel.GetControlFromPosition(0, r)
 			If Not subLineAttributePanel Is Nothing Then
 				uxTableLayoutPanel.Controls.Remove(subLineAttributePanel)

@@ -159,4 +159,62 @@ Public Class MullBuilderTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' With the sub-lines' attribute panels shown (View > Display style > Mainline and sublines, a
+    ''' choice the next mull window keeps): a new unit of two sub-lines cancelled, then another saved
+    ''' and closed answered No, with no error window; the quote holds the saved unit alone.
+    ''' </summary>
+    <Fact>
+    Public Sub TheSubLinesPanelsLeaveNoErrorOnCancelOrClose()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            Dim unexpected As New List(Of String)
+            Dim windowsButton As Action(Of Form) = Sub(mull) CType(Member(mull, "uxToolBar"), ToolStrip).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = "Windows").PerformClick()
+            ' Once the item window's OK has gone through: the builder redraws (letting other events
+            ' run) before it lists the sub-line.
+            Dim listed As Func(Of Integer, Action(Of Form), Func(Of Action)) =
+                Function(subLines, act) Function() If(Shown("FItem") Is Nothing AndAlso CType(Member(Shown("FItemMull"), "uxSubLinesListView"), ListView).Items.Count = subLines, OpenSubLine(subLines, act)(), Nothing)
+            Dim closings As Action(Of Form)() = {
+                Sub(mull) CType(Member(mull, "uxCancelButton"), Button).PerformClick(),
+                Sub(mull)
+                    CType(Member(mull, "uxMullSaveMenuItem"), ToolStripMenuItem).PerformClick()
+                    CType(Member(mull, "uxMullCloseMenuItem"), ToolStripMenuItem).PerformClick()
+                End Sub}
+            ' The error windows that the closing raises once the mull has left the screen, where the
+            ' steps no longer answer them.
+            Using errors As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler errors.Tick,
+                    Sub()
+                        For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.GetType().Name = "FError").ToList()
+                            unexpected.Add("FError: " & LabelText(open))
+                            open.DialogResult = DialogResult.OK
+                        Next
+                    End Sub
+                errors.Start()
+                For Each closing As Action(Of Form) In closings
+                    Dim steps As New List(Of Func(Of Action)) From {
+                        OpenSubLine(0, Sub(mull)
+                                           Dim style As ToolStripMenuItem = CType(Member(mull, "uxViewDisplayStyleMainlineAndSublinesMenuItem"), ToolStripMenuItem)
+                                           If Not style.Checked Then style.PerformClick()
+                                           windowsButton(mull)
+                                       End Sub)}
+                    steps.AddRange(ItemSteps("Casement Window", "CS2436"))
+                    steps.Add(listed(1, windowsButton))
+                    steps.AddRange(ItemSteps("Double-Hung Window", "DH3048"))
+                    steps.Add(listed(2, closing))
+                    steps.Add(Function()
+                                  Dim question As Form = Shown("MessageBoxForm")
+                                  If question Is Nothing Then Return Nothing
+                                  Return Sub() ButtonWithText(question, "No").PerformClick()
+                              End Function)
+                    Drive(steps, {"FItemMull", "FItem", "MessageBoxForm"}, unexpected)
+                    Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
+                Next
+            End Using
+
+            Assert.Empty(unexpected)
+            Assert.Equal({"MULL", "CSMT", "DHNG"}, SavedLines(session, quoteWindow).Select(Function(l) CStr(l("GenericCode"))))
+        End Using
+    End Sub
+
 End Class
