@@ -38,7 +38,8 @@ Public Class NetworkDatabaseTests
     ''' database Quotes, SQL authentication as qq; Test connection, then OK or Cancel there and in
     ''' Options. For OK, Options is first opened and left on File locations, where it opens again:
     ''' the licence panel, which refuses OK for a customer number that no licence validates, stays
-    ''' closed. Returns Test connection's message.
+    ''' closed. Without a password, the network database is unticked instead, with no test. Returns
+    ''' Test connection's message.
     ''' </summary>
     Private Function ChooseNetworkDatabase(session As ProgramSession, password As String, ok As Boolean) As String
         Dim fileLocations As Action(Of Form) =
@@ -60,7 +61,16 @@ Public Class NetworkDatabaseTests
                 If Not ok Then fileLocations(options)
                 WhenShown("FSqlLoginInfo",
                     Sub(login)
-                        Find(Of CheckBox)(login, "uxUseNetworkDbCheckBox").Checked = True
+                        Dim finish As Action(Of Form) =
+                            Sub(again)
+                                WhenShown("FOptions", Sub(back) CloseOptions(back, If(ok, "uxOkButton", "uxCancelButton")))
+                                Find(Of Button)(again, If(ok, "uxOkButton", "uxCancelButton")).PerformClick()
+                            End Sub
+                        Find(Of CheckBox)(login, "uxUseNetworkDbCheckBox").Checked = password IsNot Nothing
+                        If password Is Nothing Then
+                            finish(login)
+                            Return
+                        End If
                         Find(Of RadioButton)(login, "uxAuthenticationSqlRadioButton").Checked = True
                         Find(Of TextBox)(login, "uxServerNameTextBox").Text = $"127.0.0.1,{m_port}"
                         Find(Of TextBox)(login, "uxDatabaseNameTextBox").Text = "Quotes"
@@ -70,11 +80,7 @@ Public Class NetworkDatabaseTests
                             Sub(box)
                                 message = String.Join(" ", CatalogDataTests.Controls(box).Select(Function(c) c.Text))
                                 ButtonWithText(box, "OK").PerformClick()
-                                WhenShown("FSqlLoginInfo",
-                                    Sub(again)
-                                        WhenShown("FOptions", Sub(back) CloseOptions(back, If(ok, "uxOkButton", "uxCancelButton")))
-                                        Find(Of Button)(again, If(ok, "uxOkButton", "uxCancelButton")).PerformClick()
-                                    End Sub)
+                                WhenShown("FSqlLoginInfo", finish)
                             End Sub)
                         Find(Of Button)(login, "uxTestConnectionButton").PerformClick()
                     End Sub)
@@ -90,29 +96,29 @@ Public Class NetworkDatabaseTests
         Find(Of Button)(options, button).PerformClick()
     End Sub
 
+    ''' <summary>A new quote with a casement line, and the lines that the given database file (by default the local one) holds of it.</summary>
+    Private Function CasementQuote(session As ProgramSession, Optional database As String = Nothing) As (Window As Form, Lines As String())
+        Dim quoteWindow As Form = CatalogDataTests.NewQuote(session)
+        CatalogDataTests.Drive(CatalogDataTests.ItemSteps("Casement Window", "CS2436").ToList(), {"FItem"}, m_unexpected)
+        Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("W").PerformClick()
+        Return (quoteWindow, CatalogDataTests.SavedLines(session, quoteWindow, database).Select(Function(l) CStr(l("GenericCode"))).ToArray())
+    End Function
+
     <Fact>
-    Public Sub AQuoteIsKeptOnTheNetworkDatabaseChosenInOptions()
-        Dim home As String
+    Public Sub OptionsSwitchesTheRunningProgramToTheNetworkDatabaseAndBack()
         Using session As New ProgramSession()
             StartServer(session)
+            Dim server As String = Path.Combine(m_folder, "Quotes.mdb")
             Assert.Contains("Connection successful", ChooseNetworkDatabase(session, "secret", True))
-            session.KeepHome = True
-            home = session.Home
-        End Using
 
-        ' The program started again: a casement on a new quote, saved on the server.
-        Using session As New ProgramSession(earlierHome:=home)
-            Assert.True(session.Started)
-            Dim quoteWindow As Form = CatalogDataTests.NewQuote(session)
-            Dim quoteNumber As String = CType(CatalogDataTests.Member(quoteWindow, "m_quote"), IQuote).QuoteNumber
-            CatalogDataTests.Drive(CatalogDataTests.ItemSteps("Casement Window", "CS2436").ToList(), {"FItem"}, m_unexpected)
-            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("W").PerformClick()
-            Assert.Empty(m_unexpected)
-            Assert.Equal({"CSMT"}, CatalogDataTests.SavedLines(session, quoteWindow, Path.Combine(m_folder, "Quotes.mdb")).Select(Function(l) CStr(l("GenericCode"))))
-            Assert.Empty(CatalogDataTests.SavedLines(session, quoteWindow))
+            ' With no restart, a casement on a new quote is saved on the server.
+            Dim networkQuote = CasementQuote(session, server)
+            Dim quoteNumber As String = CType(CatalogDataTests.Member(networkQuote.Window, "m_quote"), IQuote).QuoteNumber
+            Assert.Equal({"CSMT"}, networkQuote.Lines)
+            Assert.Empty(CatalogDataTests.SavedLines(session, networkQuote.Window))
 
-            ' Closed, listed, and opened again from the list with its line.
-            CatalogDataTests.MenuItem(session, quoteWindow, "uxQuoteCloseMenuItem").PerformClick()
+            ' Closed, listed from the server, and opened again from the list with its line.
+            CatalogDataTests.MenuItem(session, networkQuote.Window, "uxQuoteCloseMenuItem").PerformClick()
             Dim list As Form = QuoteList(session)
             ClickMenu(list, "uxViewRefreshMenuItem")
             ClickQuote(list, quoteNumber)
@@ -120,6 +126,14 @@ Public Class NetworkDatabaseTests
             Dim reopened As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = "FQuote")
             Assert.Equal(1, CType(CatalogDataTests.Member(reopened, "m_quote"), IQuote).Details.Count)
             Assert.True(WaitFor(Function() CBool(CatalogDataTests.Member(reopened, "m_formLoaded"))))
+            CatalogDataTests.MenuItem(session, reopened, "uxQuoteCloseMenuItem").PerformClick()
+
+            ' The network database unticked: the next quote is in the local database again (its number
+            ' is the server's quote's, each database numbering its own).
+            ChooseNetworkDatabase(session, Nothing, True)
+            Dim localQuote = CasementQuote(session)
+            Assert.Equal({"CSMT"}, localQuote.Lines)
+            Assert.Empty(m_unexpected)
         End Using
     End Sub
 

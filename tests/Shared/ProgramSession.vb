@@ -25,8 +25,6 @@ Public Class ProgramSession
     ''' <summary>The web host stand-in (stubs/WebHost) and its folder: orders, blocked.txt, prices.txt …</summary>
     Public ReadOnly WebHost As Global.WebHost.Server
     Public ReadOnly WebHostFolder As String
-    ''' <summary>Leaves Home in place at the end, for the program started again in it.</summary>
-    Public KeepHome As Boolean
     ''' <summary>What the start steps returned (False: the start stopped).</summary>
     Public Started As Boolean
     Private ReadOnly m_oldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
@@ -38,9 +36,8 @@ Public Class ProgramSession
     ''' <param name="showMain">Goes on past the start to the registration reminder and FMain.</param>
     ''' <param name="register">Answers the registration window that the reminder opens.</param>
     ''' <param name="ini">The user's MIDEVIO.INI as it stands before the start reads it.</param>
-    ''' <param name="earlierHome">The Home of an earlier session: the program started again with its settings and local quotes database.</param>
-    Public Sub New(Optional login As Action(Of Form) = Nothing, Optional register As Action(Of Form) = Nothing, Optional showMain As Boolean = True, Optional ini As String = Nothing, Optional earlierHome As String = Nothing)
-        Home = If(earlierHome, Path.Combine(Path.GetTempPath(), Path.GetRandomFileName()))
+    Public Sub New(Optional login As Action(Of Form) = Nothing, Optional register As Action(Of Form) = Nothing, Optional showMain As Boolean = True, Optional ini As String = Nothing)
+        Home = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         WebHostFolder = Path.Combine(Home, "webhost")
         Dim folder As String = Path.GetDirectoryName(GetType(ProgramSession).Assembly.Location)
         Do Until File.Exists(Path.Combine(folder, "build", "app", "QuickQuote.exe"))
@@ -89,7 +86,7 @@ Public Class ProgramSession
         ' Behind the licence check: what the finished setup wizard leaves, and the catalogs enabled
         ' as CatalogManager.EnableCatalogs enables the ones that a licence permits.
         Dim quotesDb As String = Path.Combine(configuration.ApplicationDataFolder, "qqdata.mdb")
-        If earlierHome Is Nothing Then File.Copy(Path.Combine(App, "qqdata.proto"), quotesDb, True)
+        File.Copy(Path.Combine(App, "qqdata.proto"), quotesDb, True)
         Settings.MIDEVIOOrderEngineMDB = quotesDb
         For Each name As String In {"Archive", "Export", "Import"}
             Directory.CreateDirectory(Path.Combine(Home, name))
@@ -187,7 +184,7 @@ Public Class ProgramSession
         If Directory.Exists(copy) Then Directory.Delete(copy, True)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_oldConfigHome)
         Environment.SetEnvironmentVariable("MONO_REGISTRY_PATH", m_oldRegistry)
-        If Not KeepHome Then Directory.Delete(Home, True)
+        Directory.Delete(Home, True)
     End Sub
 
     ''' <summary>A port of this machine that nothing listens on.</summary>

@@ -536,9 +536,9 @@ ErrorHandler:
             Dim quotesDatabaseSame As Boolean = False
 
             'Check if the existing quote database information has changed
-            currentUseNetworkDatabase = .UseNetworkDB
+            currentUseNetworkDatabase = MyQuickQuoteContainerProperty.QQContainer.Settings.UseNetworkDB
             If m_userControlData.UseNetworkDB Then
-                newPropertyBagValues = .NetworkDBPropertyData
+                newPropertyBagValues = MyQuickQuoteContainerProperty.QQContainer.Settings.NetworkDBPropertyData
                 If Not String.IsNullOrEmpty(newPropertyBagValues) Then _
                     MiscFunctions.ReadNetworkDbPropertiesFromPropertyBag(newPropertyBagValues, oldNetworkServer,
                                                                          oldNetworkDB, oldNetworkSql2005,
