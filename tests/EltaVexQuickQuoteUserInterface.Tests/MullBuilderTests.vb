@@ -9,15 +9,25 @@ Imports Xunit
 ''' </summary>
 Public Class MullBuilderTests
 
-    ''' <summary>The step that acts on the mull builder (opens the item window, the lookup) once it is ready and holds the given number of sub-lines.</summary>
+    ''' <summary>
+    ''' The step that acts on the mull builder (opens the item window, the lookup) once it is ready
+    ''' and holds the given number of sub-lines, and an item window's OK has gone through: the
+    ''' builder redraws (letting other events run) before it lists the sub-line.
+    ''' </summary>
     Private Shared Function OpenSubLine(subLines As Integer, openItem As Action(Of Form)) As Func(Of Action)
         Return Function()
                    Dim mull As Form = Shown("FItemMull")
                    If mull Is Nothing OrElse CBool(Member(mull, "m_isLoading")) OrElse Member(mull, "m_lineitem") Is Nothing OrElse Not CType(Member(mull, "uxOkButton"), Button).Enabled Then Return Nothing
                    If CType(Member(mull, "m_lineitem"), ILineItem).MullSubLines.Count <> subLines Then Return Nothing
+                   If Shown("FItem") IsNot Nothing OrElse CType(Member(mull, "uxSubLinesListView"), ListView).Items.Count <> subLines Then Return Nothing
                    Return Sub() openItem(mull)
                End Function
     End Function
+
+    ''' <summary>The builder's Windows button, which opens the item window on a new sub-line.</summary>
+    Private Shared Sub ClickWindows(mull As Form)
+        CType(Member(mull, "uxToolBar"), ToolStrip).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = "Windows").PerformClick()
+    End Sub
 
     <Fact>
     Public Sub AMulledUnitOfTwoSubLinesIsPricedAndSavedOnTheQuote()
@@ -28,8 +38,7 @@ Public Class MullBuilderTests
             Dim steps As New List(Of Func(Of Action))
             ' The first sub-line through the Windows button, made bronze before OK; the second by
             ' a double-click on the builder.
-            Dim windowsButton As Action(Of Form) = Sub(mull) CType(Member(mull, "uxToolBar"), ToolStrip).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = "Windows").PerformClick()
-            steps.Add(OpenSubLine(0, windowsButton))
+            steps.Add(OpenSubLine(0, AddressOf ClickWindows))
             Dim casement As List(Of Func(Of Action)) = ItemSteps("Casement Window", "CS2436").ToList()
             casement.Insert(casement.Count - 1, Function()
                                                     Dim item As Form = Shown("FItem")
@@ -88,7 +97,7 @@ Public Class MullBuilderTests
             Drive(steps, {"FItemMull", "FItem", "FMullRules", "FLineItemProperties", "MessageBoxForm"}, unexpected)
             Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
             ' A new unit with a casement, cancelled.
-            Dim cancelled As New List(Of Func(Of Action)) From {OpenSubLine(0, windowsButton)}
+            Dim cancelled As New List(Of Func(Of Action)) From {OpenSubLine(0, AddressOf ClickWindows)}
             cancelled.AddRange(ItemSteps("Casement Window", "CS2436"))
             cancelled.Add(OpenSubLine(1, Sub(mull) CType(Member(mull, "uxCancelButton"), Button).PerformClick()))
             Drive(cancelled, {"FItemMull", "FItem"}, unexpected)
@@ -169,11 +178,6 @@ Public Class MullBuilderTests
         Using session As New ProgramSession()
             Dim quoteWindow As Form = NewQuote(session)
             Dim unexpected As New List(Of String)
-            Dim windowsButton As Action(Of Form) = Sub(mull) CType(Member(mull, "uxToolBar"), ToolStrip).Items.OfType(Of ToolStripButton)().Single(Function(b) b.Text = "Windows").PerformClick()
-            ' Once the item window's OK has gone through: the builder redraws (letting other events
-            ' run) before it lists the sub-line.
-            Dim listed As Func(Of Integer, Action(Of Form), Func(Of Action)) =
-                Function(subLines, act) Function() If(Shown("FItem") Is Nothing AndAlso CType(Member(Shown("FItemMull"), "uxSubLinesListView"), ListView).Items.Count = subLines, OpenSubLine(subLines, act)(), Nothing)
             Dim closings As Action(Of Form)() = {
                 Sub(mull) CType(Member(mull, "uxCancelButton"), Button).PerformClick(),
                 Sub(mull)
@@ -196,12 +200,12 @@ Public Class MullBuilderTests
                         OpenSubLine(0, Sub(mull)
                                            Dim style As ToolStripMenuItem = CType(Member(mull, "uxViewDisplayStyleMainlineAndSublinesMenuItem"), ToolStripMenuItem)
                                            If Not style.Checked Then style.PerformClick()
-                                           windowsButton(mull)
+                                           ClickWindows(mull)
                                        End Sub)}
                     steps.AddRange(ItemSteps("Casement Window", "CS2436"))
-                    steps.Add(listed(1, windowsButton))
+                    steps.Add(OpenSubLine(1, AddressOf ClickWindows))
                     steps.AddRange(ItemSteps("Double-Hung Window", "DH3048"))
-                    steps.Add(listed(2, closing))
+                    steps.Add(OpenSubLine(2, closing))
                     steps.Add(Function()
                                   Dim question As Form = Shown("MessageBoxForm")
                                   If question Is Nothing Then Return Nothing

@@ -78,7 +78,7 @@ Public Class NetworkDatabaseTests
                         Find(Of TextBox)(login, "uxPasswordTextBox").Text = password
                         WhenShown("Form",
                             Sub(box)
-                                message = String.Join(" ", CatalogDataTests.Controls(box).Select(Function(c) c.Text))
+                                message = CatalogDataTests.LabelText(box)
                                 ButtonWithText(box, "OK").PerformClick()
                                 WhenShown("FSqlLoginInfo", finish)
                             End Sub)

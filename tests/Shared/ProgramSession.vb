@@ -16,7 +16,7 @@ Imports EltaVex.QuickQuote.MyQuickQuoteContainerProperty
 Public Class ProgramSession
     Implements IDisposable
 
-    Public ReadOnly Home As String
+    Public ReadOnly Home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Public ReadOnly App As String
     Public ReadOnly Settings As Interfaces.ISettings
     Public ReadOnly CatalogManager As ICatalogManager
@@ -24,7 +24,7 @@ Public Class ProgramSession
     Public Main As Form
     ''' <summary>The web host stand-in (stubs/WebHost) and its folder: orders, blocked.txt, prices.txt …</summary>
     Public ReadOnly WebHost As Global.WebHost.Server
-    Public ReadOnly WebHostFolder As String
+    Public ReadOnly WebHostFolder As String = Path.Combine(Home, "webhost")
     ''' <summary>What the start steps returned (False: the start stopped).</summary>
     Public Started As Boolean
     Private ReadOnly m_oldConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
@@ -37,8 +37,6 @@ Public Class ProgramSession
     ''' <param name="register">Answers the registration window that the reminder opens.</param>
     ''' <param name="ini">The user's MIDEVIO.INI as it stands before the start reads it.</param>
     Public Sub New(Optional login As Action(Of Form) = Nothing, Optional register As Action(Of Form) = Nothing, Optional showMain As Boolean = True, Optional ini As String = Nothing)
-        Home = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        WebHostFolder = Path.Combine(Home, "webhost")
         Dim folder As String = Path.GetDirectoryName(GetType(ProgramSession).Assembly.Location)
         Do Until File.Exists(Path.Combine(folder, "build", "app", "QuickQuote.exe"))
             folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
