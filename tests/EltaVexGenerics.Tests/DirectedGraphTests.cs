@@ -41,5 +41,12 @@ public class DirectedGraphTests
 
         Assert.Equal(new[] { 3, 4 }, sub.Nodes.Keys.OrderBy(k => k));
         Assert.Single(sub.Edges);
+
+        // Three levels below the node, the edges listed from the bottom up: the walk keeps every one.
+        var column = new DirectedGraph<Unit>(new IDirectedEdge<Unit>[] {
+            new DirectedEdge<Unit>(units[2], units[3]),
+            new DirectedEdge<Unit>(units[1], units[2]),
+            new DirectedEdge<Unit>(units[0], units[1]) });
+        Assert.Equal(3, column.GetSubGraph(units[0]).Edges.Count());
     }
 }

@@ -248,10 +248,10 @@ namespace EltaVex.Generics.Graph
             IEnumerable<IDirectedEdge<t>> childEdges = relatedEdges;
             while (childEdges.Count() > 0)
             {
-                var childNodes = childEdges.Select(e => e.DestinationNode);
+                var childNodes = childEdges.Select(e => e.DestinationNode).ToList();
                 visitedNodes.AddRange(childNodes);
                 // Edges into nodes already visited are skipped, so a cycle does not loop forever;
-                // childNodes is lazy and read through the previous childEdges.
+                // childNodes is read from the previous childEdges before its nodes are marked visited.
                 childEdges = Edges.Where(edge => childNodes.Contains(edge.SourceNode) && !visitedNodes.Contains(edge.DestinationNode));
                 relatedEdges.AddRange(childEdges);
             }
@@ -299,13 +299,16 @@ namespace EltaVex.Generics.Graph
             StringBuilder sb = new StringBuilder(128000);
             sb.Append("Nodes (");
             // All keys but the last are written with a trailing comma and the last is added after;
-            // an empty graph throws in Last.
+            // an empty list writes nothing between the brackets.
             foreach (var node in Nodes.Keys.Take(Nodes.Keys.Count()-1))
             {
                 sb.Append(node);
                 sb.Append(",");
             }
-            sb.Append(Nodes.Keys.Last());
+            if (Nodes.Count > 0)
+            {
+                sb.Append(Nodes.Keys.Last());
+            }
             sb.Append(") ");
 
             sb.Append("Edges (");
@@ -316,7 +319,10 @@ namespace EltaVex.Generics.Graph
                 sb.Append(edge.ToString());
                 sb.Append(",");
             }
-            sb.Append(Edges.Last().ToString());
+            if (Edges.Count > 0)
+            {
+                sb.Append(Edges.Last().ToString());
+            }
             sb.Append(")");
 
             return sb.ToString();
