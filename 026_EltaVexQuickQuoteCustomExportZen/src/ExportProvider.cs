@@ -42,11 +42,11 @@ namespace EltaVex.QuickQuote.CustomExport.Zendevio
         public void StartLineItem(ILineItem LineItem)
         {
             // Validate that the line item has a price before export
-            if (LineItem.BaseListPrice == 0.0D)
+            if (LineItem.MullLineNumber == 0 && LineItem.BaseListPrice == 0.0D)
                 throw new System.Exception("A line item with a price of zero cannot be exported.");
 
-            // The zero-price check comes first, so a mull line with no price still throws even
-            // though it would not be exported.
+            // The zero-price check applies only to lines that are exported, so a mull line with
+            // no price is skipped without error.
             if (LineItem.MullLineNumber == 0) // Do not export mulls.
             {
                 // Dictionary.Add throws on a duplicate full line number, so two non-mull lines

@@ -100,6 +100,23 @@ Public Class CsPlugInTests
         Assert.Equal({ExportResultTypes.Successful, ExportResultTypes.Successful}, results)
         ' Rows in line order, the stand-in item XFIG where a line has no item number, the order's comment on the first row only.
         Assert.Equal({"1,XFIG,,,100,EA,1,0,,""Call before delivery"",,,", "2,XFIG,,,100,EA,2,0,,,,,"}, File.ReadAllLines(csv))
+
+        ' A mulled line whose sub-line has no price of its own: the sub-line is not exported, and the order is.
+        Dim order As Interfaces.OrderEngine.IQuote = QQContainer.OrderEngine.Quotes.Add(SoldName:="Ann Smith")
+        order.Status = "O"
+        Dim catalogId As Guid = QQContainer.CatalogManager.Catalogs(0).CatalogConfig.CatalogID
+        Dim mull As Interfaces.OrderEngine.IDetail = order.Details.NewDetail(String.Empty, 0, 1, 0, catalogId, "SI", Nothing, Nothing, "Z", "Mulled Unit", "G1")
+        mull.IsMull = True
+        mull.BaseListPrice = 100
+        order.Details.Add(mull)
+        order.Details.Add(order.Details.NewDetail(mull.ItemKey, 1, 1, 1, catalogId, "SI", Nothing, Nothing, "Z", "Casement Window", "G2"))
+        order.Save()
+        Dim mullCsv As String = Path.Combine(m.Home, "zendevio-mull.csv")
+
+        results = SavingAs(mullCsv, Function() Export(m.Provider("Zendevio", "EltaVex.QuickQuote.CustomExport.Zendevio.ExportProvider"), order))
+
+        Assert.Equal({ExportResultTypes.Successful, ExportResultTypes.Successful}, results)
+        Assert.Equal({"1,XFIG,,,100,EA,1,0,,,,,"}, File.ReadAllLines(mullCsv))
     End Sub
 
     <Fact>
