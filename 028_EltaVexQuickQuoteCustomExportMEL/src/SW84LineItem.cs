@@ -117,7 +117,7 @@ namespace EltaVex.QuickQuote.CustomExport.MELNEZA
                     data.AppendFormat(",\"{0}\"", "WNCO");
                     data.AppendFormat(",\"{0}\"", Strings.Format(subLineItem.BaseListPrice, "0.00"));
                     data.AppendFormat(",\"{0}\"", subLineItem.BookCode);
-                    data.AppendFormat(",\"{0}\"", subLineItem.GenericDescription);
+                    data.AppendFormat(",\"{0}\"", Strings.Replace(subLineItem.GenericDescription, ",", "", 1, -1, CompareMethod.Binary));
                     data.Append(",\"\"");
                     data.Append("\r\n");
                 }
