@@ -80,10 +80,9 @@ namespace EltaVex.QuickQuote.CustomExport.Zendevio
                     // opens in its default folder.
                     desktopPath = global::EltaVex.QuickQuote.CustomExport.Zendevio.My.MyProject.Computer.FileSystem.SpecialDirectories.Desktop;
                 }
-                catch (System.Exception exception1)
+                catch (System.Exception exception)
                 {
-                    ProjectData.SetProjectError(exception1);
-                    var exception = exception1;
+                    ProjectData.SetProjectError(exception);
                     this.m_logger.ErrorException("Error while getting My.Computer.FileSystem.SpecialDirectories.Desktop.", exception);
                     desktopPath = string.Empty;
                     ProjectData.ClearProjectError();
@@ -94,10 +93,9 @@ namespace EltaVex.QuickQuote.CustomExport.Zendevio
                     {
                         desktopPath = global::System.Environment.GetFolderPath(global::System.Environment.SpecialFolder.Desktop);
                     }
-                    catch (System.Exception exception2)
+                    catch (System.Exception exception)
                     {
-                        ProjectData.SetProjectError(exception2);
-                        System.Exception exception = exception2;
+                        ProjectData.SetProjectError(exception);
                         this.m_logger.ErrorException("Error while getting Environment.GetFolderPath(Environment.SpecialFolder.Desktop).", exception);
                         desktopPath = string.Empty;
                         ProjectData.ClearProjectError();
@@ -110,10 +108,9 @@ namespace EltaVex.QuickQuote.CustomExport.Zendevio
                     {
                         desktopPath = global::System.Environment.GetFolderPath(global::System.Environment.SpecialFolder.DesktopDirectory);
                     }
-                    catch (System.Exception exception3)
+                    catch (System.Exception exception)
                     {
-                        ProjectData.SetProjectError(exception3);
-                        System.Exception exception = exception3;
+                        ProjectData.SetProjectError(exception);
                         this.m_logger.ErrorException("Error while getting Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory).", exception);
                         desktopPath = string.Empty;
                         ProjectData.ClearProjectError();
@@ -164,13 +161,13 @@ namespace EltaVex.QuickQuote.CustomExport.Zendevio
 
                     //CUSTOM CHARGES
                     {
-                        var withBlock = (EltaVex.QuickQuote.Interfaces.OrderEngine.IQuote)this.m_quote;
-                        if (withBlock.CustomColourChargeTotal > 0.0D)
+                        var quote = (EltaVex.QuickQuote.Interfaces.OrderEngine.IQuote)this.m_quote;
+                        if (quote.CustomColourChargeTotal > 0.0D)
                         {
                             // The charge row is numbered one past the count of exported lines. For
                             // example, with 4 lines it gets the number 5, even though real full
                             // line numbers may follow a different pattern.
-                            sb.AppendFormat("{0},COPT,CUSTOM CHARGES,,{1},EA,1,{2},,,,,", this.m_lines.Count + 1, withBlock.CustomColourChargeTotal, withBlock.NetCustomColourChargeTotal);
+                            sb.AppendFormat("{0},COPT,CUSTOM CHARGES,,{1},EA,1,{2},,,,,", this.m_lines.Count + 1, quote.CustomColourChargeTotal, quote.NetCustomColourChargeTotal);
                         }
                     }
 
@@ -180,10 +177,9 @@ namespace EltaVex.QuickQuote.CustomExport.Zendevio
                     global::EltaVex.QuickQuote.CustomExport.Zendevio.My.MyProject.Computer.FileSystem.WriteAllText(filePath, sb.ToString(), false, Encoding.ASCII);
                 }
             }
-            catch (System.Exception exception4)
+            catch (System.Exception exception)
             {
-                ProjectData.SetProjectError(exception4);
-                var exception = exception4;
+                ProjectData.SetProjectError(exception);
                 // Every failure, including write errors, is logged and returned as Aborted instead
                 // of being thrown to the host.
                 this.m_logger.ErrorException("An error occurred in EndExport().", exception);
