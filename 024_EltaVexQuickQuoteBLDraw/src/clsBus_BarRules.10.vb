@@ -544,9 +544,9 @@ Partial Friend Class clsBus_BarRules
                     ' ptr_Top must point to an arc entity, because Center, Radius and the angles
                     ' are read from it. A failure here goes to the error handler.
                     With GetArcEntity(ietop)
-                        xC = CType(.Center, WW.Math.Point3D).X
-                        yC = CType(.Center, WW.Math.Point3D).Y
-                        rD = CType(.Radius, Double)
+                        xC = .Center.X
+                        yC = .Center.Y
+                        rD = .Radius
                         sA = .StartAngle
                         eA = .EndAngle
                     End With
@@ -831,8 +831,8 @@ Partial Friend Class clsBus_BarRules
                 rent2 = m_dLightRight - 3.0 - g_dCurrentBarSize - g_dCurrentBarSize
 
                 With GetArcEntity(ietop)
-                    xC = CType(.Center, WW.Math.Point3D).X + dentrx
-                    yC = CType(.Center, WW.Math.Point3D).Y
+                    xC = .Center.X + dentrx
+                    yC = .Center.Y
                 End With
 
                 ' The outer radius is half the gap between the two side bar positions, and the
@@ -868,8 +868,8 @@ Partial Friend Class clsBus_BarRules
                 End If
 
                 With GetArcEntity(g_DLOData(0).ptr_Top)
-                    xC = CType(.Center, WW.Math.Point3D).X
-                    yC = CType(.Center, WW.Math.Point3D).Y
+                    xC = .Center.X
+                    yC = .Center.Y
                 End With
 
                 ent1 = g_cTGData.CreateArc(xC, yC - 3.0, sA, eA, rD, True)
@@ -892,9 +892,9 @@ Partial Friend Class clsBus_BarRules
                 ' The radius is read here because the non-RightLeft path keeps the original arc
                 ' size, less 2.
                 With GetArcEntity(ietop)
-                    xC = CType(.Center, WW.Math.Point3D).X
-                    yC = CType(.Center, WW.Math.Point3D).Y
-                    rD = CType(.Radius, Double)
+                    xC = .Center.X
+                    yC = .Center.Y
+                    rD = .Radius
                 End With
 
                 dentrx = RndDbl(g_dCurrentBarSize / 2.0, 3.0)

@@ -136,13 +136,13 @@ Partial Friend Class clsBus_BarRules
             ' reads them.
             If g_DLOData(0).ArcFlg = True Then
                 With GetArcEntity(ptrT)
-                    tar0 = CType(.Center.X, Double)
-                    tar1 = CType(.Center.Y, Double)
+                    tar0 = .Center.X
+                    tar1 = .Center.Y
                 End With
             ElseIf g_DLOData(0).EllipseFlg = True Then
                 With GetEllipseEntity(ptrT)
-                    tar0 = CType(.Center.X, Double)
-                    tar1 = CType(.Center.Y, Double)
+                    tar0 = .Center.X
+                    tar1 = .Center.Y
                 End With
             End If
         End Select

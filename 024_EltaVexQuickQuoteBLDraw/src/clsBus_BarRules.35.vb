@@ -755,12 +755,12 @@ On Error GoTo ErrHandler
         'first do the arc next to the left vertical bar
 
         aOffset = g_cTGData.CreateTmpArc(dCenterX, dCenterY, 160, 30, dWork, 2, False)
-        dSpcY = ArcYPoint(aOffset, CType(dSpcX, Double), True, -1)
+        dSpcY = ArcYPoint(aOffset, dSpcX, True, -1)
         g_cTGData.DeleteBar(False, aOffset)
 
         'now do the arc next to the right vert bar
         aOffset = g_cTGData.CreateTmpArc(dCenterX, dCenterY, 160, 30, dWork - g_dCurrentBarSize, 2, False)
-        vnOffset = ArcYPoint(aOffset, CType(dSpcX + g_dCurrentBarSize, Double), True, -1)
+        vnOffset = ArcYPoint(aOffset, dSpcX + g_dCurrentBarSize, True, -1)
         g_cTGData.DeleteBar(False, aOffset)
 
         '*****************************************************************

@@ -157,7 +157,7 @@ Partial Friend Class clsBus_BarRules
         dxfPointBar = Nothing
         ptCenterCir = Nothing
 
-        dblRadius = CType(GetArcEntity(lngArc), DxfCircle).Radius
+        dblRadius = GetArcEntity(lngArc).Radius
 
         ' This arc is rebuilt on the bottom header midpoint with the top radius. It only supplies
         ' a far point so each ray from the hub has direction and length.

@@ -374,7 +374,7 @@ ProcError:
         Dim valueEpsilon As Double = 0.25
         Dim j As Integer
         For j = 0 To listToSearch.Count - 1
-            If CompareEQ(valueToFind, CType(listToSearch(j), Double), valueEpsilon) = True Then
+            If CompareEQ(valueToFind, listToSearch(j), valueEpsilon) = True Then
                 valueFound = True
                 Exit For
             End If
@@ -681,8 +681,8 @@ ProcError:
                         ' within 0.05 becomes the parent. When none matches, this loop leaves
                         ' searchIndex unset.
                         For j = 0 To m_vaDLOXCoords.Length - 1
-                            If CompareEQ(xNum, CType(m_vaDLOXCoords(j).Left, Double), 0.05) OrElse _
-                                        CompareEQ(x2a, CType(m_vaDLOXCoords(j).Right, Double), 0.05) Then
+                            If CompareEQ(xNum, m_vaDLOXCoords(j).Left, 0.05) OrElse _
+                                        CompareEQ(x2a, m_vaDLOXCoords(j).Right, 0.05) Then
                                 searchIndex = j : Exit For
                             End If
                         Next j

@@ -89,12 +89,12 @@ Partial Friend Class clsDat_TGDocs
                 m_vBarInfo(4) = dBarX2
                 m_vBarInfo(5) = dBarY2
                 m_vBarInfo(6) = 0
-                m_vBarInfo(7) = CStr(oSolid.Layer.Name)
+                m_vBarInfo(7) = oSolid.Layer.Name
                 m_vBarInfo(8) = 0
-                m_vBarInfo(9) = CULng(oSolid.Handle)
+                m_vBarInfo(9) = oSolid.Handle
 
             Case "CIRCLE", "ARC"
-                m_vBarInfo(9) = CULng(oEntity.Handle)
+                m_vBarInfo(9) = oEntity.Handle
 
                 nThisPartner = g_oDXFReader.Entities.IndexOf(GetBarPartner(oEntity))
 
@@ -113,14 +113,14 @@ Partial Friend Class clsDat_TGDocs
                 m_vBarInfo(4) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.Radius), 4)
                 m_vBarInfo(5) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.BeginAngle), 4)
                 m_vBarInfo(6) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.EndAngle), 4)
-                m_vBarInfo(7) = CStr(oEntity.Layer.Name)
+                m_vBarInfo(7) = oEntity.Layer.Name
                 m_vBarInfo(8) = 0
-                m_vBarInfo(9) = CULng(oEntity.Handle)
+                m_vBarInfo(9) = oEntity.Handle
 
                 nBarIndex = nThisPartner
 
             Case "ELLIPSE"
-                m_vBarInfo(9) = CULng(oEntity.Handle)
+                m_vBarInfo(9) = oEntity.Handle
 
                 nThisPartner = g_oDXFReader.Entities.IndexOf(GetBarPartner(oEntity))
 
@@ -140,8 +140,8 @@ Partial Friend Class clsDat_TGDocs
                 m_vBarInfo(5) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.MinorAxisFactor), 4)
                 m_vBarInfo(6) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.BeginAngle), 4)
                 m_vBarInfo(7) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.EndAngle), 4)
-                m_vBarInfo(8) = CStr(oEntity.Layer.Name)
-                m_vBarInfo(9) = CULng(oEntity.Handle)
+                m_vBarInfo(8) = oEntity.Layer.Name
+                m_vBarInfo(9) = oEntity.Handle
 
                 nBarIndex = nThisPartner
 
