@@ -170,13 +170,13 @@ Partial Class clsBus_BarRules
                 m_dLightRight = ArcXPoint(BarTopStart, tmpMouseValue, True, m_dLightLeft)
 
             Case WindowTypes.drawTRAPAZOID, WindowTypes.drawTRAPAZOID_L
-                'The line below corrects bug 829 for trapazoid with a multi window
+                'The line below corrects the trapazoid with a multi window
                 If dlo = LEFT_SIDE Then
                     m_dLightRight = ArcXPoint(BarTopStart, tmpMouseValue, True, m_dLightLeft)
                 End If
 
             Case WindowTypes.drawTRAPAZOID_R, WindowTypes.drawTRAPAZOID_L_ANG
-                'The line below corrects bug 829 for trapazoid with a multi window
+                'The line below corrects the trapazoid with a multi window
                 If dlo = LEFT_SIDE Then
                     m_dLightRight = ArcXPoint(BarTopStart, tmpMouseValue, True, m_dLightLeft)
                 End If
@@ -330,12 +330,10 @@ Partial Class clsBus_BarRules
 
             Case WindowTypes.drawEYE_BROW_ARCH_TRANSOM, WindowTypes.drawEYE_OVAL_ARCH_TRANSOM, WindowTypes.drawEquarch_Patio_Door,
                     WindowTypes.EquarchSideLite, WindowTypes.drawARCH_ENTRY
-                'Bug 11328
                 If tmpMouseValue >= EndArcY(ptr_Top, 0) Then
                     m_dLightLeft = ArcXPoint(ptr_Top, tmpMouseValue, False, -1)
                 End If
 
-                'Bug 11328
                 If tmpMouseValue >= StartArcY(ptr_Top, 0) Then
                     m_dLightRight = ArcXPoint(ptr_Top, tmpMouseValue, True, -1)
                 End If

@@ -361,7 +361,7 @@ ErrorHandler:
             Case Else
                 Return False
         End Select
-        dBarSize2 = modMathUtils.RndDbl(g_dCurrentBarSize / 2, 3)    '#601
+        dBarSize2 = modMathUtils.RndDbl(g_dCurrentBarSize / 2, 3)
         lBarQty = CInt(temp(2))
         lGridStyle = CInt(temp(1))
         SetCurrDLO(0)
@@ -424,7 +424,7 @@ ErrorHandler:
                     lBarQty = lBarQty - 1
                 End If
         End Select
-        If bDoBar = True Then           '#550
+        If bDoBar = True Then
             dArr = GetSectSpokes(lBarQty, lCenterX, lCenterY, hubPtr, lTop)
             ' If GetSectSpokes returns no array, no sector spokes are drawn, but the side spokes
             ' below still are.

@@ -213,7 +213,7 @@ Partial Friend Class clsBus_BarRules
         Dim dBarSize As Double = 0.0#
         Dim dShape As Double
 
-        'round off the decimals so comparison wont be as messed - fogbugz #183
+        'round off the decimals so comparison wont be as messed
         dBarSize = RndDbl(g_dCurrentBarSize, 3)
         dShape = CDbl(dloInfo(0))
 
@@ -474,7 +474,7 @@ Partial Friend Class clsBus_BarRules
         Dim lOuterArc As Integer
         Dim lInnerArc As Integer
 
-        'round up the decimals so comparison wont be as messed - fogbugz #183
+        'round up the decimals so comparison wont be as messed
         dBarSize = RndDbl(g_dCurrentBarSize, 3)
         dShape = CDbl(dloInfo(0))
 
@@ -686,7 +686,7 @@ Partial Friend Class clsBus_BarRules
 
         Dim dShape As Double
 
-        'round off the decimals so comparison wont be as messed - fogbugz #183
+        'round off the decimals so comparison wont be as messed
         dBarSize = RndDbl(g_dCurrentBarSize, 3)
         dShape = CDbl(dloInfo(0))
 

@@ -145,7 +145,7 @@ Error_Handler:
         Resume
     End Sub
 
-    ' Bug #4549: Draw DLO vertical cross buck panels.
+    ' Draw DLO vertical cross buck panels.
     Private Sub Draw_CrossBuckPanels(ByVal dloLeftPos As Double, _
                                            ByVal dloRightPos As Double, _
                                            ByVal lockrailBottom As Double, _

@@ -535,7 +535,7 @@ derp:
                     If m_WorkingWindow Is Nothing Then
                         g_WinType = WindowTypes.Undefined
                     End If
-                    'BVCOM-29 This activity in the Draw (clicking the TAG button more than one time repeatedly) results in barway coordinates re-appearing in the DRAW object causing Barway spread across the entire screen. Resolved this issue by checking whether the file is a Temp file or not,only if its not a temp file, we can create the new draw for the barway.
+                    'This activity in the Draw (clicking the TAG button more than one time repeatedly) results in barway coordinates re-appearing in the DRAW object causing Barway spread across the entire screen. Resolved this issue by checking whether the file is a Temp file or not,only if its not a temp file, we can create the new draw for the barway.
                     If g_bSizeChange = True OrElse Not objnew.FileSaveName.EndsWith("TMP", StringComparison.OrdinalIgnoreCase) Then
                         If g_bShowSectional = False Then
                             ' This holds unless BarType contains both "Special" and "UnEven",

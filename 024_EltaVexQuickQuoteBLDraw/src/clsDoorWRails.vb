@@ -197,7 +197,7 @@ ErrHandler:
         If DimE = 0 Then
             Anc(5).NewRefY = DimB * 0.3333
         Else
-            Anc(5).NewRefY = 0.5 * DimE               '.5 if the Rail Measure is Confirmed to be from the Centerline - TFS 3265
+            Anc(5).NewRefY = 0.5 * DimE               '.5 if the Rail Measure is Confirmed to be from the Centerline
         End If
 
         Anc(6).RefX = Anc(0).RefX

@@ -466,7 +466,6 @@ Operator_Error:
         ' comparison is a strict >, the earlier entity wins when two radii are equal. -1 is
         ' returned when no arc qualifies.
         FindOutsideArc = -1
-        'NCR-19572
         For iLoop = 0 To g_oDXFReader.Entities.Count - 1
 
             oEntity = g_oDXFReader.Entities.Item(iLoop)

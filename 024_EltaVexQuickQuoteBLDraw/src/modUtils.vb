@@ -126,7 +126,7 @@ Friend Partial Module modUtils
             ' With a space and no slash, Mid gets length 0, so the fraction part is empty and "5
             ' 3" gives 5.
             nNumerator = Val(Mid(sTemp, 1, nPos1))
-            nDenominator = Math.Abs(Val(Mid(sTemp, nPos1 + 1, nPos3))) 'Bug#12881 allow negative fractional amounts
+            nDenominator = Math.Abs(Val(Mid(sTemp, nPos1 + 1, nPos3))) 'allow negative fractional amounts
             nDivisor = Val(Mid(sTemp, nPos3 + 1))
             If nDenominator > 0 And nDivisor > 0 Then
                 Return nNumerator + nDenominator / nDivisor
@@ -134,11 +134,11 @@ Friend Partial Module modUtils
                 Return nNumerator
             End If
         ElseIf nPos1 > 1 And nPos2 = 0 And nPos3 > 0 Then
-            nNumerator = Val(Mid(sTemp, 1, nPos1)) 'Bug #12845
+            nNumerator = Val(Mid(sTemp, 1, nPos1))
             ' Val ignores blanks, so the " - " separator written by ConvertStringCoords reaches
             ' Val as a minus sign. Abs keeps the fraction added: "12 - 3/8" gives 12 + 3/8 =
             ' 12.375.
-            nDenominator = Math.Abs(Val(Mid(sTemp, nPos1 + 1, nPos3))) 'Bug#12881 allow negative fractional amounts
+            nDenominator = Math.Abs(Val(Mid(sTemp, nPos1 + 1, nPos3))) 'allow negative fractional amounts
 
             nDivisor = Val(Mid(sTemp, nPos3 + 1))
             If nDenominator > 0 And nDivisor > 0 Then
@@ -148,7 +148,7 @@ Friend Partial Module modUtils
             End If
         ElseIf nPos1 = 0 And nPos2 = 0 And nPos3 > 1 Then
             ' nNumerator stays at its default 0 here, so "3/8" gives 0.375.
-            nDenominator = Math.Abs(Val(Mid(sTemp, 1, nPos3))) 'Bug#12881 allow negative fractional amounts
+            nDenominator = Math.Abs(Val(Mid(sTemp, 1, nPos3))) 'allow negative fractional amounts
             nDivisor = Val(Mid(sTemp, nPos3 + 1))
 
             ' A zero or missing divisor returns the whole part instead of dividing, so "3/0" gives
