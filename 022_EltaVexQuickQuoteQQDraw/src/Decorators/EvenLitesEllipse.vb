@@ -111,7 +111,6 @@ Namespace Decorators
                     ' With only an arc, the vertical edge spans both arc crossings. With an arc
                     ' and a straight side, it ends on that side instead.
                     If numOfCurves = 1 Then
-                        'Added this condition to fix Quick 2.0 - Item #47 in Bug2766.xlsx
                         evenLitesLines(count) = New LineSegment(pts(0), pts(1))
                     Else
                         evenLitesLines(count) = New LineSegment(pts(0), _
