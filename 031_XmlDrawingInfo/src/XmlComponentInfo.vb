@@ -233,7 +233,7 @@ Friend NotInheritable Class XmlComponentInfo
 					ElseIf localName = "framingWidth" Then
 						Me.FramingWidth = XmlConvert.ToDouble(reader.ReadString())
 					ElseIf localName = "height" Then
-						CType(Me, DrawingInfo).Height = XmlConvert.ToDouble(reader.ReadString())
+						Me.Height = XmlConvert.ToDouble(reader.ReadString())
 					ElseIf localName = "horizontalOrientation" Then
 						Try
 							' A name missing from the table unboxes to the enum's zero value.
@@ -249,7 +249,7 @@ Friend NotInheritable Class XmlComponentInfo
 						Try
 							' A unit name other than "inch" or "mm" unboxes to the enum's zero
 							' value.
-							CType(Me, DrawingInfo).DrawingUnit = DirectCast(m_drawingUnitTypes(reader.ReadString().ToLower()), MeasurementUnit)
+							Me.DrawingUnit = DirectCast(m_drawingUnitTypes(reader.ReadString().ToLower()), MeasurementUnit)
 						Catch
 							Throw
 						End Try
@@ -266,7 +266,7 @@ Friend NotInheritable Class XmlComponentInfo
 							Throw
 						End Try
 					ElseIf localName = "width" Then
-						CType(Me, DrawingInfo).Width = XmlConvert.ToDouble(reader.ReadString())
+						Me.Width = XmlConvert.ToDouble(reader.ReadString())
 					ElseIf localName = "radialWidth" Then
 						Me.RadialWidth = XmlConvert.ToDouble(reader.ReadString())
 					ElseIf localName = "radius" Then
@@ -294,7 +294,7 @@ Friend NotInheritable Class XmlComponentInfo
 					If reader.LocalName = "dlo" Then
 						Dim dloInfo As New XmlDloInfo(reader)
 						' Openings are keyed by their position value.
-						Call Me.DLOInfoCollection.Add(dloInfo.Position, CType(dloInfo, DrawingElementInfo.DLOInfo))
+						Call Me.DLOInfoCollection.Add(dloInfo.Position, dloInfo)
 					End If
 				Case XmlNodeType.EndElement
 					' The end depth equals the dloList start depth only at its own end tag.
