@@ -40,7 +40,7 @@ Namespace Decorators
             Dim width As Double
             ' The outline is told apart by how many edge curves it has: 2, 3 or 4. Any other count
             ' matches no Case, and the returned Curves then holds only Nothing entries.
-            Dim count As Int32 = CType(curves, Collections.CollectionBase).Count
+            Dim count As Int32 = curves.Count
             Dim pathPos As Integer = 0
             ' Each interior bar is stored as its two edge lines, so there are two slots per bar.
             ' Example: 3 wide by 2 high gives (1 + 2) * 2 = 6 slots, and 1 by 1 gives an empty

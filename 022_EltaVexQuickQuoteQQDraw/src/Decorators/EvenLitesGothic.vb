@@ -37,7 +37,7 @@ Namespace Decorators
             'litesHigh = number_of_lites
             'pixels in a barWidth + 1 pixel
             Dim width As Double
-            Dim count As Int32 = CType(curves, Collections.CollectionBase).Count
+            Dim count As Int32 = curves.Count
             Dim pathPos As Integer = 0
             Dim _DrawingPath(0 To ((litesHigh - 1 + litesWide - 1) * 2) - 1) As Curve
             ' Curves must come in this fixed order: two circle segments, then three line segments.
