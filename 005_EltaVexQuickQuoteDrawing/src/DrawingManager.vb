@@ -284,7 +284,7 @@ ErrSection:
 
 
         'initialize window type
-        Me.m_winType = CType(Nothing, WindowTypes)
+        Me.m_winType = Nothing
 
         'exit function if passed item doesn't have a drawing
         If String.IsNullOrEmpty(irDetail.BLDrawName) OrElse String.Equals(irDetail.BLDrawName, "N/A", StringComparison.OrdinalIgnoreCase) Then
