@@ -178,7 +178,7 @@ Friend NotInheritable Class XmlComponentInfo
     ''' 5. A null or empty list gives zero, meaning no options.
     ''' </summary>
     Private Function GetDrawingOptions(ByVal optionsList As String) As DrawingOptions
-        Dim options As DrawingOptions = CType(0, DrawingOptions)
+        Dim options As DrawingOptions = DrawingOptions.None
         If Not String.IsNullOrEmpty(optionsList) Then
             Dim optionNames() As String = optionsList.Split(" "c)
             Dim optionName As String
