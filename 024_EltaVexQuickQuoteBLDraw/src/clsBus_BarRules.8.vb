@@ -187,7 +187,7 @@ Partial Friend Class clsBus_BarRules
                                 ' Only a value already typed Double is used. Any other type,
                                 ' numeric text included, falls back to 4.0, whereas PRAIRIEPD
                                 ' parses text with Val.
-                                If VarType(CObj(lc1.DimensionV)) = VariantType.Double Then
+                                If VarType(lc1.DimensionV) = VariantType.Double Then
                                     varArrPlus(0) = CDbl(lc1.DimensionV)
                                 Else
                                     varArrPlus(0) = 4.0
@@ -204,7 +204,7 @@ Partial Friend Class clsBus_BarRules
                             Case arr1DLO(I).StartsWith("PRAIRIE", StringComparison.OrdinalIgnoreCase)
                                 ReDim varArrPlus(2)
                                 Dim lc2 As IBLLineItem = g_clsLineItems.Item(g_sKeyName)
-                                If VarType(CObj(lc2.DimensionV)) = VariantType.Double Then
+                                If VarType(lc2.DimensionV) = VariantType.Double Then
                                     varArrPlus(0) = CDbl(lc2.DimensionV)
                                 Else
                                     varArrPlus(0) = 4.0
