@@ -147,7 +147,7 @@ ErrorHandler:
         Dim dEdge2EndY As Double
         Dim dLeftX As Double
         Dim dLeftY As Double
-        Dim bInvalidBar As Boolean
+        Dim bDrawBar As Boolean
         Dim bInsideDLO As Boolean
         Dim iCount As Integer
         Dim iLitePtrIndex As Integer
@@ -277,16 +277,16 @@ ErrorHandler:
 
                                     ' When the point failed validation, MsgInvalidBar decides
                                     ' whether the bar is drawn anyway. A True result here means
-                                    ' "draw", whatever the variable's name suggests.
+                                    ' "draw".
                                     If bInsideDLO = False Then
-                                        bInvalidBar = MsgInvalidBar()
+                                        bDrawBar = MsgInvalidBar()
                                     Else
-                                        bInvalidBar = True
+                                        bDrawBar = True
                                         ' A bar that validated clears any earlier error code.
                                         m_BLErrorCode = 0
                                     End If
 
-                                    If bInvalidBar = True Then
+                                    If bDrawBar = True Then
                                         DrawFullBar = g_cTGData.CreateBarsHVA(dEdge1StartX, dEdge1StartY, dEdge1EndX, dEdge1EndY, dEdge2StartX, dEdge2StartY, dEdge2EndX, dEdge2EndY, BarWorkTypes.BarWorkHor)
                                     End If
 
@@ -352,13 +352,13 @@ ErrorHandler:
                                     dEdge2EndY = RndDbl(dEdge2EndY, 4)
 
                                     If Not bInsideDLO Then
-                                        bInvalidBar = MsgInvalidBar()
+                                        bDrawBar = MsgInvalidBar()
                                     Else
-                                        bInvalidBar = True
+                                        bDrawBar = True
                                         m_BLErrorCode = 0
                                     End If
 
-                                    If bInvalidBar = True Then
+                                    If bDrawBar = True Then
                                         DrawFullBar = g_cTGData.CreateBarsHVA(dEdge1StartX, dEdge1StartY, dEdge1EndX, dEdge1EndY, dEdge2StartX, dEdge2StartY, dEdge2EndX, dEdge2EndY, BarWorkTypes.BarWorkVert)
                                     End If
                             End Select

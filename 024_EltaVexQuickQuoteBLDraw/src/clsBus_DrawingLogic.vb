@@ -1176,15 +1176,15 @@ ErrHnd:
                                 nFound1 = InStr(1, sLiteType, "Uneven", CompareMethod.Text)
                                 nFound2 = InStr(1, sLiteType, "Special", CompareMethod.Text)
                                 nFound3 = InStr(1, sLiteType, "Cut", CompareMethod.Text)
-                                ' bSpecial is True only when the lite type contains none of
-                                ' "Uneven", "Special" or "Cut" (any case). Despite its name, a
-                                ' lite type such as "Uneven 2x2" makes it False.
-                                Dim bSpecial As Boolean = If(nFound1 <> 0 OrElse nFound2 <> 0 OrElse nFound3 <> 0, False, True)
+                                ' bNotSpecial is True only when the lite type contains none of
+                                ' "Uneven", "Special" or "Cut" (any case), so a lite type such
+                                ' as "Uneven 2x2" makes it False.
+                                Dim bNotSpecial As Boolean = If(nFound1 <> 0 OrElse nFound2 <> 0 OrElse nFound3 <> 0, False, True)
                                 Dim bDimension As Boolean = If(String.Equals(sDimension, "NONE", StringComparison.OrdinalIgnoreCase) OrElse String.IsNullOrEmpty(sDimension), False, True)
                                 ' Default bars also need HaveLWLH to find lite or SMR counts,
                                 ' radius lights, or a grid window type. Without them the
                                 ' drawing stays without bars.
-                                If bSpecial OrElse bDimension Then
+                                If bNotSpecial OrElse bDimension Then
                                     If HaveLWLH() Then
                                         g_cBusBars.DoDefaultBars()
                                         g_cTGData.DeselectBar(-1)

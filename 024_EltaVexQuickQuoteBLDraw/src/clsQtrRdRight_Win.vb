@@ -66,7 +66,7 @@ ByRef wAnchor() As Anchor)
     Dim wStartX As Double
     Dim wEndX As Double
     Dim wLL_Horiz As WW.Cad.Model.Entities.DxfLine
-    Dim wLR_Vertical As WW.Cad.Model.Entities.DxfLine
+    Dim wLL_Vertical As WW.Cad.Model.Entities.DxfLine
     Dim dEntIdx As Integer
     Dim sSource As String
 
@@ -77,11 +77,11 @@ ByRef wAnchor() As Anchor)
     m_vaOuterArcInfo = New List(Of OuterArcInfo)
 
     wLL_Horiz = Nothing
-    wLR_Vertical = Nothing
+    wLL_Vertical = Nothing
 
     Call FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, wLL_Horiz, 0.05, True, True)
-    ' Despite its name, wLR_Vertical holds the jamb found at llcX, the left edge.
-    Call FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, wLR_Vertical, 0.05, True, True)
+    ' wLL_Vertical is the jamb found at llcX, the left edge.
+    Call FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, wLL_Vertical, 0.05, True, True)
 
     Call FindOutsideArc(wLL_Horiz.Start.X, wLL_Horiz.End.X, wOuterArc, 0.05, dEntIdx, -99999999.99999, 99999999.99999, True, True)
 
@@ -99,7 +99,7 @@ ByRef wAnchor() As Anchor)
 
     wAnchor(1).RefX = wEndX
     ' Y is the end of the left jamb. It maps to DimB, which equals DimA after the squaring above.
-    wAnchor(1).RefY = wLR_Vertical.End.Y
+    wAnchor(1).RefY = wLL_Vertical.End.Y
     wAnchor(1).NewRefX = DimA
     wAnchor(1).NewRefY = DimB
 

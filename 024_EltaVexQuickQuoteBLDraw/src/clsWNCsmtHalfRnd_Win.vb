@@ -66,29 +66,27 @@ Friend Class clsWNCsmtHalfRnd_Win
 
             Dim wParams As OuterArcInfo
             Dim dX1 As Double, dY1 As Double, dX2 As Double, dY2 As Double, dX3 As Double, dY3 As Double
-            Dim OuterAIndex As Integer, LeftOuterL As DxfLine, BottomOuterL As DxfLine, ArcOut As DxfArc
+            Dim OuterAIndex As Integer, BottomOuterL As DxfLine, LeftOuterL As DxfLine, ArcOut As DxfArc
             ArcOut = Nothing
-            LeftOuterL = Nothing
             BottomOuterL = Nothing
+            LeftOuterL = Nothing
 
-            ' Despite the names, BottomOuterL gets the vertical edge at llcX and LeftOuterL the
-            ' horizontal edge at llcY.
-            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, BottomOuterL, 0.05, True, True) 'left
-            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, LeftOuterL, 0.05, True, True) 'bottom
+            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, LeftOuterL, 0.05, True, True) 'left
+            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, BottomOuterL, 0.05, True, True) 'bottom
 
             ' Searches the bottom edge's X span with Y bounds wide enough to take any height.
-            FindOutsideArc(LeftOuterL.Start.X, LeftOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True) 'top arc
+            FindOutsideArc(BottomOuterL.Start.X, BottomOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True) 'top arc
 
             With wAnchor(0)
-                .RefX = LeftOuterL.Start.X
-                .RefY = BottomOuterL.Start.Y
+                .RefX = BottomOuterL.Start.X
+                .RefY = LeftOuterL.Start.Y
                 .NewRefX = 0
                 .NewRefY = 0
             End With
 
             'refx,refy start at top of arc, go cw
             With wAnchor(1)
-                .RefX = LeftOuterL.End.X
+                .RefX = BottomOuterL.End.X
                 .RefY = ArcHighPoint(OuterAIndex)
                 .NewRefX = DimA
                 .NewRefY = DimC
@@ -98,7 +96,7 @@ Friend Class clsWNCsmtHalfRnd_Win
             With wAnchor(2)
                 .RefX = wAnchor(0).RefX
                 ' Top of the left vertical, where the arc springs.
-                .RefY = BottomOuterL.End.Y
+                .RefY = LeftOuterL.End.Y
                 .NewRefX = 0
                 .NewRefY = DimB
             End With

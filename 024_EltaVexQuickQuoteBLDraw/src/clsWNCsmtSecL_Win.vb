@@ -58,30 +58,28 @@ Friend Class clsWNCsmtSecL_Win
             'dimA is the offset, dimb is the SH (excluding head), C is SW Height, D is LS height
             Dim wParams As OuterArcInfo
             Dim dX1 As Double, dY1 As Double, dX2 As Double, dY2 As Double, dX3 As Double, dY3 As Double
-            Dim OuterAIndex As Integer, LeftOuterL As DxfLine, BottomOuterL As DxfLine, RightOuterL As DxfLine, ArcOut As DxfArc
+            Dim OuterAIndex As Integer, BottomOuterL As DxfLine, LeftOuterL As DxfLine, RightOuterL As DxfLine, ArcOut As DxfArc
             RightOuterL = Nothing
-            BottomOuterL = Nothing
             LeftOuterL = Nothing
+            BottomOuterL = Nothing
             ArcOut = Nothing
-            ' Despite the names, BottomOuterL gets the vertical edge at llcX and LeftOuterL the
-            ' horizontal edge at llcY.
-            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, BottomOuterL, 0.05, True, True) 'left vert
-            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, LeftOuterL, 0.05, True, True) 'bottom hrz
+            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, LeftOuterL, 0.05, True, True) 'left vert
+            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, BottomOuterL, 0.05, True, True) 'bottom hrz
             ' The right vertical is looked up at the far end of the bottom edge, so the bottom
             ' edge must be found first.
-            FindOutsideLine(LeftOuterL.End.X, MidevioLineTypes.Vertical, 0, RightOuterL, 0.05, True, True) 'Right vert
-            FindOutsideArc(LeftOuterL.Start.X, LeftOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True) 'topArc
+            FindOutsideLine(BottomOuterL.End.X, MidevioLineTypes.Vertical, 0, RightOuterL, 0.05, True, True) 'Right vert
+            FindOutsideArc(BottomOuterL.Start.X, BottomOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True) 'topArc
 
             With wAnchor(0)
-                .RefX = LeftOuterL.Start.X
-                .RefY = BottomOuterL.Start.Y
+                .RefX = BottomOuterL.Start.X
+                .RefY = LeftOuterL.Start.Y
                 .NewRefX = 0
                 .NewRefY = 0
             End With
 
             'refx,refy start at top of arc, go cw
             With wAnchor(1)
-                .RefX = LeftOuterL.End.X
+                .RefX = BottomOuterL.End.X
                 ' Top of the right vertical, mapped to (DimA, DimD).
                 .RefY = RightOuterL.End.Y
                 .NewRefX = DimA
@@ -92,7 +90,7 @@ Friend Class clsWNCsmtSecL_Win
             With wAnchor(2)
                 .RefX = wAnchor(0).RefX
                 ' Top of the left vertical, mapped to (0, DimB).
-                .RefY = BottomOuterL.End.Y
+                .RefY = LeftOuterL.End.Y
                 .NewRefX = 0
                 .NewRefY = DimB
             End With

@@ -62,31 +62,29 @@ Friend Class clsWNCsmtSecR_Win
             'dimA is the offset, dimb is the SH (excluding head)
             Dim wParams As OuterArcInfo
             Dim dX1 As Double, dY1 As Double, dX2 As Double, dY2 As Double, dX3 As Double, dY3 As Double
-            Dim OuterAIndex As Integer, LeftOuterL As DxfLine, BottomOuterL As DxfLine, RightOuterL As DxfLine, ArcOut As DxfArc
-            BottomOuterL = Nothing
+            Dim OuterAIndex As Integer, BottomOuterL As DxfLine, LeftOuterL As DxfLine, RightOuterL As DxfLine, ArcOut As DxfArc
             LeftOuterL = Nothing
+            BottomOuterL = Nothing
             RightOuterL = Nothing
             ArcOut = Nothing
-            ' Despite the names, BottomOuterL gets the vertical edge at llcX and LeftOuterL the
-            ' horizontal edge at llcY.
-            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, BottomOuterL, 0.05, True, True) 'left vert
-            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, LeftOuterL, 0.05, True, True) 'bottom hrz
-            FindOutsideLine(LeftOuterL.End.X, MidevioLineTypes.Vertical, 0, RightOuterL, 0.05, True, True) 'Right vert
-            FindOutsideArc(LeftOuterL.Start.X, LeftOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True)
+            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, LeftOuterL, 0.05, True, True) 'left vert
+            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, BottomOuterL, 0.05, True, True) 'bottom hrz
+            FindOutsideLine(BottomOuterL.End.X, MidevioLineTypes.Vertical, 0, RightOuterL, 0.05, True, True) 'Right vert
+            FindOutsideArc(BottomOuterL.Start.X, BottomOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True)
 
             With wAnchor(0)
-                .RefX = LeftOuterL.Start.X
-                .RefY = BottomOuterL.Start.Y
+                .RefX = BottomOuterL.Start.X
+                .RefY = LeftOuterL.Start.Y
                 .NewRefX = 0
                 .NewRefY = 0
             End With
 
             'refx,refy start at top of arc, go cw
             With wAnchor(1)
-                .RefX = LeftOuterL.End.X
+                .RefX = BottomOuterL.End.X
                 ' Right-edge X paired with the top of the left vertical, whose height goes to
                 ' DimD.
-                .RefY = BottomOuterL.End.Y
+                .RefY = LeftOuterL.End.Y
                 .NewRefX = DimA
                 .NewRefY = DimD
 

@@ -62,28 +62,26 @@ Friend Class clsWNHalfRnd2Wide_Win
             'dimA is the offset, dimb is the SH (excluding head)
             Dim wParams As OuterArcInfo
             Dim dX1 As Double, dY1 As Double, dX2 As Double, dY2 As Double, dX3 As Double, dY3 As Double
-            Dim OuterAIndex As Integer, LeftOuterL As DxfLine, BottomOuterL As DxfLine, ArcOut As DxfArc
+            Dim OuterAIndex As Integer, BottomOuterL As DxfLine, LeftOuterL As DxfLine, ArcOut As DxfArc
             ArcOut = Nothing
-            LeftOuterL = Nothing
             BottomOuterL = Nothing
+            LeftOuterL = Nothing
 
-            ' Despite the names, BottomOuterL gets the vertical edge at llcX and LeftOuterL the
-            ' horizontal edge at llcY.
-            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, BottomOuterL, 0.05, True, True) 'left
-            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, LeftOuterL, 0.05, True, True) 'bottom
+            FindOutsideLine(llcX, MidevioLineTypes.Vertical, 0, LeftOuterL, 0.05, True, True) 'left
+            FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, BottomOuterL, 0.05, True, True) 'bottom
 
-            FindOutsideArc(LeftOuterL.Start.X, LeftOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True) 'top
+            FindOutsideArc(BottomOuterL.Start.X, BottomOuterL.End.X, ArcOut, 0.05, OuterAIndex, -99999999.99999, 99999999.99999, True, True) 'top
 
             With wAnchor(0)
-                .RefX = LeftOuterL.Start.X
-                .RefY = BottomOuterL.Start.Y
+                .RefX = BottomOuterL.Start.X
+                .RefY = LeftOuterL.Start.Y
                 .NewRefX = 0
                 .NewRefY = 0
             End With
 
             'refx,refy start at top of arc, go cw
             With wAnchor(1)
-                .RefX = LeftOuterL.End.X
+                .RefX = BottomOuterL.End.X
                 .RefY = ArcHighPoint(OuterAIndex)
                 .NewRefX = DimA
                 .NewRefY = DimC
@@ -100,7 +98,7 @@ Friend Class clsWNHalfRnd2Wide_Win
 
             With wAnchor(3)
                 .RefX = wAnchor(0).RefX
-                .RefY = BottomOuterL.End.Y
+                .RefY = LeftOuterL.End.Y
                 .NewRefX = 0
                 .NewRefY = DimB
             End With
