@@ -34,7 +34,7 @@ namespace EltaVex.Generics
 		{
 			get
 			{
-				return (baseType)m_defaultProvider;
+				return m_defaultProvider;
 			}
 		}
 
@@ -42,7 +42,7 @@ namespace EltaVex.Generics
 		{
 			get
 			{
-				return (baseTypeCollection)m_providers;
+				return m_providers;
 			}
 		}
 	}

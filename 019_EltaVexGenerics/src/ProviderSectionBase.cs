@@ -28,7 +28,7 @@ namespace EltaVex.Generics
 			}
 			set
 			{
-				base["default"] = (string)value;
+				base["default"] = value;
 			}
 		}
 	}
