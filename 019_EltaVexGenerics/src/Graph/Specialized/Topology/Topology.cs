@@ -27,19 +27,19 @@ namespace EltaVex.Generics.Graph.Specialized.Topology
             // NullReferenceException.
             var doc = XDocument.Parse(topologyXml);
 
-            var dataSourcesTuple = doc.Root.Element(ns + "dataSources")
+            var dataSources = doc.Root.Element(ns + "dataSources")
                                      .Elements()
                                      .Select(dataSourceNode => new DataSourceTopoNode(dataSourceNode));
  
-            var servivesTuple = doc.Root.Element(ns + "services")
+            var services = doc.Root.Element(ns + "services")
                                    .Elements()
                                    .Select(serviceNode => new ServiceTopoNode(serviceNode));
         
-            var linksTuple = doc.Root.Element(ns + "links")
+            var edges = doc.Root.Element(ns + "links")
                                  .Elements()
                                  .Select(linkNode => BuildEdge(linkNode));
 
-            Load(dataSourcesTuple, servivesTuple, linksTuple);
+            Load(dataSources, services, edges);
         }
 
         /// <summary>
