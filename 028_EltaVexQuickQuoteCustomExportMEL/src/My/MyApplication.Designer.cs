@@ -4,7 +4,7 @@ namespace EltaVex.QuickQuote.CustomExport.MELNEZA.My
     using Microsoft.VisualBasic.ApplicationServices;
     using Interop = Microsoft.VisualBasic.CompilerServices.Utils;
     using System.ComponentModel;
-    [EditorBrowsable((EditorBrowsableState)(EditorBrowsableState.Never))]
+    [EditorBrowsable(EditorBrowsableState.Never)]
     [GeneratedCode("MyTemplate", "14.0.0.0")]
     internal class MyApplication : ApplicationBase
     {

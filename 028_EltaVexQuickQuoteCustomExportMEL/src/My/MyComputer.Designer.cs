@@ -6,10 +6,10 @@ namespace EltaVex.QuickQuote.CustomExport.MELNEZA.My
     using System.ComponentModel;
     using System.Diagnostics;
     [GeneratedCode("MyTemplate", "14.0.0.0")]
-    [EditorBrowsable((EditorBrowsableState)(EditorBrowsableState.Never))]
+    [EditorBrowsable(EditorBrowsableState.Never)]
     internal class MyComputer : Computer
     {
-        [EditorBrowsable((EditorBrowsableState)(EditorBrowsableState.Never)), DebuggerHidden()]
+        [EditorBrowsable(EditorBrowsableState.Never), DebuggerHidden()]
         public MyComputer() : base()
         {
         }

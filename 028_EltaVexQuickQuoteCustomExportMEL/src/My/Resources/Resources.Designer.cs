@@ -19,7 +19,7 @@ namespace EltaVex.QuickQuote.CustomExport.MELNEZA.My.Resources
 
         private static System.Globalization.CultureInfo resourceCulture;
 
-        [EditorBrowsable((EditorBrowsableState)(EditorBrowsableState.Advanced))]
+        [EditorBrowsable(EditorBrowsableState.Advanced)]
         internal static ResourceManager ResourceManager
         {
             get
@@ -33,7 +33,7 @@ namespace EltaVex.QuickQuote.CustomExport.MELNEZA.My.Resources
             }
         }
 
-        [EditorBrowsable((EditorBrowsableState)(EditorBrowsableState.Advanced))]
+        [EditorBrowsable(EditorBrowsableState.Advanced)]
         internal static System.Globalization.CultureInfo Culture
         {
             get
