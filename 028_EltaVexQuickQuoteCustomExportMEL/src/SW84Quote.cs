@@ -50,10 +50,9 @@ lineitem.LineNumber.ToString("00000000");
             }
             char x;
             string s = string.Empty;
-            var loopTo = telephoneNumber.Length - 1;
             // Only digits are kept, and the loop stops at 10. For example, "(555) 123-4567 x89"
             // becomes "5551234567".
-            for (int i = 0; i <= loopTo; i += 1)
+            for (int i = 0; i <= telephoneNumber.Length - 1; i += 1)
             {
                 x = telephoneNumber[i];
                 if (char.IsNumber(x))
