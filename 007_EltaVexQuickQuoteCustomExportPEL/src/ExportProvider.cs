@@ -190,9 +190,8 @@ namespace EltaVex.QuickQuote.CustomExport.PELVAVIO
             m_bldr.AppendFormat("\"{0}\",\"{1}\",\"{2}\",\"{3}\",\"{4}\",\"{5}\",\"{6}\",\"{7}\"", q.QuoteNumber, quoteDate, shipToName, shipToAddress, shipToCity, shipToState, shipToZip, comments);
             m_bldr.AppendLine();
 
-            foreach (var d in q.Details)
+            foreach (var detail in q.Details)
             {
-                var detail = d;
                 // Lines of item type "Z" and mull sublines are left out, so only real line items
                 // produce rows.
                 if (StringType.StrCmp(detail.ItemType, "Z", false) == 0)
