@@ -221,7 +221,7 @@ Public NotInheritable Class EmailFunctions
                             ' fDeleteOld is False because the block from AllocHGlobal holds no
                             ' earlier structures. True would try to free whatever bytes it
                             ' happened to contain.
-                            Marshal.StructureToPtr(mapiDesc, CType(ptr, IntPtr), False)
+                            Marshal.StructureToPtr(mapiDesc, ptr, False)
                             ptr += size
                         Next
                     End If
@@ -252,7 +252,7 @@ Public NotInheritable Class EmailFunctions
                             Dim itemSize As Integer = Marshal.SizeOf(t)
                             Dim pointer As IntPtr = m_handle
                             For i As Integer = 0 To m_count - 1
-                                Marshal.DestroyStructure(CType(pointer, IntPtr), t)
+                                Marshal.DestroyStructure(pointer, t)
                                 pointer += itemSize
                             Next
                             Marshal.FreeHGlobal(m_handle)
@@ -302,7 +302,7 @@ Public NotInheritable Class EmailFunctions
                             ' full path the mail client reads from.
                             mapiDesc.name = IO.Path.GetFileName(path)
                             mapiDesc.path = path
-                            System.Runtime.InteropServices.Marshal.StructureToPtr(mapiDesc, CType(ptr, IntPtr), False)
+                            System.Runtime.InteropServices.Marshal.StructureToPtr(mapiDesc, ptr, False)
                             ptr += size
                         Next
                     End If
@@ -329,7 +329,7 @@ Public NotInheritable Class EmailFunctions
                             Dim itemSize As Integer = Marshal.SizeOf(t)
                             Dim pointer As IntPtr = m_handle
                             For i As Integer = 0 To m_count - 1
-                                Marshal.DestroyStructure(CType(pointer, IntPtr), t)
+                                Marshal.DestroyStructure(pointer, t)
                                 pointer += itemSize
                             Next
                             Marshal.FreeHGlobal(m_handle)
