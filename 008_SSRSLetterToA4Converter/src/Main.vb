@@ -78,7 +78,7 @@ Public Module Main
         Dim pk As PaperKind
         ' Missing or unparsable sizes fall back to A4. The converter supports only A4, so any
         ' other parsed kind fails inside Convert.
-        If Not settings.ContainsKey(size) OrElse (settings.ContainsKey(size) AndAlso Not [Enum].TryParse(Of PaperKind)(CType(settings(size), String), pk)) Then
+        If Not settings.ContainsKey(size) OrElse (settings.ContainsKey(size) AndAlso Not [Enum].TryParse(Of PaperKind)(settings(size), pk)) Then
             pk = PaperKind.A4
         Else
             pk = CType([Enum].Parse(GetType(PaperKind), settings(size), False), PaperKind)
