@@ -197,8 +197,7 @@ Partial Friend Class CDBDriver
         End Using
 
         If TypeOf detail Is Detail Then
-            Dim cDetail = DirectCast(detail, Detail)
-            cDetail.ItemID = returnID
+            detail.ItemID = returnID
         End If
 
         Return returnID

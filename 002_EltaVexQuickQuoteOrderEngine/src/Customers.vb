@@ -84,7 +84,7 @@ ErrorHandler:
             ' FIRST WE TRY VIA THE ARRAY BOUNDS AS WHEN WORKING WITH ONLINE CUSTOMERS
             '  THE "ItemID" WILL BE THE "INDEX"
             If index >= 0 And index <= Me.Count - 1 Then
-                rCustomer = MyBase.Item(CType(index, Integer))
+                rCustomer = MyBase.Item(index)
             End If
             '
             If rCustomer Is Nothing Then
@@ -287,7 +287,7 @@ ErrorHandler:
             Me.Add(CustomerToSave)
         Else
             'return the customer object
-            CustomerToSave = Me.Item(Customer.ItemIdToKey(CInt(iCustomerId)))
+            CustomerToSave = Me.Item(Customer.ItemIdToKey(iCustomerId))
         End If
         ICustomerCollection_Add = CustomerToSave
 

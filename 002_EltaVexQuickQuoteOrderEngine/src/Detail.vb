@@ -979,7 +979,7 @@ ErrLabel:
             ' The repository is rebuilt when it is missing or does not cover the current catalog,
             ' so changing the catalog through SetCatalogID leads to a fresh load on the next read.
             If m_discounts Is Nothing OrElse
-                CBool(m_discounts.ContainsCatalog(m_catalogId)) = False Then
+                m_discounts.ContainsCatalog(m_catalogId) = False Then
                 m_discounts = New DiscountRepository
 
                 ' With no catalog the new repository stays empty.
