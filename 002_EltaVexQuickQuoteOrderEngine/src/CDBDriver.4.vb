@@ -26,7 +26,6 @@ Partial Friend Class CDBDriver
         Dim lineNum As Integer
         Dim printDetail As String
 
-        'TFS#2663: Caution - Green Items Added to Approved
         '8/13/2010 Added code to Loop through any two dimensional arrays and concatenate the values
 
         'Convert any arrays to string for database.
