@@ -36,7 +36,7 @@ Namespace Global.Eltavex.OrderEntry.Services.Models
             ' A new ID keeps the original and the copy distinct when both sit in the same
             ' collection or store.
             ret.ID = System.Guid.NewGuid()
-            Return CType(ret, Interfaces.Container.IItemData)
+            Return ret
         End Function
 
         #Region "Implements ICloneable"
