@@ -424,7 +424,7 @@ Public Class HttpRequest
         state.request = mrWebRequest
 
         ' Issue the async dowload request and check for timeouts
-        Dim asyncResult As IAsyncResult = CType(mrWebRequest.BeginGetResponse(New AsyncCallback(AddressOf RespCallback), state), IAsyncResult)
+        Dim asyncResult As IAsyncResult = mrWebRequest.BeginGetResponse(New AsyncCallback(AddressOf RespCallback), state)
         ' executeOnlyOnce is True, so TimeoutCallback fires once: either when the response
         ' arrives or after DefaultTimeout. The request is passed as state, so the abort
         ' targets this request even if mrWebRequest is replaced later.

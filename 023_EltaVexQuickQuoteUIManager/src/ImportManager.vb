@@ -2351,15 +2351,15 @@ ErrorHandler:
                 If MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Countries.Contains(countryText) Then
                     ' Check State belongs to Country
                     If stateText <> "--" Then
-                        Dim excountry As ICountry = CType(MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Countries(countryText), ICountry)
+                        Dim excountry As ICountry = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Countries(countryText)
                         If MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States.Contains(stateText) Then
                             Dim stateFullCode As String = String.Format("{0}-{1}", countryText, stateText)
                             Dim exstate As IState = Nothing
                             If MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States.Contains(stateFullCode) Then
-                                exstate = CType(MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States(stateFullCode), IState)
+                                exstate = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States(stateFullCode)
                             End If
                             If exstate Is Nothing Then
-                                exstate = CType(MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States(stateText), IState)
+                                exstate = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States(stateText)
                             End If
                             If exstate Is Nothing Then
                                 stateText = "--"
@@ -2378,7 +2378,7 @@ ErrorHandler:
                     If MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States.Contains(stateText) Then
                         ' With an unknown country and a known state, the state's country is used.
                         ' With both unknown, both become "--".
-                        countryText = CType(MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States(stateText), IState).Country
+                        countryText = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.States(stateText).Country
                     Else
                         countryText = "--"
                         stateText = "--"

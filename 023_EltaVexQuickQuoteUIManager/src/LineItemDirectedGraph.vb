@@ -77,7 +77,7 @@ Public Class LineItemDirectedGraph
         End If
         ' The child's height is the tallest chain below it plus its own height. For example, a
         ' 20 inch node with children of 30 and 24 inches gives 50.
-        Return outGoingEdgesFromSource.Select(Function(edge) Me.GetHeightOfChild(DirectCast(edge.DestinationNode, ILineItemNodeBase))).Max() + nodeHeight
+        Return outGoingEdgesFromSource.Select(Function(edge) Me.GetHeightOfChild(edge.DestinationNode)).Max() + nodeHeight
     End Function
 
     Public Function GetHorizontalSubGraph() As ILineItemDirectedGraph Implements ILineItemDirectedGraph.GetHorizontalSubGraph

@@ -509,7 +509,7 @@ ErrorHandler:
                     forceVATRecalc = True
 
                     ' The detail needs to know the correct discounts.
-                    catalog = MyQuickQuoteContainerProperty.QQContainer.CatalogManager.Catalogs(CType(d.CatalogID, Guid))
+                    catalog = MyQuickQuoteContainerProperty.QQContainer.CatalogManager.Catalogs(d.CatalogID)
 
                     If Not catalog Is Nothing Then
                         Dim v_Catalog = d.CatalogID

@@ -20,7 +20,7 @@ Public NotInheritable Class SystemFunctions
             Case Keys.ControlKey, Keys.LControlKey, Keys.RControlKey : down = (Control.ModifierKeys And Keys.Control) <> 0
             Case Keys.Menu, Keys.LMenu, Keys.RMenu : down = (Control.ModifierKeys And Keys.Alt) <> 0
         End Select
-        Return If(down, CShort(&H8000S), 0S)
+        Return If(down, &H8000S, 0S)
     End Function
 
 End Class
