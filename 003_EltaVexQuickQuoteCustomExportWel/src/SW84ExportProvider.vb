@@ -133,8 +133,8 @@ Partial Public Class SW84ExportProvider
 			Dim etxquotetext As String = My.Computer.FileSystem.ReadAllText(jwETXFile)
 			Dim message As String = String.Empty
 			Dim blockedCustomer As QuickQuote.UIManager.BlockCustomer = Nothing
-			Dim catalogProcessing As Boolean = QuickQuote.UIManager.QuoteFunctions.TrySendEtxToEltaVexOrderEntryWebService(etxquotetext, message, blockedCustomer)
-			If Not catalogProcessing Then
+			Dim sent As Boolean = QuickQuote.UIManager.QuoteFunctions.TrySendEtxToEltaVexOrderEntryWebService(etxquotetext, message, blockedCustomer)
+			If Not sent Then
 				m_logger.Error("Sending the file to JW via the web service failed.  " & message)
 				TaskDialog.Show("The file could not be sent to EltaVex.", MsgBoxStyle.Critical)
 			End If
