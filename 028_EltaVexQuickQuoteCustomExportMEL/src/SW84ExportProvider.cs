@@ -251,7 +251,7 @@ namespace EltaVex.QuickQuote.CustomExport.MELNEZA
 
         private void SendToJW()
         {
-            if (Convert.ToInt32(CustomControls.TaskDialog.TaskDialog.Show("Would you like to send the file to EltaVex?", MsgBoxStyle.YesNo | MsgBoxStyle.Question)) == (int)MsgBoxResult.Yes)
+            if (CustomControls.TaskDialog.TaskDialog.Show("Would you like to send the file to EltaVex?", MsgBoxStyle.YesNo | MsgBoxStyle.Question) == MsgBoxResult.Yes)
             {
                 // With FTP turned off, the web service is skipped and email is used directly.
                 bool sendViaEmail = !m_sendViaFTP;
@@ -271,7 +271,7 @@ namespace EltaVex.QuickQuote.CustomExport.MELNEZA
                         // the user just gets a failure notice.
                         if (!string.IsNullOrEmpty(m_jwEmailAddress))
                         {
-                            if (Convert.ToInt32(CustomControls.TaskDialog.TaskDialog.Show("Sending the file to EltaVex failed.  Would you like to try sending it via email?", MsgBoxStyle.YesNo | MsgBoxStyle.Question)) == (int)MsgBoxResult.Yes)
+                            if (CustomControls.TaskDialog.TaskDialog.Show("Sending the file to EltaVex failed.  Would you like to try sending it via email?", MsgBoxStyle.YesNo | MsgBoxStyle.Question) == MsgBoxResult.Yes)
                             {
                                 sendViaEmail = true;
                             }
