@@ -26,7 +26,6 @@ Partial Friend Class CDBDriver
         Dim lineNum As Integer
         Dim printDetail As String
 
-        'TFS#2663: Caution - Green Items Added to Approved
         '8/13/2010 Added code to Loop through any two dimensional arrays and concatenate the values
 
         'Convert any arrays to string for database.
@@ -197,8 +196,7 @@ Partial Friend Class CDBDriver
         End Using
 
         If TypeOf detail Is Detail Then
-            Dim cDetail = DirectCast(detail, Detail)
-            cDetail.ItemID = returnID
+            detail.ItemID = returnID
         End If
 
         Return returnID
