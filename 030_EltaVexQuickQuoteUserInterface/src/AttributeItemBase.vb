@@ -14,10 +14,8 @@ Partial Public MustInherit Class AttributeItemBase
         'this call is required by the Windows form designer
         InitializeComponent()
 
-        'begin QQ-6069 Attached AttributeItemBase.vb
         uxToolTip.ShowAlways = True
         uxDisabledToolTip.ShowAlways = True
-        'end QQ-6069 Attached AttributeItemBase.vb
     End Sub
 
     ''' <summary>
@@ -43,7 +41,7 @@ Partial Public MustInherit Class AttributeItemBase
         ' area.
         Me.SetStyle(ControlStyles.ResizeRedraw, True)
 
-        'Enable optimized double-buffering on this user control - QQ-5510
+        'Enable optimized double-buffering on this user control
         Me.SetStyle(ControlStyles.UserPaint Or
                     ControlStyles.AllPaintingInWmPaint Or
                     ControlStyles.OptimizedDoubleBuffer, True)
@@ -337,7 +335,7 @@ Partial Public MustInherit Class AttributeItemBase
         AddHandler ctrl.Validating, AddressOf Me.OnTextBoxValidating
     End Sub
 
-    'QQ-5510 need a way to do cleanup of add/remove handler that doesn't have side effects
+    'Need a way to do cleanup of add/remove handler that doesn't have side effects
     Protected Sub DetachTextBoxEventHandlers(ctrl As TextBox)
         ' Removing a handler that was never added does nothing. The delegate built here equals
         ' the one added in the attach method, so the pair matches.
@@ -361,7 +359,7 @@ Partial Public MustInherit Class AttributeItemBase
     End Sub
 
     Protected Sub ConfigureComboBoxControl(comboBoxCtrl As ExtendedComboBox, autoCompleteMode As AutoCompleteMode)
-        'PA-339 this is the family decision from the histroy it was added fir ENT-336 there are no defined standard sizes in ENT (US test team requested changes)
+        'this is the family decision from the histroy; there are no defined standard sizes in ENT (US test team requested changes)
         Dim allowDropDown = True 'used to be environment specific
 
         ' A book-code-only line with a standard-size attribute gets DropDownList, so the user
@@ -405,7 +403,7 @@ Partial Public MustInherit Class AttributeItemBase
         AddHandler ctrl.Click, AddressOf Me.OnLabelClick
     End Sub
 
-    'QQ-5510 need a way to do cleanup of add/remove handler that doesn't have side effects
+    'Need a way to do cleanup of add/remove handler that doesn't have side effects
     Protected Sub DetachLabelControlEventHandlers(ctrl As Label)
         RemoveHandler ctrl.Click, AddressOf Me.OnLabelClick
     End Sub

@@ -207,7 +207,7 @@ Public Class ExtendedComboBox
                 End If
 
             Case &H5 ' WM_SIZE
-                ' DEV-11349 Fewer chances for displaying list item without focus for read/write combo box.
+                ' Fewer chances for displaying list item without focus for read/write combo box.
                 If DropDownStyle = ComboBoxStyle.DropDown AndAlso Items.Count > 0 Then
                     Dim sCurrentText As String
 
@@ -302,8 +302,8 @@ Public Class ExtendedComboBox
     ''' Raises the <see cref="DropDown"/> event.
     ''' </summary>
     ''' <param name="e">An EventArgs that contains the event data.</param>
-    ''' <remarks>A workaround for the Windows 7 binder membership target being updated bug 
-    ''' (DEV-14193, DEV-16128). Under Windows 7 the selected index is always -1 when the combo is 
+    ''' <remarks>A workaround for the Windows 7 binder membership target being updated bug.
+    ''' Under Windows 7 the selected index is always -1 when the combo is 
     ''' first dropped down instead of the value from before. Protect against this by resetting the 
     ''' selected index back to original value.</remarks>
     Protected Overrides Sub OnDropDown(e As System.EventArgs)
@@ -339,7 +339,7 @@ Public Class ExtendedComboBox
         ' Any index other than the corrected one is treated as an unwanted reset. It is reverted
         ' and then reported as committed.
         If SelectedIndex <> m_windows7CorrectedSelectedIndex Then
-            ' Fix Windows 7 selected index bug (DEV-14193, DEV-16128) by resetting the 
+            ' Fix Windows 7 selected index bug by resetting the 
             ' selection back to original value.
             SelectedIndex = m_windows7CorrectedSelectedIndex
             Me.OnSelectionChangeCommitted(e)
@@ -384,7 +384,7 @@ Public Class ExtendedComboBox
             ' when the selection is changed programatically rather than via user interaction
             ' with the control (i.e. clicking with the mouse), keep track of what our 
             ' "appropriate" value should be in case it is reset unexpectedly while
-            ' Windows 7 is handing UI processing (DEV-14193, DEV-16128).
+            ' Windows 7 is handing UI processing.
             m_windows7CorrectedSelectedIndex = Me.SelectedIndex
 
             bCommitted = False
@@ -397,7 +397,7 @@ Public Class ExtendedComboBox
         If Not Me.DroppedDown AndAlso Not bCommitted Then
             If m_processingKeyEventArgs Then
                 ' User made a change using the arraow up/down keys (and perhaps other keys). Trigger
-                ' an OnSelectionChangeCommitted event. (DEV-16599, DEV-18536)
+                ' an OnSelectionChangeCommitted event.
                 Me.OnSelectionChangeCommitted(e)
             End If
         End If
@@ -427,14 +427,14 @@ Public Class ExtendedComboBox
 
             bCommitted = False
         ElseIf m_windows7CorrectedSelectedIndex = -1 AndAlso Not String.IsNullOrEmpty(Me.Text) Then
-            ' May need to fix the selected index based on text (DEV-19071).
+            ' May need to fix the selected index based on text.
             Dim iSelectedIndex As Integer
 
             ' Looks for an exact, case-insensitive match of the text. A result of -1 leaves the
             ' selection unchanged.
             iSelectedIndex = Me.FindStringExact(Me.Text)
             If iSelectedIndex <> -1 Then
-                ' Fix Windows 7 selected index bug (DEV-19016) by resetting the 
+                ' Fix Windows 7 selected index bug by resetting the 
                 ' selection back to original value based on the text in the control.
                 Me.SelectedIndex = iSelectedIndex
 

@@ -386,7 +386,7 @@ ErrHandler:
 
 			If oSKU IsNot Nothing Then bSKUData = oSKU.Read
 
-			'YS4954: need to ensure we clear the price information if no sku data was returned to prevent the price from being applied
+			'Need to ensure we clear the price information if no sku data was returned to prevent the price from being applied
 			If Not bSKUData Then
 				m_detail.BaseListPrice = 0
 				m_detail.BaseNetPrice = 0
@@ -638,7 +638,7 @@ ErrHandler:
 		Dim y As Integer = 0
 		Dim z As Integer = 0
 
-		'YS4954: this function needs to return the number of name/value pairs contained in the resonse string
+		'This function needs to return the number of name/value pairs contained in the resonse string
 		Dim cntr As Integer = 0
 
 		' Parses "name=value,name=value" using 1-based InStr and Mid. For "A=1,B=2", the first
@@ -687,7 +687,7 @@ ErrHandler:
 
 		Dim names(-1) As String, values(-1) As String, cnt As Integer
 
-		'YS4954: get all of the parts data into a data table
+		'Get all of the parts data into a data table
 		Dim dtSource As New DataTable(uxGenericComboBox.Text)
 
 		cnt = NamesValuesFromResStr(columnDescriptionList, names, values)
@@ -766,7 +766,7 @@ ErrHandler:
 
 		End While
 
-		'YS4954: make sure that any previously retrieved data is disposed to ensure no memory leaks
+		'Make sure that any previously retrieved data is disposed to ensure no memory leaks
 		If m_partsListData IsNot Nothing Then
 			m_partsListData.Dispose()
 			m_partsListData = Nothing

@@ -366,7 +366,7 @@ PROC_ERR:
 	Private Function IsValidDoorCode() As Boolean
 		Const PROC As String = "FItem.DoorCodeIsValid"
 
-		'IP-10010: Door code is mandatory and must match the required pattern.
+		'Door code is mandatory and must match the required pattern.
 		On Error GoTo PROC_ERR
 		Dim errorMsg As String = String.Empty
 
@@ -589,7 +589,7 @@ PROC_ERR:
 		'Stox
 		If String.Equals(m_productGroupId, "A", StringComparison.OrdinalIgnoreCase) Then
 			' This can still be hidden again below when the catalog has no book codes.
-			Me.uxBookCodeComboBox.Visible = True 'Required in IM-130 ( master ordersheet scenarios which are out of stock, but custom)
+			Me.uxBookCodeComboBox.Visible = True 'Required for master ordersheet scenarios which are out of stock, but custom
 
 			If m_lineItem Is Nothing Then
 				If m_catalogHasServiceParts Then

@@ -30,7 +30,6 @@ Partial Friend Class FItem
         m_lineItemIsDirty = False
         m_isNewLineItem = False
 
-        'IMO-2503
         uxNotesToolStripButton.Visible = m_quote.IsReplacementOrder
 
         PopulateGenerics()
@@ -594,7 +593,7 @@ skipItemDifference:
 
                 AddHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
 
-                'IMO-2327 If we were passed an item id, and we did not produce a line item with that id, zeroize the 
+                'If we were passed an item id, and we did not produce a line item with that id, zeroize the 
                 'price for the current line item so we do not accidentally add the wrong price in the OK function.
                 If Not String.IsNullOrEmpty(m_itemId) AndAlso String.IsNullOrEmpty(m_lineItem.ItemId) Then
                     m_detail.BaseListPrice = 0

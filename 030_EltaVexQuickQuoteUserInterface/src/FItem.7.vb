@@ -185,7 +185,7 @@ Partial Friend Class FItem
                 ' The rebuild keeps the old SKU and alias, but passes an empty response string,
                 ' unlike the fresh build below.
                 lineItemIsDirty = True
-                'Case 2771 - We now need to create a new line item when the bookcode is altered (by itself)
+                'We now need to create a new line item when the bookcode is altered (by itself)
                 ' or when the new generic was not already used to connect the JSysDriver to our bookcodes.
                 'Create our lineItem based on our choices !!
                 RemoveHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
@@ -220,7 +220,7 @@ Partial Friend Class FItem
             End If
         End If
 
-        ' Case 4235 - a mulled single item follows the same line item set up as a regular
+        ' A mulled single item follows the same line item set up as a regular
         '               single item, so I should be able to call this code with the
         '               granted exception of not setting LineItem to nothing if it is currently invalid
         If m_lineItem Is Nothing Then
@@ -402,7 +402,7 @@ lErrHandler:
     End Sub
 
     Private Sub RefreshPricesFromLineItem()
-        'Case 2706 - used to update the prices displayed to the user
+        'Used to update the prices displayed to the user
         On Error GoTo lErrHandler
 
         With m_lineItem
@@ -412,7 +412,7 @@ lErrHandler:
             SetPrice(uxQtyListPriceTextBox, .ListExtPrice)
             SetPrice(uxQtyNetPriceTextBox, .NetExtPrice)
 
-            'Case 1102 for replacement orders
+            'For replacement orders
             If m_quote.IsReplacementOrder AndAlso m_detail.IsAccessory Then
                 SetReplacementOrderZeroAccessoryPrice()
             End If
@@ -437,7 +437,6 @@ lErrHandler:
         End If
 
         If m_detail IsNot Nothing Then
-            ' Case # 873
             If Not String.IsNullOrEmpty(m_detail.DrawingXml) Then
                 uxDrawingPanel.Visible = True
                 uxDrawingPictureBox.Visible = True
@@ -543,7 +542,6 @@ lErrHandler:
         If uxLocationComboBox.Visible = True Then
             m_detail.Symbol = uxLocationComboBox.Text
         Else
-            '' Rally Defect DE5220
             ' If it's a replacement order, we use the door code lookup button and ValidateItemMIDEVIOAttributes for validation.
             '' Can't save/quote Item in Service Parts Order
             If Not m_quote.IsReplacementOrder OrElse m_detail.IsAccessory Then
@@ -562,14 +560,13 @@ lErrHandler:
             m_detail.DrawingNumber = String.Empty
         End If
 
-        'Case 1349 by inserting a detail to the first prior, all other lineitembrowser logic preserved
+        'By inserting a detail to the first prior, all other lineitembrowser logic preserved
         If m_isNewLineItem Then
             'Add new sub lineitem to Line Item Browser
             m_quote.Details.Add(m_detail)
         End If
 
 
-        ' Case # 1268 [Performance]
         QuoteFunctions.SaveThisLineItem(m_lineItem, m_detail)
 
         ' Non-measured data is saved after the line item itself, and only for top-level,
@@ -583,7 +580,7 @@ lErrHandler:
         End If
 
 
-        'Case 1349 undo isNewLineItem so addItemClicked resets
+        'Undo isNewLineItem so addItemClicked resets
         m_isNewLineItem = False
 
         QuoteFunctions.CustomColourCheck(m_quote)
@@ -591,20 +588,19 @@ lErrHandler:
             QuoteFunctions.SaveAdditionalCharges(m_quote)
         End If
 
-        ' Case # 1268
         m_quote.UpdatePrice()
         m_quote.Save()
 
         ' If m_quote.DrawingRequired was false and the line item's IsDrawingRequired was true, then m_quote.DrawingRequired will now be true; otherwise, its current value will be retained.
         CheckForDrawingRequired()
 
-        'Case # 1777 - if this item cannot be shipped via next day, and is shipping via next day, tell the user
+        'If this item cannot be shipped via next day, and is shipping via next day, tell the user
         If m_quote.ShippingMethod = EServiceOrderShippingMethod.NextDay AndAlso Not String.IsNullOrEmpty(m_lineItem.GetStatusCode()) Then
             CustomControls.TaskDialog.TaskDialog.Show(My.Resources.I18nFItem.ThisItemHasARestrictedShipmentStatusItCannotBeShippedViaNextDay,
                                                       MsgBoxStyle.Information)
         End If
 
-        ''Case 1721 RefreshScreen in case of standard price quote invalidation cause by credit hold being set by CheckForDrawing above
+        ''RefreshScreen in case of standard price quote invalidation cause by credit hold being set by CheckForDrawing above
         RefreshScreen()
 
         Return True
@@ -614,7 +610,6 @@ lErrHandler:
 
 #Region " Item Pricing Methods "
     Private Sub SetReplacementOrderZeroAccessoryPrice()
-        'Case 1102
         On Error GoTo lErrHandler
 
         With m_lineItem

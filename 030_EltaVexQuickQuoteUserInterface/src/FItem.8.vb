@@ -304,7 +304,7 @@ HandleError:
 		m_servicePartsSelectionChangedTimer.Enabled = False
 		m_servicePartsSelectionChangedTimer.Enabled = True
 
-		'TFS 1022 ensures we only enable the add button when pricing has been run 
+		'This ensures we only enable the add button when pricing has been run 
 		uxAddButton.Enabled = uxPriceButton.Visible AndAlso uxPriceButton.Enabled
 
 		Exit Sub
@@ -317,7 +317,6 @@ HandleError:
 	Private Sub uxServicePartsListView_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles uxServicePartsListView.MouseDown
 		'----------------------------------------
 		On Error GoTo HandleError
-		'TFS 1208
 		If e.Button = Windows.Forms.MouseButtons.Left AndAlso _
 		   System.Windows.Forms.Control.ModifierKeys <> Keys.Shift AndAlso _
 		   Me.uxServicePartsListView.GetItemAt(e.X, e.Y) Is Nothing Then

@@ -1035,7 +1035,7 @@ HandleErr:
         ' After editing, re-sort the template list
         If e.CancelEdit = False Then
             uxTemplatesListView.Sort()
-            ' Jira359: Disable escape key from canceling out of app when leaving edit mode in item templates screen
+            ' Disable escape key from canceling out of app when leaving edit mode in item templates screen
             Me.CancelButton = uxCancelButton
             ' A rename does not change the image index, so Apply is enabled here instead of
             ' through UpdateUI.
@@ -1052,7 +1052,7 @@ HandleErr:
     Private Sub uxTemplatesListView_BeforeLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.LabelEditEventArgs) Handles uxTemplatesListView.BeforeLabelEdit
         On Error GoTo HandleErr
 
-        'Jira359: Disable escape key from canceling out of app when leaving edit mode in item templates screen
+        'Disable escape key from canceling out of app when leaving edit mode in item templates screen
         ' The escape key abandons the edit and closes the app. 
         ' The code in uxTemplatesListView_AfterLabelEdit re-enables the CancelButton
         Me.CancelButton = Nothing

@@ -88,7 +88,6 @@ ERROR_HANDLER:
         'user.  If none of the quotes can be converted then do not even
         'process the quotes, this way the convert does not partially convert
         'any of the quotes
-        'Fix Issue #2078
         '----------------------------------------------------------------------
         Dim quoteNumberList As System.Collections.Generic.List(Of String)
         Dim invalidNumberList As New System.Collections.Generic.List(Of String)

@@ -16,7 +16,7 @@ Partial Friend Class FQuote
 #Region " Private Data "
     ' Note - this is the current one
 
-    '(bug 29846) quote name changed info... they typed a new name into the component at some point
+    'quote name changed info... they typed a new name into the component at some point
 
     'for inhibiting certain binding behaviors on init load
 

@@ -79,7 +79,7 @@ Partial Class FQuote
                     .BackColor = System.Drawing.SystemColors.Control
                 End With
 
-                'STP12307 all replacement orders show payment 
+                'all replacement orders show payment 
                 If (m_quote.IsReplacementOrder) Then
                     'for replacement order show Payment
                     If m_quote.Payments.DepositAmount > 0 Then
@@ -104,7 +104,7 @@ Partial Class FQuote
 
                 'set PO number, Reference or Project box
                 uxPoNumberTextBox.Text = m_quote.CustomerPO
-                uxReferenceTextBox.Text = m_quote.Reference 'DE-985 add Reference
+                uxReferenceTextBox.Text = m_quote.Reference
 
                 'set "sold to" customer info
                 Dim soldToCustomer As Interfaces.OrderEngine.ICustomer = m_quote.SoldTo

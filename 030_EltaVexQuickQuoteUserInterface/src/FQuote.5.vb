@@ -390,7 +390,7 @@ ErrorHandler:
             ' The quote is saved before the report is built from it.
             m_quote.Save()
 
-            ' Added to address a bug in IBD 6490 where the detail grid after moving up into the header fields would contain detail counted twice in the quote summary report.
+            ' Added to address a bug where the detail grid after moving up into the header fields would contain detail counted twice in the quote summary report.
             m_quote.Details.Flush()
 
             Dim oReportBuilder As New Reports.QuoteSummaryReportBuilder()

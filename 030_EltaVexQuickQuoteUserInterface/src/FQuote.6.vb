@@ -294,7 +294,7 @@ HandleError:
             uxToolBarHeaderButton.Visible = Not m_quote.IsServiceCase
             uxToolBarHeaderServiceOrderButton.Visible = m_quote.IsServiceCase
 
-            ' INC0021292: "As a user, I would like to have setting to let me choose the compression of ETX files."
+            ' "As a user, I would like to have setting to let me choose the compression of ETX files."
             If m_settings.CompressSavedETXFiles Then
                 uxToolBarSendEtxMenuItem.Text = My.Resources.I18nFQuote.SendAsExportedQuoteQQE
                 uxQuoteSendEtxMenuItem.Text = My.Resources.I18nFQuote.SendAsExportedQuoteQQE

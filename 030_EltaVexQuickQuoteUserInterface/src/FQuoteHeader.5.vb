@@ -413,7 +413,7 @@ ErrHand:
             Case CheckTaxes(False) = False
 
             Case ValidateSoldToCustomer(False, False) = False
-                ' NOP - the function will show a msgbox and not allow them to continue (#338)
+                ' NOP - the function will show a msgbox and not allow them to continue
             Case (MsgBoxResult.Ok = MiscFunctions.ShowShippingMethodWarning(m_quote, shippingMethod)) = False
 
             Case Else

@@ -301,7 +301,7 @@ Partial Friend Class FQuoteHeader_NU
             m_quote.ConstructionType = OrderEngine.ConstructionTypes.None
         End If
 
-        ''ICS#79 Store Deposit Amount
+        ''Store Deposit Amount
         Double.TryParse(uxStoreDepositTextBox.Text, m_quote.StoreDeposit)
 
         ' The first checked button wins; with none checked, ShippingMethod keeps its previous
@@ -357,7 +357,6 @@ Partial Friend Class FQuoteHeader_NU
         m_quote.UseEndCustDiscount = uxUseEndCustDiscountCheckBox.Checked
         m_quote.RepriceQuote = uxRepriceQuoteCheckbox.Checked
 
-        ' TFS 13040
         'Determine whether the charge Cust should be considered when checking whether the useEndCust need be repriced.
         Dim considerChargeCust As Boolean = False
 
@@ -370,7 +369,6 @@ Partial Friend Class FQuoteHeader_NU
             considerChargeCust = True
         End If
 
-        'Fix for TFS364115 & TFS364241
         'NOTE: this code gets called a lot when the tab changes. m_quote.TestEndCustIDForDiscounts has changed value but fr lifetime of the particular quote, uxUseEndCustDiscountCheckBox.Checked may not have been set yet which causes the Reprice flag to set.
         ' Handle real end cust change
         If (m_endCustomerIdChanged AndAlso Not considerChargeCust AndAlso _

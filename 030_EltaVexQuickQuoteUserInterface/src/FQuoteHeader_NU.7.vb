@@ -18,7 +18,6 @@ Partial Class FQuoteHeader_NU
 
         Static inHandler As Boolean = False
 
-        'Changes made for HD Case 98226
         Dim reallyDoIt As Boolean
 
         On Error GoTo ErrorHandler
@@ -180,7 +179,6 @@ ErrorHandler:
                 m_infoChanged = True
                 m_chargesInfoChanged = True
                 '################################
-                'code changed for task#20835
                 'Scenario I: While IT CHARGE selected and value in text box prior to this changed. When user changed the ship to state value in screen below the value in text box remain same. Now in grid it is liking for what for selected is by default charge calculation method Calculate
                 'amout 3%. But it should be calculating amount 3% .
                 'Scenario II: While IT CHARGE selected and no value in text box prior to this changed. When user changed   the ship to state value in screen below the value is shown in text box. Now in grid it is liking for what for selected is     by default charge calculation method Calculate amout. But it should not be calculating amout.

@@ -173,7 +173,7 @@ ErrorHandler:
                 uxToolBarSendPdfEtxMenuItem.Text = My.Resources.I18nFQuote.SendAsBothPdfEtx
                 uxQuoteSendPdfEtxMenuItem.Text = My.Resources.I18nFQuote.SendAsBothPdfEtx
             End If
-            'C006 - #6615 - Service case item
+            'Service case item
             uxViewServiceOrderHeaderMenuItem.Visible = m_quote.IsServiceCase
             CheckViewMenu()
             CheckQuoteMenu()
@@ -561,7 +561,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         HuntERR31.HuntERR31.ErrorIn("FQuote.ExportThisQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
-    '<<ASO-369>> FB 660 - Prevent the user to add a new detail when the quote is getting repriced to prevent getting an ETX with missing lines
+    'Prevent the user to add a new detail when the quote is getting repriced to prevent getting an ETX with missing lines
     Private Sub EnableForm(enable As Boolean)
         ' Only these controls are toggled. Menus and the other toolbars keep their state.
         uxLineItemsListView.Enabled = enable
@@ -586,7 +586,7 @@ ErrorHandler:
             ' Main mull lines only get a message. The loop then carries on with the remaining
             ' selected lines.
             If detail.IsMull Then
-                'JIRA 826 A user can no longer export the DXF file for the main unit. To export the DXF for the main unit, the user must be in sub mode
+                'A user can no longer export the DXF file for the main unit. To export the DXF for the main unit, the user must be in sub mode
                 Dim sbMessage As New StringBuilder
 
                 sbMessage.AppendFormat(My.Resources.I18nFQuote.ThisFunctionIsNotAvailableForMainLineUnits, vbNewLine)

@@ -150,7 +150,7 @@ ErrorHandler:
         '
         'However if the same user re-enters the autofactory, by selecting the CI010 screen instead of the CI002, it changes the Specialty back to Commercial Swing Door. This is by design so that the same Construction type is there as long as the project is a "Commercial" type anything else changes it to "Specialty".   So the work around for this would be to choose the CI002 screen instead of the CI010 screen when going into the Autofactory to see and or make changes.
         '
-        '1/11/08 - Since the From Orders->Replacement functionality also uses this function, the fix is also applied here for TFS task: 6397 [Resolved] I/Replacement Quotes creates new project type of Specailty (Renamed).
+        '1/11/08 - Since the From Orders->Replacement functionality also uses this function, the fix is also applied here, so that Replacement Quotes do not create a new project type of Specialty.
         Dim quips As IQuoteCollection = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Quotes
         Me.Cursor = Cursors.WaitCursor
         Me.Enabled = False
@@ -205,7 +205,7 @@ ErrorHandler:
         irQuote.StoreNumber = m_oldQuote.StoreNumber
         irQuote.SDACode = m_oldQuote.SDACode
 
-        'TT 434 - On Save As, new quote not opening in 'Florida' version because Project Type is not coming as expected depending on quotetype chosen before. So, added the following to assign proper project type before 'Save'(e.g. Florida quote ProjectType = "01").
+        'On Save As, new quote not opening in 'Florida' version because Project Type is not coming as expected depending on quotetype chosen before. So, added the following to assign proper project type before 'Save'(e.g. Florida quote ProjectType = "01").
         '6/19/09 - Assigned the proper project type depending on construction type chosen and ne tax is assigned properly for non-USA quotes
         Dim newQuoteType As String = Convert.ToInt32(irQuote.ConstructionType).ToString()
         ' Values of three or more digits are split. The first digit becomes the BuildingType and
@@ -255,7 +255,7 @@ ErrorHandler:
 
         '2.1.8688.22578 - 6/23/2011 - Adding the charges accounts for the new service type "Replacement". Replacement orders also include payments and charges.
         If isReplaceOrder Then
-            'TFS # 22012 - Copying the deposit information for the replacement order as well
+            'Copying the deposit information for the replacement order as well
             Dim pmt As EltaVex.QuickQuote.Interfaces.OrderEngine.IPayments = m_oldQuote.Payments
             With irQuote.Payments
                 .PaymentMethod = pmt.PaymentMethod

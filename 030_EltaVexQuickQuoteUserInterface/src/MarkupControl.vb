@@ -165,8 +165,6 @@ Friend Class MarkupControl
 
     ' =================================================================================================
     '   Return or set the visible state of the Standard discount
-    '
-    '   Future programmers:  Please see ticket #14183 for an explanation of this property.
     ' =================================================================================================
     <Browsable(False)>
     Public Property StandardDiscountVisible As Boolean

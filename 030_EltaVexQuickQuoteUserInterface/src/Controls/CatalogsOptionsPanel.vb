@@ -266,7 +266,6 @@ ErrorHandler:
             Me.Enabled = True
         End If
 
-        ' Workaround bug #6047
         ' Only suppliers that accept transfers allow quote orders and this computer / another computer to be chosen
         uxThisComputerWillLabel.Visible = canExportToManufacturer
         uxAllowEltaVexOrderExportCheckBox.Visible = canExportToManufacturer
@@ -525,7 +524,7 @@ ErrorHandler:
         If imfgDiscount.ContainsDiscounts() Then
             DiscountsExhisits = False
         Else
-            If m_userControlData.License.OrderCenterMode Then   'USA-922
+            If m_userControlData.License.OrderCenterMode Then
                 DiscountsExhisits = False
             ElseIf m_userControlData.License.GetCustomerNumbers.Length = 1 Then
                 Dim customerNumber As String = m_userControlData.License.GetCustomerNumbers.GetValue(0).ToString

@@ -192,7 +192,6 @@ ErrorHandler:
             ' empty. UpdateFolder below is also stored even when empty.
             .CustomerDB = uxCustomerDbTextBox.Text
 
-            ' 2006.09.15 #124
             .AutoCheckForupdates = uxAutoCheckForUpdatesCheckBox.Checked
             .UpdateFolder = Replace(uxAutoUpdatesFolderTextBox.Text, "/", "\")
         End With
