@@ -230,7 +230,7 @@ error_trap:
 
         Dim ssItemKey As String = String.Empty
         Dim template As IDetail
-        Dim [integer] As Int32
+        Dim index As Int32
 
         ' get current item
         If uxItemTemplateComboBox.SelectedItem IsNot Nothing Then
@@ -261,9 +261,9 @@ error_trap:
         If Not String.IsNullOrEmpty(ssItemKey) AndAlso uxItemTemplateComboBox.Items.Count > 1 Then
             ' Starts at 1 because entry 0 is the blank entry, whose Template is Nothing and has no
             ' ItemKey.
-            For [integer] = 1 To uxItemTemplateComboBox.Items.Count - 1
-                If CType(uxItemTemplateComboBox.Items([integer]), MyTemplateData).Template.ItemKey = ssItemKey Then
-                    uxItemTemplateComboBox.SelectedIndex = [integer]
+            For index = 1 To uxItemTemplateComboBox.Items.Count - 1
+                If CType(uxItemTemplateComboBox.Items(index), MyTemplateData).Template.ItemKey = ssItemKey Then
+                    uxItemTemplateComboBox.SelectedIndex = index
                     Exit For
                 End If
             Next
