@@ -399,7 +399,7 @@ Private Sub CopyQuoteInfoFromMiniHeader()
     ' Each field is written and the quote marked dirty only when the text really differs, so an
     ' unchanged form does not trigger a save.
     If Not String.Equals(m_quote.SalesmanName, uxSalesmanComboBox.Text, StringComparison.OrdinalIgnoreCase) Then
-        m_quote.SalesmanName = CStr(uxSalesmanComboBox.Text)
+        m_quote.SalesmanName = uxSalesmanComboBox.Text
         m_quote.Dirty = True
     End If
 
