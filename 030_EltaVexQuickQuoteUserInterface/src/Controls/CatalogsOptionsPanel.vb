@@ -505,7 +505,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim showingOldDiscounts As Boolean = False
-        Dim DiscountsExhisits As Boolean
+        Dim stdDiscountEditable As Boolean
         Dim imfgDiscount As Interfaces.IDiscount
         Dim imfgDiscount_OLD As Interfaces.IDiscount = m_catalogData.Discounts.GetManufacturerDiscount(catalog.CatalogConfig.CatalogID)
         Dim productLineList As String = m_catalogData.ProductLineList
@@ -516,27 +516,27 @@ ErrorHandler:
         uxStdManufacturerDiscountsLabel.Visible = True
         uxStdManufacturerDiscountsLineLabel.Visible = True
         uxStdDiscountsLabel.Visible = False
-        DiscountsExhisits = True
+        stdDiscountEditable = True
         ' The standard discount box is editable only when none of these apply: the license has
         ' discounts for this supplier; order center mode is on; the single customer number has
         ' pricing discounts; or, with zero or several customer numbers, the catalog's style is
         ' CustomerHasDiscounts.
         If imfgDiscount.ContainsDiscounts() Then
-            DiscountsExhisits = False
+            stdDiscountEditable = False
         Else
             If m_userControlData.License.OrderCenterMode Then
-                DiscountsExhisits = False
+                stdDiscountEditable = False
             ElseIf m_userControlData.License.GetCustomerNumbers.Length = 1 Then
                 Dim customerNumber As String = m_userControlData.License.GetCustomerNumbers.GetValue(0).ToString
 
                 If catalog.CustomerHasPricDisc(customerNumber) Then
-                    DiscountsExhisits = False
+                    stdDiscountEditable = False
                     uxStdDiscountsLabel.Visible = True
                 End If
             Else
 
                 If (catalog.CatalogConfig.DiscountStyle = EltaVex.QuickQuote.CatalogManager.DiscountStyle.CustomerHasDiscounts) Then
-                    DiscountsExhisits = False
+                    stdDiscountEditable = False
                     uxStdManufacturerDiscountsLabel.Visible = False
                     uxStdManufacturerDiscountsLineLabel.Visible = False
                 End If
@@ -544,7 +544,7 @@ ErrorHandler:
 
 
         End If
-        If DiscountsExhisits Then
+        If stdDiscountEditable Then
 
 
             uxManufacturerDiscountTextBox.Enabled = True
