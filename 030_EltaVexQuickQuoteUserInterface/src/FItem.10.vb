@@ -102,7 +102,7 @@ ErrHandler:
 		' returns True. Otherwise the error is reported and the method returns with nothing
 		' further done.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.EditItemProperties(iePropPage)", propPage, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.EditItemProperties(iePropPage)", propPage, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -162,7 +162,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CheckItemMenu", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CheckItemMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -189,7 +189,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CheckViewMenu", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CheckViewMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -282,7 +282,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateGenerics", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateGenerics", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -475,7 +475,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.DisplayDetail", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.DisplayDetail", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -517,7 +517,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.ConfigureReleaseNotesMenu", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.ConfigureReleaseNotesMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -533,7 +533,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CopyDrawingToClipboard", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CopyDrawingToClipboard", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -565,7 +565,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateLocation", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateLocation", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -601,7 +601,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.RefreshBookcodeField", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.RefreshBookcodeField", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -628,7 +628,7 @@ ErrHandler:
 ErrHandler:
 		' After a reported error this returns False.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CheckForServicePart", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CheckForServicePart", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 
@@ -673,7 +673,7 @@ ErrHandler:
 ErrHandler:
 		' After a reported error this returns 0, the same as for a string with no pairs.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.NamesValuesFromResStr(responseString,names,values)", New Object() {responseString, names, values}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.NamesValuesFromResStr(responseString,names,values)", New Object() {responseString, names, values}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 
@@ -777,7 +777,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.GetPartsListData", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.GetPartsListData", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 

@@ -65,7 +65,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Private Sub SetCommentsIcon()
@@ -92,7 +92,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -112,7 +112,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -160,7 +160,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber, genericItemId, genericDescription, midevioGenericItemId, midevioResStr}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber, genericItemId, genericDescription, midevioGenericItemId, midevioResStr}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -235,7 +235,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -259,7 +259,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {partNumber, partNumberGenericDescription, partNumberGenericItemID, partNumberItemMidevioGenericItemID, partNumberItemMidevioRespStr}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {partNumber, partNumberGenericDescription, partNumberGenericItemID, partNumberItemMidevioGenericItemID, partNumberItemMidevioRespStr}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 #End Region
@@ -335,7 +335,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub uxDoorCodeHelperButton_Click(sender As Object, e As EventArgs) Handles uxDoorCodeLookupButton.Click
@@ -399,7 +399,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Private Sub SaveDoorCode()
@@ -728,7 +728,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub HideCalculator()
@@ -745,7 +745,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub m_calculatorForm_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_calculatorForm.VisibleChanged
@@ -809,7 +809,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, detail, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, detail, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub uxNotesToolStripButton_Click(sender As Object, e As EventArgs) Handles uxNotesToolStripButton.Click

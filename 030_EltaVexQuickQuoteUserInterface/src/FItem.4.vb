@@ -200,7 +200,7 @@ Partial Friend Class FItem
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.CatalogHasServiceParts", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.CatalogHasServiceParts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -224,7 +224,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.GenericHasServiceParts(generic,entityId,midevioResStr)", New Object() {generic, entityId, midevioResStr}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.GenericHasServiceParts(generic,entityId,midevioResStr)", New Object() {generic, entityId, midevioResStr}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -290,7 +290,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.Cancel", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.Cancel", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Function TrySaveLineItem() As Boolean

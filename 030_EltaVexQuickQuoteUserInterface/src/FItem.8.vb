@@ -186,7 +186,7 @@ Partial Friend Class FItem
 HandleError:
 		' Resume re-runs the statement that raised the error.
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.PositionControls", Nothing, kmnSPLeadTimeColumnPxWidth)
+		HuntErr31.HuntErr31.ErrorIn("FItem.PositionControls", Nothing, EA_DEFAULT)
 	End Sub
 
 	Private Sub ShowCustomBarEditor()
@@ -210,7 +210,7 @@ HandleError:
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.ShowCustomBarEditor", Nothing, kmnSPLeadTimeColumnPxWidth)
+		HuntErr31.HuntErr31.ErrorIn("FItem.ShowCustomBarEditor", Nothing, EA_DEFAULT)
 	End Sub
 
 	Private Sub uxServicePartsListView_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles uxServicePartsListView.ColumnClick

@@ -359,7 +359,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.RefreshToolBar", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.RefreshToolBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 #End Region
@@ -408,7 +408,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.SaveFormUISettings", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.SaveFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub RestoreFormUISettings()
@@ -437,7 +437,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.RestoreFormUISettings", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.RestoreFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 #Region "Combo Boxes"
@@ -526,7 +526,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.PopulateBookCodeCombo", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.PopulateBookCodeCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   '----------------------------------------------------------------------------------
@@ -590,7 +590,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.ExportDxf", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.ExportDxf", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 #End Region
@@ -637,7 +637,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.RefreshCaption", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.RefreshCaption", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Function GetPartNumberList(genericDescription As String) As ISkuList
@@ -650,7 +650,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.GetPartNumberList(genericDescription)", genericDescription, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.GetPartNumberList(genericDescription)", genericDescription, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 
@@ -685,7 +685,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.PopulatePartNumberCombo()", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.PopulatePartNumberCombo()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 
