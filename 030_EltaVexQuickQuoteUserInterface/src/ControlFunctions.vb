@@ -119,7 +119,7 @@ ErrorHandler:
 		' the error goes to ErrorIn and the method returns normally, as in the other handlers
 		' of this module.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.AdjustSectionHeader(line,adjacentControl,columnWidth)", New Object() {line, adjacentControl, columnWidth}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.AdjustSectionHeader(line,adjacentControl,columnWidth)", New Object() {line, adjacentControl, columnWidth}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -167,7 +167,7 @@ ExitProc:
 
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.AdjustSectionHeader(line1,line2,adjacentControl)", New Object() {line1, line2, adjacentControl}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.AdjustSectionHeader(line1,line2,adjacentControl)", New Object() {line1, line2, adjacentControl}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -247,7 +247,7 @@ ExitProc:
 		Return result
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.ConfigureReleaseNotesMenu(mnuReleaseNotes)", mnuReleaseNotes, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.ConfigureReleaseNotesMenu(mnuReleaseNotes)", mnuReleaseNotes, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Function
 
@@ -340,7 +340,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.HandleDateKeyPress(textBox,keyAscii)", New Object() {textBox, keyAscii}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.HandleDateKeyPress(textBox,keyAscii)", New Object() {textBox, keyAscii}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -367,7 +367,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnReleaseNotesItemClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnReleaseNotesItemClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		Call ErrorFunctions.HandleError(True, Nothing)
 		GoTo ExitProc
 	End Sub
@@ -399,7 +399,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.PopulateCountryComboBox(combo)", combo, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.PopulateCountryComboBox(combo)", combo, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -450,7 +450,7 @@ ExitProc:
 
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.PopulateStateComboBox(cboState)", cboState, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.PopulateStateComboBox(cboState)", cboState, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -476,7 +476,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.PopulateZipCodeComboBox(combo)", combo, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.PopulateZipCodeComboBox(combo)", combo, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -537,7 +537,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.RefreshStateCountryInfo(lblState,cboState,lblZip,cboCountry,defaultStateCaption,defaultZipCaption)", New Object() {lblState, cboState, lblZip, cboCountry, defaultStateCaption, defaultZipCaption}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.RefreshStateCountryInfo(lblState,cboState,lblZip,cboCountry,defaultStateCaption,defaultZipCaption)", New Object() {lblState, cboState, lblZip, cboCountry, defaultStateCaption, defaultZipCaption}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -555,7 +555,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.ScrollControl(ctrl,direction)", New Object() {ctrl, direction}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.ScrollControl(ctrl,direction)", New Object() {ctrl, direction}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -615,7 +615,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SelectComboItem(comboBox,textValue)", New Object() {comboBox, textValue}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SelectComboItem(comboBox,textValue)", New Object() {comboBox, textValue}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -627,7 +627,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnTextBoxEnterSelectText(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnTextBoxEnterSelectText(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		Call ErrorFunctions.HandleError(True, Nothing)
 		GoTo ExitProc
 	End Sub
@@ -666,7 +666,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnTextBoxKeyPress_WholeNumbersOnly(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnTextBoxKeyPress_WholeNumbersOnly(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		Call ErrorFunctions.HandleError(True, Nothing)
 		GoTo ExitProc
 	End Sub
@@ -703,7 +703,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnTextBoxKeyPress_DecimalsOnly(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.OnTextBoxKeyPress_DecimalsOnly(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		Call ErrorFunctions.HandleError(True, Nothing)
 		GoTo ExitProc
 	End Sub
@@ -734,7 +734,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SelectTextOnEnter(textBox,forceSelect)", New Object() {textBox, forceSelect}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SelectTextOnEnter(textBox,forceSelect)", New Object() {textBox, forceSelect}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -763,7 +763,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SelectTextOnEnter(comboBox,forceSelect)", New Object() {comboBox, forceSelect}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SelectTextOnEnter(comboBox,forceSelect)", New Object() {comboBox, forceSelect}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -789,7 +789,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SetControlRepaint(control,allowRepaint)", New Object() {control, allowRepaint}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SetControlRepaint(control,allowRepaint)", New Object() {control, allowRepaint}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -826,7 +826,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SetListViewColumnHeaderImage(columnHeader,imageIndex)", New Object() {columnHeader, imageIndex}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SetListViewColumnHeaderImage(columnHeader,imageIndex)", New Object() {columnHeader, imageIndex}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -900,7 +900,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SetTextSizeForToolstrip(toolstrip,gfx)", New Object() {toolstrip, gfx}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.SetTextSizeForToolstrip(toolstrip,gfx)", New Object() {toolstrip, gfx}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 
@@ -926,7 +926,7 @@ ExitProc:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.UpdateListViewSubItemText(listitem,subItemIndex,text)", New Object() {listitem, subItemIndex, text}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("ControlFunctions.UpdateListViewSubItemText(listitem,subItemIndex,text)", New Object() {listitem, subItemIndex, text}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		GoTo ExitProc
 	End Sub
 

@@ -34,7 +34,7 @@ PROC_ERR:
             ' Resume runs the failing statement again.
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FAbout.StartSysInfo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FAbout.StartSysInfo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub cmdSysInfo_Click(sender As System.Object, e As System.EventArgs) Handles cmdSysInfo.Click
         On Error GoTo PROC_ERR
@@ -44,7 +44,7 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FAbout.cmdSysInfo_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FAbout.cmdSysInfo_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub cmdOK_Click(sender As System.Object, e As System.EventArgs) Handles cmdOK.Click
@@ -56,7 +56,7 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FAbout.cmdOK_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FAbout.cmdOK_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub FAbout_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
@@ -159,7 +159,7 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FAbout.Form_Load", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FAbout.Form_Load", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 End Class

@@ -38,7 +38,7 @@ Friend Class FAttributeHelpViewer
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FAttributeHelpViewer.InitializeObject(irAttribute)", irAttribute, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FAttributeHelpViewer.InitializeObject(irAttribute)", irAttribute, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overloads Function ShowDialog(ByVal owner As System.Windows.Forms.IWin32Window) As System.Windows.Forms.DialogResult
@@ -56,7 +56,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FAttributeHelpViewer.ShowDialog(owner)", owner, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FAttributeHelpViewer.ShowDialog(owner)", owner, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -69,7 +69,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FAttributeHelpViewer.uxCloseButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FAttributeHelpViewer.uxCloseButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
     End Sub
 
@@ -84,7 +84,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FAttributeHelpViewer.KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FAttributeHelpViewer.KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
     End Sub
 

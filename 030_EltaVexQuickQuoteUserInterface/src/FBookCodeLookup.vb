@@ -165,7 +165,7 @@ Friend Class FBookCodeLookup
 ErrorHandler:
         ' When ErrMustStop returns True, Resume runs the failing statement again.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigurateMatchAttributeControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigurateMatchAttributeControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ConfigureSizeAttributeControls()
@@ -252,7 +252,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigureSizeAttributeControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigureSizeAttributeControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ConfigureTableLayoutPanel()
@@ -286,7 +286,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigureTableLayoutPanel", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigureTableLayoutPanel", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshScreen()
@@ -331,7 +331,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.RefreshScreen", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.RefreshScreen", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub PopulateMatchComboBox(ByVal matchComboBox As ComboBox)
@@ -407,7 +407,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.PopulateMatchComboBox(matchComboBox)", matchComboBox, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.PopulateMatchComboBox(matchComboBox)", matchComboBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub OnMatchAttributeSelectedValueChanged(ByVal sender As Object, ByVal e As EventArgs)
@@ -439,7 +439,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnMatchAttributeSelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnMatchAttributeSelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -525,7 +525,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnMaxSizeAttrDropDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnMaxSizeAttrDropDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -602,7 +602,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnMinSizeAttrDropDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnMinSizeAttrDropDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -615,7 +615,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.uxCloseButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.uxCloseButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -627,7 +627,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.uxBookCodeLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.uxBookCodeLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -651,7 +651,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ClearMatchAttributeControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ClearMatchAttributeControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ClearSizeAttributeControls()
@@ -680,7 +680,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ClearSizeAttributeControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ClearSizeAttributeControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ClearToolStrips()
@@ -696,7 +696,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ClearToolStrips", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ClearToolStrips", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function CreateToolStrip() As ToolStrip
@@ -725,7 +725,7 @@ ErrorHandler:
         Return ts
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.CreateToolStrip", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.CreateToolStrip", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function CreateToolStripButton(ByVal text As String, ByVal bookcode As String) As ToolStripButton
@@ -746,7 +746,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.CreateToolStripButton(text,bookcode)", New Object() {text, bookcode}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.CreateToolStripButton(text,bookcode)", New Object() {text, bookcode}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function GetTextWidth(ByVal gfx As Graphics, ByVal text As String, ByVal font As Font) As Integer
@@ -759,7 +759,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("AttributeItemBase.GetTextWidth(gfx,text,font)", New Object() {gfx, text, font}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("AttributeItemBase.GetTextWidth(gfx,text,font)", New Object() {gfx, text, font}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ConfigureToolStrips(ByVal failQuietly As Boolean)
@@ -927,7 +927,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigureToolStrips(failQuietly)", failQuietly, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.ConfigureToolStrips(failQuietly)", failQuietly, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub FBookCodeLookup_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -947,7 +947,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -973,7 +973,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -990,7 +990,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.QueryUnload(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.QueryUnload(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1007,7 +1007,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnToolStripButtonClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FBookCodeLookup.OnToolStripButtonClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

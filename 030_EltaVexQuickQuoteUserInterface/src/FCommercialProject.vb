@@ -160,7 +160,7 @@ Friend Class FCommercialProject
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.InitializeObject()", New Object() {}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.InitializeObject()", New Object() {}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function ICommercialProjectDialog_ShowDialog() As System.Windows.Forms.DialogResult Implements UIManager.ICommercialProjectDialog.ShowDialog
@@ -169,7 +169,7 @@ ErrorHandler:
         Return MyBase.ShowDialog()
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.IOrderCenterCustomerDialog_ShowDialog", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.IOrderCenterCustomerDialog_ShowDialog", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function CreateProjectToCPT() As Boolean
@@ -394,7 +394,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

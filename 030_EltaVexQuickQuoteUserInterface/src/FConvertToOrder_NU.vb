@@ -111,7 +111,7 @@ Friend Class FConvertToOrder_NU
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.New(quoteNumbers,convertToReplacementOrder)", New Object() {quoteNumbers, convertToReplacementOrder}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.New(quoteNumbers,convertToReplacementOrder)", New Object() {quoteNumbers, convertToReplacementOrder}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 
@@ -285,7 +285,7 @@ errHandler:
         Return bResult
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.RePriceThisQuote(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.RePriceThisQuote(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Private Sub RefreshView()
         On Error GoTo errHandler
@@ -308,7 +308,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.RefreshView", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.RefreshView", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub RefreshRowFromData(ByVal dgvRow As DataGridViewRow)
         Dim data As MyConversionData = dgvRow.Tag
@@ -348,7 +348,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.ChangePO", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.ChangePO", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub ChangePO(ByVal dgvRow As DataGridViewRow)
         On Error GoTo errHandler
@@ -380,7 +380,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.ChangePO(dgvRow)", dgvRow, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.ChangePO(dgvRow)", dgvRow, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub IncrementProgress(Optional ByVal increment As Integer = 1)
         ' i is Static, so it keeps its value across calls and is shared by every instance of this
@@ -406,7 +406,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxPrintButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxPrintButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxCancelButton_Click(sender As System.Object, e As System.EventArgs) Handles uxCancelButton.Click
@@ -424,7 +424,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxChangePoButton_Click(sender As System.Object, e As System.EventArgs) Handles uxChangePoButton.Click
@@ -433,7 +433,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxChangePoButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxChangePoButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxConvertButton_Click(sender As System.Object, e As System.EventArgs) Handles uxConvertButton.Click
@@ -453,7 +453,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxConvertButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxConvertButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Cursor = System.Windows.Forms.Cursors.Default
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -464,7 +464,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.FormClosing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.FormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxExportButton_Click(sender As System.Object, e As System.EventArgs) Handles uxExportButton.Click
@@ -486,7 +486,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxExportButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxExportButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub RefreshUI()
@@ -537,7 +537,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.RefreshUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.RefreshUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' The row is redrawn from its data, so any cell content is replaced by what MyConversionData
@@ -550,7 +550,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxDataGridView_CellValidated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxDataGridView_CellValidated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxDataGridView_Click(sender As System.Object, e As System.EventArgs) Handles uxDataGridView.Click
@@ -559,7 +559,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxDataGridView_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxDataGridView_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxDataGridView_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles uxDataGridView.DataError
@@ -575,7 +575,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxDataGridView_DoubleClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxDataGridView_DoubleClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxDataGridView_EditingControlShowing(sender As Object, e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles uxDataGridView.EditingControlShowing
@@ -594,7 +594,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxDataGridView_EditingControlShowing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxDataGridView_EditingControlShowing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub OnComboBoxSelectedIndexChanged(sender As Object, e As System.EventArgs)
@@ -613,7 +613,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.OnComboBoxSelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.OnComboBoxSelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxDataGridView_Resize(sender As Object, e As System.EventArgs) Handles uxDataGridView.Resize
@@ -631,7 +631,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.uxDataGridView_Resize(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.uxDataGridView_Resize(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub FConvertToOrder_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
@@ -640,7 +640,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FConvertToOrder.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FConvertToOrder.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 #End Region

@@ -341,7 +341,7 @@ HandleError:
         End If
         ErrorIn("FCustomerEdit.InitializeObject(customer,currentCatalogID,initialPropPage,initialCustomerName,initialAddress,initialCity,initialState,initialZip,initialCountry,initialPhone,initialFax,initialContact)", _
                 New Object() {customer, currentCatalogID, initialPropPage, initialCustomerName, initialAddress, initialCity, initialState, initialZip, initialCountry, initialPhone, initialFax, initialContact}, _
-                43, Nothing, Nothing, Nothing, Nothing)
+                EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -440,7 +440,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.ApplyChanges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.ApplyChanges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -475,7 +475,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.LockInputControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.LockInputControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -513,7 +513,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.RefreshCountries(currentCountry)", currentCountry, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.RefreshCountries(currentCountry)", currentCountry, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -582,7 +582,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.RefreshStates(currentState)", currentState, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.RefreshStates(currentState)", currentState, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -599,7 +599,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.SetLastVisitedControl", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.SetLastVisitedControl", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -615,7 +615,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.ShowCatalogDiscounts(discounts)", customerDiscounts, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.ShowCatalogDiscounts(discounts)", customerDiscounts, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -692,7 +692,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.Validate(silent)", silent, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.Validate(silent)", silent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -716,7 +716,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.uxCountryComboBox_KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.uxCountryComboBox_KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -739,7 +739,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.uxCountryComboBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.uxCountryComboBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -757,7 +757,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.uxStateComboBox_KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.uxStateComboBox_KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -787,7 +787,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.uxStateComboBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.uxStateComboBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -812,7 +812,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.cmdApply_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.cmdApply_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -832,7 +832,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -854,7 +854,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -877,7 +877,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.Activated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.Activated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -903,7 +903,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.Form_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.Form_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -930,7 +930,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.uxTabControl_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.uxTabControl_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -961,7 +961,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.OnTextBoxTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.OnTextBoxTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -995,7 +995,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1023,7 +1023,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.OnTaxRateKeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.OnTaxRateKeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1085,7 +1085,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FCustomerEdit.OnTaxRateValidating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCustomerEdit.OnTaxRateValidating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1151,7 +1151,7 @@ HandleError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOptions.uxMarkupControl_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOptions.uxMarkupControl_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

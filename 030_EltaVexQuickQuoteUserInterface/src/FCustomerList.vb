@@ -366,7 +366,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.cmdClose_Click(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.cmdClose_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -378,7 +378,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.cmdDelete_Click(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.cmdDelete_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -390,7 +390,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.cmdEdit_Click(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.cmdEdit_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -400,7 +400,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.cmdNew_Click(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.cmdNew_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -418,7 +418,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.cmdOK_Click(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.cmdOK_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -442,7 +442,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.Form_KeyPress(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.Form_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -512,7 +512,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.Form_Load(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.Form_Load(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -656,7 +656,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.lvCustomers_DoubleClick(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.lvCustomers_DoubleClick(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -700,7 +700,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.lvCustomers_KeyPress(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.lvCustomers_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -725,7 +725,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.lvCustomers_KeyUp(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.lvCustomers_KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -768,7 +768,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.optSearchBy_Click(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.optSearchBy_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -806,7 +806,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.txtSearch_Change(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.txtSearch_Change(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -853,7 +853,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.uxImportButton_Click(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.uxImportButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 
@@ -1035,7 +1035,7 @@ EH:
         Exit Sub
 EH:
         If ErrMustStop() Then Resume
-        ErrorIn("FCustomerList.FormClosing(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FCustomerList.FormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError(True)
     End Sub
 

@@ -27,7 +27,7 @@ Friend Class FDealerStaffEmail
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.InitializeObject(title,caption)", New Object() {"", ""}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.InitializeObject(title,caption)", New Object() {"", ""}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function IDealerStaffEmailDialog_ShowDialog() As DialogResult Implements IDealerStaffEmailDialog.ShowDialog
@@ -35,7 +35,7 @@ ErrHandler:
         Return ShowDialog()
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.IOrderCenterCustomerDialog_ShowDialog", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.IOrderCenterCustomerDialog_ShowDialog", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub uxOkButton_Click(sender As Object, e As EventArgs) Handles uxOkButton.Click
@@ -53,7 +53,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -64,7 +64,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 End Class

@@ -293,7 +293,7 @@ Partial Friend Class FDebug
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.LoadAttributerTab(lineitem)", lineitem, 43)
+        HuntERR31.ErrorIn("FDebug.LoadAttributerTab(lineitem)", lineitem, EA_DEFAULT)
     End Sub
 
     Private Sub LoadBLDrawTab(catalog As Interfaces.CatalogManager.ICatalog, pdxRef As IPrintDrawXRef)
@@ -399,7 +399,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.LoadBLDrawTab(pdfRef)", pdxRef, 43)
+        HuntERR31.ErrorIn("FDebug.LoadBLDrawTab(pdfRef)", pdxRef, EA_DEFAULT)
     End Sub
 
     Private Sub LoadComponentsTab()
@@ -422,7 +422,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.LoadComponentsTab", Nothing, 43)
+        HuntERR31.ErrorIn("FDebug.LoadComponentsTab", Nothing, EA_DEFAULT)
     End Sub
 
     Private Sub LoadLineItemTreeViewTab(lineitem As ILineItem, pdxref As IPrintDrawXRef)
@@ -573,7 +573,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.LoadLineItemTreeViewTab(lineitem,pdxref)", New Object() {lineitem, pdxref}, 43)
+        HuntERR31.ErrorIn("FDebug.LoadLineItemTreeViewTab(lineitem,pdxref)", New Object() {lineitem, pdxref}, EA_DEFAULT)
     End Sub
 
     Private Sub LoadObjectsTab()
@@ -604,7 +604,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.LoadObjectsTab", Nothing, 43)
+        HuntERR31.ErrorIn("FDebug.LoadObjectsTab", Nothing, EA_DEFAULT)
     End Sub
 
     Private Sub LoadPriceReportTab(lineitem As ILineItem)
@@ -679,7 +679,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.LoadPriceReportTab(lineitem)", lineitem, 43)
+        HuntERR31.ErrorIn("FDebug.LoadPriceReportTab(lineitem)", lineitem, EA_DEFAULT)
     End Sub
 
     Private Function AddPriceReportListViewItem(priceCode As String, description As String, priceType As String, addDesc As String, formulaCode As String, valueCodeA As String, valueCodeB As String, promoCode As String, addOn As String) As ListViewItem
@@ -745,7 +745,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.LoadStringsTab(lineitem)", lineitem, 43)
+        HuntERR31.ErrorIn("FDebug.LoadStringsTab(lineitem)", lineitem, EA_DEFAULT)
     End Sub
 
     ''' <summary>
@@ -898,7 +898,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.uxCurrentLineComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.uxCurrentLineComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -908,7 +908,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.uxCloseButton_Click(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.uxCloseButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -988,7 +988,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.uxCopyToClipboardButton_Click(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.uxCopyToClipboardButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -1002,7 +1002,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.uxEmailLogFileButton_Click(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.uxEmailLogFileButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -1032,7 +1032,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.uxViewPriceReportButton_Click(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.uxViewPriceReportButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -1056,7 +1056,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.Form_KeyPress(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.Form_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -1110,7 +1110,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.Load(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -1142,7 +1142,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.uxAttributesListView_ColumnClick(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.uxAttributesListView_ColumnClick(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 
@@ -1176,7 +1176,7 @@ Err_:
         Exit Sub
 Err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FDebug.uxBLDrawListView_ColumnClick(sender,e)", New Object() {sender, e}, 42)
+        HuntERR31.ErrorIn("FDebug.uxBLDrawListView_ColumnClick(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         ErrorFunctions.HandleError(True)
     End Sub
 #End Region

@@ -129,7 +129,7 @@ Err_:
             If ErrMustStop() Then
                 Resume
             End If
-            ErrorIn("FDoorCodeHelper.DoorCode", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FDoorCodeHelper.DoorCode", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 #End Region
@@ -152,7 +152,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.GetSelectedPartCode(comboBox)", comboBox, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.GetSelectedPartCode(comboBox)", comboBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -178,7 +178,7 @@ Err_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.PopulateComboBox(comboBox,partCodes,partCodeKeyToSelect)", New Object() {comboBox, partCodes, partCodeKeyToSelect}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.PopulateComboBox(comboBox,partCodes,partCodeKeyToSelect)", New Object() {comboBox, partCodes, partCodeKeyToSelect}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -234,7 +234,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.UpdateUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.UpdateUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxDoorNumberComboBox_SelectedValueChanged(sender As Object, e As EventArgs) Handles uxDoorNumberComboBox.SelectedValueChanged
@@ -246,7 +246,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.uxDoorNumberComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.uxDoorNumberComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxDoorSideComboBox_SelectedValueChanged(sender As Object, e As EventArgs) Handles uxDoorSideComboBox.SelectedValueChanged
@@ -258,7 +258,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.uxDoorSideComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.uxDoorSideComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
     Private Sub uxDoorSideHiMarkComboBox_SelectedValueChanged(sender As Object, e As EventArgs) Handles uxDoorSideHiMarkComboBox.SelectedValueChanged
@@ -270,7 +270,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.OnDoorSideComboBoxSelectedValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.OnDoorSideComboBoxSelectedValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -291,7 +291,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.OnDoorTypeComboBoxSelectedValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.OnDoorTypeComboBoxSelectedValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -304,7 +304,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.uxFloorComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.uxFloorComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -317,7 +317,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.uxRoomComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.uxRoomComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -330,7 +330,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.uxRoomNumberComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.uxRoomNumberComboBox_SelectedValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -379,7 +379,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.OnDoorCodeRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.OnDoorCodeRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -407,7 +407,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.uxMeasureHiMarkTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.uxMeasureHiMarkTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -422,7 +422,7 @@ Catch_:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FDoorCodeHelper.uxMeasureHiMarkTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FDoorCodeHelper.uxMeasureHiMarkTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

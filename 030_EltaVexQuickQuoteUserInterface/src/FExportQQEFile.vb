@@ -87,7 +87,7 @@ Public Class FExportQQEFile
 
 ErrHnd:
         If ErrMustStop() Then Resume
-        ErrorIn("FCreateQQEFile.ExportQuotes.Click(submit)", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FCreateQQEFile.ExportQuotes.Click(submit)", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

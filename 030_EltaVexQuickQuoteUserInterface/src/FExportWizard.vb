@@ -94,7 +94,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -122,7 +122,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.FormClosing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.FormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 #End Region
@@ -152,7 +152,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxCheckQuotesButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxCheckQuotesButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -175,7 +175,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -189,7 +189,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportAsButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportAsButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -203,7 +203,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileBrowseButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileBrowseButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -215,7 +215,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceBrowseButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceBrowseButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -229,7 +229,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxPreviewButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxPreviewButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -243,7 +243,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxPrintButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxPrintButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 #End Region
@@ -261,7 +261,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -275,7 +275,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -289,7 +289,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToEmailRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToEmailRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -303,7 +303,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToJwInternetRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToJwInternetRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -317,7 +317,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToJwCustomPricingRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToJwCustomPricingRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -331,7 +331,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToCustomRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToCustomRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 #End Region
@@ -360,7 +360,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -376,7 +376,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToFileTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -398,7 +398,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -414,7 +414,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceTextBox_Validated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxExportToDeviceTextBox_Validated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 #End Region
@@ -452,7 +452,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxQuotesDataGridView_Resize(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.uxQuotesDataGridView_Resize(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 #End Region
@@ -486,7 +486,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMessageToUser(message,type)", New Object() {message, type}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMessageToUser(message,type)", New Object() {message, type}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -500,7 +500,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ClearExportData", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ClearExportData", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -535,7 +535,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_AddQuoteData(quoteId,quoteNumber,project,reference,estimatedDate,netTotal,status,foreColor)", New Object() {quoteId, quoteNumber, project, reference, estimatedDate, netTotal, status, foreColor}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_AddQuoteData(quoteId,quoteNumber,project,reference,estimatedDate,netTotal,status,foreColor)", New Object() {quoteId, quoteNumber, project, reference, estimatedDate, netTotal, status, foreColor}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -558,7 +558,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_UpdateQuoteData(quoteId,quoteNumber,project,reference,estimatedDate,netTotal,status,foreColor)", New Object() {quoteId, quoteNumber, project, reference, estimatedDate, netTotal, status, foreColor}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_UpdateQuoteData(quoteId,quoteNumber,project,reference,estimatedDate,netTotal,status,foreColor)", New Object() {quoteId, quoteNumber, project, reference, estimatedDate, netTotal, status, foreColor}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -587,7 +587,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_TryGetExportFolderFromUser(defaultFolderPath,exportFolder)", New Object() {defaultFolderPath, exportFolder}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_TryGetExportFolderFromUser(defaultFolderPath,exportFolder)", New Object() {defaultFolderPath, exportFolder}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Function
 
@@ -610,7 +610,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_CanOverwriteFile(fileName)", fileName, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_CanOverwriteFile(fileName)", fileName, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Function
 
@@ -627,7 +627,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQuoteErrorReport(errors)", errors, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQuoteErrorReport(errors)", errors, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -648,7 +648,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_PreviewExportResults(quoteData)", quoteData, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_PreviewExportResults(quoteData)", quoteData, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -665,7 +665,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_PrintExportResults(quoteData)", quoteData, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_PrintExportResults(quoteData)", quoteData, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -698,7 +698,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_SelectExportMethod(exportMethod)", exportMethod, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_SelectExportMethod(exportMethod)", exportMethod, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -717,7 +717,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableView", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableView", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -735,7 +735,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableView", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableView", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -749,7 +749,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnablePrint", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnablePrint", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -763,7 +763,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnablePreview", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnablePreview", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -777,7 +777,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisablePrint", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisablePrint", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -791,7 +791,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisablePreview", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisablePreview", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -805,7 +805,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableExport", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableExport", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -819,7 +819,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableExport", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableExport", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -833,7 +833,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableExportAs", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableExportAs", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -847,7 +847,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableCustomExportControls", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableCustomExportControls", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -861,7 +861,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableCustomExportControls", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableCustomExportControls", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -875,7 +875,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableExportAs", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableExportAs", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -894,7 +894,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableQqeFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableQqeFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -908,7 +908,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQqeFileExportFolder(exportFolderPath)", exportFolderPath, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQqeFileExportFolder(exportFolderPath)", exportFolderPath, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -930,7 +930,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableQqeFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableQqeFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -948,7 +948,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideQqeFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideQqeFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -969,7 +969,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQqeFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQqeFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -985,7 +985,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableQqeFileExportMethodControls", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableQqeFileExportMethodControls", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1001,7 +1001,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableQqeFileExportMethodControls", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableQqeFileExportMethodControls", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1023,7 +1023,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQqeFileExportFolderValidationMessage(message)", message, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowQqeFileExportFolderValidationMessage(message)", message, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1058,7 +1058,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_TryGetQqeFilePathFromUser(defaultFilePath,filePath)", New Object() {defaultFilePath, filePath}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_TryGetQqeFilePathFromUser(defaultFilePath,filePath)", New Object() {defaultFilePath, filePath}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Function
 
@@ -1077,7 +1077,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableMeasurementDeviceFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableMeasurementDeviceFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1091,7 +1091,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMeasurementDeviceFileExportFolder(exportFolderPath)", exportFolderPath, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMeasurementDeviceFileExportFolder(exportFolderPath)", exportFolderPath, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1108,7 +1108,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableMeasurementDeviceFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableMeasurementDeviceFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1125,7 +1125,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideMeasurementDeviceFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideMeasurementDeviceFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1142,7 +1142,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMeasurementDeviceFileExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMeasurementDeviceFileExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1163,7 +1163,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableQqeFileExportMethodControls", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableQqeFileExportMethodControls", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1180,7 +1180,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableMeasurementDeviceFileExportMethodControls", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableMeasurementDeviceFileExportMethodControls", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1200,7 +1200,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMeasurementDeviceFileExportFolderValidationMessage(message)", message, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowMeasurementDeviceFileExportFolderValidationMessage(message)", message, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1214,7 +1214,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableEmailExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableEmailExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1228,7 +1228,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEmailExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEmailExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1242,7 +1242,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEmailExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEmailExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1256,7 +1256,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEmailExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEmailExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1276,7 +1276,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEmailToUser(destinations,subject,attachments)", New Object() {destinations, subject, attachments}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEmailToUser(destinations,subject,attachments)", New Object() {destinations, subject, attachments}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1290,7 +1290,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableEltaVexOrderWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableEltaVexOrderWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1304,7 +1304,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEltaVexOrderWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEltaVexOrderWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1318,7 +1318,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideEltaVexOrderWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideEltaVexOrderWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1332,7 +1332,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEltaVexOrderWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEltaVexOrderWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1347,7 +1347,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableEltaVexCustomPricingWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableEltaVexCustomPricingWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1361,7 +1361,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEltaVexCustomPricingWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableEltaVexCustomPricingWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1376,7 +1376,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideEltaVexCustomPricingWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideEltaVexCustomPricingWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1391,7 +1391,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEltaVexCustomPricingWebServiceExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEltaVexCustomPricingWebServiceExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1408,7 +1408,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEltaVexCustomPricingWebServiceValidationMessage", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowEltaVexCustomPricingWebServiceValidationMessage", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1429,7 +1429,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableCustomExportProviderExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_EnableCustomExportProviderExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1443,7 +1443,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableCustomExportProviderExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_DisableCustomExportProviderExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1458,7 +1458,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideCustomExportProviderExportMethod", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_HideCustomExportProviderExportMethod", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1482,7 +1482,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowCustomExportProviderExportMethod(providerName)", providerName, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowCustomExportProviderExportMethod(providerName)", providerName, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -1497,7 +1497,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowCustomExportProviderValidationMessage(message)", message, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FExportWizard.IExportScreenView_ShowCustomExportProviderValidationMessage(message)", message, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -56,7 +56,7 @@ Friend Class FGenericLookup
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.InitializeObject(irProductCatalog,isProductGroupID,isGenericDescription,isPriceVersion,irMullParentLineItem)", New Object() {irProductCatalog, isProductGroupID, isGenericDescription, isPriceVersion, irMullParentLineItem}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.InitializeObject(irProductCatalog,isProductGroupID,isGenericDescription,isPriceVersion,irMullParentLineItem)", New Object() {irProductCatalog, isProductGroupID, isGenericDescription, isPriceVersion, irMullParentLineItem}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overloads Function ShowDialog(ByVal owner As IWin32Window) As DialogResult
@@ -74,7 +74,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.ShowDialog(owner)", owner, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.ShowDialog(owner)", owner, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub LayoutToolbar()
@@ -110,7 +110,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.LayoutToolbar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.LayoutToolbar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub LoadImageList(ByVal irGenerics As Interfaces.CatalogManager.IGenericCollection)
@@ -141,7 +141,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.LoadImageList(irGenerics)", irGenerics, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.LoadImageList(irGenerics)", irGenerics, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub LoadToolbar(ByVal irGenerics As Interfaces.CatalogManager.IGenericCollection)
@@ -219,7 +219,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.LoadToolbar(irGenerics)", irGenerics, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.LoadToolbar(irGenerics)", irGenerics, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -235,7 +235,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.cmdCancel_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.cmdCancel_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -256,7 +256,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.Form_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.Form_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -272,7 +272,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.tbrToolBar_ButtonClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FGenericLookup.tbrToolBar_ButtonClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

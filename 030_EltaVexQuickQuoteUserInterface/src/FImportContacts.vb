@@ -142,7 +142,7 @@ Public Class FImportContacts
         errHandler:
         ' Resume re-runs the statement that raised the error.
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.FImportContacts_Load", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.FImportContacts_Load", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -164,7 +164,7 @@ Public Class FImportContacts
 
         errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.Button_Click", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.Button_Click", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub optButton_CheckedChanged(sender As Object, e As EventArgs) Handles uxErrorsOnlyRadioButton.CheckedChanged, uxShowAllRecordsRadioButton.CheckedChanged, uxShowImportInformation.CheckedChanged
@@ -181,7 +181,7 @@ Public Class FImportContacts
 
         errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.optButton_CheckChanged", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.optButton_CheckChanged", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DataGridView_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles uxPreImportedRecordsDataGridView.CellEndEdit
@@ -202,7 +202,7 @@ Public Class FImportContacts
 
         errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.dgvDataGridView_CellEndEdit", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.dgvDataGridView_CellEndEdit", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #Region "LoadDataGridView"
@@ -491,7 +491,7 @@ Public Class FImportContacts
 
         errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.LoadDataGridView", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.LoadDataGridView", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -566,7 +566,7 @@ Public Class FImportContacts
 
         errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.BuildDataGridView", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.BuildDataGridView", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -617,7 +617,7 @@ Public Class FImportContacts
 
         errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.PreImportFile", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.PreImportFile", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -647,7 +647,7 @@ Public Class FImportContacts
 
         errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FImportContacts.ImportContacts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FImportContacts.ImportContacts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 End Class

@@ -76,7 +76,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.InitializeObject(customerInfoFile,customerNumber)", New Object() {customerInfoFile, customerNumber}, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.InitializeObject(customerInfoFile,customerNumber)", New Object() {customerInfoFile, customerNumber}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -167,7 +167,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.CheckCustomerInfoFile(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.CheckCustomerInfoFile(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -228,7 +228,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.SaveCustomerInfoFile(customerInfoXML)", customerInfoXml, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.SaveCustomerInfoFile(customerInfoXML)", customerInfoXml, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 	''' <summary>
@@ -311,7 +311,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.InitializeForm", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.InitializeForm", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub SelectText()
@@ -339,7 +339,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.SelectText", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.SelectText", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 	#End Region
 
@@ -457,7 +457,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -481,7 +481,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.cmdCancel_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.cmdCancel_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -533,7 +533,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.cmdFindCustomerInfoFile_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.cmdFindCustomerInfoFile_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -562,7 +562,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.cmdGetLicenseFromPortal_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.cmdGetLicenseFromPortal_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -627,7 +627,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.cmdOK_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.cmdOK_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -669,7 +669,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -756,7 +756,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.optLicenseInfoLocation_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.optLicenseInfoLocation_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -771,7 +771,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.txtCustomerInfoFile_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.txtCustomerInfoFile_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -786,7 +786,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.txtCustomerInfoFile_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.txtCustomerInfoFile_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -801,7 +801,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.txtPassword_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.txtPassword_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -816,7 +816,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.txtUserName_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.txtUserName_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 

@@ -57,7 +57,7 @@ Friend Class FImportWizard
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -88,7 +88,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
         Windows.Forms.Cursor.Current = Cursors.Default
-        ErrorIn("FImportWizard.uxImportButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxImportButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -103,7 +103,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxPreviewButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxPreviewButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -118,7 +118,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxPrintButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxPrintButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -138,7 +138,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxImportDataGridView_CellClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxImportDataGridView_CellClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -159,7 +159,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxDetailsButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxDetailsButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -222,7 +222,7 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.ShowDialog(owner)", owner, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.ShowDialog(owner)", owner, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -247,7 +247,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.EnableImport", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.EnableImport", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub LoadQuotes(importFiles As String())
@@ -260,7 +260,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.LoadQuotes(importFiles)", importFiles, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.LoadQuotes(importFiles)", importFiles, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -384,7 +384,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.GridInit", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.GridInit", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #Region "Grid Columns"
@@ -587,7 +587,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.GridRefresh", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.GridRefresh", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -637,7 +637,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.ImportQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.ImportQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub FImportWizard_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
@@ -667,7 +667,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.FormClosing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.FormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -716,7 +716,7 @@ ErrorHandler:
         Return printInfo
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.GetPrintInfo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.GetPrintInfo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub uxImportDataGridView_DataError(sender As Object, e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles uxImportDataGridView.DataError
@@ -747,7 +747,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxImportDataGridView_EditingControlShowing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxImportDataGridView_EditingControlShowing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -762,7 +762,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxImportDataGridView_CellMouseEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxImportDataGridView_CellMouseEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -774,7 +774,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxImportDataGridView_CellMouseLeave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxImportDataGridView_CellMouseLeave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -799,7 +799,7 @@ ErrorHandler:
         Return hasImported
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.GetHasImportedQuote(rowIndex)", rowIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.GetHasImportedQuote(rowIndex)", rowIndex, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #Region "Setting column formats that need to be applied when grid is reformatted"
@@ -819,7 +819,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FImportWizard.uxImportDataGridView_CellFormatting(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FImportWizard.uxImportDataGridView_CellFormatting(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

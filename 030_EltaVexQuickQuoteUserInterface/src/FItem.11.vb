@@ -201,7 +201,7 @@ Present:
         ' Resume with no label runs the failing statement again.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.CreatePartsListColumns(columnDescriptionList)", columnDescriptionList, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.CreatePartsListColumns(columnDescriptionList)", columnDescriptionList, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub PopulatePartsList()
@@ -299,7 +299,7 @@ Present:
         ' Resume with no label runs the failing statement again.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.PopulatePartsList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.PopulatePartsList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub FilterPartsList()
@@ -362,7 +362,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.FilterPartsList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.FilterPartsList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     'escapes quotes and wildcard characters for a LIKE filter expression
@@ -442,7 +442,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayPartTypeResults", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayPartTypeResults", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DisplayPartInListFromItemId(ByVal itemId As String)
@@ -493,7 +493,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayPartListFromItemId(itemId)", itemId, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayPartListFromItemId(itemId)", itemId, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub OnBarEditorDrawingNameChanged(ByVal sender As Object, ByVal e As Interfaces.BLDraw.IBEBarEditorEngineEventArgs)
@@ -513,7 +513,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.OnBarEditorDrawingNameChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.OnBarEditorDrawingNameChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -528,7 +528,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.OnCopyDrawingClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.OnCopyDrawingClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -543,7 +543,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpContentsMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpContentsMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -558,7 +558,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpSearchMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpSearchMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -581,7 +581,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpWarrantyMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpWarrantyMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -607,7 +607,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpCatalogSupportMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpCatalogSupportMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -624,7 +624,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpAboutMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxHelpAboutMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -639,7 +639,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemSaveMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemSaveMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -654,7 +654,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemExportDxfMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemExportDxfMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -669,7 +669,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.OnLineItemPrintClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.OnLineItemPrintClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -684,7 +684,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemPropertiesMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemPropertiesMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -721,7 +721,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemCloseMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemCloseMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -736,7 +736,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxItemMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -751,7 +751,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxViewMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxViewMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -766,7 +766,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.OnShowCustomBarEditorClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.OnShowCustomBarEditorClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ' Line item details are logged before the error is handled, to help trace bar editor
         ' failures.
         QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
@@ -803,7 +803,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.OnShowCalculatorClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.OnShowCalculatorClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -818,7 +818,7 @@ Present:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxCommentsToolStripButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxCommentsToolStripButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -29,7 +29,7 @@ PROC_EXIT:
 PROC_ERR:
 		' Resume runs the statement that raised the error again.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -359,7 +359,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -461,7 +461,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -488,7 +488,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 #End Region
@@ -517,7 +517,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -569,7 +569,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -668,7 +668,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -699,7 +699,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -766,7 +766,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -784,7 +784,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -839,7 +839,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 

@@ -36,7 +36,7 @@ errHandler:
             ' Resume retries the statement that raised the error.
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxAddButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxAddButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

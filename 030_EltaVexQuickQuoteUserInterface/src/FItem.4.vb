@@ -421,7 +421,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.uxBookCodeComboBox_DropDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.uxBookCodeComboBox_DropDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 
@@ -436,7 +436,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.uxBookCodeComboBox_GotFocus(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.uxBookCodeComboBox_GotFocus(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 
@@ -460,7 +460,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.uxBookCodeComboBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.uxBookCodeComboBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
 		HandleError(True, Nothing)
 	End Sub
@@ -480,7 +480,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.OnFilterSelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.OnFilterSelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 
@@ -514,7 +514,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.uxGenericComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.uxGenericComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
 		HandleError(True, Nothing)
 	End Sub
@@ -543,7 +543,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.uxLocationComboBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.uxLocationComboBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
 		HandleError(True, Nothing)
 	End Sub
@@ -562,7 +562,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.uxPartNumberComboBox_KeyUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.uxPartNumberComboBox_KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 	Private Sub uxPartNumberComboBox_Leave(sender As Object, e As EventArgs) Handles uxPartNumberComboBox.Leave
@@ -583,7 +583,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		ErrorIn("FItem.uxPartNumberComboBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FItem.uxPartNumberComboBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 

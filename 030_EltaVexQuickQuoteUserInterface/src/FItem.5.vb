@@ -30,7 +30,7 @@ ErrorHandler:
         ' When ErrMustStop returns True, Resume re-runs the statement that failed. It keeps
         ' retrying for as long as ErrMustStop says so, and the logging below is skipped.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -58,7 +58,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -99,7 +99,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxBookCodeLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxBookCodeLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -112,7 +112,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -158,7 +158,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxGenericLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxGenericLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -177,7 +177,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -205,7 +205,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -234,7 +234,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartTypesButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxPartTypesButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -302,7 +302,7 @@ ErrorHandler:
         uxCancelButton.Enabled = True
         uxOkButton.Enabled = True
         Me.Cursor = Cursors.Default
-        HuntERR31.HuntERR31.ErrorIn("FItem.uxPriceButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.uxPriceButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -335,7 +335,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.PrintThisLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.PrintThisLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub LockForm(ByVal locked As Boolean)
@@ -362,7 +362,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.LockForm(locked)", locked, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.LockForm(locked)", locked, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub OnAttributesPanelAttributeChanged(sender As Object, e As AttributesPanel.AttributeChangedEventArgs) Handles uxLeftAttributesPanel.AttributeChanged, uxRightAttributesPanel.AttributeChanged
@@ -397,7 +397,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         LockForm(False)
-        HuntERR31.HuntERR31.ErrorIn("FItem.OnAttributesPanelAttributeChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.OnAttributesPanelAttributeChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -410,7 +410,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.MIDEVIOAttributesPanel_ShowHelpRequest(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.MIDEVIOAttributesPanel_ShowHelpRequest(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -436,7 +436,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.MIDEVIOAttributesPanel_ShowUserWarning(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.MIDEVIOAttributesPanel_ShowUserWarning(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -484,7 +484,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.Disposed(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.Disposed(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -545,7 +545,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.Form_GotFocus(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.Form_GotFocus(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
@@ -559,7 +559,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.Resize(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.Resize(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -588,7 +588,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FItem.KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub

@@ -150,7 +150,7 @@ L0:
             ' recorded with the method name and arguments and then reported to the user.
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FItem.Form_Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.Form_Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -199,7 +199,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function IsAttributedAccessory(genericDescription As String) As Boolean
@@ -215,7 +215,7 @@ L0:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("FItem.IsAttributedAccessory(genericDescription)",
-                                    genericDescription, 43, Nothing, Nothing, Nothing, Nothing)
+                                    genericDescription, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function AccessoryHasPartNumbers(genericDescription As String) As Boolean
@@ -235,7 +235,7 @@ L0:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("FItem.AccessoryHasPartNumbers(genericDescription)",
-                                    genericDescription, 43, Nothing, Nothing, Nothing, Nothing)
+                                    genericDescription, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -392,7 +392,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayAccessoryItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayAccessoryItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DisplayStandardLineItem()

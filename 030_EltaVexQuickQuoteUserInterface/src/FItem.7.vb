@@ -321,7 +321,7 @@ lErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItem.DisplayMullSubLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem.DisplayMullSubLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -375,7 +375,7 @@ lErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItem.RefreshScreen", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem.RefreshScreen", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -398,7 +398,7 @@ lErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItem.RefreshAttributePanels", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem.RefreshAttributePanels", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshPricesFromLineItem()
@@ -424,7 +424,7 @@ lErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItem.RefreshPricesFromLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem.RefreshPricesFromLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshDrawing()
@@ -495,7 +495,7 @@ lErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItem.RefreshDrawing", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem.RefreshDrawing", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshDrawingNumberControls()
@@ -629,7 +629,7 @@ lErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItem..SetReplacementOrderZeroAccessoryPrice", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem..SetReplacementOrderZeroAccessoryPrice", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

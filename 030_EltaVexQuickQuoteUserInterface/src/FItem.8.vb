@@ -278,7 +278,7 @@ HandleError:
 
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ColumnClick(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ColumnClick(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -310,7 +310,7 @@ HandleError:
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ItemSelectionChanged(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ItemSelectionChanged(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -335,7 +335,7 @@ HandleError:
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_MouseDown(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_MouseDown(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -366,7 +366,7 @@ HandleError:
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("frmQuote.OnHelpReleaseNotesClick(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("frmQuote.OnHelpReleaseNotesClick(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -499,7 +499,7 @@ HandleError:
 
 			Case Else
 				If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-				HuntErr31.HuntErr31.ErrorIn("FItem.mrBookCodeTimer_Tick(sender,e)", {sender, e}, 42)
+				HuntErr31.HuntErr31.ErrorIn("FItem.mrBookCodeTimer_Tick(sender,e)", {sender, e}, EA_NORERAISE)
 				QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
 				UIManager.ErrorFunctions.HandleError(True, Nothing)
 		End Select
@@ -578,7 +578,7 @@ HandleError:
 
 			Case Else
 				If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-				HuntErr31.HuntErr31.ErrorIn("FItem.mrGenericTimer_Timer(sender,e)", {sender, e}, 42)
+				HuntErr31.HuntErr31.ErrorIn("FItem.mrGenericTimer_Timer(sender,e)", {sender, e}, EA_NORERAISE)
 				HuntErr31.HuntErr31.ErrSaveToLogger()
 				QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
 				UIManager.ErrorFunctions.HandleError(True, Nothing)

@@ -86,7 +86,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.m_partNumberTimer_Timer(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.m_partNumberTimer_Timer(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
     HandleError(True, Nothing)
   End Sub
@@ -100,7 +100,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.mrFilterDescriptionTimer_Timer(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.mrFilterDescriptionTimer_Timer(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -121,7 +121,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.uxDrawingPictureBox_DoubleClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.uxDrawingPictureBox_DoubleClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -136,7 +136,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.uxDrawingPanel_DoubleClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.uxDrawingPanel_DoubleClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -152,7 +152,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -189,7 +189,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.uxFilterDescriptionTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.uxFilterDescriptionTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -203,7 +203,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.uxFilterDescriptionTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.uxFilterDescriptionTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -239,7 +239,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.uxPartNumberTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -279,7 +279,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.uxQuantityTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.uxQuantityTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
     HandleError(True, Nothing)
   End Sub
@@ -302,7 +302,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.uxQuantityTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.uxQuantityTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -380,7 +380,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FItem.moLineItem_DrawingNameChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItem.moLineItem_DrawingNameChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 

@@ -20,7 +20,7 @@ Partial Friend Class FItemMull
 
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.ctlMullBuilder_AddNewSubLine(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.ctlMullBuilder_AddNewSubLine(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -44,7 +44,7 @@ ErrHandler:
 
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.uxBookCodeComboBox_DropDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxBookCodeComboBox_DropDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -102,7 +102,7 @@ ErrHandler:
 
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.uxBookCodeLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxBookCodeLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -139,7 +139,7 @@ ErrHandler:
 
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.uxGenericLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxGenericLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -171,7 +171,7 @@ ErrHandler:
 
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub

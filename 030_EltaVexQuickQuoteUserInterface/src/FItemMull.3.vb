@@ -21,7 +21,7 @@ ErrHandler:
       ' Resume re-runs the statement that raised the error.
       Resume
     End If
-    ErrorIn("FItemMull.ctlMullBuilder_DeleteSubLine(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.ctlMullBuilder_DeleteSubLine(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -49,7 +49,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.ctlMullBuilder_EditSubLine(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.ctlMullBuilder_EditSubLine(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -65,7 +65,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.ctlMullBuilder_RightMouseDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.ctlMullBuilder_RightMouseDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -85,7 +85,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.ctlMullBuilder_SubLineMoved(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.ctlMullBuilder_SubLineMoved(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -115,7 +115,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.ctlMullBuilder_SubLineSelected(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.ctlMullBuilder_SubLineSelected(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -133,7 +133,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.ctlMullBuilder_Verified(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.ctlMullBuilder_Verified(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -168,7 +168,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemTemplates.LockForm(locked)", locked, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemTemplates.LockForm(locked)", locked, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 
@@ -210,7 +210,7 @@ ErrHandler:
     End If
     ' Unlocking on the error path keeps a failed change from leaving the form locked.
     LockForm(False)
-    ErrorIn("FItemMull.OnAttributesPanelAttributeChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnAttributesPanelAttributeChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -262,7 +262,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.UpdateSubLines(lineItem,forceSweep)", New Object() {lineItem, forceSweep}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.UpdateSubLines(lineItem,forceSweep)", New Object() {lineItem, forceSweep}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 
@@ -276,7 +276,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.OnAttributesPanelShowHelpRequest(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnAttributesPanelShowHelpRequest(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -304,7 +304,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.OnAttributesPanelShowUserWarning(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnAttributesPanelShowUserWarning(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -340,7 +340,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.Disposed(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.Disposed(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -392,7 +392,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.OnFItemShowUserWarning(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnFItemShowUserWarning(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -412,7 +412,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxSubLinesListView_KeyUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxSubLinesListView_KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -426,7 +426,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxHelpContentsMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxHelpContentsMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -440,7 +440,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxHelpSearchMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxHelpSearchMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -460,7 +460,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxHelpWarrantyMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxHelpWarrantyMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -478,7 +478,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxHelpSalesSupportMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxHelpSalesSupportMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -494,7 +494,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxHelpAboutMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxHelpAboutMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -518,7 +518,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.OnHelpReleaseNotesClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnHelpReleaseNotesClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -532,7 +532,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.OnOpenMenuItemClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnOpenMenuItemClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -546,7 +546,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxItemCloneMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxItemCloneMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -562,7 +562,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.OnDeleteMenuItemClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnDeleteMenuItemClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -576,7 +576,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.OnCopyAttributesMenuItemClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.OnCopyAttributesMenuItemClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -590,7 +590,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxMullMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxMullMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -604,7 +604,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxItemMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxItemMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -620,7 +620,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxMullSaveMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxMullSaveMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -634,7 +634,7 @@ ErrHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FItemMull.uxMullPrintMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.uxMullPrintMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 

@@ -27,7 +27,7 @@ ErrHandler:
     ' Resume runs the failing statement again when ErrMustStop returns True; otherwise the error
     ' is logged and handled.
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxMullPropertiesMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxMullPropertiesMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -39,7 +39,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxMullCloseMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxMullCloseMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -67,7 +67,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.OnViewConversionCalculatorClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.OnViewConversionCalculatorClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -83,7 +83,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.OnViewMullRules(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.OnViewMullRules(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -242,7 +242,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.moBookCodeTimer_Timer(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.moBookCodeTimer_Timer(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -307,7 +307,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.m_genericTimer_Tick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.m_genericTimer_Tick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -333,7 +333,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.OnNewMenuItemClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.OnNewMenuItemClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ' The line item state is logged before the error is handled, to help trace the failed add.
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
@@ -346,7 +346,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -446,7 +446,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.CloneSubline", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.CloneSubline", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub RefreshAfterMullBuilder(ibMullIsValid As Boolean)
@@ -468,7 +468,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.RefreshAfterMullBuilder(ibMullIsValid)", ibMullIsValid, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.RefreshAfterMullBuilder(ibMullIsValid)", ibMullIsValid, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Sub uxPriceButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxPriceButton.Click
@@ -515,7 +515,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxPriceButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxPriceButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
 
     HandleError(True, Nothing)
@@ -552,7 +552,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -570,7 +570,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxDeleteToolStripButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxDeleteToolStripButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -583,7 +583,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxCommentsToolStripButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxCommentsToolStripButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -596,7 +596,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxDiscountsToolStripButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxDiscountsToolStripButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -609,7 +609,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxEditToolStripButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxEditToolStripButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -622,7 +622,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxCloneToolStripButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxCloneToolStripButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub
@@ -636,7 +636,7 @@ ErrHandler:
 
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxPrintToolStripButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FItemMull.uxPrintToolStripButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineitem)
     HandleError(True, Nothing)
   End Sub

@@ -19,7 +19,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -66,7 +66,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.uxQuantityTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.uxQuantityTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         LogLineItemInfo(m_logger, m_lineitem)
         HandleError(True, Nothing)
     End Sub
@@ -91,7 +91,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.uxQuantityTextBox_KeyPress(KeyAscii)", KeyAscii, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.uxQuantityTextBox_KeyPress(KeyAscii)", KeyAscii, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         LogLineItemInfo(m_logger, m_lineitem)
         HandleError(True, Nothing)
     End Sub
@@ -221,7 +221,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.UpdateThisMullLineItemInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.UpdateThisMullLineItemInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -255,7 +255,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.UpdateThisMullLineItemSubLines(parentLineItem,priceIsValid,doorcode)", New Object() {parentLineItem, priceIsValid, doorcode}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.UpdateThisMullLineItemSubLines(parentLineItem,priceIsValid,doorcode)", New Object() {parentLineItem, priceIsValid, doorcode}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -304,7 +304,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.SaveThisMullLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.SaveThisMullLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -336,7 +336,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.SaveThisMullLineItemSubLines(parentLineItem)", parentLineItem, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.SaveThisMullLineItemSubLines(parentLineItem)", parentLineItem, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DeleteSubLine()
@@ -403,7 +403,7 @@ Err_Handler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.DeleteSubLine", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.DeleteSubLine", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DeleteDetailFromLineItems(ByVal dtl As IDetail)
@@ -447,7 +447,7 @@ Err_Handler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FItemMull.uxSubLinesListView_DoubleClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.uxSubLinesListView_DoubleClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         LogLineItemInfo(m_logger, m_lineitem)
         HandleError(True, Nothing)
     End Sub

@@ -24,7 +24,7 @@ Runtime:    iSel = 0
             Return iSel
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.ListItemSelected(irListBox)", listBox, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.ListItemSelected(irListBox)", listBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub SaveFormUISettings()
@@ -47,7 +47,7 @@ Runtime:    FormFunctions.SaveFormPlacement(Me)
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.SaveFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.SaveFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RestoreFormUISettings()
@@ -79,7 +79,7 @@ Runtime:    SetCurrentDisplayStyle(lDispStyle)
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.RestoreFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.RestoreFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshPricesFromLineItem()
@@ -140,7 +140,7 @@ Setting:    If m_lineitem IsNot Nothing Then
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.PopulateBookCodeCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.PopulateBookCodeCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DeleteAllSubLines(lineItem As Interfaces.Attributer.ILineItem, detail As Interfaces.OrderEngine.IDetail)
@@ -173,7 +173,7 @@ Err_Renamed:
         Exit Sub
 Err_Renamed:
         If ErrMustStop() Then Resume
-        ErrorIn("FItemMull.DeleteAllSubLines(lineitem,detail)", New Object() {lineItem, detail}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.DeleteAllSubLines(lineitem,detail)", New Object() {lineItem, detail}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub PopulateLocation()
@@ -214,7 +214,7 @@ Runtime:    Using llist As Interfaces.CatalogManager.ILocationList = m_catalog.G
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.PopulateLocation", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.PopulateLocation", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub PopulateSubLinesBasedOnBookCode()
@@ -280,7 +280,7 @@ Runtime:            fProg.InitializeObject(My.Resources.I18nFItemMull.CreatingSu
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.PopulateSubLinesBasedOnBookCode", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.PopulateSubLinesBasedOnBookCode", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub InitializeSubLinesForJSysDriver(refreshUI As Boolean)
@@ -401,7 +401,7 @@ Runtime:    lineNumCounter = 0
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.CheckForDrawingRequired", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.CheckForDrawingRequired", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Shared Sub AddLineItemToPanel(panel As AttributesPanel, lineItem As Interfaces.Attributer.ILineItem,
@@ -452,7 +452,7 @@ Runtime:    prtSize1 = String.Empty
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.AddLineItemToPanel(panel,lineItem,detail,enabledAttributesOnly)", New Object() {panel, lineItem, detail, enabledAttributesOnly}, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.AddLineItemToPanel(panel,lineItem,detail,enabledAttributesOnly)", New Object() {panel, lineItem, detail, enabledAttributesOnly}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshAttributePanels()
@@ -578,7 +578,7 @@ Runtime:    'initialize the mainline
         Exit Sub
 Err_Renamed:
         If ErrMustStop() Then Resume
-        ErrorIn("FItemMull.RefreshAttributePanels", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.RefreshAttributePanels", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub InitializeViewMullRulesMenu()
@@ -611,7 +611,7 @@ Runtime:    For i = 0 To uxGenericComboBox.Items.Count - 1
             Exit Sub
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.InitializeViewMullRulesMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.InitializeViewMullRulesMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function IsValidDoorCode() As Boolean
@@ -644,7 +644,7 @@ Runtime:        If DoorCodeFunctions.IsDoorCodeValid(m_quote, m_detail, uxLocati
             Return uxDoorCodeInfoPictureBox.Visible = False
 Err_Renamed:
             If ErrMustStop() Then Resume
-            ErrorIn("FItemMull.IsValidDoorCode", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FItemMull.IsValidDoorCode", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub SaveDoorCode()

@@ -74,7 +74,7 @@ Partial Friend Class FItemMull
 ErrorHandler:
         ' When ErrMustStop returns True, Resume runs the failing statement again.
         If ErrMustStop() Then Resume
-        ErrorIn("FItem.ShowCalculator", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem.ShowCalculator", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub HideCalculator()
@@ -86,7 +86,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FItem.HideCalculator", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItem.HideCalculator", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub m_calculatorForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_calculatorForm.VisibleChanged
@@ -101,7 +101,7 @@ ErrorHandler:
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FItemMull.m_calculatorForm_VisibleChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.m_calculatorForm_VisibleChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -128,7 +128,7 @@ HandleError:
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FItemMull.uxLocationTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.uxLocationTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -148,7 +148,7 @@ HandleError:
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FItemMull.uxDoorCodeLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.uxDoorCodeLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -214,7 +214,7 @@ HandleError:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FItemMull.RefreshBookCodeLookupButton", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FItemMull.RefreshBookCodeLookupButton", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshDrawingNumberControls()

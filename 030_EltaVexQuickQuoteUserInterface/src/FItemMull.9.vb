@@ -143,7 +143,7 @@ Partial Friend Class FItemMull
     Exit Sub
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.RefreshScreen", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.RefreshScreen", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub RefreshToolBar()
@@ -153,7 +153,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.RefreshToolBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.RefreshToolBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub SetCommentsIcon()
@@ -198,7 +198,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.RefreshSubLinesList(selectKey,refreshPanels,ensureVisible)", New Object() {selectKey, refreshPanels, ensureVisible}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.RefreshSubLinesList(selectKey,refreshPanels,ensureVisible)", New Object() {selectKey, refreshPanels, ensureVisible}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -264,7 +264,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.EditItemProperties(propPage)", propPage, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.EditItemProperties(propPage)", propPage, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -328,7 +328,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FItemMull.Cancel", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FItemMull.Cancel", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 End Class

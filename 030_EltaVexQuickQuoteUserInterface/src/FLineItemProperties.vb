@@ -278,7 +278,7 @@ Partial Friend Class FLineItemProperties
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.InitializeObject(catalog,quote,detail,canEditGeneralTab,canEditDiscountTab,canEditCustomPricing,propPage)", New Object() {catalog, quote, detail, canEditGeneralTab, canEditDiscountTab, canEditCustomPricing, propPage}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.InitializeObject(catalog,quote,detail,canEditGeneralTab,canEditDiscountTab,canEditCustomPricing,propPage)", New Object() {catalog, quote, detail, canEditGeneralTab, canEditDiscountTab, canEditCustomPricing, propPage}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -354,7 +354,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.ApplyChanges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.ApplyChanges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ApplyDiscounts(ByVal detail As IDetail, ByVal customerDiscounts As IDiscount, ByVal manufacturerDiscounts As IDiscount)
@@ -385,7 +385,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.ApplyDiscounts(detail,customerDiscounts,manufacturerDiscounts)", New Object() {detail, customerDiscounts, manufacturerDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.ApplyDiscounts(detail,customerDiscounts,manufacturerDiscounts)", New Object() {detail, customerDiscounts, manufacturerDiscounts}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -431,7 +431,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.CalculateNetPrice", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.CalculateNetPrice", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     'Check so see if the price in the Discount tab should be enabled or disabled
@@ -472,7 +472,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.CheckDiscountsEnabled", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.CheckDiscountsEnabled", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub UpdateReplacementOrderInfo(ByVal doorCode As String)
@@ -521,7 +521,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.UpdateReplacementOrderInfo(doorCode)", doorCode, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.UpdateReplacementOrderInfo(doorCode)", doorCode, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SetLastVisitedControl()
@@ -535,7 +535,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.SetLastVisitedControl", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.SetLastVisitedControl", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #Region "Form Event Handlers"
@@ -551,7 +551,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -569,7 +569,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -603,7 +603,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -626,7 +626,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.tbsPropertyPages_Deselecting(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.tbsPropertyPages_Deselecting(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -647,7 +647,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxTabControl_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxTabControl_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -671,7 +671,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCommentsTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCommentsTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -685,7 +685,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCommentsTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCommentsTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -701,7 +701,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -752,7 +752,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxNetUnitPriceTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxNetUnitPriceTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -782,7 +782,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxNetUnitPriceTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxNetUnitPriceTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -803,7 +803,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxQuantityTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxQuantityTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -845,7 +845,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxQuantityTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxQuantityTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -870,7 +870,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCustomListPriceTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCustomListPriceTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -891,7 +891,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCustomListPriceTextBox_Validated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxCustomListPriceTextBox_Validated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -922,7 +922,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxMarkupControl_DiscountChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxMarkupControl_DiscountChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -941,7 +941,7 @@ PROC_ERR:
 
 PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxMarkupControl_DiscountTypeChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.uxMarkupControl_DiscountTypeChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -66,7 +66,7 @@ Friend Class FListViewColumnChooser
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.InitializeObject(columnHeaders)", columnHeaders, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.InitializeObject(columnHeaders)", columnHeaders, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub ApplyHeaderChanges()
@@ -88,7 +88,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.ApplyHeaderChanges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.ApplyHeaderChanges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub SetupHeaderList()
@@ -132,7 +132,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.SetupHeaderList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.SetupHeaderList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub UpdateUI()
@@ -179,7 +179,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.UpdateUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.UpdateUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub uxCancelButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxCancelButton.Click
@@ -189,7 +189,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxHideButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxHideButton.Click
@@ -199,7 +199,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxHideButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxHideButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxMoveDownButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxMoveDownButton.Click
@@ -218,7 +218,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxMoveDownButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxMoveDownButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxMoveUpButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxMoveUpButton.Click
@@ -234,7 +234,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxMoveUpButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxMoveUpButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxOkButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxOkButton.Click
@@ -247,7 +247,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxShowButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxShowButton.Click
@@ -257,7 +257,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxShowButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxShowButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxUseDefaultsButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxUseDefaultsButton.Click
@@ -290,7 +290,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxUseDefaultsButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxUseDefaultsButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -309,7 +309,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnsListView_ItemCheck(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnsListView_ItemCheck(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxColumnsListView_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles uxColumnsListView.SelectedIndexChanged
@@ -318,7 +318,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnsListView_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnsListView_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxColumnsListView_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles uxColumnsListView.MouseDown
@@ -332,7 +332,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnsListView_MouseDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnsListView_MouseDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -347,7 +347,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnWidthTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnWidthTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 	Private Sub uxColumnWidthTextBox_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles uxColumnWidthTextBox.Validating
@@ -363,7 +363,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnWidthTextBox_Validate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.uxColumnWidthTextBox_Validate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -375,7 +375,7 @@ L0:
 		Exit Sub
 L0:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FListViewColumnChooser.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 

@@ -73,7 +73,7 @@ ERROR_HANDLER:
       ' Resume re-runs the statement that raised the error.
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FLogin.ProcessUserName(isUserName,ibSilent)", New Object() {userName, silent}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FLogin.ProcessUserName(isUserName,ibSilent)", New Object() {userName, silent}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Function
 
@@ -97,7 +97,7 @@ ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FLogin.PopulateUserNameComboBox", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FLogin.PopulateUserNameComboBox", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 
@@ -122,7 +122,7 @@ ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FLogin.uxUserNameComboBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FLogin.uxUserNameComboBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -144,7 +144,7 @@ ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FLogin.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FLogin.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub 'uxOkButton_Click
 
@@ -168,7 +168,7 @@ ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FLogin.Form_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FLogin.Form_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 
@@ -188,7 +188,7 @@ ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("FLogin.Form_Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FLogin.Form_Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 

@@ -72,7 +72,7 @@ Friend Class FMarkupCalculator
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.Calculate(markupType,value)", New Object() {markupType, value}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.Calculate(markupType,value)", New Object() {markupType, value}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub CalculateDiscountFromMarginPercent(ByVal margin As String)
         On Error GoTo errHandler
@@ -93,7 +93,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.CalculateDiscountFromMarginPercent(margin)", margin, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.CalculateDiscountFromMarginPercent(margin)", margin, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub CalculateDiscountFromMarkupAmount(ByVal amount As String)
         On Error GoTo errHandler
@@ -118,7 +118,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.CalculateDiscountFromMarkupAmount(amount)", amount, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.CalculateDiscountFromMarkupAmount(amount)", amount, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub CalculateDiscountFromMarkupPercent(ByVal percent As String)
         On Error GoTo errHandler
@@ -145,7 +145,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.CalculateDiscountFromMarkupPercent(percent)", percent, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.CalculateDiscountFromMarkupPercent(percent)", percent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub SetEnabled(ByVal ctrl As Control, ByVal enabled As Boolean)
         On Error GoTo errHandler
@@ -163,7 +163,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.SetEnabled(ctrl,enabled)", New Object() {ctrl, enabled}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.SetEnabled(ctrl,enabled)", New Object() {ctrl, enabled}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub uxCloseButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxCloseButton.Click
         On Error GoTo errHandler
@@ -176,7 +176,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.cmdClose_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.cmdClose_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
     Private Sub FMarkupCalculator_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -192,7 +192,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.Form_Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.Form_Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
     ''' <summary>
@@ -239,7 +239,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.OnRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.OnRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
     ''' <summary>
@@ -275,7 +275,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.OnTextBoxTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.OnTextBoxTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
     Private Sub OnTextBoxKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles uxMarkupByAmountTextBox.KeyPress, uxMarkupByMarginTextBox.KeyPress, uxMarkupByPercentTextBox.KeyPress, uxCompanyDiscountTextBox.KeyPress
@@ -321,7 +321,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.OnTextBoxKeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.OnTextBoxKeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
     Private Sub uxRetailDiscountTextBox_TextChanged(sender As Object, e As EventArgs) Handles uxRetailDiscountTextBox.TextChanged
@@ -341,7 +341,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.uxRetailDiscountTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.uxRetailDiscountTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -370,7 +370,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FMarkupCalculator.uxAcceptButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMarkupCalculator.uxAcceptButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

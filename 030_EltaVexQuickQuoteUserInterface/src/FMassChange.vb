@@ -205,7 +205,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.PrintMassChangeReport(preview)", preview, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.PrintMassChangeReport(preview)", preview, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub GridInit()
@@ -235,7 +235,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.OnComboBoxDropDown", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.OnComboBoxDropDown", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -283,7 +283,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxChangeFromComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxChangeFromComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -298,7 +298,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxChangeToComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxChangeToComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -315,7 +315,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -328,7 +328,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxChangeAllButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxChangeAllButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -341,7 +341,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -354,7 +354,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxPreviewButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxPreviewButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -367,7 +367,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxPrintButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxPrintButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -380,7 +380,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxSaveAsButton(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxSaveAsButton(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -399,7 +399,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -417,7 +417,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -431,7 +431,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.FormClosing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.FormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -446,7 +446,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.txtChangeTo_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.txtChangeTo_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -493,7 +493,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxDataGridView_CellValueChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxDataGridView_CellValueChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -517,7 +517,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxPreviewButton_Paint(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxPreviewButton_Paint(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -539,7 +539,7 @@ errexit:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FMassChange.uxPrintButton_Paint(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FMassChange.uxPrintButton_Paint(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 #End Region

@@ -35,7 +35,7 @@ Friend Class FMullRules
 ErrorHandler:
         ' Resume runs the failing statement again.
         If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.InitializeObject(catalog,lineitem,genericID)", {catalog, lineitem, genericID}, 43, Nothing, Nothing, Nothing, Nothing)
+        EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.InitializeObject(catalog,lineitem,genericID)", {catalog, lineitem, genericID}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 	''' <summary>
@@ -61,7 +61,7 @@ ErrorHandler:
 		Exit Function
 ErrorHandler:
 		If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.ShowDialog(owner)", owner, 43, Nothing, Nothing, Nothing, Nothing)
+		EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.ShowDialog(owner)", owner, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Private Sub uxOkButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxOkButton.Click
@@ -74,7 +74,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.uxOkButton_Click(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.uxOkButton_Click(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		EltaVex.QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -94,7 +94,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.KeyPress(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.KeyPress(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		EltaVex.QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -187,7 +187,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.Load(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FMullRules.Load(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         EltaVex.QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

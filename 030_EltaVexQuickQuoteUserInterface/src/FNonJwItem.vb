@@ -32,7 +32,7 @@ Friend Class FNonJwItem
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.InitializeObject(quote,detail,catalogId)", New Object() {quote, detail, catalogId}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.InitializeObject(quote,detail,catalogId)", New Object() {quote, detail, catalogId}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -50,7 +50,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.InitializeObject(quote,detail,catalog)", New Object() {quote, detail, catalog}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.InitializeObject(quote,detail,catalog)", New Object() {quote, detail, catalog}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -90,7 +90,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.DataIsValid", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.DataIsValid", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -119,7 +119,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.UpdateNetExtPrice", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.UpdateNetExtPrice", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -141,7 +141,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -217,7 +217,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -273,7 +273,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -296,7 +296,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.OnTextBoxTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.OnTextBoxTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -326,7 +326,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.uxNetUnitPriceTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.uxNetUnitPriceTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -352,7 +352,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.uxQuantityTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.uxQuantityTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -382,7 +382,7 @@ ErrorHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FNonJwItem.uxNetUnitPriceTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FNonJwItem.uxNetUnitPriceTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -82,7 +82,7 @@ ErrorHandler:
         ' Resume runs the failing statement again, so it is only reached when ErrMustStop asks for
         ' a retry. Otherwise the error is logged and the routine ends.
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.ConfigureWarrantyMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.ConfigureWarrantyMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function CreateExplorerBar(ByVal text As String, ByVal state As ExplorerPane.ExplorerBarState) As ExplorerPane.ExplorerBar
@@ -137,7 +137,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.ViewProductSpecificationsFolder", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.ViewProductSpecificationsFolder", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub CheckPriceVersion(ByVal quote As IQuote, ByVal catalogList As List(Of Interfaces.CatalogManager.ICatalog), ByRef proceed As Boolean, ByRef reprice As Boolean)
@@ -233,7 +233,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.CheckPriceVersion(quote,catalogList,proceed,reprice)", New Object() {quote, catalogList, proceed, reprice}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.CheckPriceVersion(quote,catalogList,proceed,reprice)", New Object() {quote, catalogList, proceed, reprice}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function GetEType(ByVal selectedQuoteCount As Integer, ByVal selectedOrderCount As Integer, ByVal selectedServiceOrderCount As Integer, ByVal selectedReplacementOrderCount As Integer) As UIManager.Enumerations.EQuoteSelectionTypes
@@ -275,7 +275,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.GetEType(selectedQuoteCount,selectedOrderCount,selectedServiceOrderCount,selectedReplacementOrderCount)", New Object() {selectedQuoteCount, selectedOrderCount, selectedServiceOrderCount, selectedReplacementOrderCount}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.GetEType(selectedQuoteCount,selectedOrderCount,selectedServiceOrderCount,selectedReplacementOrderCount)", New Object() {selectedQuoteCount, selectedOrderCount, selectedServiceOrderCount, selectedReplacementOrderCount}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub OpenListViewItem(ByVal item As ListViewItem)
@@ -325,7 +325,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OpenListViewItem(item)", item, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OpenListViewItem(item)", item, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxQuotesListView_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles uxQuotesListView.DragDrop
@@ -360,7 +360,7 @@ ErrorHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_DragDrop(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_DragDrop(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -382,7 +382,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.GetValidDragAndDropFiles(draggedFiles,validFiles)", New Object() {draggedFiles, validFiles}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.GetValidDragAndDropFiles(draggedFiles,validFiles)", New Object() {draggedFiles, validFiles}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxQuotesListView_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles uxQuotesListView.DragEnter
@@ -406,7 +406,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_DragEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_DragEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -429,7 +429,7 @@ ErrHandler:
         Exit Function
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.GetSelectedQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.GetSelectedQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function GetSelectedQuoteNumbers() As List(Of String)
@@ -449,7 +449,7 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.GetSelectedQuoteNumbers", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.GetSelectedQuoteNumbers", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub uxToolsRegisterMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxToolsRegisterMenuItem.Click
@@ -460,7 +460,7 @@ ErrorHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxToolsRegisterMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxToolsRegisterMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -481,7 +481,7 @@ ErrHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.RegisterQuickQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.RegisterQuickQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #Region " IMdiChildToolStrip Members "
@@ -540,7 +540,7 @@ ErrorHandler:
 ErrHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.m_quoteListFilter_FilterChanged_NU(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.m_quoteListFilter_FilterChanged_NU(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
         ' The cursor is reset on the error path too, so an error does not leave the wait cursor
         ' showing.
@@ -563,7 +563,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.m_quoteListFilter_FilterChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.m_quoteListFilter_FilterChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
         Cursor = Cursors.Default
     End Sub
@@ -581,7 +581,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewLanguageMenuItemClicked(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewLanguageMenuItemClicked(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -612,7 +612,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.ChangeUILanguage(culture)", culture, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.ChangeUILanguage(culture)", culture, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub UpdateLanguageMenu()
 
@@ -641,7 +641,7 @@ ErrHandler:
 ErrorHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.UpdateLanguageMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.UpdateLanguageMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

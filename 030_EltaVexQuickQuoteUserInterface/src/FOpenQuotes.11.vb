@@ -30,7 +30,7 @@ Partial Friend Class FOpenQuotes
 ErrHandler:
         ' Resume re-runs the statement that raised the error.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.UpdateWindowTitle", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.UpdateWindowTitle", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function CustomTaskDialog(mainMsg As String,
@@ -73,7 +73,7 @@ ErrHandler:
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         Call HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.CustomTaskDialog(mainMsg,dialogContent,tdButtons,icon,useLinks,dialogWidth,expandedInfo,footerInfo)",
-                              New Object() {mainMsg, dialogContent, tdButtons, icon, useLinks, dialogWidth, expandedInfo, footerInfo}, 43, Nothing, Nothing, Nothing, Nothing)
+                              New Object() {mainMsg, dialogContent, tdButtons, icon, useLinks, dialogWidth, expandedInfo, footerInfo}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub uxExportQuoteListToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles uxExportQuoteListToolStripMenuItem.Click
@@ -103,7 +103,7 @@ errHandler:
 
         Exit Sub
 ErrHandler:
-        Call HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.uxExportQuoteListToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.uxExportQuoteListToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -219,7 +219,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.QuoteMatchesFilter(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.QuoteMatchesFilter(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #End Region

@@ -120,7 +120,7 @@ ErrorHandler:
         End If
         ' Unlike the event handlers in this form, this method logs the error but does not call
         ' HandleError.
-        ErrorIn("FOpenQuotes.SetComboBoxToolTip(comboBox)", comboBox, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.SetComboBoxToolTip(comboBox)", comboBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub OnComboBoxSelectedIndexChanged(sender As Object, e As EventArgs)
@@ -135,7 +135,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnComboBoxSelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnComboBoxSelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -177,7 +177,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.uxTaskPaneExplorerBar_ItemClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxTaskPaneExplorerBar_ItemClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -198,7 +198,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.RefreshQuotesCollection", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.RefreshQuotesCollection", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub FOpenQuotes_Activated(sender As Object, e As EventArgs) Handles Me.Activated
@@ -212,7 +212,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.Activated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.Activated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

@@ -25,7 +25,7 @@ Partial Class FOpenQuotes
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -152,7 +152,7 @@ ErrorHandler:
         ' ErrMustStop decides whether the failing line is retried with Resume; otherwise the error
         ' is logged and handled.
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
         ' Resuming at Cleanup keeps the refreshing flag from staying set after a failed load.
         Resume Cleanup
@@ -174,7 +174,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.FormClosing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.FormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -249,7 +249,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnFQuoteFormClosing(sender,e)", New Object() {sender, e}, 42, Nothing, "e.CloseReason", New Object() {e.CloseReason}, Nothing)
+        ErrorIn("FOpenQuotes.OnFQuoteFormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, "e.CloseReason", New Object() {e.CloseReason}, Nothing)
 
         HandleError(True, Nothing)
     End Sub
@@ -322,7 +322,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_ColumnClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_ColumnClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
         ' The wait cursor is also reset on the error path so a failed sort does not leave it
         ' showing.
@@ -349,7 +349,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -363,7 +363,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_KeyUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -380,7 +380,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_MouseDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_MouseDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -410,7 +410,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_MouseMove(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_MouseMove(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -424,7 +424,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.uxQuotesListView_MouseUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.uxQuotesListView_MouseUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -437,7 +437,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnFileNewClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileNewClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -452,7 +452,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnFileOpenClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileOpenClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -465,7 +465,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnFileCloneClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileCloneClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -478,7 +478,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnFileDeleteClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileDeleteClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -491,7 +491,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnFileExportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileExportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -504,7 +504,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsConvertToOrderClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsConvertToOrderClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -517,7 +517,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsRepriceClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsRepriceClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -532,7 +532,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsConvertToReplacementOrderClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsConvertToReplacementOrderClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -545,7 +545,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsUnlockClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsUnlockClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -561,7 +561,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsRetailDiscountCalculatorClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsRetailDiscountCalculatorClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -574,7 +574,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnFilePrintClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFilePrintClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -588,7 +588,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsDatabaseBackupQuotesDbClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsDatabaseBackupQuotesDbClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -601,7 +601,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsDatabaseRestoreQuotesDbClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsDatabaseRestoreQuotesDbClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -615,7 +615,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsDatabaseRepairQuotesDbClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsDatabaseRepairQuotesDbClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

@@ -32,7 +32,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-		ErrorIn("FOpenQuotes.OnToolsDatabaseBackupAddressBookDbClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FOpenQuotes.OnToolsDatabaseBackupAddressBookDbClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 
@@ -47,7 +47,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-		ErrorIn("FOpenQuotes.OnToolsDatabaseRestoreAddressBookDbClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FOpenQuotes.OnToolsDatabaseRestoreAddressBookDbClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 
@@ -60,7 +60,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnToolsDatabaseCatalogImportWizardClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsDatabaseCatalogImportWizardClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -187,7 +187,7 @@ ERROR_HANDLER:
             Resume
         End If
         ' Unlike the menu handlers, this handler logs with ErrorIn and does not call HandleError.
-        ErrorIn("FOpenQuotes.ConvertToOrder(convertToReplacementOrder)", convertToReplacementOrder, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.ConvertToOrder(convertToReplacementOrder)", convertToReplacementOrder, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub OnEditSelectAllClick(sender As Object, e As EventArgs) Handles uxEditSelectAllMenuItem.Click
@@ -201,7 +201,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnEditSelectAllClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnEditSelectAllClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -216,7 +216,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnFileNewServiceOrderClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileNewServiceOrderClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -231,7 +231,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnFileNewReplacementOrderClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileNewReplacementOrderClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -250,7 +250,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnFileImportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileImportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -275,7 +275,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnFileMRUClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileMRUClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -304,7 +304,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnFileExitClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnFileExitClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -327,7 +327,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpContentsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpContentsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -346,7 +346,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpSearchClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpSearchClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -372,7 +372,7 @@ MICROSOFT_ERROR_HANDLER:
                 If ErrMustStop() Then
                     Resume
                 End If
-                ErrorIn("FOpenQuotes.OnHelpEltaVexHomePageClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                ErrorIn("FOpenQuotes.OnHelpEltaVexHomePageClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HandleError(True, Nothing)
 
                 If CustomControls.TaskDialog.TaskDialog.Show(
@@ -387,7 +387,7 @@ MICROSOFT_ERROR_HANDLER:
                 If ErrMustStop() Then
                     Resume
                 End If
-                ErrorIn("FOpenQuotes.OnHelpEltaVexHomePageClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                ErrorIn("FOpenQuotes.OnHelpEltaVexHomePageClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HandleError(True, Nothing)
 
         End Select
@@ -407,7 +407,7 @@ MICROSOFT_ERROR_HANDLER:
                 If ErrMustStop() Then
                     Resume
                 End If
-                ErrorIn("FOpenQuotes.OnHelpEltaVexPartnersPortalClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                ErrorIn("FOpenQuotes.OnHelpEltaVexPartnersPortalClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HandleError(True, Nothing)
 
                 If CustomControls.TaskDialog.TaskDialog.Show(
@@ -420,7 +420,7 @@ MICROSOFT_ERROR_HANDLER:
                 If ErrMustStop() Then
                     Resume
                 End If
-                ErrorIn("FOpenQuotes.OnHelpEltaVexPartnersPortalClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                ErrorIn("FOpenQuotes.OnHelpEltaVexPartnersPortalClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HandleError(True, Nothing)
         End Select
     End Sub
@@ -442,7 +442,7 @@ MICROSOFT_ERROR_HANDLER:
                 If ErrMustStop() Then
                     Resume
                 End If
-                ErrorIn("FOpenQuotes.OnHelpEltaVexSmartHomePageClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                ErrorIn("FOpenQuotes.OnHelpEltaVexSmartHomePageClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HandleError(True, Nothing)
 
                 If CustomControls.TaskDialog.TaskDialog.Show(
@@ -456,7 +456,7 @@ MICROSOFT_ERROR_HANDLER:
                 If ErrMustStop() Then
                     Resume
                 End If
-                ErrorIn("FOpenQuotes.OnHelpEltaVexSmartHomePageClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                ErrorIn("FOpenQuotes.OnHelpEltaVexSmartHomePageClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HandleError(True, Nothing)
         End Select
     End Sub
@@ -479,7 +479,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpAboutClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpAboutClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -531,7 +531,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpCheckForUpdatesClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpCheckForUpdatesClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -550,7 +550,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpViewProductSpecsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpViewProductSpecsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -570,7 +570,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpReleaseNotesClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpReleaseNotesClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
 
     End Sub
@@ -603,7 +603,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpSalesSupportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpSalesSupportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
 
     End Sub
@@ -621,7 +621,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnHelpTechSupportSendEmailClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnHelpTechSupportSendEmailClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -644,7 +644,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnToolsCheckForErrorsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsCheckForErrorsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -666,7 +666,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnToolsItemTemplatesClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsItemTemplatesClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -724,7 +724,7 @@ ERROR_HANDLER:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnToolsOptionsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsOptionsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

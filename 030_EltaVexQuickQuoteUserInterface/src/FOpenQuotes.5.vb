@@ -40,7 +40,7 @@ errHandler:
         ' Resume re-runs the statement that raised the error. Otherwise the error is logged with
         ' the arguments, and the user is notified.
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnToolsArchiveClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnToolsArchiveClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -54,7 +54,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewOrderStatusClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewOrderStatusClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -67,7 +67,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewOperationLogClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewOperationLogClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -83,7 +83,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewCustomersClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewCustomersClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -101,7 +101,7 @@ errHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FOpenQuotes.OnViewSalesRepsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewSalesRepsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -115,7 +115,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewZipCodesClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewZipCodesClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -127,7 +127,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewRefreshClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewRefreshClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -142,7 +142,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewFilterClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewFilterClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -154,7 +154,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewToolbarClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewToolbarClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -165,7 +165,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewTaskPaneClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewTaskPaneClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -180,7 +180,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.OnViewColumnsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.OnViewColumnsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         QuickQuote.UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -243,7 +243,7 @@ errHandler:
         Return exportedQqeFiles
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.AutoExportQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.AutoExportQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -360,7 +360,7 @@ errHandler:
         End If
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.CanDisplayQuote(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.CanDisplayQuote(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub CheckQuotes()
@@ -384,7 +384,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.CheckQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.CheckQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ExportQuotes()
@@ -420,7 +420,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.ExportQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.ExportQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ImportQuotes()
@@ -464,7 +464,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.ImportQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.ImportQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub RepriceSelectedQuotes()
@@ -501,7 +501,7 @@ errHandler:
         If ErrMustStop() Then Resume
         Me.Enabled = True
         Me.Cursor = Cursors.Default
-        ErrorIn("FOpenQuotes.RepriceSelectedQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.RepriceSelectedQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub UnlockSelectedQuotes()
@@ -536,7 +536,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOpenQuotes.UnlockSelectedQuotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOpenQuotes.UnlockSelectedQuotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

@@ -79,7 +79,7 @@ Partial Friend Class FOpenQuotes
 ErrorHandler:
       ' When ErrMustStop returns True, Resume re-executes the statement that raised the error.
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.ShowImportWizard(importfiles)", importfiles, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.ShowImportWizard(importfiles)", importfiles, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
    End Sub
 
    Private Sub m_importTimer_Timer(sender As Object, e As EventArgs) Handles m_importTimer.Tick
@@ -110,7 +110,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.m_importTimer_Timer(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.m_importTimer_Timer(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
       HandleError(True, Nothing)
    End Sub
 
@@ -129,7 +129,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.OnHelpWarrantyClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.OnHelpWarrantyClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
       HandleError(True, Nothing)
    End Sub
 
@@ -181,7 +181,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.m_startupTimer_Tick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.m_startupTimer_Tick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
       HandleError(True, Nothing)
    End Sub
 
@@ -227,7 +227,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.SaveFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.SaveFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
       ' No need to say anything
    End Sub
 
@@ -312,7 +312,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.RestoreFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.RestoreFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
       ' No need to say anything
    End Sub
 
@@ -365,7 +365,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.ArchiveSelectedItems(archiveFolder,fileName)", New Object() {archiveFolder, fileName}, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.ArchiveSelectedItems(archiveFolder,fileName)", New Object() {archiveFolder, fileName}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
    End Sub
 
    ''' <summary>
@@ -439,7 +439,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.ArchiveQuote(quote,archiveFolder,fileName)", New Object() {quote, archiveFolder, fileName}, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.ArchiveQuote(quote,archiveFolder,fileName)", New Object() {quote, archiveFolder, fileName}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
    End Function
 
    Private Function GetArchiveFilename() As String
@@ -624,7 +624,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("FOpenQuotes.GetArchiveFilename", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("FOpenQuotes.GetArchiveFilename", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
       ' No need to say anything
    End Function
 

@@ -80,7 +80,7 @@ ErrHandler:
         ' When ErrMustStop returns True, Resume runs the failing statement again. Otherwise the
         ' error is reported and the method ends.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ShowFilter(refreshFilterOnly)", refreshFilterOnly, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ShowFilter(refreshFilterOnly)", refreshFilterOnly, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -196,7 +196,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.BackupQuotesDB(beSilent)", beSilent, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.BackupQuotesDB(beSilent)", beSilent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RestoreCustomerDB()
@@ -329,7 +329,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         restoreCode = 4
         Me.Cursor = Cursors.Default
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.RestoreCustomerDB", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.RestoreCustomerDB", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -430,7 +430,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ShowQuoteInListItem(quote,listItem)", New Object() {quote, listItem}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ShowQuoteInListItem(quote,listItem)", New Object() {quote, listItem}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -463,7 +463,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.RefreshStatusBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.RefreshStatusBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 
@@ -500,7 +500,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ShowQuote(quoteNumber,newQuoteType)", New Object() {quoteNumber, newQuoteType}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ShowQuote(quoteNumber,newQuoteType)", New Object() {quoteNumber, newQuoteType}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -535,7 +535,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ConfigureHelpMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ConfigureHelpMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ConfigureSalesSupportMenu()
@@ -571,7 +571,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ConfigureSalesSupportMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.ConfigureSalesSupportMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 

@@ -86,7 +86,7 @@ Friend Class FOperationLog
 HandleErr:
         ' When ErrMustStop returns True, Resume retries the statement that failed.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.InitializeObject(isFilterQuote)", isFilterQuote, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.InitializeObject(isFilterQuote)", isFilterQuote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -107,7 +107,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.SelectAll()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.SelectAll()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -137,7 +137,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.CheckSelectedItems()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.CheckSelectedItems()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -175,7 +175,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.ShowEmpty()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.ShowEmpty()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -211,7 +211,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.RefreshLogList()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.RefreshLogList()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -242,7 +242,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.ShowLogInDescription(irLog)", irLog, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.ShowLogInDescription(irLog)", irLog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -300,7 +300,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.ShowLogInListItem(irLog,irListItem)", New Object() {irLog, irListItem}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.ShowLogInListItem(irLog,irListItem)", New Object() {irLog, irListItem}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -350,7 +350,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.DeleteSelectedItems()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.DeleteSelectedItems()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -365,7 +365,7 @@ HandleErr:
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         ' Event handlers log the error and also call HandleError. The helper methods only log.
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxDeleteButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxDeleteButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -396,7 +396,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxPrintButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxPrintButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -427,7 +427,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -503,7 +503,7 @@ ExitThisSub:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxLogInfoListView_ColumnClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxLogInfoListView_ColumnClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call UIManager.ErrorFunctions.HandleError(True, Nothing)
         ' This returns to the cursor reset so the wait cursor does not stay after an error.
         Resume ExitThisSub
@@ -524,7 +524,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxLogInfoListView_ItemSelectionChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxLogInfoListView_ItemSelectionChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -551,7 +551,7 @@ HandleErr:
 
 HandleErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxLogInfoListView_MouseUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("FOperationLog.uxLogInfoListView_MouseUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

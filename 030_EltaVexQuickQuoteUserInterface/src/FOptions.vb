@@ -130,7 +130,7 @@ Public Class FOptions
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FOptions.FOptions_Disposed(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOptions.FOptions_Disposed(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -144,7 +144,7 @@ HandleError:
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FOptions.KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOptions.KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -218,7 +218,7 @@ HandleError:
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FOptions.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOptions.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -241,7 +241,7 @@ HandleError:
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FOptions.FormClosed(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOptions.FormClosed(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -444,7 +444,7 @@ HandleError:
         Exit Sub
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("FOptions.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOptions.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -486,7 +486,7 @@ HandleError:
 
 HandleError:
         If ErrMustStop() Then Resume
-        ErrorIn("ApplicationRestartTaskDialog(mainMsg,dialogContent,tdButtons,icon,useLinks,dialogWidth,expandedInfo,footerInfo)", New Object() {mainMsg, dialogContent, tdButtons, icon, useLinks, dialogWidth, expandedInfo, footerInfo}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ApplicationRestartTaskDialog(mainMsg,dialogContent,tdButtons,icon,useLinks,dialogWidth,expandedInfo,footerInfo)", New Object() {mainMsg, dialogContent, tdButtons, icon, useLinks, dialogWidth, expandedInfo, footerInfo}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 

@@ -104,7 +104,7 @@ EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 		' The error path leaves the return value at 0, which is OkOnly, so cmdOK_Click treats it
 		' as not blocking.
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.CheckPricingDB(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.CheckPricingDB(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		Exit Function
 
 	End Function
@@ -188,7 +188,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.SelectText", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.SelectText", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		Exit Sub
 
 	End Sub
@@ -202,7 +202,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdCancel_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdCancel_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -230,7 +230,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdFindDrawingsFolder_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdFindDrawingsFolder_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -265,7 +265,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdFindPricingDB_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdFindPricingDB_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -296,7 +296,7 @@ EH:
 			Case 380 'Cancel validation button clicked
 			Case Else
 				If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-				HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdOK_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+				HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.cmdOK_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 				ErrorFunctions.HandleError(True, Nothing)
 		End Select
 		Exit Sub
@@ -312,7 +312,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.Form_Load", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.Form_Load", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -332,7 +332,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtDrawings_GotFocus", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtDrawings_GotFocus", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -347,7 +347,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtDrawings_LostFocus", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtDrawings_LostFocus", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -371,7 +371,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtDrawings_Validate(KeepFocus)", Cancel, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtDrawings_Validate(KeepFocus)", Cancel, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -385,7 +385,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtPricingDatabase_GotFocus", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtPricingDatabase_GotFocus", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 
@@ -404,7 +404,7 @@ EH:
 
 EH:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtPricingDatabase_Validate(KeepFocus)", Cancel, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FOptionsCatalogAdvanced.txtPricingDatabase_Validate(KeepFocus)", Cancel, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 		Exit Sub
 

@@ -83,7 +83,7 @@ Friend Class FOrderCenterCustomer
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.InitializeObject(title,caption)", New Object() {title, caption}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.InitializeObject(title,caption)", New Object() {title, caption}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxCancelButton_Click(sender As Object, e As EventArgs) Handles uxCancelButton.Click
@@ -94,7 +94,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -123,7 +123,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -148,7 +148,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxCustomerListView_DoubleClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxCustomerListView_DoubleClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -160,7 +160,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxCustomerListView_ItemSelectionChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxCustomerListView_ItemSelectionChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -169,7 +169,7 @@ ErrorHandler:
         Return ShowDialog(Nothing)
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.IOrderCenterCustomerDialog_ShowDialog", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.IOrderCenterCustomerDialog_ShowDialog", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub uxCustomerListView_Resize(sender As Object, e As EventArgs) Handles uxCustomerListView.Resize
@@ -179,7 +179,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FOrderCenterCustomer.uxCustomerListView_Resize(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FOrderCenterCustomer.uxCustomerListView_Resize(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -78,7 +78,7 @@ Friend Class FPartNumberLookup
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "InitializeObject(catalog,entity,priceVersion)"), New Object() {catalog, entity, priceVersion}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "InitializeObject(catalog,entity,priceVersion)"), New Object() {catalog, entity, priceVersion}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -97,7 +97,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "cmdCancel_Click(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "cmdCancel_Click(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -157,7 +157,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "cmdLookupPartNumbers_Click(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "cmdLookupPartNumbers_Click(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -179,7 +179,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "cmdOK_Click(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "cmdOK_Click(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -194,7 +194,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "frmPartNumberLookup_Load(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "frmPartNumberLookup_Load(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -211,7 +211,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "frmPartNumberLookup_FormClosing(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "frmPartNumberLookup_FormClosing(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -226,7 +226,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "lvwPartNumbers_Click(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "lvwPartNumbers_Click(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -297,7 +297,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "lvwPartNumbers_ColumnClick(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "lvwPartNumbers_ColumnClick(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -312,7 +312,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "lvwPartNumbers_DoubleClick(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "lvwPartNumbers_DoubleClick(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -330,7 +330,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "OnTextBoxEnter(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "OnTextBoxEnter(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -346,7 +346,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn((kmsModuleName & "OnTextBoxLeave(sender,e)"), New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn((kmsModuleName & "OnTextBoxLeave(sender,e)"), New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

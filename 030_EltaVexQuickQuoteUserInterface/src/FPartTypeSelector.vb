@@ -82,7 +82,7 @@ Friend Class FPartTypeSelector
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.InitializeObject(catalog,priceVersion)", New Object() {catalog, priceVersion}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.InitializeObject(catalog,priceVersion)", New Object() {catalog, priceVersion}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   '/////////////////////////////////////////////////////////////////////
@@ -107,7 +107,7 @@ ErrorHandler:
     Return liPosition
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.FindServicePartType(isPartType)", isPartType, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.FindServicePartType(isPartType)", isPartType, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   '/////////////////////////////////////////////////////////////////////
@@ -189,7 +189,7 @@ ErrorHandler:
 ErrorHandler:
     If ErrMustStop() Then Resume
     ErrorIn("FPartTypeSelector.NamesValuesFromResStr(isResStr,oasNames,oasValues)",
-            New Object() {isResStr, oasNames, oasValues}, 43, Nothing, Nothing, Nothing, Nothing)
+            New Object() {isResStr, oasNames, oasValues}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   '/////////////////////////////////////////////////////////////////////
@@ -209,7 +209,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.PopulateServicePartGroupList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.PopulateServicePartGroupList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   '/////////////////////////////////////////////////////////////////////
@@ -279,7 +279,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.PopulateServicePartTypeList(isPartTypeKeywordList)", isPartTypeKeywordList, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.PopulateServicePartTypeList(isPartTypeKeywordList)", isPartTypeKeywordList, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   '/////////////////////////////////////////////////////////////////////
@@ -295,7 +295,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.UpdateUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.UpdateUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   '/////////////////////////////////////////////////////////////////////
@@ -310,7 +310,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.cmdCancel_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.cmdCancel_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -343,7 +343,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.cmdOK_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.cmdOK_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -361,7 +361,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.ctlHotspotImage_HotspotClick(sender,e}", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.ctlHotspotImage_HotspotClick(sender,e}", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -386,7 +386,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.ctlHotspotImage_HotspotOver(sender,e}", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.ctlHotspotImage_HotspotOver(sender,e}", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -425,7 +425,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.lstServicePartGroups_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.lstServicePartGroups_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -439,7 +439,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FPartTypeSelector.lstServicePartTypes_SelectedIndexChanged(sender,e}", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FPartTypeSelector.lstServicePartTypes_SelectedIndexChanged(sender,e}", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 

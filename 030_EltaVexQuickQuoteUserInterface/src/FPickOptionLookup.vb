@@ -25,7 +25,7 @@ Friend Class FPickOptionLookup
 ErrHandler:
         ' When ErrMustStop is true, Resume retries the statement that failed.
         If ErrMustStop() Then Resume
-        Call ErrorIn("FPickOptionLookup.InitializeObject(attr)", attr, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FPickOptionLookup.InitializeObject(attr)", attr, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub LoadToolStrip()
@@ -121,7 +121,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FPickOptionLookup.LoadToolStrip", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FPickOptionLookup.LoadToolStrip", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub LayoutToolStrip()
@@ -173,7 +173,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FPickOptionLookup.LayoutToolStrip", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FPickOptionLookup.LayoutToolStrip", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub FPickOptionLookup_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
@@ -189,7 +189,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FPickOptionLookup.KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FPickOptionLookup.KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -208,7 +208,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FPickOptionLookup.uxToolStrip_ItemClicked(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FPickOptionLookup.uxToolStrip_ItemClicked(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call ErrorFunctions.HandleError(True, Nothing)
     End Sub
 End Class

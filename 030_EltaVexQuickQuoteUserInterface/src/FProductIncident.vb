@@ -22,7 +22,7 @@ Friend Class FProductIncident
 		mrProdIncident = irProdIncident
 		Exit Sub
 ErrorHandler:
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.InitializeObject(irProdIncident,irQuote)", New Object(){irProdIncident, irQuote}, 43)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.InitializeObject(irProdIncident,irQuote)", New Object(){irProdIncident, irQuote}, EA_DEFAULT)
 	End Sub
 
 	''' <summary>
@@ -50,7 +50,7 @@ ErrorHandler:
 		
 		Exit Sub
 ErrorHandler:
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.PopulateCatalogCombo", Nothing, 43)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.PopulateCatalogCombo", Nothing, EA_DEFAULT)
 	End Sub
 
 	Private Sub PopulateFailureCodesCombo()
@@ -72,7 +72,7 @@ ErrorHandler:
 		Me.cmdAdd.Enabled = False
 		Exit Sub
 ErrorHandler:
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.PopulateFailureCodesCombo", Nothing, 43)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.PopulateFailureCodesCombo", Nothing, EA_DEFAULT)
 	End Sub
 
 	Private Sub PopulateProductGroupsCombo()
@@ -92,7 +92,7 @@ ErrorHandler:
 		
 		Exit Sub
 ErrorHandler:
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.PopulateProductGroupsCombo", Nothing, 43)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.PopulateProductGroupsCombo", Nothing, EA_DEFAULT)
 	End Sub
 
 	''' <summary>
@@ -174,7 +174,7 @@ ErrorHandler:
 		
 		Exit Sub
 ErrorHandler:
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.SetupDialogUI", Nothing, 43)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.SetupDialogUI", Nothing, EA_DEFAULT)
 	End Sub
 
 	''' <summary>
@@ -242,7 +242,7 @@ ErrorHandler:
 		
 		Exit Function
 ErrorHandler:
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.ValidateProductIncident", Nothing, 43)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.ValidateProductIncident", Nothing, EA_DEFAULT)
 	End Function
 
 	Private Sub cboCatalogs_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboCatalogs.SelectedIndexChanged
@@ -256,7 +256,7 @@ ErrorHandler:
 		PopulateProductGroupsCombo()
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cboCatalogs_Click(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cboCatalogs_Click(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -284,7 +284,7 @@ ErrorHandler:
 		Me.cmdAdd.Enabled = bEnabled
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cboFailureCodes_Click(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cboFailureCodes_Click(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -305,7 +305,7 @@ ErrorHandler:
 		
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdAdd_Click(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdAdd_Click(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -316,7 +316,7 @@ ErrorHandler:
 		Me.Close()
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdCancel_Click(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdCancel_Click(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -387,7 +387,7 @@ ErrorHandler:
 		
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdOK_Click(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdOK_Click(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -418,7 +418,7 @@ ErrorHandler:
 		End If
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdRemove_Click(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.cmdRemove_Click(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -441,7 +441,7 @@ ErrorHandler:
 		
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.Form_Load(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.Form_Load(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -451,7 +451,7 @@ ErrorHandler:
 		cmdRemove.Enabled = lstFailureCodes.SelectedIndex >= 0
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.lstFailureCodes_Click(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.lstFailureCodes_Click(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -475,7 +475,7 @@ ErrorHandler:
         End If
         Exit Sub
 ErrorHandler:
-        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.optOrderNo_Click(sender,e)", New Object() {sender, e}, 42)
+        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.optOrderNo_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         Call ErrorFunctions.HandleError(True)
     End Sub
 
@@ -497,7 +497,7 @@ ErrorHandler:
         End If
         Exit Sub
 ErrorHandler:
-        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.optWinNumber_Click(sender,e)", New Object() {sender, e}, 42)
+        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.optWinNumber_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         Call ErrorFunctions.HandleError(True)
     End Sub
 
@@ -507,7 +507,7 @@ ErrorHandler:
 		ControlFunctions.SelectTextOnEnter(CType(sender, System.Windows.Forms.TextBox), False)
 		Exit Sub
 ErrorHandler: 
-		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.OnTextBoxEnter(sender,e)", New Object(){sender, e}, 42)
+		Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.OnTextBoxEnter(sender,e)", New Object(){sender, e}, EA_NORERAISE)
 		Call ErrorFunctions.HandleError(True)
 	End Sub
 
@@ -530,7 +530,7 @@ ErrorHandler:
         End If
         Exit Sub
 ErrorHandler:
-        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.OnTextBoxKeyPress(sender,e)", New Object() {sender, e}, 42)
+        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.OnTextBoxKeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         Call ErrorFunctions.HandleError(True)
     End Sub
 
@@ -550,7 +550,7 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
-        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.optOrderNumberUnknown_Click(sender,e)", New Object() {sender, e}, 42)
+        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("FProductIncident.optOrderNumberUnknown_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         Call ErrorFunctions.HandleError(True)
 
     End Sub

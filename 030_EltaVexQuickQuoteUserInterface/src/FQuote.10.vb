@@ -104,7 +104,7 @@ error_trap:
 error_trap:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.uxSalesmanComboBox_Validating(sender,e)", New Object() {sender, e}, 42)
+        ErrorIn("FQuote.uxSalesmanComboBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE)
         HandleError()
 
     End Sub

@@ -117,7 +117,7 @@ ErrorHandler:
       Resume
     End If
     ' The name list and the value array are in the same order: catalogID, catalogName, entityID.
-    ErrorIn("FQuote.CreateCatalogMenus", Nothing, 43, Nothing, "catalogID,catalogName,entityID",
+    ErrorIn("FQuote.CreateCatalogMenus", Nothing, EA_DEFAULT, Nothing, "catalogID,catalogName,entityID",
         New Object() {catalogID, catalogName, entityID}, Nothing)
 
   End Sub
@@ -177,7 +177,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FQuote.SelectNewActiveCatalog(igCatalogID)", igCatalogID, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FQuote.SelectNewActiveCatalog(igCatalogID)", igCatalogID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Function
   Private Sub SetWindowCaption()
@@ -213,7 +213,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FQuote.SetWindowCaption", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FQuote.SetWindowCaption", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
   ''' <summary>
@@ -399,7 +399,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FQuote.UpdateCatalogUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FQuote.UpdateCatalogUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 #End Region
@@ -434,7 +434,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FQuote.RefreshPriceVersionList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FQuote.RefreshPriceVersionList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 
@@ -465,7 +465,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FQuote.uxPriceVersionButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FQuote.uxPriceVersionButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
 
   End Sub
@@ -566,7 +566,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FQuote.uxQuoteRetrieveCustomPricingMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FQuote.uxQuoteRetrieveCustomPricingMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
 
   End Sub

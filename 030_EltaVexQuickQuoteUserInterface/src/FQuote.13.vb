@@ -193,7 +193,7 @@ Err_Handler:
 
         HuntERR31.ErrorIn("FQuote.uxBuildingTypeComboBox_SelectedIndexChanged(sender,e)", _
                         New Object() {sender, e}, _
-                        42, Nothing, Nothing, Nothing, Nothing)
+                        EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 
         ErrorFunctions.HandleError(True, Nothing)
     End Sub

@@ -353,7 +353,7 @@ errHand:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeObject(quote,quoteType)", New Object() {quote, quoteType}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeObject(quote,quoteType)", New Object() {quote, quoteType}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

@@ -161,7 +161,7 @@ Partial Friend Class FQuote
         Return valid
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.SoldToCustomerIsValid", Nothing, 43, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.SoldToCustomerIsValid", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing) ' Do not translate
     End Function
 
 #End Region
@@ -205,7 +205,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.uxSoldToCustomerNameComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.uxSoldToCustomerNameComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) ' Do not translate
         HandleError(True, Nothing)
     End Sub
 
@@ -234,7 +234,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.uxSoldToCustomerNameComboBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.uxSoldToCustomerNameComboBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) ' Do not translate
         HandleError(True, Nothing)
     End Sub
 
@@ -262,7 +262,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.uxSoldToCustomerLookupButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.uxSoldToCustomerLookupButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) ' Do not translate
         HandleError(True, Nothing)
     End Sub
 
@@ -282,7 +282,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) ' Do not translate
         HandleError(True, Nothing)
         Cursor = Cursors.Default
     End Sub
@@ -300,7 +300,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.Activated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.Activated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) ' Do not translate
         HandleError(True, Nothing)
     End Sub
 
@@ -341,7 +341,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.Form_KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.Form_KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) ' Do not translate
         HandleError(True, Nothing)
     End Sub
 
@@ -507,7 +507,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) ' Do not translate
+        ErrorIn("FQuote.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) ' Do not translate
         HandleError(True, Nothing)
     End Sub
 
@@ -587,7 +587,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.FormClosing(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.FormClosing(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
         Cursor = Cursors.Default
     End Sub

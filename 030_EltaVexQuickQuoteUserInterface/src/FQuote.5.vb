@@ -24,9 +24,9 @@ ErrorHandler:
             ' Resume runs again the statement that raised the error, so this handler retries for
             ' as long as ErrMustStop returns True.
             If ErrMustStop() Then Resume
-            ' Event handlers pass 42 to ErrorIn and then call HandleError themselves. The helper
-            ' routines pass 43 and do not call HandleError here.
-            ErrorIn("FQuote.OnQuoteExportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ' Event handlers pass EA_NORERAISE to ErrorIn and then call HandleError themselves. The helper
+            ' routines pass EA_DEFAULT and do not call HandleError here.
+            ErrorIn("FQuote.OnQuoteExportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -38,7 +38,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnQuoteImportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnQuoteImportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -60,7 +60,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnQuoteRepriceClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnQuoteRepriceClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -72,7 +72,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnQuotePreviewClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnQuotePreviewClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -85,7 +85,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnQuotePrintClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnQuotePrintClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -103,7 +103,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnQuotePrintClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnQuotePrintClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -128,7 +128,7 @@ ErrorHandler:
 ErrorHandler:
             If ErrMustStop() Then Resume
             ' Unlike the click handlers, this routine does not call HandleError after ErrorIn.
-            ErrorIn("FQuote.NewNonJWItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.NewNonJWItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         Private Sub OnHelpContentsClick(sender As Object, e As EventArgs) Handles uxHelpContentsMenuItem.Click, uxToolBarHelpButton.Click
@@ -139,7 +139,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnHelpContentsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnHelpContentsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -151,7 +151,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnHelpContentsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnHelpContentsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -172,7 +172,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnHelpWarrantyClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnHelpWarrantyClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -188,7 +188,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnHelpSalesSupportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnHelpSalesSupportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -202,7 +202,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnHelpAboutClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnHelpAboutClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -242,7 +242,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.MassChangeQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.MassChangeQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         Private Sub PrintSelectedLineItem()
@@ -274,7 +274,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.PrintSelectedLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.PrintSelectedLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         Private Sub OnToolsOptionsClick(sender As Object, e As EventArgs) Handles uxToolsOptionsMenuItem.Click
@@ -313,7 +313,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnToolsOptionsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnToolsOptionsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -325,7 +325,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnToolsItemTemplatesClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnToolsItemTemplatesClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -337,7 +337,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnToolsRetailDiscountCalculatorClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnToolsRetailDiscountCalculatorClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -357,7 +357,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnToolsCheckErrorsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnToolsCheckErrorsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -378,7 +378,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnToolsSummaryCostReportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnToolsSummaryCostReportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
             ' Without this, a failed report would leave the wait cursor showing.
             Me.Cursor = Cursors.Default
@@ -401,7 +401,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnToolsSummaryCheckingReportClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnToolsSummaryCheckingReportClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -413,7 +413,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnToolsChangeAllClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnToolsChangeAllClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -426,7 +426,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnViewOrderStatusClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnViewOrderStatusClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -443,7 +443,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnViewOperationLogClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnViewOperationLogClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -455,7 +455,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnViewQuoteHeaderClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnViewQuoteHeaderClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -467,7 +467,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnViewServiceOrderHeaderClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnViewServiceOrderHeaderClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -481,7 +481,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnViewDiscountsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnViewDiscountsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -503,7 +503,7 @@ ErrorHandler:
             Exit Sub
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnViewProductPicturesClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnViewProductPicturesClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 
@@ -520,7 +520,7 @@ ErrorHandler:
 
 ErrorHandler:
             If ErrMustStop() Then Resume
-            ErrorIn("FQuote.OnViewColumnChooserClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FQuote.OnViewColumnChooserClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
             ErrorFunctions.HandleError(True, Nothing)
         End Sub
 

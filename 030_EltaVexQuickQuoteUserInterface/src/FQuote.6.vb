@@ -106,7 +106,7 @@ HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         Me.Cursor = Cursors.Default
-        HuntERR31.HuntERR31.ErrorIn("FQuote.AddNewLineItem(productGroupID)", productGroupID, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.AddNewLineItem(productGroupID)", productGroupID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -149,7 +149,7 @@ HandleError:
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.CheckPriceVersion", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.CheckPriceVersion", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function ValidSublines(ByVal catalog As ICatalog, ByVal parentDetail As IDetail) As Boolean
@@ -218,7 +218,7 @@ HandleError:
         ' default.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.ValidSublines(catalog, parentDetail)", New Object() {catalog, parentDetail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.ValidSublines(catalog, parentDetail)", New Object() {catalog, parentDetail}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -244,7 +244,7 @@ HandleError:
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SetCommentsIcon(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SetCommentsIcon(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SetNotesIcon(ByVal quote As IQuote)
@@ -264,7 +264,7 @@ HandleError:
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SetNotesIcon(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SetNotesIcon(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -322,7 +322,7 @@ HandleError:
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeToolBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeToolBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -436,7 +436,7 @@ HandleError:
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub AddProductGroupToolbarButton(ByVal text As String, ByVal name As String, ByVal tag As String, ByVal tooltipText As String, ByVal showImage As Boolean)
@@ -475,7 +475,7 @@ HandleError:
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar(text,name,tag,tooltipText,showImage)", New Object() {text, name, tag, tooltipText, showImage}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar(text,name,tag,tooltipText,showImage)", New Object() {text, name, tag, tooltipText, showImage}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -605,7 +605,7 @@ HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         Me.Cursor = Cursors.Default
-        HuntERR31.HuntERR31.ErrorIn("FQuote.DeleteSelectedLineItems", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.DeleteSelectedLineItems", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -641,7 +641,7 @@ HandleError:
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SaveFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SaveFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

@@ -89,7 +89,7 @@ Private Sub RestoreFormUISettings()
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.RestoreFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.RestoreFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -115,7 +115,7 @@ Private Sub ExportThisQuote()
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.ExportThisQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.ExportThisQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 Private Sub EnableForm(enable As Boolean)
@@ -189,7 +189,7 @@ Private Sub Export_DXF()
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.Export_DXF", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.Export_DXF", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -242,7 +242,7 @@ Private Sub MoveListItem(listItem As ListViewItem, moveAmount As Integer)
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.MoveSelectedListItemDown(listitem,moveAmount)", New Object() {listItem, moveAmount}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.MoveSelectedListItemDown(listitem,moveAmount)", New Object() {listItem, moveAmount}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -303,7 +303,7 @@ Private Sub mrPostFormLoad_Timer(ByVal sender As System.Object, ByVal e As Syste
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.mrPostFormLoad_Tick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.mrPostFormLoad_Tick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
 
 End Sub
@@ -326,7 +326,7 @@ Private Sub OnViewCommentsClick(sender As Object, e As EventArgs) Handles uxTool
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.OnViewCommentsClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.OnViewCommentsClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
 
 End Sub
@@ -344,7 +344,7 @@ Private Sub OnQuoteSendPdfClick(sender As Object, e As EventArgs) Handles uxQuot
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.OnQuoteSendPdfClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.OnQuoteSendPdfClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
 
 End Sub
@@ -363,7 +363,7 @@ Private Sub OnQuoteSendEtxClick(sender As Object, e As EventArgs) Handles uxQuot
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.OnQuoteSendEtxClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.OnQuoteSendEtxClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
 
 End Sub
@@ -381,7 +381,7 @@ Private Sub uxQuoteSendPdfEtxClick(sender As Object, e As EventArgs) Handles uxQ
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.OnQuoteSendPdfEtxClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.OnQuoteSendPdfEtxClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
 
 End Sub
@@ -446,7 +446,7 @@ Private Sub CopyQuoteInfoFromMiniHeader()
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.CopyQuoteInfoFromMiniHeader", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.CopyQuoteInfoFromMiniHeader", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 ''' <summary>
@@ -506,7 +506,7 @@ Private Sub SaveQuoteInfo()
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.SaveQuoteInfo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.SaveQuoteInfo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -521,7 +521,7 @@ Private Sub PreviewThisQuote()
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.PreviewThisQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.PreviewThisQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -574,7 +574,7 @@ Private Sub EditQuoteHeader(Optional iePage As UIManager.Enumerations.EQuoteHead
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.EditQuoteHeader(iePage)", iePage, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.EditQuoteHeader(iePage)", iePage, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -602,7 +602,7 @@ Private Sub EditQuoteNotes()
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.EditQuoteNotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.EditQuoteNotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -645,7 +645,7 @@ Private Sub EditServiceOrderHeader()
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.EditServiceOrderHeader", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.EditServiceOrderHeader", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region
@@ -714,7 +714,7 @@ Private Function TrySaveThisQuote() As Boolean
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.TrySaveThisQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.TrySaveThisQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Function
 
 
@@ -742,7 +742,7 @@ Private Sub SaveThisQuote()
 
 ErrHandler:
     If HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.ErrorIn("FQuote.SaveThisQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("FQuote.SaveThisQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 End Sub
 
 #End Region

@@ -148,7 +148,7 @@ ErrorHandler:
         ' error is logged. The normal path exits above and never reaches this.
         If HuntERR31.ErrMustStop Then Resume
         Cursor = Cursors.Default
-        HuntERR31.ErrorIn("FQuote.DisplayCurrentlySelectedLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuote.DisplayCurrentlySelectedLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub CloneCurrentlySelectedLineItem()
@@ -250,7 +250,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.ErrMustStop Then Resume
         Cursor = Cursors.Default
-        HuntERR31.ErrorIn("FQuote.CloneCurrentlySelectedLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuote.CloneCurrentlySelectedLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub MoveLineItemsUpList(startPos As Integer, lastLineNumber As Integer)
@@ -285,7 +285,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FQuote.MoveLineItemsUpList(startPos,lastLineNumber)", New Object() {startPos, lastLineNumber}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuote.MoveLineItemsUpList(startPos,lastLineNumber)", New Object() {startPos, lastLineNumber}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub CopySelectedLineItems()
@@ -304,7 +304,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FQuote.CopySelectedLineItems", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuote.CopySelectedLineItems", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SendCustomerAnEMail()
@@ -341,7 +341,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FQuote.SendCustomerAnEMail", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuote.SendCustomerAnEMail", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -432,7 +432,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("FQuote.PopulateSoldToCustomerComboBox", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuote.PopulateSoldToCustomerComboBox", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

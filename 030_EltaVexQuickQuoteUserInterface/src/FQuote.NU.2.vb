@@ -242,7 +242,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuote.ImportReplacementOrderXml", Nothing, 43)
+        HuntERR31.ErrorIn("FQuote.ImportReplacementOrderXml", Nothing, EA_DEFAULT)
     End Sub
 
     Public ReadOnly Property ImageList As System.Windows.Forms.ImageList Implements IMdiChildToolStrip.ImageList

@@ -50,7 +50,7 @@ ErrorHandler:
         ' ErrMustStop returns True the failing call is retried. Any statement placed before
         ' the failing one is not repeated.
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -66,7 +66,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -90,7 +90,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -109,7 +109,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -127,7 +127,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -172,7 +172,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
         ' Private helpers like this one call ErrorIn without HandleError. The menu handlers
         ' that call them add HandleError in their own error handlers.
-        HuntERR31.ErrorIn(csFunctionName, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub PrintSelectedLineItem()
@@ -205,7 +205,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub OnToolsOptionsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxToolsOptionsMenuItem.Click
@@ -245,7 +245,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -262,7 +262,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -279,7 +279,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -306,7 +306,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -329,7 +329,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
         Cursor = Cursors.Default
     End Sub
@@ -355,7 +355,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -371,7 +371,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -387,7 +387,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -406,7 +406,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -422,7 +422,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -438,7 +438,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -454,7 +454,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -479,7 +479,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -502,7 +502,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -598,7 +598,7 @@ ErrorHandler:
         ' The cursor is restored in the handler, after ErrMustStop, because an error skips the
         ' normal reset further up. productGroupID is passed to ErrorIn as the call's argument.
         Cursor = Cursors.Default
-        HuntERR31.ErrorIn(csFunctionName, productGroupID, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, productGroupID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -650,7 +650,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn(csFunctionName, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(csFunctionName, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

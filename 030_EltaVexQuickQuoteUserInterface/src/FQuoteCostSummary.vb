@@ -40,7 +40,7 @@ Friend Class FQuoteCostSummary
         Exit Sub
 ErrorHandler:
         ErrMustStop()
-        ErrorIn("FQuoteCostSummary.InitializeObject", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteCostSummary.InitializeObject", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub BuildListCostGroupBox()

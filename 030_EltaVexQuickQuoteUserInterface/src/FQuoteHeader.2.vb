@@ -97,7 +97,7 @@ Partial Friend Class FQuoteHeader
 Block_Err:
         ' When ErrMustStop returns True, Resume runs the failing statement again.
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.InitializeObject(quote,activeCatalog,initialPropPage)", New Object() {quote, activeCatalog, initialPropPage}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.InitializeObject(quote,activeCatalog,initialPropPage)", New Object() {quote, activeCatalog, initialPropPage}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -690,7 +690,7 @@ Block_Err:
 
 Block_Err:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.ApplyChanges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ApplyChanges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 
     End Sub

@@ -99,7 +99,7 @@ Partial Friend Class FQuoteHeader
 ERROR_HANDLER:
     ' When ErrMustStop returns True, Resume re-runs the statement that raised the error.
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CheckTax(taxNumber,taxRate,taxDescription)", New Object() {taxNumber, taxRate, taxDescription}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CheckTax(taxNumber,taxRate,taxDescription)", New Object() {taxNumber, taxRate, taxDescription}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -160,7 +160,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CheckTaxes(ibSilent)", silent, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CheckTaxes(ibSilent)", silent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -220,7 +220,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.DisplayAdditionalCharges(irListItem)", item, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.DisplayAdditionalCharges(irListItem)", item, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 
@@ -249,7 +249,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableControl(ctrl,enable)", New Object() {ctrl, enable}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableControl(ctrl,enable)", New Object() {ctrl, enable}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -284,7 +284,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableShipToControls(enable)", enable, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableShipToControls(enable)", enable, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Function GetLastDayOfMonth(iiMonth As Integer, iiYear As Integer) As Integer
@@ -312,7 +312,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.HideDiscountControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.HideDiscountControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   'LoadCatalogList
@@ -442,7 +442,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.LoadCatalogList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.LoadCatalogList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub PopulateAdditionalCharges()
@@ -512,7 +512,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateAdditionalCharges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateAdditionalCharges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 
@@ -546,7 +546,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardTypeCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardTypeCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -579,7 +579,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryMonthCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryMonthCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -612,7 +612,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryYearCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryYearCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -642,7 +642,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulatePaymentTypeCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulatePaymentTypeCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -709,7 +709,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateShipToCustomerComboBox", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateShipToCustomerComboBox", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -765,7 +765,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateSoldToCustomerComboBox", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateSoldToCustomerComboBox", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub SaveAdditionalCharges()
@@ -816,7 +816,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SaveAdditionalCharges()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SaveAdditionalCharges()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 

@@ -52,7 +52,7 @@ ErrorHandler:
         ' Resume re-executes the statement that raised the error, so a True result retries it.
         ' Otherwise the error is logged and the method returns.
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.SaveCatalogDiscounts(catalog)", catalog, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SaveCatalogDiscounts(catalog)", catalog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SelectText()
@@ -69,7 +69,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.SelectText", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SelectText", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -85,7 +85,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.CalculateChargeAmount(lvi)", lvi, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.CalculateChargeAmount(lvi)", lvi, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -144,7 +144,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.CalculateChargeAmount(chargeInfo,lvi,updateUI)", New Object() {chargeInfo, lvi, updateUI}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.CalculateChargeAmount(chargeInfo,lvi,updateUI)", New Object() {chargeInfo, lvi, updateUI}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -167,7 +167,7 @@ ErrorHandler:
         Return bln_CatalogInQuoteHasCatalogDiscounts
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.CatalogInQuoteHasCatalogDiscounts(endCustomerNum)", endCustomerNum, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.CatalogInQuoteHasCatalogDiscounts(endCustomerNum)", endCustomerNum, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -179,7 +179,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.SetLastVisitedControl", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SetLastVisitedControl", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -195,7 +195,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.SetPaymentAddress", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SetPaymentAddress", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SetShipToData()
@@ -220,7 +220,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.SetShipToData", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SetShipToData", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function ShipToMatchesSoldTo() As Boolean
@@ -264,7 +264,7 @@ ErrorHandler:
         Return matches
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.ShipToMatchesSoldTo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ShipToMatchesSoldTo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ShowDiscounts(ByVal customerDiscounts As IDiscount, ByVal manufacturerDiscounts As IDiscount)
@@ -276,7 +276,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.ShowCatalogDiscounts(customerDiscounts, manufacturerDiscounts)", New Object() {customerDiscounts, manufacturerDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ShowCatalogDiscounts(customerDiscounts, manufacturerDiscounts)", New Object() {customerDiscounts, manufacturerDiscounts}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -368,7 +368,7 @@ ErrorHandler:
         Return isValid
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.ValidateSoldToCustomer(ibSilent,ibReplace)", New Object() {silent, replace}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ValidateSoldToCustomer(ibSilent,ibReplace)", New Object() {silent, replace}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -396,7 +396,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.ValidateState(irCboState,irCboCountry)", New Object() {cboState, cboCountry}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ValidateState(irCboState,irCboCountry)", New Object() {cboState, cboCountry}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -462,7 +462,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.ValidateZipCode(obHasChanged,irCboZip,irTxtCity,irCboState,irCboCountry)", New Object() {hasChanged, cboZip, txtCity, cboState, cboCountry}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ValidateZipCode(obHasChanged,irCboZip,irTxtCity,irCboState,irCboCountry)", New Object() {hasChanged, cboZip, txtCity, cboState, cboCountry}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -482,7 +482,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.OnComboBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnComboBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ' Event handlers are the outermost frame, so after logging they also call HandleError,
         ' which the private methods do not.
         HandleError(True, Nothing)
@@ -561,7 +561,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.OnControlChanged(sender, e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnControlChanged(sender, e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -580,7 +580,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.OnSoldToTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnSoldToTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -605,7 +605,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -618,7 +618,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxShipToCountryComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToCountryComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

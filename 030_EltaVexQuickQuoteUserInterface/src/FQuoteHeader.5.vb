@@ -50,7 +50,7 @@ Partial Friend Class FQuoteHeader
 ErrHand:
         ' When ErrMustStop returns True, Resume re-executes the statement that raised the error.
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxShipToNameComboBox_SelectedIndexChanged(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToNameComboBox_SelectedIndexChanged(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -103,7 +103,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxShipToNameComboBox_Validate(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToNameComboBox_Validate(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     '-------------------------------------------------------------------------------
@@ -120,7 +120,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxShipToStateComboBox_SelectedIndexChanged(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToStateComboBox_SelectedIndexChanged(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -135,7 +135,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxShipToZipComboBox_Validate(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToZipComboBox_Validate(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -160,7 +160,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxSoldToCountryComboBox_SelectedIndexChanged(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxSoldToCountryComboBox_SelectedIndexChanged(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -272,7 +272,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxSoldToNameComboBox_Validate(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxSoldToNameComboBox_Validate(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -292,7 +292,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxSoldToStateComboBox_SelectedIndexChanged(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxSoldToStateComboBox_SelectedIndexChanged(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -315,7 +315,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxSoldToZipComboBox_SelectedIndexChanged(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxSoldToZipComboBox_SelectedIndexChanged(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -330,7 +330,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxSoldToZipComboBox_Validate(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxSoldToZipComboBox_Validate(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -348,7 +348,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxCancelButton_Click(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxCancelButton_Click(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -368,7 +368,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxSDACodextBox_Validating(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxSDACodextBox_Validating(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -453,7 +453,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxOkButton_Click(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxOkButton_Click(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -500,7 +500,7 @@ ErrHand:
 
 ErrHand:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.Form_KeyDown(sender,e)", {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.Form_KeyDown(sender,e)", {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

@@ -31,7 +31,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.uxBillingAddressSameAsSoldToCheckBox_CheckedChanged(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -92,7 +92,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -110,7 +110,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.uxChargeListView_Click(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -131,7 +131,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.uxChargeListView_KeyUp(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -171,7 +171,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.OnDecimalsOnlyTextBoxKeyPress(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -205,7 +205,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.OnNumbersOnlyTextBoxKeyPress(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -231,7 +231,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.uxChargeUserInputTextBox_TextChanged(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -252,7 +252,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.uxSoldToAddressTextBox_TextChanged(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -280,7 +280,7 @@ ErrorHandler:
         Const cProcName As String = "FQuoteHeader.ShowQuoteRepriceWarning"
         ' This handler only reports the error and does not call HandleError as the event
         ' handlers do.
-        HuntERR31.ErrorIn(cProcName, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxPaymentTypeComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) _
@@ -341,7 +341,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.uxPaymentTypeComboBox_SelectedIndexChanged(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -369,7 +369,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.m_HeaderTimer_Tick(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -432,7 +432,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FOptions.uxCatalogTreeView_AfterSelect(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -482,7 +482,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FOptions.uxMarkupControl_Validated(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -512,7 +512,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuoteHeader.uxViewSoldToFooterButton_Click(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -610,7 +610,7 @@ ErrorHandler:
             Resume
         End If
         Const cProcName As String = "FQuote.uxConstructionTypeComboBox_SelectedIndexChanged(sender,e)"
-        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

@@ -59,7 +59,7 @@ PROC_ERR:
         ' ErrMustStop returns True.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         Dim targetMethod As String = "FQuote.uxBuildingTypeComboBox_SelectedIndexChanged(sender,e)"
-        HuntERR31.HuntERR31.ErrorIn(targetMethod, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(targetMethod, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -534,7 +534,7 @@ Partial Friend Class FQuoteHeader_NU
 ErrorHandler:
         ' Resume re-runs the statement that raised the error.
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.ApplyChanges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ApplyChanges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -623,7 +623,7 @@ ErrorHandler:
 ' A normal run returns before this label, so the handler runs only after an error.
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.CheckTax(taxNumber,taxRate,taxDescription)", New Object() {taxNumber, taxRate, taxDescription}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.CheckTax(taxNumber,taxRate,taxDescription)", New Object() {taxNumber, taxRate, taxDescription}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #End Region

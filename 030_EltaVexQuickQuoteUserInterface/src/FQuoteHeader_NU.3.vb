@@ -49,7 +49,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CalculateChargeAmount(lvi)", lvi, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CalculateChargeAmount(lvi)", lvi, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -110,7 +110,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CheckTaxes(ibSilent)", silent, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.CheckTaxes(ibSilent)", silent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -164,7 +164,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.DisplayAdditionalCharges(irListItem)", item, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.DisplayAdditionalCharges(irListItem)", item, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub EnableControl(ctrl As Control, enable As Boolean)
@@ -182,7 +182,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableControl(ctrl,enable)", New Object() {ctrl, enable}, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableControl(ctrl,enable)", New Object() {ctrl, enable}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -208,7 +208,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableShipToControls(enable)", enable, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.EnableShipToControls(enable)", enable, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -239,7 +239,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.HideDiscountControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.HideDiscountControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -353,7 +353,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.LoadCatalogList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.LoadCatalogList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -428,7 +428,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateAdditionalCharges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateAdditionalCharges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub PopulateCardTypeCombo()
@@ -461,7 +461,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardTypeCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardTypeCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub PopulateCardExpiryMonthCombo()
@@ -491,7 +491,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryMonthCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryMonthCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub PopulateCardExpiryYearCombo()
@@ -522,7 +522,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryYearCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateCardExpiryYearCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub PopulatePaymentTypeCombo()
@@ -553,7 +553,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulatePaymentTypeCombo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulatePaymentTypeCombo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub PopulateShipToCustomerComboBox()
@@ -604,7 +604,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateShipToCustomerComboBox", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateShipToCustomerComboBox", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub PopulateSoldToCustomerComboBox()
@@ -645,7 +645,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateSoldToCustomerComboBox", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.PopulateSoldToCustomerComboBox", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -689,7 +689,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SaveAdditionalCharges()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SaveAdditionalCharges()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub SaveCatalogDiscounts(catalog As ICatalog)
@@ -727,7 +727,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SaveCatalogDiscounts(catalog)", catalog, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SaveCatalogDiscounts(catalog)", catalog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 
@@ -754,7 +754,7 @@ ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then
 			Resume
 		End If
-		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SelectText", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.SelectText", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 End Class

@@ -95,6 +95,6 @@ Partial Class FQuoteHeader_NU
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.InitializeObject(quote,activeCatalog,initialPropPage)", New Object() {quote, activeCatalog, initialPropPage}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuoteHeader.InitializeObject(quote,activeCatalog,initialPropPage)", New Object() {quote, activeCatalog, initialPropPage}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 End Class

@@ -75,7 +75,7 @@ ERH:
             ' Resume runs the failed statement again.
             Resume
         End If
-        ErrorIn("FQuoteHeader.CalculateChargeAmount(chargeInfo,lvi,updateUI)", New Object() {chargeInfo, lvi, updateUI}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.CalculateChargeAmount(chargeInfo,lvi,updateUI)", New Object() {chargeInfo, lvi, updateUI}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -103,7 +103,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.CatalogInQuoteHasCatalogDiscounts(endCustomerNum)", endCustomerNum, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.CatalogInQuoteHasCatalogDiscounts(endCustomerNum)", endCustomerNum, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub SetLastVisitedControl()
@@ -115,7 +115,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.SetLastVisitedControl", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SetLastVisitedControl", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SetPaymentAddress()
@@ -131,7 +131,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.SetPaymentAddress", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SetPaymentAddress", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SetShipToData()
@@ -156,7 +156,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.SetShipToData", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.SetShipToData", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -200,7 +200,7 @@ ERH:
             Resume
         End If
         ' If ErrorIn returns, the function falls off its end and returns False.
-        ErrorIn("FQuoteHeader.ShipToMatchesSoldTo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ShipToMatchesSoldTo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ShowDiscounts(ByVal customerDiscounts As Interfaces.IDiscount, ByVal manufacturerDiscounts As Interfaces.IDiscount)
@@ -215,7 +215,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.ShowCatalogDiscounts(customerDiscounts, manufacturerDiscounts)", New Object() {customerDiscounts, manufacturerDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ShowCatalogDiscounts(customerDiscounts, manufacturerDiscounts)", New Object() {customerDiscounts, manufacturerDiscounts}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -324,7 +324,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.ValidateSoldToCustomer(ibSilent,ibReplace)", New Object() {silent, replace}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ValidateSoldToCustomer(ibSilent,ibReplace)", New Object() {silent, replace}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ValidateState(ByVal cboState As ComboBox, ByVal cboCountry As ComboBox)
@@ -358,7 +358,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.ValidateState(irCboState,irCboCountry)", New Object() {cboState, cboCountry}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ValidateState(irCboState,irCboCountry)", New Object() {cboState, cboCountry}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -430,7 +430,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.ValidateZipCode(obHasChanged,irCboZip,irTxtCity,irCboState,irCboCountry)", New Object() {hasChanged, cboZip, txtCity, cboState, cboCountry}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.ValidateZipCode(obHasChanged,irCboZip,irTxtCity,irCboState,irCboCountry)", New Object() {hasChanged, cboZip, txtCity, cboState, cboCountry}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub OnComboBoxEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxSoldToNameComboBox.Enter, uxSoldToZipComboBox.Enter, uxSoldToCountryComboBox.Enter, uxSoldToStateComboBox.Enter, uxShipToZipComboBox.Enter, uxShipToCountryComboBox.Enter, uxShipToStateComboBox.Enter, uxShipToNameComboBox.Enter, uxCardTypeComboBox.Enter, uxCardExpirationDateYearComboBox.Enter, uxCardExpirationDateMonthComboBox.Enter, uxPaymentTypeComboBox.Enter
@@ -442,7 +442,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.OnComboBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnComboBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -504,7 +504,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.OnControlChanged(sender, e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnControlChanged(sender, e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -525,7 +525,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.OnSoldToTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnSoldToTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -538,7 +538,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -556,7 +556,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.uxShipToCountryComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToCountryComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -596,7 +596,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.uxShipToNameComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToNameComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxShipToNameComboBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxShipToNameComboBox.TextChanged
@@ -642,7 +642,7 @@ ERH:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FQuoteHeader.uxShipToNameComboBox_Validate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxShipToNameComboBox_Validate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

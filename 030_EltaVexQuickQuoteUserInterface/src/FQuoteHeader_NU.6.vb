@@ -441,7 +441,7 @@ Partial Friend Class FQuoteHeader_NU
 ErrorHandler:
         ' Resume retries the statement that raised the error.
         If ErrMustStop() Then Resume
-        ErrorIn(ThisMethodName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(ThisMethodName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -472,7 +472,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(ThisMethodName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(ThisMethodName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -505,7 +505,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(ThisMethodName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(ThisMethodName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -536,7 +536,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(ThisMethodName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(ThisMethodName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -573,7 +573,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(ThisMethodName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(ThisMethodName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -628,7 +628,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(ThisMethodName, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(ThisMethodName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -652,7 +652,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxEndCustomerButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxEndCustomerButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -675,7 +675,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuoteHeader.uxBillingAddressSameAsSoldToCheckBox_CheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuoteHeader.uxBillingAddressSameAsSoldToCheckBox_CheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 End Class

@@ -59,7 +59,7 @@ Partial Class FQuoteHeader_NU
 ErrorHandler:
         ' Resume re-runs the statement that raised the error.
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -75,7 +75,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -96,7 +96,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_KeyUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -134,7 +134,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.OnDecimalsOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.OnDecimalsOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -165,7 +165,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.OnNumbersOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.OnNumbersOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -196,7 +196,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxChargeUserInputTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxChargeUserInputTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -217,7 +217,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxSoldToAddressTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxSoldToAddressTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -244,7 +244,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.ShowQuoteRepriceWarning", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.ShowQuoteRepriceWarning", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxPaymentTypeComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles uxPaymentTypeComboBox.SelectedIndexChanged
@@ -295,7 +295,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxPaymentTypeComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxPaymentTypeComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -321,7 +321,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.m_HeaderTimer_Tick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.m_HeaderTimer_Tick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -368,7 +368,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FOptions.uxCatalogTreeView_AfterSelect(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FOptions.uxCatalogTreeView_AfterSelect(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -412,7 +412,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FOptions.uxMarkupControl_Validated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FOptions.uxMarkupControl_Validated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -430,7 +430,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxViewSoldToFooterButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxViewSoldToFooterButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

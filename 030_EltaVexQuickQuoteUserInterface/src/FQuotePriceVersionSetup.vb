@@ -125,7 +125,7 @@ Friend Class FQuotePriceVersionSetup
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.InitializeObject(irQuote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.InitializeObject(irQuote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -167,7 +167,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.PopulatePriceVersionListByCustomerAndEntity(customerNumber,catalog,priceVersions,entityId)", New Object() {customerNumber, catalog, priceVersions, entityId}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.PopulatePriceVersionListByCustomerAndEntity(customerNumber,catalog,priceVersions,entityId)", New Object() {customerNumber, catalog, priceVersions, entityId}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -192,7 +192,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.PopulatePriceVersionListByLicense(customerNumber,catalog,priceVersions)", New Object() {customerNumber, catalog, priceVersions}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.PopulatePriceVersionListByLicense(customerNumber,catalog,priceVersions)", New Object() {customerNumber, catalog, priceVersions}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -209,7 +209,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -276,7 +276,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -341,7 +341,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.GetListRow(catalog)", catalog, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.GetListRow(catalog)", catalog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -359,7 +359,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.GetComboBox()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.GetComboBox()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -378,7 +378,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.GetTextBox()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.GetTextBox()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -408,7 +408,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.GetLabel(sText,iTextBoxHeight)", New Object() {sText, iTextBoxHeight}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.GetLabel(sText,iTextBoxHeight)", New Object() {sText, iTextBoxHeight}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -509,7 +509,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.GetDataToPopulate(catalog,quoteCurrentPriceVersion)", New Object() {catalog, quoteCurrentPriceVersion}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.GetDataToPopulate(catalog,quoteCurrentPriceVersion)", New Object() {catalog, quoteCurrentPriceVersion}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

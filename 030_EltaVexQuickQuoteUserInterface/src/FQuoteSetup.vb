@@ -27,7 +27,7 @@ Friend Class FQuoteSetup
         Return llChoicesExist
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuoteSetup.InitializeObject(irQuote)", irQuote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuoteSetup.InitializeObject(irQuote)", irQuote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Overloads Function ShowDialog(ByVal owner As IWin32Window) As System.Windows.Forms.DialogResult
@@ -179,7 +179,7 @@ ErrorHandler:
         If owner Is Nothing Then Return MyBase.ShowDialog() Else Return MyBase.ShowDialog(owner)
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuoteSetup.ShowDialog(owner)", owner, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuoteSetup.ShowDialog(owner)", owner, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
@@ -215,7 +215,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuoteSetup.cmdOK_Click", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuoteSetup.cmdOK_Click", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>

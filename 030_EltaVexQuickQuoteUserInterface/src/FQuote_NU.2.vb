@@ -315,7 +315,7 @@ ErrorHandler:
         ' ErrMustStop decides whether the failing statement is retried. Otherwise the error is
         ' reported with the constructor arguments.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeObject(quote,quoteType)", New Object() {quote, quoteType}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeObject(quote,quoteType)", New Object() {quote, quoteType}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

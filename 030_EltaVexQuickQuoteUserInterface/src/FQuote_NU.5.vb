@@ -92,7 +92,7 @@ ErrorHandler:
         ' Otherwise ErrorIn logs it. If ErrorIn returns, the function ends without a Return, so
         ' the caller gets False.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.ValidSublines(catalog, parentDetail)", New Object() {catalog, parentDetail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.ValidSublines(catalog, parentDetail)", New Object() {catalog, parentDetail}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub SetCommentsIcon(quote As IQuote)
@@ -114,7 +114,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SetCommentsIcon(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SetCommentsIcon(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SetNotesIcon(quote As IQuote)
@@ -132,7 +132,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SetNotesIcon(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SetNotesIcon(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub InitializeToolBars()
@@ -185,7 +185,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeToolBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeToolBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshProductGroupToolBar()
@@ -283,7 +283,7 @@ AddProductGroups:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub AddProductGroupToolbarButton(text As String, name As String, tag As String, tooltipText As String, showImage As Boolean)
@@ -327,7 +327,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar(text,name,tag,tooltipText,showImage)", New Object() {text, name, tag, tooltipText, showImage}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar(text,name,tag,tooltipText,showImage)", New Object() {text, name, tag, tooltipText, showImage}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DeleteSelectedLineItems()
@@ -447,7 +447,7 @@ ErrorHandler:
         ' occurs.
         Me.Cursor = Cursors.Default
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.DeleteSelectedLineItems", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.DeleteSelectedLineItems", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SaveFormUISettings()
@@ -482,7 +482,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SaveFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SaveFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RestoreFormUISettings()
@@ -541,7 +541,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RestoreFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RestoreFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -559,7 +559,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.ExportThisQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.ExportThisQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     'Prevent the user to add a new detail when the quote is getting repriced to prevent getting an ETX with missing lines
     Private Sub EnableForm(enable As Boolean)
@@ -636,7 +636,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.Export_DXF", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.Export_DXF", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

@@ -30,7 +30,7 @@ Fin:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
-		HuntERR31.ErrorIn("FQuote.CopySelectedLineItems", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.ErrorIn("FQuote.CopySelectedLineItems", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	'Shared with the Action menu and tool bar buttons
@@ -62,7 +62,7 @@ Fin:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
-		HuntERR31.ErrorIn("FQuote.SendCustomerAnEMail", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.ErrorIn("FQuote.SendCustomerAnEMail", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -149,7 +149,7 @@ Fin:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
-		HuntERR31.ErrorIn("FQuote.PopulateSoldToCustomerComboBox", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.ErrorIn("FQuote.PopulateSoldToCustomerComboBox", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -393,7 +393,7 @@ ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
 		Cursor = Cursors.Default
 		HuntERR31.ErrorIn("FQuote.RefreshLineItems(lineItemID,reselectItem)",
-						New Object() {lineItemID, reselectItem}, 43, Nothing, Nothing, Nothing, Nothing)
+						New Object() {lineItemID, reselectItem}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -472,7 +472,7 @@ Fin:
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
 		HuntERR31.ErrorIn("FQuote.tmrSoldToNameValidation_Tick(sender,e)",
-						New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+						New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		UIManager.HandleError(True, Nothing)
 	End Sub
 
@@ -487,7 +487,7 @@ Fin:
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
 		HuntERR31.ErrorIn("FQuote.OnTextBoxEnter(sender,e)",
-						New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+						New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		UIManager.HandleError(True, Nothing)
 	End Sub
 
@@ -510,7 +510,7 @@ Fin:
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
 		HuntERR31.ErrorIn("FQuote.uxPoNumberTextBox_Validating(sender,e)",
-						New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+						New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		UIManager.HandleError(True, Nothing)
 	End Sub
 
@@ -532,7 +532,7 @@ Fin:
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
 		HuntERR31.ErrorIn("FQuote.uxProjectTextBox_Validating(sender,e)",
-						New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+						New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		UIManager.HandleError(True, Nothing)
 	End Sub
 
@@ -554,7 +554,7 @@ Fin:
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
 		HuntERR31.ErrorIn("FQuote.uxSoldToContactTextBox_Validating(sender,e)",
-						New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+						New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		UIManager.HandleError(True, Nothing)
 	End Sub
 
@@ -576,7 +576,7 @@ Fin:
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
 		HuntERR31.ErrorIn("FQuote.uxSoldToPhoneTextBox_Validating(sender,e)",
-						New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+						New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		UIManager.HandleError(True, Nothing)
 	End Sub
 
@@ -595,7 +595,7 @@ Fin:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
-		HuntERR31.ErrorIn("FQuote.ShowItemTemplates", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.ErrorIn("FQuote.ShowItemTemplates", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub ShowRetailDiscountCalculator()
@@ -609,7 +609,7 @@ Fin:
 		Exit Sub
 ErrorHandler:
 		If HuntERR31.ErrMustStop Then Resume
-		HuntERR31.ErrorIn("FQuote.ShowRetailDiscountCalculator", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.ErrorIn("FQuote.ShowRetailDiscountCalculator", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 End Class

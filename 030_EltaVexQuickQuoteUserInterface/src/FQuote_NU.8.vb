@@ -155,7 +155,7 @@ ErrorHandler:
         ' When ErrMustStop returns True, Resume re-runs the statement that failed, so the handler
         ' can loop until the error clears.
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.UpdateQuoteWithCustomerInfo(quote,customerName,customerKey)", New Object() {quote, customerName, customerKey}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.UpdateQuoteWithCustomerInfo(quote,customerName,customerKey)", New Object() {quote, customerName, customerKey}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -241,7 +241,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.GetDetailKey(listViewKey)", listViewKey, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.GetDetailKey(listViewKey)", listViewKey, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -289,7 +289,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.AddToMRUList(caption,tag)", New Object() {caption, tag}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.AddToMRUList(caption,tag)", New Object() {caption, tag}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxSalesmanComboBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles uxSalesmanComboBox.Validating
@@ -321,7 +321,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.uxSalesmanComboBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.uxSalesmanComboBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -376,7 +376,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.EditItemProperties", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.EditItemProperties", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub PasteLineItems()
@@ -421,7 +421,7 @@ ErrorHandler:
         If ErrMustStop() Then Resume
         ' The handler resets the cursor because the normal path's reset is skipped on error.
         Me.Cursor = Cursors.Default
-        ErrorIn("FQuote.PasteLineItems", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.PasteLineItems", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -489,7 +489,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.PopulateItemTemplateList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.PopulateItemTemplateList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -536,7 +536,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.RefreshItemTemplate", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.RefreshItemTemplate", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -712,7 +712,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuote.CheckItemMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuote.CheckItemMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

@@ -107,7 +107,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.CheckQuoteMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.CheckQuoteMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -166,7 +166,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.CheckToolsMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.CheckToolsMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -188,7 +188,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.CheckViewMenu", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.CheckViewMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -224,7 +224,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.AdjustToolbarUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.AdjustToolbarUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -249,7 +249,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.SelectCustomer(iiItemID)", iiItemID, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.SelectCustomer(iiItemID)", iiItemID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -280,7 +280,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.GetUnitQuantity", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.GetUnitQuantity", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -361,7 +361,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.CreateCatalogMenus", Nothing, 43, Nothing, "catalogID,catalogName,entityID", New Object() {lCatalogID, lCatalogName, lEntityID}, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.CreateCatalogMenus", Nothing, EA_DEFAULT, Nothing, "catalogID,catalogName,entityID", New Object() {lCatalogID, lCatalogName, lEntityID}, Nothing)
 
     End Sub
 
@@ -411,7 +411,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.SelectNewActiveCatalog(igCatalogID)", igCatalogID, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.SelectNewActiveCatalog(igCatalogID)", igCatalogID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -439,7 +439,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.SetWindowCaption", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.SetWindowCaption", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -621,7 +621,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.UpdateCatalogUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.UpdateCatalogUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -651,7 +651,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.RefreshPriceVersionList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.RefreshPriceVersionList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -681,7 +681,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        Call HuntERR31.ErrorIn("FQuote.uxPriceVersionButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("FQuote.uxPriceVersionButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

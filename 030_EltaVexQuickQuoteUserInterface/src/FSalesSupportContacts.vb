@@ -42,7 +42,7 @@ Friend Class FSalesSupportContacts
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.ShowCatalogInfo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.ShowCatalogInfo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 	'---------------------------------------------------------------------------------------------------------------
 	Private Function GetPlant(ByVal irCatalog As Interfaces.CatalogManager.ICatalog) As Plants
@@ -137,7 +137,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.ShowCatalogInfo", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.ShowCatalogInfo", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 	'---------------------------------------------------------------------------------------------------------------
 	Private Sub cboCatalogs_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cboCatalogs.SelectedIndexChanged
@@ -148,7 +148,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.cboCatalogs_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.cboCatalogs_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 	'---------------------------------------------------------------------------------------------------------------
@@ -160,7 +160,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.cmdClose_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.cmdClose_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 	'---------------------------------------------------------------------------------------------------------------
@@ -212,7 +212,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.Form_Load", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.Form_Load", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 	'==============================================================================
@@ -224,7 +224,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 	'---------------------------------------------------------------------------------------------------------------
@@ -239,7 +239,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.txtEMail_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.txtEMail_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 	'---------------------------------------------------------------------------------------------------------------
@@ -256,7 +256,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler:
 		If ErrMustStop() Then Resume
-		Call ErrorIn("FSalesSupportContacts.txtEMail_KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn("FSalesSupportContacts.txtEMail_KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		HandleError(True, Nothing)
 	End Sub
 	'---------------------------------------------------------------------------------------------------------------

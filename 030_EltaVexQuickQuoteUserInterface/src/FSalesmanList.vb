@@ -72,7 +72,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.RefreshButtons", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.RefreshButtons", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
     Private Sub RefreshList()
@@ -100,7 +100,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.RefreshList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.RefreshList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -120,7 +120,7 @@ PROC_ERR:
 
     PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.frmSalesman_Load", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.frmSalesman_Load", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -140,7 +140,7 @@ PROC_ERR:
 
     PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.frmSalesman_KeyPress", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.frmSalesman_KeyPress", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -159,7 +159,7 @@ PROC_ERR:
 
         PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.lstSalesman_SelectedIndexChanged", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.lstSalesman_SelectedIndexChanged", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -212,7 +212,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.cmdNew_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.cmdNew_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
 	End Sub
 
@@ -244,7 +244,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.cmdDelete_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.cmdDelete_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
 	End Sub
 
@@ -258,7 +258,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.cmdClose_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.cmdClose_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
 	End Sub
 

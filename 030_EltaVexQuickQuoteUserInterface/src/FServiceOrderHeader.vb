@@ -107,7 +107,7 @@ Friend Class FServiceOrderHeader
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.New(quote,lineitems)", New Object() {quote, lineitems}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.New(quote,lineitems)", New Object() {quote, lineitems}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -182,7 +182,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.DisplayProdIncidentList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.DisplayProdIncidentList", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -206,7 +206,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.EditProductByLineItem(lvi)", lvi, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.EditProductByLineItem(lvi)", lvi, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -268,7 +268,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.EnableControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.EnableControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -313,7 +313,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.PopulateShippingDestination", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.PopulateShippingDestination", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -398,7 +398,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.SetupDialogUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.SetupDialogUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -535,7 +535,7 @@ ErrHandler:
         Exit Function
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.ValidateServiceOrderHeader", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.ValidateServiceOrderHeader", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -568,7 +568,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cboShippingMethod_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cboShippingMethod_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -588,7 +588,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cboStructCountry_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cboStructCountry_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -606,7 +606,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cboStructZip_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cboStructZip_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -624,7 +624,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.uxProductsAreInstalledCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.uxProductsAreInstalledCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -655,7 +655,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cmdAddProduct_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cmdAddProduct_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -672,7 +672,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cmdCancel_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cmdCancel_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -697,7 +697,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cmdDeleteProduct_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cmdDeleteProduct_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -713,7 +713,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cmdEditProduct_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cmdEditProduct_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -823,7 +823,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.cmdOK_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.cmdOK_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -844,7 +844,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.lvwProducts_DoubleClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.lvwProducts_DoubleClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -866,7 +866,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.lvwProducts_MouseDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.lvwProducts_MouseDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -901,7 +901,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -931,7 +931,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FServiceOrderHeader.uxExistingCaseCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FServiceOrderHeader.uxExistingCaseCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

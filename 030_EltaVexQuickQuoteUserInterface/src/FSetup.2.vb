@@ -147,7 +147,7 @@ Partial Public Class FSetup
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.RunWizard", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.RunWizard", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Sub ConfigurePageList()
@@ -183,7 +183,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.BrowseForFolder(initFolder,Description,Title)", New Object() {initFolder, Description, Title}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.BrowseForFolder(initFolder,Description,Title)", New Object() {initFolder, Description, Title}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CatalogsMissingSuppliers() As Boolean
@@ -212,7 +212,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.CatalogsMissingSuppliers", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.CatalogsMissingSuppliers", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -258,7 +258,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckDirectories(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckDirectories(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CheckLicenseFile(Optional ByVal ibShowMsgBox As Boolean = False) As Boolean
@@ -291,7 +291,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FOptions.CheckLicenseFile(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FOptions.CheckLicenseFile(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CheckOrderTransferInfo(Optional ByVal ibShowMsgBox As Boolean = False) As Boolean
@@ -335,7 +335,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckOrderTransferInfo(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckOrderTransferInfo(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CheckQuotesDB(Optional ByVal ibShowMsgBox As Boolean = False) As Boolean
@@ -382,7 +382,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckQuotesDB(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckQuotesDB(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CheckSiteID(Optional ByVal ibShowMsgBox As Boolean = False) As Boolean
@@ -401,7 +401,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckSiteID(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckSiteID(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CheckSuppliers(Optional ByVal ibShowMsgBox As Boolean = False) As Boolean
@@ -451,6 +451,6 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckSuppliers(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FSetup.CheckSuppliers(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 End Class

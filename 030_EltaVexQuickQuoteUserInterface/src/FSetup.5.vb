@@ -97,7 +97,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnNavigateFinishClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnNavigateFinishClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -115,7 +115,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.Activated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.Activated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -170,7 +170,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -264,7 +264,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
 
     End Sub
@@ -280,7 +280,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.uxPortalLinkLabel_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.uxPortalLinkLabel_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -292,7 +292,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.uxCreateNewQuotesDbRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.uxCreateNewQuotesDbRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -305,7 +305,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.uxUseExistingQuotesDbRadioButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.uxUseExistingQuotesDbRadioButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -334,7 +334,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -349,7 +349,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnDatabasesTextBoxTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnDatabasesTextBoxTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -364,7 +364,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnDatabasesTextBoxValidating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnDatabasesTextBoxValidating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -380,7 +380,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnDirectoryTextBoxTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnDirectoryTextBoxTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -396,7 +396,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnDirectoryTextBoxValidating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnDirectoryTextBoxValidating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -411,7 +411,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnFileLocationTextBoxTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnFileLocationTextBoxTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -426,7 +426,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnFileLocationTextBoxValidating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnFileLocationTextBoxValidating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -445,7 +445,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnOrderTransferTextBoxTextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnOrderTransferTextBoxTextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -464,7 +464,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.OnOrderTransferTextBoxValidating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.OnOrderTransferTextBoxValidating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -494,7 +494,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.txtROEState_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.txtROEState_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -507,7 +507,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.txtSiteID_Change(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.txtSiteID_Change(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -535,7 +535,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.txtSiteID_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.txtSiteID_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -548,7 +548,7 @@ procError:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FSetup.txtSiteID_Validate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FSetup.txtSiteID_Validate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 #End Region 'Private Event Handlers

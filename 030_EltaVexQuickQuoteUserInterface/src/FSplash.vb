@@ -31,7 +31,7 @@ Err_Handler:
             ' When ErrMustStop returns True, Resume re-runs the statement that raised the error.
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FSplash.Form_Load", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FSplash.Form_Load", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 

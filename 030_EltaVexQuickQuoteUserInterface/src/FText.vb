@@ -38,7 +38,7 @@ Partial Public Class FText
 HandleError:
         ' Stop breaks into the debugger, then Resume reruns the failing line.
         If HuntERR31.HuntERR31.ErrMustStop() Then Stop : Resume
-        HuntERR31.HuntERR31.ErrorIn("FText.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FText.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(False, Nothing)
     End Sub
 

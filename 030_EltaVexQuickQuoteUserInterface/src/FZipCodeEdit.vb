@@ -47,7 +47,7 @@ Friend Class FZipCodeEdit
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FZipCodeEdit.uxCancelButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FZipCodeEdit.uxCancelButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -148,7 +148,7 @@ ErrorHandler:
 ErrorHandler:
     ' Resume retries the statement that raised the error.
     If ErrMustStop() Then Resume
-    ErrorIn("FZipCodeEdit.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FZipCodeEdit.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -173,7 +173,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FZipCodeEdit.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FZipCodeEdit.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 
@@ -185,7 +185,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("FZipCodeEdit.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FZipCodeEdit.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     HandleError(True, Nothing)
   End Sub
 

@@ -36,7 +36,7 @@ Friend Class FZipCodeList
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.EditSelectedZipCode", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.EditSelectedZipCode", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshButtons()
@@ -48,7 +48,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.RefreshButtons", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.RefreshButtons", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshListView()
@@ -81,7 +81,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.RefreshListView", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.RefreshListView", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub cmdDelete_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDelete.Click
@@ -98,7 +98,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.cmdDelete_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.cmdDelete_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -108,7 +108,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.cmdEdit_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.cmdEdit_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -124,7 +124,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.cmdNew_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.cmdNew_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -134,7 +134,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.cmdOK_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.cmdOK_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -150,7 +150,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.Form_KeyPress(KeyAscii)", KeyAscii, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.Form_KeyPress(KeyAscii)", KeyAscii, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -162,7 +162,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.Form_Load", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.Form_Load", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -172,7 +172,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.lvZipCodes_DoubleClick", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.lvZipCodes_DoubleClick", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -182,7 +182,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("FZipCodeList.lvZipCodes_SelectedIndexChanged", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FZipCodeList.lvZipCodes_SelectedIndexChanged", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 End Class

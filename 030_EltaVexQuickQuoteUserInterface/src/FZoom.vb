@@ -21,7 +21,7 @@ Public Class FZoom
           Exit Sub
 ErrorHandler:
           If ErrMustStop() Then Resume
-          ErrorIn("FZoom.New(irDetail)", irDetail, 43, Nothing, Nothing, Nothing, Nothing)
+          ErrorIn("FZoom.New(irDetail)", irDetail, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
      End Sub
 
      Public Sub New(ByVal imagePath As String)
@@ -31,7 +31,7 @@ ErrorHandler:
           Exit Sub
 ErrorHandler:
           If ErrMustStop() Then Resume
-          ErrorIn("FZoom.New(imagePath)", imagePath, 43, Nothing, Nothing, Nothing, Nothing)
+          ErrorIn("FZoom.New(imagePath)", imagePath, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
      End Sub
 
      Private Sub FZoom_KeyPress(ByVal eventSender As Object, ByVal eventArgs As KeyPressEventArgs) Handles MyBase.KeyPress

@@ -239,7 +239,7 @@ Friend Class MarkupControl
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {enteredValue, discountKey}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {enteredValue, discountKey}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -278,7 +278,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {enteredValue, discountKey}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {enteredValue, discountKey}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -301,7 +301,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {enteredValue, discountKey}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {enteredValue, discountKey}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxDiscount1TextBox_TextChanged(sender As Object, e As EventArgs) Handles uxDiscount1TextBox.TextChanged
@@ -311,7 +311,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -322,7 +322,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -333,7 +333,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -344,7 +344,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -355,7 +355,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -366,7 +366,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -383,7 +383,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -396,7 +396,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -429,7 +429,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -458,7 +458,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -487,7 +487,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -522,7 +522,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -550,7 +550,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -638,7 +638,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -812,7 +812,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -878,7 +878,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -915,7 +915,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -948,7 +948,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -1005,7 +1005,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -1055,7 +1055,7 @@ ErrorHandler:
         Return m_markupLogic.CustomerDiscounts
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetManufacturerDiscount() As IDiscount
@@ -1070,7 +1070,7 @@ ErrorHandler:
         Return m_markupLogic.ManufacturerDiscounts
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 End Class

@@ -66,7 +66,7 @@ L0:
         ' If ErrMustStop returns True, Resume runs the failing statement again. Otherwise
         ' ErrorIn records the call and its arguments, and the function ends returning Nothing.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ArchiveQuoteToQQE(owner,quote,destFolder)", New Object() {owner, quote, destFolder}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ArchiveQuoteToQQE(owner,quote,destFolder)", New Object() {owner, quote, destFolder}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -115,7 +115,7 @@ L0:
         Return rsResult
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.AskToUpdateAllDiscounts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.AskToUpdateAllDiscounts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Sub BackupQuotesDB(ByVal owner As System.Windows.Forms.Form, ByVal ibSilent As Boolean)
@@ -235,7 +235,7 @@ L0:
         Exit Sub
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.BackupQuotesDB(owner,ibSilent)", New Object() {owner, ibSilent}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.BackupQuotesDB(owner,ibSilent)", New Object() {owner, ibSilent}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub CompactQuotesDatabase(ByVal ibSilent As Boolean)
@@ -303,7 +303,7 @@ L0:
         End Select
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.CompactQuotesDatabase(ibSilent)", ibSilent, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.CompactQuotesDatabase(ibSilent)", ibSilent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -361,7 +361,7 @@ L0:
         End If
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.CreatePictureDXFFile(irQuote,irDetail)", New Object() {irQuote, irDetail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.CreatePictureDXFFile(irQuote,irDetail)", New Object() {irQuote, irDetail}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -405,7 +405,7 @@ L0:
         Return sReadmeFile
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.GetReadmeFile(path)", path, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.GetReadmeFile(path)", path, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetReadmeFile(ByVal catalog As ICatalog) As String
@@ -422,7 +422,7 @@ L0:
         Return sReadmeFile
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.GetReadmeFile(catalog)", catalog, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.GetReadmeFile(catalog)", catalog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -466,7 +466,7 @@ L0:
         ' An empty or Nothing password is passed unchanged.
         HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ReadNetworkDbPropertiesFromPropertyBag(serverName,database,useWindowsAuthentication,userName,password)", _
                                     New Object() {serverName, database, useWindowsAuthentication, userName, If(String.IsNullOrEmpty(password), password, "********")}, _
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -477,7 +477,7 @@ L0:
         Exit Sub
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowOrderStatus(owner)", owner, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowOrderStatus(owner)", owner, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub ShowOrderStatus(ByVal owner As System.Windows.Forms.Form, ByVal isOrderNumber As String)
@@ -486,7 +486,7 @@ L0:
         Exit Sub
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowOrderStatus(owner,isOrderNumber)", New Object() {owner, isOrderNumber}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowOrderStatus(owner,isOrderNumber)", New Object() {owner, isOrderNumber}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub ShowOrderStatus(ByVal owner As System.Windows.Forms.Form, ByVal isOrderNumber As String, ByVal igCatalogID As Guid)
@@ -499,7 +499,7 @@ L0:
         Exit Sub
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowOrderStatus(owner,isOrderNumber,igCatalogID)", New Object() {owner, isOrderNumber, igCatalogID}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowOrderStatus(owner,isOrderNumber,igCatalogID)", New Object() {owner, isOrderNumber, igCatalogID}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -574,7 +574,7 @@ L0:
         Return oResult
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowShippingMethodWarning(irQuote,ieShippingMethod)", New Object() {irQuote, ieShippingMethod}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowShippingMethodWarning(irQuote,ieShippingMethod)", New Object() {irQuote, ieShippingMethod}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -642,7 +642,7 @@ L0:
         Exit Sub
 L3:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowHelpRequest(owner,attribute)", New Object() {owner, attribute}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.ShowHelpRequest(owner,attribute)", New Object() {owner, attribute}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -683,7 +683,7 @@ L0:
         ' As in the reader, a non-empty password reaches the error log only as "********".
         HuntERR31.HuntERR31.ErrorIn("MiscFunctions.WriteNetworkDbPropertiesToPropertyBag(serverName,database,useWindowsAuthentication,userName,password)", _
                                     New Object() {serverName, database, useWindowsAuthentication, userName, If(String.IsNullOrEmpty(password), password, "********")}, _
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -742,7 +742,7 @@ L0:
             Return result
         Catch ex As Exception
             HuntERR31.HuntERR31.ErrMustStop()
-            HuntERR31.HuntERR31.ErrorIn("MiscFunctions.DontShowThisMessageTaskDialog(dialogName,message,okonly,yesButtonText)", New Object() {dialogName, message, okOnly, yesButtonText}, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("MiscFunctions.DontShowThisMessageTaskDialog(dialogName,message,okonly,yesButtonText)", New Object() {dialogName, message, okOnly, yesButtonText}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
             ' Abort is returned only on an error, which lets callers tell a failure apart from
             ' a user's answer. An error inside CustomTaskDialog returns Nothing there, and the
             ' .Show call then throws into this handler.
@@ -813,7 +813,7 @@ L0:
             HuntERR31.HuntERR31.ErrMustStop()
             HuntERR31.HuntERR31.ErrorIn("MiscFunctions.CustomTaskDialog(mainMsg,dialogContent,tdButtons,icon,useLinks,dialogWidth,expandedInfo,expandFooter,footerInfo)", _
                                         New Object() {mainMsg, dialogContent, tdButtons, icon, useLinks, dialogWidth, expandedInfo, expandFooter, footerInfo}, _
-                                        43, Nothing, Nothing, Nothing, Nothing)
+                                        EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
             Return Nothing
         End Try
         Return msgOpts
@@ -846,7 +846,7 @@ L0:
         Exit Sub
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.SendTechSupportEMail(qqeList)", qqeList, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MiscFunctions.SendTechSupportEMail(qqeList)", qqeList, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub StartAutoUpdate(showStatusForm As Boolean)

@@ -84,7 +84,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.AddWarrantyInfo(quote)", New Object() {quote}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.AddWarrantyInfo(quote)", New Object() {quote}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -136,7 +136,7 @@ L0:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.AddProtectionInfo(quote)", New Object() {quote}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.AddProtectionInfo(quote)", New Object() {quote}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -268,7 +268,7 @@ L0:
       ' If ErrorIn returns, the function ends with False, so the caller does not print.
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.OKToPrint(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.OKToPrint(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -303,7 +303,7 @@ L1:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.PrintQuote(ownerForm,quote,printMethod)", New Object() {ownerForm, quote, printMethod}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.PrintQuote(ownerForm,quote,printMethod)", New Object() {ownerForm, quote, printMethod}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 
@@ -344,7 +344,7 @@ L1:
 L1:
     ' This handler has no ErrMustStop check, so nothing is retried and every error goes to
     ' ErrorIn.
-    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.PrintQuotes(ownerForm,quotes,printMethod)", New Object() {ownerForm, quotes, printMethod}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ReportFunctions.PrintQuotes(ownerForm,quotes,printMethod)", New Object() {ownerForm, quotes, printMethod}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Sub
 

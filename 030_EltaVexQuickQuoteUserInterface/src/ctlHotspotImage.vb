@@ -224,7 +224,7 @@ Partial Friend Class ctlHotspotImage
             Exit Property
 ErrHandler:
             If ErrMustStop() Then Resume
-            Call ErrorIn("ctlHotspotImage.ImageMapXml(Value)", Value, 43, Nothing, Nothing, Nothing, Nothing)
+            Call ErrorIn("ctlHotspotImage.ImageMapXml(Value)", Value, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Set
     End Property
 
@@ -244,7 +244,7 @@ ErrHandler:
             Exit Property
 ErrHandler:
             If ErrMustStop() Then Resume
-            Call ErrorIn("ctlHotspotImage.Picture(Value)", Value, 43, Nothing, Nothing, Nothing, Nothing)
+            Call ErrorIn("ctlHotspotImage.Picture(Value)", Value, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Set
     End Property
 
@@ -260,7 +260,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("ctlHotspotImage.DeleteHitRegions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("ctlHotspotImage.DeleteHitRegions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub InitializeHitRegions()
@@ -298,7 +298,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("ctlHotspotImage.InitializeHitRegions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("ctlHotspotImage.InitializeHitRegions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function HitTest(ByVal X As Integer, ByVal Y As Integer) As String
@@ -315,7 +315,7 @@ ErrHandler:
         Return sID
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("ctlHotspotImage.HitTest(X,Y)", New Object() {X, Y}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("ctlHotspotImage.HitTest(X,Y)", New Object() {X, Y}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ctlHotspotImage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picImage.Click
@@ -358,7 +358,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("ctlHotspotImage.UserControl_MouseMove", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("ctlHotspotImage.UserControl_MouseMove", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
     End Sub
 
@@ -381,7 +381,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("ctlHotspotImage.picImage_Paint", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("ctlHotspotImage.picImage_Paint", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
     End Sub
 

@@ -102,7 +102,7 @@ ErrorHandler:
         ' Resume runs the failing statement again.
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -232,7 +232,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -462,7 +462,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings(catalogID)", catalogID, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings(catalogID)", catalogID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -494,7 +494,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ValidatePanel", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ValidatePanel", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -569,7 +569,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowManufacturerDiscounts(catalog)", catalog, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowManufacturerDiscounts(catalog)", catalog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -608,7 +608,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowCustomerDiscounts(catalog,discountList)", New Object() {catalog, discountList}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowCustomerDiscounts(catalog,discountList)", New Object() {catalog, discountList}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -639,7 +639,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxEntityComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxEntityComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -660,7 +660,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.UpdateOptionsInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.UpdateOptionsInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -680,7 +680,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.CheckProductCatalogs", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.CheckProductCatalogs", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -735,7 +735,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.CheckProductLines(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.CheckProductLines(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -770,7 +770,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.CheckSupplier(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.CheckSupplier(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -858,7 +858,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.UpdateCustomerDiscounts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.UpdateCustomerDiscounts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -886,7 +886,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxCatalogAdvancedButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxCatalogAdvancedButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -921,7 +921,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogOptionsPanel.uxAllowIncompleteItemExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogOptionsPanel.uxAllowIncompleteItemExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -937,7 +937,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexOrderExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexOrderExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -953,7 +953,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexQuoteExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexQuoteExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -975,7 +975,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxProductLineComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxProductLineComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -999,7 +999,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxMarkupControl_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxMarkupControl_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1056,7 +1056,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxManufacturerDiscountTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxManufacturerDiscountTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1087,7 +1087,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxProductLinesListView_ItemCheck(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxProductLinesListView_ItemCheck(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1109,7 +1109,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxSaveLineItemCommentsWithConvertToOrderCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxSaveLineItemCommentsWithConvertToOrderCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

@@ -1238,7 +1238,7 @@ ErrorHandler:
             If ErrMustStop() Then Resume
             ' This is reached when ErrMustStop returns False. The method then ends with the
             ' remaining settings and catalogs not loaded.
-            ErrorIn("FOptionsData.LoadFromDisk(midevioSettings)", midevioSettings, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("FOptionsData.LoadFromDisk(midevioSettings)", midevioSettings, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
     End Class

@@ -65,7 +65,7 @@ ErrorHandler:
         ' Resume retries the statement that raised the error.
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.New(myData, parentilsOptions" _
-                    , New Object() {myData, parentILSOptions}, 43, Nothing, Nothing, Nothing, Nothing)
+                    , New Object() {myData, parentILSOptions}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -153,7 +153,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -201,7 +201,7 @@ ErrorHandler:
 ' yields False, the Boolean default.
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.UpdateOptionsInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.UpdateOptionsInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -446,7 +446,7 @@ ErrorHandler:
         Return vNewMessageType
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckQuotesDB(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckQuotesDB(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -502,7 +502,7 @@ ErrorHandler:
         Return result
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckCustomerDB(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckCustomerDB(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -629,7 +629,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewQuotesDB", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewQuotesDB", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -697,7 +697,7 @@ ErrorHandler:
         Return success
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewCustomerDB", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewCustomerDB", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -711,7 +711,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -741,7 +741,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -757,7 +757,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -801,7 +801,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindQuotesDbButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindQuotesDbButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -817,7 +817,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesBackupOptionsButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesBackupOptionsButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -845,7 +845,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxNetworkDbButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxNetworkDbButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -868,7 +868,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.SetTextBoxEnabled(txtBox,isEnabled)", New Object() {txtBox, isEnabled}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.SetTextBoxEnabled(txtBox,isEnabled)", New Object() {txtBox, isEnabled}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -884,7 +884,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -898,7 +898,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -917,7 +917,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -945,7 +945,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindExportFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindExportFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -966,7 +966,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -983,7 +983,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1009,7 +1009,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindImportFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindImportFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1024,7 +1024,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1038,7 +1038,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1055,7 +1055,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1081,7 +1081,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindArchiveFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindArchiveFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1102,7 +1102,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxUseExternalAddressBookCheckBox_CheckStateChanged(sender,e)",
-                          New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                          New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1116,7 +1116,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1130,7 +1130,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxCustomerDbTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxCustomerDbTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1163,7 +1163,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindCustomerDbButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindCustomerDbButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1180,7 +1180,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoCheckForUpdatesCheckBox_CheckStateChanged(sender,e)",
-                          New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                          New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1195,7 +1195,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1212,7 +1212,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Validate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Validate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1238,7 +1238,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindAutoUpdatesFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindAutoUpdatesFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1307,7 +1307,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxClearDownloadedUpdatesFolderButton_Click(sender,e)",
-                          New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                          New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1321,7 +1321,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

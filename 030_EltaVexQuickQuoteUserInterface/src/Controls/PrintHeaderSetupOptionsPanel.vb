@@ -71,7 +71,7 @@ ErrHandler:
         ' When ErrMustStop is true, Resume re-runs the failing statement. Otherwise the error is
         ' logged and the sub exits.
         If ErrMustStop() Then Resume
-        ErrorIn("PrintHeaderSetupOptionsPanel.InsertRoeInfoIntoPrintOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintHeaderSetupOptionsPanel.InsertRoeInfoIntoPrintOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides Sub LoadOptions()
@@ -107,7 +107,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintSetupOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintSetupOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides Function UpdateOptionsInMemory() As Boolean
@@ -131,7 +131,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintSetupOptionsPanel.UpdateOptionsInMemory", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintSetupOptionsPanel.UpdateOptionsInMemory", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 
         Return False
     End Function
@@ -176,7 +176,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintHeaderSetupOptionsPanel.LoadOptionsShowCompanyLogo(suppressTaskDialog)", suppressTaskDialog, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintHeaderSetupOptionsPanel.LoadOptionsShowCompanyLogo(suppressTaskDialog)", suppressTaskDialog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -215,7 +215,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintHeaderSetupOptionsPanel.uxFindCompanyLogoButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintHeaderSetupOptionsPanel.uxFindCompanyLogoButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -236,7 +236,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintHeaderSetupOptionsPanel.uxDeleteCompanyLogoButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintHeaderSetupOptionsPanel.uxDeleteCompanyLogoButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -251,7 +251,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintHeaderSetupOptionsPanel.uxCompanyAddressTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintHeaderSetupOptionsPanel.uxCompanyAddressTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -274,7 +274,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintHeaderSetupOptionsPanel.uxCompanyAddressTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintHeaderSetupOptionsPanel.uxCompanyAddressTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -298,7 +298,7 @@ ErrHandler:
 
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintHeaderSetupOptionsPanel.uxUseRoeCompanyInfoCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintHeaderSetupOptionsPanel.uxUseRoeCompanyInfoCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -269,7 +269,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -318,7 +318,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.UpdateOptionsInMemory", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.UpdateOptionsInMemory", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Return False
 
     End Function
@@ -378,7 +378,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.uxIncludeMullSubLinesCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.uxIncludeMullSubLinesCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -421,7 +421,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.uxQuotePricing_CheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.uxQuotePricing_CheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -439,7 +439,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.uxPictureScaleMeasurementTypeComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("PrintSetupOptionsPanel.uxPictureScaleMeasurementTypeComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

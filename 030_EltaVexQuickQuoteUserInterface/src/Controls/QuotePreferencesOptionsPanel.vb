@@ -45,7 +45,7 @@ Public Class QuotePreferencesOptionsPanel : Inherits FOptionsUserControlBase
 ErrHandler:
         ' Resume re-runs the statement that raised the error.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuotePreferencesOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuotePreferencesOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides Function UpdateOptionsInMemory() As Boolean
@@ -69,7 +69,7 @@ ErrHandler:
         Return True
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuotePreferencesOptionsPanel.UpdateOptionsInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuotePreferencesOptionsPanel.UpdateOptionsInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -118,7 +118,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuotePreferencesOptionsPanel.UpdateAutoApplyCustomerDiscountUI", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuotePreferencesOptionsPanel.UpdateAutoApplyCustomerDiscountUI", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 End Class

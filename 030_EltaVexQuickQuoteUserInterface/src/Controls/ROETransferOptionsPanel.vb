@@ -123,7 +123,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.New(myData, parentIlsoptions)", New Object() {myData, parentILSOptions}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.New(myData, parentIlsoptions)", New Object() {myData, parentILSOptions}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -257,7 +257,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.UpdateOptionsInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.UpdateOptionsInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -353,7 +353,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.ValidateProxyServer", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.ValidateProxyServer", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -500,7 +500,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.CheckCustomExportMethod(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.CheckCustomExportMethod(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -549,7 +549,7 @@ ErrorHandler:
 
     ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.ValidateConvertToOrder", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.ValidateConvertToOrder", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -594,7 +594,7 @@ ErrorHandler:
 
     ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.SetFocusToROEControl", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.SetFocusToROEControl", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -620,7 +620,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxConfigureCustomExportButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxConfigureCustomExportButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -655,7 +655,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.SetROECtrlsEnabledState", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.SetROECtrlsEnabledState", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -677,7 +677,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.SetTextBoxEnabled(txtBox,isEnabled)", New Object() {txtBox, isEnabled}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.SetTextBoxEnabled(txtBox,isEnabled)", New Object() {txtBox, isEnabled}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -695,7 +695,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxSiteIdTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxSiteIdTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -751,7 +751,7 @@ ErrorHandler:
 
     ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxSiteIdTextBox_KeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxSiteIdTextBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -778,7 +778,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxSiteIdTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxSiteIdTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -822,7 +822,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxProxySettings_CheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxProxySettings_CheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -840,7 +840,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxConvertToOrderEnabledCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxConvertToOrderEnabledCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -861,7 +861,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxUseCustomExportMethodCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxUseCustomExportMethodCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -878,7 +878,7 @@ ErrorHandler:
 
     ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxProxyServerTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxProxyServerTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -892,7 +892,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxCustomExportMethodComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxCustomExportMethodComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -913,7 +913,7 @@ On Error GoTo ErrorHandler
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxCustomExportMethodComboBox_KeyUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ROETransferOptionsPanel.uxCustomExportMethodComboBox_KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -174,7 +174,7 @@ Partial Public Class SettingsOptionsPanel
         Exit Sub
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides Function UpdateOptionsInMemory() As Boolean
@@ -257,7 +257,7 @@ err_:
         Return True
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.UpdateOptionsInMemory", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.UpdateOptionsInMemory", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Return False
     End Function
 
@@ -370,7 +370,7 @@ err_:
         Exit Sub
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.ShowDefaultQuoteType", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.ShowDefaultQuoteType", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -413,7 +413,7 @@ err_:
         Exit Sub
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.UpdateCustomerTaxes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.UpdateCustomerTaxes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -434,7 +434,7 @@ err_:
         Exit Sub
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.uxResetDontAskMeAgainButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.uxResetDontAskMeAgainButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Accepts a blank entry as 0, or a number from 0 up to but not including 100. Setting e.Cancel
@@ -469,7 +469,7 @@ err_:
         Exit Sub
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.OnTaxRateTextBoxValidating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.OnTaxRateTextBoxValidating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -482,7 +482,7 @@ err_:
         Exit Sub
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.uxUseDefaultUserNameCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.uxUseDefaultUserNameCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -501,7 +501,7 @@ err_:
         Exit Sub
 err_:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("SettingsOptionsPanel.Disposed(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("SettingsOptionsPanel.Disposed(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
