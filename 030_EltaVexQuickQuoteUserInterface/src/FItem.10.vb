@@ -102,7 +102,7 @@ ErrHandler:
 		' returns True. Otherwise the error is reported and the method returns with nothing
 		' further done.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.EditItemProperties(iePropPage)", propPage, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.EditItemProperties(iePropPage)", propPage, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -162,7 +162,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CheckItemMenu", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CheckItemMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -189,7 +189,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CheckViewMenu", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CheckViewMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -282,7 +282,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateGenerics", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateGenerics", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -386,7 +386,7 @@ ErrHandler:
 
 			If oSKU IsNot Nothing Then bSKUData = oSKU.Read
 
-			'YS4954: need to ensure we clear the price information if no sku data was returned to prevent the price from being applied
+			'Need to ensure we clear the price information if no sku data was returned to prevent the price from being applied
 			If Not bSKUData Then
 				m_detail.BaseListPrice = 0
 				m_detail.BaseNetPrice = 0
@@ -475,7 +475,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.DisplayDetail", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.DisplayDetail", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -517,7 +517,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.ConfigureReleaseNotesMenu", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.ConfigureReleaseNotesMenu", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -533,7 +533,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CopyDrawingToClipboard", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CopyDrawingToClipboard", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -565,7 +565,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateLocation", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.PopulateLocation", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -601,7 +601,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.RefreshBookcodeField", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.RefreshBookcodeField", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -628,7 +628,7 @@ ErrHandler:
 ErrHandler:
 		' After a reported error this returns False.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.CheckForServicePart", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.CheckForServicePart", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 
@@ -638,7 +638,7 @@ ErrHandler:
 		Dim y As Integer = 0
 		Dim z As Integer = 0
 
-		'YS4954: this function needs to return the number of name/value pairs contained in the resonse string
+		'This function needs to return the number of name/value pairs contained in the resonse string
 		Dim cntr As Integer = 0
 
 		' Parses "name=value,name=value" using 1-based InStr and Mid. For "A=1,B=2", the first
@@ -673,7 +673,7 @@ ErrHandler:
 ErrHandler:
 		' After a reported error this returns 0, the same as for a string with no pairs.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.NamesValuesFromResStr(responseString,names,values)", New Object() {responseString, names, values}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.NamesValuesFromResStr(responseString,names,values)", New Object() {responseString, names, values}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 
@@ -687,7 +687,7 @@ ErrHandler:
 
 		Dim names(-1) As String, values(-1) As String, cnt As Integer
 
-		'YS4954: get all of the parts data into a data table
+		'Get all of the parts data into a data table
 		Dim dtSource As New DataTable(uxGenericComboBox.Text)
 
 		cnt = NamesValuesFromResStr(columnDescriptionList, names, values)
@@ -766,7 +766,7 @@ ErrHandler:
 
 		End While
 
-		'YS4954: make sure that any previously retrieved data is disposed to ensure no memory leaks
+		'Make sure that any previously retrieved data is disposed to ensure no memory leaks
 		If m_partsListData IsNot Nothing Then
 			m_partsListData.Dispose()
 			m_partsListData = Nothing
@@ -777,7 +777,7 @@ ErrHandler:
 
 ErrHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("FItem.GetPartsListData", Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("FItem.GetPartsListData", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 

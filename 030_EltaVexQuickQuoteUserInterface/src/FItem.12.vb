@@ -29,7 +29,7 @@ PROC_EXIT:
 PROC_ERR:
 		' Resume runs the statement that raised the error again.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -65,7 +65,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Private Sub SetCommentsIcon()
@@ -92,7 +92,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -112,7 +112,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -160,7 +160,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber, genericItemId, genericDescription, midevioGenericItemId, midevioResStr}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {selectedGenericDescription, selectedPartNumber, genericItemId, genericDescription, midevioGenericItemId, midevioResStr}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' <summary>
@@ -235,7 +235,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -259,7 +259,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {partNumber, partNumberGenericDescription, partNumberGenericItemID, partNumberItemMidevioGenericItemID, partNumberItemMidevioRespStr}, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {partNumber, partNumberGenericDescription, partNumberGenericItemID, partNumberItemMidevioGenericItemID, partNumberItemMidevioRespStr}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 #End Region
@@ -335,7 +335,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub uxDoorCodeHelperButton_Click(sender As Object, e As EventArgs) Handles uxDoorCodeLookupButton.Click
@@ -359,14 +359,14 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
 	Private Function IsValidDoorCode() As Boolean
 		Const PROC As String = "FItem.DoorCodeIsValid"
 
-		'IP-10010: Door code is mandatory and must match the required pattern.
+		'Door code is mandatory and must match the required pattern.
 		On Error GoTo PROC_ERR
 		Dim errorMsg As String = String.Empty
 
@@ -399,7 +399,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Private Sub SaveDoorCode()
@@ -461,7 +461,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -488,7 +488,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 #End Region
@@ -517,7 +517,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -569,7 +569,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -589,7 +589,7 @@ PROC_ERR:
 		'Stox
 		If String.Equals(m_productGroupId, "A", StringComparison.OrdinalIgnoreCase) Then
 			' This can still be hidden again below when the catalog has no book codes.
-			Me.uxBookCodeComboBox.Visible = True 'Required in IM-130 ( master ordersheet scenarios which are out of stock, but custom)
+			Me.uxBookCodeComboBox.Visible = True 'Required for master ordersheet scenarios which are out of stock, but custom
 
 			If m_lineItem Is Nothing Then
 				If m_catalogHasServiceParts Then
@@ -668,7 +668,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -699,7 +699,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -728,7 +728,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub HideCalculator()
@@ -745,7 +745,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub m_calculatorForm_VisibleChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_calculatorForm.VisibleChanged
@@ -766,7 +766,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -784,7 +784,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -809,7 +809,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, detail, kmnSPLeadTimeColumnPxWidth, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, detail, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub uxNotesToolStripButton_Click(sender As Object, e As EventArgs) Handles uxNotesToolStripButton.Click
@@ -839,7 +839,7 @@ PROC_EXIT:
 
 PROC_ERR:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn(PROC, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 

@@ -30,7 +30,6 @@ Partial Friend Class FItem
         m_lineItemIsDirty = False
         m_isNewLineItem = False
 
-        'IMO-2503
         uxNotesToolStripButton.Visible = m_quote.IsReplacementOrder
 
         PopulateGenerics()
@@ -151,7 +150,7 @@ L0:
             ' recorded with the method name and arguments and then reported to the user.
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FItem.Form_Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.Form_Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -200,7 +199,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayLineItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayLineItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function IsAttributedAccessory(genericDescription As String) As Boolean
@@ -216,7 +215,7 @@ L0:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("FItem.IsAttributedAccessory(genericDescription)",
-                                    genericDescription, 43, Nothing, Nothing, Nothing, Nothing)
+                                    genericDescription, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function AccessoryHasPartNumbers(genericDescription As String) As Boolean
@@ -236,7 +235,7 @@ L0:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("FItem.AccessoryHasPartNumbers(genericDescription)",
-                                    genericDescription, 43, Nothing, Nothing, Nothing, Nothing)
+                                    genericDescription, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -393,7 +392,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayAccessoryItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FItem.DisplayAccessoryItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DisplayStandardLineItem()
@@ -594,7 +593,7 @@ skipItemDifference:
 
                 AddHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
 
-                'IMO-2327 If we were passed an item id, and we did not produce a line item with that id, zeroize the 
+                'If we were passed an item id, and we did not produce a line item with that id, zeroize the 
                 'price for the current line item so we do not accidentally add the wrong price in the OK function.
                 If Not String.IsNullOrEmpty(m_itemId) AndAlso String.IsNullOrEmpty(m_lineItem.ItemId) Then
                     m_detail.BaseListPrice = 0

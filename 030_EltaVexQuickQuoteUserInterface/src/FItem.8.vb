@@ -186,7 +186,7 @@ Partial Friend Class FItem
 HandleError:
 		' Resume re-runs the statement that raised the error.
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.PositionControls", Nothing, kmnSPLeadTimeColumnPxWidth)
+		HuntErr31.HuntErr31.ErrorIn("FItem.PositionControls", Nothing, EA_DEFAULT)
 	End Sub
 
 	Private Sub ShowCustomBarEditor()
@@ -210,7 +210,7 @@ HandleError:
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.ShowCustomBarEditor", Nothing, kmnSPLeadTimeColumnPxWidth)
+		HuntErr31.HuntErr31.ErrorIn("FItem.ShowCustomBarEditor", Nothing, EA_DEFAULT)
 	End Sub
 
 	Private Sub uxServicePartsListView_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs) Handles uxServicePartsListView.ColumnClick
@@ -278,7 +278,7 @@ HandleError:
 
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ColumnClick(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ColumnClick(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -304,20 +304,19 @@ HandleError:
 		m_servicePartsSelectionChangedTimer.Enabled = False
 		m_servicePartsSelectionChangedTimer.Enabled = True
 
-		'TFS 1022 ensures we only enable the add button when pricing has been run 
+		'This ensures we only enable the add button when pricing has been run 
 		uxAddButton.Enabled = uxPriceButton.Visible AndAlso uxPriceButton.Enabled
 
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ItemSelectionChanged(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_ItemSelectionChanged(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
 	Private Sub uxServicePartsListView_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles uxServicePartsListView.MouseDown
 		'----------------------------------------
 		On Error GoTo HandleError
-		'TFS 1208
 		If e.Button = Windows.Forms.MouseButtons.Left AndAlso _
 		   System.Windows.Forms.Control.ModifierKeys <> Keys.Shift AndAlso _
 		   Me.uxServicePartsListView.GetItemAt(e.X, e.Y) Is Nothing Then
@@ -336,7 +335,7 @@ HandleError:
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_MouseDown(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("FItem.uxServicePartsListView_MouseDown(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -367,7 +366,7 @@ HandleError:
 		Exit Sub
 HandleError:
 		If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-		HuntErr31.HuntErr31.ErrorIn("frmQuote.OnHelpReleaseNotesClick(sender,e)", {sender, e}, 42)
+		HuntErr31.HuntErr31.ErrorIn("frmQuote.OnHelpReleaseNotesClick(sender,e)", {sender, e}, EA_NORERAISE)
 		UIManager.ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -500,7 +499,7 @@ HandleError:
 
 			Case Else
 				If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-				HuntErr31.HuntErr31.ErrorIn("FItem.mrBookCodeTimer_Tick(sender,e)", {sender, e}, 42)
+				HuntErr31.HuntErr31.ErrorIn("FItem.mrBookCodeTimer_Tick(sender,e)", {sender, e}, EA_NORERAISE)
 				QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
 				UIManager.ErrorFunctions.HandleError(True, Nothing)
 		End Select
@@ -579,7 +578,7 @@ HandleError:
 
 			Case Else
 				If HuntErr31.HuntErr31.ErrMustStop() Then Resume
-				HuntErr31.HuntErr31.ErrorIn("FItem.mrGenericTimer_Timer(sender,e)", {sender, e}, 42)
+				HuntErr31.HuntErr31.ErrorIn("FItem.mrGenericTimer_Timer(sender,e)", {sender, e}, EA_NORERAISE)
 				HuntErr31.HuntErr31.ErrSaveToLogger()
 				QuickQuoteLogFunctions.LogLineItemInfo(m_logger, m_lineItem)
 				UIManager.ErrorFunctions.HandleError(True, Nothing)

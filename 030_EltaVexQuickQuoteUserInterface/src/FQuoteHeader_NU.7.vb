@@ -18,7 +18,6 @@ Partial Class FQuoteHeader_NU
 
         Static inHandler As Boolean = False
 
-        'Changes made for HD Case 98226
         Dim reallyDoIt As Boolean
 
         On Error GoTo ErrorHandler
@@ -60,7 +59,7 @@ Partial Class FQuoteHeader_NU
 ErrorHandler:
         ' Resume re-runs the statement that raised the error.
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -76,7 +75,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -97,7 +96,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_KeyUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxChargeListView_KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -135,7 +134,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.OnDecimalsOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.OnDecimalsOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -166,7 +165,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.OnNumbersOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.OnNumbersOnlyTextBoxKeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -180,7 +179,6 @@ ErrorHandler:
                 m_infoChanged = True
                 m_chargesInfoChanged = True
                 '################################
-                'code changed for task#20835
                 'Scenario I: While IT CHARGE selected and value in text box prior to this changed. When user changed the ship to state value in screen below the value in text box remain same. Now in grid it is liking for what for selected is by default charge calculation method Calculate
                 'amout 3%. But it should be calculating amount 3% .
                 'Scenario II: While IT CHARGE selected and no value in text box prior to this changed. When user changed   the ship to state value in screen below the value is shown in text box. Now in grid it is liking for what for selected is     by default charge calculation method Calculate amout. But it should not be calculating amout.
@@ -198,7 +196,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxChargeUserInputTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxChargeUserInputTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -219,7 +217,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxSoldToAddressTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxSoldToAddressTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -246,7 +244,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.ShowQuoteRepriceWarning", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.ShowQuoteRepriceWarning", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxPaymentTypeComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles uxPaymentTypeComboBox.SelectedIndexChanged
@@ -297,7 +295,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxPaymentTypeComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxPaymentTypeComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -323,7 +321,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.m_HeaderTimer_Tick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.m_HeaderTimer_Tick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -370,7 +368,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FOptions.uxCatalogTreeView_AfterSelect(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FOptions.uxCatalogTreeView_AfterSelect(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -414,7 +412,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FOptions.uxMarkupControl_Validated(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FOptions.uxMarkupControl_Validated(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -432,7 +430,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("FQuoteHeader.uxViewSoldToFooterButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("FQuoteHeader.uxViewSoldToFooterButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

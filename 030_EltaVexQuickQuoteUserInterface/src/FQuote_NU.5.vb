@@ -92,7 +92,7 @@ ErrorHandler:
         ' Otherwise ErrorIn logs it. If ErrorIn returns, the function ends without a Return, so
         ' the caller gets False.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.ValidSublines(catalog, parentDetail)", New Object() {catalog, parentDetail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.ValidSublines(catalog, parentDetail)", New Object() {catalog, parentDetail}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub SetCommentsIcon(quote As IQuote)
@@ -114,7 +114,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SetCommentsIcon(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SetCommentsIcon(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SetNotesIcon(quote As IQuote)
@@ -132,7 +132,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SetNotesIcon(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SetNotesIcon(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub InitializeToolBars()
@@ -173,7 +173,7 @@ ErrorHandler:
                 uxToolBarSendPdfEtxMenuItem.Text = My.Resources.I18nFQuote.SendAsBothPdfEtx
                 uxQuoteSendPdfEtxMenuItem.Text = My.Resources.I18nFQuote.SendAsBothPdfEtx
             End If
-            'C006 - #6615 - Service case item
+            'Service case item
             uxViewServiceOrderHeaderMenuItem.Visible = m_quote.IsServiceCase
             CheckViewMenu()
             CheckQuoteMenu()
@@ -185,7 +185,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeToolBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.InitializeToolBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RefreshProductGroupToolBar()
@@ -283,7 +283,7 @@ AddProductGroups:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub AddProductGroupToolbarButton(text As String, name As String, tag As String, tooltipText As String, showImage As Boolean)
@@ -327,7 +327,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar(text,name,tag,tooltipText,showImage)", New Object() {text, name, tag, tooltipText, showImage}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RefreshProductGroupToolBar(text,name,tag,tooltipText,showImage)", New Object() {text, name, tag, tooltipText, showImage}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DeleteSelectedLineItems()
@@ -447,7 +447,7 @@ ErrorHandler:
         ' occurs.
         Me.Cursor = Cursors.Default
 
-        HuntERR31.HuntERR31.ErrorIn("FQuote.DeleteSelectedLineItems", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.DeleteSelectedLineItems", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SaveFormUISettings()
@@ -482,7 +482,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.SaveFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.SaveFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub RestoreFormUISettings()
@@ -541,7 +541,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.RestoreFormUISettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.RestoreFormUISettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -559,9 +559,9 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.ExportThisQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.ExportThisQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
-    '<<ASO-369>> FB 660 - Prevent the user to add a new detail when the quote is getting repriced to prevent getting an ETX with missing lines
+    'Prevent the user to add a new detail when the quote is getting repriced to prevent getting an ETX with missing lines
     Private Sub EnableForm(enable As Boolean)
         ' Only these controls are toggled. Menus and the other toolbars keep their state.
         uxLineItemsListView.Enabled = enable
@@ -586,7 +586,7 @@ ErrorHandler:
             ' Main mull lines only get a message. The loop then carries on with the remaining
             ' selected lines.
             If detail.IsMull Then
-                'JIRA 826 A user can no longer export the DXF file for the main unit. To export the DXF for the main unit, the user must be in sub mode
+                'A user can no longer export the DXF file for the main unit. To export the DXF for the main unit, the user must be in sub mode
                 Dim sbMessage As New StringBuilder
 
                 sbMessage.AppendFormat(My.Resources.I18nFQuote.ThisFunctionIsNotAvailableForMainLineUnits, vbNewLine)
@@ -636,7 +636,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FQuote.Export_DXF", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FQuote.Export_DXF", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

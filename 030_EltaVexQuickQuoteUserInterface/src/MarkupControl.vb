@@ -165,8 +165,6 @@ Friend Class MarkupControl
 
     ' =================================================================================================
     '   Return or set the visible state of the Standard discount
-    '
-    '   Future programmers:  Please see ticket #14183 for an explanation of this property.
     ' =================================================================================================
     <Browsable(False)>
     Public Property StandardDiscountVisible As Boolean
@@ -241,7 +239,7 @@ Friend Class MarkupControl
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {enteredValue, discountKey}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {enteredValue, discountKey}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -280,7 +278,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {enteredValue, discountKey}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {enteredValue, discountKey}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -303,7 +301,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {enteredValue, discountKey}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {enteredValue, discountKey}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxDiscount1TextBox_TextChanged(sender As Object, e As EventArgs) Handles uxDiscount1TextBox.TextChanged
@@ -313,7 +311,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -324,7 +322,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -335,7 +333,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -346,7 +344,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -357,7 +355,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -368,7 +366,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -385,7 +383,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -398,7 +396,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -431,7 +429,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -460,7 +458,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -489,7 +487,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -524,7 +522,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -552,7 +550,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -640,7 +638,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -814,7 +812,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -880,7 +878,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -917,7 +915,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -950,7 +948,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -1007,7 +1005,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -1057,7 +1055,7 @@ ErrorHandler:
         Return m_markupLogic.CustomerDiscounts
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetManufacturerDiscount() As IDiscount
@@ -1072,7 +1070,7 @@ ErrorHandler:
         Return m_markupLogic.ManufacturerDiscounts
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(cSource, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cSource, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 End Class

@@ -102,7 +102,7 @@ ErrorHandler:
         ' Resume runs the failing statement again.
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -232,7 +232,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -266,7 +266,6 @@ ErrorHandler:
             Me.Enabled = True
         End If
 
-        ' Workaround bug #6047
         ' Only suppliers that accept transfers allow quote orders and this computer / another computer to be chosen
         uxThisComputerWillLabel.Visible = canExportToManufacturer
         uxAllowEltaVexOrderExportCheckBox.Visible = canExportToManufacturer
@@ -463,7 +462,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings(catalogID)", catalogID, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowCatalogSettings(catalogID)", catalogID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -495,7 +494,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ValidatePanel", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ValidatePanel", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -506,7 +505,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim showingOldDiscounts As Boolean = False
-        Dim DiscountsExhisits As Boolean
+        Dim stdDiscountEditable As Boolean
         Dim imfgDiscount As Interfaces.IDiscount
         Dim imfgDiscount_OLD As Interfaces.IDiscount = m_catalogData.Discounts.GetManufacturerDiscount(catalog.CatalogConfig.CatalogID)
         Dim productLineList As String = m_catalogData.ProductLineList
@@ -517,27 +516,27 @@ ErrorHandler:
         uxStdManufacturerDiscountsLabel.Visible = True
         uxStdManufacturerDiscountsLineLabel.Visible = True
         uxStdDiscountsLabel.Visible = False
-        DiscountsExhisits = True
+        stdDiscountEditable = True
         ' The standard discount box is editable only when none of these apply: the license has
         ' discounts for this supplier; order center mode is on; the single customer number has
         ' pricing discounts; or, with zero or several customer numbers, the catalog's style is
         ' CustomerHasDiscounts.
         If imfgDiscount.ContainsDiscounts() Then
-            DiscountsExhisits = False
+            stdDiscountEditable = False
         Else
-            If m_userControlData.License.OrderCenterMode Then   'USA-922
-                DiscountsExhisits = False
+            If m_userControlData.License.OrderCenterMode Then
+                stdDiscountEditable = False
             ElseIf m_userControlData.License.GetCustomerNumbers.Length = 1 Then
                 Dim customerNumber As String = m_userControlData.License.GetCustomerNumbers.GetValue(0).ToString
 
                 If catalog.CustomerHasPricDisc(customerNumber) Then
-                    DiscountsExhisits = False
+                    stdDiscountEditable = False
                     uxStdDiscountsLabel.Visible = True
                 End If
             Else
 
                 If (catalog.CatalogConfig.DiscountStyle = EltaVex.QuickQuote.CatalogManager.DiscountStyle.CustomerHasDiscounts) Then
-                    DiscountsExhisits = False
+                    stdDiscountEditable = False
                     uxStdManufacturerDiscountsLabel.Visible = False
                     uxStdManufacturerDiscountsLineLabel.Visible = False
                 End If
@@ -545,7 +544,7 @@ ErrorHandler:
 
 
         End If
-        If DiscountsExhisits Then
+        If stdDiscountEditable Then
 
 
             uxManufacturerDiscountTextBox.Enabled = True
@@ -570,7 +569,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowManufacturerDiscounts(catalog)", catalog, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowManufacturerDiscounts(catalog)", catalog, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -609,7 +608,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.ShowCustomerDiscounts(catalog,discountList)", New Object() {catalog, discountList}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.ShowCustomerDiscounts(catalog,discountList)", New Object() {catalog, discountList}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -640,7 +639,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxEntityComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxEntityComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -661,7 +660,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.UpdateOptionsInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.UpdateOptionsInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -681,7 +680,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.CheckProductCatalogs", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.CheckProductCatalogs", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -736,7 +735,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.CheckProductLines(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.CheckProductLines(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -771,7 +770,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.CheckSupplier(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.CheckSupplier(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Function
 
@@ -859,7 +858,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.UpdateCustomerDiscounts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.UpdateCustomerDiscounts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Exit Sub
 
@@ -887,7 +886,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxCatalogAdvancedButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxCatalogAdvancedButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -922,7 +921,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogOptionsPanel.uxAllowIncompleteItemExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogOptionsPanel.uxAllowIncompleteItemExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -938,7 +937,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexOrderExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexOrderExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -954,7 +953,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexQuoteExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxAllowEltaVexQuoteExportCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -976,7 +975,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxProductLineComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxProductLineComboBox_SelectedIndexChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1000,7 +999,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxMarkupControl_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxMarkupControl_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1057,7 +1056,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxManufacturerDiscountTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxManufacturerDiscountTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1088,7 +1087,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxProductLinesListView_ItemCheck(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxProductLinesListView_ItemCheck(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1110,7 +1109,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
 
-        ErrorIn("CatalogsOptionsPanel.uxSaveLineItemCommentsWithConvertToOrderCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("CatalogsOptionsPanel.uxSaveLineItemCommentsWithConvertToOrderCheckBox_CheckStateChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub

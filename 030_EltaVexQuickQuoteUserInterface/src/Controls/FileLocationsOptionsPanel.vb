@@ -65,7 +65,7 @@ ErrorHandler:
         ' Resume retries the statement that raised the error.
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.New(myData, parentilsOptions" _
-                    , New Object() {myData, parentILSOptions}, 43, Nothing, Nothing, Nothing, Nothing)
+                    , New Object() {myData, parentILSOptions}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -153,7 +153,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -192,7 +192,6 @@ ErrorHandler:
             ' empty. UpdateFolder below is also stored even when empty.
             .CustomerDB = uxCustomerDbTextBox.Text
 
-            ' 2006.09.15 #124
             .AutoCheckForupdates = uxAutoCheckForUpdatesCheckBox.Checked
             .UpdateFolder = Replace(uxAutoUpdatesFolderTextBox.Text, "/", "\")
         End With
@@ -202,7 +201,7 @@ ErrorHandler:
 ' yields False, the Boolean default.
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.UpdateOptionsInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.UpdateOptionsInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -447,7 +446,7 @@ ErrorHandler:
         Return vNewMessageType
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckQuotesDB(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckQuotesDB(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -503,7 +502,7 @@ ErrorHandler:
         Return result
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckCustomerDB(showMsgBox)", showMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.CheckCustomerDB(showMsgBox)", showMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -630,7 +629,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewQuotesDB", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewQuotesDB", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -698,7 +697,7 @@ ErrorHandler:
         Return success
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewCustomerDB", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.ChangeToNewCustomerDB", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -712,7 +711,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -742,7 +741,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -758,7 +757,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesDatabaseTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -802,7 +801,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindQuotesDbButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindQuotesDbButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -818,7 +817,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesBackupOptionsButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxQuotesBackupOptionsButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -846,7 +845,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxNetworkDbButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxNetworkDbButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -869,7 +868,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.SetTextBoxEnabled(txtBox,isEnabled)", New Object() {txtBox, isEnabled}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.SetTextBoxEnabled(txtBox,isEnabled)", New Object() {txtBox, isEnabled}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -885,7 +884,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -899,7 +898,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -918,7 +917,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxExportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -946,7 +945,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindExportFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindExportFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -967,7 +966,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -984,7 +983,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxImportFolderTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1010,7 +1009,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindImportFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindImportFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1025,7 +1024,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1039,7 +1038,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1056,7 +1055,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxArchiveFolderTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1082,7 +1081,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindArchiveFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindArchiveFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1103,7 +1102,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxUseExternalAddressBookCheckBox_CheckStateChanged(sender,e)",
-                          New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                          New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1117,7 +1116,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1131,7 +1130,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxCustomerDbTextBox_Validating(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxCustomerDbTextBox_Validating(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1164,7 +1163,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindCustomerDbButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindCustomerDbButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1181,7 +1180,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoCheckForUpdatesCheckBox_CheckStateChanged(sender,e)",
-                          New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                          New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1196,7 +1195,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Enter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Enter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1213,7 +1212,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Validate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Validate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1239,7 +1238,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindAutoUpdatesFolderButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxFindAutoUpdatesFolderButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1308,7 +1307,7 @@ ErrorHandler:
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
         HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxClearDownloadedUpdatesFolderButton_Click(sender,e)",
-                          New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+                          New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
@@ -1322,7 +1321,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Leave(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileLocationsOptionsPanel.uxAutoUpdatesFolderTextBox_Leave(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
 
     End Sub
