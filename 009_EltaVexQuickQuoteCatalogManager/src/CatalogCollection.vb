@@ -323,8 +323,8 @@ ErrorHandler:
         End If
 
         productCatalog.InitializeObject(searchPath, p, initializationContext)
-        Dim obj As Object = productCatalog.CatalogInfo
-        Dim obj1 As Object = productCatalog.DataManager
+        Dim catalogInfo As Object = productCatalog.CatalogInfo
+        Dim dataManager As Object = productCatalog.DataManager
     End Sub
 
 End Class
