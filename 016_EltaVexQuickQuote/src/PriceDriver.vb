@@ -204,7 +204,7 @@ Public Class PriceDriver
         ' With no usable masks, the result depends only on the mask text. Blank or
         ' whitespace-only text passes. Non-blank text that parses to nothing fails.
         If (m_masks Is Nothing) OrElse (m_masks.Count = 0) Then Return String.IsNullOrWhiteSpace(m_selMask)
-        Return MaskMatches(CType(lineitem, ILineItem), m_masks)
+        Return MaskMatches(lineitem, m_masks)
     End Function
 
 End Class

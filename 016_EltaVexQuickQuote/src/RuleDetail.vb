@@ -136,7 +136,7 @@ Public Class RuleDetail
         If (lineitem Is Nothing) Then Return True
         Dim t_masks As List(Of MaskBase) = GetMasks()
         If (t_masks Is Nothing) OrElse (t_masks.Count = 0) Then Return String.IsNullOrWhiteSpace(m_condition)
-        Return MaskMatches(CType(lineitem, ILineItem), t_masks, defaultToMainLine)
+        Return MaskMatches(lineitem, t_masks, defaultToMainLine)
     End Function
 
     Public Function IsValidForResponseString(responseString As String) As Boolean Implements IRuleDetail.IsValidForResponseString

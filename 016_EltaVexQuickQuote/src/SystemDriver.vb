@@ -159,7 +159,7 @@ Public Class SystemDriver
         ' With no usable masks, whitespace-only mask text passes and any other mask text
         ' fails.
         If (m_masks Is Nothing) OrElse (m_masks.Count = 0) Then Return String.IsNullOrWhiteSpace(m_selectionMask)
-        Return MaskMatches(CType(lineitem, ILineItem), m_masks)
+        Return MaskMatches(lineitem, m_masks)
     End Function
 
 End Class
