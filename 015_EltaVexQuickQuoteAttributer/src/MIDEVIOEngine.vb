@@ -277,13 +277,13 @@ Public Class MIDEVIOEngine
                 err.Append("catalog=Nothing, ")
             End If
 
-            err.AppendFormat("entityId={0}, ", If(entity IsNot Nothing, CObj(entity.EntityID), "Nothing"))
-            err.AppendFormat("priceVersionCode={0}, ", If(priceVersion IsNot Nothing, CObj(priceVersion.VersionCode), "Nothing"))
+            err.AppendFormat("entityId={0}, ", If(entity IsNot Nothing, entity.EntityID, "Nothing"))
+            err.AppendFormat("priceVersionCode={0}, ", If(priceVersion IsNot Nothing, priceVersion.VersionCode, "Nothing"))
             err.AppendFormat("energyStarZipCode={0}, ", energyStarZipCode)
             err.AppendFormat("isQuote={0}, ", isQuote)
             err.AppendFormat("customerNumber={0}, ", customerNumber)
             err.AppendFormat("lineitemId={0}, ", lineitemId)
-            err.AppendFormat("genericDescription={0}, ", If(generic IsNot Nothing, CObj(generic.Description), "Nothing"))
+            err.AppendFormat("genericDescription={0}, ", If(generic IsNot Nothing, generic.Description, "Nothing"))
             If itemsToInheritFrom IsNot Nothing Then
                 err.AppendFormat("itemsToInheritFrom.Count={0}, ", itemsToInheritFrom.Count)
             Else
@@ -858,8 +858,8 @@ Public Class MIDEVIOEngine
                 err.Append("catalog=Nothing, ")
             End If
 
-            err.AppendFormat("entityId={0}, ", If(entity IsNot Nothing, CObj(entity.EntityID), "Nothing"))
-            err.AppendFormat("priceVersionCode={0}, ", If(priceVersion IsNot Nothing, CObj(priceVersion.VersionCode), "Nothing"))
+            err.AppendFormat("entityId={0}, ", If(entity IsNot Nothing, entity.EntityID, "Nothing"))
+            err.AppendFormat("priceVersionCode={0}, ", If(priceVersion IsNot Nothing, priceVersion.VersionCode, "Nothing"))
             err.AppendFormat("energyStarZipCode={0}, ", energyStarZipCode)
             err.AppendFormat("isQuote={0}, ", isQuote)
             err.AppendFormat("customerNumber={0}, ", customerNumber)
