@@ -248,7 +248,7 @@ Public NotInheritable Class DbCommandFunctions
         Dim targetDataReaderRef As Object
         Dim isAlive As Boolean
         Dim inUse As Boolean
-        Dim text As Object
+        Dim target As Object
         Dim targetCmd As System.Data.Common.DbCommand
 
         ' The listing is stamped with local date and time so that successive dumps can be told
@@ -264,22 +264,22 @@ Public NotInheritable Class DbCommandFunctions
 
             If isAlive Then
                 inUse = CType((targetDataReaderRef.GetType.GetProperty("InUse").GetValue(targetDataReaderRef, Nothing)), Boolean)
-                text = targetDataReaderRef.GetType.GetProperty("Target").GetValue(targetDataReaderRef, Nothing)
+                target = targetDataReaderRef.GetType.GetProperty("Target").GetValue(targetDataReaderRef, Nothing)
                 result.AppendFormat("  <Item id=""{0}"" inUse=""{1}""  type=""{2}""  hashCode=""{3}"">" & Environment.NewLine, _
-                    i, inUse, text.GetType(), text.GetHashCode())
+                    i, inUse, target.GetType(), target.GetHashCode())
 
                 targetCmd = Nothing
-                If TypeOf text Is System.Data.Common.DbDataReader Then
-                    Dim targetDr As System.Data.Common.DbDataReader = TryCast(text, System.Data.Common.DbDataReader)
+                If TypeOf target Is System.Data.Common.DbDataReader Then
+                    Dim targetDr As System.Data.Common.DbDataReader = TryCast(target, System.Data.Common.DbDataReader)
                     Try
                         ' A reader's command comes from a non-public property; if that lookup
                         ' fails, the item is still reported, just without a Command element.
-                        targetCmd = TryCast(text.GetType.GetProperty("Command", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(text, Nothing), System.Data.Common.DbCommand)
+                        targetCmd = TryCast(target.GetType.GetProperty("Command", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(target, Nothing), System.Data.Common.DbCommand)
                     Catch
                         ' Ignore Error Here.
                     End Try
-                ElseIf TypeOf text Is System.Data.Common.DbCommand Then
-                    targetCmd = TryCast(text, System.Data.Common.DbCommand)
+                ElseIf TypeOf target Is System.Data.Common.DbCommand Then
+                    targetCmd = TryCast(target, System.Data.Common.DbCommand)
                 End If
 
                 If targetCmd IsNot Nothing Then
