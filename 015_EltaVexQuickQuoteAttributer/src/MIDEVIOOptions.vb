@@ -371,12 +371,12 @@ Partial Friend Class MIDEVIOOptions
         If Me.m_enabledOptions.Count > 0 Then
             Me.m_enabledOptions.Sort(New MidevioOptionComparer)
         ElseIf (Me.m_parentAttribute.AttributeTypeValue = AttributeTypeValues.jTEXT AndAlso Me.m_parentAttribute.PermitPickListDefault = True) Then
-            Dim text As MIDEVIOOption = Nothing
+            Dim fallbackOption As MIDEVIOOption = Nothing
             ' This is the dictionary's own lookup, so only a set code of "N" matches, not a
             ' Setting.
-            If (Me.TryGetValue("N", text)) Then
-                text.ForceEnabled()
-                Me.m_enabledOptions.Add(text)
+            If (Me.TryGetValue("N", fallbackOption)) Then
+                fallbackOption.ForceEnabled()
+                Me.m_enabledOptions.Add(fallbackOption)
             End If
         End If
 
