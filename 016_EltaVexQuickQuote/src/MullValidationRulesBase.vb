@@ -343,13 +343,13 @@ errHandler:
 
 		' Bubble sort in place, ascending X. Only strictly greater values swap, so equal X
 		' keeps input order. Empty and one-item lists are left unchanged.
-		For int1 As Integer = lineInfoItems.Count - 1 To 1 Step -1
-			For int2 As Integer = 0 To int1 - 1
-				lineInfo1 = lineInfoItems(int2)
-				lineInfo2 = lineInfoItems(int2 + 1)
+		For lastIndex As Integer = lineInfoItems.Count - 1 To 1 Step -1
+			For index As Integer = 0 To lastIndex - 1
+				lineInfo1 = lineInfoItems(index)
+				lineInfo2 = lineInfoItems(index + 1)
 				If lineInfo1.LineXPosition > lineInfo2.LineXPosition Then
-					lineInfoItems(int2) = lineInfo2
-					lineInfoItems(int2 + 1) = lineInfo1
+					lineInfoItems(index) = lineInfo2
+					lineInfoItems(index + 1) = lineInfo1
 				End If
 			Next
 		Next
@@ -367,14 +367,14 @@ errHandler:
 		Dim lineInfo1 As LineItemInfo
 		Dim lineInfo2 As LineItemInfo
 
-		For int1 As Integer = lineInfoItems.Count - 1 To 1 Step -1
-			For int2 As Integer = 0 To int1 - 1
-				lineInfo1 = lineInfoItems(int2)
-				lineInfo2 = lineInfoItems(int2 + 1)
+		For lastIndex As Integer = lineInfoItems.Count - 1 To 1 Step -1
+			For index As Integer = 0 To lastIndex - 1
+				lineInfo1 = lineInfoItems(index)
+				lineInfo2 = lineInfoItems(index + 1)
 				' Sorts by descending Y, so the top-most unit comes first.
 				If lineInfo1.LineYPosition < lineInfo2.LineYPosition Then
-					lineInfoItems(int2) = lineInfo2
-					lineInfoItems(int2 + 1) = lineInfo1
+					lineInfoItems(index) = lineInfo2
+					lineInfoItems(index + 1) = lineInfo1
 				End If
 			Next
 		Next
