@@ -45,7 +45,7 @@ Partial Public MustInherit Class DataManagerBase
 
                 Dim ordinalSysDescription As Integer = GetOrdinal(ordinals, "sys_description")
                 Dim ordinalAttrLenStr As Integer = GetOrdinal(ordinals, "attr_len_str")
-                Dim ordinalm_cacheSize As Integer = GetOrdinal(ordinals, "sweep_flag")
+                Dim ordinalSweepFlag As Integer = GetOrdinal(ordinals, "sweep_flag")
                 Dim ordinalSweepJaEnd As Integer = GetOrdinal(ordinals, "sweep_ja_end")
                 Dim ordinalAssignDefault As Integer = GetOrdinal(ordinals, "assign_default")
                 '#1833, Add Sys_BookCode
@@ -89,7 +89,7 @@ Partial Public MustInherit Class DataManagerBase
                                 GetStringFromDataReader(reader, ordinalConvertTo, String.Empty),
                                 GetBooleanFromDataReader(reader, ordinalSysDescription, False),
                                 GetBooleanFromDataReader(reader, ordinalAttrLenStr, False),
-                                GetStringFromDataReader(reader, ordinalm_cacheSize),
+                                GetStringFromDataReader(reader, ordinalSweepFlag),
                                 GetBooleanFromDataReader(reader, ordinalSweepJaEnd, False),
                                 GetBooleanFromDataReader(reader, ordinalAssignDefault, False),
                                 GetBooleanFromDataReader(reader, ordinalSysBookCode, False),
