@@ -11,11 +11,11 @@ Partial Public MustInherit Class DataManagerBase
         ' lock itself.
         Dim entities As New Dictionary(Of String, IEntity)(StringComparer.OrdinalIgnoreCase)
         Dim ordinals As Dictionary(Of String, Integer) = Nothing
-        Dim selectSql As String = IfElse(m_jaControlExists, ENTITY_SELECT_WITH_JACONTROL, ENTITY_SELECT)    '#153
+        Dim selectSql As String = IfElse(m_jaControlExists, ENTITY_SELECT_WITH_JACONTROL, ENTITY_SELECT)
 
         ' A Nothing reader leaves the dictionary empty, and the empty result is still cached
         ' below. It is not reloaded while the cache entry remains.
-        Using reader As IDataReader = CreateDataReaderFromText(selectSql)  ' #2802
+        Using reader As IDataReader = CreateDataReaderFromText(selectSql)
             If reader IsNot Nothing Then
                 ' Columns are found by name through the ordinals map, so the order of columns in
                 ' the query does not matter.
@@ -48,12 +48,9 @@ Partial Public MustInherit Class DataManagerBase
                 Dim ordinalSweepFlag As Integer = GetOrdinal(ordinals, "sweep_flag")
                 Dim ordinalSweepJaEnd As Integer = GetOrdinal(ordinals, "sweep_ja_end")
                 Dim ordinalAssignDefault As Integer = GetOrdinal(ordinals, "assign_default")
-                '#1833, Add Sys_BookCode
+                'Add Sys_BookCode
                 Dim ordinalSysBookCode As Integer = GetOrdinal(ordinals, "sys_bookcode")
-                '1786
                 Dim ordinalTwoPassPricing As Integer = GetOrdinal(ordinals, "two_pass_pricing")
-                'end 1786
-                '#2896
                 Dim ordinalSSHHostKey As Integer = GetOrdinal(ordinals, "SSHHostKey")
                 Dim ordinalSFTPHostIP As Integer = GetOrdinal(ordinals, "SFTPHostIP")
                 Dim ordinalSFTPHostUserName As Integer = GetOrdinal(ordinals, "SFTPHostUserName")
@@ -93,7 +90,7 @@ Partial Public MustInherit Class DataManagerBase
                                 GetBooleanFromDataReader(reader, ordinalSweepJaEnd, False),
                                 GetBooleanFromDataReader(reader, ordinalAssignDefault, False),
                                 GetBooleanFromDataReader(reader, ordinalSysBookCode, False),
-                                GetBooleanFromDataReader(reader, ordinalTwoPassPricing, False),  '#153
+                                GetBooleanFromDataReader(reader, ordinalTwoPassPricing, False),
                                 GetStringFromDataReader(reader, ordinalSSHHostKey, String.Empty),
                                 GetStringFromDataReader(reader, ordinalSFTPHostIP, String.Empty),
                                 GetStringFromDataReader(reader, ordinalSFTPHostUserName, String.Empty),
@@ -110,7 +107,7 @@ Partial Public MustInherit Class DataManagerBase
         End Using
 
         m_cache.Add(CacheObjectType.EntityResults, 0, entities)
-        m_logger.Debug("Loaded and cached {0} entity records.  m_jaControlExists={1}", entities.Count, m_jaControlExists)    '#153
+        m_logger.Debug("Loaded and cached {0} entity records.  m_jaControlExists={1}", entities.Count, m_jaControlExists)
     End Sub
 
     Private Function GetEntities() As Dictionary(Of String, IEntity) Implements IDataManager.GetEntities
@@ -155,7 +152,7 @@ Partial Public MustInherit Class DataManagerBase
         Dim value As Object = Nothing
 
 
-        Using reader As IDataReader = CreateDataReaderFromText(JGENPROD_SELECT)  ' #2802
+        Using reader As IDataReader = CreateDataReaderFromText(JGENPROD_SELECT)
             If reader IsNot Nothing Then
                 ordinals = GetOrdinals(reader)
 
@@ -182,7 +179,7 @@ Partial Public MustInherit Class DataManagerBase
                 Dim ordinalMatchType1 As Integer = GetOrdinal(ordinals, "match_type1")
                 Dim ordinalMatchType2 As Integer = GetOrdinal(ordinals, "match_type2")
                 Dim ordinalMatchType3 As Integer = GetOrdinal(ordinals, "match_type3")
-                Dim ordinalWeight As Integer = GetOrdinal(ordinals, "weight")      '#153
+                Dim ordinalWeight As Integer = GetOrdinal(ordinals, "weight")
 
                 While reader.Read()
                     ' The three attribute, match attribute and match type columns each become a
@@ -233,7 +230,7 @@ Partial Public MustInherit Class DataManagerBase
                             },
                         GetBooleanFromDataReader(reader, ordinalUseBookCode, False),
                         GetStringFromDataReader(reader, ordinalMIDEVIOValidEntites, String.Empty),
-                        GetDoubleFromDataReader(reader, ordinalWeight, 0.0)  '#153
+                        GetDoubleFromDataReader(reader, ordinalWeight, 0.0)
                     )
 
                     'Retrieve cached generics in group or create and ad if not found.                    
@@ -338,7 +335,6 @@ Partial Public MustInherit Class DataManagerBase
     ''' returns all of the item data sold for a given generic/entity code.
     ''' </summary>
     Private Function GetItemDataByGenericItemID(genericName As String, entityId As String, attributeString As String) As IDataReader Implements IDataManager.GetItemDataByGenericItemID
-        ' #2802
         Try
             ' The reader is not disposed here. The caller owns it and must dispose it.
             Using cmd As New DataManagerCommands.GetItemDataByGenericItemID(Connection, m_languageXrefTableExists, m_itemLeadTimeExists, m_itemStatusCodeExists, m_itemMidevioExists, entityId, genericName, IfElse(attributeString Is Nothing, String.Empty, attributeString))
@@ -357,7 +353,6 @@ Partial Public MustInherit Class DataManagerBase
     ''' items that exist for a given entity code would be returned.
     ''' </summary>
     Private Function GetItemDataByItemID(itemId As String, entityId As String) As IDataReader Implements IDataManager.GetItemDataByItemID
-        ' #2802
         Try
             ' Nulls are turned into empty strings before the command runs, so the error log below
             ' shows empty values rather than null.
@@ -382,7 +377,6 @@ Partial Public MustInherit Class DataManagerBase
     '''          driver data.</returns>
     ''' <remarks>Works with key fields - jruleshdr.generic_item_no, jruleshdr.entityid and generic_item_no.</remarks>
     Private Function GetJSysDriverData(genericName As String) As IDataReader Implements IDataManager.GetJSysDriverData
-        ' #2802
         Try
             ' genericName is passed through as given, unlike the null handling in the two methods
             ' above.
@@ -492,7 +486,6 @@ Partial Public MustInherit Class DataManagerBase
         End Try
     End Function
 
-    '#286
     Private Function GetLineOptionList(genericName As String, attributeId As Integer) As IPickOptionList Implements IDataManager.GetLineOptionList
         Try
             ' For example, genericName "W100" with attributeId 3 gives "W100-3". This must match

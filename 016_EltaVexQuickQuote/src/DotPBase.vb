@@ -499,7 +499,7 @@ Public MustInherit Class DotPBase
 												  ByVal isActive As Boolean) As String
 		Try
 			Dim formulaType As Type = Nothing
-			'24-10-2011 TASK 16: Any attribute description not containing '/' should be considered as Local code else DotP code .
+			'24-10-2011: Any attribute description not containing '/' should be considered as Local code else DotP code .
 			'if attribute description doesn't contains '/' then it's not DotP code and simply return it
 			If InStr(pickFormula, "/") = 0 Then
 				' For example, "WHITE" is returned as the value itself while "FRAME/COLOR" is

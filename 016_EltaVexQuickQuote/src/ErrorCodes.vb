@@ -199,10 +199,8 @@ Public Module ErrorCodes
         ItemNotFound
         GenericItemNotFound
 
-        'BUG 466
         PriceErrorIsValidFalse
-        PriceErrorNoQty             'added for IR 72
-        'end bug 466
+        PriceErrorNoQty
 
         MullAddToMullError
         MullPositionError

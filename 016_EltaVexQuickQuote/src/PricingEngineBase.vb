@@ -366,7 +366,6 @@ ErrorHandler:
     netUnitPrice = listUnitPrice*(1.0R - lineItem.DiscountFactor)
 
     ' Apply markup.
-    ' TFS # 16038
     If Not lineItem.IsMullSublineItem Then
 
       Dim buildingLevelLineItem = lineItem

@@ -38,7 +38,6 @@ Namespace Interfaces.BLDraw
 		''' <summary>
 		''' Resets drawing manager to default settings and loads quotes, without the need for creating a new instance of DrawMan
 		''' </summary>
-		''' <remarks>Added to fix bug 171779 - explanation in solution</remarks>
 		Overloads Sub Reset(quote As IQuote)
 
 		''' <summary>
