@@ -895,7 +895,7 @@ Friend Class LineItem
 
             ' Save the latest drawing name after all of the validation and processing has been complete.
             ' Save it before the return statement to circumvent the normal operation.
-            ' 20140130 - (Ticket #107449 - fixes an issue in combination with
+            ' 20140130 - (fixes an issue in combination with
             '             the above RaiseEvent statement.)
             m_drawingName = returnValue
         End Try
@@ -1119,7 +1119,7 @@ Friend Class LineItem
                 End If
             End If
 
-            ' Added to fix a catalog issue (#342).
+            ' Added to fix a catalog issue.
             If ret Then
                 If m_generic Is Nothing Then
                     ret = False
@@ -1844,7 +1844,7 @@ Friend Class LineItem
                     If IsMull Then
 
                         ' 20110121
-                        ' Added the m_sublines.IsValid check before processing. -- Case 24876
+                        ' Added the m_sublines.IsValid check before processing.
                         If m_sublines.IsValid(True) Then
 
                             ' Each sub-line takes the parent's customer, order type and
@@ -2061,7 +2061,7 @@ Friend Class LineItem
 
             Dim resetAtr As Boolean = False
 
-            ' 2015-10-05 - Fix for ES #138 - Last Name defaults to previous detail item
+            ' 2015-10-05 - Last Name defaults to previous detail item
             ' Last name isn't cleared when key is changed.
             Dim canBeCleared As Boolean = (
                 attr.ValueSetBy = MIDEVIOValueSetBy.Inherited OrElse
@@ -2320,7 +2320,7 @@ Friend Class LineItem
             m_itemAttributeString = Me.GetAttributeString
         End If
 
-        ' 20140206 - Item Master Edit - Optimization S#078
+        ' 20140206 - Item Master Edit - Optimization
         ' 20160229 - Last line is to support the Item Master Page.
         If String.IsNullOrEmpty(responseString) AndAlso
             m_catalog.TryGetItemDataByItemID(Me.ItemNumber, Me.EntityID, rsGenericItemId,
@@ -2575,7 +2575,7 @@ Friend Class LineItem
         Dim attr As AttributeBase
 
         If IsMull Then
-            ' 20150430 - Bug#41277. Mull position test to run for Subline not for Mull group Item by Subline ItemId.
+            ' 20150430 - Mull position test to run for Subline not for Mull group Item by Subline ItemId.
 
             ' Done here because values in mull validation formula may depend on
             ' values from multiple other sub-lines (snap processing)
@@ -2659,7 +2659,7 @@ Friend Class LineItem
         If m_settings.OperatingMode = OperatingModes.QuickQuote OrElse m_settings.OperatingMode = OperatingModes.QuickQuoteCostOnly Then
             Me.SetAttribute("MIDEVIOEngineVersion", m_catalog.Version.ToString, String.Empty, True)
             Me.SetAttribute("EPCDBVersion", m_catalog.DBVersion, String.Empty, True)
-            ' Ticket 119770 - add company code as user_defined_variable during QQ
+            ' add company code as user_defined_variable during QQ
             Me.SetAttribute("ic-entity", m_catalog.CatalogConfig.CompanyEPCID, String.Empty, True)
         End If
 
@@ -2806,7 +2806,7 @@ Friend Class LineItem
         Dim rsMidevioGraphic As String = String.Empty
         Dim xrefEntryDesc As String = String.Empty
 
-        ' 20150409 - Bug#41276. Mull Components item undefined in Quick Quote S#73
+        ' 20150409 - Mull Components item undefined in Quick Quote
         If Not m_catalog.TryGetItemDataByItemID(itemNumber, m_entityId, itemGenericId,
                                                 responseString, rsItemAttributeString, uom,
                                                 longDesc, shortDesc, leadTime, statusCode,
@@ -4224,7 +4224,7 @@ Friend Class LineItem
         Dim newCustDiscounts As Core.Discount
         Dim attr As AttributeBase
 
-        newLineItem.m_settings = m_settings 'Issue # 27710
+        newLineItem.m_settings = m_settings
         newLineItem.m_attributeRequiredMessage = m_attributeRequiredMessage
 
         newLineItem.m_attributesDirtySinceLastSweep = New List(Of AttributeBase)(m_attributesDirtySinceLastSweep)
@@ -4345,7 +4345,7 @@ Friend Class LineItem
 
         ' 2014-12-02
         ' Must use Init instead of Reset in the constructor to handle
-        ' the LineItemId. (TFS Issue #105933)
+        ' the LineItemId.
         newLineItem.m_attributes = New MIDEVIOAttributes(newLineItem, m_catalog)
 
         ' Each attribute is copied with the new line as its owner.
@@ -4392,7 +4392,7 @@ Friend Class LineItem
         Try
             newLineItem = New LineItem()
 
-            newLineItem.m_settings = m_settings 'Issue # 27710
+            newLineItem.m_settings = m_settings
             newLineItem.m_attributeRequiredMessage = m_attributeRequiredMessage
 
             newLineItem.m_attributesDirtySinceLastSweep = New List(Of AttributeBase)(m_attributesDirtySinceLastSweep)
@@ -4620,7 +4620,7 @@ Friend Class LineItem
         Next
     End Sub
 
-    ' 4/7/2010 [VBQ-0045090]
+    ' 4/7/2010
     Public Function GetHeight(units As IMullValidationRules.MeasurementUnits) As Double Implements ILineItem.GetHeight
         Try
             Select Case units
@@ -4766,7 +4766,7 @@ Friend Class LineItem
 
                 defaultResStr = m_parent.MullSubLines.JSysDriverCollection.GetDefaultResponseString(Me)
 
-                ' issue # 35782 - This defaultResStr supposed to set once per generic basis. Do not alter this behavior.
+                ' This defaultResStr supposed to set once per generic basis. Do not alter this behavior.
                 If Not String.IsNullOrEmpty(defaultResStr) Then
                     m_attributes.SetAttributesFromResponseStringFragment(defaultResStr, MIDEVIOValueSetBy.DefaultGeneric, PrecedenceTypes.BookCodeOnly, "j-sysdrv, default response string")
                 End If

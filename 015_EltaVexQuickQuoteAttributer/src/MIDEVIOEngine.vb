@@ -119,9 +119,8 @@ Public Class MIDEVIOEngine
     ''' A new driver is created on every call, so callers never share one.
     ''' </summary>
     Private Function GetMassChangeDriver() As IMassChange Implements IAttributerEngine.GetMassChangeDriver
-        'INC0044071 - Revert changes in MC
+        'Revert changes in MC
         Return New MassChange2()
-        'End INC0044071
     End Function
 
     ''' <summary>

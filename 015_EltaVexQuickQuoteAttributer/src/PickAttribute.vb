@@ -213,9 +213,9 @@ Friend Class PickAttribute
 
     'Check for a change in the options state. This state change results in previously set but now disabled items not going invalid
     '  if they become enabled again, e.g. Mulled and New Construction Frame now has 2 options. It will stay valid on values of 0 from a save/load.
-    '  (Reported as DE:3593 - Lost values or cleared fields that get defaulted on re-entry. 
+    '  (Lost values or cleared fields that get defaulted on re-entry. 
     '  This problem probably affects all pick-type attributes but I will only put the fix in for pick-now.)
-    '  (SPARK 3048 - Setting WasDisabled to true here helps
+    '  (Setting WasDisabled to true here helps
     '                       pick attributes when we save and open a quote.  When we then view the
     '                       quote in Consultation, if any pick attributes were previously 
     '                       disabled, the corresponding ATTRIBUTE_NAME.WAS_DISABLED column in the 
