@@ -4,9 +4,9 @@ Imports EltaVex.QuickQuote.Interfaces
 Imports EltaVex.QuickQuote.Interfaces.CatalogManager
 Imports EltaVex.QuickQuote.Interfaces.ProductCatalogs
 
-' 8/5/2016 - PROW-99 - Added enumerator
+' 8/5/2016 - Added enumerator
 Public Class AdditChargeList
-    Implements EltaVex.QuickQuote.Interfaces.CatalogManager.IAdditChargeList, IDisposable 'PROW-291
+    Implements EltaVex.QuickQuote.Interfaces.CatalogManager.IAdditChargeList, IDisposable
 
     ''' <summary>
     ''' Column positions for the current reader, looked up by name in Reset. They fit only
@@ -34,7 +34,7 @@ Public Class AdditChargeList
 
 #Region "IAdditChargeList Implementation"
 
-    ' 7/7/2016 - PROW-73 Added AddFormula and Midevio_Autocalc
+    ' 7/7/2016 - Added AddFormula and Midevio_Autocalc
     Public ReadOnly Property AddFormula() As String Implements IAdditChargeList.AddFormula
         Get
             ' Like every column property here, this reads the current row, so it is meaningful
@@ -68,7 +68,7 @@ Public Class AdditChargeList
         End Get
     End Property
 
-    ' 7/27/2016 - BV-167 - Added VersionCode
+    ' 7/27/2016 - Added VersionCode
     Public ReadOnly Property VersionCode As String Implements IAdditChargeList.VersionCode
         Get
             Return DataReaderFunctions.GetStringFromDataReader(m_dataReader, m_versionCodeOrdinal)
@@ -125,15 +125,15 @@ Public Class AdditChargeList
         m_dataReader = m_dataTable.CreateDataReader
 
         If m_dataReader IsNot Nothing Then
-            'BV-774 Don't go searching for a column every loop, just do it once
-            ' 7/7/2016 - PROW-73 Added AddFormula and Midevio_Autocalc
+            'Don't go searching for a column every loop, just do it once
+            ' 7/7/2016 - Added AddFormula and Midevio_Autocalc
             m_addFormulaOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "Add_Formula")
             m_chargeCodeOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "Charge_Code")
             m_descriptionOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "Description")
             m_chargeUnitOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "Midevio_Charge_Unit")
             m_validEntitiesOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "Valid_Entity_List")
-            m_midevioDescriptionOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "Midevio_Description") 'PROW-67
-            m_midevioAutoCalcOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "MIDEVIO_Autocalc") 'PROW-67
+            m_midevioDescriptionOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "Midevio_Description")
+            m_midevioAutoCalcOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "MIDEVIO_Autocalc")
             m_versionCodeOrdinal = DataReaderFunctions.GetOrdinalFromDataReader(m_dataReader, "version_code")
         End If
     End Sub
@@ -151,7 +151,6 @@ Public Class AdditChargeList
         Reset()
     End Sub
 
-    'PROW-291
     ' IDisposable
     Protected Overridable Sub Dispose(ByVal disposing As Boolean)
         If Not Me.disposedValue Then

@@ -60,7 +60,7 @@ Friend Class BookCodeData
     ''' Like MidevioValidEntities, this is never Nothing or empty after construction, because the
     ''' constructor stores "*" instead.
     ''' </summary>
-    Private msBookCodeEntities As String  'BV-177
+    Private msBookCodeEntities As String
 
     Public ReadOnly Property BookCode() As String
         Get
@@ -288,7 +288,7 @@ Friend Class BookCodeData
     ''' Stored exactly as passed, like MaskList and MaskType. Any list inside the string is not
     ''' split here.
     ''' </summary>
-    Public ReadOnly Property ExclID() As String 'BV-177
+    Public ReadOnly Property ExclID() As String
         Get
             Return msExclID
         End Get
@@ -372,7 +372,6 @@ Friend Class BookCodeData
                     ByVal isMidevioProductGroupID As String,
                     ByVal isMidevioValidEntities As String,
                     ByVal isBookCodeEntities As String)
-        'BV-177
 
         msBookCode = isBookCode
         msGenericItemNo = isGenericItemNo
