@@ -913,7 +913,7 @@ CATCH_EXCEPTION1:
         ' "E1" and number 123 give "E1-123".
         If m_quote.IsReplacementOrder Then
 
-            '  JWI-13830 add titan order number to the report
+            '  add titan order number to the report
             '    Rule: order of details will have the entity we want to use
             '        use the first items entity
             If m_quote.Details.Count > 0 Then
@@ -1220,7 +1220,7 @@ CATCH_EXCEPTION6:
                 m_params(CStr(ParameterIndexes.LessDiscount)).Values(0) = I18nFunctions.ConvertToCurrency(m_discountsTotal + m_customChargeDiscounts)
             End If
 
-            'Repeat for Additional Charges. JWI-10998
+            'Repeat for Additional Charges.
 
             Dim additionalCharges As Dictionary(Of String, Double)
             Dim additionalChargeTotal As Double = 0.0
@@ -1279,7 +1279,6 @@ CATCH_EXCEPTION6:
                 End If
             End If
 
-            '  Bug JWI-4913
             m_netTotal = Math.Round(m_subTotal + Math.Round(m_taxesTotal, 2), 2)
 
             ' The net total computed just above rounds the taxes to cents before adding them.
@@ -1310,7 +1309,6 @@ CATCH_EXCEPTION6:
         'Show total units section
         '----------------------------------------------------------------------------------------------
 
-        'For Bug JWI-1056
         If m_suppressTotals Then
             'Do not show the totals, because the totals would be incorrect.
             m_params(CStr(ParameterIndexes.TotalUnits)).Values(0) = I18nRptLineItems.TotalsCouldNotBePrintedBecauseSomeItemsHaveNotBeenPricedYet
@@ -1387,7 +1385,7 @@ CATCH_EXCEPTION6:
             returnText = RemoveTaggedText(returnText, ChrW(2), ChrW(26))
         End If
 
-        'JWI-8737. Remove the performance data when it is not printed
+        'Remove the performance data when it is not printed
         If (Not String.IsNullOrEmpty(returnText)) AndAlso Not m_printPerformanceData Then
             returnText = RemoveTaggedText(returnText, ChrW(3), ChrW(26))
         End If
@@ -1970,7 +1968,7 @@ CATCH_EXCEPTION3:
 
             Dim additionalFooterNote As String = String.Empty
             Dim nonCaCheckDate As DateTime = New DateTime(2021, 1, 1)
-            ' JWI-17103 - When the 'nonUSA' setting is False, print the footer note.
+            ' When the 'nonUSA' setting is False, print the footer note.
             If (MyQuickQuoteContainerProperty.QQContainer.Settings.nonUSA = False) Then
 
                 ' The CA note is added only while the current date is before nonCaCheckDate,
@@ -2304,7 +2302,6 @@ CATCH_EXCEPTION4:
             ' A mull has no drawing of its own. It is marked IMAGE so it goes on to be
             ' stitched from its sublines, never through the XML or DXF paths.
             If detail.IsMull() Then
-                'JWI-14693
                 imageSourceType = ImageSourceTypes.IMAGE
             Else
                 ' If BLDrawName contains "N/A" in any letter case, or its extension is neither
@@ -2348,7 +2345,6 @@ CATCH_EXCEPTION4:
                 Dim mullHeight() As Double = New Double() {}
 
                 If detail.IsMull Then
-                    'JWI-14693
                     'Handle mull/mull subline photos
                     SetupDrawingArrays(detail.ItemKey, mullX, mullY, mullWidth, mullHeight)
                     Dim mullRectInfo As Tuple(Of Double, Double, Double, Double) = CalculateUnitDimensions(mullWidth, mullHeight, mullX, mullY, detail)
@@ -2787,7 +2783,6 @@ CATCH_EXCEPTION6:
 
         On Error GoTo CATCH_EXCEPTION7
 
-        'JWI-11182
         'Height is the tallest
 
         If (dimB >= dimC) AndAlso (dimB >= dimD) Then tallest = dimB
