@@ -620,7 +620,6 @@ Namespace ChangeAllScreen
                         Next
                         newQuote.Details.Flush()
                         newQuote.UpdatePrice()
-                        'Team Center Task 10829
                         'If we had do a change on an order then copy to a new quote we do not want to save as order
                         'we want to save as a quote
                         If m_quote.IsOrder AndAlso newQuote.IsOrder = False Then
