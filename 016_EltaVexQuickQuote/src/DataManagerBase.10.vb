@@ -464,7 +464,7 @@ Partial Public MustInherit Class DataManagerBase
 
            ' This method does not lock. It is called here only from inside SyncLock m_cache. An
            ' entity with no items caches an empty list, so it is not queried again.
-           m_cache.Add(22, entityId, result)
+           m_cache.Add(DataManagerCache.CacheType.Item, entityId, result)
            Return result
 
        End Function
@@ -489,7 +489,7 @@ Partial Public MustInherit Class DataManagerBase
                    ' The lock covers only the cache lookup or load. The filtering below reads the
                    ' shared cached list outside the lock and only builds a new filtered list from
                    ' it.
-                   If m_cache.TryGetValue(22, entityID, cacheValue) Then
+                   If m_cache.TryGetValue(DataManagerCache.CacheType.Item, entityID, cacheValue) Then
                        itemData = DirectCast(cacheValue, List(Of Interfaces.Model.IItem))
                    Else
                        itemData = PopulateItemDataByEntityInCache(entityID)
@@ -693,7 +693,7 @@ Partial Public MustInherit Class DataManagerBase
 
                ' Every call counts as a Hit or a Miss, and each Miss that finishes loading also
                ' counts an Add.
-               If m_cache.TryGetValue(31, pickCode, cacheValue) Then
+               If m_cache.TryGetValue(DataManagerCache.CacheType.JAttrPick, pickCode, cacheValue) Then
 
                    CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_pick, CachePerformanceCounterManager.CacheActionType.Hit)
                    result = DirectCast(cacheValue, PickOptionList)
@@ -714,8 +714,8 @@ Partial Public MustInherit Class DataManagerBase
                            Dim ordinals As Dictionary(Of String, Integer) = Nothing
 
                            ' Check the cache for an existing ordinal dictionary.
-                           If m_cache.TryGetValue(31, 0, cacheValue) Then
-                               ' The ordinal dictionary is cached once under key 31/0 and reused
+                           If m_cache.TryGetValue(DataManagerCache.CacheType.JAttrPick, 0, cacheValue) Then
+                               ' The ordinal dictionary is cached once under JAttrPick key 0 and reused
                                ' for every pick code. This holds only because JATTRPICK_TEMPLATE
                                ' always selects * from the same table, so every reader has the
                                ' same column layout. Any change to that query's column list must
@@ -724,7 +724,7 @@ Partial Public MustInherit Class DataManagerBase
                            Else
                                ordinals = DataReaderFunctions.GetOrdinals(reader)
 
-                               m_cache.Add(31, 0, ordinals)
+                               m_cache.Add(DataManagerCache.CacheType.JAttrPick, 0, ordinals)
                            End If
 
                            ' Get the SetSeq, SetCode, descriptions and SetActive ordinals for all options from j_attr_pick.
@@ -803,7 +803,7 @@ Partial Public MustInherit Class DataManagerBase
                    End Using
                    ' The list is cached even when no options or header were found, so unknown
                    ' pick codes are not queried again.
-                   m_cache.Add(31, pickCode, result)
+                   m_cache.Add(DataManagerCache.CacheType.JAttrPick, pickCode, result)
                    CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_pick, CachePerformanceCounterManager.CacheActionType.Add)
                End If
 

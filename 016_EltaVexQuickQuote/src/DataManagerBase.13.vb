@@ -469,9 +469,9 @@ Public Class DataManagerCache
 
     ''' <summary>
     ''' The categories of the cache, one a table or a kind of query result. The pieces of
-    ''' DataManagerBase name this enum under several names (see the project's imports), some
-    ''' by the number of their DataCategoryTypes table (21, 22, 31), and ClearCache casts a
-    ''' DataCategoryTypes to it: so each category has its table's number.
+    ''' DataManagerBase name this enum under several names (see the project's imports),
+    ''' GetGenericMassChangeRules by the number of its DataCategoryTypes table (21), and
+    ''' ClearCache casts a DataCategoryTypes to it: so each category has its table's number.
     ''' </summary>
     Public Enum CacheType
         AdditCharge_Midevio = DataCategoryTypes.AddItChargeMidevio
