@@ -524,7 +524,7 @@ ErrorHandler:
         If imfgDiscount.ContainsDiscounts() Then
             stdDiscountEditable = False
         Else
-            If m_userControlData.License.OrderCenterMode Then
+            If m_userControlData.License.OrderCenterMode Then   'USA-922
                 stdDiscountEditable = False
             ElseIf m_userControlData.License.GetCustomerNumbers.Length = 1 Then
                 Dim customerNumber As String = m_userControlData.License.GetCustomerNumbers.GetValue(0).ToString
