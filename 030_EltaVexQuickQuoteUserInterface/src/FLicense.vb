@@ -67,7 +67,7 @@ Friend Class FLicense
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.InitializeObject(isLicenseFile,isCustomerNumber)", New Object() {isLicenseFile, isCustomerNumber}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.InitializeObject(isLicenseFile,isCustomerNumber)", New Object() {isLicenseFile, isCustomerNumber}, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 
@@ -115,7 +115,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.CheckCustomerNumber(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.CheckCustomerNumber(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
         Exit Function
 
     End Function
@@ -172,7 +172,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.CheckLicenseFile(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.CheckLicenseFile(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
         Exit Function
 
     End Function
@@ -224,7 +224,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.InitializeForm", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.InitializeForm", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
 
     End Sub
@@ -249,7 +249,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.SelectText", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.SelectText", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
 
     End Sub
@@ -273,7 +273,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.cmdCancel_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.cmdCancel_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -311,7 +311,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.cmdFindLicenseFile_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.cmdFindLicenseFile_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -330,7 +330,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.cmdGetLicenseFromPortal_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.cmdGetLicenseFromPortal_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -367,7 +367,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.cmdOK_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.cmdOK_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -393,7 +393,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.Form_Load", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.Form_Load", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -487,7 +487,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.OnWebRequestStatusUpdate", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.OnWebRequestStatusUpdate", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -565,7 +565,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.optLicenseInfoLocation_Click", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.optLicenseInfoLocation_Click", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -578,7 +578,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtCustNum_Change", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtCustNum_Change", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -591,7 +591,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtCustNum_GotFocus", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtCustNum_GotFocus", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -615,7 +615,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtCustNum_KeyPress(KeyAscii)", liAscii, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtCustNum_KeyPress(KeyAscii)", liAscii, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -628,7 +628,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtCustNum_Validate", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtCustNum_Validate", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -641,7 +641,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtLicenseFile_GotFocus", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtLicenseFile_GotFocus", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -654,7 +654,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtLicensePath_Validate", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtLicensePath_Validate", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -667,7 +667,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtPassword_GotFocus", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtPassword_GotFocus", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -680,7 +680,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
         If ErrMustStop() Then Resume
-        ErrorIn("FLicense.txtUserName_GotFocus", Nothing, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FLicense.txtUserName_GotFocus", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 #End Region

@@ -145,7 +145,7 @@ Public Class FRegistrationInfo
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.ShowUserRegistration(alwaysAsk)", alwaysAsk, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.ShowUserRegistration(alwaysAsk)", alwaysAsk, 43, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -164,7 +164,7 @@ ErrPanel:
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.ReplaceXmlChars(text)", text, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.ReplaceXmlChars(text)", text, 43, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -274,7 +274,7 @@ ErrPanel:
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.AddChildNode(xmlDoc,parentNode,name,value)", _
-            New Object() {xmlDoc, parentNode, name, value}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+            New Object() {xmlDoc, parentNode, name, value}, 43, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -419,7 +419,7 @@ ErrPanel:
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
 
   End Sub
@@ -447,7 +447,7 @@ ErrPanel:
     Return t
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.UrlEncode(text)", text, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.UrlEncode(text)", text, 43, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 
@@ -489,7 +489,7 @@ ErrPanel:
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.Form_Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.Form_Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
 
   End Sub
@@ -506,7 +506,7 @@ ErrPanel:
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.uxCloseButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.uxCloseButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
 
 

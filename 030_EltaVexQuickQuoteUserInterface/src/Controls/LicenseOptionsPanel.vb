@@ -111,7 +111,7 @@ ErrorHandler:
         ' When ErrMustStop returns True, Resume re-executes the failing statement. Otherwise the
         ' error is reported and the method exits.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.New(myDataClass,parentImageList)", New Object() {myDataClass, parentImageList}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.New(myDataClass,parentImageList)", New Object() {myDataClass, parentImageList}, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides Sub LoadOptions()
@@ -141,7 +141,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.LoadOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.LoadOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides Function UpdateOptionsInMemory() As Boolean
@@ -159,7 +159,7 @@ ErrorHandler:
 ' If the handler does not resume, execution reaches End Function and the function returns False.
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.UpdateOptionsInMemory", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.UpdateOptionsInMemory", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Overrides Function TrySaveToDisk(midevioSettings As Interfaces.ISettings, ByRef errorDescription As String) As Boolean
@@ -205,7 +205,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ValidatePanel", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ValidatePanel", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -263,7 +263,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.CheckCustomerNumber(showMsgBox)", New Object() {showMsgBox}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.CheckCustomerNumber(showMsgBox)", New Object() {showMsgBox}, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ShowLicenseInfo(Optional updateCatalogInfo As Boolean = False)
@@ -370,7 +370,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ShowLicenseInfo(updateCatalogInfo)", New Object() {updateCatalogInfo}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ShowLicenseInfo(updateCatalogInfo)", New Object() {updateCatalogInfo}, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -432,7 +432,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ClearLicenseInfo()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ClearLicenseInfo()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -570,7 +570,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ShowCatalogLicenseInfo(catalog)", New Object() {catalog}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ShowCatalogLicenseInfo(catalog)", New Object() {catalog}, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -617,7 +617,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsOptionsPanel.AddLicenseInfo(labelText,valueText,top,left)", New Object() {labelText, valueText, top, left}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsOptionsPanel.AddLicenseInfo(labelText,valueText,top,left)", New Object() {labelText, valueText, top, left}, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -663,7 +663,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ShowDefaultQuoteType", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.ShowDefaultQuoteType", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub UpdateCatalogsFromLicense()
@@ -772,7 +772,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.UpdateCatalogsFromLicense()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.UpdateCatalogsFromLicense()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -787,7 +787,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.OnTextBoxEnter(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.OnTextBoxEnter(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -807,7 +807,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.uxFindCustomerInfoButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.uxFindCustomerInfoButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -837,7 +837,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.uxFindLicenseFileButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LicenseOptionsPanel.uxFindLicenseFileButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
         ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
