@@ -562,7 +562,7 @@ ErrorHandler:
 		If ErrMustStop() Then
 			Resume
 		End If
-		ErrorIn("FImportCustInfo.cmdGetLicenseFromPortal_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("FImportCustInfo.cmdGetLicenseFromPortal_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
 		ErrorFunctions.HandleError(True, Nothing)
 	End Sub
 
@@ -756,7 +756,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("FImportCustInfo.optLicenseInfoLocation_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("FImportCustInfo.optLicenseInfoLocation_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
   End Sub
 

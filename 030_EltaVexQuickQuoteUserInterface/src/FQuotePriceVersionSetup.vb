@@ -192,7 +192,7 @@ L0:
 
 L0:
         If ErrMustStop() Then Resume
-        ErrorIn("FQuotePriceVersionSetup.PopulatePriceVersionListByLicense(customerNumber,catalog,priceVersions)", New Object() {customerNumber, catalog, priceVersions}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FQuotePriceVersionSetup.PopulatePriceVersionListByLicense(customerNumber,catalog,priceVersions)", New Object() {customerNumber, catalog, priceVersions}, 43, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

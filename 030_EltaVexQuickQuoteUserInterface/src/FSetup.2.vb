@@ -291,7 +291,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FOptions.CheckLicenseFile(ibShowMsgBox)", ibShowMsgBox, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FOptions.CheckLicenseFile(ibShowMsgBox)", ibShowMsgBox, 43, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CheckOrderTransferInfo(Optional ByVal ibShowMsgBox As Boolean = False) As Boolean
