@@ -41,14 +41,14 @@ namespace EltaVex.QuickQuote.CustomExport.Zendevio
 
         public void StartLineItem(ILineItem LineItem)
         {
-            // Validate that the line item has a price before export
-            if (LineItem.MullLineNumber == 0 && LineItem.BaseListPrice == 0.0D)
-                throw new System.Exception("A line item with a price of zero cannot be exported.");
-
             // The zero-price check applies only to lines that are exported, so a mull line with
             // no price is skipped without error.
             if (LineItem.MullLineNumber == 0) // Do not export mulls.
             {
+                // Validate that the line item has a price before export
+                if (LineItem.BaseListPrice == 0.0D)
+                    throw new System.Exception("A line item with a price of zero cannot be exported.");
+
                 // Dictionary.Add throws on a duplicate full line number, so two non-mull lines
                 // with the same number abort the export.
                 this.m_lines.Add(LineItem.GetFullLineNumber(), LineItem);
