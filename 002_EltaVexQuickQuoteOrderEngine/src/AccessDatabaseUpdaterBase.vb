@@ -119,11 +119,13 @@ Public MustInherit Class AccessDatabaseUpdaterBase
                 backupFile = System.IO.Path.Combine(IO.Path.GetDirectoryName(dbFile), String.Format("{0}.bak", version))
 
                 ' The connection is closed so that no connection holds the file open during
-                ' the copy. If the copy throws, Open is skipped and the connection stays
-                ' closed.
+                ' the copy. If the copy throws, the connection is still reopened.
                 conn.Close()
-                IO.File.Copy(dbFile, backupFile, True)
-                conn.Open()
+                Try
+                    IO.File.Copy(dbFile, backupFile, True)
+                Finally
+                    conn.Open()
+                End Try
             End If
         Catch ex As Exception
             ' An empty result means either the provider is not Jet or the backup failed.
@@ -381,7 +383,7 @@ Public MustInherit Class AccessDatabaseUpdaterBase
                         If CInt(dr("ORDINAL_POSITION")) = 1 Then
                             If Not CBool(dr("PRIMARY_KEY")) Then
 
-                                command = String.Format("DROP INDEX [{0}] ON {1}", dr("INDEX_NAME").ToString, tableName)
+                                command = String.Format("DROP INDEX [{0}] ON [{1}]", dr("INDEX_NAME").ToString, tableName)
 
                                 Using deleter As OleDbCommand = New OleDbCommand
                                     deleter.Connection = m_conn
@@ -403,7 +405,7 @@ Public MustInherit Class AccessDatabaseUpdaterBase
                     Try
                         If CInt(dr("ORDINAL_POSITION")) = 1 Then
                             If CBool(dr("PRIMARY_KEY")) Then
-                                command = String.Format("DROP INDEX [{0}] ON {1}", dr("INDEX_NAME").ToString, tableName)
+                                command = String.Format("DROP INDEX [{0}] ON [{1}]", dr("INDEX_NAME").ToString, tableName)
                                 Using deleter As OleDbCommand = New OleDbCommand
                                     deleter.Connection = m_conn
                                     deleter.CommandType = CommandType.Text
@@ -436,7 +438,7 @@ Public MustInherit Class AccessDatabaseUpdaterBase
                         ' CONSTRAINT_TYPE text, so pass a KeyTypes constant.
                         If (dr("CONSTRAINT_TYPE").ToString = keyType) Then
 
-                            command = String.Format("ALTER TABLE {0} DROP CONSTRAINT [{1}]", tableName, dr("CONSTRAINT_NAME").ToString)
+                            command = String.Format("ALTER TABLE [{0}] DROP CONSTRAINT [{1}]", tableName, dr("CONSTRAINT_NAME").ToString)
 
                             Using deleter As OleDbCommand = New OleDbCommand
                                 deleter.CommandText = command
