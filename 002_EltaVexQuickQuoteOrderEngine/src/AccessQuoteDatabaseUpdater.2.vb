@@ -88,8 +88,8 @@ Partial Friend Class AccessQuoteDatabaseUpdater
             End With
         Catch ex As Exception
             Try
-                trans.Rollback()
-            Catch exTrans As OleDbException
+                If trans IsNot Nothing Then trans.Rollback()
+            Catch exTrans As Exception
                 ' A rollback error is logged only while the transaction still has a
                 ' connection.
                 If trans.Connection IsNot Nothing Then
@@ -125,7 +125,7 @@ Partial Friend Class AccessQuoteDatabaseUpdater
             m_logger.Info("Schema version before updates: {0}", dbVersion)
 
             ' Exclusive mode is set before the backup, compaction and schema changes. It is
-            ' set back to NonExclusive only on the success path further down.
+            ' set back to NonExclusive before this method returns, on success or failure.
             m_jwConn.DatabaseMode = DatabaseModeTypes.Exclusive
             Dim conn As OleDbConnection = DirectCast(m_jwConn.Connection, OleDbConnection)
             ' back up the database (doesn't change the database schema version)
@@ -137,6 +137,7 @@ Partial Friend Class AccessQuoteDatabaseUpdater
 
             ' if the database couldn't be backed up, don't update it
             If (String.IsNullOrEmpty(backupPath) OrElse File.Exists(backupPath) = False) Then
+                m_jwConn.DatabaseMode = DatabaseModeTypes.NonExclusive
                 RaiseStatusCompleted(My.Resources.I18nAccessQuoteDatabaseUpdater.TheDatabaseCouldNotBeBackedUp, False)
                 Exit Sub
             End If
@@ -479,6 +480,8 @@ Partial Friend Class AccessQuoteDatabaseUpdater
             If File.Exists(backupPath) Then
                 m_jwConn.Restore(backupPath, True)
             End If
+
+            m_jwConn.DatabaseMode = DatabaseModeTypes.NonExclusive
 
             ' The full exception text is added to the status message, not just its message.
             RaiseStatusError(My.Resources.I18nAccessQuoteDatabaseUpdater.TheDatabaseUpdateCouldNotBeCompleted & Environment.NewLine & Environment.NewLine & ex.ToString())
