@@ -222,7 +222,7 @@ HandleErrors:
 
         description = "Updating CHECK constraint for Status column in Quote table." : step_num += 1
         m_logger.Info(description)
-        Dim cADOXConn As ADODB.Connection
+        Dim cADOXConn As ADODB.Connection = Nothing
         cADOXConn = New ADODB.Connection
         ' ADOX works through its own ADODB connection to the same database file. The OleDb
         ' connection is closed first, so only one connection has the file open while the table
@@ -230,7 +230,7 @@ HandleErrors:
         cADOXConn.ConnectionString = conn.ConnectionString
         conn.Close()
         cADOXConn.Open()
-        Dim cADOXCat As ADOX.Catalog
+        Dim cADOXCat As ADOX.Catalog = Nothing
         cADOXCat = New ADOX.Catalog
         cADOXCat.ActiveConnection = cADOXConn
         With cADOXCat.Tables("Quote").Columns("Status")
@@ -272,6 +272,20 @@ HandleErrors:
 
         If (command IsNot Nothing) Then
             command.Dispose()
+        End If
+        If (cADOXCat IsNot Nothing) Then
+            If Marshal.IsComObject(cADOXCat) Then Marshal.ReleaseComObject(cADOXCat)
+            cADOXCat = Nothing
+        End If
+        If (cADOXConn IsNot Nothing) Then
+            If cADOXConn.State <> ObjectStateEnum.adStateClosed Then
+                cADOXConn.Close()
+            End If
+            If Marshal.IsComObject(cADOXConn) Then Marshal.ReleaseComObject(cADOXConn)
+            cADOXConn = Nothing
+            If conn.State = ConnectionState.Closed Then
+                conn.Open()
+            End If
         End If
         ' trans is Nothing during the ADOX step, so a failure there skips the rollback.
         If (trans IsNot Nothing) Then
@@ -557,12 +571,12 @@ HandleErrors:
             command.CommandType = CommandType.Text
             command.CommandText = sqlCommand
             command.ExecuteNonQuery()
-
-            'Update database version
-            description = "Updating DBVersion table." : step_num += 1
-            m_logger.Info(description)
-            UpdateSchemaNumber(conn, schemaNum, trans)
         End If
+
+        'Update database version
+        description = "Updating DBVersion table." : step_num += 1
+        m_logger.Info(description)
+        UpdateSchemaNumber(conn, schemaNum, trans)
 
         command.Dispose()
         trans.Commit()

@@ -9,11 +9,22 @@ Namespace ADODB
         adSchemaProviderSpecific = -1
     End Enum
 
+    Public Enum ObjectStateEnum
+        adStateClosed = 0
+        adStateOpen = 1
+    End Enum
+
     Public Class Connection
         Private Const JET_SCHEMA_USERROSTER As String = "{947bb102-5d43-11d1-bdbf-00c04fb92675}"
         Private m_open As Boolean
 
         Public Property ConnectionString As String
+
+        Public ReadOnly Property State As ObjectStateEnum
+            Get
+                Return If(m_open, ObjectStateEnum.adStateOpen, ObjectStateEnum.adStateClosed)
+            End Get
+        End Property
 
         Public Sub Open(Optional connectionString As String = Nothing, Optional userID As String = Nothing, Optional password As String = Nothing, Optional options As Integer = -1)
             If connectionString IsNot Nothing Then Me.ConnectionString = connectionString
