@@ -439,7 +439,10 @@ HandleError:
                                 Dim detailLineNum = 0
 
                                 For Each detail In detailStringArray
-                                    If String.IsNullOrEmpty(detail) Then Exit For
+                                    If String.IsNullOrEmpty(detail) Then
+                                        detailLineNum += 1
+                                        Continue For
+                                    End If
 
                                     cmd.Parameters("DetailLineNumber").Value = detailLineNum
                                     cmd.Parameters("Detail").Value = detail

@@ -137,6 +137,32 @@ Public Class OrderEngineTests
     End Sub
 
     <Fact>
+    Public Sub TheUpdaterKeepsThePrintDetailsThatFollowABlankOne()
+        Dim engine As IOrderEngine = Start()
+        ' A quote line as the older version kept it, its print details in the line's own columns,
+        ' the second of them blank.
+        Dim db As IJwDbConnection = engine.QuotesDbConnection
+        Using insertQuote As IDbCommand = db.CreateCommand("INSERT INTO Quote(ItemID, QuoteNumber, Status, CatalogID, Entity, PriceVersion, SoldToPriceLevel) " &
+                                                               "VALUES(1, 'Q1', 'Q', {guid {6F9619FF-8B86-D011-B42D-00C04FC964FF}}, 'E1', '1', 'A')"),
+              insertLine As IDbCommand = db.CreateCommand("INSERT INTO LineItem(ItemID, QuoteItemID, Detail01, Detail02, Detail03) VALUES(1, 1, 'Oak', '', 'Brass handle')")
+            db.ExecuteNonQuery(insertQuote)
+            db.ExecuteNonQuery(insertLine)
+        End Using
+
+        Dim result As IDatabaseUpdaterStatusChangedEventArgs = Update(engine)
+
+        Assert.True(result.UpdateCompletedSuccessfully, result.StatusMessage)
+        Dim details As New List(Of String)
+        Using query As IDbCommand = db.CreateCommand("SELECT Detail FROM LineItemPrintDetails WHERE ParentLineItemID = 1 ORDER BY DetailLineNumber"),
+              reader As IDataReader = db.ExecuteReader(query)
+            While reader.Read()
+                details.Add(reader.GetString(0))
+            End While
+        End Using
+        Assert.Equal({"Oak", "Brass handle"}, details)
+    End Sub
+
+    <Fact>
     Public Sub AQuoteNumberThatDoesNotExistIsNotFound()
         Dim engine As IOrderEngine = Start()
         Assert.True(Update(engine).UpdateCompletedSuccessfully)
