@@ -219,10 +219,10 @@ errHandler:
         ' refuses to run a command whose Transaction does not match the connection's pending
         ' transaction, so it is reassigned once BeginTransaction succeeds.
         dbCmd.Transaction = trans
-        ' The step runs only while QuoteProject still has ApprovalStatus. Otherwise nothing is
+        ' The step runs only while QuoteProject still has OrderStatus. Otherwise nothing is
         ' altered and no schema number is written, yet the transaction still commits and 559 is
         ' still returned.
-        If ColumnExistsInTable("QuoteProject", "ApprovalStatus") Then
+        If ColumnExistsInTable("QuoteProject", "OrderStatus") Then
             'QMET-319 -> Alter QuoteNumber field size in QuoteProject Table
             stepDescription = "Alter field QuoteNumber in Quote table."
             stepNum += 1
