@@ -429,6 +429,8 @@ CheckForUpdatesExit:
 							result = True
 						Case KeyExists("ServiceCase", "PK_ServiceCase")
 							result = True
+						Case KeyExists("ServiceCase", "FK_ServiceCase_QuoteItemID")
+							result = True
 					End Select
 				End If
 			End If
