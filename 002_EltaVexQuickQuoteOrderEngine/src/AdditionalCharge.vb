@@ -132,12 +132,14 @@ ErrHandler:
     End Sub
 
     ''' <summary>
-    ''' Every field is copied except the quote id, which comes from the argument, and the dirty
-    ''' flag, so the copy starts with Dirty False.
+    ''' Every field is copied except the quote id, which comes from the argument, the charge ID,
+    ''' which starts at 0 so the copy has no row yet, and the dirty flag, so the copy starts with
+    ''' Dirty True.
     ''' </summary>
     Friend Function Copy(quoteId As Integer) As IAdditionalCharge Implements IAdditionalCharge.Copy
         Dim oCopy As New AdditionalCharge(quoteId)
-        oCopy.m_additionalChargeID = m_additionalChargeID
+        oCopy.m_additionalChargeID = 0
+        oCopy.m_dirty = True
         oCopy.m_chargeCode = m_chargeCode
         oCopy.m_description = m_description
         oCopy.m_unitCharge = m_unitCharge
