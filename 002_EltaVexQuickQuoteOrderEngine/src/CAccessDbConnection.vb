@@ -512,13 +512,15 @@ ErrHandler:
         'Some record locks may remain in the Quote Db.
         'This code reinitializes the locked quote field.
         sStep = "Resetting quote locks"
-        Using c As OleDbCommand = Connection.CreateCommand
-            ' Clears InUseBy on every quote where it has any value or is null, so that no quote
-            ' stays marked as in use after a compact.
-            c.CommandText = "UPDATE Quote SET Quote.InUseBy = '' WHERE Quote.InUseBy <> '' OR Quote.InUseBy IS NULL"
-            i = c.ExecuteNonQuery
-            If i > 0 Then m_logger.Info("Found {0} locked quotes while doing compact.", i)
-        End Using
+        If m_dbType = DatabaseTypes.QuoteDb Then
+            Using c As OleDbCommand = Connection.CreateCommand
+                ' Clears InUseBy on every quote where it has any value or is null, so that no quote
+                ' stays marked as in use after a compact.
+                c.CommandText = "UPDATE Quote SET Quote.InUseBy = '' WHERE Quote.InUseBy <> '' OR Quote.InUseBy IS NULL"
+                i = c.ExecuteNonQuery
+                If i > 0 Then m_logger.Info("Found {0} locked quotes while doing compact.", i)
+            End Using
+        End If
 
         Return retVal
 ErrHandler:
@@ -544,7 +546,7 @@ ErrHandler:
                          "sStep", sStep)
             ErrSaveToLogger()
             m_logger.Warn("Failing quietly.")
-            Connection.Open()
+            If Connection.State <> ConnectionState.Open Then Connection.Open()
             retVal = False
             Exit Function
         Else
