@@ -231,59 +231,59 @@ Partial Friend Class CDBDriver
                     ' For Framing, addQtr is empty only when BuildingType is none of the three
                     ' handled types. In that case every building digit is listed.
                     If addQtr = String.Empty Then
-                        addSql = " AND ([ConstructionType] in (199,299,399,9999,999,99)) OR ( ([BuildingType] = 1 AND [ConstructionType]=99) OR ([BuildingType] = 2 AND [ConstructionType]=99) OR ([BuildingType] = 9 AND [ConstructionType]=99) ) "
+                        addSql = " AND (([ConstructionType] in (199,299,399,9999,999,99)) OR ( ([BuildingType] = 1 AND [ConstructionType]=99) OR ([BuildingType] = 2 AND [ConstructionType]=99) OR ([BuildingType] = 9 AND [ConstructionType]=99) )) "
                     Else
                         ' For example, Commercial gives ConstructionType 299, or 99 with
                         ' BuildingType 2.
-                        addSql = " AND (" &
+                        addSql = " AND ((" &
                                  "[ConstructionType] = " & addQtr & "99" &
                                  ") OR (" &
                                  "[ConstructionType] = 99 AND [BuildingType] = " & addQtr &
-                                 " ) "
+                                 " )) "
                     End If
                 Case ConstructionTypes.Door
                     If addQtr = String.Empty Then
                         ' With no building digit, every door code is accepted. That covers 110,
                         ' 210, 310 and 910, the coil and segmental codes 1, 3 and 5, and plain 10
                         ' for each building type.
-                        addSql = " AND ([ConstructionType]  in (110,210,310,910,3,1,5) ) OR (([ConstructionType] = 10 AND  [BuildingType] = 1) OR ([ConstructionType] = 10 AND  [BuildingType] = 2) OR ([ConstructionType] = 10 AND  [BuildingType] = 9))"
+                        addSql = " AND (([ConstructionType]  in (110,210,310,910,3,1,5) ) OR (([ConstructionType] = 10 AND  [BuildingType] = 1) OR ([ConstructionType] = 10 AND  [BuildingType] = 2) OR ([ConstructionType] = 10 AND  [BuildingType] = 9)))"
                     Else
                         Select Case locfilter.BuildingType
                             Case BuildingTypes.Commercial
                                 ' Commercial doors also take the commercial coil and segmental
                                 ' codes 3 and 5.
-                                addSql = " AND ([ConstructionType] = " & addQtr & "10 OR [ConstructionType] = 3 OR [ConstructionType] = 5 )" &
-                                    " OR ([ConstructionType]=10 AND [BuildingType] = 2)" & ""
+                                addSql = " AND (([ConstructionType] = " & addQtr & "10 OR [ConstructionType] = 3 OR [ConstructionType] = 5 )" &
+                                    " OR ([ConstructionType]=10 AND [BuildingType] = 2))" & ""
 
                             Case BuildingTypes.Residential
-                                addSql = " AND ([ConstructionType] = " & addQtr & "10 OR [ConstructionType] = 1 )" &
-                                    " OR ([ConstructionType]=10 AND [BuildingType] = 1)"
+                                addSql = " AND (([ConstructionType] = " & addQtr & "10 OR [ConstructionType] = 1 )" &
+                                    " OR ([ConstructionType]=10 AND [BuildingType] = 1))"
 
                             Case BuildingTypes.Unknown
                                 ' For an unknown building with a door, addQtr is "9", so this
                                 ' gives 910 or 99.
-                                addSql = " AND ([ConstructionType] = " & addQtr & "10 OR [ConstructionType] = 99 )" &
-                                     " OR ([ConstructionType]=10 AND [BuildingType] = 9) "
+                                addSql = " AND (([ConstructionType] = " & addQtr & "10 OR [ConstructionType] = 99 )" &
+                                     " OR ([ConstructionType]=10 AND [BuildingType] = 9)) "
                         End Select
                     End If
                 Case ConstructionTypes.Window
                     If addQtr = String.Empty Then
                         ' With no building digit, every window code is accepted, including codes
                         ' 2, 4 and 6.
-                        addSql = " AND ([ConstructionType]  in (120,220,320,920,4,2,6) ) OR ( ([BuildingType] = 1 AND [ConstructionType]=20) OR ([BuildingType] = 2 AND [ConstructionType]=20) OR ([BuildingType] = 9 AND [ConstructionType]=20) )"
+                        addSql = " AND (([ConstructionType]  in (120,220,320,920,4,2,6) ) OR ( ([BuildingType] = 1 AND [ConstructionType]=20) OR ([BuildingType] = 2 AND [ConstructionType]=20) OR ([BuildingType] = 9 AND [ConstructionType]=20) ))"
                     Else
                         Select Case locfilter.BuildingType
                             Case BuildingTypes.Commercial
-                                addSql = " AND ([ConstructionType] = " & addQtr & "20 OR [ConstructionType] = 4 OR [ConstructionType] = 6 )" &
-                                    " OR ([ConstructionType]=20 AND [BuildingType] = 2) "
+                                addSql = " AND (([ConstructionType] = " & addQtr & "20 OR [ConstructionType] = 4 OR [ConstructionType] = 6 )" &
+                                    " OR ([ConstructionType]=20 AND [BuildingType] = 2)) "
 
                             Case BuildingTypes.Residential
-                                addSql = " AND ([ConstructionType] = " & addQtr & "20 OR [ConstructionType] = 2 )" &
-                                    " OR ([ConstructionType]=20 AND [BuildingType] = 1) "
+                                addSql = " AND (([ConstructionType] = " & addQtr & "20 OR [ConstructionType] = 2 )" &
+                                    " OR ([ConstructionType]=20 AND [BuildingType] = 1)) "
 
                             Case BuildingTypes.Unknown
-                                addSql = " AND ([ConstructionType] = " & addQtr & "20 OR [ConstructionType] = 99) " &
-                                    " OR (([ConstructionType]=20 AND [BuildingType] = 9))  "
+                                addSql = " AND (([ConstructionType] = " & addQtr & "20 OR [ConstructionType] = 99) " &
+                                    " OR (([ConstructionType]=20 AND [BuildingType] = 9)))  "
 
                         End Select
                     End If
@@ -292,19 +292,19 @@ Partial Friend Class CDBDriver
                         ' For All, addQtr is set only for the three building types handled below,
                         ' so one of them always closes this IN list. For example, Commercial gives
                         ' in (210,220,299,3,4,5,6).
-                        addSql = " AND ([ConstructionType] in (" & addQtr & "10," & addQtr & "20," & addQtr & "99"
+                        addSql = " AND (([ConstructionType] in (" & addQtr & "10," & addQtr & "20," & addQtr & "99"
                         Select Case locfilter.BuildingType
                             Case BuildingTypes.Commercial
                                 addSql &= ",3,4,5,6))" &
-                                    " OR (([BuildingType] = 2 AND [ConstructionType] = 20) OR ([BuildingType] = 2 AND [ConstructionType] = 10) OR ([BuildingType] = 2 AND [ConstructionType] = 99)) "
+                                    " OR (([BuildingType] = 2 AND [ConstructionType] = 20) OR ([BuildingType] = 2 AND [ConstructionType] = 10) OR ([BuildingType] = 2 AND [ConstructionType] = 99))) "
 
                             Case BuildingTypes.Residential
                                 addSql &= ",1,2))" &
-                                    " OR (([BuildingType] = 1 AND [ConstructionType] = 20) OR ([BuildingType] = 1 AND [ConstructionType] = 10) OR ([BuildingType] = 1 AND [ConstructionType] = 99)) "
+                                    " OR (([BuildingType] = 1 AND [ConstructionType] = 20) OR ([BuildingType] = 1 AND [ConstructionType] = 10) OR ([BuildingType] = 1 AND [ConstructionType] = 99))) "
 
                             Case BuildingTypes.Unknown
                                 addSql &= ",99))" &
-                                    " OR (([BuildingType] = 9 AND [ConstructionType] = 10) OR ([BuildingType] = 9 AND [ConstructionType] = 20) OR ([BuildingType] = 9 AND [ConstructionType] = 99)) "
+                                    " OR (([BuildingType] = 9 AND [ConstructionType] = 10) OR ([BuildingType] = 9 AND [ConstructionType] = 20) OR ([BuildingType] = 9 AND [ConstructionType] = 99))) "
                         End Select
                     End If
 
@@ -492,8 +492,8 @@ L0:
                              PARAM_EPCAUTOCALC, addCharge.AutoCalc,
                              PARAM_ADDITIONALCHARGE, addCharge.AdditionalCharge)
 
-            ' The new ID is taken as the highest AdditionalChargeID in the table after the insert.
-            Using cmd As IDbCommand = .CreateCommand("SELECT MAX(AdditionalChargeID) FROM AdditionalCharge")
+            ' The new ID is the identity value last generated on this connection by the insert.
+            Using cmd As IDbCommand = .CreateCommand("SELECT @@IDENTITY")
                 Using reader As IDataReader = .ExecuteReader(cmd)
                     If Not reader Is Nothing AndAlso reader.Read Then
                         rtnValue = GetIntegerFromDataReader(reader, 0) : addCharge.AdditionalChargeID = rtnValue

@@ -1,5 +1,5 @@
 // Part of the Jet stand-in (System.Data.OleDb over SQLite): turns the Jet SQL that the code sends
-// into SQLite's. Literals ("text", #date#, {guid {...}}, True/False as 1/0), ? and @name parameters,
+// into SQLite's. Literals ("text", #date#, {guid {...}}, True/False as 1/0), ? and @name parameters, @@IDENTITY,
 // TOP n, Len(), UPDATE ... INNER JOIN ... SET, the Jet column types, CREATE TABLE constraints,
 // CREATE INDEX ... WITH PRIMARY, DROP INDEX ... ON, and ALTER TABLE ADD/DROP/ALTER COLUMN and
 // ADD/DROP CONSTRAINT. Jet keys become SQLite indexes marked /*PRIMARY*/ or /*FOREIGN ...*/.
@@ -78,6 +78,12 @@ namespace System.Data.OleDb
                 {
                     toks.Add(new Tok(Kind.Param, "?"));
                     i++;
+                }
+                else if (string.Compare(sql, i, "@@IDENTITY", 0, 10, StringComparison.OrdinalIgnoreCase) == 0)
+                {
+                    // Jet's last counter value on this connection: SQLite's last rowid, which a COUNTER key is.
+                    toks.Add(new Tok(Kind.Word, "last_insert_rowid()"));
+                    i += 10;
                 }
                 else if (c == '@' && i + 1 < sql.Length && (char.IsLetter(sql[i + 1]) || sql[i + 1] == '_'))
                 {
