@@ -379,7 +379,7 @@ errHandler:
         With mrOrderEngine.QuotesDbConnection
             rdr = .ExecuteReader(mcmdQuoteExists, PARAM_QUOTENUMBER, quoteNumber)
             Using rdr
-                Return (rdr IsNot Nothing)
+                Return (rdr IsNot Nothing AndAlso rdr.Read)
             End Using
         End With
 
