@@ -931,7 +931,7 @@ Partial Friend Class CDBDriver
 
 			' Retrieve Quote Settings by Item ID
 			sbQuery = New System.Text.StringBuilder
-			' The columns are listed explicitly, so readers get exactly these nine and no others
+			' The columns are listed explicitly, so readers get exactly these ten and no others
 			' from QuoteSettings.
 			sbQuery.AppendFormat("SELECT QuoteItemID, ")
 			sbQuery.AppendFormat("       CatalogID, ")
@@ -941,7 +941,8 @@ Partial Friend Class CDBDriver
 			sbQuery.AppendFormat("       SoldToPriceLevel, ")
 			sbQuery.AppendFormat("       EPCDBVersion, ")
 			sbQuery.AppendFormat("       CustomColourCharge, ")
-			sbQuery.AppendFormat("       NetCustomColourCharge ")
+			sbQuery.AppendFormat("       NetCustomColourCharge, ")
+			sbQuery.AppendFormat("       CustPricingGrp ")
 			sbQuery.AppendFormat("  FROM QuoteSettings ")
 			sbQuery.AppendFormat(" WHERE QuoteItemID = @{0} ", PARAM_QUOTEITEMID)
 			mcmdRetrieveQuoteSettingsByItemID = .CreateCommand(sbQuery.ToString)
