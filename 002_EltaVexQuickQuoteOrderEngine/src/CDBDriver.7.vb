@@ -438,8 +438,8 @@ ErrorHandler:
             .AddParameterToCommand(mcmdFindCustomerByName, PARAM_NAME, DbType.AnsiString, 40, ParameterDirection.Input, False)
 
             strSQL = New System.Text.StringBuilder
-            ' DISTINCT collapses repeated names under one sold-to id into a single row.
-            strSQL.AppendFormat("SELECT DISTINCT Name ")
+            ' One row per customer under the sold-to id; its ItemID gives the collection key.
+            strSQL.AppendFormat("SELECT DISTINCT Name, ItemID ")
             strSQL.AppendFormat("           FROM Customer ")
             strSQL.AppendFormat("          WHERE SoldToID = @{0} ", PARAM_SOLDTOID)
             mcmdFindCustomerBySoldToID = .CreateCommand(strSQL.ToString)

@@ -408,10 +408,10 @@ ErrorHandler:
         Using rsUsers
             If rsUsers IsNot Nothing Then
                 ' The ordinal is resolved once instead of on every row.
-                Dim k As Integer = DataReaderFunctions.GetOrdinalFromDataReader(rsUsers, "Name")
+                Dim k As Integer = DataReaderFunctions.GetOrdinalFromDataReader(rsUsers, "ItemID")
                 While rsUsers.Read
-                    ' Each row's Name is passed to Remove(String) as the key.
-                    Remove(DataReaderFunctions.GetStringFromDataReader(rsUsers, k))
+                    ' Each row's ItemID is turned into its key and passed to Remove(String).
+                    Remove(Customer.ItemIdToKey(DataReaderFunctions.GetIntegerFromDataReader(rsUsers, k)))
                 End While
 
                 rsUsers.Close()
