@@ -2309,13 +2309,14 @@ ErrLabel:
         m_blMetaFile = GetStringFromDataReader(rdr, "BLMetaFile")
         m_blModifyDim = GetBooleanFromDataReader(rdr, "BLModifyDim")
 
-        m_blMullPosition = String.Format("{0},{1}", m_pictureX, m_pictureY)
         m_blQuoteNumber = GetStringFromDataReader(rdr, "BLQuoteNumber")
         m_blQuoteRef = GetStringFromDataReader(rdr, "BLQuoteRef")
         m_blROFlag = GetBooleanFromDataReader(rdr, "BLROFlag")
         m_blTotalLites = GetStringFromDataReader(rdr, "BLTotalLites")
         m_pictureX = GetDoubleFromDataReader(rdr, "PictureX")
         m_pictureY = GetDoubleFromDataReader(rdr, "PictureY")
+        ' The mull position is built from the picture coordinates, so it follows them.
+        m_blMullPosition = String.Format("{0},{1}", m_pictureX, m_pictureY)
         m_drawingXml = GetStringFromDataReader(rdr, "DrawingXml")
         m_leadTime = GetIntegerFromDataReader(rdr, "LeadTime")
         m_statusCode = GetStringFromDataReader(rdr, "StatusCode")
