@@ -41,7 +41,7 @@ Public Class Details
     m_parentQuote = parentQuote
 
     If loadQuotes Then
-      Reload()
+      Load()
     End If
 
 PROC_EXIT:
@@ -828,7 +828,7 @@ PROC_EXIT:
 PROC_ERR:
     If ErrMustStop() Then Resume
     ErrorIn(THIS_METHOD, New Object() {presentPosition, changePos})
-    Resume
+    GoTo PROC_EXIT
   End Sub
 
   Private Sub ReOrderSubLines(mullParent As IDetail) Implements IDetailCollection.ReOrderSubLines
