@@ -68,6 +68,7 @@ ErrSection:
             For Each kvp As KeyValuePair(Of String, Double) In discounts.DiscountDictionary
                 g_rDBDriver.InsertDiscount(tableID, itemID, kvp.Key, kvp.Value, discounts.CatalogID, discounts.ProductLineID)
             Next
+            TrySaveDiscounts = True
         End If
 
         Exit Function
