@@ -270,6 +270,10 @@ ErrHandler:
                 sameAsQuoteDb = FileFunctions.IsPathSamePath(newCustomerDbPath, quoteDbDataSource)
             End If
 
+            If mrCustomerDbConnection IsNot Nothing AndAlso mrCustomerDbConnection IsNot mrQuotesDbConnection Then
+                mrCustomerDbConnection.Connection.Dispose()
+            End If
+
             If sameAsQuoteDb Then
                 'Reference Quote DB as the Customer DB
                 mrCustomerDbConnection = mrQuotesDbConnection
@@ -281,6 +285,8 @@ ErrHandler:
                 mrCustomerDbConnection = customerDbConnection
                 customerDbConnection.Connect(newCustomerDbPath, DatabaseTypes.CustomerDb)
             End If
+            g_rDBDriver.RefreshCustomerDbCommands()
+            Me.RefreshCustomerDbObjects()
 
         End If
 
@@ -299,7 +305,7 @@ ErrHandler:
         End If
 
         If result = 0 Then
-            If Not IOrderEngine_IsValidAccessQuotesDatabase(newQuotesDbPath) Then result = DatabaseActionResultTypes.NewDatabaseFileNotFound
+            If Not IOrderEngine_IsValidAccessQuotesDatabase(newQuotesDbPath) Then result = DatabaseActionResultTypes.NewDatabaseNotValid
         End If
 
         If result = 0 Then
@@ -326,6 +332,9 @@ ErrHandler:
                     mrQuotesDbConnection.Connection.Dispose()
                     mrQuotesDbConnection = Nothing
                     mrQuotesDbConnection = newQuoteDbConnection
+                    gcolCopiedDetails.Clear()
+                    g_rDBDriver.RefreshQuotesDbCommands()
+                    Me.RefreshQuoteDbObjects()
 
                     ' Without an external address book, customers live in the quote database.
                     ' The old customer connection is disposed and the customer field follows
@@ -335,6 +344,7 @@ ErrHandler:
                         mrCustomerDbConnection = Nothing
                         mrCustomerDbConnection = mrQuotesDbConnection
                         g_rDBDriver.RefreshCustomerDbCommands()
+                        Me.RefreshCustomerDbObjects()
                     End If
                 End If
             End If
@@ -394,6 +404,7 @@ ErrHandler:
             Dim newQuoteDbConnection As New CSqlDbConnection
             ' The customer-sharing flag must be worked out before this assignment. After it,
             ' the identity comparison with mrCustomerDbConnection would no longer match.
+            mrQuotesDbConnection.Connection.Dispose()
             mrQuotesDbConnection = newQuoteDbConnection
             newQuoteDbConnection.Connect(isServerName,
                                          isDbName,
