@@ -27,11 +27,12 @@ PROC_ERR:
 
   Sub UpdateEPCDBVersion(irQuote As IQuote, ifEPCDBVersion As Single, Optional ibSaveQuoteAfterUpdate As Boolean = True)
     On Error GoTo PROC_ERR
-    Dim fCurrentValue As Single
+    Dim fCurrentValue As Single = ifEPCDBVersion
 
     ' Each detail is upgraded and saved on its own. When ibSaveQuoteAfterUpdate is False, nothing
     ' is flushed or saved at quote level.
     For Each MyDetail As IDetail In irQuote.Details
+      If MyDetail.EPCDBVersion < fCurrentValue Then fCurrentValue = MyDetail.EPCDBVersion
       UpdateDetail(MyDetail, ifEPCDBVersion)
     Next
 
