@@ -1665,6 +1665,8 @@ ErrorHandler:
                 ieExportCode = EExportError.InvalidPayment
               End If
 
+          End Select
+          Select Case Payments.PaymentType
             Case PaymentTypes.Check, PaymentTypes.CheckAndCreditCard
               If Not Payments.CheckNumber = Nothing Then
 
@@ -2648,7 +2650,9 @@ ErrorHandler:
       clonedQuote.m_serviceCase = Me.ServiceCase.Clone
     End If
 
-    clonedQuote.m_quoteSettingsList = m_quoteSettingsList.Clone()
+    If clonedQuote.m_quoteSettingsList IsNot Nothing Then
+      clonedQuote.m_quoteSettingsList = m_quoteSettingsList.Clone()
+    End If
 
     'clone discounts
     If clonedQuote.m_discounts IsNot Nothing Then
