@@ -385,6 +385,7 @@ ErrorHandler:
                 strFax = .Fax
                 strPhone = .Phone
                 strState = .State
+                strZip = .Zip
             End With
             ' Nothing makes Add initialize discounts from the catalogs. Price level and tax
             ' accrual follow the quote's sold-to account.
