@@ -55,12 +55,12 @@ ErrHandler:
                     'Check if the salesman exists
                     Dim insertNew As Boolean = False
 
-                    rowsAffected = l_djc.ExecuteNonQuery(existingOne, "Salesman", salesRep.Name)
-
-                    ' A lookup result of zero is the only case that leads to an insert.
-                    If rowsAffected = 0 Then
-                        insertNew = True
-                    End If
+                    Using existing As IDataReader = l_djc.ExecuteReader(existingOne, "Salesman", salesRep.Name)
+                        ' A lookup that finds no row is the only case that leads to an insert.
+                        If existing Is Nothing OrElse Not existing.Read() Then
+                            insertNew = True
+                        End If
+                    End Using
 
                     If insertNew Then
                         rowsAffected = l_djc.ExecuteNonQuery(insertDoctorCmd, "Salesman", salesRep.Name)
