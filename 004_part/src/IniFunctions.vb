@@ -285,9 +285,8 @@ ReadIniGuid_Err:
         If HuntERR31.ErrMustStop Then Debug.Assert(False) : Resume
         Call HuntERR31.ErrorIn("IniFunctions.ReadIniGuid(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
 
-        ' For a Guid, Nothing is Guid.Empty, not defaultValue. This is what a malformed entry
-        ' yields.
-        Return Nothing
+        ' A malformed entry yields the caller's defaultValue.
+        Return defaultValue
     End Function
 
     ''' <summary>
@@ -326,10 +325,10 @@ ReadIniGuid_Err:
                 strKeyString = New String(Chr(32), intDefaultBlockSize)
                 intASize = GetPrivateProfileString(sectionName, keyName, defaultValue, strKeyString, intDefaultBlockSize, iniFilePath)
 
-                ' A count below size - 1 proves nothing was cut off. For example, a 300-character
-                ' value in a 256 buffer returns 255, so the loop retries at 1024; that call
-                ' returns 300, and those 300 characters are kept.
-                If intASize < intDefaultBlockSize - 1 Then
+                ' A count below size - 2 proves nothing was cut off, for a value or a key-name list.
+                ' For example, a 300-character value in a 256 buffer returns 255, so the loop
+                ' retries at 1024; that call returns 300, and those 300 characters are kept.
+                If intASize < intDefaultBlockSize - 2 Then
                     '   All of the value was returned with room to spare
                     '   Trim out everything Greater Than the value limit
                     '   Which leaves only the data desired
