@@ -180,7 +180,7 @@ Friend NotInheritable Class XmlComponentInfo
     Private Function GetDrawingOptions(ByVal optionsList As String) As DrawingOptions
         Dim options As DrawingOptions = DrawingOptions.None
         If Not String.IsNullOrEmpty(optionsList) Then
-            Dim optionNames() As String = optionsList.Split(" "c)
+            Dim optionNames() As String = optionsList.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             Dim optionName As String
             For i As Integer = 0 To optionNames.Length - 1
                 optionName = optionNames(i)

@@ -37,4 +37,12 @@ Public Class DrawingXmlTests
         Dim badXml As String = TwoLiteXml.Replace("<width>36</width>", "<width>wide</width>")
         Assert.Throws(Of DataFormatException)(Function() EltaVex.Drawing.XmlDrawingInfo.XmlDrawingInfo.CreateDrawingInfo(badXml))
     End Sub
+
+    <Fact>
+    Public Sub DrawingOptionsWithTwoSpacesBetweenThemAreAllRead()
+        Dim xml As String = TwoLiteXml.Replace("<width>36</width>", "<drawingOptions>InternalVerticalLines  InternalHorizontalLines</drawingOptions><width>36</width>")
+        Dim info = DirectCast(EltaVex.Drawing.XmlDrawingInfo.XmlDrawingInfo.CreateDrawingInfo(xml), EltaVex.Drawing.DrawingElementInfo.ComponentInfo)
+        Assert.Equal(EltaVex.Drawing.Drawings.DrawingOptions.InternalVerticalLines Or EltaVex.Drawing.Drawings.DrawingOptions.InternalHorizontalLines, info.DrawingOptions)
+        Assert.Equal(36.0, info.Width)
+    End Sub
 End Class
