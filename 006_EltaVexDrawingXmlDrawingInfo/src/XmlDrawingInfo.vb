@@ -11,7 +11,9 @@ Public NotInheritable Class XmlDrawingInfo
     Public Shared Function CreateDrawingInfo(ByVal xmlString As String) As DrawingInfoBase
         Dim settings As New XmlReaderSettings
         settings.ValidationType = ValidationType.Schema
-        settings.Schemas.Add(Nothing, GetSchemaReader())
+        Using schemaReader As XmlTextReader = GetSchemaReader()
+            settings.Schemas.Add(Nothing, schemaReader)
+        End Using
         AddHandler settings.ValidationEventHandler, AddressOf OnSchemaValidationEvent
 
         Dim textReader As New XmlTextReader(New StringReader(xmlString))
