@@ -92,7 +92,7 @@ Public Module Main
             toConvert.AddRange(Directory.GetFiles(settings(inputDirectory), "*.rdl*"))
         End If
 
-        Dim sizeConverter = New SSRSSizeConverter()
+        Dim sizeConverter = converter
 
         Dim a4 As String = String.Empty
 
@@ -106,11 +106,12 @@ Public Module Main
                 Try
                     a4 = sizeConverter.Convert(rdl, pk)
                 Catch ex As Exception
-                    Console.Write(a4 & ": " & ex.ToString())
+                    Console.Write(fileToConvert & ": " & ex.ToString())
+                    Continue For
                 End Try
 
                 ' For example, "Sales.rdl" becomes "SalesA4.rdl".
-                Dim fileName As String = Path.GetFileNameWithoutExtension(fileToConvert) & pk.ToString() & Path.GetExtension(fileToConvert)
+                Dim fileName As String = If(settings.ContainsKey(outputFile), settings(outputFile), Path.GetFileNameWithoutExtension(fileToConvert) & pk.ToString() & Path.GetExtension(fileToConvert))
                 Dim writePath As String = Path.Combine(settings(outputDirectory), fileName)
 
                 File.WriteAllText(writePath, a4)

@@ -45,4 +45,15 @@ Public Class ConverterTests
         Assert.Contains("Unable to convert", ex.Message)
     End Sub
 
+    <Fact>
+    Public Sub AReportThatCannotBeConvertedGetsNoA4File()
+        Dim input As String = Folder()
+        Dim output As String = Path.Combine(Folder(), "a4")
+        File.WriteAllText(Path.Combine(input, "rptWide.rdlc"), Letter.Replace("<LeftMargin>1in</LeftMargin><RightMargin>1in</RightMargin>", "<LeftMargin>0.1in</LeftMargin><RightMargin>0.1in</RightMargin>"))
+
+        Main.ProcessArguments(New SSRSSizeConverter(), New ObjectModel.ReadOnlyCollection(Of String)({"/id:" & input, "/od:" & output}))
+
+        Assert.False(File.Exists(Path.Combine(output, "rptWideA4.rdlc")))
+    End Sub
+
 End Class
