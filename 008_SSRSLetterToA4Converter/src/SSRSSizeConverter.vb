@@ -1,4 +1,5 @@
 Imports System.Drawing.Printing
+Imports System.Globalization
 Imports System.Xml
 
 ''' <summary>
@@ -44,7 +45,7 @@ Public Class SSRSSizeConverter
         If (Not (CanConvert(currentlyUsedArea, destinationSize))) Then
             ' Hundredths are divided by 100 so the message shows inches. For A4 portrait the
             ' maximum is 7.77 x 11.19.
-            Throw New ArgumentException(String.Format("Unable to convert this report. Maximum usable area for destination kind of paper is {0}""x{1}"". The current size is:  {2}""x{3}"" ", (destinationSize.Width - (minimumMargin * 2)) / 100, (destinationSize.Height - (minimumMargin * 2)) / 100, (currentlyUsedArea.Width + (minimumMargin * 2)) / 100, (currentlyUsedArea.Height + (minimumMargin * 2)) / 100))
+            Throw New ArgumentException(String.Format("Unable to convert this report. Maximum usable area for destination kind of paper is {0}""x{1}"". The current size is:  {2}""x{3}"" ", (destinationSize.Width - (minimumMargin * 2)) / 100, (destinationSize.Height - (minimumMargin * 2)) / 100, currentlyUsedArea.Width / 100, currentlyUsedArea.Height / 100))
         End If
 
         ' Half the page-size difference per side. Letter to A4 portrait gives (850-827)\2 = 11 and
@@ -63,12 +64,12 @@ Public Class SSRSSizeConverter
         SetDimensionValue(rdl, "PageWidth", "//*[local-name()='Page']", destinationSize.Width)
         SetDimensionValue(rdl, "PageHeight", "//*[local-name()='Page']", destinationSize.Height)
 
-        ' Each margin changes by twice the delta, and a missing margin counts as 0. With a delta
-        ' of 11, a 100 (1in) margin becomes 78.
-        SetDimensionValue(rdl, "LeftMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='LeftMargin']", 0) - (leftRightMarginDelta * 2))
-        SetDimensionValue(rdl, "RightMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='RightMargin']", 0) - (leftRightMarginDelta * 2))
-        SetDimensionValue(rdl, "TopMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='TopMargin']", 0) - (topBottomMarginDelta * 2))
-        SetDimensionValue(rdl, "BottomMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='BottomMargin']", 0) - (topBottomMarginDelta * 2))
+        ' Each margin changes by the delta, and a missing margin counts as 0. With a delta
+        ' of 11, a 100 (1in) margin becomes 89.
+        SetDimensionValue(rdl, "LeftMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='LeftMargin']", 0) - leftRightMarginDelta)
+        SetDimensionValue(rdl, "RightMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='RightMargin']", 0) - leftRightMarginDelta)
+        SetDimensionValue(rdl, "TopMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='TopMargin']", 0) - topBottomMarginDelta)
+        SetDimensionValue(rdl, "BottomMargin", "//*[local-name()='Page']", GetDimensionValue(rdl, "//*[local-name()='BottomMargin']", 0) - topBottomMarginDelta)
 
     End Sub
 
@@ -137,7 +138,7 @@ Public Class SSRSSizeConverter
         ' Only inch values are parsed, and other units fall back to the default. CInt rounds half
         ' to even, so "0.125in" gives 12.
         If dimension.InnerText.EndsWith("in", StringComparison.InvariantCultureIgnoreCase) Then
-            Return CInt(CDbl(dimension.InnerText.Replace("in", String.Empty)) * 100)
+            Return CInt(Double.Parse(dimension.InnerText.Replace("in", String.Empty), CultureInfo.InvariantCulture) * 100)
         Else
             Console.WriteLine("Using default value for: " & xpath)
             Return defaultValue
@@ -146,7 +147,7 @@ Public Class SSRSSizeConverter
 
     Private Shared Sub SetDimensionValue(ByVal rdl As XmlDocument, ByVal nodeName As String, ByVal parentXPath As String, ByVal newValue As Integer)
         ' Floating division, so 78 is written as "0.78in".
-        Dim valueToSet As String = (newValue / 100).ToString() & "in"
+        Dim valueToSet As String = (newValue / 100).ToString(CultureInfo.InvariantCulture) & "in"
         Dim node As XmlNode = rdl.SelectSingleNode(parentXPath & "/*[local-name()='" & nodeName & "']")
         If (node IsNot Nothing) Then
             node.InnerText = valueToSet
@@ -157,7 +158,7 @@ Public Class SSRSSizeConverter
             ' The parent must exist. Without a Page element nodeParent is Nothing and creating the
             ' node throws.
             nodeParent = rdl.SelectSingleNode(parentXPath)
-            node = nodeParent.OwnerDocument.CreateElement(nodeName)
+            node = nodeParent.OwnerDocument.CreateElement(nodeName, nodeParent.NamespaceURI)
             node.InnerText = valueToSet
             nodeParent.AppendChild(node)
         End If

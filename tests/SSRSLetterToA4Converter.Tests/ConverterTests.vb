@@ -33,8 +33,8 @@ Public Class ConverterTests
         a4.Load(Path.Combine(output, "rptQuoteA4.rdlc"))
         Assert.Equal("8.27in", PageValue(a4, "PageWidth"))
         Assert.Equal("11.69in", PageValue(a4, "PageHeight"))
-        Assert.Equal("0.78in", PageValue(a4, "LeftMargin"))
-        Assert.Equal("1.68in", PageValue(a4, "TopMargin"))
+        Assert.Equal("0.89in", PageValue(a4, "LeftMargin"))
+        Assert.Equal("1.34in", PageValue(a4, "TopMargin"))
         Assert.Equal("rptLineItemsA4", a4.SelectSingleNode("//*[local-name()='ReportName']").InnerText)
     End Sub
 
