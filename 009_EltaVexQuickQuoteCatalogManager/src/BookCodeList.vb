@@ -165,6 +165,7 @@ ErrorHandler:
 
         ' m_lineItem is cleared so the special rules check does not use a line item from an
         ' earlier initialization. With no line item, the entity ID passed here takes effect.
+        m_parentLineItem = Nothing
         m_lineItem = Nothing
         m_specialRules = specialRules
         m_entityID = entityId
@@ -444,6 +445,7 @@ ErrorHandler:
         Const Method As String = "BookCodeList.InitializeObjectForPrefixSearch(dataManager,specialRules,lineitem,bookCodePrefix,productGroupId,priceVersion,entityId)"
         On Error GoTo ErrorHandler
 
+        m_parentLineItem = Nothing
         m_lineItem = lineitem
         m_specialRules = specialRules
         m_entityID = entityId
@@ -492,6 +494,7 @@ ErrorHandler:
         Const Method As String = "BookCodeList.InitializeObjectForProductGroupSearch(dataManager,specialRules,lineitem,productGroupId,priceVersion,entityId)"
         On Error GoTo ErrorHandler
 
+        m_parentLineItem = Nothing
         m_lineItem = lineitem
         m_specialRules = specialRules
         m_entityID = entityId
