@@ -316,9 +316,9 @@ ErrorHandler:
         If String.IsNullOrEmpty(searchPath) Then searchPath = "this_path_has_no_directory_part.txt"
         Dim p = MyQuickQuoteContainerProperty.QQContainer.Settings.ReadProgramSetting(cid.ToString, "DrawingsFolder")
         drawingsPath = initializationContext.DrawingsPath
-        ' The drawings setting is replaced only when the context's drawings folder exists.
-        ' Otherwise the setting is passed on even if it does not exist.
-        If (Not System.IO.File.Exists(p)) AndAlso IO.Directory.Exists(drawingsPath) Then
+        ' The drawings setting is replaced only when its folder does not exist and the context's
+        ' drawings folder does. Otherwise the setting is passed on even if it does not exist.
+        If (Not System.IO.Directory.Exists(p)) AndAlso IO.Directory.Exists(drawingsPath) Then
             p = drawingsPath
         End If
 
