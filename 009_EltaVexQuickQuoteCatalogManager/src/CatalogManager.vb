@@ -574,7 +574,11 @@ errHandler:
 
 	Private Function OnAssemblyResolve(sender As Object, e As ResolveEventArgs) As Assembly
 		' Names already recorded as failed return Nothing at once, without touching the disk.
-		If m_assembliesThatFailed.Contains(e.Name) Then
+		Dim alreadyFailed As Boolean = False
+		SyncLock m_assembliesThatFailed
+			alreadyFailed = m_assembliesThatFailed.Contains(e.Name)
+		End SyncLock
+		If alreadyFailed Then
 			' -- don't bother trying to load these assemblies. They're not here
 			Return Nothing
 		End If
