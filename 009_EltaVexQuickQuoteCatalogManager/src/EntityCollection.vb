@@ -223,7 +223,6 @@ Friend Class EntityCollection
 
             Try
 
-                CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.Entities, CachePerformanceCounterManager.CacheActionType.Hit)
                 Return Item(key)
 
             Catch ex As Exception
