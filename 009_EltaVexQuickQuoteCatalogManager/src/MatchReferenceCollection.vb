@@ -64,11 +64,11 @@ ProcError:
     End Property
 
     ''' <summary>
-    ''' Passes the key as given, with no upper-casing. A mixed-case key is not found here even
-    ''' when Item(key) would find it.
+    ''' Upper-cases the key as Item(key) does, so a mixed-case key is found here whenever
+    ''' Item(key) would find it.
     ''' </summary>
     Private Function ContainsKey(key As String) As Boolean Implements IMatchReferenceCollection.ContainsKey
-        Return MyBase.Contains(key)
+        Return MyBase.Contains(UCase(key))
     End Function
 
     Private Function IEnumerable_GetEnumerator() As IEnumerator(Of IMatchReference) Implements IEnumerable(Of IMatchReference).GetEnumerator
