@@ -268,6 +268,7 @@ ErrorHandler:
 		If mrsListData IsNot Nothing Then
 			mfldGenericItemNo = DataReaderFunctions.GetOrdinalFromDataReader(mrsListData, "generic_item_no")
 			mfldDrwgType = DataReaderFunctions.GetOrdinalFromDataReader(mrsListData, "drwg_type")
+			mfldDrwgAttrName = DataReaderFunctions.GetOrdinalFromDataReader(mrsListData, "drwg_attr_name")
 			mfldMatchAttr = DataReaderFunctions.GetOrdinalFromDataReader(mrsListData, "match_attr")
 			mfldMatchValue = DataReaderFunctions.GetOrdinalFromDataReader(mrsListData, "match_value")
 			mfldMatchValType = DataReaderFunctions.GetOrdinalFromDataReader(mrsListData, "match_val_type")
