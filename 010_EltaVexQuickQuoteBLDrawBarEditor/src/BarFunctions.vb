@@ -451,6 +451,7 @@ HandleEx:
             MsgBox("No bar selected for Centering.", MsgBoxStyle.OkOnly, String.Format("{0} Center{1}", "Tormevel QuickDraw", " Operation Halted"))
         End If
 
+        CenterBar = lBarPtrOut
         Exit Function
 HandleEx:
         If UnknownError(Err.Number) Then
@@ -487,6 +488,7 @@ HandleEx:
                 iBarId = DirectCast(ivEntityArray, Object())(0)
                 goBLDraw.SetBarID = iBarId
                 goBLDraw.EditBar(ptrLine, BarWorkTypes.DraggedBar)
+                UpdateBarPosition = True
             End If
         End If
 
