@@ -104,10 +104,10 @@ Error_Handler:
 
             If (BLExists(detail.ItemKey)) Then
                 If (detail.ItemKey = m_sLineID) Then
-                    ' OrElse skips IsValueChanged when forceRefresh is True, so on a forced redraw
-                    ' the stored dimensions, lites, handings and arrays are not synced with the
+                    ' Or evaluates IsValueChanged even when forceRefresh is True, so on a forced
+                    ' redraw the stored dimensions, lites, handings and arrays are synced with the
                     ' detail.
-                    If forceRefresh OrElse IsValueChanged(detail, m_sLineID) Then
+                    If forceRefresh Or IsValueChanged(detail, m_sLineID) Then
                         DrawBLDrawing(detail, scale, String.Empty)
                     End If
                 End If
@@ -142,7 +142,7 @@ Error_Handler:
     Private Function ValidInfo(ByVal objDetail As Interfaces.OrderEngine.IDetail) As Boolean
         On Error GoTo Error_Handler
 
-        ValidInfo = True
+        ValidInfo = False
         With objDetail
             If String.IsNullOrEmpty(.BLDimensionA) Then ValidInfo = False
             If Val(.BLDimensionA) > 0 Then
@@ -434,12 +434,14 @@ Error_Handler:
                 If Val(.BLLitesWideA) <> Val(detailBL.LitesWA) Then detailBL.LitesWA = .BLLitesWideA : IsValueChanged = True
                 If Val(.BLLitesWideB) <> Val(detailBL.LitesWB) Then detailBL.LitesWB = .BLLitesWideB : IsValueChanged = True
                 If Val(.BLLitesWideC) <> Val(detailBL.LitesWC) Then detailBL.LitesWC = .BLLitesWideC : IsValueChanged = True
-                If Val(.BLLitesWideD) <> (detailBL.LitesWD) Then detailBL.LitesWD = .BLLitesWideD : IsValueChanged = True
+                If Val(.BLLitesWideD) <> Val(detailBL.LitesWD) Then detailBL.LitesWD = .BLLitesWideD : IsValueChanged = True
 
                 If .BLGlazing <> (detailBL.Glazing) Then detailBL.Glazing = .BLGlazing : IsValueChanged = True
                 If Val(.BLLiteSpec) <> Val(detailBL.LiteSpecs) Then detailBL.LiteSpecs = Val(.BLLiteSpec) : IsValueChanged = True
                 If .BLLiteType <> detailBL.LiteType Then detailBL.LiteType = .BLLiteType : IsValueChanged = True
 
+                ' Every line is drawn with the trim "0" that CreateNew passes, so a differing trim is
+                ' put back to "0" and reports no change.
                 If Val(.BLExtTrim) <> Val(detailBL.ExtTrim) Then detailBL.ExtTrim = "0"
 
                 If Radius_Array_New(detailBL.RadiusLights, .BLRadiusLitesInfo) Then detailBL.RadiusLights = .BLRadiusLitesInfo : IsValueChanged = True
@@ -450,6 +452,8 @@ Error_Handler:
                 If detailBL.DecodedHanding(.BLHanding4) <> detailBL.Handing4 Then detailBL.Handing4 = .BLHanding4 : IsValueChanged = True
                 If detailBL.DecodedHanding(.BLHanding5) <> detailBL.Handing5 Then detailBL.Handing5 = .BLHanding5 : IsValueChanged = True
                 If detailBL.DecodedHanding(.BLHanding6) <> detailBL.Handing6 Then detailBL.Handing6 = .BLHanding6 : IsValueChanged = True
+                If detailBL.DecodedHanding(.BLHanding7) <> detailBL.Handing7 Then detailBL.Handing7 = .BLHanding7 : IsValueChanged = True
+                If detailBL.DecodedHanding(.BLHanding8) <> detailBL.Handing8 Then detailBL.Handing8 = .BLHanding8 : IsValueChanged = True
 
                 If Rail_Array_New(detailBL.RailArray, .BLRailArray) Then detailBL.RailArray = .BLRailArray : IsValueChanged = True
 
