@@ -271,12 +271,16 @@ ErrHandler:
                     If Not mnNudgeVertical = 0 Then
                         'Horizontal bar mouse position 
                         'ypos = (bartop + barbottom) / 2
-                        ypos = CInt(((CDbl(lBarInfo(5)) + CDbl(lBarInfo(3))) / 2) + (mnNudgeVertical * 0.0625))
+                        ypos = CSng(((CDbl(lBarInfo(5)) + CDbl(lBarInfo(3))) / 2) + (mnNudgeVertical * 0.0625))
                     Else
                         'vertical bar mouse position
                         'xpos =  (barleft + barright) / 2
-                        xpos = CInt(((CDbl(lBarInfo(4)) + CDbl(lBarInfo(2))) / 2) + (mnNudgeHorizontal * 0.0625))
+                        xpos = CSng(((CDbl(lBarInfo(4)) + CDbl(lBarInfo(2))) / 2) + (mnNudgeHorizontal * 0.0625))
                     End If
+
+                    m_lCurrBar = lBarsSelected(0)
+                    UpdateBarPosition(m_picDraw, m_selectedEntityInfo, m_lCurrBar, xpos, ypos)
+                    m_picDraw.Refresh()
 
                     goBLDraw.StartWork("", WorkControlTypes.wkBARSELECT, BarWorkTypes.NONE)
                     'We need to select the current bar
