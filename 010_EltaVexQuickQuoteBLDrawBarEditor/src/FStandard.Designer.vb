@@ -271,7 +271,6 @@ Partial Class FStandard
         '
         'uxOkButton
         '
-        Me.uxOkButton.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.uxOkButton.Location = New System.Drawing.Point(12, 275)
         Me.uxOkButton.Name = "uxOkButton"
         Me.uxOkButton.Size = New System.Drawing.Size(75, 24)

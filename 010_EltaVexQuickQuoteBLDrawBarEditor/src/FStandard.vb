@@ -86,6 +86,7 @@ ErrHandler:
                     goBLDraw.StandardBars(Me.dloInfo, BarWorkTypes.Diamond)
                 Else
                     MsgBox("Diamonds must have values greater than ONE.", MsgBoxStyle.OkOnly, "Invalid Data Entered")
+                    Exit Sub
                 End If
 
             Case kmsGothic
@@ -94,6 +95,7 @@ ErrHandler:
                     goBLDraw.StandardBars(Me.dloInfo, BarWorkTypes.Gothic)
                 Else
                     MsgBox("Gothics must have values greater than ONE.", MsgBoxStyle.OkOnly, "Invalid Data Entered")
+                    Exit Sub
                 End If
 
             Case kmsSquare
