@@ -93,10 +93,9 @@ ErrHandler:
         Dim locIntX As Double, nCheck As Integer, sSubText As String
         Dim nDash As Integer, nSlash As Integer, nBlank As Integer
         Dim sDecX As String, sTemp As String = String.Empty
-        ' The Double goes through implicit conversion, which uses the current culture. A comma
-        ' decimal separator, or exponent form such as "1E-05", falls into Case Else below and
-        ' returns the non-numeric error.
-        Dim sFinal As String = dCoords
+        ' The Double is formatted with the invariant culture and without exponent form, so the
+        ' text always uses a period as the decimal separator.
+        Dim sFinal As String = dCoords.ToString("0.###############", System.Globalization.CultureInfo.InvariantCulture)
 
         'Remove nSpaces
         sFinal = Trim(sFinal)
@@ -142,9 +141,9 @@ ErrHandler:
                 Exit Function
             ElseIf (nDash = 0) And (nSlash = 0) And (nBlank = 0) Then
                 locIntX = Val(sFinal)
-                locY = CDbl(locIntX - Int(locIntX))
+                locY = CDbl(Math.Abs(locIntX - Fix(locIntX)))
                 'Truncate to get the whole number
-                locIntX = Int(locIntX)
+                locIntX = Fix(locIntX)
 
                 ' Adding about 1/32 (half a sixteenth) before truncating rounds to the nearest
                 ' sixteenth. For 0.5 this gives 8.4992, which truncates to 8.
@@ -228,7 +227,7 @@ ErrHandler:
                 sTemp = " - " & locY / 8 & "/2"
             Case 16
                 sTemp = ""
-                locIntX = locIntX + 1
+                locIntX = locIntX + Math.Sign(dCoords)
 
             Case Else
         End Select
@@ -276,8 +275,8 @@ ErrHandler:
         End Select
     End Function
 
-    Public Sub ParseString(ByVal sText As String, ByVal sLine As String,
-                           ByVal sSubLine As String)
+    Public Sub ParseString(ByVal sText As String, ByRef sLine As String,
+                           ByRef sSubLine As String)
 
         Dim nCommaIndex As Integer = InStr(sText, ",")
 
