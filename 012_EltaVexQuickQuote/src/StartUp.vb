@@ -227,26 +227,31 @@ ErrorHandler:
         Select Case Err.Number
             Case -2147219482, -2147219484
                 MsgBox(String.Format(My.Resources.Resources.TheServerTheQuoteDatabaseResidesOnCouldNotBeFoundPleaseVerifyThatTheNetworkDatabaseInformationIsCorrect, vbCrLf), MsgBoxStyle.Exclamation)
-                ' Recovery re-runs only InitializeOrderEngine and returns its result; the drawing,
-                ' update, catalog, attributer, station and supplier steps of the main body are not
-                ' reached from the handler.
+                ' Recovery re-runs InitializeOrderEngine; when it succeeds, Resume Next goes on
+                ' with the drawing, update, catalog, attributer, station and supplier steps of the
+                ' main body.
                 InitializeContainer = LocateNewQuotesDB(ibTestMode, ibDebugMode, curIOrderEngine)
+                If InitializeContainer Then Resume Next
 
             Case -2147219481  'The network database doesn't accept sql logins.
                 MsgBox(String.Format(My.Resources.Resources.TheNetworkDatabaseDoesNotAcceptSQLLoginsPleaseVerifyThatTheNetworkDatabaseInformationIsCorrect, vbCrLf), MsgBoxStyle.Exclamation)
                 InitializeContainer = LocateNewQuotesDB(ibTestMode, ibDebugMode, curIOrderEngine)
+                If InitializeContainer Then Resume Next
 
             Case -2147219503, -2147219483
                 MsgBox(String.Format(My.Resources.Resources.TheQuoteDatabaseDoesNotExistOrIsUnreachablePleaseVerifyThatTheDatabaseExistsAndItsNameHasBeenEnteredCorrectly, vbCrLf), MsgBoxStyle.Exclamation)
                 InitializeContainer = LocateNewQuotesDB(ibTestMode, ibDebugMode, curIOrderEngine)
+                If InitializeContainer Then Resume Next
 
             Case -2147219502  ' no permissions
                 MsgBox(String.Format(My.Resources.Resources.NoChangesCanBeMadeToTheQuoteDatabaseBecauseItIsReadOnlyPleaseSelectADifferentDatabase, vbCrLf), MsgBoxStyle.Exclamation)
                 InitializeContainer = LocateNewQuotesDB(ibTestMode, ibDebugMode, curIOrderEngine)
+                If InitializeContainer Then Resume Next
 
             Case -2147219480  'The network database would not accept your login.   Invalid login.
                 MsgBox(String.Format(My.Resources.Resources.TheNetworkDatabaseWouldNotAcceptYourLoginPleaseVerifyThatTheNetworkDatabaseInformationIsCorrect, vbCrLf), MsgBoxStyle.Exclamation)
                 InitializeContainer = LocateNewQuotesDB(ibTestMode, ibDebugMode, curIOrderEngine)
+                If InitializeContainer Then Resume Next
 
             Case -2147219488, -2147219493  'table doesn't exist, and invalid db status
                 HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
@@ -271,8 +276,9 @@ ErrorHandler:
                 ' curObjectName is set just before each component is created and cleared right
                 ' after, so it names the component whose creation failed, or is empty when the
                 ' error came from elsewhere.
-                mLogger.Error("Error creating component '" & curObjectName & "'.")
+                If mLogger IsNot Nothing Then mLogger.Error("Error creating component '" & curObjectName & "'.")
                 MsgBox(String.Format(My.Resources.Resources.HasEncounteredAnErrorWhileStartingUpAndWillNowShutDown, QQContainer.Configuration.ProductName), MsgBoxStyle.OkOnly)
+                InitializeContainer = False
 
             Case -2147219501
                 HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
@@ -295,8 +301,8 @@ ErrorHandler:
     ''' Always returns False, so handler branches can assign it straight to the result.
     ''' </summary>
     Private Function AbnormalExit() As Boolean
-        mLogger.Info("StartUp.InitializeContainer() - Line: " & Erl())
-        mLogger.Info("-------- Shutting Down MIDEVIO from Startup.Main - Abnormal Termination!! -------")
+        If mLogger IsNot Nothing Then mLogger.Info("StartUp.InitializeContainer() - Line: " & Erl())
+        If mLogger IsNot Nothing Then mLogger.Info("-------- Shutting Down MIDEVIO from Startup.Main - Abnormal Termination!! -------")
         Return (False)
     End Function
 
@@ -403,6 +409,7 @@ ErrorHandler:
             ElseIf frmUser.ShowDialog(frmSplash) = DialogResult.Cancel Then
                 brc = False
             End If
+            DeletePerSessionInfo(frmUser)
 
         End If
 
