@@ -1708,6 +1708,7 @@ CATCH_EXCEPTION3:
                     Case 2 'Second tax
                         m_params(CStr(ParameterIndexes.lblTax2)).Values(0) = exportLabel
                         m_params(CStr(ParameterIndexes.Tax2)).Values(0) = I18nFunctions.ConvertToCurrency(item.Value)
+                        taxCount += 1
                     Case Else
                         'No more than two taxes are supported.
                 End Select
