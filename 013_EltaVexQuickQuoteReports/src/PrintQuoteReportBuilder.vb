@@ -62,6 +62,7 @@ Public Class PrintQuoteReportBuilder
 
         'Initialize the report parameters
         ReDim m_params(122)
+        m_paramCount = 0
 
         'Add some additional report parameters that control report behavior
         Dim additionalParameters As New List(Of ReportParameter)
