@@ -355,10 +355,9 @@ hell:
 
 		m_params(ParamIndexes.QuoteNo).Values(0) = m_quote.QuoteNumber
 
-		' Status text with the exported and imported words removed, then uppercased. It is
-		' used for the QUOTE BY and number labels.
-		Dim _QE1 = Replace(m_quote.StatusDescription, I18nRptQuoteSummary.Exported, "")
-		_QE1 = UCase(Replace(_QE1, I18nRptQuoteSummary.Imported, ""))
+		' Uppercased ORDER for a replacement order, else status text with the exported and
+		' imported words removed. It is used for the QUOTE BY and number labels.
+		Dim _QE1 As String = _QE
 		m_params(ParamIndexes.lblQuoteBy).Values(0) = _QE1 & I18nRptQuoteSummary.BY
 		m_params(ParamIndexes.lblQuoteNo).Values(0) = _QE1 & " #:"
 
