@@ -236,8 +236,8 @@ ErrorHandler:
         m_params(ParameterIndexes.DrawingsAreForVisualReference).Values(0) = My.Resources.I18nRptServiceCase.DrawingsAreForVisualReferenceOnlyAndMayNotBeToExactScaleAllOrdersAreSubjectToReviewBy & QQContainer.Configuration.CompanyShortName
 
         m_params(ParameterIndexes.lblBuildVersion).Values(0) = String.Format("QQ-{0}.{1}.{2} cust-{3}", My.Application.Info.Version.Minor, My.Application.Info.Version.Revision, My.Application.Info.Version.Build, QQContainer.Settings.CustNum)
-        ' "hh" is a 12-hour clock with no AM/PM marker, so 14:05 and 02:05 print the same.
-        m_params(ParameterIndexes.lblDateTime).Values(0) = String.Format("{0} - {1}", mrQuote.QuoteNumber, Now.ToString("M/d/yyyy - hh:mm"))
+        ' "HH" is a 24-hour clock, so 14:05 and 02:05 print differently.
+        m_params(ParameterIndexes.lblDateTime).Values(0) = String.Format("{0} - {1}", mrQuote.QuoteNumber, Now.ToString("M/d/yyyy - HH:mm"))
 
         Exit Sub
 ErrorHandler:
