@@ -85,6 +85,8 @@ errHandler:
 
         ' Removes rows from an earlier call so the table holds only this call's quotes.
         m_dataSet.Tables(DataSourceTableName).Clear()
+        mcExtQuotesNetTotal = 0
+        mcExtQuotesListTotal = 0
 
         SetupReportParameters()
         m_report.DisplayName = $"{oConfig.CompanyShortName} {oConfig.ProductName} - {m_params(ParamIndexes.lblHeader).Values(0)}"
