@@ -203,10 +203,14 @@ Public Class ExportProvider
             ' Get the FTP information for the customer.
             Dim ftpRemotePath As String = String.Empty
 
-            ' The lookup uses the number exactly as given to StartExport, with no
-            ' left-padding. An unlisted number skips the upload, and the method still returns
+            ' The lookup pads numbers shorter than six characters with leading zeros, as
+            ' IsVisibleToCustomer does. An unlisted number skips the upload, and the method still returns
             ' Success once the temp file is deleted.
-            If m_allowedCustomers.TryGetValue(m_customerNumber, ftpRemotePath) Then
+            Dim lookupNumber As String = m_customerNumber
+            If Not String.IsNullOrEmpty(lookupNumber) AndAlso lookupNumber.Length < 6 Then
+                lookupNumber = lookupNumber.PadLeft(6, "0"c)
+            End If
+            If m_allowedCustomers.TryGetValue(lookupNumber, ftpRemotePath) Then
                 ' Attempt to send the appended file.
                 Using ftp As New FtpToEltaVex()
                     ftp.SendFile(filePath, "ftp.example", 0, ftpRemotePath, "<ftp-user>", "<ftp-password>", proxyServer:=Nothing)
