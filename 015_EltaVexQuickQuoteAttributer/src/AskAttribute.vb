@@ -34,10 +34,10 @@ Friend Class AskAttribute
 		m_convertedValue = oldItem.m_convertedValue
 		m_isInvalidAskValue = oldItem.m_isInvalidAskValue
 
-		' The display value is rebuilt from the current value instead of being copied, so a
-		' clone shows the formatted value even where the source showed an option's Setting.
+		' The display value is copied from the source, so a clone shows the same text,
+		' including an option's Setting.
 		If m_currentValue IsNot Nothing Then
-			m_displayValue = m_currentValue.Value
+			m_displayValue = oldItem.m_displayValue
 		End If
 
 		' Options are copied with the clone as their new owner.
@@ -355,7 +355,7 @@ Friend Class AskAttribute
 			Dim ratio As Integer
 			If m_formatAsDecimal Then
 				formattedValue = newValue.ToString()
-			ElseIf m_doSizeFmt2FormattedFractionConversion AndAlso strValue.Length >= 3 AndAlso Not strValue.StartsWith("0") AndAlso Not strValue.Contains(" ") AndAlso Not strValue.Contains(".") Then
+			ElseIf m_doSizeFmt2FormattedFractionConversion AndAlso strValue.Length >= 3 AndAlso Not strValue.StartsWith("0") AndAlso Not strValue.Contains(" ") AndAlso Not strValue.Contains(".") AndAlso Integer.TryParse(strValue.Substring(0, strValue.Length - 2), whole) AndAlso Char.IsDigit(strValue(strValue.Length - 2)) AndAlso Char.IsDigit(strValue(strValue.Length - 1)) Then
 				whole = CInt(strValue.Substring(0, strValue.Length - 2))
 				fraction = strValue.Substring(strValue.Length - 2, 2)
 				' A fraction part of "00" marks the entry invalid, so the raw text is stored
@@ -380,7 +380,11 @@ Friend Class AskAttribute
 								formattedValue = String.Format("{0} 3/8", whole)
 							End If
 						Case 2
-							formattedValue = String.Format("{0} 7/8", whole)
+							If ratio = 14 Then
+								formattedValue = String.Format("{0} 7/8", whole)
+							Else
+								formattedValue = String.Format("{0} {1}/16", whole, ratio)
+							End If
 						Case Else
 							formattedValue = String.Format("{0} {1}/16", whole, ratio)
 					End Select
@@ -450,9 +454,9 @@ Friend Class AskAttribute
 	Public Overrides Function GetStandardValues() As StandardValueCollection
 		Dim stdValues As New StandardValueCollection
 
-		' Option values take the place of the catalog standard values; where options share a
-		' numeric value, only the first is offered.
-		If (m_options.Count > 0) AndAlso (m_options.DataSourceType <> MIDEVIOOptions.PickListDataSourceType.JAttrLine) Then
+		' Options from the item's j-attr-line records take the place of the catalog standard
+		' values; where options share a numeric value, only the first is offered.
+		If (m_options.Count > 0) AndAlso (m_options.DataSourceType = MIDEVIOOptions.PickListDataSourceType.JAttrLine) Then
 			'User has already set limited set of values through his/her entries in j-attr-line.
 			Dim values As New List(Of Double)
 			For Each midevioOption In m_options.EnabledOptions
