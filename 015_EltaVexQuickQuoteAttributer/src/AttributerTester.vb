@@ -79,6 +79,7 @@ Friend Class AttributerTester
     Private mlCurLine As Integer
     Private msPriceVersion As String
     Private m_customerNumber As String
+    Private msCatalog As String
 
 #Region " Properties "
     Public ReadOnly Property Catalog() As ICatalog
@@ -193,6 +194,7 @@ Friend Class AttributerTester
                 llError = 2
             Else
                 lsCatalog = lasSplit(0)
+                msCatalog = lsCatalog
                 msPriceVersion = lasSplit(1)
                 m_customerNumber = lasSplit(2)
 
@@ -236,8 +238,8 @@ ErrorHandler:
     End Function
     ''' <summary>
     ''' Checks only the header and the first data line, skipping blank and comment lines before
-    ''' each. The header passes when it has exactly two ";" fields and the first field is two
-    ''' characters long. The data line passes when it has seven "^" fields and a numeric price.
+    ''' each. The header passes when it has exactly three ";" fields and the first field is not
+    ''' empty. The data line passes when it has seven "^" fields and a numeric price.
     ''' An empty file fails, because Split on a missing line gives one empty field.
     ''' </summary>
     Public Function IsValidTestFile(ByVal isFilePath As String) As Boolean
@@ -257,9 +259,9 @@ ErrorHandler:
 
             'verify the header line is present
             lasData = Split(lsLine, ";")
-            If (UBound(lasData) <> 1) Then
+            If (UBound(lasData) <> 2) Then
                 lbStreamOpen = False
-            ElseIf (Len(lasData(0)) <> 2) Then
+            ElseIf (Len(lasData(0)) = 0) Then
                 lbStreamOpen = False
             Else
                 lbStreamOpen = True
@@ -293,8 +295,8 @@ ErrorHandler:
         ErrorIn("AttributerTester.IsValidTestFile", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
     End Function
     ''' <summary>
-    ''' Expects a successful InitializeObject, because the header line reads mrCatalog, which is
-    ''' Nothing after a failed load. Any existing file at isFilePath is replaced.
+    ''' Expects a successful InitializeObject, because the header line is written from the
+    ''' header values it loaded. Any existing file at isFilePath is replaced.
     ''' </summary>
     Public Sub Save(ByVal isFilePath As String)
         On Error GoTo ErrorHandler
@@ -314,7 +316,7 @@ ErrorHandler:
         'write the results to the specified file
         Using lrOutput As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(isFilePath, False)
             'write the header line first
-            lrOutput.WriteLine(String.Format("{0};{1}", mrCatalog.CatalogConfig.CompanyEPCID, msPriceVersion))
+            lrOutput.WriteLine(String.Format("{0};{1};{2}", msCatalog, msPriceVersion, m_customerNumber))
             lrOutput.WriteLine("")
 
             'walk the list of tested items, writing each to the file

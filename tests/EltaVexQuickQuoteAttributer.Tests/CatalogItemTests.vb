@@ -99,4 +99,17 @@ Public Class CatalogItemTests
         Assert.False(item.PriceIt())
     End Sub
 
+    <Fact>
+    Public Sub AnAttributerTestReportBeginsWithTheScriptsHeaderSoItsLinesCanBeRunAgain()
+        Dim script As String = Path.Combine(m_home, "script.txt")
+        Dim report As String = Path.Combine(m_home, "report.txt")
+        File.WriteAllText(script, "5a1d0c3e-7b2f-4e61-9c0a-51ca7a109001;PV1;C1001" & vbCrLf &
+                                  "IT1^CSMT^W=24,H=36^^404^Casement^Casement Window" & vbCrLf)
+
+        Dim engine As IAttributerEngine = MIDEVIOEngine.Default
+        engine.RunAttributerTest(script, report, True, True, True, True, False)
+
+        Assert.Equal("5a1d0c3e-7b2f-4e61-9c0a-51ca7a109001;PV1;C1001", File.ReadAllLines(report)(0))
+    End Sub
+
 End Class
