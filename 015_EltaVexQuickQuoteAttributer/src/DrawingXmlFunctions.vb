@@ -75,7 +75,7 @@ Module DrawingXmlFunctions
   ''' wins. MatchValType and MatchValue are indexed by the same position as MatchAttr, so each
   ''' needs at least as many entries.
   ''' </summary>
-  Private Function cr_t_drwg_DotP_FindDrwgType(line As LineItem, ByVal jDrwgGeneric As String) As String
+  Private Function cr_t_drwg_DotP_FindDrwgType(line As LineItem, ByRef jDrwgGeneric As String) As String
 
     Dim drwgType As String = String.Empty
 
