@@ -148,7 +148,8 @@ Partial Friend Class JSysDriverCollection
           Dim attr As AttributeBase = Nothing
           If subLine.MIDEVIOAttributes.TryGetValue("MIDEVIOSysDrvMullPosition", attr) Then
             subLineItemName = attr.Value
-          Else
+          End If
+          If String.IsNullOrEmpty(subLineItemName) Then
             subLineItemName = subLine.MullPosition
           End If
 
