@@ -740,7 +740,7 @@ Friend Class LineItem
                             builder.Append(backDesc).Append(" "c)
                         End If
                     ElseIf Not String.IsNullOrEmpty(frontDesc) AndAlso m_catalog.SpecialRules.AlwaysShowFrontDescription Then
-                        builder.Append(frontDesc)
+                        builder.Append(frontDesc).Append(" "c)
                     End If
                 End If
             Next
@@ -1810,7 +1810,7 @@ Friend Class LineItem
                 ' m_components is cleared first so the engine starts from an empty list. The
                 ' totals below read this line's unit prices after this call, so whatever the
                 ' engine leaves in them becomes the line's own share.
-                readyToPrice = m_pricingEngine.PriceItem(m_components)
+                readyToPrice = m_pricingEngine IsNot Nothing AndAlso m_pricingEngine.PriceItem(m_components)
 
                 ' 20140311 - case 70065
                 If readyToPrice OrElse m_catalog.SpecialRules.AllowZeroPrice(Me) Then
@@ -2744,6 +2744,9 @@ Friend Class LineItem
         ' A default generic gets no pricing engine. CheckAllAttributes skips its bookcode
         ' refreshes for a default generic.
         If Not m_isDefaultGeneric Then
+            If Not m_pricingEngine Is Nothing Then
+                CType(m_pricingEngine, IDisposable).Dispose()
+            End If
             ' Instantiate the pricing object.
             m_pricingEngine = m_catalog.GetPricingEngine(Me, m_settings.OperatingMode)
         End If
@@ -3168,6 +3171,9 @@ Friend Class LineItem
         End If
 
         If Not m_isDefaultGeneric Then
+            If Not m_pricingEngine Is Nothing Then
+                CType(m_pricingEngine, IDisposable).Dispose()
+            End If
             ' Instantiate the pricing object.
             m_pricingEngine = m_catalog.GetPricingEngine(Me, m_settings.OperatingMode)
         End If
@@ -3496,7 +3502,7 @@ Friend Class LineItem
             End If
 
         Catch ex As Exception
-            m_logger.ErrorException(String.Format("An unexpected error occurred while changing the generic.  newGeneric={0}", newGeneric.GenericItemID), ex)
+            m_logger.ErrorException(String.Format("An unexpected error occurred while changing the generic.  newGeneric={0}", If(newGeneric Is Nothing, String.Empty, newGeneric.GenericItemID)), ex)
             Throw
         End Try
     End Sub
@@ -4612,7 +4618,7 @@ Friend Class LineItem
                     Continue For
                 End If
 
-                Me.SetAttribute(existingAttr.Name, existingAttr.Value, existingAttr.Operand, existingAttr.ValueSetBy, precedence, "PopulateAttributesFromResponseString")
+                Me.SetAttribute(existingAttr.Name, existingAttr.Value, existingAttr.Operand, existingAttr.ValueSetBy, attrPrecedence, "PopulateAttributesFromResponseString")
 
             Catch ex As Exception
                 Throw
