@@ -44,15 +44,16 @@ Friend Class MCAttribDescr
     End Property
 
     Public Function GetAttributeNames() As Specialized.StringCollection
-        ' The catalog is read only on the first call. Later calls return the same cached
+        ' The catalog is read until one read completes. Later calls return the same cached
         ' collection, so later catalog changes are not seen.
         If m_nameList Is Nothing Then
-            m_nameList = New Specialized.StringCollection()
+            Dim names As New Specialized.StringCollection()
             Using list = m_catalog.GetMCAttributeNamesList(m_attrDescription)
                 Do While list.Read()
-                    m_nameList.Add(list.AttributeName)
+                    names.Add(list.AttributeName)
                 Loop
             End Using
+            m_nameList = names
         End If
         Return m_nameList
     End Function
