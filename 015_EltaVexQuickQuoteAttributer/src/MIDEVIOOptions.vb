@@ -150,10 +150,14 @@ Partial Friend Class MIDEVIOOptions
                     retval.Add(opt.SetCode, opt)
                     If (opt.IsEnabled) Then
                         retval.m_enabledOptions.Add(opt)
-                        retval.m_enabledIOptions.Add(opt)
                     End If
                 End If
             Next
+        Next
+
+        retval.m_enabledOptions.Sort(New MidevioOptionComparer)
+        For Each opt As MIDEVIOOption In retval.m_enabledOptions
+            retval.m_enabledIOptions.Add(opt)
         Next
 
         Return retval
