@@ -484,7 +484,7 @@ ErrorHandler:
 					Dim opt As MIDEVIOOption = attr1.Options(attrName2)
 					If opt IsNot Nothing AndAlso opt.IsEnabled Then
 						Dim attr2 As AttributeBase = Nothing
-						If lineitem.MIDEVIOAttributes.TryGetValue(attrName, attr2) Then
+						If lineitem.MIDEVIOAttributes.TryGetValue(attrName1, attr2) Then
 							attr2.SetValue(opt.SetCode, OperatorTypes.equals, MIDEVIOValueSetBy.CAI, PrecedenceTypes.Normal, String.Empty)
 						End If
 					End If
@@ -533,6 +533,8 @@ ErrorHandler:
 							' After the ChangeGeneric the collections have changed. The above attr may not be valid anymore so let's get another copy...
 							If attrLineItem.MIDEVIOAttributes.TryGetValue(attr.Name, attr) Then
 								attr.MassChangeResult = MassChangeResultTypes.Changed
+							Else
+								Return
 							End If
 						End If
 					End If
