@@ -26,11 +26,13 @@ Class MullSubLines
 		Else
 			m_validationRules = Nothing
 		End If
-		m_catalog.GetMullRulePatternCode(m_parent.EntityID, m_parent.GenericItemID, m_patternCode, m_patternDescription)
-		' If the catalog returns no description, the generic ID plus " Unit" is used; for
-		' example, generic "DH" gives "DH Unit".
-		If String.IsNullOrEmpty(m_patternDescription) Then
-			m_patternDescription = String.Concat(m_parent.GenericItemID, " Unit")
+		If (m_parent IsNot Nothing) Then
+			m_catalog.GetMullRulePatternCode(m_parent.EntityID, m_parent.GenericItemID, m_patternCode, m_patternDescription)
+			' If the catalog returns no description, the generic ID plus " Unit" is used; for
+			' example, generic "DH" gives "DH Unit".
+			If String.IsNullOrEmpty(m_patternDescription) Then
+				m_patternDescription = String.Concat(m_parent.GenericItemID, " Unit")
+			End If
 		End If
 	End Sub
 
