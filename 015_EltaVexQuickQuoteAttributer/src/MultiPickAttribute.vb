@@ -600,7 +600,7 @@ Friend Class MultiPickAttribute
         If foundNumberSelected = 0 AndAlso foundNumberEnabled > 1 AndAlso Not forceRetainMultiPickAttribValForExistingItem Then
             Dim optionNone As MIDEVIOOption = m_options.FindOptionBySetting("None")
             If optionNone IsNot Nothing AndAlso optionNone.IsEnabled Then
-                SetValue(m_options.EnabledOptions(0).SetCode, OperatorTypes.PickValueFromList, MIDEVIOValueSetBy.SetBySystem, PrecedenceTypes.BaseDefault, String.Empty)
+                SetValue(optionNone.SetCode, OperatorTypes.PickValueFromList, MIDEVIOValueSetBy.SetBySystem, PrecedenceTypes.BaseDefault, String.Empty)
                 m_hasBeenSet = True
                 RefreshState(True, True, False)
                 ' Counting this pick stops the block below from selecting a second option.
