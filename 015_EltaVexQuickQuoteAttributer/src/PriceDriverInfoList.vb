@@ -57,8 +57,8 @@ Friend Class PriceDriverInfoList
 
 	Public Overloads Sub Remove(ByVal item As EltaVex.QuickQuote.Interfaces.Attributer.IPriceDriverInfo) Implements EltaVex.QuickQuote.Interfaces.Attributer.IPriceDriverInfoList.Remove
 		' A Nothing item throws here, before the list changes.
-		m_total -= item.AddOn
-		MyBase.Remove(item)
+		Dim addOn As Double = item.AddOn
+		If MyBase.Remove(item) Then m_total -= addOn
 	End Sub
 
 	Private m_total As Double
