@@ -29,8 +29,9 @@ Friend Class ResponseStringOnlyPickAttribute
 
         m_options = New MIDEVIOOptions(m_catalog, Me)
 
-        ' Both default permissions are worked out once here from the operating mode and the
-        ' data. The copy constructor copies them instead of working them out again.
+        ' Both default permissions are worked out here from the operating mode and the
+        ' data. The copy constructor copies them instead of working them out again. The
+        ' first-value permission is worked out again each time a first value is picked.
         m_canPickFirstValue = CanPickFirstValue()
         m_canPickOnlyValue = CanPickOnlyValue()
     End Sub
@@ -172,8 +173,7 @@ Friend Class ResponseStringOnlyPickAttribute
                 If m_data.MidevioPermitPickListDefault AndAlso m_catalog.SpecialRules.PermitPickListDefault(Me) Then
                     Return True
                 Else
-                    ' This runs from the constructor, so m_isValid is read as it stands at
-                    ' that time.
+                    ' m_isValid is read as it stands at the time of the call.
                     If AttributerProperty.AttributerEngine.MassChangeIsActive AndAlso Not m_isValid Then
                         Return True
                     End If
@@ -228,7 +228,7 @@ Friend Class ResponseStringOnlyPickAttribute
                 End If
             End If
 
-            If m_canPickFirstValue Then
+            If CanPickFirstValue() Then
                 If m_options.EnabledOptions.Count > 0 Then
                     SetValue(m_options.EnabledOptions(0).SetCode, OperatorTypes.Is, MIDEVIOValueSetBy.ValidValue, PrecedenceTypes.FirstValidValue, String.Empty)
                     If m_isValid Then
