@@ -116,8 +116,9 @@ Friend Class StandardValue
     Public Function CompareTo(ByVal other As StandardValue) As Integer Implements IComparable(Of StandardValue).CompareTo
 
         ' A missing other item, or one with empty ValueText, makes this item sort after it.
-        ' This returns 1 whatever this item's own ValueText holds.
-        If other Is Nothing OrElse String.IsNullOrEmpty(other.ValueText) Then Return 1
+        ' Two items that both have empty ValueText compare as equal.
+        If other Is Nothing Then Return 1
+        If String.IsNullOrEmpty(other.ValueText) Then Return If(String.IsNullOrEmpty(m_valueText), 0, 1)
         Return m_comparer.Compare(m_valueText, other.ValueText)
 
     End Function
