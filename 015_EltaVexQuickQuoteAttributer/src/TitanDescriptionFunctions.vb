@@ -457,7 +457,7 @@ Public Class TitanDescriptionFunctions
                             ' Only the first result with the matching prefix is used. If none
                             ' matches, the text stays empty and the description is dropped further
                             ' down.
-                            valueData = result.FirstOrDefault(Function(item) String.Equals(item.RuleValue.Prefix, "cShortDesc", StringComparison.OrdinalIgnoreCase))
+                            valueData = result.FirstOrDefault(Function(item) String.Equals(item.RuleValue.Prefix, "cSetShortDesc", StringComparison.OrdinalIgnoreCase))
                             If valueData IsNot Nothing Then
                                 baseShortDescription = valueData.FinalValue
                             End If
