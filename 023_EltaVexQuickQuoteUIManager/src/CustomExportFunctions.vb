@@ -151,7 +151,7 @@ Public NotInheritable Class CustomExportFunctions
         Dim properties As New Specialized.StringDictionary
         Dim data As String = QQContainer.Settings.CustomExportProviderData
         If Not String.IsNullOrEmpty(data) Then
-            data = Base64.FromBase64ToString(data)
+            data = Text.Encoding.UTF8.GetString(Convert.FromBase64String(data))
             Dim pairs() As String = Split(data, PROVIDER_DATA_SEPARATOR)
             For Each pair As String In pairs
                 Dim keyValue() As String = Split(pair, "=")
@@ -220,7 +220,7 @@ Public NotInheritable Class CustomExportFunctions
                 End If
                 sb.AppendFormat("{0}={1}", key, properties.Item(key))
             Next
-            data = Base64.ToBase64(sb.ToString())
+            data = Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(sb.ToString()))
             sb = Nothing
         End If
         Return data

@@ -49,6 +49,10 @@ Public Class UIManagerTests
             Assert.Equal(2, read.Count)
             Assert.Equal("/srv/export", read("ExportFolder"))
             Assert.Equal("C1001", read("Customer"))
+            ' A value with accents comes back as it was written.
+            written("ExportFolder") = "/srv/Café Müller"
+            QQContainer.Settings.CustomExportProviderData = CustomExportFunctions.SerializeProviderProperties(written)
+            Assert.Equal("/srv/Café Müller", CustomExportFunctions.GetSelectedExportProviderProperties()("ExportFolder"))
             ' Nothing configured gives no properties.
             QQContainer.Settings.CustomExportProviderData = CustomExportFunctions.SerializeProviderProperties(New StringDictionary())
             Assert.Equal(0, CustomExportFunctions.GetSelectedExportProviderProperties().Count)
