@@ -44,7 +44,7 @@ Public Class CatalogInitializationContext
         m_catalogsIniLocation = catalogsIniLocation
         m_catalogsIniSection = catalogsIniSection
 
-        m_name = Name
+        m_name = m_catalogsIniSection
         m_enabled = (0 <> IniFunctions.ReadIniNumber("Catalogs", m_catalogsIniSection, 0, m_catalogsIniLocation))
 
 
@@ -217,6 +217,20 @@ Public Class CatalogInitializationContext
 
             conn = Nothing
             ex = ex1
+            Return False
+
+        Catch ex2 As Exception
+            m_logger.Error("An unexpected error occurred when opening the Access pricing database.", ex2)
+            m_statusCode = -1
+            m_statusDescription = ex2.Message
+
+            If accessDbConn IsNot Nothing Then
+                accessDbConn.Dispose()
+                accessDbConn = Nothing
+            End If
+
+            conn = Nothing
+            ex = ex2
             Return False
         End Try
 
