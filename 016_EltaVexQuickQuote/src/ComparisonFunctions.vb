@@ -104,7 +104,7 @@ Public Module ComparisonFunctions
       Dim isValueInList = False
 
       If listEnd = -1 Then
-        If list.Length > listStart + 1 AndAlso list(listStart + 1) = "!"c Then
+        If list.Length > listStart AndAlso list(listStart) = "!"c Then
           isValueInList = True
           listStart = listStart + 1
         End If
@@ -260,7 +260,7 @@ Public Module ComparisonFunctions
     Else
       ' If no item matched and the list holds a '.', each item is then tried as a regular
       ' expression.
-      Return list.IndexOf("."c) > -1 AndAlso Can_Do3(list, value)
+      Return list.IndexOf("."c) > -1 AndAlso ListContainsRegexMatch(list, delimiter, value)
     End If
   End Function
 
@@ -285,6 +285,27 @@ Public Module ComparisonFunctions
       End If
 
       ' The anchors force a whole-value match, so "a.c" matches "ABC" but not "xabc".
+      If Regex.IsMatch(value, "^" & Item & "$", RegexOptions.IgnoreCase) Then
+        Return True
+      End If
+    Next
+
+    Return False
+  End Function
+
+  ''' <summary>
+  ''' Same as Can_Do3, but splits the list on the given delimiter.
+  ''' </summary>
+  Private Function ListContainsRegexMatch(ByVal list As String, ByVal delimiter As Char, ByVal value As String) As Boolean
+    If String.IsNullOrEmpty(list) OrElse String.IsNullOrEmpty(value) Then
+      Return False
+    End If
+
+    For Each Item As String In list.Split(delimiter)
+      If String.IsNullOrEmpty(Item) Then
+        Continue For
+      End If
+
       If Regex.IsMatch(value, "^" & Item & "$", RegexOptions.IgnoreCase) Then
         Return True
       End If
