@@ -50,7 +50,7 @@ Public Module ConfigurationFunctions
     End Function
 
     Public Function GetPriceVersionCustomerNumber(ByVal quote As IQuote) As String
-        Dim customerNumber As String = GetCustomerNumber()
+        Dim customerNumber As String = GetCustomerNumber(quote)
         Try
             If String.Equals("SALES", customerNumber, StringComparison.OrdinalIgnoreCase) AndAlso quote IsNot Nothing AndAlso Not String.IsNullOrEmpty(quote.SoldTo.EndCustomerID) Then
                 customerNumber = StringFunctions.RegularizeCustNo(quote.SoldTo.EndCustomerID)
