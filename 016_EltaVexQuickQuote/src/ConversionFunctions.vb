@@ -95,6 +95,8 @@ Public Module ConversionFunctions
                     feetText = text.Substring(0, dashPos)
                     inchText = text.Substring(dashPos + 1)
                 End If
+            Else
+                success = False
             End If
 
             If success Then
@@ -158,7 +160,13 @@ Public Module ConversionFunctions
             Case Double.IsNaN(value)
                 Return "0"
         End Select
-        ' Int rounds toward negative infinity, so -1.25 splits into -2 and 0.75.
+        ' Int rounds toward negative infinity, so a negative value is formatted from its
+        ' magnitude with a leading minus sign: -1.25 gives "-1 1/4". A magnitude that rounds to
+        ' 0 gives "0".
+        If value < 0 Then
+            Dim magnitudeText As String = ConvertValueToFraction(-value, base, roundUp)
+            Return If(magnitudeText = "0", magnitudeText, "-" & magnitudeText)
+        End If
         wholeValue = Int(value)
         decimalValue = value - wholeValue
         Return ConvertDecimalPartsToFraction(wholeValue, decimalValue, base, roundUp)
@@ -176,6 +184,10 @@ Public Module ConversionFunctions
             Case Single.IsNaN(value)
                 Return "0"
         End Select
+        If value < 0 Then
+            Dim magnitudeText As String = ConvertValueToFraction(-value, base, roundUp)
+            Return If(magnitudeText = "0", magnitudeText, "-" & magnitudeText)
+        End If
         wholeValue = Int(value)
         decimalValue = value - wholeValue
         Return ConvertDecimalPartsToFraction(wholeValue, decimalValue, base, roundUp)
@@ -337,7 +349,7 @@ Public Module ConversionFunctions
         ' of exactly 0.5 rounds down.
         convertedDecimalValue = convertedDecimalValue * base
         Dim remainder As Double
-        Dim units As Double = Fix(convertedDecimalValue)
+        Dim units As Double = Math.Floor(convertedDecimalValue)
         remainder = convertedDecimalValue - units
         If roundUp AndAlso remainder > 0 Then
             units += 1

@@ -1,0 +1,13 @@
+Imports Xunit
+
+''' <summary>
+''' The shared conversions of the core functions, called as the program calls them.
+''' </summary>
+Public Class CoreFunctionsTests
+
+    <Fact>
+    Public Sub NegativeValueIsWrittenAsItsFraction()
+        Assert.Equal("-1 1/4", ConversionFunctions.ConvertValueToFraction(-1.25))
+    End Sub
+
+End Class
