@@ -94,6 +94,8 @@ Namespace Core
         Public Sub New(ByVal discount As Discount)
             Me.New(discount.ProductLineID, discount.CatalogID)
 
+            m_productLineDescription = discount.ProductDescription
+
             For Each keyAndValue As KeyValuePair(Of String, Double) In discount.DiscountDictionary
                 Me.Add(keyAndValue.Key, keyAndValue.Value)
             Next
