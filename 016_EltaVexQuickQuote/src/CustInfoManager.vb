@@ -378,9 +378,12 @@ ErrHandler:
         Dim newTable As DataTable = Nothing
         Dim row As DataRow
 
+        Dim seenSets As New List(Of DataSet)
         Dim valIter As Dictionary(Of String, DataSet).ValueCollection.Enumerator = m_customerData.Values.GetEnumerator()
         While valIter.MoveNext()
             ds = valIter.Current
+            If seenSets.Contains(ds) Then Continue While
+            seenSets.Add(ds)
             If custDS Is Nothing Then
                 custDS = ds
                 newTable = CType(custDS.Tables("j_price_version").Clone, DataTable)
@@ -473,8 +476,9 @@ ErrHandler:
         If xmlNode Is Nothing Then
             infoDate = DateTime.MinValue
         Else
-            dateString = xmlNode.Attributes.GetNamedItem("date").Value
-            m_date = DateTime.Parse(dateString)
+            Dim dateAttr As System.Xml.XmlNode = xmlNode.Attributes.GetNamedItem("date")
+            dateString = If(dateAttr Is Nothing, String.Empty, dateAttr.Value)
+            DateTime.TryParse(dateString, m_date)
             If String.IsNullOrEmpty(dateString) OrElse Not DateTime.TryParse(dateString, ConversionFunctions.StandardCultureInfo, DateTimeStyles.None, infoDate) Then
                 infoDate = DateTime.MinValue
             End If
