@@ -100,7 +100,13 @@ Namespace Data
                 ' are ignored.
                 Return String.Format("Data Source={0};Initial Catalog={1};Integrated Security=SSPI;MultipleActiveResultSets=true;", serverName, databaseName)
             Else
-                Return String.Format("Data Source={0};Initial Catalog={1};User Id={2};Password={3};MultipleActiveResultSets=true;", serverName, databaseName, username, password)
+                Dim builder As New SqlConnectionStringBuilder()
+                builder.DataSource = If(serverName, String.Empty)
+                builder.InitialCatalog = If(databaseName, String.Empty)
+                builder.UserID = If(username, String.Empty)
+                builder.Password = If(password, String.Empty)
+                builder.MultipleActiveResultSets = True
+                Return builder.ConnectionString
             End If
         End Function
         Public Overridable Sub OpenConnection(ByVal serverName As String, ByVal databaseName As String, ByVal useWindowsAuth As Boolean _
@@ -114,6 +120,7 @@ Namespace Data
             Else
                 ' m_conn is assigned before Open, so it holds the new connection even if Open
                 ' throws.
+                CloseConnection()
                 m_conn = New SqlClient.SqlConnection(connectionString)
                 m_conn.Open()
 			End If
@@ -257,8 +264,8 @@ Namespace Data
         End Property
 
         Private Function IJwDbConnection_ExecuteNonQuery(commandText As String) As Integer Implements IJwDbConnection.ExecuteNonQuery
-            ' This retries with no limit while the failure is a SqlException with the
-            ' transport-level error code or a command on a connection that is not open. It
+            ' This retries with no limit while the failure is a SqlException that leaves the
+            ' connection not open or a command on a connection that is not open. It
             ' reconnects before each retry. Every other exception is logged and rethrown. A new
             ' command is built on each pass.
             While True
@@ -266,7 +273,7 @@ Namespace Data
                     Using cmd As IDbCommand = CreateCommand(commandText)
                         Return ExecuteNonQuery(cmd, Nothing)
                     End Using
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException("commandText=" & commandText, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -284,7 +291,7 @@ Namespace Data
             While True
                 Try
                     Return ExecuteNonQuery(command, params)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException("command.CommandText=" & command.CommandText, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -312,7 +319,7 @@ Namespace Data
             While True
                 Try
                     Return ExecuteReader(commandText)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException("commandText=" & commandText, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -333,7 +340,7 @@ Namespace Data
             While True
                 Try
                     Return ExecuteReader(command, params)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException("command.CommandText=" & command.CommandText, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -373,7 +380,7 @@ Namespace Data
             While True
                 Try
                     Return ExecuteScalar(commandText)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException("commandText=" & commandText, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -390,7 +397,7 @@ Namespace Data
             While True
                 Try
                     Return ExecuteScalar(command, params)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException("command.CommandText=" & command.CommandText, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -418,7 +425,7 @@ Namespace Data
             While True
                 Try
                     Return GetConnectionList()
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException(String.Empty, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -454,7 +461,7 @@ Namespace Data
             While True
                 Try
                     Return HasAccessToTable(tableName, accessType)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException($"tableName={tableName}, accessType={accessType}", ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -503,7 +510,7 @@ Namespace Data
             While True
                 Try
                     Return DbConnectionFunctions.ColumnExists(m_conn, tableName, columnName)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException($"tableName={tableName}, columnName={columnName}", ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
@@ -528,7 +535,7 @@ Namespace Data
             While True
                 Try
                     Return DbConnectionFunctions.TableExists(m_conn, tableName)
-                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR
+                Catch ex As SqlException When ex.ErrorCode = TRANSPORT_LEVEL_ERROR AndAlso m_conn.State <> System.Data.ConnectionState.Open
                     m_logger.ErrorException("tableName=" & tableName, ex)
                     RefreshConnection()
                 Catch ex As InvalidOperationException When ex.Message.Contains("requires an open and available Connection")
