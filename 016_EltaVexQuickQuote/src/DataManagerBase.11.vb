@@ -524,7 +524,7 @@ Partial Public MustInherit Class DataManagerBase
                         DataReaderFunctions.GetStringFromDataReader(reader, attrOrdinal, String.Empty),
                         DataReaderFunctions.GetStringFromDataReader(reader, resolutionOrdinal, String.Empty),
                         DataReaderFunctions.GetStringFromDataReader(reader, skuOrdinal, String.Empty),
-                        DataReaderFunctions.GetIntegerFromDataReader(reader, amtOrdinal, Nothing),
+                        DataReaderFunctions.GetDoubleFromDataReader(reader, amtOrdinal, Nothing),
                         DataReaderFunctions.GetStringFromDataReader(reader, inEntityOrdinal, "*"))
                     itemCustList.Add(mymyItemCust)
                 Loop
