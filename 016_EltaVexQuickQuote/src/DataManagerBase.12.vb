@@ -404,11 +404,13 @@ Partial Public MustInherit Class DataManagerBase
         Try
             Dim data As Object = Nothing
             Dim map As Dictionary(Of Integer, String) = Nothing
-            If m_cache.TryGetValue(DataManagerCache.CacheType.LanguageXref, langId, data) Then
-                map = data
-            Else
-                map = PopulateLanguageXrefDataInCache(langId)
-            End If
+            SyncLock m_cache
+                If m_cache.TryGetValue(DataManagerCache.CacheType.LanguageXref, langId, data) Then
+                    map = data
+                Else
+                    map = PopulateLanguageXrefDataInCache(langId)
+                End If
+            End SyncLock
 
             Dim tValue As String = Nothing
             If map IsNot Nothing AndAlso map.TryGetValue(lxId, tValue) Then
