@@ -182,9 +182,10 @@ Partial Public MustInherit Class DataManagerBase
             End If
             Dim conditionList As New List(Of Predicate(Of IBomRef))
             ' This filter runs over every bom_ref cached so far, not just the rows read by
-            ' this call. VB string equality treats Nothing and "" as equal, so a Nothing
-            ' argument matches rows whose column is empty.
-            conditionList.Add(Function(p) p.Entity = entity AndAlso p.SeriesName = seriesName AndAlso p.Config = config)
+            ' this call. The comparison ignores case, as the loaded-combination check does, and
+            ' treats Nothing and "" as equal, so a Nothing argument matches rows whose column
+            ' is empty.
+            conditionList.Add(Function(p) String.Equals(If(p.Entity, ""), If(entity, ""), StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(If(p.SeriesName, ""), If(seriesName, ""), StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(If(p.Config, ""), If(config, ""), StringComparison.OrdinalIgnoreCase))
 
 
             refList = ListFunctions.FilterDictionaryToList(cacheDictionary, conditionList)
