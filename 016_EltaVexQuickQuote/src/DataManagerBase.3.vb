@@ -733,10 +733,11 @@ Partial Public MustInherit Class DataManagerBase
             End If
 
             retList = Nothing
-            ' The list comes back Nothing when either date has no value, even if discounts exist.
+            ' The list comes back Nothing only when no discounts exist. A date with no value leaves
+            ' that side of the checked range open.
             ' Only the date filter runs here; customer and group were already narrowed by the
             ' query.
-            If pricDiscList IsNot Nothing AndAlso startDateToCheck.HasValue AndAlso endDateToCheck.HasValue Then
+            If pricDiscList IsNot Nothing Then
                 'this does the same as a sql call of
                 'WHERE pricing_grp = @[pricingGroup]
                 'AND (cust_no = @customerNumber OR cust_no = '*')
@@ -746,7 +747,7 @@ Partial Public MustInherit Class DataManagerBase
                 ' missing start or end counts as open. Example: a record for 1–10 March with a
                 ' check of 5–20 March passes (1 ≤ 20 and 10 ≥ 5), but with a check of 11–20 March
                 ' it fails (10 < 11).
-                predList.Add(Function(x) ((x.EffectiveStartDate Is Nothing OrElse (x.EffectiveStartDate IsNot Nothing AndAlso x.EffectiveStartDate <= endDateToCheck.Value)) AndAlso (x.EffectiveEndDate Is Nothing OrElse (x.EffectiveEndDate IsNot Nothing AndAlso x.EffectiveEndDate >= startDateToCheck.Value))))
+                predList.Add(Function(x) ((Not endDateToCheck.HasValue OrElse x.EffectiveStartDate Is Nothing OrElse (x.EffectiveStartDate IsNot Nothing AndAlso x.EffectiveStartDate <= endDateToCheck.Value)) AndAlso (Not startDateToCheck.HasValue OrElse x.EffectiveEndDate Is Nothing OrElse (x.EffectiveEndDate IsNot Nothing AndAlso x.EffectiveEndDate >= startDateToCheck.Value))))
                 retList = ListFunctions.FilterList(pricDiscList, predList)
             End If
         End SyncLock
