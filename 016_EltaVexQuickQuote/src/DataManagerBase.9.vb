@@ -464,7 +464,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim driverList = GetSystemDriverListByGeneric(genericName)
             ' The copy keeps callers from changing the cached list. The ISystemDriver objects
             ' themselves are shared.
-            Return New List(Of ISystemDriver)(driverList)
+            Return If(driverList Is Nothing, New List(Of ISystemDriver)(), New List(Of ISystemDriver)(driverList))
         Catch ex As Exception
             m_logger.ErrorException("genericName=" + genericName, ex)
             Throw
@@ -504,7 +504,6 @@ Partial Public MustInherit Class DataManagerBase
                     ' loaded. Once it is present, an attributeId with no rows returns Nothing
                     ' without another query.
                     If (Not m_cache.TryGetValue(CacheObjectType.LineAttributeResults, genericName, value)) Then
-                        CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Miss)
                         CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Miss)
                         'Fill line option list cache for generic
                         Dim selectSql As String = String.Format(JATTRLINE_SELECT_TEMPLATE, If(genericName, String.Empty).Replace("'", "''"))
