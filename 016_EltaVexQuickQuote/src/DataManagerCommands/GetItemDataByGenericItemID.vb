@@ -50,9 +50,9 @@ Namespace DataManagerCommands
 
             Sql.Append(" item.pricing_grp FROM Item ")
 
-            ' This join matches on item_no only.
+            ' This join matches on item_no and entity.
             If itemMidevioExists Then
-                Sql.Append(" LEFT OUTER JOIN item_midevio ON item.item_no = item_midevio.item_no ")
+                Sql.Append(" LEFT OUTER JOIN item_midevio ON item.item_no = item_midevio.item_no AND item.in_entity = item_midevio.in_entity ")
             End If
 
             Sql.Append(" WHERE Item.in_entity = @in_entity AND Item.generic_item_no = @generic_item_no AND Item.attr_str = @attr_str ")
