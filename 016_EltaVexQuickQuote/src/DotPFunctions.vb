@@ -384,7 +384,7 @@ Public NotInheritable Class DotPFunctions
 
     Public Shared Sub SetAsk(ByVal lineitem As ILineItem, ByVal attributeName As String, ByVal attributeValue As Single, Optional ByVal dotpName As String = Nothing)
         If Single.IsNaN(attributeValue) OrElse Single.IsInfinity(attributeValue) Then attributeValue = 0
-        SetAsk(lineitem, attributeName, CStr(attributeValue), dotpName)
+        SetAsk(lineitem, attributeName, attributeValue.ToString(ConversionFunctions.StandardCultureInfo), dotpName)
     End Sub
 
     ''' <summary>
@@ -461,8 +461,8 @@ Public NotInheritable Class DotPFunctions
                     value = Trim(splitValue)
                     If String.IsNullOrEmpty(value) Then Continue For
 
-                    Dim fullName As String = attr.Name & "-" & value ' Can be [attrName]-[value]
-                    ' The recursive call resolves "NAME-VALUE" on the same line item and ends
+                    Dim fullName As String = GetLocationPrefix(attributeName) & attr.Name & "-" & value ' Can be [attrName]-[value]
+                    ' The recursive call resolves "NAME-VALUE" on the located line item and ends
                     ' after one level. The child is not multi-pick, so it falls through to the
                     ' plain assignment branch.
                     SetAss(lineitem, fullName, "YES", dotPName) ' Piggy back on the next block of code by calling recursively
@@ -528,17 +528,17 @@ Public NotInheritable Class DotPFunctions
                     value = Trim(splitValue)
                     If String.IsNullOrEmpty(value) Then Continue For
 
-                    Dim fullName As String = attr.Name & "-" & value ' Can be [attrName]-[value]
+                    Dim fullName As String = GetLocationPrefix(attributeName) & attr.Name & "-" & value ' Can be [attrName]-[value]
 
                     'Make sure our full name doesn't match an existing attribute
                     '   If it does, we will skip this one
                     Dim mayRun As Boolean = True
-                    Dim tempAttr As IAttribute = Nothing
-                    ' This check only looks at the line item passed in. An existing attribute
+                    Dim tempAttr As IAttribute = GetAttribute(lineitem, fullName, False)
+                    ' This check only looks at the line item the location resolves to. An existing attribute
                     ' with the full name that is not a multi-pick child is left untouched and
                     ' only a warning is logged. SetAss and SetDef expand multi-picks without
                     ' this check.
-                    If lineitem.MIDEVIOAttributes.TryGetValue(fullName, tempAttr) Then
+                    If tempAttr IsNot Nothing Then
                         If Not tempAttr.AttributeTypeValue = AttributeTypeValues.MultiPickChildAttribute Then
                             mayRun = False
                             m_logger.Warn("Could not set the value because there is an attribute with the same name that is not a multi-pick child attribute.  name={0}, attr-no={1}", tempAttr.Name, tempAttr.AttributeID)
@@ -668,7 +668,7 @@ Public NotInheritable Class DotPFunctions
                     value = Trim(splitValue)
                     If String.IsNullOrEmpty(value) Then Continue For
 
-                    Dim fullName As String = attr.Name & "-" & value ' Can be [attrName]-[value]
+                    Dim fullName As String = GetLocationPrefix(attributeName) & attr.Name & "-" & value ' Can be [attrName]-[value]
                     SetDef(lineitem, fullName, "YES", dotPName) ' Piggy back on the next block of code by calling recursively
                 Next
 
@@ -761,6 +761,14 @@ Public NotInheritable Class DotPFunctions
             Throw
         End Try
     End Sub
+
+    Private Shared Function GetLocationPrefix(ByVal locationAndName As String) As String
+        Dim location As String = Nothing
+        Dim name As String = Nothing
+        SplitAttrLocationAndName(locationAndName, location, name)
+        If String.IsNullOrEmpty(location) Then Return String.Empty
+        Return location & ":"
+    End Function
 
 #End Region
 
