@@ -210,7 +210,7 @@ Public NotInheritable Class DrawingFunctions
 
 
                     Dim matchingFirstRowItem = (From c As ILineItem In sublineitems
-                                                Where c.MullPosition.Equals(searchCriteria)).FirstOrDefault()
+                                                Where String.Equals(c.MullPosition, searchCriteria)).FirstOrDefault()
                     ' When the previous row has no unit with that code, this unit keeps its
                     ' position.
                     If matchingFirstRowItem IsNot Nothing Then
@@ -250,7 +250,7 @@ Public NotInheritable Class DrawingFunctions
             Exit Sub
         End If
 
-        numOfRows = Val(lineitem.MullSubLines.Max(Function(x) x.MullPosition(0)))
+        numOfRows = Asc(lineitem.MullSubLines.Max(Function(x) x.MullPosition(0))) - _baseRow + 1
         ' Highest column character as a number, for example '3' gives 3.
         numOfColumns = Char.GetNumericValue(lineitem.MullSubLines.Max(Function(x) x.MullPosition(1)))
 
@@ -272,8 +272,8 @@ Public NotInheritable Class DrawingFunctions
         sortedMaxYPosition = lineitem.MullSubLines.OrderBy(Function(y) y.PositionY).
                                 ThenBy(Function(x) x.PositionX).ToList()
 
-        lowestPositionYs = sortedPosY.Min(Function(sl) sl.PositionY)
-        largestHeight = sortedMaxYPosition.Max(Function(sl) sl.PositionY + sl.GetHeight(IMullValidationRules.MeasurementUnits.Inches))
+        lowestPositionYs = sortedPosY.Min(Function(sl) sl.PositionY - sl.GetHeight(IMullValidationRules.MeasurementUnits.Inches))
+        largestHeight = sortedMaxYPosition.Max(Function(sl) sl.PositionY)
         largestWidths = sortedMaxYPosition.Max(Function(sl) sl.PositionX + sl.GetWidth(IMullValidationRules.MeasurementUnits.Inches))
         lowestPositionX = sortedMaxYPosition.Min(Function(sl) sl.PositionX)
 
@@ -281,18 +281,18 @@ Public NotInheritable Class DrawingFunctions
         ' Example: units at X 0 with width 36 and at X 36.1 with width 24 give a width of 60.1.
         mullWidth = largestWidths - lowestPositionX
 
-        'check to see if there are overmulls located vertically, if so then increase the mullheight
+        'check to see if there are overmulls located side by side in a row, if so then increase the mullwidth
         Dim collection As IEnumerable(Of IGrouping(Of Char, ILineItem)) = lineitem.MullSubLines.GroupBy(Function(z) z.MullPosition(0))
         Dim totalVerticalHeights As Double = 0
         Dim totalHorizontalWidths As Double = 0
 
         For Each groupItem As IGrouping(Of Char, ILineItem) In collection
             If groupItem.Count > 1 Then
-                totalVerticalHeights = groupItem.Sum(Function(h) h.GetHeight(IMullValidationRules.MeasurementUnits.Inches))
-                totalVerticalHeights = totalVerticalHeights + ((groupItem.Count - 1) * totalHorizontalWidths)
+                Dim rowWidths As Double = groupItem.Sum(Function(w) w.GetWidth(IMullValidationRules.MeasurementUnits.Inches))
+                rowWidths = rowWidths + ((groupItem.Count - 1) * totalHorizontalWidths)
 
-                If totalVerticalHeights > mullHeight Then
-                    mullHeight = totalVerticalHeights
+                If rowWidths > mullWidth Then
+                    mullWidth = rowWidths
                 End If
             End If
         Next
