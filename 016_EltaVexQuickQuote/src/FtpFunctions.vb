@@ -229,7 +229,7 @@ Partial Public NotInheritable Class FtpFunctions
 
       Using responseStream As Stream = ftpResponse.GetResponseStream()
 
-        Using reader As New StreamReader(responseStream)
+        Using reader As New StreamReader(responseStream, System.Text.Encoding.Default)
 
           contents = reader.ReadToEnd()
           reader.Close()
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class FtpFunctions
 
       End Using
 
-      My.Computer.FileSystem.WriteAllText(filePath, contents, False)
+      My.Computer.FileSystem.WriteAllText(filePath, contents, False, System.Text.Encoding.Default)
       Return True
 
     Catch ex As Exception
