@@ -446,7 +446,7 @@ Public NotInheritable Class FtpToEltaVex
         RaiseEvent SendUpdate(Me, New FtpToEltaVexSendUpdateEventArgs(ftpFile.FilePath, FtpToEltaVexSendUpdateEventArgs.SendStatusTypes.Failed))
       End If
 
-      Return True
+      Return hasSentFile
 
     Catch ex As Exception
 
