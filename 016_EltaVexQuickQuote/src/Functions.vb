@@ -1090,7 +1090,7 @@ SafeExit:
 
     'loop through string until value changes from a space
     For i = 0 To value.Length - 1
-      If i > Len(value) Then
+      If i >= Len(value) Then
         Exit For
       End If
 
@@ -1357,10 +1357,10 @@ SafeExit:
   End Function
 
   ''' <summary>
-  ''' Split arrays are cached per list text, and the key ignores case, so lists that differ only in
-  ''' case share one array. The arrays are shared between callers and must not be changed.
+  ''' Split arrays are cached per delimiter and list text, and the key is case-sensitive. The
+  ''' arrays are shared between callers and must not be changed.
   ''' </summary>
-  Private Shared m_entryCache As New System.Collections.Generic.Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
+  Private Shared m_entryCache As New System.Collections.Generic.Dictionary(Of String, String())(StringComparer.Ordinal)
 
   <MethodImpl(MethodImplOptions.NoInlining Or MethodImplOptions.NoOptimization)>
   Public Overloads Shared Function TitanEntry(element As Integer, list As String, delimiter As Char) As String
@@ -1373,9 +1373,9 @@ SafeExit:
     Dim elements() As String = Nothing
     ' The dictionary is shared by all threads, so both lookup and add stay inside the lock.
     SyncLock m_entryCache
-      If Not m_entryCache.TryGetValue(list, elements) Then
+      If Not m_entryCache.TryGetValue(CStr(delimiter) & list, elements) Then
         elements = list.Split(delimiter)
-        m_entryCache.Add(list, elements)
+        m_entryCache.Add(CStr(delimiter) & list, elements)
       End If
     End SyncLock
     If elements Is Nothing OrElse elements.Length = 0 Then Return String.Empty

@@ -10,4 +10,9 @@ Public Class CoreFunctionsTests
         Assert.Equal("-1 1/4", ConversionFunctions.ConvertValueToFraction(-1.25))
     End Sub
 
+    <Fact>
+    Public Sub SpacedDashSizeIsASize()
+        Assert.True(Functions.IsSize("1 - 1/2"))
+    End Sub
+
 End Class
