@@ -958,7 +958,7 @@ ERROR_HANDLER:
           End If
 
           h3 = netrad - uoffset
-          hh2 = netrad + uoffset
+          hh2 = netrad2 - uoffset
           rad = h3 * osm_ang * (3.14159 / 180)
           sexrad = hh2 * osm_ang * (3.14159 / 180)
 
