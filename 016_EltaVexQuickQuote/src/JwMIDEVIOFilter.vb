@@ -268,8 +268,8 @@ ErrorHandler:
   End Property
 
   ''' <summary>
-  ''' Unlike the other setters, the construction and building type setters do not set the dirty
-  ''' flag, so changing only them does not make Save write.
+  ''' Like the other setters, the construction and building type setters set the dirty flag, so
+  ''' changing only them makes Save write.
   ''' </summary>
   Private Property ConstructionType() As OrderEngine.ConstructionTypes Implements IFilter.ConstructionType
     Get
@@ -277,6 +277,7 @@ ErrorHandler:
     End Get
     Set(ByVal value As OrderEngine.ConstructionTypes)
       m_constructionType = value
+      mbIsDirty = True
     End Set
   End Property
 
@@ -286,6 +287,7 @@ ErrorHandler:
     End Get
     Set(ByVal value As OrderEngine.BuildingTypes)
       m_BuildingType = value
+      mbIsDirty = True
     End Set
   End Property
 

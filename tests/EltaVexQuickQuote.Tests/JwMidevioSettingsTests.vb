@@ -66,6 +66,24 @@ Public Class JwMidevioSettingsTests
     End Sub
 
     <Fact>
+    Public Sub AFilterWhoseConstructionTypeAloneChangedIsSaved()
+        Dim configuration As New JwMidevioConfig()
+        Dim iniPath As String = Path.Combine(configuration.ApplicationDataFolder, "MIDEVIO.INI")
+        Dim first As ISettings = Start(configuration)
+        first.Filters("Custom").Customer = "Smith"
+        first.Filters.Save(iniPath)
+
+        Dim second As ISettings = Start(configuration)
+        second.Filters("Custom").ConstructionType = OrderEngine.ConstructionTypes.NewConstruction
+        second.Filters.Save(iniPath)
+
+        Dim again As IFilter = Start(configuration).Filters("Custom")
+
+        Assert.Equal("Smith", again.Customer)
+        Assert.Equal(OrderEngine.ConstructionTypes.NewConstruction, again.ConstructionType)
+    End Sub
+
+    <Fact>
     Public Sub WritingNoKeyRemovesTheWholeSectionAndLeavesTheOthers()
         Dim configuration As New JwMidevioConfig()
         Dim iniPath As String = Path.Combine(configuration.ApplicationDataFolder, "MIDEVIO.INI")
