@@ -664,6 +664,7 @@ Public Class JwMidevioSettings : Implements ISettings
         End Get
         Set(value As Boolean)
             m_autoDownloadUpdates = value
+            IniFunctions.WriteIniString(c_SECTION_USERINFO, c_KEY_AUTODOWNLOADUPDATES, CInt(m_autoDownloadUpdates).ToString(), m_iniFilePath)
         End Set
     End Property
 

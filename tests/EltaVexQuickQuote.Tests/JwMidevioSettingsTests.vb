@@ -84,6 +84,16 @@ Public Class JwMidevioSettingsTests
     End Sub
 
     <Fact>
+    Public Sub TheAutomaticUpdateDownloadTurnedOffStaysOffAfterARestart()
+        Dim configuration As New JwMidevioConfig()
+        Dim first As ISettings = Start(configuration)
+        Assert.True(first.AutoDownloadUpdates)
+        first.AutoDownloadUpdates = False
+
+        Assert.False(Start(configuration).AutoDownloadUpdates)
+    End Sub
+
+    <Fact>
     Public Sub WritingNoKeyRemovesTheWholeSectionAndLeavesTheOthers()
         Dim configuration As New JwMidevioConfig()
         Dim iniPath As String = Path.Combine(configuration.ApplicationDataFolder, "MIDEVIO.INI")
