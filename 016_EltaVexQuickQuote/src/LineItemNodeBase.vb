@@ -22,11 +22,11 @@ Public Class LineItemNodeBase
     End Property
 
 #Region "equals and hashcode implementations"
-    Public Overloads Function Equals(rhs As Object) As Boolean
+    Public Overrides Function Equals(rhs As Object) As Boolean
         Return Me.Equals(Me, rhs)
     End Function
 
-    Public Overloads Function GetHashCode() As Integer
+    Public Overrides Function GetHashCode() As Integer
         Return Me.GetHashCode(Me)
     End Function
 
