@@ -113,6 +113,7 @@ Namespace MaskTesting
                 Dim i As Integer
                 For i = 0 To values.Length - 1
                     Dim cleanValue As String = values(i).Trim()
+                    values(i) = cleanValue
                     If Not String.IsNullOrEmpty(cleanValue) Then
                         If m_trimLeadingZeros Then
                             'This is to specifically handle mask checks on attributes where leading zeros are being added.
