@@ -76,7 +76,7 @@ Namespace MaskTesting
                         If TryParseBooleanMaskToken(rawToken, t) Then
                             tokenList.Add(t)
                             If Not t.IsValid Then
-                                m_logger.Warn("Token '{0}' of mask '{1}' is invalid: {2}.  The mask will evaluate to false.", rawToken, maskText)
+                                m_logger.Warn("Token '{0}' of mask '{1}' is invalid.  The mask will evaluate to false.", rawToken, maskText)
                             End If
                         End If
                     Next i
@@ -120,7 +120,13 @@ Namespace MaskTesting
                         ' The date is parsed once with the standard culture, and the parsed date
                         ' is then cached with the token.
                         If String.Equals(name, "TODAY", StringComparison.OrdinalIgnoreCase) Then
-                            token = New BooleanMaskTokenDate(tokenText, operType, DateTime.Parse(value, ConversionFunctions.StandardCultureInfo))
+                            Dim parsedDate As DateTime
+                            If DateTime.TryParse(value, ConversionFunctions.StandardCultureInfo, System.Globalization.DateTimeStyles.None, parsedDate) Then
+                                token = New BooleanMaskTokenDate(tokenText, operType, parsedDate)
+                            Else
+                                Dim msg As String = "The date in the mask token could not be parsed: " & tokenText
+                                m_logger.Warn(msg)
+                            End If
                         Else
                             token = New BooleanMaskTokenString(tokenText, name, operType, value)
                         End If
