@@ -926,10 +926,10 @@ ErrHandler:
             On Error GoTo ErrHandler
 
             node = FindXmlNode(parentNode, name)
-            tempValue = value.ToString
+            tempValue = value.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             ' An existing element is updated in place. A new one is preceded by AddCrlfToXml at
-            ' indentLevel. The number text follows the current culture's format.
+            ' indentLevel. The number text uses the invariant culture's format.
             If node Is Nothing Then
                 AddCrlfToXml(parentNode.OwnerDocument, parentNode, indentLevel)
                 AddNode(parentNode.OwnerDocument, parentNode, name, tempValue)
