@@ -241,6 +241,7 @@ errH:
             If fc IsNot Nothing Then
                 Dim node As XmlNode = fc.GetMeasurementNode
                 XmlFunctions.SetAttribute(fc.Document, node, "Measured", "False")
+                detail.PerfectFitData = fc.GetMeasurementData
             End If
 
             Exit Sub
