@@ -136,6 +136,9 @@ ErrorHandler:
 
 ErrorHandler:
       If HuntERR31.HuntERR31.ErrMustStop() Then Resume
+      If progressForm IsNot Nothing Then
+        progressForm.Close()
+      End If
       HuntERR31.HuntERR31.ErrorIn("FileImportHiMark.UpdateDetailsFromData(quote,progressForm,measuredDoorCodes,notMeasuredDoorCodes)", New Object() {quote, progressForm, measuredDoorCodes, notMeasuredDoorCodes}, 43, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
