@@ -607,7 +607,7 @@ ErrorHandler:
             Dim node As XmlNode = MeasurementXmlFunctions.FindXmlNode(parentNode, name)
             ' Five decimal places, half to even, keep the 0.0001 offsets from
             ' TranslateHiMarkMeasurementsToJw: 80 - 0.0001 is stored as 79.9999.
-            Dim inchStr As String = Math.Round(value, 5, MidpointRounding.ToEven).ToString()
+            Dim inchStr As String = Math.Round(value, 5, MidpointRounding.ToEven).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
             ' An absent node is added with its value in a Value attribute; an existing one has
             ' only that attribute replaced.
