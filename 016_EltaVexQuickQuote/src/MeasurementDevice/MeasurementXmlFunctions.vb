@@ -12,9 +12,8 @@ Friend NotInheritable Class MeasurementXmlFunctions
   End Sub
 
   ''' <summary>
-  ''' The "//" path searches the whole document from the root, not only below parentNode, so the
-  ''' first match anywhere wins. An element named nodeName takes precedence over a Text element with
-  ''' that Name.
+  ''' Only direct children of parentNode are searched, so the first matching child wins. An element
+  ''' named nodeName takes precedence over a Text element with that Name.
   ''' </summary>
   Public Shared Function FindXmlNode(ByVal parentNode As XmlNode, ByVal nodeName As String) As XmlNode
     On Error GoTo ErrHandler
@@ -22,12 +21,12 @@ Friend NotInheritable Class MeasurementXmlFunctions
     Dim foundNode As XmlNode = Nothing
 
     'check for node
-    foundNode = parentNode.SelectSingleNode("//" & nodeName)
+    foundNode = parentNode.SelectSingleNode("./" & nodeName)
 
     'check for text node
     If foundNode Is Nothing Then
-      ' Tried only when no element with that name exists anywhere in the document.
-      foundNode = parentNode.SelectSingleNode(String.Format("//Text[@Name='{0}']", nodeName))
+      ' Tried only when no child element with that name exists under parentNode.
+      foundNode = parentNode.SelectSingleNode(String.Format("./Text[@Name='{0}']", nodeName))
     End If
 
     Return foundNode
@@ -53,7 +52,7 @@ ErrHandler:
   End Sub
 
   ''' <summary>
-  ''' An existing node is updated in place wherever the search found it; otherwise a new Text
+  ''' An existing child of parentNode is updated in place; otherwise a new Text
   ''' element is appended under parentNode. Example: nodeName "Width", value "900" and no match adds
   ''' a Text element with Name "Width" and text 900.
   ''' </summary>
@@ -81,8 +80,8 @@ ErrHandler:
   End Sub
 
   ''' <summary>
-  ''' Removes only the first match. RemoveChild throws ArgumentException unless the match is a
-  ''' direct child of parentNode, so callers must pass the node's actual parent.
+  ''' Removes only the first match. Only direct children of parentNode are searched, so the match
+  ''' is always one that RemoveChild can remove.
   ''' </summary>
   Public Shared Sub RemoveNode(ByVal parentNode As XmlNode, ByVal nodeName As String)
     On Error GoTo ErrHandler
