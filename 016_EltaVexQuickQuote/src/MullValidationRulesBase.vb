@@ -639,10 +639,10 @@ ErrorHandler:
 	Protected Overridable Function GetUnitHeight(ByVal lineItem As ILineItem, ByVal units As IMullValidationRules.MeasurementUnits, ByVal isDrawing As Boolean) As Double Implements IMullValidationRules.GetUnitHeight
 
 		If m_specialRules IsNot Nothing Then
-			Return m_specialRules.GetUnitHeight(lineItem, IMullValidationRules.MeasurementUnits.Inches, isDrawing)
+			Return m_specialRules.GetUnitHeight(lineItem, units, isDrawing)
 		End If
 
-		Return GetUnitHeight(lineItem, IMullValidationRules.MeasurementUnits.Inches)
+		Return GetUnitHeight(lineItem, units)
 	End Function
 
 #Region " GetUnitWidth "
@@ -935,7 +935,7 @@ ErrorHandler:
 
 		Dim sAtrrValue As String = String.Empty
 
-		For Each lineItem As ILineItem In mrMainLineItem.MullSubLines
+		For Each lineItem As ILineItem In mainLineItem.MullSubLines
 			DotPFunctions.GetChar(lineItem, attrName, sAtrrValue)
 			' Returns True at the first subline whose value matches. Returns False when none
 			' matches or there are no sublines.
