@@ -87,25 +87,25 @@ Public Class PerformanceCounterManager
   ''' </summary>
   Public Overridable Sub IncrementCounter(ByVal name As String)
     If m_countersEnabled Then
-      Dim counter As New PerformanceCounter(Category, name, False)
-
-      counter.Increment()
+      Using counter As New PerformanceCounter(Category, name, False)
+        counter.Increment()
+      End Using
     End If
   End Sub
 
   Public Overridable Sub DecrementCounter(ByVal name As String)
     If m_countersEnabled Then
-      Dim counter As New PerformanceCounter(Category, name, False)
-
-      counter.Decrement()
+      Using counter As New PerformanceCounter(Category, name, False)
+        counter.Decrement()
+      End Using
     End If
   End Sub
 
   Public Overridable Sub ResetCounter(ByVal name As String)
     If m_countersEnabled Then
-      Dim counter As New PerformanceCounter(Category, name, False)
-
-      counter.RawValue = 0
+      Using counter As New PerformanceCounter(Category, name, False)
+        counter.RawValue = 0
+      End Using
     End If
   End Sub
 
