@@ -53,7 +53,7 @@ Public Class PickOptionListHeader
 
     Public Function CheckIfExcluded(lineitem As Interfaces.Attributer.ILineItem, ByRef excludingType As String, ByRef excludingMask As String) As Boolean Implements Interfaces.Model.IPickOptionListHeader.CheckIfExcluded
         If lineitem Is Nothing Then
-            Return True
+            Return False
         End If
 
         ' A Nothing result from GetMaskList is not cached, so mask text that fails to parse is
