@@ -11,7 +11,7 @@ Public NotInheritable Class ResponseStringFunctions
 #Region " Original code from AttirbuteParsing.AttrPrs - processes attributes "
 
     ' The following two variables are used to process attribute code
-    Private Shared ReadOnly ATTRPRS_OPER_LIST() As String = {"==", "?=", "|=", ">=", "<=", "<>", "=", ">", "<", ":=", ":-"}
+    Private Shared ReadOnly ATTRPRS_OPER_LIST() As String = {"==", "?=", "|=", ">=", "<=", "<>", ":=", "=", ">", "<", ":-"}
 
     ''' <summary>
     ''' Splits around the first operator of ATTRPRS_OPER_LIST that occurs anywhere in the
