@@ -25,6 +25,7 @@ Public Class RuleDetail
     Private m_rules As List(Of IRuleDetail)
     Private m_values As List(Of IRuleValue)
     Private m_masks As List(Of MaskBase) = Nothing
+    Private ReadOnly m_masksLock As New Object()
 
     Public Sub New(ByVal dataManager As IDataManager,
                    ByVal ruleId As Integer,
@@ -120,7 +121,7 @@ Public Class RuleDetail
     ''' masks Nothing. Parsing happens inside the lock, so concurrent callers share one list.
     ''' </summary>
     Private Function GetMasks() As List(Of MaskBase)
-        SyncLock m_condition
+        SyncLock m_masksLock
             If (m_masks Is Nothing) AndAlso (Not String.IsNullOrEmpty(m_condition)) Then
                 m_masks = GetMaskList("e", m_condition)
             End If
