@@ -244,7 +244,7 @@ Public NotInheritable Class RuleFunctions
         'Check the cache first
         SyncLock (m_cacheMidevioVisibleRuleValues)
             If (m_cacheMidevioVisibleRuleValues.TryGetValue(ruleInputKey, display)) Then
-                Return True
+                Return Not String.IsNullOrEmpty(display)
             End If
 
             Dim specifyCode As String = String.Empty
@@ -319,7 +319,7 @@ Public NotInheritable Class RuleFunctions
             If (m_cacheMidevioPrintRuleValues.TryGetValue(ruleInputKey, ruleValues)) Then
                 printLineNo = ruleValues.LineNo
                 printSeqNo = ruleValues.SeqNo
-                Return True
+                Return Not (String.IsNullOrEmpty(printLineNo) AndAlso String.IsNullOrEmpty(printSeqNo))
             End If
 
             Dim ruleValueList As New List(Of RulesProcessing.RuleValueData)
@@ -372,7 +372,7 @@ Public NotInheritable Class RuleFunctions
         'Check the cache first
         SyncLock (m_cacheAlternateDescriptionValues)
             If (m_cacheAlternateDescriptionValues.TryGetValue(ruleInputKey, display)) Then
-                Return True
+                Return Not String.IsNullOrEmpty(display)
             End If
 
             Dim specifyCode As String = String.Empty
