@@ -342,7 +342,7 @@ Namespace RulesProcessing
           If (IsNumeric(strValue)) Then
             ' Halves round away from zero, so 2.5 gives 3 and -2.5 gives -3. Values beyond the
             ' Integer range make CInt throw OverflowException.
-            nIntegerValue = CInt(Math.Round(Convert.ToDecimal(strValue), MidpointRounding.AwayFromZero))
+            nIntegerValue = CInt(Math.Round(Convert.ToDecimal(strValue, ConversionFunctions.StandardCultureInfo), MidpointRounding.AwayFromZero))
             vocAttrValue = nIntegerValue.ToString(ConversionFunctions.StandardCultureInfo)
           Else
             lrc = String.Format("ERROR:Integer Function cannot convert expression '{0}' value '{1}'.", Expr, strValue)
