@@ -69,15 +69,17 @@ Namespace RulesProcessing
 
 						' Check one match
 						If RuleDetailMatchList.Count > 0 Then
-							' Exit For leaves only the detail loop. Because the match list stays
-							' filled, each later header processes just its first detail before
-							' exiting again.
+							' Exit For leaves the detail loop; the header loop is left below.
 							If oneMatch Then
 								Exit For
 							End If
 						End If
 
 					Next ' Next detail
+
+					If oneMatch AndAlso RuleDetailMatchList.Count > 0 Then
+						Exit For
+					End If
 
 				Next ' Next header
 
@@ -152,7 +154,10 @@ Namespace RulesProcessing
 						' Process values based on type
 						Dim sourceValue = value.Value
 						Dim sourceAttribute As EltaVex.QuickQuote.Interfaces.Attributer.IAttribute = Nothing
-						errStr = ProcessValues(dataManager, ruleData, value.TypeValue, sourceValue, sourceAttribute)
+						Dim valueErr = ProcessValues(dataManager, ruleData, value.TypeValue, sourceValue, sourceAttribute)
+						If String.IsNullOrEmpty(errStr) Then
+							errStr = valueErr
+						End If
 
 						' RuleValueToProcess is already in ruleValues, so these assignments update
 						' that list entry.
