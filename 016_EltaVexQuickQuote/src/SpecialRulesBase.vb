@@ -296,11 +296,11 @@ Public MustInherit Class SpecialRulesBase
                 ' feeds this lookup and is not part of the test, so a later call for the same
                 ' customer with another entityID reuses the cached list.
                 sChargeCustOnCust = m_dataManager.GetChargeCustForCustNo(customerID, entityID)
-                sPreviousCustomerNo = customerID
                 ' The excluded list is fetched with both the customer number and the charge
                 ' customer found above, which is why the charge-customer lookup has to come
                 ' first.
                 sExcludedGenerics = m_dataManager.GetExcludedGenericsByCustomer(customerID, sChargeCustOnCust)
+                sPreviousCustomerNo = customerID
             End If
 
             ''Generic allowed unless found in the excluded generics list 
@@ -421,7 +421,7 @@ ErrHandler:
     End Function
 
     Protected Overridable Function GetUnitHeight(ByVal detail As EltaVex.QuickQuote.Interfaces.OrderEngine.IDetail, ByVal units As IMullValidationRules.MeasurementUnits, ByVal drawing As Boolean) As Double Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.GetUnitHeight
-        Return GetUnitHeight(detail, IMullValidationRules.MeasurementUnits.Inches)
+        Return GetUnitHeight(detail, units)
     End Function
 
     Protected Overridable Function GetUnitWidth(ByVal detail As EltaVex.QuickQuote.Interfaces.OrderEngine.IDetail) As Double Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.GetUnitWidth
