@@ -412,7 +412,7 @@ Public NotInheritable Class StringFunctions
                 delimiterIndex = pair.IndexOf(keyValueDelimiter)
                 If delimiterIndex > -1 Then
                     key = pair.Substring(0, delimiterIndex)
-                    valueText = pair.Substring(delimiterIndex + 1)
+                    valueText = pair.Substring(delimiterIndex + keyValueDelimiter.Length)
                     If Not String.IsNullOrEmpty(valueText) AndAlso IsNumeric(valueText) Then
                         amount = CSng(valueText)
                     Else
@@ -421,7 +421,11 @@ Public NotInheritable Class StringFunctions
                     If Not result.ContainsKey(key) Then
                         result.Add(key, amount)
                     ElseIf key.StartsWith("Error", StringComparison.OrdinalIgnoreCase) Then
-                        result.Add(key & Now.Ticks, amount)
+                        Dim suffix As Long = Now.Ticks
+                        While result.ContainsKey(key & suffix)
+                            suffix += 1
+                        End While
+                        result.Add(key & suffix, amount)
                     Else
                         result(key) += amount
                     End If
@@ -449,7 +453,7 @@ Public NotInheritable Class StringFunctions
             Else
                 result.Add(dataString.Substring(startIndex))
             End If
-            startIndex = foundIndex + 1
+            startIndex = foundIndex + Math.Max(delimiter.Length, 1)
         End While
         Return result
     End Function
