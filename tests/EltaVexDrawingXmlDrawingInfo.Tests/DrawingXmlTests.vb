@@ -33,6 +33,23 @@ Public Class DrawingXmlTests
     End Sub
 
     <Fact>
+    Public Sub AristocratBarsRunInwardFromTheBorderAtTopAndBottomAsAtTheSides()
+        ' The left lite (2 to 17.5 wide, 2 to 46 high) gets Aristocrat bars 1 wide, 3 in from its
+        ' edges: the bottom bar spans Y 5 to 6 and the top bar 42 to 43, inward like the side bars.
+        Dim xml As String = TwoLiteXml.Replace("<position>Left</position><openingWidth>18</openingWidth><openingHeight>48</openingHeight><barType>None</barType>",
+            "<position>Left</position><openingWidth>18</openingWidth><openingHeight>48</openingHeight><barType>Aristocrat</barType><barWidth>1</barWidth><borderWidth>3</borderWidth>")
+        Assert.NotEqual(TwoLiteXml, xml)
+        Using box As New System.Windows.Forms.PictureBox With {.Width = 300, .Height = 200}
+            Assert.True(EltaVex.QuickQuote.UIManager.QQDrawFunctions.DrawXmlToPictureBox(box, xml))
+
+            Dim picture As System.Drawing.Bitmap = DirectCast(box.Image, System.Drawing.Bitmap)
+            Dim drawn = Function(inchX As Double, inchY As Double) picture.GetPixel(CInt(inchX * 200 / 48), CInt(200 - inchY * 200 / 48)).A <> 0
+            Assert.True(drawn(5, 5)) : Assert.True(drawn(5, 6))
+            Assert.True(drawn(5, 43)) : Assert.True(drawn(5, 42))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DrawingXmlThatBreaksTheSchemaIsRefused()
         Dim badXml As String = TwoLiteXml.Replace("<width>36</width>", "<width>wide</width>")
         Assert.Throws(Of DataFormatException)(Function() EltaVex.Drawing.XmlDrawingInfo.XmlDrawingInfo.CreateDrawingInfo(badXml))

@@ -117,17 +117,17 @@ Friend Class AristocratRectangle
                           Bounds.X + Bounds.Width,
                           innerRecYCoord)
                 .DrawLine(Bounds.X,
-                          innerRecYCoord - (m_barWidth / 2),
+                          innerRecYCoord + m_barWidth,
                           Bounds.X + Bounds.Width,
-                          innerRecYCoord - (m_barWidth / 2))
+                          innerRecYCoord + m_barWidth)
                 .DrawLine(Bounds.X,
                           innerRecYCoord + innerRecHeight,
                           Bounds.X + Bounds.Width,
                           innerRecYCoord + innerRecHeight)
                 .DrawLine(Bounds.X,
-                          innerRecYCoord + innerRecHeight + (m_barWidth / 2),
+                          innerRecYCoord + innerRecHeight - m_barWidth,
                           Bounds.X + Bounds.Width,
-                          innerRecYCoord + innerRecHeight + (m_barWidth / 2))
+                          innerRecYCoord + innerRecHeight - m_barWidth)
 
                 ' Only wide openings get short vertical pieces at mid-width linking the outer top
                 ' and bottom to the horizontal bars.
