@@ -237,24 +237,24 @@ Namespace Decorators
                     Dim litesLine As New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
 
                     ' Only the first edge of a bar picks the branch, and the second edge reuses it
-                    ' even if it crosses a threshold. A Y exactly equal to either threshold
-                    ' matches no branch, so that bar is left out.
+                    ' even if it crosses a threshold. A Y exactly equal to a threshold takes
+                    ' a branch that ends on the side line with that threshold.
                     If litesLine.P1.Y > topLineY AndAlso litesLine.P1.Y > topCircleY Then
                         litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineCircleSegmentIntersection(litesLine, topCircle)(1)))
                         units += barWidth
                         litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
                         litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineCircleSegmentIntersection(litesLine, topCircle)(1)))
-                    ElseIf litesLine.P1.Y > topLineY AndAlso litesLine.P1.Y < topCircleY Then
+                    ElseIf litesLine.P1.Y > topLineY AndAlso litesLine.P1.Y <= topCircleY Then
                         litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineLineIntersection(litesLine, circList2, False)))
                         units += barWidth
                         litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
                         litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineLineIntersection(litesLine, circList2, False)))
-                    ElseIf litesLine.P1.Y < topLineY AndAlso litesLine.P1.Y > topCircleY Then
+                    ElseIf litesLine.P1.Y <= topLineY AndAlso litesLine.P1.Y > topCircleY Then
                         litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineLineIntersection(litesLine, circList, False)))
                         units += barWidth
                         litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
                         litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineLineIntersection(litesLine, circList, False)))
-                    ElseIf litesLine.P1.Y < topLineY AndAlso litesLine.P1.Y < topCircleY Then
+                    ElseIf litesLine.P1.Y <= topLineY AndAlso litesLine.P1.Y <= topCircleY Then
                         ' When Y is below both thresholds, both ends land on the side lines.
                         litesList.Add(New LineSegment(Calc.LineLineIntersection(litesLine, circList, False), Calc.LineLineIntersection(litesLine, circList2, False)))
                         units += barWidth
