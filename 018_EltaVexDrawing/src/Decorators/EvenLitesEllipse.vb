@@ -184,7 +184,7 @@ Namespace Decorators
             For i As Integer = 0 To litesHigh - 2
                temp = (bounds.Height * (i + 1) / litesHigh) - (barWidth / 2)
                ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-               ' The first edge's Y picks the case for both edges of the bar. Past both sides'
+               ' The first edge's Y picks the case for the first edge, and the second edge picks its own. Past both sides'
                ' larger Y the bar spans the ellipse, past one it runs from the ellipse to the
                ' other side, and past neither it runs side to side.
                If ray.P1.Y > highestY And ray.P1.Y > highestY2 Then
@@ -193,31 +193,28 @@ Namespace Decorators
                   retval(count) = New LineSegment(points(0), points(1))
                   count += 1 : temp += barWidth
                   ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  points = ellipse.IntersectsLine(ray)
-                  retval(count) = New LineSegment(points(0), points(1))
+                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
                   count += 1
-               ElseIf ray.P1.Y > highestY And ray.P1.Y < highestY2 Then
+               ElseIf ray.P1.Y > highestY And ray.P1.Y <= highestY2 Then
                   points = ellipse.IntersectsLine(ray)
                   retval(count) = New LineSegment(points(0), Calc.LineLineIntersection(ray, verticalLineRight, False))
                   count += 1 : temp += barWidth
                   ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  points = ellipse.IntersectsLine(ray)
-                  retval(count) = New LineSegment(points(0), Calc.LineLineIntersection(ray, verticalLineRight, False))
+                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
                   count += 1
-               ElseIf ray.P1.Y < highestY And ray.P1.Y > highestY2 Then
+               ElseIf ray.P1.Y <= highestY And ray.P1.Y > highestY2 Then
                   points = ellipse.IntersectsLine(ray)
                   retval(count) = New LineSegment(points(0), Calc.LineLineIntersection(ray, verticalLineLeft, False))
                   count += 1 : temp += barWidth
                   ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  points = ellipse.IntersectsLine(ray)
-                  retval(count) = New LineSegment(points(0), Calc.LineLineIntersection(ray, verticalLineLeft, False))
+                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
                   count += 1
-               ElseIf ray.P1.Y < highestY And ray.P1.Y < highestY2 Then
+               ElseIf ray.P1.Y <= highestY And ray.P1.Y <= highestY2 Then
                   'no intersections with line just connect the 2 points to vertical lines with horizontal lines.
                   retval(count) = New LineSegment(Calc.LineLineIntersection(ray, verticalLineLeft, False), Calc.LineLineIntersection(ray, verticalLineRight, False))
                   count += 1 : temp += barWidth
                   ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  retval(count) = New LineSegment(Calc.LineLineIntersection(ray, verticalLineLeft, False), Calc.LineLineIntersection(ray, verticalLineRight, False))
+                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
                   count += 1
                End If
             Next i
@@ -237,6 +234,22 @@ Namespace Decorators
          ' The array is copied into a new list.
          Return New List(Of Curve)(retval)
 
+      End Function
+
+      Private Shared Function CreateBarEdge(ByVal ray As LineSegment, ByVal ellipse As EllipseSegment, ByVal leftLine As LineSegment, ByVal rightLine As LineSegment, ByVal highestY As Double, ByVal highestY2 As Double) As LineSegment
+         Dim points() As PointF
+         If ray.P1.Y > highestY And ray.P1.Y > highestY2 Then
+            points = ellipse.IntersectsLine(ray)
+            Return New LineSegment(points(0), points(1))
+         ElseIf ray.P1.Y > highestY Then
+            points = ellipse.IntersectsLine(ray)
+            Return New LineSegment(points(0), Calc.LineLineIntersection(ray, rightLine, False))
+         ElseIf ray.P1.Y > highestY2 Then
+            points = ellipse.IntersectsLine(ray)
+            Return New LineSegment(points(0), Calc.LineLineIntersection(ray, leftLine, False))
+         Else
+            Return New LineSegment(Calc.LineLineIntersection(ray, leftLine, False), Calc.LineLineIntersection(ray, rightLine, False))
+         End If
       End Function
    End Class
 
