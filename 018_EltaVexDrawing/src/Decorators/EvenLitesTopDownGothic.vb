@@ -26,8 +26,9 @@ Namespace Decorators
     End Sub
 #End Region
     Private Sub CreateLines(ByVal dloInfo As DrawingElementInfo.DLOInfo)
-      ' Band of height TopDownDimension that ends at Bounds.Top. Example: Top 100 and
-      ' TopDownDimension 40 give a band from Y 60 to 100.
+      ' Band of height TopDownDimension that ends at Bounds.Top, so it runs down from the top of
+      ' the opening (Y grows upward). Example: Top 100 and TopDownDimension 40 give a band from
+      ' Y 60 to 100.
       Dim currentSize As New RectangleF(Bounds.X, Bounds.Top - dloInfo.TopDownDimension, Bounds.Width, dloInfo.TopDownDimension)
 
       m_drawingPath = CreateEvenLites(dloInfo.LitesWide, dloInfo.LitesHigh, dloInfo.BarWidth, currentSize, Me.DLOCurves) 'pass the configuration to the common method
@@ -71,15 +72,15 @@ Namespace Decorators
         BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
         ' Edges past the left bar's P1.Y end on the arcs; the others end on the straight side
         ' bars.
-        If bounds.Bottom + uplimit > LeftBar.P1.Y Then
+        If bounds.Y + uplimit > LeftBar.P1.Y Then
           IntersectorSquare(t) = New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, LeftArc)(0), Calc.LineCircleSegmentIntersection(BarsBoundry, RightArc)(0))
         Else
           IntersectorSquare(t) = New LineSegment(Calc.LineLineIntersection(BarsBoundry, LeftBar, False), Calc.LineLineIntersection(BarsBoundry, RightBar, False))
         End If
         t = t + 1
         uplimit = uplimit + barWidth
-        BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Bottom + uplimit, bounds.Right + 1, bounds.Bottom + uplimit)
-        If bounds.Bottom + uplimit > LeftBar.P1.Y Then
+        BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
+        If bounds.Y + uplimit > LeftBar.P1.Y Then
           IntersectorSquare(t) = New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, LeftArc)(0), Calc.LineCircleSegmentIntersection(BarsBoundry, RightArc)(0))
         Else
           IntersectorSquare(t) = New LineSegment(Calc.LineLineIntersection(BarsBoundry, LeftBar, False), Calc.LineLineIntersection(BarsBoundry, RightBar, False))
