@@ -89,10 +89,10 @@ Namespace Decorators
                         circleEdge = DirectCast(curves(dloIndex), CircleSegment)
                     ElseIf TypeOf curves(dloIndex) Is LineSegment Then
                         Dim tmpLine As LineSegment = DirectCast(curves(dloIndex), LineSegment)
-                        ' The Y values are rounded to whole numbers before comparing. So 9.6 and
-                        ' 10.4 both give 10 and count as horizontal, while 10.4 and 10.6 do not.
+                        ' A line whose Y values differ by less than one unit counts as horizontal.
+                        ' So 9.6 and 10.4 count as horizontal, and so do 10.4 and 10.6.
                         ' Every other line becomes sideEdge, and the last one wins.
-                        If Convert.ToInt32(tmpLine.P0.Y) = Convert.ToInt32(tmpLine.P1.Y) Then
+                        If Math.Abs(tmpLine.P0.Y - tmpLine.P1.Y) < 1 Then
                             horizontalEdge = tmpLine 'found the top edge
                         Else
                             sideEdge = tmpLine
@@ -185,7 +185,7 @@ Namespace Decorators
                         circleEdge = DirectCast(curves(dloIndex), CircleSegment)
                     ElseIf TypeOf curves(dloIndex) Is LineSegment Then
                         Dim tmpLine As LineSegment = DirectCast(curves(dloIndex), LineSegment)
-                        If Convert.ToInt32(tmpLine.P0.Y) = Convert.ToInt32(tmpLine.P1.Y) Then
+                        If Math.Abs(tmpLine.P0.Y - tmpLine.P1.Y) < 1 Then
                             topEdge = tmpLine 'found the top edge
                         Else
                             lineEdges(lineEdgeIndex) = tmpLine
