@@ -188,7 +188,7 @@ Namespace Drawings
           dloX = Bounds.Left + framingWidth
           dloY = Bounds.Bottom + framingWidth
           dloW = points(1).X - points(0).X
-          dloH = Bounds.Top - (2 * framingWidth)
+          dloH = Bounds.Height - (2 * framingWidth)
         Else
           ' The first opening's left side collapses to one corner point, so points(0) equals
           ' points(3) and three curves close it. The last opening mirrors this on the right, where
