@@ -105,7 +105,7 @@ Namespace Drawings
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.ArcExtended, archBounds, dloCurveList, topDLOInfo))
 
             'create the bottom left DLO
-            Dim dloBounds As New RectangleF(Me.Bounds.Left + framingWidth, Me.Bounds.Bottom + framingWidth, bottomLeftDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - mullionWidth - framingWidth)
+            Dim dloBounds As New RectangleF(Me.Bounds.Left + framingWidth, Me.Bounds.Bottom + framingWidth, bottomLeftDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - Me.Bounds.Bottom - mullionWidth - framingWidth)
             ' OpeningWidth runs from the outer frame edge to the mullion centre. The height stops
             ' a full mullion below dloArchHeight, which leaves a mullion centred on the shoulder
             ' line. With Bottom 0, shoulder 40, mullion 2 and framing 3, the pane is 36 high with
@@ -113,7 +113,7 @@ Namespace Drawings
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, dloBounds, bottomLeftDLOInfo))
 
             'create the bottom right DLO
-            Dim rightDloBounds As New RectangleF(Me.Bounds.Left + framingWidth + dloBounds.Width + mullionWidth, Me.Bounds.Bottom + framingWidth, bottomRightDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - mullionWidth - framingWidth)
+            Dim rightDloBounds As New RectangleF(Me.Bounds.Left + framingWidth + dloBounds.Width + mullionWidth, Me.Bounds.Bottom + framingWidth, bottomRightDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - Me.Bounds.Bottom - mullionWidth - framingWidth)
             ' This pane starts one mullion past the left pane. For Bounds 50 wide, framing 3,
             ' mullion 2 and both OpeningWidths 25, the panes span 3–24 and 26–47. The right pane
             ' ends at the inner frame edge only when the two widths add up to Bounds.Width.
