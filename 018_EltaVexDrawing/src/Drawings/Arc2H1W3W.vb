@@ -106,20 +106,20 @@ Namespace Drawings
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.ArcExtended, archBounds, dloCurveList, topDLOInfo))
 
             'create the bottom left DLO
-            Dim bottomLeftDLO As New RectangleF(Me.Bounds.Left + framingWidth, Me.Bounds.Bottom + framingWidth, bottomLeftDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - mullionWidth - framingWidth)
+            Dim bottomLeftDLO As New RectangleF(Me.Bounds.Left + framingWidth, Me.Bounds.Bottom + framingWidth, bottomLeftDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - Me.Bounds.Bottom - mullionWidth - framingWidth)
             ' The height stops a full mullion below dloArchHeight, leaving a mullion centred on
             ' the shoulder line. With Bottom 0, shoulder 40, mullion 2 and framing 3, the pane is
             ' 36 high.
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, bottomLeftDLO, bottomLeftDLOInfo))
 
             'create the bottom center DLO
-            Dim centerDLO As New RectangleF(bottomLeftDLO.Right + mullionWidth, Me.Bounds.Bottom + framingWidth, centerDLOInfo.OpeningWidth - mullionWidth, dloArchHeight - mullionWidth - framingWidth)
+            Dim centerDLO As New RectangleF(bottomLeftDLO.Right + mullionWidth, Me.Bounds.Bottom + framingWidth, centerDLOInfo.OpeningWidth - mullionWidth, dloArchHeight - Me.Bounds.Bottom - mullionWidth - framingWidth)
             ' The centre pane sits one mullion right of the left pane and loses half a mullion on
             ' each side, so OpeningWidth 25 with mullion 2 gives 23.
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, centerDLO, centerDLOInfo))
 
             'create the bottom right DLO
-            Dim rightDloBounds As New RectangleF(centerDLO.Right + mullionWidth, Me.Bounds.Bottom + framingWidth, bottomRightDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - mullionWidth - framingWidth)
+            Dim rightDloBounds As New RectangleF(centerDLO.Right + mullionWidth, Me.Bounds.Bottom + framingWidth, bottomRightDLOInfo.OpeningWidth - framingWidth - mullionWidth / 2, dloArchHeight - Me.Bounds.Bottom - mullionWidth - framingWidth)
             ' For Bounds 75 wide, framing 3, mullion 2 and all three widths 25, the panes span
             ' 3–24, 26–49 and 51–72, ending at the inner frame edge. The right pane ends there
             ' only when the three widths add up to Bounds.Width.
