@@ -89,18 +89,18 @@ Namespace Drawings
 
             ' Outer panes lose a full frame width and half a mullion from their opening width.
             ' Example: width 30, frame 3, mullion 2 gives 26.
-            Dim rectF2 As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, dlo2Info.OpeningWidth - framingWidth - mullionWidth / 2, yMediansPosition - mullionWidth - framingWidth)
+            Dim rectF2 As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, dlo2Info.OpeningWidth - framingWidth - mullionWidth / 2, yMediansPosition - Bounds.Bottom - mullionWidth - framingWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF2, dlo2Info))
 
             ' Inner panes start one mullion right of the previous pane and lose a whole mullion,
             ' half on each side.
-            Dim rectF3 As New RectangleF(rectF2.Right + mullionWidth, Bounds.Bottom + framingWidth, dlo3Info.OpeningWidth - mullionWidth, yMediansPosition - mullionWidth - framingWidth)
+            Dim rectF3 As New RectangleF(rectF2.Right + mullionWidth, Bounds.Bottom + framingWidth, dlo3Info.OpeningWidth - mullionWidth, yMediansPosition - Bounds.Bottom - mullionWidth - framingWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF3, dlo3Info))
 
-            Dim rectF4 As New RectangleF(rectF3.Right + mullionWidth, Bounds.Bottom + framingWidth, dlo4Info.OpeningWidth - mullionWidth, yMediansPosition - mullionWidth - framingWidth)
+            Dim rectF4 As New RectangleF(rectF3.Right + mullionWidth, Bounds.Bottom + framingWidth, dlo4Info.OpeningWidth - mullionWidth, yMediansPosition - Bounds.Bottom - mullionWidth - framingWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF4, dlo4Info))
 
-            Dim rectF5 As New RectangleF(rectF4.Right + mullionWidth, Bounds.Bottom + framingWidth, dlo5Info.OpeningWidth - framingWidth - mullionWidth / 2, yMediansPosition - mullionWidth - framingWidth)
+            Dim rectF5 As New RectangleF(rectF4.Right + mullionWidth, Bounds.Bottom + framingWidth, dlo5Info.OpeningWidth - framingWidth - mullionWidth / 2, yMediansPosition - Bounds.Bottom - mullionWidth - framingWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF5, dlo5Info))
 
         End Sub
