@@ -89,10 +89,10 @@ Namespace Drawings
 
             ' rectF2 and rectF3 are the bottom row, built from dlo4Info and dlo5Info. The
             ' numbering of rectangles and infos differs.
-            Dim rectF2 As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, dlo4Info.OpeningWidth - mullionWidth / 2 - framingWidth, Bounds.Bottom + dlo4Info.OpeningHeight - mullionWidth / 2 - framingWidth)
+            Dim rectF2 As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, dlo4Info.OpeningWidth - mullionWidth / 2 - framingWidth, dlo4Info.OpeningHeight - mullionWidth / 2 - framingWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF2, dlo4Info))
 
-            Dim rectF3 As New RectangleF(dlo4Info.OpeningWidth + mullionWidth / 2, Bounds.Bottom + framingWidth, dlo5Info.OpeningWidth - mullionWidth / 2 - framingWidth, Bounds.Bottom + dlo5Info.OpeningHeight - mullionWidth / 2 - framingWidth)
+            Dim rectF3 As New RectangleF(Bounds.Left + dlo4Info.OpeningWidth + mullionWidth / 2, Bounds.Bottom + framingWidth, dlo5Info.OpeningWidth - mullionWidth / 2 - framingWidth, dlo5Info.OpeningHeight - mullionWidth / 2 - framingWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF3, dlo5Info))
 
             ' rectF4 and rectF5 are the centre row, starting half a mullion above the bottom
