@@ -48,9 +48,9 @@ Namespace Drawings
 #Region " Create Openings "
         Protected Sub CreateOpenings(ByVal componentInfo As ComponentInfo, ByVal dloPositions() As DLOPositions)
 
-            ' xPos starts at 0 and sums opening widths. Example: widths 30 and 40 put mullion
-            ' centres at 30 and 70.
-            Dim xPos As Double
+            ' xPos starts at the left edge of the bounds and sums opening widths. Example: with the
+            ' left edge at 0, widths 30 and 40 put mullion centres at 30 and 70.
+            Dim xPos As Double = Bounds.Left
             Dim framingWidth As Double = componentInfo.FramingWidth
             Dim mullionWidth As Double = componentInfo.MullionWidth
             Dim arcCurve1 As CircleSegment = CType(m_drawingPath(0), CircleSegment)
