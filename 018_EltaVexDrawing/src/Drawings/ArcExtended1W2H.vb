@@ -172,7 +172,7 @@ Namespace Drawings
 
             ' The bottom glass starts inside the frame at Bottom + fw, spans the inner width and
             ' stops a full mullion below perpY.
-            Dim botRect As New RectangleF(Me.Bounds.Left + fw, Me.Bounds.Bottom + fw, Me.Bounds.Width - 2 * fw, perpY - mw - fw)
+            Dim botRect As New RectangleF(Me.Bounds.Left + fw, Me.Bounds.Bottom + fw, Me.Bounds.Width - 2 * fw, perpY - Me.Bounds.Bottom - mw - fw)
             Me.m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, botRect, botPanelInfo))
 
         End Sub 'CreateOpenings
