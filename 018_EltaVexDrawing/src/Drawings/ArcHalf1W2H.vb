@@ -128,7 +128,7 @@ Namespace Drawings
 			m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.ArcExtended, topDLOFrame, topDLOPath, topDLOInfo))
 
 			' Create the bottom DLO
-			Dim bottomDLOFrame As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, Bounds.Width - (2 * framingWidth), mullBuffer - mullWidth - framingWidth)
+			Dim bottomDLOFrame As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, Bounds.Width - (2 * framingWidth), mullBuffer - Bounds.Bottom - mullWidth - framingWidth)
 			' The bottom height stops one mullion below mullBuffer: with Bottom 0, mullBuffer 21,
 			' a mullion of 2 and framing of 1 it is 18.
 			m_dloList.Add(DrawingElement.CreateDLO(EltaVex.Drawing.DLO.DLOTypes.Rectangle, bottomDLOFrame, bottomDLOInfo))
