@@ -156,13 +156,13 @@ Friend NotInheritable Class ArcHalf2H1W2W
         Dim TopRightRect As RectangleF
 
         ' Bottom Left
-        TopLeftRect = New RectangleF(Bounds.Left + FrameWidth, Bounds.Bottom + FrameWidth, BottomLeftDLO.OpeningWidth - FrameWidth - MullionWidth / 2.0!, x - MullionWidth - FrameWidth)
+        TopLeftRect = New RectangleF(Bounds.Left + FrameWidth, Bounds.Bottom + FrameWidth, BottomLeftDLO.OpeningWidth - FrameWidth - MullionWidth / 2.0!, x - Bounds.Bottom - MullionWidth - FrameWidth)
 
         m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, TopLeftRect, BottomLeftDLO))
 
         ' Bottom Right
         TopRightRect = New RectangleF(Bounds.Left + FrameWidth + TopLeftRect.Width + MullionWidth, _
-         Bounds.Bottom + FrameWidth, BottomRightDLO.OpeningWidth - FrameWidth - MullionWidth / 2.0!, x - MullionWidth - FrameWidth)
+         Bounds.Bottom + FrameWidth, BottomRightDLO.OpeningWidth - FrameWidth - MullionWidth / 2.0!, x - Bounds.Bottom - MullionWidth - FrameWidth)
 
         ' The right light starts one mullion width past the left light's right edge.
         m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, TopRightRect, BottomRightDLO))
