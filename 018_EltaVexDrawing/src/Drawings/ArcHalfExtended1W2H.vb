@@ -122,7 +122,7 @@ Friend NotInheritable Class ArcHalfExtended1W2H
 
 
         ' Bottom
-        Dim BottomRect As New RectangleF(Bounds.Left + FrameWidth, Bounds.Bottom + FrameWidth, Bounds.Width - 2.0! * FrameWidth, x - MullionWidth - FrameWidth)
+        Dim BottomRect As New RectangleF(Bounds.Left + FrameWidth, Bounds.Bottom + FrameWidth, Bounds.Width - 2.0! * FrameWidth, x - Bounds.Bottom - MullionWidth - FrameWidth)
 
         ' Bottom light: full inner width, with its top a full mullion below x. Example: frame 3, x
         ' 41, mullion 2 gives height 36, spanning 3 to 39 when the bottom is 0.
