@@ -219,7 +219,7 @@ Namespace Drawings
 
             ' The box starts at the first shoulder point, the lower left corner of the top
             ' opening, and spans the inner width. The polygon carries the clipped shape.
-            Dim opening As New RectangleF(shoulderPath(0).X, shoulderPath(0).Y, Bounds.Width - framingWidth * 2.0, Bounds.Top - framingWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2.0)
+            Dim opening As New RectangleF(shoulderPath(0).X, shoulderPath(0).Y, Bounds.Width - framingWidth * 2.0, Bounds.Top - Bounds.Bottom - framingWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2.0)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Polygon, opening, CreatePolygon(shoulderPath), topDLOInfo))
 
             ' The bottom OpeningHeight is measured from Bounds.Bottom to the mullion centre line.
@@ -352,7 +352,7 @@ Namespace Drawings
                 shoulderPath.Add(New PointF(Bounds.Right - framingWidth, Bounds.Bottom + bottomDLOInfo.OpeningHeight + centerDLOInfo.OpeningHeight + mullionWidth / 2.0))
             End If
 
-            Dim opening As New RectangleF(shoulderPath(0).X, shoulderPath(0).Y, Bounds.Width - framingWidth * 2.0, Bounds.Top - framingWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2.0)
+            Dim opening As New RectangleF(shoulderPath(0).X, shoulderPath(0).Y, Bounds.Width - framingWidth * 2.0, Bounds.Top - Bounds.Bottom - framingWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2.0)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Polygon, opening, CreatePolygon(shoulderPath), topDLOInfo))
 
             Dim bottomOpening As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, Bounds.Width - 2.0 * framingWidth, bottomDLOInfo.OpeningHeight - framingWidth - mullionWidth / 2.0)
@@ -486,7 +486,7 @@ Namespace Drawings
                 shoulderPath.Add(New PointF(Bounds.Right - framingWidth, Bounds.Bottom + leftBottomDLOInfo.OpeningHeight + mullionWidth / 2.0))
             End If
 
-            Dim opening As New RectangleF(shoulderPath(0).X, shoulderPath(0).Y, Bounds.Width - framingWidth * 2.0, Bounds.Top - framingWidth - leftBottomDLOInfo.OpeningHeight - mullionWidth / 2.0)
+            Dim opening As New RectangleF(shoulderPath(0).X, shoulderPath(0).Y, Bounds.Width - framingWidth * 2.0, Bounds.Top - Bounds.Bottom - framingWidth - leftBottomDLOInfo.OpeningHeight - mullionWidth / 2.0)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Polygon, opening, CreatePolygon(shoulderPath), topDLOInfo))
 
             ' OpeningWidth, like OpeningHeight, is measured from the outer edge to the mullion
