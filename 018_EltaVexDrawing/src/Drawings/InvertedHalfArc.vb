@@ -92,8 +92,11 @@ Public MustInherit Class InvertedHalfArc
             framing = New Geometry.LineSegment(Me.Bounds.Left + radialWidth, bottomY, Me.Bounds.Left + radialWidth, Me.Bounds.Top)
             topP0 = Geometry.Calc.TopPoint(Geometry.Calc.LineCircleSegmentIntersection(framing, innerArcSeg, True))
             bottomP0 = Geometry.Calc.TopPoint(Geometry.Calc.LineCircleSegmentIntersection(framing, outerCircularSegment, True))
+            ' The foot end takes the higher-X crossing, the mirror of the lower-X one about the centre.
             topP1 = Geometry.Calc.LeftPoint(Geometry.Calc.LineCircleSegmentIntersection(bottomLine, innerArcSeg, True))
+            topP1 = New Geometry.PointF(2 * innerArcSeg.Center.X - topP1.X, topP1.Y)
             bottomP1 = Geometry.Calc.LeftPoint(Geometry.Calc.LineCircleSegmentIntersection(bottomLine, outerCircularSegment, True))
+            bottomP1 = New Geometry.PointF(2 * outerCircularSegment.Center.X - bottomP1.X, bottomP1.Y)
             lineAnchorPoint = New Geometry.PointF(Me.Bounds.Left, Me.Bounds.Bottom)
         End If
 
