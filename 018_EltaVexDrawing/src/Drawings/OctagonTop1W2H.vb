@@ -72,12 +72,12 @@ Namespace Drawings
             polygoPoints.Add(New Geometry.PointF(Me.Bounds.Right, topOpeningBottom)) '5
             Dim polygonCurves As List(Of Geometry.Curve) = Geometry.Figure.CreatePolygon(polygoPoints)
 
-            Dim center As New Geometry.PointF(0.5 * (Me.Bounds.Right - Me.Bounds.Left), 0.5 * (Me.Bounds.Top + topOpeningBottom))
+            Dim center As New Geometry.PointF(0.5 * (Me.Bounds.Right + Me.Bounds.Left), 0.5 * (Me.Bounds.Top + topOpeningBottom))
             Dim topFrameBorder As List(Of Geometry.Curve) = Geometry.Figure.CreateConstantWidthBorder(polygonCurves, center, frameWidth)
 
             ' With Top 80 and the numbers above, the top glass runs from 30.5 to 78, so it is 80 -
             ' 2 - 30 - 0.5 = 47.5 high.
-            Dim topOpeningBounds As New Geometry.RectangleF(polygoPoints(0).X + frameWidth, polygoPoints(0).Y + frameWidth, Me.Bounds.Width - frameWidth * 2.0, Me.Bounds.Top - frameWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2.0)
+            Dim topOpeningBounds As New Geometry.RectangleF(polygoPoints(0).X + frameWidth, polygoPoints(0).Y + frameWidth, Me.Bounds.Width - frameWidth * 2.0, Me.Bounds.Top - Me.Bounds.Bottom - frameWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2.0)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, topOpeningBounds, topFrameBorder, topDLOInfo))
 
             Dim bottomOpeningBounds As Geometry.RectangleF
