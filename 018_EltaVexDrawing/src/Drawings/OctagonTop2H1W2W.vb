@@ -70,7 +70,7 @@ Namespace Drawings
             polygoPoints.Add(New Geometry.PointF(Me.Bounds.Right, topOpeningBottom)) '5
             Dim polygonCurves As List(Of Geometry.Curve) = Geometry.Figure.CreatePolygon(polygoPoints)
 
-            Dim center As New Geometry.PointF(0.5 * (Me.Bounds.Right - Me.Bounds.Left), 0.5 * (Me.Bounds.Top + topOpeningBottom))
+            Dim center As New Geometry.PointF(0.5 * (Me.Bounds.Right + Me.Bounds.Left), 0.5 * (Me.Bounds.Top + topOpeningBottom))
             Dim topFrameBorder As List(Of Geometry.Curve) = Geometry.Figure.CreateConstantWidthBorder(polygonCurves, center, frameWidth)
 
             ' The top glass spans the full inner width and ends frameWidth below Top.
