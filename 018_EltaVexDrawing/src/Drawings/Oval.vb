@@ -56,10 +56,10 @@ Namespace Drawings
         Private Sub CreateOutline(ByVal componentInfo As DrawingElementInfo.ComponentInfo)
             ' With Left and Bottom at 0, a 60 x 40 unit gets center (30, 20) and radii 30 and 20.
             ' The ellipse then touches all four sides of Bounds.
-            Dim center As New Geometry.PointF(0.5 * (Me.Bounds.Left + Me.Bounds.Width), 0.5 * (Me.Bounds.Bottom + Me.Bounds.Top))
+            Dim center As New Geometry.PointF(0.5 * (Me.Bounds.Left + Me.Bounds.Right), 0.5 * (Me.Bounds.Bottom + Me.Bounds.Top))
 
             Me.m_drawingPath = New List(Of Geometry.Curve)
-            Me.m_drawingPath.Add(New Geometry.EllipseSegment(center, Me.Bounds.Right / 2.0, Me.Bounds.Top / 2.0))
+            Me.m_drawingPath.Add(New Geometry.EllipseSegment(center, (Me.Bounds.Right - Me.Bounds.Left) / 2.0, (Me.Bounds.Top - Me.Bounds.Bottom) / 2.0))
         End Sub
 
         Private Sub Initialize(ByVal componentInfo As DrawingElementInfo.ComponentInfo)
