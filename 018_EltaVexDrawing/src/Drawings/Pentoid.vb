@@ -115,12 +115,12 @@ Namespace Drawings
 
             ElseIf (horizOrient = HorizontalOrientations.Left AndAlso _
                 vertOrient = VerticalOrientations.Up) Then
-                ' Left/Up runs the slant from shoulerW in from the right on the bottom edge to
+                ' Left/Up runs the slant from shoulerW in from the left on the bottom edge to
                 ' shoulderH below the top on the left side.
                 points.Add(New Geometry.PointF(Bounds.Left, Bounds.Top))
                 points.Add(New Geometry.PointF(Bounds.Right, Bounds.Top))
                 points.Add(New Geometry.PointF(Bounds.Right, Bounds.Bottom))
-                points.Add(New Geometry.PointF(Bounds.Right - shoulerW, Bounds.Bottom))
+                points.Add(New Geometry.PointF(Bounds.Left + shoulerW, Bounds.Bottom))
                 points.Add(New Geometry.PointF(Bounds.Left, Bounds.Top - shoulderH))
 
             ElseIf (horizOrient = HorizontalOrientations.Right AndAlso _
