@@ -364,7 +364,7 @@ Namespace Drawings
 
         ''' <summary>
         ''' When the info has either position, this splits outerBounds at the mid-rail position and
-        ''' height and adds a lower and an upper pane. When the info has neither position, nothing
+        ''' height and adds a pane for each position it has. When the info has neither position, nothing
         ''' is added.
         ''' </summary>
         Private Sub CreateMidRailDLO(ByVal outerBounds As RectangleF, ByVal componentInfo As DrawingElementInfo.ComponentInfo, ByVal dloPositionLower As DLO.DLOPositions, _
@@ -380,8 +380,12 @@ Namespace Drawings
                 DrawingElement.CreateMidrailBounds(outerBounds, componentInfo.MidRailPosition, componentInfo.MidRailHeight, dloBoundsLower, dloBoundsUpper)
 
                 ' create DLOs
-                m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsLower, DLOInfoCollection(dloPositionLower)))
-                m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsUpper, DLOInfoCollection(dloPositionUpper)))
+                If DLOInfoCollection.ContainsKey(dloPositionLower) Then
+                    m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsLower, DLOInfoCollection(dloPositionLower)))
+                End If
+                If DLOInfoCollection.ContainsKey(dloPositionUpper) Then
+                    m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBoundsUpper, DLOInfoCollection(dloPositionUpper)))
+                End If
             End If
         End Sub
 
@@ -767,7 +771,7 @@ Namespace Drawings
                                 dloVertLeft.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
 
             dloBoundsRight = New Geometry.RectangleF( _
-                                dloBoundsLeft.Right + m_mullionWidth, _
+                                dloBoundsLeft.Right + mullionWidth, _
                                 dloBoundsLeft.Bottom, _
                                 dloVertRight.OpeningWidth - mullionWidth * 0.5 - m_framingWidth, _
                                 dloVertRight.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
