@@ -85,14 +85,14 @@ Namespace Drawings
 
             Dim ptCenter As PointF
             ' Y is halfway between Top and noSep, which keeps the point inside the upper polygon.
-            ptCenter = New Geometry.PointF((Bounds.Right - Bounds.Left) / 2, (Bounds.Top + noSep) / 2)
+            ptCenter = New Geometry.PointF((Bounds.Right + Bounds.Left) / 2, (Bounds.Top + noSep) / 2)
             Dim dloBorderSegments As Generic.List(Of Geometry.Curve)
             dloBorderSegments = Figure.CreateConstantWidthBorder(outerEdgeSegments, ptCenter, framingWidth)
 
             ' With the numbers above and Top 100, the top glass starts at 28 + 3 = 31. Its height
             ' is 100 - 3 - 30 - 1 = 66, so it ends at 97, one framing width under Top.
             Dim rect As New Geometry.RectangleF(outerEdge.Item(0).X + framingWidth, outerEdge.Item(0).Y + framingWidth,
-                Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - framingWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2)
+                Me.Bounds.Width - framingWidth * 2, (Me.Bounds.Top - Me.Bounds.Bottom) - framingWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, rect, dloBorderSegments, topDLOInfo))
 
             'Create the lower DLO
@@ -216,14 +216,14 @@ Namespace Drawings
             outerEdgeSegments = Figure.CreatePolygon(outerEdge)
 
             Dim ptCenter As PointF
-            ptCenter = New Geometry.PointF((Bounds.Right - Bounds.Left) / 2, (Bounds.Top + noSep) / 2)
+            ptCenter = New Geometry.PointF((Bounds.Right + Bounds.Left) / 2, (Bounds.Top + noSep) / 2)
             Dim dloBorderSegments As Generic.List(Of Geometry.Curve)
             dloBorderSegments = Figure.CreateConstantWidthBorder(outerEdgeSegments, ptCenter, framingWidth)
 
             ' The top glass starts at 48 + 3 = 51. With Top 100, its height is 100 - 3 - 30 - 20 -
             ' 1 = 46, ending at 97.
             Dim rect As New Geometry.RectangleF(outerEdge.Item(0).X + framingWidth, outerEdge.Item(0).Y + framingWidth,
-                Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - framingWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2)
+                Me.Bounds.Width - framingWidth * 2, (Me.Bounds.Top - Me.Bounds.Bottom) - framingWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, rect, dloBorderSegments, topDLOInfo))
 
             'Create the lower DLO
@@ -355,13 +355,13 @@ Namespace Drawings
             outerEdgeSegments = Figure.CreatePolygon(outerEdge)
 
             Dim ptCenter As PointF
-            ptCenter = New Geometry.PointF((Bounds.Right - Bounds.Left) / 2, (Bounds.Top + noSep) / 2)
+            ptCenter = New Geometry.PointF((Bounds.Right + Bounds.Left) / 2, (Bounds.Top + noSep) / 2)
             Dim dloBorderSegments As Generic.List(Of Geometry.Curve)
             dloBorderSegments = Figure.CreateConstantWidthBorder(outerEdgeSegments, ptCenter, framingWidth)
 
             ' The top glass height is also derived from the bottom-left opening height alone.
             Dim rect As New Geometry.RectangleF(outerEdge.Item(0).X + framingWidth, outerEdge.Item(0).Y + framingWidth,
-                Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - framingWidth - bottomLeftDLOInfo.OpeningHeight - mullionWidth / 2)
+                Me.Bounds.Width - framingWidth * 2, (Me.Bounds.Top - Me.Bounds.Bottom) - framingWidth - bottomLeftDLOInfo.OpeningHeight - mullionWidth / 2)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, rect, dloBorderSegments, topDLOInfo))
 
             'Create the bottom left DLO
