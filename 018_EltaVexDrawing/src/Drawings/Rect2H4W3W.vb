@@ -78,7 +78,7 @@ Namespace Drawings
             ' With DoNotDrawFirstMull set, mullWidth is zero and closes the gaps that use it. The
             ' upper row spaces its openings by m_mullionWidth either way.
             If ((componentInfo.DrawingOptions And DrawingOptions.DoNotDrawFirstMull) = DrawingOptions.None) Then
-                mullWidth = Me.m_framingWidth
+                mullWidth = Me.m_mullionWidth
             Else
                 mullWidth = 0.0
             End If
@@ -111,14 +111,14 @@ Namespace Drawings
             Dim lowerRightBounds As RectangleF = New RectangleF( _
                 lowerCenterBounds.Right + mullWidth, _
                 lowerLeftBounds.Bottom, _
-                LowerRightInfo.OpeningWidth - mullWidth * 0.5 - m_mullionWidth, _
+                LowerRightInfo.OpeningWidth - mullWidth * 0.5 - m_framingWidth, _
                 LowerRightInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
 
             'upper
             Dim upperLeftBounds As RectangleF = New RectangleF( _
                 lowerLeftBounds.Left, _
                 lowerLeftBounds.Top + m_mullionWidth, _
-                UpperLeftInfo.OpeningWidth - mullWidth * 0.5 - m_mullionWidth, _
+                UpperLeftInfo.OpeningWidth - mullWidth * 0.5 - m_framingWidth, _
                 UpperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
 
             ' The upper row is aligned on the upper-left opening, which sits one mullion above the
@@ -158,9 +158,9 @@ Namespace Drawings
             Me.m_transomTop = New Double(0) {}
 
             ' The transom bar is centred on the lower-left opening height. A height of 30 with
-            ' mullion 2 puts the lines at 29 and 31.
-            Me.m_transomBottom(0) = LowerLeftInfo.OpeningHeight - 0.5 * Me.m_mullionWidth
-            Me.m_transomTop(0) = LowerLeftInfo.OpeningHeight + 0.5 * Me.m_mullionWidth
+            ' mullion 2 puts the lines 29 and 31 above the component bottom.
+            Me.m_transomBottom(0) = Me.Bounds.Bottom + LowerLeftInfo.OpeningHeight - 0.5 * Me.m_mullionWidth
+            Me.m_transomTop(0) = Me.Bounds.Bottom + LowerLeftInfo.OpeningHeight + 0.5 * Me.m_mullionWidth
         End Sub
 
     End Class
