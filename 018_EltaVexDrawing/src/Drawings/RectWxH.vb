@@ -510,9 +510,9 @@ Namespace Drawings
         ReDim m_transomBottom(iRowCount - 2)
         ReDim m_transomTop(iRowCount - 2)
 
-        ' These y values begin at m_framingWidth and are not offset by the Bounds position. Draw
+        ' These y values begin one framing width above Bounds.Bottom, as the rows do. Draw
         ' uses them directly as y coordinates.
-        y = m_framingWidth
+        y = Me.Bounds.Bottom + m_framingWidth
         ' The loop mirrors the row heights above. With framing 2, mullion 3 and a bottom row of
         ' 40: the bottom of the bar is 2 + 40 - 3.5 = 38.5 and its top is 41.5. The top row never
         ' needs its framing subtracted here.
