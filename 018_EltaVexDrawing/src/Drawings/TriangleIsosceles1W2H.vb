@@ -63,9 +63,9 @@ Friend NotInheritable Class TriangleIsosceles1W2H
     Dim yShoulder As Double = shoulderHeight + mullionWidth / 2
     ' Create the vertex collection in clockwise order
     Dim vertices As New List(Of PointF)
-    vertices.Add(New PointF(Me.Bounds.Left, yShoulder))
-    vertices.Add(New PointF(xCenter, Me.Bounds.Top))
-    vertices.Add(New PointF(Me.Bounds.Right, yShoulder))
+    vertices.Add(New PointF(Me.Bounds.Left, Me.Bounds.Bottom + yShoulder))
+    vertices.Add(New PointF(Me.Bounds.Left + xCenter, Me.Bounds.Top))
+    vertices.Add(New PointF(Me.Bounds.Right, Me.Bounds.Bottom + yShoulder))
 
     Dim trianglePath As List(Of Curve) = Figure.CreatePolygon(vertices)
     Dim centroid As PointF = Figure.GetTriangleCentroid(trianglePath)
@@ -86,7 +86,7 @@ Friend NotInheritable Class TriangleIsosceles1W2H
     Dim innerPath As List(Of Curve) = Figure.CreatePolygon(polygonPath)
 
     ' Create the top dlo
-    Dim topClearRectangle As New EltaVex.Drawing.Geometry.RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - yShoulder)
+    Dim topClearRectangle As New EltaVex.Drawing.Geometry.RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Height - yShoulder)
     m_dloList.Add( _
       DrawingElement.CreateDLO( _
         DLO.DLOTypes.Polygon, _
@@ -191,9 +191,9 @@ Friend NotInheritable Class TriangleIsosceles1W3H
     Dim yShoulder As Double = shoulderHeight + mullionWidth / 2
     ' Create the vertex collection in clockwise order
     Dim vertices As New List(Of PointF)
-    vertices.Add(New PointF(Me.Bounds.Left, yShoulder))
-    vertices.Add(New PointF(xCenter, Me.Bounds.Top))
-    vertices.Add(New PointF(Me.Bounds.Right, yShoulder))
+    vertices.Add(New PointF(Me.Bounds.Left, Me.Bounds.Bottom + yShoulder))
+    vertices.Add(New PointF(Me.Bounds.Left + xCenter, Me.Bounds.Top))
+    vertices.Add(New PointF(Me.Bounds.Right, Me.Bounds.Bottom + yShoulder))
 
     Dim trianglePath As List(Of Curve) = Figure.CreatePolygon(vertices)
     Dim centroid As PointF = Figure.GetTriangleCentroid(trianglePath)
@@ -210,7 +210,7 @@ Friend NotInheritable Class TriangleIsosceles1W3H
     Dim innerPath As List(Of Curve) = Figure.CreatePolygon(polygonPath)
 
     ' Create the top dlo
-    Dim topClearRectangle As New EltaVex.Drawing.Geometry.RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - yShoulder)
+    Dim topClearRectangle As New EltaVex.Drawing.Geometry.RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Height - yShoulder)
     m_dloList.Add( _
       DrawingElement.CreateDLO( _
         DLO.DLOTypes.Polygon, _
@@ -325,9 +325,9 @@ Friend NotInheritable Class TriangleIsosceles2H1W2W
     Dim yShoulder As Double = shoulderHeight + mullionWidth / 2
     ' Create the vertex collection in clockwise order
     Dim vertices As New List(Of PointF)
-    vertices.Add(New PointF(Me.Bounds.Left, yShoulder))
-    vertices.Add(New PointF(xCenter, Me.Bounds.Top))
-    vertices.Add(New PointF(Me.Bounds.Right, yShoulder))
+    vertices.Add(New PointF(Me.Bounds.Left, Me.Bounds.Bottom + yShoulder))
+    vertices.Add(New PointF(Me.Bounds.Left + xCenter, Me.Bounds.Top))
+    vertices.Add(New PointF(Me.Bounds.Right, Me.Bounds.Bottom + yShoulder))
 
     Dim trianglePath As List(Of Curve) = Figure.CreatePolygon(vertices)
     Dim centroid As PointF = Figure.GetTriangleCentroid(trianglePath)
@@ -344,7 +344,7 @@ Friend NotInheritable Class TriangleIsosceles2H1W2W
     Dim innerPath As List(Of Curve) = Figure.CreatePolygon(polygonPath)
 
     ' Create the top dlo
-    Dim topClearRectangle As New EltaVex.Drawing.Geometry.RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - yShoulder)
+    Dim topClearRectangle As New EltaVex.Drawing.Geometry.RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Height - yShoulder)
     m_dloList.Add( _
       DrawingElement.CreateDLO( _
         DLO.DLOTypes.Polygon, _
