@@ -73,9 +73,9 @@ Namespace Drawings
       Dim bottomOpeningInfo As DrawingElementInfo.DLOInfo = componentInfo.DLOInfoCollection(DLO.DLOPositions.Bottom)
 
       Dim shoulderHeight As Double = componentInfo.ShoulderHeight
-      ' The top triangle's base sits half a mullion above the shoulder. For example, shoulder 30
-      ' and mullion 2 give 31.
-      Dim globalOpeningHeight As Double = shoulderHeight + (mullionWidth / 2)
+      ' The top triangle's base sits half a mullion above the shoulder. For example, bottom 0,
+      ' shoulder 30 and mullion 2 give 31.
+      Dim globalOpeningHeight As Double = Bounds.Bottom + shoulderHeight + (mullionWidth / 2)
 
       Dim trianglePolygon As List(Of PointF) = New List(Of PointF)
       Dim triangleInnerPoints As List(Of PointF) = New List(Of PointF)
@@ -122,7 +122,7 @@ Namespace Drawings
       ' Bounding rectangle of the top pane. For example, Top 100 and an opening height of 31 give
       ' a height of 69.
       Dim triangleDLORect As RectangleF = New RectangleF(trianglePolygon(0).X + framingWidth,
-                                                         trianglePolygon(0).Y + framingWidth,
+                                                         trianglePolygon(0).Y,
                                                          Bounds.Width - (framingWidth * 2),
                                                          Bounds.Top - globalOpeningHeight)
 
@@ -134,7 +134,7 @@ Namespace Drawings
       Dim bottomDLORect As RectangleF = New RectangleF(Bounds.Left + framingWidth,
                                                        Bounds.Bottom + framingWidth,
                                                        Bounds.Width - (2.0 * framingWidth),
-                                                       globalOpeningHeight - framingWidth - mullionWidth)
+                                                       (globalOpeningHeight - Bounds.Bottom) - framingWidth - mullionWidth)
 
       m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, bottomDLORect, bottomOpeningInfo))
 
