@@ -75,8 +75,8 @@ Namespace Drawings
 
       Dim shoulderHeight As Double = componentInfo.ShoulderHeight
       ' The top triangle's base sits half a mullion above the shoulder. For example, shoulder 30
-      ' and mullion 2 give 31. Only the top pane follows shoulderHeight.
-      Dim globalOpeningHeight As Double = shoulderHeight + (mullionWidth / 2)
+      ' and mullion 2 give 31 above Bounds.Bottom. Only the top pane follows shoulderHeight.
+      Dim globalOpeningHeight As Double = Bounds.Bottom + shoulderHeight + (mullionWidth / 2)
 
       Dim trianglePolygon As List(Of PointF) = New List(Of PointF)
       Dim triangleInnerPoints As List(Of PointF) = New List(Of PointF)
