@@ -73,9 +73,9 @@ Namespace Drawings
       Dim bottomRightOpeningInfo As DrawingElementInfo.DLOInfo = componentInfo.DLOInfoCollection(DLO.DLOPositions.BottomRight)
 
       Dim shoulderHeight As Double = componentInfo.ShoulderHeight
-      ' The top triangle's base sits half a mullion above the shoulder. For example, shoulder 30
-      ' and mullion 2 give 31.
-      Dim globalOpeningHeight As Double = shoulderHeight + (mullionWidth / 2)
+      ' The top triangle's base sits half a mullion above the shoulder, measured from the bottom
+      ' of the bounds. For example, bottom 0, shoulder 30 and mullion 2 give 31.
+      Dim globalOpeningHeight As Double = Bounds.Bottom + shoulderHeight + (mullionWidth / 2)
 
       Dim trianglePolygon As List(Of PointF) = New List(Of PointF)
       Dim triangleInnerPoints As List(Of PointF) = New List(Of PointF)
@@ -135,7 +135,7 @@ Namespace Drawings
       Dim bottomleftRect As RectangleF = New RectangleF(Bounds.Left + framingWidth,
                                                         Bounds.Bottom + framingWidth,
                                                         bottomleftOpeningInfo.OpeningWidth - framingWidth - (mullionWidth / 2),
-                                                        globalOpeningHeight - mullionWidth - framingWidth)
+                                                        globalOpeningHeight - Bounds.Bottom - mullionWidth - framingWidth)
 
       m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, bottomleftRect, bottomleftOpeningInfo))
 
@@ -144,7 +144,7 @@ Namespace Drawings
       Dim bottomrightRect As RectangleF = New RectangleF(Bounds.Left + framingWidth + bottomleftRect.Width + mullionWidth,
                                                         Bounds.Bottom + framingWidth,
                                                         bottomRightOpeningInfo.OpeningWidth - framingWidth - (mullionWidth / 2),
-                                                        globalOpeningHeight - mullionWidth - framingWidth)
+                                                        globalOpeningHeight - Bounds.Bottom - mullionWidth - framingWidth)
 
       m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, bottomrightRect, bottomRightOpeningInfo))
 
