@@ -156,7 +156,7 @@ Namespace Geometry
 
                     ' Both bounds are inclusive, so touching an edge end or the line end still
                     ' counts as a crossing.
-                    If 0 <= t AndAlso t <= 1 AndAlso 0 <= u AndAlso u <= 1 Then
+                    If 0 <= t AndAlso t <= 1 AndAlso 0 <= u AndAlso u <= 1 AndAlso Not parameters.Contains(t) Then
                         parameters.Add(t)
                     End If
                 End If
@@ -286,10 +286,11 @@ Namespace Geometry
 
                     ' With lineSegmentOnly, u must lie in [0, 1], ends included.
                     If (Not lineSegmentOnly) OrElse ((0 <= u0) AndAlso (u0 <= 1)) Then
-                        ' The angle from ParameterFromPoint is in [0, 2π) and is compared as is
-                        ' against StartAngle through StartAngle + SweepAngle. It is not shifted by
-                        ' 2π to match an end angle above 2π.
+                        ' The angle from ParameterFromPoint is in [0, 2π) and is compared against
+                        ' StartAngle through StartAngle + SweepAngle. An angle below StartAngle is
+                        ' shifted by 2π to match an end angle above 2π.
                         Dim radialSpace As Double = circleSegment.ParameterFromPoint(lineSegment.ParameterToPoint(u0))
+                        If radialSpace < circleSegment.StartAngle Then radialSpace += 2 * Math.PI
                         If (circleSegment.StartAngle <= radialSpace) AndAlso (radialSpace <= circleSegment.StartAngle + circleSegment.SweepAngle) Then
                             result.Add(lineSegment.ParameterToPoint(u0))
                         End If
@@ -304,6 +305,7 @@ Namespace Geometry
 
                     If (Not lineSegmentOnly) OrElse ((0 <= u0) AndAlso (u0 <= 1)) Then
                         Dim radialSpace As Double = circleSegment.ParameterFromPoint(lineSegment.ParameterToPoint(u0))
+                        If radialSpace < circleSegment.StartAngle Then radialSpace += 2 * Math.PI
                         If (circleSegment.StartAngle <= radialSpace) AndAlso (radialSpace <= (circleSegment.StartAngle + circleSegment.SweepAngle)) Then
                             result.Add(lineSegment.ParameterToPoint(u0))
                         End If
@@ -314,6 +316,7 @@ Namespace Geometry
 
                     If (Not lineSegmentOnly) OrElse ((0 <= u0) AndAlso (u0 <= 1)) Then
                         Dim radialSpace As Double = circleSegment.ParameterFromPoint(lineSegment.ParameterToPoint(u0))
+                        If radialSpace < circleSegment.StartAngle Then radialSpace += 2 * Math.PI
                         If (circleSegment.StartAngle <= radialSpace) AndAlso (radialSpace <= (circleSegment.StartAngle + circleSegment.SweepAngle)) Then
                             result.Add(lineSegment.ParameterToPoint(u0))
                         End If
@@ -378,12 +381,13 @@ Namespace Geometry
             ' m is the negative reciprocal of L0.Slope(). The second end is at x = 0, the
             ' y-intercept of the perpendicular through P0, not its foot on L0. For example, m = 2
             ' and P0 = (3, 1) give b = 1 − 6 = −5 and the segment (3, 1)-(0, −5). With P0.X = 0
-            ' both ends coincide.
+            ' the second end is at x = 1 instead.
             Dim m As Double = -1 / L0.Slope()
             'The equation of a line 90 degrees from L0 is y = mx + b
             'thus b = y - mx
             'b = P0.Y - m * P0.X
-            Return New LineSegment(P0.X, P0.Y, 0, m * -P0.X + P0.Y)
+            Dim x1 As Integer = If(P0.X = 0, 1, 0)
+            Return New LineSegment(P0.X, P0.Y, x1, m * (x1 - P0.X) + P0.Y)
         End Function
 
         ''' <summary>
@@ -417,7 +421,8 @@ Namespace Geometry
             'The equation of a line parallel to L0 is y = mx + b
             'thus b = y - mx
             'b = P0.Y - m * P0.X
-            Return New LineSegment(P0.X, P0.Y, 0, m * -P0.X + P0.Y)
+            Dim x1 As Integer = If(P0.X = 0, 1, 0)
+            Return New LineSegment(P0.X, P0.Y, x1, m * (x1 - P0.X) + P0.Y)
         End Function
 
         ''' <summary>
@@ -458,7 +463,7 @@ Namespace Geometry
                 ' This moves from the foot toward P0 by distance. fullDistance 10 and distance 3
                 ' place p0_t 30% of the way.
                 Dim p0_t As New PointF(p0_normal.X + ((distance / fullDistance) * (P0.X - p0_normal.X)), p0_normal.Y + ((distance / fullDistance) * (P0.Y - p0_normal.Y)))
-                ' The result inherits LineParallelPoint's second end at x = 0.
+                ' The result inherits LineParallelPoint's second end at x = 0 (x = 1 when p0_t.X is 0).
                 returnValue = LineParallelPoint(L0, p0_t)
             End If
             Return returnValue
@@ -486,7 +491,7 @@ Namespace Geometry
             ' other. Only an exact d = r1 + r2 takes the one-point branch, where the first root on
             ' the center-line segment is the tangent point. Internal tangency falls to the
             ' two-point branch, where h is 0 in exact arithmetic.
-            If d > (circle1.Radius + circle2.Radius) OrElse d < Math.Abs(circle1.Radius - circle2.Radius) Then
+            If d = 0 OrElse d > (circle1.Radius + circle2.Radius) OrElse d < Math.Abs(circle1.Radius - circle2.Radius) Then
                 'Circles do not overlap
             ElseIf d = circle1.Radius + circle2.Radius Then
                 'One intersection point
@@ -502,8 +507,8 @@ Namespace Geometry
                 ' h is half the chord length, 3 for that example.
                 Dim h As Double = Math.Sqrt(circle1.Radius * circle1.Radius - a * a)
 
-                Dim p3 As New PointF(p2x + (line.Rise() * (h / d)), p2y + (line.Run() * (h / d)))
-                Dim p4 As New PointF(p2x - (line.Rise() * (h / d)), p2y - (line.Run() * (h / d)))
+                Dim p3 As New PointF(p2x + (line.Rise() * (h / d)), p2y - (line.Run() * (h / d)))
+                Dim p4 As New PointF(p2x - (line.Rise() * (h / d)), p2y + (line.Run() * (h / d)))
                 results.Add(p3)
                 results.Add(p4)
             End If
@@ -545,7 +550,7 @@ Namespace Geometry
         Public Shared Function ExtendLine(ByVal line As LineSegment, ByVal amount As Double) As LineSegment
             ' Run and Rise are scaled by amount, so amount is a multiple of them, not a length. P0
             ' and P1 move by the same vector in opposite directions.
-            Return New LineSegment(line.P0.X + (line.Run() * amount), line.P0.Y + (line.Rise() * amount), line.P1.X - (line.Run() * amount), line.P1.Y - (line.Rise() * amount))
+            Return New LineSegment(line.P0.X - (line.Run() * amount), line.P0.Y - (line.Rise() * amount), line.P1.X + (line.Run() * amount), line.P1.Y + (line.Rise() * amount))
         End Function
 
         ''' <summary>
