@@ -79,7 +79,13 @@ Namespace Geometry
                 y = (delY - (delX * Math.Sqrt(((4 * Math.Pow(radius, 2)) / Math.Pow(distance, 2)) - 1))) / 2
             End If
 
-            x = (Math.Pow(delX, 2) - (delY * ((2 * y) - delY))) / (2 * delX)
+            If (delX = 0) Then
+                ' A vertical chord has no side above or below its midpoint; True puts the center on its left.
+                x = Math.Abs(delY) * Math.Sqrt(((4 * Math.Pow(radius, 2)) / Math.Pow(distance, 2)) - 1) / 2
+                If centerBelowMidpoint Then x = -x
+            Else
+                x = (Math.Pow(delX, 2) - (delY * ((2 * y) - delY))) / (2 * delX)
+            End If
 
             'Set the properties accordingly
             Me.m_center = New PointF(x + p1.X, y + p1.Y)
