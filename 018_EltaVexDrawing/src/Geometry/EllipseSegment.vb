@@ -26,8 +26,8 @@ Friend Class EllipseSegment
 
     ''' <summary>
     ''' The forward matrix maps this ellipse onto the unit circle at the origin, and the inverse
-    ''' maps back. Both are built only in Initialize, so later changes to Center or the radii
-    ''' through the properties leave them as the constructor set them.
+    ''' maps back. Both are built in Initialize, which the constructors and the Center, RadiusA
+    ''' and RadiusB setters call.
     ''' </summary>
     Dim m_circleXform As TransformationMatrix
     Dim m_inverseXform As TransformationMatrix
@@ -109,6 +109,7 @@ Friend Class EllipseSegment
         End Get
         Set(ByVal value As PointF)
             m_center = value
+            Initialize()
         End Set
     End Property
 
@@ -118,6 +119,7 @@ Friend Class EllipseSegment
         End Get
         Set(ByVal value As Double)
             m_radiusA = value
+            Initialize()
         End Set
     End Property
 
@@ -127,6 +129,7 @@ Friend Class EllipseSegment
         End Get
         Set(ByVal value As Double)
             m_radiusB = value
+            Initialize()
         End Set
     End Property
 
