@@ -260,10 +260,13 @@ Friend NotInheritable Class Figure
 
                         If TypeOf loadCurves(nextCol) Is CircleSegment Then
 
-                            ' The line ends at the first returned circle hit (index 0), not at the
-                            ' larger-Y hit used elsewhere.
+                            ' The line ends at the larger-Y hit on the next circle, where that
+                            ' circle starts.
+                            Dim nextList As List(Of PointF) = Calc.LineCircleSegmentIntersection(topLine, loadCurves(nextCol), True)
+                            IntersectTopEllipseY = 0
+                            If nextList.Count >= 2 AndAlso Not (nextList(0).Y > nextList(1).Y) Then IntersectTopEllipseY = 1
                             fullList.Add(New LineSegment(Calc.LineLineIntersection(loadCurves(lastCol), _
-                                topLine, False), Calc.LineCircleSegmentIntersection(topLine, loadCurves(nextCol), True)(0)))
+                                topLine, False), nextList(IntersectTopEllipseY)))
 
                         ElseIf TypeOf loadCurves(lastCol) Is CircleSegment Then
 
