@@ -121,8 +121,8 @@ Public Class FUpdateManager
   ''' </summary>
   Private Sub ClearPanelControls()
     If uxUpdatesPanel.Controls.Count > 0 Then
-      For Each vControl As Control In uxUpdatesPanel.Controls
-        vControl.Dispose()
+      For vIndex As Integer = uxUpdatesPanel.Controls.Count - 1 To 0 Step -1
+        uxUpdatesPanel.Controls(vIndex).Dispose()
       Next
       uxUpdatesPanel.Controls.Clear()
     End If
