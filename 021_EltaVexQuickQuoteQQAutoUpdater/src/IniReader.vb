@@ -79,7 +79,7 @@ Public Class IniReader
 
     Dim iSectionsLen As Integer = GetPrivateProfileSectionNames(INISections, SEC_SIZE, sIniFile)
 
-    Dim sSectionNames As String = System.Text.Encoding.ASCII.GetString(INISections)
+    Dim sSectionNames As String = System.Text.Encoding.Default.GetString(INISections)
 
     ' Names are separated by null characters. A file with no sections yields a single empty
     ' string, not an empty list.
