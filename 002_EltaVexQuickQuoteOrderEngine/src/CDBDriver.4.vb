@@ -231,7 +231,7 @@ errHandler:
                              PARAM_DETAILITEMID, detailNotes.DetailItemID,
                              PARAM_QUOTENOTES, detailNotes.Notes)
 
-            Using cmd = .CreateCommand("SELECT MAX(LineItemNotesID) FROM LineItemNotes")
+            Using cmd = .CreateCommand("SELECT @@IDENTITY")
                 Using reader = .ExecuteReader(cmd)
                     If reader IsNot Nothing AndAlso reader.Read Then
                         notesID = GetIntegerFromDataReader(reader, 0)
@@ -305,7 +305,7 @@ errHandler:
                              PARAM_CUSTOMERBANKINFO, payments.CustomerBankInfo,
                              PARAM_DEPOSITAMOUNT, payments.DepositAmount)
 
-            Using cmd = .CreateCommand("SELECT MAX(PaymentID) FROM Payments")
+            Using cmd = .CreateCommand("SELECT @@IDENTITY")
                 Using reader = .ExecuteReader(cmd)
                     If reader IsNot Nothing AndAlso reader.Read Then
                         paymentID = GetIntegerFromDataReader(reader, 0)

@@ -23,9 +23,9 @@ Partial Friend Class CDBDriver
                              prodIncident.FailureCode, PARAM_ORDERNUMBER, prodIncident.OrderNumber, PARAM_LINENUMBER, prodIncident.LineNumber, PARAM_PRODUCTGROUP,
                              prodIncident.ProductGroup, PARAM_INCIDENTMETHODID, prodIncident.IncidentMethodID, PARAM_LOCATION, prodIncident.Location, PARAM_INCIDENTQUANTITY,
                              prodIncident.IncidentQuantity, PARAM_INSTALLATIONDATE, prodIncident.InstallationDate, PARAM_ENTITY, prodIncident.Entity, PARAM_COMMENTS, prodIncident.Comments)
-            ' The new row's id is taken as the largest ProdIncidentID in the table and written
-            ' back to the incident.
-            cmd = .CreateCommand("SELECT MAX(ProdIncidentID) FROM ProdIncident")
+            ' The new row's id is the identity value last generated on this connection by the
+            ' insert, and it is written back to the incident.
+            cmd = .CreateCommand("SELECT @@IDENTITY")
             Using cmd
                 rdr = .ExecuteReader(cmd)
                 Using rdr
@@ -70,9 +70,9 @@ errHandler:
                                 PARAM_BUILDINGTYPE, Convert.ToInt32(quoteProject.BuildingType),
                                 PARAM_ORDERAPPROVALREQUESTGUID, IIf(quoteProject.OrderApprovalRequestGuid = Guid.Empty, "", quoteProject.OrderApprovalRequestGuid))
 
-            ' The new row's id is taken as the largest ProjectUniqueId in the table and written
-            ' back to the project.
-            cmd = .CreateCommand("SELECT MAX(ProjectUniqueId) FROM QuoteProject")
+            ' The new row's id is the identity value last generated on this connection by the
+            ' insert, and it is written back to the project.
+            cmd = .CreateCommand("SELECT @@IDENTITY")
             Using cmd
                 rdr = .ExecuteReader(cmd)
                 Using rdr
@@ -223,8 +223,8 @@ errHandler:
                 PARAM_QUOTENOTES, quoteNotes.Notes
                 )
 
-            ' The new row's id is taken as the largest QuoteNotesID in the table.
-            cmd = .CreateCommand("SELECT MAX(QuoteNotesID) FROM QuoteNotes")
+            ' The new row's id is the identity value last generated on this connection by the insert.
+            cmd = .CreateCommand("SELECT @@IDENTITY")
             Using cmd
                 rdr = .ExecuteReader(cmd)
                 Using rdr
