@@ -92,8 +92,8 @@ ErrorHandler:
 
   Private Sub SetupReportParameters()
     m_params(0) = New ReportParameter("lblBuildVersion", String.Format("v{0}", My.Application.Info.Version.ToString))
-    ' Twelve-hour clock with no AM/PM marker, month spelled out, and two spaces before the time.
-    m_params(1) = New ReportParameter("lblDateTime", Now.ToString("MMMM d, yyyy  hh:mm"))
+    ' Twenty-four-hour clock, month spelled out, and two spaces before the time.
+    m_params(1) = New ReportParameter("lblDateTime", Now.ToString("MMMM d, yyyy  HH:mm"))
     m_params(2) = New ReportParameter("lblPage", My.Resources.I18nRptImport.PFPage)
     m_params(3) = New ReportParameter("lblPageOf", My.Resources.I18nRptImport.PFOf)
     m_params(4) = New ReportParameter("lblSiteID", String.Empty)

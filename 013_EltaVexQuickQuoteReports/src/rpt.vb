@@ -270,9 +270,8 @@ errHandler:
 #Region "HeaderFormatting"
 
     Private Sub ReportStart()
-        ' hh is the 12-hour hour and the pattern has no AM/PM marker, so 13:05 prints as
-        ' 01:05.
-        m_params(ParamIndexes.lblPrintedTimeStamp).Values(0) = Now.ToString("yyyy-MM-dd hh:mm")
+        ' HH is the 24-hour hour, so 13:05 prints as 13:05 and 01:05 as 01:05.
+        m_params(ParamIndexes.lblPrintedTimeStamp).Values(0) = Now.ToString("yyyy-MM-dd HH:mm")
         m_params(ParamIndexes.FolderLocation).Values(0) = MyQuickQuoteContainerProperty.QQContainer.Settings.ExportFolder
 
         ' The four branches cover every combination of the two flags, so lblReportType always
