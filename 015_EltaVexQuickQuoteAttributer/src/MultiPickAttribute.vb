@@ -48,8 +48,8 @@ Friend Class MultiPickAttribute
         'so we assume that they will never be changed in a single user workflow and 
         'any change to them will take effect with a fresh session
         m_canPickFirstValue = CanPickFirstValue()
-        ' Both flags are fixed for the life of the attribute. A later change in the special
-        ' rules has no effect until new attributes are built.
+        ' The only-value flag is fixed for the life of the attribute. The first-value
+        ' permission is worked out again each time a first value is picked.
         m_canPickOnlyValue = CanPickOnlyValue()
     End Sub
 #End Region
@@ -510,7 +510,7 @@ Friend Class MultiPickAttribute
             End If
 
             'If 'CanSetDefaultValues is True and m_options.enabledOptions.count > 0 then attempt to set 'FirstValue'(variant of 'default from list value')
-            If m_canPickFirstValue AndAlso m_options.EnabledOptions.Count > 0 Then
+            If CanPickFirstValue() AndAlso m_options.EnabledOptions.Count > 0 Then
                 ' The first value is set at BaseDefault precedence, the only value at
                 ' LevelSetDotR precedence.
                 SetValue(m_options.EnabledOptions(0).SetCode, OperatorTypes.PickValueFromList, MIDEVIOValueSetBy.SetBySystem, PrecedenceTypes.BaseDefault, String.Empty)

@@ -39,6 +39,7 @@ Friend Class PickAttribute
     m_options = New MIDEVIOOptions(m_catalog, Me)
 
     'We set these variables now so they don't have to be recalculated during a quote session (quotes are long transactions).
+    ' The first-value permission is worked out again each time a first value is picked.
     m_canPickFirstValue = CanPickFirstValue()
     m_canPickOnlyValue = CanPickOnlyValue()
   End Sub
@@ -291,7 +292,7 @@ Friend Class PickAttribute
       End If
 
       'Next try picking the first or only selection.
-      If m_canPickFirstValue AndAlso m_options.EnabledOptions.Count > 0 Then
+      If CanPickFirstValue() AndAlso m_options.EnabledOptions.Count > 0 Then
         ' The first-option default is set with PrecedenceTrue.
         SetValue(m_options.EnabledOptions.Item(0).SetCode, OperatorTypes.DotP, MIDEVIOValueSetBy.sysDrvDefault, PrecedenceTypes.PrecedenceTrue, String.Empty)
         If m_isValid Then

@@ -25,7 +25,7 @@ Friend Class TextAttribute
         m_pickText = oldItem.m_pickText
         m_convertedValue = oldItem.m_convertedValue
         ' The defaulting flags are copied rather than recomputed. A copy keeps the source's
-        ' decision even when newParent runs in a different operating mode.
+        ' only-value decision even when newParent runs in a different operating mode.
         m_canPickFirstValue = oldItem.m_canPickFirstValue
         m_canPickOnlyValue = oldItem.m_canPickOnlyValue
         m_hasPickFormula = oldItem.m_hasPickFormula
@@ -50,8 +50,9 @@ Friend Class TextAttribute
         If m_hasPickFormula Then
             m_options = New MIDEVIOOptions(m_catalog, Me)
         End If
-        ' Both defaulting flags are computed once, from the parent's operating mode at
-        ' construction. A later mode change does not alter them.
+        ' The only-value flag is computed once, from the parent's operating mode at
+        ' construction. The first-value permission is worked out again each time a first
+        ' value is picked.
         m_canPickFirstValue = CanPickFirstValue()
         m_canPickOnlyValue = CanPickOnlyValue()
     End Sub
@@ -321,7 +322,7 @@ Friend Class TextAttribute
         ' Taking the first enabled option is tried before the single-option rule, at BestGuess
         ' precedence. The single-option rule below uses Default precedence and needs exactly
         ' one enabled option.
-        If m_canPickFirstValue AndAlso m_options.EnabledOptions.Count > 0 Then
+        If CanPickFirstValue() AndAlso m_options.EnabledOptions.Count > 0 Then
             ' Attribute can pick its first value
             SetValue(m_options.EnabledOptions(0).SetCode, OperatorTypes.Equal, MIDEVIOValueSetBy.PropagateUp, PrecedenceTypes.BestGuess, String.Empty)
             If m_isValid Then Return True
