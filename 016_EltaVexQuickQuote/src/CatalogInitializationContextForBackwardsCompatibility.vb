@@ -56,6 +56,15 @@ Public Class CatalogInitializationContextForBackwardsCompatibility
             End If
             conn = Nothing
             ex = oleEx
+        Catch otherEx As Exception
+            m_statusCode = -1
+            m_statusDescription = otherEx.Message
+            If c IsNot Nothing Then
+                c.Dispose()
+                c = Nothing
+            End If
+            conn = Nothing
+            ex = otherEx
         End Try
         Return False
     End Function
