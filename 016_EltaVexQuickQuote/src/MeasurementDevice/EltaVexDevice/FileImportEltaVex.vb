@@ -111,6 +111,7 @@ errHnd:
 
 errHnd:
         If ErrMustStop() Then Resume
+        If Not progressForm Is Nothing Then progressForm.Close()
         ErrorIn("FileImportEltaVex.UpdateDetailsFromData(quote,progressForm,measuredDoorCodes,notMeasuredDoorCodes)", New Object() {quote, progressForm, measuredDoorCodes, notMeasuredDoorCodes}, 43, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
