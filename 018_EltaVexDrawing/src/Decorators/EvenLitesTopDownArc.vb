@@ -194,15 +194,15 @@ Namespace Decorators
                     uplimit = ((bounds.Height * (i / litesHigh) - barWidth / 2))
                     BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
                     ' The branch is picked from the first edge, and the second edge picks its own
-                    ' ends. A first edge whose Y equals either threshold matches no branch, and that
-                    ' bar adds no segments.
+                    ' ends. A first edge whose Y equals a threshold takes the branch that ends on
+                    ' the side line with that threshold.
                     If BarsBoundry.P1.Y > X1Calc AndAlso BarsBoundry.P1.Y > X2Calc Then
                         returnedCurves.Add(New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(0), Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(1)))
                         uplimit = uplimit + barWidth
                         BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
                         AddHorizontalEdge(returnedCurves, BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc)
 
-                    ElseIf BarsBoundry.P1.Y > X1Calc AndAlso BarsBoundry.P1.Y < X2Calc Then
+                    ElseIf BarsBoundry.P1.Y > X1Calc AndAlso BarsBoundry.P1.Y <= X2Calc Then
                         ' Past the left threshold but not the right one: left end on the arc,
                         ' right end on the right side.
                         returnedCurves.Add(New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(0), Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Right, False)))
@@ -210,13 +210,13 @@ Namespace Decorators
                         BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
                         AddHorizontalEdge(returnedCurves, BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc)
 
-                    ElseIf BarsBoundry.P1.Y < X1Calc AndAlso BarsBoundry.P1.Y > X2Calc Then
+                    ElseIf BarsBoundry.P1.Y <= X1Calc AndAlso BarsBoundry.P1.Y > X2Calc Then
                         returnedCurves.Add(New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(0), Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Left, False)))
                         uplimit = uplimit + barWidth
                         BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
                         AddHorizontalEdge(returnedCurves, BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc)
 
-                    ElseIf BarsBoundry.P1.Y < X1Calc AndAlso BarsBoundry.P1.Y < X2Calc Then
+                    ElseIf BarsBoundry.P1.Y <= X1Calc AndAlso BarsBoundry.P1.Y <= X2Calc Then
                         ' Within both thresholds the edge spans between the two side lines.
                         returnedCurves.Add(New LineSegment(Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Left, False), Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Right, False)))
                         uplimit = uplimit + barWidth

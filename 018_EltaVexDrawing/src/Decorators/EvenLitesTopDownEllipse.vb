@@ -206,8 +206,8 @@ Namespace Decorators
 
                     ' Only the first edge's Y picks the case. The second edge, barWidth further
                     ' on, uses the same end shapes even if it lands on the other side of a side
-                    ' top. A Y exactly equal to leftTop or rightTop matches no case, and that row
-                    ' adds nothing.
+                    ' top. A Y exactly equal to leftTop or rightTop takes the case that ends on that
+                    ' side line.
                     If line.P1.Y > leftTop AndAlso line.P1.Y > rightTop Then
                         points = ellipse.IntersectsLine(line)
                         result.Add(New LineSegment(points(0), points(1)))
@@ -215,21 +215,21 @@ Namespace Decorators
                         line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
                         points = ellipse.IntersectsLine(line)
                         result.Add(New LineSegment(points(0), points(1)))
-                    ElseIf line.P1.Y > leftTop AndAlso line.P1.Y < rightTop Then
+                    ElseIf line.P1.Y > leftTop AndAlso line.P1.Y <= rightTop Then
                         points = ellipse.IntersectsLine(line)
                         result.Add(New LineSegment(points(0), Calc.LineLineIntersection(line, rightLine, False)))
                         offset += barWidth
                         line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
                         points = ellipse.IntersectsLine(line)
                         result.Add(New LineSegment(points(0), Calc.LineLineIntersection(line, rightLine, False)))
-                    ElseIf line.P1.Y < leftTop AndAlso line.P1.Y > rightTop Then
+                    ElseIf line.P1.Y <= leftTop AndAlso line.P1.Y > rightTop Then
                         points = ellipse.IntersectsLine(line)
                         result.Add(New LineSegment(points(0), Calc.LineLineIntersection(line, leftLine, False)))
                         offset += barWidth
                         line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
                         points = ellipse.IntersectsLine(line)
                         result.Add(New LineSegment(points(0), Calc.LineLineIntersection(line, leftLine, False)))
-                    ElseIf line.P1.Y < leftTop AndAlso line.P1.Y < rightTop Then
+                    ElseIf line.P1.Y <= leftTop AndAlso line.P1.Y <= rightTop Then
                         result.Add(New LineSegment(Calc.LineLineIntersection(line, leftLine, False), Calc.LineLineIntersection(line, rightLine, False)))
                         offset += barWidth
                         line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
