@@ -67,11 +67,12 @@ Namespace Drawings
       Dim rightDLOSeparatorLines(componentInfo.DLOInfoCollection.Count - 1) As LineSegment
       ' create a reference line for left-most DLO:
       leftDLOSeparatorLines(0) = New LineSegment(dloArcIntersections(0), dloArcIntersections(0))
-      Dim cumulativeOpeningWidth As Double = 0
+      Dim cumulativeOpeningWidth As Double = Bounds.Left
       For i As Integer = 0 To componentInfo.DLOInfoCollection.Count - 2
         ' Widths are summed in dloPositions order, so that array must list openings left to right.
-        ' For example, widths 30 and 40 with mullion 2 put the first opening's right edge at X 29,
-        ' the second's left edge at 31, and the next pair at 69 and 71.
+        ' Sums start at Bounds.Left. For example, Left 0, widths 30 and 40 and mullion 2 put the
+        ' first opening's right edge at X 29, the second's left edge at 31, and the next pair at
+        ' 69 and 71.
         cumulativeOpeningWidth += componentInfo.DLOInfoCollection(dloPositions(i)).OpeningWidth
         leftDLOSeparatorLines(i + 1) = New LineSegment((cumulativeOpeningWidth + 0.5 * mullionWidth), lineY, (cumulativeOpeningWidth + 0.5 * mullionWidth), Me.Bounds.Top)
         rightDLOSeparatorLines(i) = New LineSegment((cumulativeOpeningWidth - 0.5 * mullionWidth), lineY, (cumulativeOpeningWidth - 0.5 * mullionWidth), Me.Bounds.Top)
@@ -147,7 +148,7 @@ Namespace Drawings
       Dim rightDLOSeparatorLines(componentInfo.DLOInfoCollection.Count - 1) As LineSegment
       ' create a reference line for left-most DLO:
       leftDLOSeparatorLines(0) = New LineSegment(dloArcIntersections(0), dloArcIntersections(0))
-      Dim cumulativeOpeningWidth As Double = 0
+      Dim cumulativeOpeningWidth As Double = Bounds.Left
       For i As Integer = 0 To componentInfo.DLOInfoCollection.Count - 2
         cumulativeOpeningWidth += componentInfo.DLOInfoCollection(dloPositions(i)).OpeningWidth
         leftDLOSeparatorLines(i + 1) = New LineSegment((cumulativeOpeningWidth + 0.5 * mullionWidth), Bounds.Bottom, (cumulativeOpeningWidth + 0.5 * mullionWidth), lineY)
