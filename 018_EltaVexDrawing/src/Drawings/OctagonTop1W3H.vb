@@ -76,7 +76,7 @@ Namespace Drawings
 
             ' With Top 100 and the numbers above, this is 100 - 2 - 30 - 20 - 0.5 = 47.5, so the
             ' glass runs from 50.5 to 98.
-            Dim topOpeningBounds As New Geometry.RectangleF(polygoPoints(0).X + frameWidth, polygoPoints(0).Y + frameWidth, Me.Bounds.Width - frameWidth * 2.0, Me.Bounds.Top - frameWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2.0)
+            Dim topOpeningBounds As New Geometry.RectangleF(polygoPoints(0).X + frameWidth, polygoPoints(0).Y + frameWidth, Me.Bounds.Width - frameWidth * 2.0, Me.Bounds.Top - Me.Bounds.Bottom - frameWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2.0)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, topOpeningBounds, topFrameBorder, topDLOInfo))
 
             Dim bottomOpeningBounds As Geometry.RectangleF

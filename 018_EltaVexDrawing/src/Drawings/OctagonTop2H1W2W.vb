@@ -74,7 +74,7 @@ Namespace Drawings
             Dim topFrameBorder As List(Of Geometry.Curve) = Geometry.Figure.CreateConstantWidthBorder(polygonCurves, center, frameWidth)
 
             ' The top glass spans the full inner width and ends frameWidth below Top.
-            Dim topOpeningBounds As New Geometry.RectangleF(polygoPoints(0).X + frameWidth, polygoPoints(0).Y + frameWidth, Me.Bounds.Width - frameWidth * 2.0, Me.Bounds.Top - frameWidth - bottomLeftDLOInfo.OpeningHeight - mullionWidth / 2.0)
+            Dim topOpeningBounds As New Geometry.RectangleF(polygoPoints(0).X + frameWidth, polygoPoints(0).Y + frameWidth, Me.Bounds.Width - frameWidth * 2.0, Me.Bounds.Top - Me.Bounds.Bottom - frameWidth - bottomLeftDLOInfo.OpeningHeight - mullionWidth / 2.0)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, topOpeningBounds, topFrameBorder, topDLOInfo))
 
             Dim bottomLeftOpeningBounds As Geometry.RectangleF

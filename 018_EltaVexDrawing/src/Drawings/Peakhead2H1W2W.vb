@@ -86,9 +86,9 @@ Namespace Drawings
             Dim sashOutline As List(Of Geometry.Curve) = Geometry.Figure.CreatePolygon(polyPoints)
 
             'center
-            Dim org As New Geometry.PointF((Bounds.Right - Bounds.Left) / 2, (Bounds.Top + frameCrestY) / 2)
+            Dim org As New Geometry.PointF((Bounds.Right + Bounds.Left) / 2, (Bounds.Top + frameCrestY) / 2)
             Dim topOutline As List(Of Geometry.Curve) = Geometry.Figure.CreateConstantWidthBorder(sashOutline, org, frameWidth)
-            Dim rfPolygon As New Geometry.RectangleF(polyPoints(0).X + frameWidth, polyPoints(0).Y + frameWidth, Bounds.Width - frameWidth * 2, Bounds.Top - frameWidth - botLeftDLOInfo.OpeningHeight - mullW / 2)
+            Dim rfPolygon As New Geometry.RectangleF(polyPoints(0).X + frameWidth, polyPoints(0).Y + frameWidth, Bounds.Width - frameWidth * 2, Bounds.Top - Bounds.Bottom - frameWidth - botLeftDLOInfo.OpeningHeight - mullW / 2)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, rfPolygon, topOutline, topDLOInfo))
 
             'BL

@@ -97,11 +97,11 @@ Namespace Drawings
             Dim boundsPath As List(Of Curve) = Figure.CreatePolygon(points)
 
             ' center of PeakHead1W2
-            Dim frameCenter As New Geometry.PointF((Bounds.Right - Bounds.Left) / 2, (Bounds.Top + Y) / 2)
+            Dim frameCenter As New Geometry.PointF((Bounds.Right + Bounds.Left) / 2, (Bounds.Top + Y) / 2)
             Dim frameCurves As List(Of Curve) = Figure.CreateConstantWidthBorder(boundsPath, frameCenter, FramingWidth)
 
             ' Create Top Peakhead DLO
-            Dim dloBoundsTop As New RectangleF(points(0).X + FramingWidth, points(0).Y + FramingWidth, Bounds.Width - (FramingWidth * 2), Bounds.Top - FramingWidth - dloInfoBottom.OpeningHeight - (MullionWidth / 2))
+            Dim dloBoundsTop As New RectangleF(points(0).X + FramingWidth, points(0).Y + FramingWidth, Bounds.Width - (FramingWidth * 2), Bounds.Top - Bounds.Bottom - FramingWidth - dloInfoBottom.OpeningHeight - (MullionWidth / 2))
             ' Height is Top - FramingWidth - bottom opening - MullionWidth/2. With Top 100 and the
             ' numbers above, that is 57.5.
             Me.m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, dloBoundsTop, frameCurves, dloInfoTop))
@@ -235,12 +235,12 @@ Namespace Drawings
             Dim boundsPath As List(Of Curve) = Figure.CreatePolygon(points)
 
             ' center of PeakHead1W2
-            Dim frameCenter As New Geometry.PointF((Bounds.Right - Bounds.Left) / 2, (Bounds.Top + Y) / 2)
+            Dim frameCenter As New Geometry.PointF((Bounds.Right + Bounds.Left) / 2, (Bounds.Top + Y) / 2)
             ' The border comes from the peak path only, so it frames just the top pane.
             Dim frameCurves As List(Of Curve) = Figure.CreateConstantWidthBorder(boundsPath, frameCenter, FramingWidth)
 
             ' Create Top Peakhead DLO
-            Dim dloBoundsTop As New RectangleF(points(0).X + FramingWidth, points(0).Y + FramingWidth, Bounds.Width - (FramingWidth * 2), Bounds.Top - FramingWidth - dloInfoBottom.OpeningHeight - dloInfoCenter.OpeningHeight - (MullionWidth / 2))
+            Dim dloBoundsTop As New RectangleF(points(0).X + FramingWidth, points(0).Y + FramingWidth, Bounds.Width - (FramingWidth * 2), Bounds.Top - Bounds.Bottom - FramingWidth - dloInfoBottom.OpeningHeight - dloInfoCenter.OpeningHeight - (MullionWidth / 2))
             ' With Top 100 and the numbers above, the height is 100 - 2 - 40 - 30 - 0.5 = 27.5.
             Me.m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Polygon, dloBoundsTop, frameCurves, dloInfoTop))
 
