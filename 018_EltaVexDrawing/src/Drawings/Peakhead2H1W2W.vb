@@ -79,9 +79,9 @@ Namespace Drawings
             'sash 
             Dim polyPoints As New List(Of Geometry.PointF)
             polyPoints.Add(New Geometry.PointF(Bounds.Left, frameCrestY))
-            polyPoints.Add(New Geometry.PointF(Bounds.Left, shoulderH))
-            polyPoints.Add(New Geometry.PointF(halfShoulderW, Bounds.Top))
-            polyPoints.Add(New Geometry.PointF(Bounds.Right, shoulderH))
+            polyPoints.Add(New Geometry.PointF(Bounds.Left, Bounds.Bottom + shoulderH))
+            polyPoints.Add(New Geometry.PointF(Bounds.Left + halfShoulderW, Bounds.Top))
+            polyPoints.Add(New Geometry.PointF(Bounds.Right, Bounds.Bottom + shoulderH))
             polyPoints.Add(New Geometry.PointF(Bounds.Right, frameCrestY))
             Dim sashOutline As List(Of Geometry.Curve) = Geometry.Figure.CreatePolygon(polyPoints)
 

@@ -87,9 +87,9 @@ Namespace Drawings
             ' A five-sided path from Y up past the shoulders to the apex, covering only the area
             ' above the bottom pane.
             points.Add(New PointF(Bounds.Left, Y))
-            points.Add(New PointF(Bounds.Left, ShoulderHeight))
-            points.Add(New PointF(X, Bounds.Top))
-            points.Add(New PointF(Bounds.Right, ShoulderHeight))
+            points.Add(New PointF(Bounds.Left, Bounds.Bottom + ShoulderHeight))
+            points.Add(New PointF(Bounds.Left + X, Bounds.Top))
+            points.Add(New PointF(Bounds.Right, Bounds.Bottom + ShoulderHeight))
             points.Add(New PointF(Bounds.Right, Y))
 
             ' The border curves come from this path, not from the full outline, so they frame only
@@ -227,9 +227,9 @@ Namespace Drawings
 
             Dim points As New List(Of PointF)
             points.Add(New PointF(Bounds.Left, Y))
-            points.Add(New PointF(Bounds.Left, ShoulderHeight))
-            points.Add(New PointF(X, Bounds.Top))
-            points.Add(New PointF(Bounds.Right, ShoulderHeight))
+            points.Add(New PointF(Bounds.Left, Bounds.Bottom + ShoulderHeight))
+            points.Add(New PointF(Bounds.Left + X, Bounds.Top))
+            points.Add(New PointF(Bounds.Right, Bounds.Bottom + ShoulderHeight))
             points.Add(New PointF(Bounds.Right, Y))
 
             Dim boundsPath As List(Of Curve) = Figure.CreatePolygon(points)
