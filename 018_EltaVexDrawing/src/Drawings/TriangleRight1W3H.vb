@@ -123,7 +123,7 @@ Namespace Drawings
       ' Bounding rectangle of the top pane. For example, Top 100 and an opening height of 31 give
       ' a height of 69.
       Dim triangleDLORect As RectangleF = New RectangleF(trianglePolygon(0).X + framingWidth,
-                                                         trianglePolygon(0).Y + framingWidth,
+                                                         trianglePolygon(0).Y,
                                                          Bounds.Width - (framingWidth * 2),
                                                          Bounds.Top - globalOpeningHeight)
 
