@@ -288,11 +288,11 @@ Namespace Drawings
             '* Transom
             ReDim m_transomBottom(0)
             ' There is one transom. Its lower and upper lines sit half a mullion either side of
-            ' the left pane's opening height, so a height of 40 and a mullion of 2 give 39 and 41.
+            ' the left pane's opening height, so a height of 40 and a mullion of 2 give 39 and 41 above Bounds.Bottom.
             ' The arrays hold one entry, but Draw walks any length as long as both arrays match.
             ReDim m_transomTop(0)
-            m_transomBottom(0) = dloVertLeft.OpeningHeight - 0.5 * m_mullionWidth
-            m_transomTop(0) = dloVertLeft.OpeningHeight + 0.5 * m_mullionWidth
+            m_transomBottom(0) = Me.Bounds.Bottom + dloVertLeft.OpeningHeight - 0.5 * m_mullionWidth
+            m_transomTop(0) = Me.Bounds.Bottom + dloVertLeft.OpeningHeight + 0.5 * m_mullionWidth
         End Sub
 
 #End Region
@@ -484,8 +484,8 @@ Namespace Drawings
             ' The transom follows the left pane's opening height; the other lower panes are not
             ' consulted.
             ReDim m_transomTop(0)
-            m_transomBottom(0) = dloLeft.OpeningHeight - 0.5 * m_mullionWidth
-            m_transomTop(0) = dloLeft.OpeningHeight + 0.5 * m_mullionWidth
+            m_transomBottom(0) = Me.Bounds.Bottom + dloLeft.OpeningHeight - 0.5 * m_mullionWidth
+            m_transomTop(0) = Me.Bounds.Bottom + dloLeft.OpeningHeight + 0.5 * m_mullionWidth
         End Sub
 
 #End Region
@@ -651,8 +651,8 @@ Namespace Drawings
             ' The transom follows the LowerCenterLeft pane's opening height, half a mullion below
             ' and above it.
             ReDim m_transomTop(0)
-            m_transomBottom(0) = dloCL.OpeningHeight - 0.5 * m_mullionWidth
-            m_transomTop(0) = dloCL.OpeningHeight + 0.5 * m_mullionWidth
+            m_transomBottom(0) = Me.Bounds.Bottom + dloCL.OpeningHeight - 0.5 * m_mullionWidth
+            m_transomTop(0) = Me.Bounds.Bottom + dloCL.OpeningHeight + 0.5 * m_mullionWidth
         End Sub
 
 #End Region
@@ -798,8 +798,8 @@ Namespace Drawings
             ' The transom lines sit half a mullion either side of the bottom pane's opening
             ' height.
             ReDim m_transomTop(0)
-            m_transomBottom(0) = dloHorBottom.OpeningHeight - 0.5 * m_mullionWidth
-            m_transomTop(0) = dloHorBottom.OpeningHeight + 0.5 * m_mullionWidth
+            m_transomBottom(0) = Me.Bounds.Bottom + dloHorBottom.OpeningHeight - 0.5 * m_mullionWidth
+            m_transomTop(0) = Me.Bounds.Bottom + dloHorBottom.OpeningHeight + 0.5 * m_mullionWidth
         End Sub
 
 #End Region

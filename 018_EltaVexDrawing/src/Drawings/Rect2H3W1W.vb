@@ -153,9 +153,9 @@ Namespace Drawings
             Me.m_transomTop = New Double(0) {}
 
             ' The transom bar is centred on the bottom opening height. A height of 30 with mullion
-            ' 2 puts the lines at 29 and 31.
-            Me.m_transomBottom(0) = BottomInfo.OpeningHeight - 0.5 * Me.m_mullionWidth
-            Me.m_transomTop(0) = BottomInfo.OpeningHeight + 0.5 * Me.m_mullionWidth
+            ' 2 puts the lines 29 and 31 above the bounds bottom.
+            Me.m_transomBottom(0) = Me.Bounds.Bottom + BottomInfo.OpeningHeight - 0.5 * Me.m_mullionWidth
+            Me.m_transomTop(0) = Me.Bounds.Bottom + BottomInfo.OpeningHeight + 0.5 * Me.m_mullionWidth
         End Sub
 
     End Class
