@@ -140,10 +140,9 @@ Namespace Decorators
                         topCircle = CType(curves(i), CircleSegment)
                     ElseIf TypeOf curves(i) Is LineSegment Then
                         tempLine = CType(curves(i), LineSegment)
-                        ' A line counts as horizontal when both end Y values round to the same
-                        ' integer, so a slight slope still qualifies. Convert.ToInt32 rounds
-                        ' halves to even, e.g. 2.5 and 1.6 both give 2.
-                        If Convert.ToInt32(tempLine.P0.Y) = Convert.ToInt32(tempLine.P1.Y) Then
+                        ' A line counts as horizontal when its end Y values differ by less than
+                        ' one, so a slight slope still qualifies, e.g. 2.5 and 1.6.
+                        If Math.Abs(tempLine.P0.Y - tempLine.P1.Y) < 1 Then
                             horList = tempLine
                         Else
                             vertList = tempLine
@@ -197,7 +196,7 @@ Namespace Decorators
                         topCircle = CType(curves(i), CircleSegment)
                     ElseIf TypeOf curves(i) Is LineSegment Then
                         tempLine = CType(curves(i), LineSegment)
-                        If Convert.ToInt32(tempLine.P0.Y) = Convert.ToInt32(tempLine.P1.Y) Then
+                        If Math.Abs(tempLine.P0.Y - tempLine.P1.Y) < 1 Then
                             horList = tempLine
                         Else
                             circListArray(circListIndex) = tempLine

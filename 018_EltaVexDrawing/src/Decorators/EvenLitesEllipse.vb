@@ -104,10 +104,10 @@ Namespace Decorators
                   ellipse = DirectCast(curves(i), EllipseSegment)
                ElseIf TypeOf curves(i) Is LineSegment Then
                   ray = DirectCast(curves(i), LineSegment)
-                  ' Lines are sorted by rounding their end Y values to whole numbers, so ends at
-                  ' 10.4 and 9.6 both give 10 and the line counts as horizontal. A second line of
+                  ' Lines whose end Y values differ by less than one, such as 10.4 and 9.6 or
+                  ' 10.4 and 10.6, count as horizontal. A second line of
                   ' the same kind replaces the first.
-                  If Convert.ToInt32(ray.P0.Y) = Convert.ToInt32(ray.P1.Y) Then
+                  If Math.Abs(ray.P0.Y - ray.P1.Y) < 1 Then
                      horizontalLine = DirectCast(curves(i), LineSegment)
                   Else
                      verticalLine = DirectCast(curves(i), LineSegment)
@@ -153,7 +153,7 @@ Namespace Decorators
                   ellipse = DirectCast(curves(i), EllipseSegment)
                ElseIf TypeOf curves(i) Is LineSegment Then
                   ray = DirectCast(curves(i), LineSegment)
-                  If Convert.ToInt32(ray.P0.Y) = Convert.ToInt32(ray.P1.Y) Then
+                  If Math.Abs(ray.P0.Y - ray.P1.Y) < 1 Then
                      horizontalLineTop = ray
                   Else
                      temporaryArray(count2) = ray : count2 += 1

@@ -109,10 +109,10 @@ Namespace Decorators
                         TopArchBar1 = curves(index)
                     ElseIf TypeOf curves(index) Is LineSegment Then
                         BarsBoundry = curves(index)
-                        ' Lines whose ends round to the same whole Y count as horizontal.
-                        ' Convert.ToInt32 rounds to nearest, so 10.4 and 9.6 both give 10. The
+                        ' Lines whose end Y values differ by less than one, such as 10.4 and 9.6,
+                        ' count as horizontal. The
                         ' other line becomes the side that horizontal edges end on.
-                        If Convert.ToInt32(BarsBoundry.P0.Y) = Convert.ToInt32(BarsBoundry.P1.Y) Then
+                        If Math.Abs(BarsBoundry.P0.Y - BarsBoundry.P1.Y) < 1 Then
                             LeftBar = BarsBoundry
                         Else
                             RightBar = BarsBoundry
@@ -158,7 +158,7 @@ Namespace Decorators
                         Upper1Bar = curves(index)
                     ElseIf TypeOf curves(index) Is LineSegment Then
                         BarsBoundry = curves(index)
-                        If Convert.ToInt32(BarsBoundry.P0.Y) = Convert.ToInt32(BarsBoundry.P1.Y) Then
+                        If Math.Abs(BarsBoundry.P0.Y - BarsBoundry.P1.Y) < 1 Then
                             ArcExtendedBar1Left = BarsBoundry
                         Else
                             LineArray1(t1) = BarsBoundry

@@ -112,10 +112,9 @@ Namespace Decorators
                         ellipse = CType(curves(i), EllipseSegment)
                     ElseIf TypeOf curves(i) Is LineSegment Then
                         line = CType(curves(i), LineSegment)
-                        ' Convert.ToInt32 rounds to the nearest whole number, with halves going to
-                        ' the even one. So ends at 10.4 and 9.6 both become 10, and the line is
-                        ' taken as the horizontal bottom.
-                        If Convert.ToInt32(line.P0.Y) = Convert.ToInt32(line.P1.Y) Then
+                        ' Ends whose Y values differ by less than one, such as 10.4 and 9.6, make
+                        ' the line the horizontal bottom.
+                        If Math.Abs(line.P0.Y - line.P1.Y) < 1 Then
                             bottomLine = line
                         Else
                             sideLine = line
@@ -166,7 +165,7 @@ Namespace Decorators
                         ellipse = CType(curves(i), EllipseSegment)
                     ElseIf TypeOf curves(i) Is LineSegment Then
                         line = CType(curves(i), LineSegment)
-                        If Convert.ToInt32(line.P0.Y) = Convert.ToInt32(line.P1.Y) Then
+                        If Math.Abs(line.P0.Y - line.P1.Y) < 1 Then
                             bottomLine = line
                         Else
                             sideLines(sideCount) = line
