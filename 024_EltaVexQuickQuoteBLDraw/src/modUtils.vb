@@ -253,7 +253,8 @@ ERROR_HANDLER:
         sTemp = Nothing
 
         '~~~>make sure that someone didn't send in a null value
-        sTemp = dCoords.ToString.Trim
+        ' Invariant culture and no exponent form, so the text always has a period as its decimal separator.
+        sTemp = dCoords.ToString("0.###############", Globalization.CultureInfo.InvariantCulture).Trim
 
         '~~~>validate that the string is valid
         For nIndex = 1 To Len(sTemp)
