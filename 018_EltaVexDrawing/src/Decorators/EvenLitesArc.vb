@@ -235,31 +235,12 @@ Namespace Decorators
 
                     Dim litesLine As New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
 
-                    ' The first edge of a bar picks the branch, and the second edge picks its own
-                    ' ends in BarEdge, as it may cross a threshold. A Y exactly equal to a threshold
-                    ' takes a branch that ends on the side line with that threshold.
-                    If litesLine.P1.Y > topLineY AndAlso litesLine.P1.Y > topCircleY Then
-                        litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineCircleSegmentIntersection(litesLine, topCircle)(1)))
-                        units += barWidth
-                        litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
-                        litesList.Add(BarEdge(litesLine, topCircle, circList, circList2, topLineY, topCircleY))
-                    ElseIf litesLine.P1.Y > topLineY AndAlso litesLine.P1.Y <= topCircleY Then
-                        litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineLineIntersection(litesLine, circList2, False)))
-                        units += barWidth
-                        litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
-                        litesList.Add(BarEdge(litesLine, topCircle, circList, circList2, topLineY, topCircleY))
-                    ElseIf litesLine.P1.Y <= topLineY AndAlso litesLine.P1.Y > topCircleY Then
-                        litesList.Add(New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineLineIntersection(litesLine, circList, False)))
-                        units += barWidth
-                        litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
-                        litesList.Add(BarEdge(litesLine, topCircle, circList, circList2, topLineY, topCircleY))
-                    ElseIf litesLine.P1.Y <= topLineY AndAlso litesLine.P1.Y <= topCircleY Then
-                        ' When Y is below both thresholds, both ends land on the side lines.
-                        litesList.Add(New LineSegment(Calc.LineLineIntersection(litesLine, circList, False), Calc.LineLineIntersection(litesLine, circList2, False)))
-                        units += barWidth
-                        litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
-                        litesList.Add(BarEdge(litesLine, topCircle, circList, circList2, topLineY, topCircleY))
-                    End If
+                    ' Each edge of a bar picks its own ends in BarEdge, as the second may cross a threshold
+                    ' that the first does not.
+                    litesList.Add(BarEdge(litesLine, topCircle, circList, circList2, topLineY, topCircleY))
+                    units += barWidth
+                    litesLine = New LineSegment(bounds.Left - 1, bounds.Y + units, bounds.Right + 1, bounds.Y + units)
+                    litesList.Add(BarEdge(litesLine, topCircle, circList, circList2, topLineY, topCircleY))
                 Next
 
                 For i As Integer = 0 To litesWide - 2
@@ -286,7 +267,7 @@ Namespace Decorators
         ''' <summary>
         ''' One horizontal bar edge, its ends picked from its own Y against the side line tops.
         ''' </summary>
-        Private Shared Function BarEdge(ByVal litesLine As LineSegment, ByVal topCircle As CircleSegment, ByVal circList As LineSegment, ByVal circList2 As LineSegment, ByVal topLineY As Double, ByVal topCircleY As Double) As LineSegment
+        Friend Shared Function BarEdge(ByVal litesLine As LineSegment, ByVal topCircle As CircleSegment, ByVal circList As LineSegment, ByVal circList2 As LineSegment, ByVal topLineY As Double, ByVal topCircleY As Double) As LineSegment
             If litesLine.P1.Y > topLineY AndAlso litesLine.P1.Y > topCircleY Then
                 Return New LineSegment(Calc.LineCircleSegmentIntersection(litesLine, topCircle)(0), Calc.LineCircleSegmentIntersection(litesLine, topCircle)(1))
             ElseIf litesLine.P1.Y > topLineY Then

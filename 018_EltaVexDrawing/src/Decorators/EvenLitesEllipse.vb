@@ -184,39 +184,13 @@ Namespace Decorators
             For i As Integer = 0 To litesHigh - 2
                temp = (bounds.Height * (i + 1) / litesHigh) - (barWidth / 2)
                ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-               ' The first edge's Y picks the case for the first edge, and the second edge picks its own. Past both sides'
-               ' larger Y the bar spans the ellipse, past one it runs from the ellipse to the
-               ' other side, and past neither it runs side to side.
-               If ray.P1.Y > highestY And ray.P1.Y > highestY2 Then
-                  'draw it regularly
-                  points = ellipse.IntersectsLine(ray)
-                  retval(count) = New LineSegment(points(0), points(1))
-                  count += 1 : temp += barWidth
-                  ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
-                  count += 1
-               ElseIf ray.P1.Y > highestY And ray.P1.Y <= highestY2 Then
-                  points = ellipse.IntersectsLine(ray)
-                  retval(count) = New LineSegment(points(0), Calc.LineLineIntersection(ray, verticalLineRight, False))
-                  count += 1 : temp += barWidth
-                  ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
-                  count += 1
-               ElseIf ray.P1.Y <= highestY And ray.P1.Y > highestY2 Then
-                  points = ellipse.IntersectsLine(ray)
-                  retval(count) = New LineSegment(points(0), Calc.LineLineIntersection(ray, verticalLineLeft, False))
-                  count += 1 : temp += barWidth
-                  ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
-                  count += 1
-               ElseIf ray.P1.Y <= highestY And ray.P1.Y <= highestY2 Then
-                  'no intersections with line just connect the 2 points to vertical lines with horizontal lines.
-                  retval(count) = New LineSegment(Calc.LineLineIntersection(ray, verticalLineLeft, False), Calc.LineLineIntersection(ray, verticalLineRight, False))
-                  count += 1 : temp += barWidth
-                  ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
-                  retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
-                  count += 1
-               End If
+               ' Each edge of the bar picks its own ends in CreateBarEdge, as the second may cross a
+               ' side's larger Y that the first does not.
+               retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
+               count += 1 : temp += barWidth
+               ray = New LineSegment(bounds.Left - 1, bounds.Y + temp, bounds.Right + 1, bounds.Y + temp)
+               retval(count) = CreateBarEdge(ray, ellipse, verticalLineLeft, verticalLineRight, highestY, highestY2)
+               count += 1
             Next i
             ' Vertical bars always end on horizontalLineTop, whatever their X.
             For i As Integer = 0 To litesWide - 2
@@ -236,7 +210,12 @@ Namespace Decorators
 
       End Function
 
-      Private Shared Function CreateBarEdge(ByVal ray As LineSegment, ByVal ellipse As EllipseSegment, ByVal leftLine As LineSegment, ByVal rightLine As LineSegment, ByVal highestY As Double, ByVal highestY2 As Double) As LineSegment
+      ''' <summary>
+      ''' One horizontal bar edge, its ends picked from its own Y: past both sides' larger Y it spans
+      ''' the ellipse, past one it runs from the ellipse to the other side, and past neither it runs
+      ''' side to side.
+      ''' </summary>
+      Friend Shared Function CreateBarEdge(ByVal ray As LineSegment, ByVal ellipse As EllipseSegment, ByVal leftLine As LineSegment, ByVal rightLine As LineSegment, ByVal highestY As Double, ByVal highestY2 As Double) As LineSegment
          Dim points() As PointF
          If ray.P1.Y > highestY And ray.P1.Y > highestY2 Then
             points = ellipse.IntersectsLine(ray)

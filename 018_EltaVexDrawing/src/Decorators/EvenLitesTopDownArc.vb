@@ -193,37 +193,12 @@ Namespace Decorators
                 For i As Integer = 0 To litesHigh - 1 Step 1
                     uplimit = ((bounds.Height * (i / litesHigh) - barWidth / 2))
                     BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
-                    ' The branch is picked from the first edge, and the second edge picks its own
-                    ' ends. A first edge whose Y equals a threshold takes the branch that ends on
-                    ' the side line with that threshold.
-                    If BarsBoundry.P1.Y > X1Calc AndAlso BarsBoundry.P1.Y > X2Calc Then
-                        returnedCurves.Add(New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(0), Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(1)))
-                        uplimit = uplimit + barWidth
-                        BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
-                        AddHorizontalEdge(returnedCurves, BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc)
-
-                    ElseIf BarsBoundry.P1.Y > X1Calc AndAlso BarsBoundry.P1.Y <= X2Calc Then
-                        ' Past the left threshold but not the right one: left end on the arc,
-                        ' right end on the right side.
-                        returnedCurves.Add(New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(0), Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Right, False)))
-                        uplimit = uplimit + barWidth
-                        BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
-                        AddHorizontalEdge(returnedCurves, BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc)
-
-                    ElseIf BarsBoundry.P1.Y <= X1Calc AndAlso BarsBoundry.P1.Y > X2Calc Then
-                        returnedCurves.Add(New LineSegment(Calc.LineCircleSegmentIntersection(BarsBoundry, Upper1Bar)(0), Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Left, False)))
-                        uplimit = uplimit + barWidth
-                        BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
-                        AddHorizontalEdge(returnedCurves, BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc)
-
-                    ElseIf BarsBoundry.P1.Y <= X1Calc AndAlso BarsBoundry.P1.Y <= X2Calc Then
-                        ' Within both thresholds the edge spans between the two side lines.
-                        returnedCurves.Add(New LineSegment(Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Left, False), Calc.LineLineIntersection(BarsBoundry, ArcExtendedBar1Right, False)))
-                        uplimit = uplimit + barWidth
-                        BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
-                        AddHorizontalEdge(returnedCurves, BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc)
-
-                    End If
+                    ' Each edge picks its own ends in EvenLitesArc.BarEdge, as the second may cross a
+                    ' threshold that the first does not.
+                    returnedCurves.Add(EvenLitesArc.BarEdge(BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc))
+                    uplimit = uplimit + barWidth
+                    BarsBoundry = New LineSegment(bounds.Left - 1, bounds.Y + uplimit, bounds.Right + 1, bounds.Y + uplimit)
+                    returnedCurves.Add(EvenLitesArc.BarEdge(BarsBoundry, Upper1Bar, ArcExtendedBar1Left, ArcExtendedBar1Right, X1Calc, X2Calc))
                 Next
 
 
@@ -239,22 +214,6 @@ Namespace Decorators
             End If
             Return returnedCurves
         End Function
-
-        ''' <summary>
-        ''' Adds one horizontal edge, choosing its ends from the edge's own Y against the side thresholds.
-        ''' </summary>
-        Private Shared Sub AddHorizontalEdge(ByVal edges As List(Of Curve), ByVal edgeLine As LineSegment, ByVal arc As CircleSegment, ByVal leftSide As LineSegment, ByVal rightSide As LineSegment, ByVal leftLimit As Double, ByVal rightLimit As Double)
-            Dim y As Double = edgeLine.P1.Y
-            If y > leftLimit AndAlso y > rightLimit Then
-                edges.Add(New LineSegment(Calc.LineCircleSegmentIntersection(edgeLine, arc)(0), Calc.LineCircleSegmentIntersection(edgeLine, arc)(1)))
-            ElseIf y > leftLimit AndAlso y <= rightLimit Then
-                edges.Add(New LineSegment(Calc.LineCircleSegmentIntersection(edgeLine, arc)(0), Calc.LineLineIntersection(edgeLine, rightSide, False)))
-            ElseIf y <= leftLimit AndAlso y > rightLimit Then
-                edges.Add(New LineSegment(Calc.LineCircleSegmentIntersection(edgeLine, arc)(0), Calc.LineLineIntersection(edgeLine, leftSide, False)))
-            ElseIf y <= leftLimit AndAlso y <= rightLimit Then
-                edges.Add(New LineSegment(Calc.LineLineIntersection(edgeLine, leftSide, False), Calc.LineLineIntersection(edgeLine, rightSide, False)))
-            End If
-        End Sub
 
 #End Region
 

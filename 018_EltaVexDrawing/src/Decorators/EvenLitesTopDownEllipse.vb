@@ -203,34 +203,12 @@ Namespace Decorators
                     offset = bounds.Height * (CDbl(i) / CDbl(litesHigh)) - barWidth / 2
                     line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
 
-                    ' The first edge's Y picks the case for the first edge. The second edge,
-                    ' barWidth further on, picks its own end shapes in BarEdge, as it may land on
-                    ' the other side of a side top. A Y exactly equal to leftTop or rightTop takes
-                    ' the case that ends on that side line.
-                    If line.P1.Y > leftTop AndAlso line.P1.Y > rightTop Then
-                        points = ellipse.IntersectsLine(line)
-                        result.Add(New LineSegment(points(0), points(1)))
-                        offset += barWidth
-                        line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
-                        result.Add(BarEdge(line, ellipse, leftLine, rightLine, leftTop, rightTop))
-                    ElseIf line.P1.Y > leftTop AndAlso line.P1.Y <= rightTop Then
-                        points = ellipse.IntersectsLine(line)
-                        result.Add(New LineSegment(points(0), Calc.LineLineIntersection(line, rightLine, False)))
-                        offset += barWidth
-                        line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
-                        result.Add(BarEdge(line, ellipse, leftLine, rightLine, leftTop, rightTop))
-                    ElseIf line.P1.Y <= leftTop AndAlso line.P1.Y > rightTop Then
-                        points = ellipse.IntersectsLine(line)
-                        result.Add(New LineSegment(points(0), Calc.LineLineIntersection(line, leftLine, False)))
-                        offset += barWidth
-                        line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
-                        result.Add(BarEdge(line, ellipse, leftLine, rightLine, leftTop, rightTop))
-                    ElseIf line.P1.Y <= leftTop AndAlso line.P1.Y <= rightTop Then
-                        result.Add(New LineSegment(Calc.LineLineIntersection(line, leftLine, False), Calc.LineLineIntersection(line, rightLine, False)))
-                        offset += barWidth
-                        line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
-                        result.Add(BarEdge(line, ellipse, leftLine, rightLine, leftTop, rightTop))
-                    End If
+                    ' Each edge, the second barWidth further on, picks its own end shapes in
+                    ' EvenLitesEllipse.CreateBarEdge, as the second may land on the other side of a side top.
+                    result.Add(EvenLitesEllipse.CreateBarEdge(line, ellipse, leftLine, rightLine, leftTop, rightTop))
+                    offset += barWidth
+                    line = New LineSegment(bounds.Left - 1, bounds.Y + offset, bounds.Right + 1, bounds.Y + offset)
+                    result.Add(EvenLitesEllipse.CreateBarEdge(line, ellipse, leftLine, rightLine, leftTop, rightTop))
                 Next
 
                 For j As Integer = 0 To litesWide - 2
@@ -246,25 +224,6 @@ Namespace Decorators
             End If
 
             Return result
-        End Function
-
-        ''' <summary>
-        ''' One horizontal bar edge, its ends picked from its own Y against the side tops.
-        ''' </summary>
-        Private Shared Function BarEdge(ByVal line As LineSegment, ByVal ellipse As EllipseSegment, ByVal leftLine As LineSegment, ByVal rightLine As LineSegment, ByVal leftTop As Double, ByVal rightTop As Double) As LineSegment
-            Dim points() As PointF
-            If line.P1.Y > leftTop AndAlso line.P1.Y > rightTop Then
-                points = ellipse.IntersectsLine(line)
-                Return New LineSegment(points(0), points(1))
-            ElseIf line.P1.Y > leftTop Then
-                points = ellipse.IntersectsLine(line)
-                Return New LineSegment(points(0), Calc.LineLineIntersection(line, rightLine, False))
-            ElseIf line.P1.Y > rightTop Then
-                points = ellipse.IntersectsLine(line)
-                Return New LineSegment(points(0), Calc.LineLineIntersection(line, leftLine, False))
-            Else
-                Return New LineSegment(Calc.LineLineIntersection(line, leftLine, False), Calc.LineLineIntersection(line, rightLine, False))
-            End If
         End Function
 
 #End Region
