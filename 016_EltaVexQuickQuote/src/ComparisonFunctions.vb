@@ -260,16 +260,16 @@ Public Module ComparisonFunctions
     Else
       ' If no item matched and the list holds a '.', each item is then tried as a regular
       ' expression.
-      Return list.IndexOf("."c) > -1 AndAlso ListContainsRegexMatch(list, delimiter, value)
+      Return list.IndexOf("."c) > -1 AndAlso Can_Do3(list, value, delimiter)
     End If
   End Function
 
   ''' <summary>
-  ''' Each non-empty comma item is used unescaped as a regular expression, so characters such as
-  ''' '.', '+' and '(' keep their regex meaning. A malformed item makes Regex throw
-  ''' ArgumentException.
+  ''' Each non-empty item between delimiters (commas unless another is given) is used unescaped
+  ''' as a regular expression, so characters such as '.', '+' and '(' keep their regex meaning. A
+  ''' malformed item makes Regex throw ArgumentException.
   ''' </summary>
-  Function Can_Do3(ByVal list As String, ByVal value As String) As Boolean
+  Function Can_Do3(ByVal list As String, ByVal value As String, Optional ByVal delimiter As Char = ","c) As Boolean
     'Empty or null lists are not valid.
     If String.IsNullOrEmpty(list) OrElse String.IsNullOrEmpty(value) Then
       Can_Do3 = False
@@ -277,7 +277,7 @@ Public Module ComparisonFunctions
     End If
 
     Dim Item As String
-    Dim Items() As String = list.Split(","c)
+    Dim Items() As String = list.Split(delimiter)
 
     For Each Item In Items
       If String.IsNullOrEmpty(Item) Then
@@ -285,27 +285,6 @@ Public Module ComparisonFunctions
       End If
 
       ' The anchors force a whole-value match, so "a.c" matches "ABC" but not "xabc".
-      If Regex.IsMatch(value, "^" & Item & "$", RegexOptions.IgnoreCase) Then
-        Return True
-      End If
-    Next
-
-    Return False
-  End Function
-
-  ''' <summary>
-  ''' Same as Can_Do3, but splits the list on the given delimiter.
-  ''' </summary>
-  Private Function ListContainsRegexMatch(ByVal list As String, ByVal delimiter As Char, ByVal value As String) As Boolean
-    If String.IsNullOrEmpty(list) OrElse String.IsNullOrEmpty(value) Then
-      Return False
-    End If
-
-    For Each Item As String In list.Split(delimiter)
-      If String.IsNullOrEmpty(Item) Then
-        Continue For
-      End If
-
       If Regex.IsMatch(value, "^" & Item & "$", RegexOptions.IgnoreCase) Then
         Return True
       End If
