@@ -273,20 +273,7 @@ HandleErrors:
         If (command IsNot Nothing) Then
             command.Dispose()
         End If
-        If (cADOXCat IsNot Nothing) Then
-            If Marshal.IsComObject(cADOXCat) Then Marshal.ReleaseComObject(cADOXCat)
-            cADOXCat = Nothing
-        End If
-        If (cADOXConn IsNot Nothing) Then
-            If cADOXConn.State <> ObjectStateEnum.adStateClosed Then
-                cADOXConn.Close()
-            End If
-            If Marshal.IsComObject(cADOXConn) Then Marshal.ReleaseComObject(cADOXConn)
-            cADOXConn = Nothing
-            If conn.State = ConnectionState.Closed Then
-                conn.Open()
-            End If
-        End If
+        If (cADOXConn IsNot Nothing) Then ReleaseAdoxStep(cADOXCat, cADOXConn, conn)
         ' trans is Nothing during the ADOX step, so a failure there skips the rollback.
         If (trans IsNot Nothing) Then
             trans.Rollback()
@@ -298,6 +285,23 @@ HandleErrors:
         HuntERR31.ErrorIn("QuoteDatabaseUpdater.UpdateToVersion514(conn)", conn, 59, conn, "stepNum,stepDesc", New Object() {step_num, description})
 
     End Function
+
+    ''' <summary>
+    ''' The error path of an ADOX step: releases the catalog, closes and releases its ADODB
+    ''' connection, and reopens conn, which the step closed.
+    ''' </summary>
+    Private Shared Sub ReleaseAdoxStep(ByRef cat As ADOX.Catalog, ByRef adoCon As ADODB.Connection, conn As OleDbConnection)
+        If cat IsNot Nothing Then
+            If Marshal.IsComObject(cat) Then Marshal.ReleaseComObject(cat)
+            cat = Nothing
+        End If
+        If adoCon IsNot Nothing Then
+            If adoCon.State <> ADODB.ObjectStateEnum.adStateClosed Then adoCon.Close()
+            If Marshal.IsComObject(adoCon) Then Marshal.ReleaseComObject(adoCon)
+            adoCon = Nothing
+        End If
+        If conn.State = ConnectionState.Closed Then conn.Open()
+    End Sub
 
     ''' <summary>
     ''' Performs the set of steps in order to convert the database to version 515

@@ -103,16 +103,7 @@ errpt:
       tran.Rollback()
       tran.Dispose()
     End If
-    If cat IsNot Nothing Then
-      If Marshal.IsComObject(cat) Then Marshal.ReleaseComObject(cat)
-      cat = Nothing
-    End If
-    If adoCon IsNot Nothing Then
-      If adoCon.State <> ADODB.ObjectStateEnum.adStateClosed Then adoCon.Close()
-      If Marshal.IsComObject(adoCon) Then Marshal.ReleaseComObject(adoCon)
-      adoCon = Nothing
-    End If
-    If conn.State = ConnectionState.Closed Then conn.Open()
+    ReleaseAdoxStep(cat, adoCon, conn)
     ' step_num and step_desc identify the step that was running when the error occurred. If
     ' ErrorIn returns, the function reaches End Function without a Return and yields 0, never a
     ' version number.
@@ -329,16 +320,7 @@ errpt:
       tran.Rollback()
       tran.Dispose()
     End If
-    If cat IsNot Nothing Then
-      If Marshal.IsComObject(cat) Then Marshal.ReleaseComObject(cat)
-      cat = Nothing
-    End If
-    If adoCon IsNot Nothing Then
-      If adoCon.State <> ADODB.ObjectStateEnum.adStateClosed Then adoCon.Close()
-      If Marshal.IsComObject(adoCon) Then Marshal.ReleaseComObject(adoCon)
-      adoCon = Nothing
-    End If
-    If conn.State = ConnectionState.Closed Then conn.Open()
+    ReleaseAdoxStep(cat, adoCon, conn)
     HuntERR31.HuntERR31.ErrorIn("QuoteDatabaseUpdater.UpdateToVersion525(conn)", conn, 59, conn, "stepNum,stepDesc", New Object() {step_num, step_desc}, Nothing)
   End Function
 
