@@ -151,11 +151,12 @@ Public Class CatalogDataTests
                   Dim generics As ToolStripComboBox = CType(Member(item, "uxGenericComboBox"), ToolStripComboBox)
                   Return Sub() generics.SelectedIndex = generics.FindStringExact(generic)
               End Function
-        ' The book code: chosen from its list (which fills when it drops down) and Enter pressed, as
-        ' often as the box has not taken it once its lookup is over.
+        ' The book code, once the generic's lookup is over (which lets other events run while it loads
+        ' and sets the box as it ends): chosen from its list (which fills when it drops down) and
+        ' Enter pressed, as often as the box has not taken it once its lookup is over.
         Yield Function()
                   Dim item As Form = Shown("FItem")
-                  If Member(item, "m_lineItem") Is Nothing OrElse CType(Member(item, "m_genericTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
+                  If Member(item, "m_lineItem") Is Nothing OrElse CBool(Member(item, "m_isLoading")) OrElse CType(Member(item, "m_genericTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
                   If CType(Member(item, "m_lineItem"), ILineItem).BookCodeID = bookCode Then Return Sub() Return
                   If CType(Member(item, "m_bookCodeTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
                   Dim bookCodes As ComboBox = CType(Member(item, "uxBookCodeComboBox"), ToolStripComboBox).ComboBox

@@ -82,7 +82,7 @@ Public Class MullBuilderTests
                                      End Sub))
             steps.Add(Function()
                           Dim item As Form = Shown("FItem")
-                          If item Is Nothing OrElse CBool(Member(item, "m_isLoading")) Then Return Nothing
+                          If item Is Nothing OrElse CBool(Member(item, "m_isLoading")) OrElse CType(Member(item, "m_startupTimer"), System.Windows.Forms.Timer).Enabled Then Return Nothing
                           Return Sub() Find(Of Button)(item, "uxCancelButton").PerformClick()
                       End Function)
             steps.Add(OpenSubLine(2, Sub(mull)
