@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports NLog
 
 ''' <summary>
@@ -6,6 +7,7 @@ Imports NLog
 ''' </summary>
 Public Class QuickQuoteReporter
     Private m_quickQuoteProcessList As Process() = Nothing
+    Private ReadOnly m_syncRoot As New Object()
     Private m_recheckTimer As Timer
     Private m_logger As Logger = NLog.LogManager.GetCurrentClassLogger()
     Public Event QuickQuoteIsRunningChanged As EventHandler
@@ -26,18 +28,26 @@ Public Class QuickQuoteReporter
     Private Sub CheckForQuickQuoteRunning()
         ' Polling pauses while a list is held, so instances started later are not tracked until
         ' all tracked ones exit.
-        If (m_quickQuoteProcessList IsNot Nothing) AndAlso (m_quickQuoteProcessList.Length > 0) Then Return
+        SyncLock m_syncRoot
+            If (m_quickQuoteProcessList IsNot Nothing) AndAlso (m_quickQuoteProcessList.Length > 0) Then Return
 
-        m_quickQuoteProcessList = Process.GetProcessesByName("quickquote")
-        If m_quickQuoteProcessList.Length > 0 Then
-            ' quick quote is running. get notifications when quick quote is closed
-            For Each quickQuoteProcess In m_quickQuoteProcessList
-                ' Exited is raised only when EnableRaisingEvents is True.
-                quickQuoteProcess.EnableRaisingEvents = True
-                AddHandler quickQuoteProcess.Exited, AddressOf OnQuickQuoteProcessExited
+            Dim trackedProcesses As New List(Of Process)()
+            For Each quickQuoteProcess In Process.GetProcessesByName("quickquote")
+                Try
+                    ' Exited is raised only when EnableRaisingEvents is True.
+                    quickQuoteProcess.EnableRaisingEvents = True
+                    AddHandler quickQuoteProcess.Exited, AddressOf OnQuickQuoteProcessExited
+                    trackedProcesses.Add(quickQuoteProcess)
+                Catch exc As Exception
+                    quickQuoteProcess.Dispose()
+                End Try
             Next
-            RaiseEvent QuickQuoteIsRunningChanged(Me, EventArgs.Empty)
-        End If
+            m_quickQuoteProcessList = trackedProcesses.ToArray()
+            If m_quickQuoteProcessList.Length > 0 Then
+                ' quick quote is running. get notifications when quick quote is closed
+                RaiseEvent QuickQuoteIsRunningChanged(Me, EventArgs.Empty)
+            End If
+        End SyncLock
 
     End Sub
 
@@ -45,23 +55,30 @@ Public Class QuickQuoteReporter
 
         Dim isProcessRunning As Boolean = False
 
-        ' Check if all instances of QQ processes are closed.
-        For i As Integer = 0 To m_quickQuoteProcessList.Length - 1
-            ' Entries already disposed and set to Nothing are skipped on later Exited calls.
-            If m_quickQuoteProcessList(i) IsNot Nothing Then
-                If m_quickQuoteProcessList(i).HasExited Then
-                    m_quickQuoteProcessList(i).Dispose()
-                    m_quickQuoteProcessList(i) = Nothing
-                Else
-                    ' QQ process is running.
-                    isProcessRunning = True
+        SyncLock m_syncRoot
+            If (m_quickQuoteProcessList Is Nothing) OrElse (m_quickQuoteProcessList.Length = 0) Then Return
+
+            ' Check if all instances of QQ processes are closed.
+            For i As Integer = 0 To m_quickQuoteProcessList.Length - 1
+                ' Entries already disposed and set to Nothing are skipped on later Exited calls.
+                If m_quickQuoteProcessList(i) IsNot Nothing Then
+                    If m_quickQuoteProcessList(i).HasExited Then
+                        m_quickQuoteProcessList(i).Dispose()
+                        m_quickQuoteProcessList(i) = Nothing
+                    Else
+                        ' QQ process is running.
+                        isProcessRunning = True
+                    End If
                 End If
+            Next
+
+            If isProcessRunning = False Then
+                ' reset flag to check again if a QQ process is detected
+                m_quickQuoteProcessList = Nothing
             End If
-        Next
+        End SyncLock
 
         If isProcessRunning = False Then
-            ' reset flag to check again if a QQ process is detected
-            m_quickQuoteProcessList = Nothing
             RaiseEvent QuickQuoteIsRunningChanged(Me, EventArgs.Empty)
         End If
 
