@@ -305,9 +305,9 @@ Public NotInheritable Class UpdateInfo
         Dim job As Job
         Try
             If IO.File.Exists(Me.m_localInstallerPath) Then
-                Dim liVersion As New Version(FileVersionInfo.GetVersionInfo(Me.m_localInstallerPath).FileVersion)
+                Dim liVersion As System.Version = Nothing
 
-                If liVersion = Me.m_version Then
+                If System.Version.TryParse(FileVersionInfo.GetVersionInfo(Me.m_localInstallerPath).FileVersion, liVersion) AndAlso liVersion = Me.m_version Then
                     Me.BitsDownloadProgress = 100
                     Return
                 End If
@@ -490,6 +490,8 @@ Public NotInheritable Class UpdateInfo
                         End With
                         RaiseEvent InstallationProgressChanged(Me, New UpdateInstallationProgressChangedEventArgs(2, "Running the core updater..."))
                         coreAutoUpdateProcess.Start()
+                        Dim coreErrorTask As Threading.Tasks.Task(Of String) = Threading.Tasks.Task.Factory.StartNew(Function() coreAutoUpdateProcess.StandardError.ReadToEnd())
+                        Dim coreOutput As String = coreAutoUpdateProcess.StandardOutput.ReadToEnd()
 
                         ' Wait for the process to end.  If we do get hung up once in a while when it does not quit... 
                         ' then we can deal with it (copy release testing / support information for that on barring that).
@@ -500,8 +502,8 @@ Public NotInheritable Class UpdateInfo
                         Else
                             m_isInstalled = False
                             m_logger.Error("Process {0} exited with code {1}.", Me.m_localInstallerPath, coreAutoUpdateProcess.ExitCode)
-                            m_logger.Error("Process {0} standard error:{1}{2}.", Me.m_localInstallerPath, vbNewLine, coreAutoUpdateProcess.StandardError.ReadToEnd())
-                            m_logger.Error("Process {0} standard output:{1}{2}.", Me.m_localInstallerPath, vbNewLine, coreAutoUpdateProcess.StandardOutput.ReadToEnd())
+                            m_logger.Error("Process {0} standard error:{1}{2}.", Me.m_localInstallerPath, vbNewLine, coreErrorTask.Result)
+                            m_logger.Error("Process {0} standard output:{1}{2}.", Me.m_localInstallerPath, vbNewLine, coreOutput)
                         End If
                     End Using
                 Else
@@ -516,6 +518,8 @@ Public NotInheritable Class UpdateInfo
                             .UseShellExecute = False
                         End With
                         catalogUpdateProcess.Start()
+                        Dim catalogErrorTask As Threading.Tasks.Task(Of String) = Threading.Tasks.Task.Factory.StartNew(Function() catalogUpdateProcess.StandardError.ReadToEnd())
+                        Dim catalogOutput As String = catalogUpdateProcess.StandardOutput.ReadToEnd()
 
                         ' Wait for the process to end.  If we do get hung up once in a while when it does not quit... 
                         ' then we can deal with it (copy release testing / support information for that on barring that).
@@ -526,8 +530,8 @@ Public NotInheritable Class UpdateInfo
                         Else
                             m_isInstalled = False
                             m_logger.Error("Process {0} exited with code {1}.", Me.m_localInstallerPath, catalogUpdateProcess.ExitCode)
-                            m_logger.Error("Process {0} standard error:{1}{2}.", Me.m_localInstallerPath, vbNewLine, catalogUpdateProcess.StandardError.ReadToEnd())
-                            m_logger.Error("Process {0} standard output:{1}{2}.", Me.m_localInstallerPath, vbNewLine, catalogUpdateProcess.StandardOutput.ReadToEnd())
+                            m_logger.Error("Process {0} standard error:{1}{2}.", Me.m_localInstallerPath, vbNewLine, catalogErrorTask.Result)
+                            m_logger.Error("Process {0} standard output:{1}{2}.", Me.m_localInstallerPath, vbNewLine, catalogOutput)
                         End If
                     End Using
                 End If

@@ -106,7 +106,7 @@ Public Class CheckForUpdatesTests
         Dim updater As Process = StartUpdater("/check")
         Dim downloaded As String = Path.Combine(m_updateFolder, installerName)
         Dim deadline As DateTime = DateTime.Now.AddSeconds(60)
-        While Not File.Exists(downloaded) AndAlso DateTime.Now < deadline
+        While (Not File.Exists(downloaded) OrElse New FileInfo(downloaded).Length <> installer.Length) AndAlso DateTime.Now < deadline
             Thread.Sleep(200)
         End While
 
@@ -120,6 +120,14 @@ Public Class CheckForUpdatesTests
         Dim updater As Process = CheckDownloadsTheOffer("core.txt", "QQ2Setup.exe", "17.1.0.0")
         ' With an update waiting to be installed the updater stays in the tray.
         Assert.False(updater.HasExited)
+    End Sub
+
+    <Fact>
+    Public Sub CheckReplacesAFileWithoutVersionLeftInTheUpdateFolder()
+        Directory.CreateDirectory(m_updateFolder)
+        File.WriteAllText(Path.Combine(m_updateFolder, "QQ2Setup.exe"), "left from an earlier download")
+
+        CheckDownloadsTheOffer("core.txt", "QQ2Setup.exe", "17.1.0.0")
     End Sub
 
     <Fact>
