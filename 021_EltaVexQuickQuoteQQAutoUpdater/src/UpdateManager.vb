@@ -168,13 +168,13 @@ Public Class UpdateManager
     End Property
 
     ''' <summary>
-    ''' Returns False whenever the list holds fewer than two entries. A cached True is returned as
+    ''' Returns False whenever the list is empty. A cached True is returned as
     ''' is, while a False is recomputed on every read. Example: with three updates where the second
     ''' is incomplete, the loop stops at the second and caches False.
     ''' </summary>
     Friend ReadOnly Property AllDownloadsComplete() As Boolean
         Get
-            If Me.UpdateList.Count > 1 Then
+            If Me.UpdateList.Count > 0 Then
                 If Not m_allDownloadsComplete.HasValue OrElse Not m_allDownloadsComplete Then
                     m_allDownloadsComplete = True
 
