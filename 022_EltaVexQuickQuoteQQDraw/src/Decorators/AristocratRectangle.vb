@@ -56,11 +56,11 @@ Friend Class AristocratRectangle
         Surface.DrawLine(Me.Bounds.X, Me.Bounds.Y + Me.Bounds.Height / 2 - Me.barWidth / 2, Me.Bounds.X + Me.Bounds.Width, Me.Bounds.Y + Me.Bounds.Height / 2 - Me.barWidth / 2)
         Surface.DrawLine(Me.Bounds.X, Me.Bounds.Y + Me.Bounds.Height / 2 + Me.barWidth / 2, Me.Bounds.X + Me.Bounds.Width, Me.Bounds.Y + Me.Bounds.Height / 2 + Me.barWidth / 2)
       Else
-        ' E.g. Y 0, height 40, borderWidth 5 and barWidth 2 give lines at 4, 5, 35 and 36.
+        ' E.g. Y 0, height 40, borderWidth 5 and barWidth 2 give lines at 5, 7, 33 and 35.
         Surface.DrawLine(Me.Bounds.X, y, Me.Bounds.X + Me.Bounds.Width, y)
-        Surface.DrawLine(Me.Bounds.X, y - Me.barWidth / 2, Me.Bounds.X + Me.Bounds.Width, y - Me.barWidth / 2)
+        Surface.DrawLine(Me.Bounds.X, y + Me.barWidth, Me.Bounds.X + Me.Bounds.Width, y + Me.barWidth)
         Surface.DrawLine(Me.Bounds.X, y + h, Me.Bounds.X + Me.Bounds.Width, y + h)
-        Surface.DrawLine(Me.Bounds.X, y + h + Me.barWidth / 2, Me.Bounds.X + Me.Bounds.Width, y + h + Me.barWidth / 2)
+        Surface.DrawLine(Me.Bounds.X, y + h - Me.barWidth, Me.Bounds.X + Me.Bounds.Width, y + h - Me.barWidth)
 
         If Me.Bounds.Width >= 1.4 / 0.0254 Then
           ' When the width is at least about 55.1, centre stubs join the top and bottom bars to
