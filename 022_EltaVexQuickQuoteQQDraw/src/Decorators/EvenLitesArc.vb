@@ -155,8 +155,8 @@ Namespace Decorators
                         CurveBParallel = ArrayBars(0)
                         CurveBSlanted = ArrayBars(1)
                     Else
-                        CurveBParallel = ArrayBars(0)
-                        CurveBSlanted = ArrayBars(1)
+                        CurveBParallel = ArrayBars(1)
+                        CurveBSlanted = ArrayBars(0)
                     End If
                     ' Keep the larger Y of each non-horizontal edge. Each horizontal bar's Y is
                     ' compared with these two values to pick the edges it is clipped to.
@@ -177,8 +177,8 @@ Namespace Decorators
                         ' If Y is above both values, the bar runs arc to arc. Between them, it
                         ' runs from the arc to one side. Below both, it runs side to side. The
                         ' pair is chosen from the first edge only and reused for the second edge.
-                        ' A Y exactly equal to either value matches no branch and adds nothing,
-                        ' which leaves the last two slots Nothing.
+                        ' A Y exactly equal to either value is treated as being below that
+                        ' value.
                         If line.P1.Y > CurveBStartParallel And line.P1.Y > CurveBEndParallel Then
                             _DrawingPath(pathPos) = New Geometry.LineSegment(Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(0), Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(1))
                             pathPos = pathPos + 1
@@ -186,21 +186,21 @@ Namespace Decorators
                             line = New Geometry.LineSegment(bounds.Left - 1, bounds.Y + width, bounds.Right + 1, bounds.Y + width)
                             _DrawingPath(pathPos) = New Geometry.LineSegment(Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(0), Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(1))
                             pathPos = pathPos + 1
-                        ElseIf line.P1.Y > CurveBStartParallel And line.P1.Y < CurveBEndParallel Then
+                        ElseIf line.P1.Y > CurveBStartParallel And line.P1.Y <= CurveBEndParallel Then
                             _DrawingPath(pathPos) = New Geometry.LineSegment(Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(0), Calc.LineLineIntersection(line, CurveBSlanted, False))
                             pathPos = pathPos + 1
                             width = width + barWidth
                             line = New Geometry.LineSegment(bounds.Left - 1, bounds.Y + width, bounds.Right + 1, bounds.Y + width)
                             _DrawingPath(pathPos) = New Geometry.LineSegment(Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(0), Calc.LineLineIntersection(line, CurveBSlanted, False))
                             pathPos = pathPos + 1
-                        ElseIf line.P1.Y < CurveBStartParallel And line.P1.Y > CurveBEndParallel Then
+                        ElseIf line.P1.Y <= CurveBStartParallel And line.P1.Y > CurveBEndParallel Then
                             _DrawingPath(pathPos) = New Geometry.LineSegment(Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(0), Calc.LineLineIntersection(line, CurveBParallel, False))
                             pathPos = pathPos + 1
                             width = width + barWidth
                             line = New Geometry.LineSegment(bounds.Left - 1, bounds.Y + width, bounds.Right + 1, bounds.Y + width)
                             _DrawingPath(pathPos) = New Geometry.LineSegment(Calc.LineCircleSegmentIntersection(line, CurveA, False, False)(0), Calc.LineLineIntersection(line, CurveBParallel, False))
                             pathPos = pathPos + 1
-                        ElseIf line.P1.Y < CurveBStartParallel And line.P1.Y < CurveBEndParallel Then
+                        ElseIf line.P1.Y <= CurveBStartParallel And line.P1.Y <= CurveBEndParallel Then
                             _DrawingPath(pathPos) = New Geometry.LineSegment(Calc.LineLineIntersection(line, CurveBParallel, False), Calc.LineLineIntersection(line, CurveBSlanted, False))
                             pathPos = pathPos + 1
                             width = width + barWidth
