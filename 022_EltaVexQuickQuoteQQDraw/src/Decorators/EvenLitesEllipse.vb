@@ -271,8 +271,9 @@ Namespace Decorators
 
                         pts = ellipse.IntersectsLine(line)
                         ' Here only the left threshold is passed, so the left end comes from the
-                        ' arc and the right end stops on Lowline1.
-                        evenLitesLines(count) = New LineSegment(pts(0), _
+                        ' arc and the right end stops on Lowline1. IntersectsLine gives the right
+                        ' crossing first, so the left one is pts(1).
+                        evenLitesLines(count) = New LineSegment(pts(1), _
                                                                 Calc.LineLineIntersection(line, Lowline1, False))
                         count += 1
 
@@ -280,7 +281,7 @@ Namespace Decorators
                         line = New LineSegment(bounds.Left - 1, bounds.Y + y, _
                         bounds.Right + 1, bounds.Y + y)
                         pts = ellipse.IntersectsLine(line)
-                        evenLitesLines(count) = New LineSegment(pts(0), _
+                        evenLitesLines(count) = New LineSegment(pts(1), _
                                                                 Calc.LineLineIntersection(line, Lowline1, False))
                         count += 1
 
@@ -290,8 +291,8 @@ Namespace Decorators
 
 
                         pts = ellipse.IntersectsLine(line)
-                        ' Here only the right threshold is passed, so the right end stops on
-                        ' Lowline0 instead.
+                        ' Here only the right threshold is passed, so the right end comes from the
+                        ' arc and the left end stops on Lowline0 instead.
                         evenLitesLines(count) = New LineSegment(pts(0), _
                                                                 Calc.LineLineIntersection(line, Lowline0, False))
                         count += 1
