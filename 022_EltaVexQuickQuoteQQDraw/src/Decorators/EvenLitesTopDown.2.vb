@@ -199,8 +199,8 @@ Namespace Decorators
                     LineSegmentsVert1 = LineSegmentsArr(0)
                     LineSegmentsVert2 = LineSegmentsArr(1)
                 Else
-                    LineSegmentsVert1 = LineSegmentsArr(0)
-                    LineSegmentsVert2 = LineSegmentsArr(1)
+                    LineSegmentsVert1 = LineSegmentsArr(1)
+                    LineSegmentsVert2 = LineSegmentsArr(0)
                 End If
                 Dim ArrayLine1Max As Double
                 Dim ArrayLine2Max As Double
@@ -378,7 +378,7 @@ Namespace Decorators
 
                 ' Above the top of item 4, the bar spans between the two arcs. Otherwise it runs
                 ' from item 4 to item 2.
-                If bounds.Bottom + Offset > LineSegmentsVertNew.P1.Y Then
+                If bounds.Y + Offset > LineSegmentsVertNew.P1.Y Then
                     lines(j) = New LineSegment _
                         (Calc.LineCircleSegmentIntersection(LineMet, CircleSegmentInitH, False, False)(0) _
                          , Calc.LineCircleSegmentIntersection(LineMet, CircleSegmentInitV, False, False)(0))
@@ -390,9 +390,9 @@ Namespace Decorators
                 j += 1
                 Offset += barWidth
 
-                LineMet = New LineSegment(bounds.Left - 1, bounds.Bottom + Offset, bounds.Right + 1, bounds.Bottom + Offset)
+                LineMet = New LineSegment(bounds.Left - 1, bounds.Y + Offset, bounds.Right + 1, bounds.Y + Offset)
 
-                If bounds.Bottom + Offset > LineSegmentsVertNew.P1.Y Then
+                If bounds.Y + Offset > LineSegmentsVertNew.P1.Y Then
                     lines(j) = New LineSegment _
                         (Calc.LineCircleSegmentIntersection(LineMet, CircleSegmentInitH, False, False)(0) _
                          , Calc.LineCircleSegmentIntersection(LineMet, CircleSegmentInitV, False, False)(0))
