@@ -430,11 +430,12 @@ Namespace Decorators
 						leftVertLine = Calc.ExtendLine(Calc.LineParallelPointDistance(topDLOLine, dloCenter, borderWidth + barWidth), 100)
 
 						liteCurves(index) = New LineSegment(Calc.LineLineIntersection(leftVertLine, leftTopVerticalLine, False), Calc.LineLineIntersection(leftVertLine, rightTopVerticalLine, False))
+						index += 1
 					End If
 
-					' Cuts the array down to upper bound index, dropping the slots above it that
-					' the border flags skipped.
-					ReDim Preserve liteCurves(index)
+					' Cuts the array down to upper bound index - 1, dropping the slots from index
+					' up that the border flags skipped.
+					ReDim Preserve liteCurves(index - 1)
 				End If
 			End If
 
