@@ -82,9 +82,9 @@ Public MustInherit Class Arc
         ' The outermost edges collapse to single points on the arc, so the first and last openings
         ' have no side line of real length.
         mullLineL(0) = New Geometry.LineSegment(p(0), p(0))
-        Dim xSum As Double = 0
+        Dim xSum As Double = Me.Bounds.Left
         ' xSum is the running sum of opening widths and marks each mullion centreline; each edge
-        ' sits half a mullion away. Widths 30 and 30 with mullion 2 give edges at 29 and 31.
+        ' sits half a mullion away. Widths 30 and 30 with mullion 2 give edges 29 and 31 from the left.
         For i As Integer = 0 To componentInfo.DLOInfoCollection.Count - 2
             xSum += componentInfo.DLOInfoCollection.Item(dloPositions(i)).OpeningWidth
             mullLineL(i + 1) = New Geometry.LineSegment(xSum + 0.5 * mull, y, xSum + 0.5 * mull, Me.Bounds.Top)
@@ -153,7 +153,7 @@ Public MustInherit Class Arc
         Dim mullLineR(componentInfo.DLOInfoCollection.Count - 1) As Geometry.LineSegment
 
         mullLineL(0) = New Geometry.LineSegment(p(0), p(0))
-        Dim xSum As Double = 0
+        Dim xSum As Double = Me.Bounds.Left
         For i As Integer = 0 To componentInfo.DLOInfoCollection.Count - 2
             xSum += componentInfo.DLOInfoCollection.Item(dloPositions(i)).OpeningWidth
             mullLineL(i + 1) = New Geometry.LineSegment(xSum + 0.5 * mull, Me.Bounds.Bottom, xSum + 0.5 * mull, y)
@@ -183,7 +183,7 @@ Public MustInherit Class Arc
                 x = Me.Bounds.Left + net
                 y1 = Me.Bounds.Bottom + net
                 wid = pi(1).X - pi(0).X
-                ht = Me.Bounds.Top - 2 * net
+                ht = Me.Bounds.Height - 2 * net
             Else
                 ' The first opening's left edge is a point, so it is a three-sided shape: an arc
                 ' down to the right mullion, then up and across.
