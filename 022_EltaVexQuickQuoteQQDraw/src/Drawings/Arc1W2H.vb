@@ -93,7 +93,7 @@ Friend NotInheritable Class Arc1W2H
     dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.ArcExtended, topRectangle, dloCurvePath, topOpeningInfo))
 
     Dim bottomDloRect As New Geometry.RectangleF(bounds.Left + framingWidth, bounds.Bottom + framingWidth, _
-                                                 bounds.Width - 2 * framingWidth, mullionY - mullionWidth - framingWidth)
+                                                 bounds.Width - 2 * framingWidth, mullionY - mullionWidth - bounds.Bottom - framingWidth)
     dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bottomDloRect, bottomOpeningInfo))
 
   End Sub
