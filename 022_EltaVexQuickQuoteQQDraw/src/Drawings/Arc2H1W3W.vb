@@ -106,7 +106,7 @@ Friend NotInheritable Class Arc2H1W3W
                 Bounds.Left + FramingWidth, _
                 Bounds.Bottom + FramingWidth, _
                 bottomLeftInfo.OpeningWidth - FramingWidth - mullionWidth / 2, _
-                intoClosureY - mullionWidth - FramingWidth)
+                intoClosureY - Bounds.Bottom - mullionWidth - FramingWidth)
             dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBounds, bottomLeftInfo))
 
 
@@ -117,14 +117,14 @@ Friend NotInheritable Class Arc2H1W3W
                 dloBounds.Right + mullionWidth, _
                 Bounds.Bottom + FramingWidth, _
                 centerInfo.OpeningWidth - mullionWidth, _
-                intoClosureY - mullionWidth - FramingWidth)
+                intoClosureY - Bounds.Bottom - mullionWidth - FramingWidth)
             dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBounds, centerInfo))
 
             dloBounds = New RectangleF( _
                 dloBounds.Right + mullionWidth, _
                 Bounds.Bottom + FramingWidth, _
                 bottomRightInfo.OpeningWidth - FramingWidth - mullionWidth / 2, _
-                intoClosureY - mullionWidth - FramingWidth)
+                intoClosureY - Bounds.Bottom - mullionWidth - FramingWidth)
             dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBounds, bottomRightInfo))
         End With
     End Sub
