@@ -99,7 +99,7 @@ Friend NotInheritable Class Arc2H1W4W
 				Bounds.Left + FramingWidth, _
 				Bounds.Bottom + FramingWidth, _
 				bottomLeftInfo.OpeningWidth - FramingWidth - mullionWidth / 2, _
-				intoClosureY - mullionWidth - FramingWidth)
+				intoClosureY - Bounds.Bottom - mullionWidth - FramingWidth)
 			dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBounds, bottomLeftInfo))
 
 
@@ -107,21 +107,21 @@ Friend NotInheritable Class Arc2H1W4W
 				dloBounds.Right + mullionWidth, _
 				Bounds.Bottom + FramingWidth, _
 				bottomCenterLeftInfo.OpeningWidth - mullionWidth, _
-				intoClosureY - mullionWidth - FramingWidth)
+				intoClosureY - Bounds.Bottom - mullionWidth - FramingWidth)
 			dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBounds, bottomCenterLeftInfo))
 
 			dloBounds = New RectangleF( _
 				dloBounds.Right + mullionWidth, _
 				Bounds.Bottom + FramingWidth, _
 				bottomCenterRightInfo.OpeningWidth - mullionWidth, _
-				intoClosureY - mullionWidth - FramingWidth)
+				intoClosureY - Bounds.Bottom - mullionWidth - FramingWidth)
 			dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBounds, bottomCenterRightInfo))
 
 			dloBounds = New RectangleF( _
 				dloBounds.Right + mullionWidth, _
 				Bounds.Bottom + FramingWidth, _
 				bottomRightInfo.OpeningWidth - FramingWidth - mullionWidth / 2, _
-				intoClosureY - mullionWidth - FramingWidth)
+				intoClosureY - Bounds.Bottom - mullionWidth - FramingWidth)
 			dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBounds, bottomRightInfo))
 		End With
 	End Sub
