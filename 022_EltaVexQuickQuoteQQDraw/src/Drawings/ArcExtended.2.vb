@@ -89,10 +89,10 @@ Namespace Drawings
             Dim rightDividerLines(componentInfo.DLOInfoCollection.Count - 1) As Geometry.LineSegment
 
             leftDividerLines(0) = New Geometry.LineSegment(Bounds.Left + framingWidth, boundBottom, Bounds.Left + framingWidth, Bounds.Top)
-            Dim openingRight As Double
+            Dim openingRight As Double = Bounds.Left
 
             For i As Integer = 0 To componentInfo.DLOInfoCollection.Count - 2
-                ' openingRight starts at zero and adds widths in dloPositions order, so the
+                ' openingRight starts at the left edge and adds widths in dloPositions order, so the
                 ' positions must run left to right. For example, four widths of 20 and a mullion
                 ' of 2 put the first divider at 20: the next opening starts at 21 and this one
                 ' ends at 19.
@@ -330,7 +330,7 @@ Namespace Drawings
                                         Me.Bounds.Left + framingWidth, _
                                         Me.Bounds.Bottom + framingWidth, _
                                         dloInfoBottomLeft.OpeningWidth - mullionWidth / 2 - framingWidth, _
-                                        Me.Bounds.Bottom + dloInfoBottomLeft.OpeningHeight - mullionWidth / 2 - framingWidth)
+                                        dloInfoBottomLeft.OpeningHeight - mullionWidth / 2 - framingWidth)
             Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, rectFBottomLeftOpening, dloInfoBottomLeft))
 
             'bottom right
@@ -339,7 +339,7 @@ Namespace Drawings
                                         dloInfoBottomLeft.OpeningWidth + mullionWidth / 2, _
                                         Me.Bounds.Bottom + framingWidth, _
                                         dloInfoBottomRight.OpeningWidth - mullionWidth / 2 - framingWidth, _
-                                        Me.Bounds.Bottom + dloInfoBottomRight.OpeningHeight - mullionWidth / 2 - framingWidth)
+                                        dloInfoBottomRight.OpeningHeight - mullionWidth / 2 - framingWidth)
             Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, rectFBottomRightOpening, dloInfoBottomRight))
 
             'center left
