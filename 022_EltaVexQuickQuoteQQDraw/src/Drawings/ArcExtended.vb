@@ -127,13 +127,13 @@ Namespace Drawings
             ' The left pane loses the framing and half the mullion from its opening width, e.g. 20
             ' − 3 − 1 = 16. With the numbers above its height is 31 − 2 − 3 = 26.
             Dim dloBLRect As RectangleF = New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, _
-                                                            dloInfoBottomLeft.OpeningWidth - framingWidth - (mullionWidth / 2.0R), bottomHeight - mullionWidth - framingWidth)
+                                                            dloInfoBottomLeft.OpeningWidth - framingWidth - (mullionWidth / 2.0R), bottomHeight - Bounds.Bottom - mullionWidth - framingWidth)
             dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBLRect, dloInfoBottomLeft))
 
             ' The right pane starts one mullion width past the left pane's inner edge, whatever
             ' the two opening widths are.
             Dim dloBRRect As RectangleF = New RectangleF(Bounds.Left + framingWidth + dloBLRect.Width + mullionWidth, Bounds.Bottom + framingWidth, _
-                                                            dloInfoBottomRight.OpeningWidth - framingWidth - (mullionWidth / 2.0R), bottomHeight - mullionWidth - framingWidth)
+                                                            dloInfoBottomRight.OpeningWidth - framingWidth - (mullionWidth / 2.0R), bottomHeight - Bounds.Bottom - mullionWidth - framingWidth)
             dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBRRect, dloInfoBottomRight))
 
         End Sub
@@ -433,7 +433,7 @@ Namespace Drawings
             ' This pane spans the full inner width, the frame width less framing on both sides,
             ' e.g. 40 − 6 = 34.
             Dim dloRectangle As RectangleF = New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, _
-                                                            Bounds.Width - (2.0R * framingWidth), bottomHeight - mullionWidth - framingWidth)
+                                                            Bounds.Width - (2.0R * framingWidth), bottomHeight - Bounds.Bottom - mullionWidth - framingWidth)
             dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloRectangle, dloInfobottom))
 
         End Sub
