@@ -56,10 +56,10 @@ Namespace Drawings
             Dim arcCircle As New Geometry.CircleSegment(leftDrawingPathCircle.Center, leftDrawingPathCircle.Radius - frameProfileWidth)
 
             ' Line 1
-            Dim openingLine1X As Double = leftDLO.OpeningWidth - mullionProfileWidth / 2
-            ' The first mullion is centered on leftDLO.OpeningWidth, and this edge stops half a
-            ' mullion short of it. For example, width 20 and mullion 3 give 18.5, and the center
-            ' opening starts at 21.5.
+            Dim openingLine1X As Double = Bounds.Left + leftDLO.OpeningWidth - mullionProfileWidth / 2
+            ' The first mullion is centered leftDLO.OpeningWidth past Bounds.Left, and this edge
+            ' stops half a mullion short of it. For example, left bound 0, width 20 and mullion 3
+            ' give 18.5, and the center opening starts at 21.5.
             Dim opening1Line1 As New Geometry.LineSegment(openingLine1X, Bounds.Bottom, openingLine1X, Bounds.Top)
 
             ' Line 3
@@ -86,11 +86,11 @@ Namespace Drawings
             Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.ArcExtended, opening1Rectangle, opening1Geometry, leftDLO))
 
             ' Line 2
-            Dim openingLine2X As Double = leftDLO.OpeningWidth + centerDLO.OpeningWidth - mullionProfileWidth / 2
-            ' The second mullion is centered on the left plus center opening widths.
+            Dim openingLine2X As Double = Bounds.Left + leftDLO.OpeningWidth + centerDLO.OpeningWidth - mullionProfileWidth / 2
+            ' The second mullion is centered the left plus center opening widths past Bounds.Left.
             Dim opening2Line1 As New Geometry.LineSegment(openingLine2X, Bounds.Bottom, openingLine2X, Bounds.Top)
 
-            Dim line4_2X As Double = leftDLO.OpeningWidth + mullionProfileWidth / 2
+            Dim line4_2X As Double = Bounds.Left + leftDLO.OpeningWidth + mullionProfileWidth / 2
             Dim opening2Line4 As New Geometry.LineSegment(line4_2X, Bounds.Bottom, line4_2X, Bounds.Top)
             ' Line 4
             Dim line4_2Y As Double = Bounds.Bottom + frameProfileWidth
@@ -111,7 +111,7 @@ Namespace Drawings
             Dim opening3Line3 As New Geometry.LineSegment(openingLine3X, Bounds.Bottom, openingLine3X, Bounds.Top)
 
             ' The right opening starts half a mullion past the second mullion's center.
-            Dim line1X As Double = leftDLO.OpeningWidth + centerDLO.OpeningWidth + mullionProfileWidth / 2
+            Dim line1X As Double = Bounds.Left + leftDLO.OpeningWidth + centerDLO.OpeningWidth + mullionProfileWidth / 2
             Dim opening3Line1 As New Geometry.LineSegment(line1X, Bounds.Bottom, line1X, Bounds.Top)
             ' Line 4
             Dim line4_3Y As Double = Bounds.Bottom + frameProfileWidth
