@@ -138,10 +138,10 @@ Namespace Drawings
             dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.ArcExtended, topShape, topPath, topInfo))
 
             ' Fills the full inner width and starts framingWidth above Bounds.Bottom. The height
-            ' is midY - mullW - framingWidth.
+            ' is midY - Bounds.Bottom - mullW - framingWidth.
             Dim centerShape As New RectangleF(Bounds.Left + framingWidth, _
                                               Bounds.Bottom + framingWidth, _
-                                              Bounds.Width - 2 * framingWidth, midY - mullW - framingWidth)
+                                              Bounds.Width - 2 * framingWidth, midY - Bounds.Bottom - mullW - framingWidth)
             dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, centerShape, centerInfo))
         End Sub
 
