@@ -123,9 +123,9 @@ Namespace Drawings
                 points(0) = points(1)
                 points(1) = point
             End If
-            ' The width is half the intersection span, and the height runs from midY to the inner
-            ' top.
-            Dim topShape As New RectangleF(verticies(0).X, verticies(2).Y, (points(1).X - points(0).X) / 2, Bounds.Top - framingWidth - midY)
+            ' The width is half the intersection span less the frame, and the height runs from midY
+            ' to the inner top.
+            Dim topShape As New RectangleF(verticies(0).X, verticies(2).Y, (points(1).X - points(0).X) / 2 - framingWidth, Bounds.Top - framingWidth - midY)
             Dim topCurves(2) As Curve
             topCurves(0) = New CircleSegment(verticies(0), verticies(1), arc2.Radius, True)
             topCurves(1) = New LineSegment(verticies(1), verticies(2))
