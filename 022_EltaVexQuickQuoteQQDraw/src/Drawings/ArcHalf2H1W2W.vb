@@ -101,9 +101,9 @@ Namespace Drawings
             seamPoints(0) = seamPoints(1)
             seamPoints(1) = sp_temp
          End If
-         ' The chord is symmetric about the centre on the unit edge, so half of it is the glass
-         ' width. Crossings at 4 and 68 give 32.
-         right_arch_rect = New RectangleF(sp(0).X, sp(2).Y, (seamPoints(1).X - seamPoints(0).X) / 2, Bounds.Top - fw - seam1Plumb)
+         ' The chord is symmetric about the centre on the unit edge, so half of it less the frame
+         ' is the glass width. Crossings at 4 and 68 with a frame of 2 give 30.
+         right_arch_rect = New RectangleF(sp(0).X, sp(2).Y, (seamPoints(1).X - seamPoints(0).X) / 2 - fw, Bounds.Top - fw - seam1Plumb)
          Dim dloArchCurves(2) As Curve
          ' The three curves chain arch, plumb, seam to close a single region.
          dloArchCurves(0) = New CircleSegment(sp(0), sp(1), archCL.Radius, True)
@@ -116,10 +116,10 @@ Namespace Drawings
 
          ' OpeningWidth reaches the mullion centre, so the frame and half the mullion are taken
          ' off. For example, 18 - 2 - 1 leaves 15.
-         dloRect = New RectangleF(Bounds.Left + fw, Bounds.Bottom + fw, dloInfoBottomLeft.OpeningWidth - fw - mw / 2, seam1Plumb - mw - fw)
+         dloRect = New RectangleF(Bounds.Left + fw, Bounds.Bottom + fw, dloInfoBottomLeft.OpeningWidth - fw - mw / 2, seam1Plumb - Bounds.Bottom - mw - fw)
          dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloRect, dloInfoBottomLeft))
          ' This rectangle is the bottom-right opening and starts one mullion past the left glass.
-         left_arch_rect = New RectangleF(Bounds.Left + fw + dloRect.Width + mw, Bounds.Bottom + fw, dloInfoBottomRight.OpeningWidth - fw - mw / 2, seam1Plumb - mw - fw)
+         left_arch_rect = New RectangleF(Bounds.Left + fw + dloRect.Width + mw, Bounds.Bottom + fw, dloInfoBottomRight.OpeningWidth - fw - mw / 2, seam1Plumb - Bounds.Bottom - mw - fw)
          dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, left_arch_rect, dloInfoBottomRight))
       End Sub
 
