@@ -142,7 +142,7 @@ Namespace Drawings
             Dim bldloBounds As New Geometry.RectangleF(Bounds.Left + framingWidth,
                                                    Bounds.Bottom + framingWidth,
                                                    bldloInfo.OpeningWidth - framingWidth - interLockWidth / 2,
-                                                   iMullionHorizontal - interLockWidth - framingWidth
+                                                   iMullionHorizontal - interLockWidth - framingWidth - Bounds.Bottom
                                                    )
             Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bldloBounds, bldloInfo))
 
@@ -151,7 +151,7 @@ Namespace Drawings
             Dim brdloBounds As New Geometry.RectangleF(Bounds.Left + framingWidth + bldloBounds.Width + interLockWidth,
                                                    Bounds.Bottom + framingWidth,
                                                     brdloInfo.OpeningWidth - framingWidth - interLockWidth / 2,
-                                                   iMullionHorizontal - interLockWidth - framingWidth
+                                                   iMullionHorizontal - interLockWidth - framingWidth - Bounds.Bottom
                                                    )
             ' Each bottom pane drops one frame side and half the mullion from its opening width,
             ' and the right pane starts a full mullion past the left one. With opening width 15,
