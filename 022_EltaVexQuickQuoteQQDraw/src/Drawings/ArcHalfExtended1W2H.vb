@@ -89,7 +89,7 @@ Namespace Drawings
             New LineSegment(p(3), p(0))
          )
          dloList.Add(DrawingElement.CreateDLO(DLOType.ArcExtended, arcRect, dloCurves, dloTop))
-         dloBody = New RectangleF(Bounds.Left + fw, Bounds.Bottom + fw, Bounds.Width - 2 * fw, seam1Plumb - mw - fw)
+         dloBody = New RectangleF(Bounds.Left + fw, Bounds.Bottom + fw, Bounds.Width - 2 * fw, seam1Plumb - Bounds.Bottom - mw - fw)
          dloList.Add(DrawingElement.CreateDLO(DLOType.Rectangle, dloBody, dloBottom))
       End Sub
 
