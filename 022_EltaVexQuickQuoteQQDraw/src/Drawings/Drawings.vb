@@ -285,7 +285,7 @@ Namespace Drawings
             Dim fPts(2) As PointF
 
             decPts(0) = New PointF(Me.Bounds.Left, cpy)
-            decPts(1) = New PointF(halfWidth, Me.Bounds.Top)
+            decPts(1) = New PointF(Me.Bounds.Left + halfWidth, Me.Bounds.Top)
             decPts(2) = New PointF(Me.Bounds.Right, cpy)
 
             Dim decFrame As Curves = Figure.CreatePolygon(decPts)
@@ -410,7 +410,7 @@ Namespace Drawings
             Dim fPts(2) As PointF
 
             decPts(0) = New PointF(Me.Bounds.Left, cpy)
-            decPts(1) = New PointF(halfWidth, Me.Bounds.Top)
+            decPts(1) = New PointF(Me.Bounds.Left + halfWidth, Me.Bounds.Top)
             decPts(2) = New PointF(Me.Bounds.Right, cpy)
 
             Dim decFrame As Curves = Figure.CreatePolygon(decPts)
