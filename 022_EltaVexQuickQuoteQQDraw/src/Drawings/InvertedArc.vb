@@ -140,7 +140,7 @@ Public MustInherit Class InvertedArc
         ' does not run.
         currentAngle = outerArc.StartAngle + outerArc.SweepAngle
         ' Each mullion centre line runs from its point on the outer arc toward this point.
-        averageLineSnapPoint = New Geometry.PointF(Me.Bounds.Right / 2, Me.Bounds.Bottom)
+        averageLineSnapPoint = New Geometry.PointF(Me.Bounds.Left + Me.Bounds.Width / 2, Me.Bounds.Bottom)
         'base the first line on the leftmost intersection points
         baseLines(0) = New Geometry.LineSegment(outerIntersects(0), innerIntersects(0))
 
