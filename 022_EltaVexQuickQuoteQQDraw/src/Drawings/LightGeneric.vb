@@ -108,9 +108,9 @@ Namespace Drawings
             End With
         End Function
         Private Sub CreateOutline(ByRef componentInfo As ComponentInfo)
-            Dim center As PointF = New PointF(0.5F * (Me.Bounds.Left + Me.Bounds.Width), 0.5F * (Me.Bounds.Bottom + Me.Bounds.Top))
+            Dim center As PointF = New PointF(0.5F * (Me.Bounds.Left + Me.Bounds.Right), 0.5F * (Me.Bounds.Bottom + Me.Bounds.Top))
             Me.drawingPath = New Curves()
-            Me.drawingPath.Add(New EllipseSegment(center, Me.Bounds.Right / 2.0F, Me.Bounds.Top / 2.0F))
+            Me.drawingPath.Add(New EllipseSegment(center, Me.Bounds.Width / 2.0F, Me.Bounds.Height / 2.0F))
         End Sub
         Private Sub Initialize(componentInfo As ComponentInfo)
             Debug.Assert(componentInfo.DrawingType = Drawings.DrawingType.Oval)
@@ -183,7 +183,7 @@ Namespace Drawings
             ' Same six vertices as the outline, except the two lower corners sit on the gap line
             ' instead of the unit's bottom edge.
             Dim centerSashBorder As Curves = Figure.CreatePolygon(vertices)
-            Dim centerPoint As PointF = New PointF((Me.Bounds.Right - Me.Bounds.Left) / 2.0F, (Me.Bounds.Top + lowerAndUpperGap) / 2.0F)
+            Dim centerPoint As PointF = New PointF((Me.Bounds.Right + Me.Bounds.Left) / 2.0F, (Me.Bounds.Top + lowerAndUpperGap) / 2.0F)
             ' The upper light's curves are the polygon inset by one frame width toward
             ' centerPoint.
             Dim centerCurves As Curves = Figure.CreateConstantWidthBorder(centerSashBorder, centerPoint, framingWidth)
@@ -289,7 +289,7 @@ Namespace Drawings
             vertices(5) = New PointF(Me.Bounds.Right, lowerAndUpperGap)
 
             Dim centerSashBorder As Curves = Figure.CreatePolygon(vertices)
-            Dim centerPoint As PointF = New PointF((Me.Bounds.Right - Me.Bounds.Left) / 2.0F, (Me.Bounds.Top + lowerAndUpperGap) / 2.0F)
+            Dim centerPoint As PointF = New PointF((Me.Bounds.Right + Me.Bounds.Left) / 2.0F, (Me.Bounds.Top + lowerAndUpperGap) / 2.0F)
             Dim centerCurves As Curves = Figure.CreateConstantWidthBorder(centerSashBorder, centerPoint, framingWidth)
 
             ' The upper light's height leaves out both lower openings and half a mullion.
