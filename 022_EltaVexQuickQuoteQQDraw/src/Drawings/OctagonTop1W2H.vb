@@ -96,13 +96,13 @@ Namespace Drawings
             '---------------
             'create the Polygon here
             Dim pathOuter As Curves = Figure.CreatePolygon(arrayOfPoints)
-            Dim p As New Geometry.PointF((MyBase.Bounds.Right - MyBase.Bounds.Left) / 2, (MyBase.Bounds.Top + PanelCorner) / 2)
+            Dim p As New Geometry.PointF((MyBase.Bounds.Right + MyBase.Bounds.Left) / 2, (MyBase.Bounds.Top + PanelCorner) / 2)
 
             ' The inner path is the outer polygon offset inward by framingWidth, with p as the
             ' interior reference point.
             Dim pathInner As Curves = Figure.CreateConstantWidthBorder(pathOuter, p, framingWidth)
 
-            Dim dloRect2 As New RectangleF(arrayOfPoints(0).X + framingWidth, arrayOfPoints(0).Y + framingWidth, MyBase.Bounds.Width - (framingWidth * 2), MyBase.Bounds.Top() - framingWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2)
+            Dim dloRect2 As New RectangleF(arrayOfPoints(0).X + framingWidth, arrayOfPoints(0).Y + framingWidth, MyBase.Bounds.Width - (framingWidth * 2), MyBase.Bounds.Top() - MyBase.Bounds.Bottom - framingWidth - bottomDLOInfo.OpeningHeight - mullionWidth / 2)
 
             dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Polygon, dloRect2, pathInner, topDLOInfo))
             '--------------
