@@ -84,9 +84,9 @@ Namespace Drawings
             Dim framePoints(4) As Geometry.PointF
 
             framePoints(0) = New Geometry.PointF(Bounds.Left, bottomY)
-            framePoints(1) = New Geometry.PointF(Bounds.Left, shoulderHeight)
-            framePoints(2) = New Geometry.PointF(peakHoriz, Bounds.Top)
-            framePoints(3) = New Geometry.PointF(Bounds.Right, shoulderHeight)
+            framePoints(1) = New Geometry.PointF(Bounds.Left, Bounds.Bottom + shoulderHeight)
+            framePoints(2) = New Geometry.PointF(Bounds.Left + peakHoriz, Bounds.Top)
+            framePoints(3) = New Geometry.PointF(Bounds.Right, Bounds.Bottom + shoulderHeight)
             framePoints(4) = New Geometry.PointF(Bounds.Right, bottomY)
 
             Dim frameLine As Geometry.Curves = Geometry.Figure.CreatePolygon(framePoints)
@@ -251,9 +251,9 @@ Namespace Drawings
             Dim framePoints(4) As Geometry.PointF
 
             framePoints(0) = New Geometry.PointF(Bounds.Left, bottomY)
-            framePoints(1) = New Geometry.PointF(Bounds.Left, shoulderHeight)
-            framePoints(2) = New Geometry.PointF(peakHoriz, Bounds.Top)
-            framePoints(3) = New Geometry.PointF(Bounds.Right, shoulderHeight)
+            framePoints(1) = New Geometry.PointF(Bounds.Left, Bounds.Bottom + shoulderHeight)
+            framePoints(2) = New Geometry.PointF(Bounds.Left + peakHoriz, Bounds.Top)
+            framePoints(3) = New Geometry.PointF(Bounds.Right, Bounds.Bottom + shoulderHeight)
             framePoints(4) = New Geometry.PointF(Bounds.Right, bottomY)
 
             Dim frameLine As Geometry.Curves = Geometry.Figure.CreatePolygon(framePoints)
@@ -407,9 +407,9 @@ Namespace Drawings
             Dim framePoints(4) As Geometry.PointF
 
             framePoints(0) = New Geometry.PointF(Bounds.Left, bottomY)
-            framePoints(1) = New Geometry.PointF(Bounds.Left, shoulderHeight)
-            framePoints(2) = New Geometry.PointF(peakHoriz, Bounds.Top)
-            framePoints(3) = New Geometry.PointF(Bounds.Right, shoulderHeight)
+            framePoints(1) = New Geometry.PointF(Bounds.Left, Bounds.Bottom + shoulderHeight)
+            framePoints(2) = New Geometry.PointF(Bounds.Left + peakHoriz, Bounds.Top)
+            framePoints(3) = New Geometry.PointF(Bounds.Right, Bounds.Bottom + shoulderHeight)
             framePoints(4) = New Geometry.PointF(Bounds.Right, bottomY)
 
             Dim frameLine As Geometry.Curves = Geometry.Figure.CreatePolygon(framePoints)
