@@ -74,7 +74,7 @@ Namespace Drawings
                 outerPoints(0) = New Geometry.PointF(bounds.Left, bounds.Top)
                 outerPoints(1) = New Geometry.PointF(bounds.Right, bounds.Top)
                 outerPoints(2) = New Geometry.PointF(bounds.Right, bounds.Bottom)
-                outerPoints(3) = New Geometry.PointF(bounds.Right - shoulderWidth, bounds.Bottom)
+                outerPoints(3) = New Geometry.PointF(bounds.Left + shoulderWidth, bounds.Bottom)
                 outerPoints(4) = New Geometry.PointF(bounds.Left, bounds.Top - shoulderHeight)
             ElseIf orientation = HorizontalOrientation.Right AndAlso _
             vertOrientation = VerticalOrientation.Down Then
