@@ -340,7 +340,7 @@ Friend NotInheritable Class Rakehead2H1W2W
         Dim bottomBoundary As Curves = Figure.CreatePolygon(bottomBoundaryPoints)
 
         'This will be the opening location, inset by the framing width
-        Dim center As New PointF((Me.Bounds.Right - Me.Bounds.Left) / 2, (Me.Bounds.Top + bottomMullionHeight) / 2)
+        Dim center As New PointF((Me.Bounds.Right + Me.Bounds.Left) / 2, (Me.Bounds.Top + bottomMullionHeight) / 2)
 
         Dim topFramingBorder As Curves = Figure.CreateConstantWidthBorder(bottomBoundary, center, framingWidth)
 
@@ -482,7 +482,7 @@ Friend NotInheritable Class Rakehead1W3H
         Dim bottomBoundary As Curves = Figure.CreatePolygon(bottomBoundaryPoints)
 
         'This will be the opening location, inset by the framing width
-        Dim center As New PointF((Me.Bounds.Right - Me.Bounds.Left) / 2, (Me.Bounds.Top + bottomMullionHeight) / 2)
+        Dim center As New PointF((Me.Bounds.Right + Me.Bounds.Left) / 2, (Me.Bounds.Top + bottomMullionHeight) / 2)
 
         Dim topFramingBorder As Curves = Figure.CreateConstantWidthBorder(bottomBoundary, center, framingWidth)
 
