@@ -62,13 +62,13 @@ Namespace Drawings
             End If
             'The outerpath.
             Dim outerPath As Geometry.Curves = Geometry.Figure.CreatePolygon(outerPoints)
-            Dim center As New Geometry.PointF((bounds.Right - bounds.Left) / 2, (bounds.Top + openingFromShoulder) / 2)
+            Dim center As New Geometry.PointF((bounds.Right + bounds.Left) / 2, (bounds.Top + openingFromShoulder) / 2)
             ' The border is one frame wide and sits inside the upper polygon only, not the whole
             ' outline.
             Dim topBorder As Geometry.Curves = Geometry.Figure.CreateConstantWidthBorder(outerPath, center, frame)
 
             ' Starts one frame in from the upper polygon's lower-left corner.
-            Dim topOpeningBounds As New Geometry.RectangleF(outerPoints(0).X + frame, outerPoints(0).Y + frame, bounds.Width - frame * 2, bounds.Top - frame - bottomOpening.OpeningHeight - mullionWidth / 2)
+            Dim topOpeningBounds As New Geometry.RectangleF(outerPoints(0).X + frame, outerPoints(0).Y + frame, bounds.Width - frame * 2, bounds.Top - bounds.Bottom - frame - bottomOpening.OpeningHeight - mullionWidth / 2)
             dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Polygon, topOpeningBounds, topBorder, topOpening))
             ' The bottom opening height includes the bottom frame and half the mullion. Example:
             ' 20 - 2 - 0.5 = 17.5.
