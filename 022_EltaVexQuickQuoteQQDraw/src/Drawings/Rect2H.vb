@@ -397,7 +397,7 @@ Namespace Drawings
             If componentInfo.DrawingOptions And DrawingOptions.VaryFramingForScale Then
                 scl = 0
             Else
-                scl = framingWidth
+                scl = mullionWidth
             End If
 
             dloList = New DrawingElements.ComponentCollection()
@@ -414,12 +414,12 @@ Namespace Drawings
 
             Dim rectLL As New Geometry.RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, diLowerLeft.OpeningWidth - 0.5 * scl - framingWidth, diLowerLeft.OpeningHeight - 0.5 * mullionWidth - framingWidth)
             Dim rectLC As New Geometry.RectangleF(rectLL.Right + scl, rectLL.Bottom, diLowerCenter.OpeningWidth - scl, diLowerCenter.OpeningHeight - 0.5 * mullionWidth - framingWidth)
-            Dim rectLR As New Geometry.RectangleF(rectLC.Right + scl, rectLL.Bottom, diLowerRight.OpeningWidth - 0.5 * scl - mullionWidth, diLowerRight.OpeningHeight - 0.5 * mullionWidth - framingWidth)
+            Dim rectLR As New Geometry.RectangleF(rectLC.Right + scl, rectLL.Bottom, diLowerRight.OpeningWidth - 0.5 * scl - framingWidth, diLowerRight.OpeningHeight - 0.5 * mullionWidth - framingWidth)
 
-            Dim rectUL As New Geometry.RectangleF(rectLL.Left, rectLL.Top + mullionWidth, diUpperLeft.OpeningWidth - 0.5 * scl - mullionWidth, diUpperLeft.OpeningHeight - 0.5 * mullionWidth - framingWidth)
-            Dim rectUC1 As New Geometry.RectangleF(rectUL.Right + mullionWidth, rectUL.Bottom, diUpperCenterLeft.OpeningWidth - scl, diUpperCenterLeft.OpeningHeight - 0.5 * mullionWidth - framingWidth)
-            Dim rectUC2 As New Geometry.RectangleF(rectUC1.Right + mullionWidth, rectUL.Bottom, diUpperCenterRight.OpeningWidth - scl, diUpperCenterRight.OpeningHeight - 0.5 * mullionWidth - framingWidth)
-            Dim rectUR As New Geometry.RectangleF(rectUC2.Right + mullionWidth, rectUL.Bottom, diUpperRight.OpeningWidth - 0.5 * scl - framingWidth, diUpperRight.OpeningHeight - 0.5 * mullionWidth - framingWidth)
+            Dim rectUL As New Geometry.RectangleF(rectLL.Left, rectLL.Top + mullionWidth, diUpperLeft.OpeningWidth - 0.5 * scl - framingWidth, diUpperLeft.OpeningHeight - 0.5 * mullionWidth - framingWidth)
+            Dim rectUC1 As New Geometry.RectangleF(rectUL.Right + scl, rectUL.Bottom, diUpperCenterLeft.OpeningWidth - scl, diUpperCenterLeft.OpeningHeight - 0.5 * mullionWidth - framingWidth)
+            Dim rectUC2 As New Geometry.RectangleF(rectUC1.Right + scl, rectUL.Bottom, diUpperCenterRight.OpeningWidth - scl, diUpperCenterRight.OpeningHeight - 0.5 * mullionWidth - framingWidth)
+            Dim rectUR As New Geometry.RectangleF(rectUC2.Right + scl, rectUL.Bottom, diUpperRight.OpeningWidth - 0.5 * scl - framingWidth, diUpperRight.OpeningHeight - 0.5 * mullionWidth - framingWidth)
 
             dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, rectLL, diLowerLeft))
             dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, rectLC, diLowerCenter))
