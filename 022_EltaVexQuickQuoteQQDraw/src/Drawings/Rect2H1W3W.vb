@@ -99,7 +99,7 @@ Namespace Drawings
 			With componentInfo.DLOInfoCollection
 				' Both halves come from the same outerBounds and are added as a pair, lower first.
 				' They go after the unsplit opening already in dloList, so they draw after it.
-				If .ContainsKey(dloPositionLower) OrElse .ContainsKey(dloPositionUpper) Then
+				If .ContainsKey(dloPositionLower) AndAlso .ContainsKey(dloPositionUpper) Then
 					' The split uses the component-wide MidRailPosition and MidRailHeight, so
 					' every split opening is divided the same way.
 					DrawingElement.CreateMidrailBounds( _
