@@ -131,7 +131,7 @@ Namespace Drawings
 				leftDLOInfo.OpeningHeight - (0.5 * Me.mullionWidth) - Me.framingWidth)
 
 			Dim rightDLORect As RectangleF = New RectangleF( _
-				leftDLORect.Right + Me.mullionWidth, _
+				leftDLORect.Right + frameMullWidth, _
 				leftDLORect.Bottom, _
 				rightDLOInfo.OpeningWidth - (frameMullWidth * 0.5) - Me.framingWidth, _
 				rightDLOInfo.OpeningHeight - (0.5 * Me.mullionWidth) - Me.framingWidth)
@@ -142,10 +142,10 @@ Namespace Drawings
 
 			ReDim transomBottom(0)
 			ReDim transomTop(0)
-			' The lines sit half a mullion either side of the bottom opening's height, e.g. height
-			' 30 and mullion 2 give 29 and 31.
-			transomBottom(0) = bottomDLOInfo.OpeningHeight - (0.5 * Me.mullionWidth)
-			transomTop(0) = bottomDLOInfo.OpeningHeight + (0.5 * Me.mullionWidth)
+			' The lines sit half a mullion either side of the bottom opening's height above the
+			' bounds' Bottom, e.g. height 30 and mullion 2 give 29 and 31 above it.
+			transomBottom(0) = Me.Bounds.Bottom + bottomDLOInfo.OpeningHeight - (0.5 * Me.mullionWidth)
+			transomTop(0) = Me.Bounds.Bottom + bottomDLOInfo.OpeningHeight + (0.5 * Me.mullionWidth)
 		End Sub
 
 #End Region
