@@ -100,7 +100,7 @@ Namespace Drawings
             ' the mullions and 4 for the frame, which is 100.
             Dim dloLeftTopRect As Geometry.RectangleF = New Geometry.RectangleF(dloLeftBottomRect.Left, _
                                                         dloLeftRect.Top + mullionWidth, _
-                                                        dloLeftBottomInfo.OpeningWidth - (0.5D * mullionWidth) - framingWidth, _
+                                                        dloLeftTopInfo.OpeningWidth - (0.5D * mullionWidth) - framingWidth, _
                                                         dloLeftTopInfo.OpeningHeight - (0.5D * mullionWidth) - framingWidth)
             ' The center column has a mullion on both sides, so it loses one full mullion width:
             ' an opening width of 30 gives 29. It runs the full height, losing frame top and
