@@ -93,7 +93,7 @@ Namespace Drawings
             ' The middle cell has transoms above and below, so a half-mullion comes off each. With
             ' OpeningHeight 20 and mullion 2, the height is 18.
             leftBounds = New Geometry.RectangleF(lowerLeftBounds.Left, lowerLeftBounds.Top + mullionWidth, leftInfo.OpeningWidth - 0.5 * mullionWidth - framingWidth, leftInfo.OpeningHeight - mullionWidth)
-            upperLeftBounds = New Geometry.RectangleF(lowerLeftBounds.Left, leftBounds.Top + mullionWidth, lowerLeftInfo.OpeningWidth - 0.5 * mullionWidth - framingWidth, upperLeftInfo.OpeningHeight - 0.5 * mullionWidth - framingWidth)
+            upperLeftBounds = New Geometry.RectangleF(lowerLeftBounds.Left, leftBounds.Top + mullionWidth, upperLeftInfo.OpeningWidth - 0.5 * mullionWidth - framingWidth, upperLeftInfo.OpeningHeight - 0.5 * mullionWidth - framingWidth)
             ' The centre spans both frame edges, so two frame widths come off its height. With
             ' OpeningHeight 60 and frame 3, that gives 54.
             centerBounds = New Geometry.RectangleF(lowerLeftBounds.Right + mullionWidth, lowerLeftBounds.Bottom, centerInfo.OpeningWidth - mullionWidth, centerInfo.OpeningHeight - 2 * framingWidth)
