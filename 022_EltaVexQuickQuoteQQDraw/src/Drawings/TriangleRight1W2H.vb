@@ -70,8 +70,8 @@ Namespace Drawings
 
             'note the mull width is split up because one part of it is connected to the bottom sash and the other to the top sash
             Dim shoulderHeight As Double = componentInfo.ShoulderHeight
-            ' Example: ShoulderHeight 30 and MullionWidth 2 give a base at 31.
-            Dim bottomLeftY As Double = shoulderHeight + (mullionWidth / 2)
+            ' Example: ShoulderHeight 30 and MullionWidth 2 give a base 31 above Bounds.Bottom.
+            Dim bottomLeftY As Double = Me.Bounds.Bottom + shoulderHeight + (mullionWidth / 2)
 
             Dim verticies(2) As PointF
             'we need to know that vertical offset of the points that made up the main shape
@@ -110,7 +110,7 @@ Namespace Drawings
 
 
                 'setup the bounds based on the shoulder height and framing width.
-                Dim bottomBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, Me.Bounds.Width - (2 * framingWidth), bottomLeftY - framingWidth - mullionWidth)
+                Dim bottomBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, Me.Bounds.Width - (2 * framingWidth), (bottomLeftY - Me.Bounds.Bottom) - framingWidth - mullionWidth)
 
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bottomBounds, dloInfoBottomLarge))
 
@@ -145,7 +145,7 @@ Namespace Drawings
 
 
                 'setup the bounds based on the shoulder height and framing width.
-                Dim bottomBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, Bounds.Width - (2 * framingWidth), bottomLeftY - framingWidth - mullionWidth)
+                Dim bottomBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, Bounds.Width - (2 * framingWidth), (bottomLeftY - Me.Bounds.Bottom) - framingWidth - mullionWidth)
 
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bottomBounds, dloInfoBottomLarge))
 
