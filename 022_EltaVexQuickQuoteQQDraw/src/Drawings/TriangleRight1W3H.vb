@@ -74,8 +74,8 @@ Namespace Drawings
             Dim shoulderHeight As Double = componentInfo.ShoulderHeight
             ' Only the triangle's base comes from ShoulderHeight. The rectangles below take their
             ' heights from OpeningHeight, so changing one does not move the other. Example:
-            ' shoulder 30 and mullion 2 give a base at 31.
-            Dim bottomLeftY As Double = shoulderHeight + (mullionWidth / 2)
+            ' shoulder 30 and mullion 2 give a base 31 above Bottom.
+            Dim bottomLeftY As Double = Me.Bounds.Bottom + shoulderHeight + (mullionWidth / 2)
 
             Dim verticies(2) As PointF
             'we need to know that vertical offset of the points that made up the main shape
