@@ -73,8 +73,8 @@ Namespace Drawings
 
             'note the mull width is split up because one part of it is connected to the bottom sash and the other to the top sash
             Dim shoulderHeight As Double = componentInfo.ShoulderHeight
-            ' Example: ShoulderHeight 30 and MullionWidth 2 put the triangle's base at 31.
-            Dim bottomLeftY As Double = shoulderHeight + (mullionWidth / 2)
+            ' Example: ShoulderHeight 30 and MullionWidth 2 put the triangle's base 31 above Bottom.
+            Dim bottomLeftY As Double = Me.Bounds.Bottom + shoulderHeight + (mullionWidth / 2)
 
             Dim verticies(2) As PointF
             'we need to know that vertical offset of the points that made up the main shape
@@ -110,17 +110,17 @@ Namespace Drawings
                 innerTriangle = Figure.CreatePolygon(points)
 
                 'setup the bounds based on the shoulder height and framing width.
-                Dim topBounds As New RectangleF(verticies(0).X + framingWidth, verticies(0).Y + framingWidth, Me.Bounds.Width - (framingWidth * 2), Me.Bounds.Top - bottomLeftY)
+                Dim topBounds As New RectangleF(verticies(0).X + framingWidth, verticies(0).Y, Me.Bounds.Width - (framingWidth * 2), Me.Bounds.Top - bottomLeftY)
                 
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Polygon, topBounds, innerTriangle, dloInfoTop))
 
 
                 'one of the bottom sash
-                Dim bottomLeftBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomLeft.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - mullionWidth - framingWidth)
+                Dim bottomLeftBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomLeft.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - Me.Bounds.Bottom - mullionWidth - framingWidth)
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bottomLeftBounds, dloInfoBottomLeft))
 
                 'one of the bottom sash
-                Dim bottomRightBounds As New RectangleF(Me.Bounds.Left + framingWidth + bottomLeftBounds.Width + mullionWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomRight.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - mullionWidth - framingWidth)
+                Dim bottomRightBounds As New RectangleF(Me.Bounds.Left + framingWidth + bottomLeftBounds.Width + mullionWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomRight.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - Me.Bounds.Bottom - mullionWidth - framingWidth)
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bottomRightBounds, dloInfoBottomRight))
 
             Else
@@ -153,11 +153,11 @@ Namespace Drawings
 
 
                 'one of the bottom sash
-                Dim bottomLeftBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomLeft.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - mullionWidth - framingWidth)
+                Dim bottomLeftBounds As New RectangleF(Me.Bounds.Left + framingWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomLeft.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - Me.Bounds.Bottom - mullionWidth - framingWidth)
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bottomLeftBounds, dloInfoBottomLeft))
 
                 'one of the bottom sash
-                Dim bottomRightBounds As New RectangleF(Me.Bounds.Left + framingWidth + bottomLeftBounds.Width + mullionWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomRight.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - mullionWidth - framingWidth)
+                Dim bottomRightBounds As New RectangleF(Me.Bounds.Left + framingWidth + bottomLeftBounds.Width + mullionWidth, (Me.Bounds.Bottom) + framingWidth, dloInfoBottomRight.OpeningWidth - framingWidth - (mullionWidth / 2), bottomLeftY - Me.Bounds.Bottom - mullionWidth - framingWidth)
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Rectangle, bottomRightBounds, dloInfoBottomRight))
 
             End If
