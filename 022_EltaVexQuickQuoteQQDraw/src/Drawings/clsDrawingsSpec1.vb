@@ -210,10 +210,10 @@ Namespace Drawings
                 topDLOInfo = .DLOInfoCollection(DLOPosition.Top)
                 bottomDLOInfo = .DLOInfoCollection(DLOPosition.Bottom)
 
-                Dim faceCenterX As Double = Bounds.Width / 2
+                Dim faceCenterX As Double = Bounds.Left + Bounds.Width / 2
                 ' mullionLevel is the centre line of the horizontal mullion. With ShoulderHeight
-                ' 40 and MullionWidth 2 it is 41.
-                Dim mullionLevel As Double = .ShoulderHeight + mullionWidth / 2
+                ' 40 and MullionWidth 2 it is 41 above Bounds.Bottom.
+                Dim mullionLevel As Double = Bounds.Bottom + .ShoulderHeight + mullionWidth / 2
 
                 Dim initialVertex(2) As PointF
                 Dim insetVertex(2) As PointF
@@ -259,7 +259,7 @@ Namespace Drawings
                 rectBounds = New RectangleF(Bounds.Left + framingWidth, _
                             Bounds.Bottom + framingWidth, _
                             Bounds.Width - 2 * framingWidth, _
-                            mullionLevel - framingWidth - mullionWidth)
+                            mullionLevel - Bounds.Bottom - framingWidth - mullionWidth)
                 dloList.Add(CreateDLO(DLOType.Rectangle, rectBounds, bottomDLOInfo))
 
             End With
