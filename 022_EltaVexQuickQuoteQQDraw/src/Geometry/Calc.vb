@@ -34,6 +34,7 @@ Friend Module Calc
                 parameters.Add(arc.ParameterFromPoint(pt))
             Next pt
         Next
+        Dim crossings As Integer = parameters.Count
         ' With fewer than two crossings, the arc's own end angles are added so the kept span can
         ' be bounded by them.
         If parameters.Count < 2 Then
@@ -48,10 +49,17 @@ Friend Module Calc
         Dim endPt As PointF
         If parameters.Count = 2 Then
             ' The start point decides which span is inside. If the start is inside, the arc begins
-            ' inside; otherwise the first crossing enters the polygon.
+            ' inside; otherwise, when there are crossings, the first crossing enters the polygon.
             If PointInPolygon(arc.ParameterToPoint(arc.StartAngle), drawingPath) Then
                 startPt = arc.ParameterToPoint(arc.StartAngle)
-                endPt = arc.ParameterToPoint(arc.StartAngle + arc.SweepAngle)
+                If crossings = 2 Then
+                    endPt = arc.ParameterToPoint(CDbl(parameters(0)))
+                Else
+                    endPt = arc.ParameterToPoint(arc.StartAngle + arc.SweepAngle)
+                End If
+            ElseIf crossings = 0 Then
+                startPt = PointF.Empty
+                endPt = PointF.Empty
             Else
                 With arc
                     startPt = .ParameterToPoint(CDbl(parameters(0)))
@@ -315,7 +323,7 @@ Friend Module Calc
             Return New LineSegment(parallelPt, parallelPt2)
         End If
         ' If the algorithm reaches this point L0 is neither vertical nor horizontal
-        Dim n As LineSegment = LineNormalPoint(L0, P0)
+        Dim n As LineSegment = New LineSegment(P0.X, P0.Y, P0.X - L0.Rise, P0.Y + L0.Run)
         Dim IsectPt As PointF = LineLineIntersection(L0, n)
         Dim pointDistance As Double = P0.Distance(IsectPt)
         ' Scales the vector from the foot of the normal to P0 down to length distance. Example:
@@ -366,9 +374,9 @@ Friend Module Calc
                                (C0C1.Rise * a / d)
             Dim h As Double = System.Math.Sqrt(Sc0.Radius * Sc0.Radius - a * a)
             P0 = New PointF(x2 + C0C1.Rise * (h / d), _
-                            y2 + C0C1.Run * (h / d))
-            P1 = New PointF(x2 - C0C1.Rise * (h / d), _
                             y2 - C0C1.Run * (h / d))
+            P1 = New PointF(x2 - C0C1.Rise * (h / d), _
+                            y2 + C0C1.Run * (h / d))
             ' When h is 0 (inner tangency), the two points coincide and both are returned.
             ReDim Preserve sp(1)
             sp(0) = P0
@@ -407,10 +415,10 @@ Friend Module Calc
     ''' both ends move by the same distance.
     ''' </summary>
     Public Function ExtendLine(ByVal line As LineSegment, ByVal amount As Double) As LineSegment
-        Return New LineSegment(line.P0.X + line.Run * amount, _
-                               line.P0.Y + line.Rise * amount, _
-                               line.P1.X - line.Run * amount, _
-                               line.P1.Y - line.Rise * amount)
+        Return New LineSegment(line.P0.X - line.Run * amount, _
+                               line.P0.Y - line.Rise * amount, _
+                               line.P1.X + line.Run * amount, _
+                               line.P1.Y + line.Rise * amount)
     End Function
 
     ''' <summary>
