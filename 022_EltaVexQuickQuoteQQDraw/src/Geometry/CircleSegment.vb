@@ -118,9 +118,8 @@ Namespace Geometry
         ''' <summary>Inverse of Circle.ParameterFromPoint; returns a point for the Circle give a Circle.parameter</summary>
         ''' <param name="param">Parameter of the Circle to find a Point on.</param>
         Public Function ParameterToPoint(ByVal param As Double) As PointF
-            ' Cos and sin are rounded to 2 decimals, so the point can be off the circle by up to
-            ' 0.005 × radius per axis, which is 0.5 for radius 100.
-            Return New PointF(_Radius * Math.Round(Math.Cos(param), 2) + _Center.X, _Radius * Math.Round(Math.Sin(param), 2) + _Center.Y)
+            ' Cos and sin are scaled by the radius unrounded, so the point stays on the circle.
+            Return New PointF(_Radius * Math.Cos(param) + _Center.X, _Radius * Math.Sin(param) + _Center.Y)
         End Function
 
         ''' <summary>Returns x on the circle for a given y, on the chosen side of the circle</summary>
