@@ -92,6 +92,7 @@ Namespace Geometry
             End Get
             Set(ByVal value As PointF)
                 _Center = value
+                Initialize()
             End Set
         End Property
 
@@ -101,6 +102,7 @@ Namespace Geometry
             End Get
             Set(ByVal value As Double)
                 _RadiusA = value
+                Initialize()
             End Set
         End Property
 
@@ -110,6 +112,7 @@ Namespace Geometry
             End Get
             Set(ByVal value As Double)
                 _RadiusB = value
+                Initialize()
             End Set
         End Property
 
@@ -200,8 +203,8 @@ Namespace Geometry
         End Function
 
         ''' <summary>
-        ''' Both maps are built only here, from the values the constructor set. Setting Center,
-        ''' RadiusA or RadiusB later does not rebuild them. Translating before scaling sends a point
+        ''' Both maps are built only here, from the current center and radii. Setting Center,
+        ''' RadiusA or RadiusB rebuilds them. Translating before scaling sends a point
         ''' to ((x - cx)/RadiusA, (y - cy)/RadiusB). With center (10,5) and radii 4 and 2, (14,5)
         ''' becomes (1,0). The inverse scales first, then translates.
         ''' </summary>
