@@ -190,9 +190,12 @@ Namespace Geometry
                             shapePolygon(i) = New Geometry.CircleSegment(firstintersectionPoints(goodPointFirst), secondintersectionPoints(goodPointSecond), CType(shiftedShapes(i), Geometry.CircleSegment).Radius, CType(shiftedShapes(i), Geometry.CircleSegment).BelowMidpoint)
                         ElseIf TypeOf (shiftedShapes(i)) Is Geometry.LineSegment Then
                             If TypeOf (shiftedShapes(nextOne)) Is Geometry.CircleSegment Then
-                                ' When the next shape is a circle, the line ends at the first
-                                ' returned hit, with no choice by Y.
-                                shapePolygon(i) = New Geometry.LineSegment(Calc.LineLineIntersection(CType(shiftedShapes(prev), Geometry.LineSegment), CType(shiftedShapes(i), Geometry.LineSegment), False), Calc.LineCircleSegmentIntersection(CType(shiftedShapes(i), Geometry.LineSegment), CType(shiftedShapes(nextOne), Geometry.CircleSegment), True, False)(0))
+                                ' When the next shape is a circle, the line ends at the hit with
+                                ' the larger Y, the same hit the circle starts from.
+                                Dim nextintersectionPoints() As PointF = Calc.LineCircleSegmentIntersection(CType(shiftedShapes(i), Geometry.LineSegment), CType(shiftedShapes(nextOne), Geometry.CircleSegment), True, False)
+                                Dim goodPointNext As Integer = 0
+                                If nextintersectionPoints.Length >= 2 AndAlso Not nextintersectionPoints(0).Y > nextintersectionPoints(1).Y Then goodPointNext = 1
+                                shapePolygon(i) = New Geometry.LineSegment(Calc.LineLineIntersection(CType(shiftedShapes(prev), Geometry.LineSegment), CType(shiftedShapes(i), Geometry.LineSegment), False), nextintersectionPoints(goodPointNext))
                             ElseIf TypeOf (shiftedShapes(prev)) Is Geometry.CircleSegment Then
                                 Dim goodPointFirst As Integer = -1
                                 Dim firstintersectionPoints() As PointF = Calc.LineCircleSegmentIntersection(CType(shiftedShapes(i), Geometry.LineSegment), CType(shiftedShapes(prev), Geometry.CircleSegment), True, False)
