@@ -127,7 +127,7 @@ Runtime.InteropServices.GuidAttribute("2562B7D7-D17E-4706-921B-E1D5810A449A")> P
     ''' <remarks></remarks>
     Shared Function Distance(p0 As PointF, p1 As PointF) As Double
         ' Euclidean distance, e.g. (0, 0) to (3, 4) gives 5.
-        Return CSng(Math.Sqrt((p1._X - p0._X) * (p1._X - p0._X) + (p1._Y - p0._Y) * (p1._Y - p0._Y)))
+        Return Math.Sqrt((p1._X - p0._X) * (p1._X - p0._X) + (p1._Y - p0._Y) * (p1._Y - p0._Y))
     End Function
 
 End Class
