@@ -28,6 +28,10 @@ Public NotInheritable Class ContactListExporter
         Return filePath
     End Function
 
+    Private Shared Function EscapeField(ByVal value As Object) As String
+        Return Convert.ToString(value).Replace("""", """""")
+    End Function
+
     ''' <summary>
     ''' Writes twelve quoted fields per customer in a fixed order, with no header row. An empty list
     ''' still writes an empty file if a path is chosen. Nothing is written if the dialog is
@@ -41,9 +45,9 @@ Public NotInheritable Class ContactListExporter
 
         For Each cust In contactList
             sb.AppendFormat("""{0}"",""{1}"",""{2}"",""{3}"",""{4}"",""{5}"",""{6}"",""{7}"",""{8}"",""{9}"",""{10}"",""{11}""", _
-                                          cust.Name, cust.Contact, cust.Address, cust.City, cust.State, _
-                                          cust.Zip, cust.Country, cust.Phone, cust.Fax, _
-                                          cust.EMailAddress, cust.CellPhone, cust.EndCustomerID)
+                                          EscapeField(cust.Name), EscapeField(cust.Contact), EscapeField(cust.Address), EscapeField(cust.City), EscapeField(cust.State), _
+                                          EscapeField(cust.Zip), EscapeField(cust.Country), EscapeField(cust.Phone), EscapeField(cust.Fax), _
+                                          EscapeField(cust.EMailAddress), EscapeField(cust.CellPhone), EscapeField(cust.EndCustomerID))
             sb.AppendLine()
         Next
 
