@@ -101,7 +101,7 @@ Public NotInheritable Class DataGridViewFunctions
 
         Dim c As DataGridViewImageColumn = New DataGridViewImageColumn()
         c.Name = columnName
-        c.HeaderText = String.Empty
+        c.HeaderText = columnHeaderText
         c.ReadOnly = True
         c.Image = Nothing
         c.ImageLayout = DataGridViewImageCellLayout.NotSet
