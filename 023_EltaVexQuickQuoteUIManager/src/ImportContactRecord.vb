@@ -594,13 +594,15 @@ ErrorHandler:
     Dim retval As IState = Nothing
     For Each US_States As IState In QQContainer.OrderEngine.States
       ' The abbreviation is matched against the first two characters only, but the full name is
-      ' matched against the whole input. Case is ignored and the first match wins. For example,
+      ' matched against the whole input. Case is ignored. A full name match wins over any
+      ' abbreviation match; otherwise the first abbreviation match is used. For example,
       ' "Texas" can match by name, and "txx" matches an abbreviation "TX" through its prefix
       ' "tx".
-      If String.Equals(US_States.Abbrev, searchString, StringComparison.OrdinalIgnoreCase) OrElse String.Equals(US_States.Name, state, StringComparison.OrdinalIgnoreCase) Then
+      If String.Equals(US_States.Name, state, StringComparison.OrdinalIgnoreCase) Then
         retval = US_States
         Exit For
       End If
+      If retval Is Nothing AndAlso String.Equals(US_States.Abbrev, searchString, StringComparison.OrdinalIgnoreCase) Then retval = US_States
     Next
     Return retval
   End Function

@@ -88,4 +88,11 @@ Public Class ImportTests
         Assert.Empty(importer.QuoteList)
     End Sub
 
+    <Fact>
+    Public Sub AContactInNevadaIsSuggestedItsOwnState()
+        Dim record As New ImportContactRecord(1, {"Ann Builder", "Ann", "1 Main St", "Reno", "Nevada", "89501", "USA", "555-0100", "", "ann@example.com", ""})
+
+        Assert.Equal("NV", record.State(True))
+    End Sub
+
 End Class
