@@ -199,7 +199,8 @@ Public NotInheritable Class ImportManager
                                             ' GetInitialQuoteState returns InvalidEntity before
                                             ' its own QuoteList scan, so repeated invalid quotes
                                             ' are only caught by this loop.
-                                            If String.Equals(existingQuote.QuoteNumber, newQuote.QuoteNumber, StringComparison.OrdinalIgnoreCase) Then
+                                            If String.Equals(existingQuote.QuoteNumber, newQuote.QuoteNumber, StringComparison.OrdinalIgnoreCase) AndAlso
+                                                FileFunctions.IsPathSamePath(existingQuote.ParentFile, newQuote.ParentFile) Then
                                                 addQuoteToList = False
                                                 quoteExistsInImportFile = True
                                                 Exit For
@@ -276,7 +277,7 @@ Public NotInheritable Class ImportManager
 
                                     ' Field 32 of a DET record is the entity, and it is checked
                                     ' against the quote's catalog.
-                                    If detailArray.Length > 0 AndAlso currentQuote.Catalog.Entities.ContainsKey(detailArray(32)) Then
+                                    If detailArray.Length > 32 AndAlso currentQuote.Catalog.Entities.ContainsKey(detailArray(32)) Then
                                         For Each quoteSetting As QuoteSettingsData In currentQuote.QuoteSettings
                                             Dim quoteSettingsCatalogId As Guid = quoteSetting.CatalogId
                                             If quoteSettingsCatalogId.Equals(currentQuote.Catalog.CatalogConfig.CatalogID) Then
@@ -1294,7 +1295,12 @@ ErrorHandler:
                                 ' for example, "a,EPCSKU=x,b" becomes "a,b". The search for the
                                 ' closing comma starts six characters past the opening comma,
                                 ' inside the entry name.
-                                eachDetail.ResponseString = Left(eachDetail.ResponseString, index) & Mid(eachDetail.ResponseString, InStr(index + 6, eachDetail.ResponseString, ",", CompareMethod.Text) + 1)
+                                Dim closingIndex = InStr(index + 6, eachDetail.ResponseString, ",", CompareMethod.Text)
+                                If closingIndex > 0 Then
+                                    eachDetail.ResponseString = Left(eachDetail.ResponseString, index) & Mid(eachDetail.ResponseString, closingIndex + 1)
+                                Else
+                                    eachDetail.ResponseString = Left(eachDetail.ResponseString, index - 1)
+                                End If
                                 blnReprice = True
                             End If
                         End If
@@ -1691,7 +1697,7 @@ ErrorHandler:
                             customer = m_customers.Add(0, .Name, .Contact, .Phone, .Address, .City, .State, .Zip, .Country, .Fax, .SoldToID, .EndCustomerID, .EMailAddress, Nothing, Nothing)
                             customer.Taxes.Clear()
 
-                            For Each eachTax In customer.Taxes
+                            For Each eachTax In .Taxes
                                 If eachTax.Rate > 0 Then
                                     customer.Taxes.Add(eachTax.Description, eachTax.Rate)
                                 End If

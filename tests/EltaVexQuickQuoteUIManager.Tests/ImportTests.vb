@@ -77,6 +77,21 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub AQuoteInTwoFilesIsListedForEachFileWithItsOwnLines()
+        Dim etxFiles As String() = {Path.Combine(m_home, "first.etx"), Path.Combine(m_home, "second.etx")}
+        Dim importer As New ImportManager()
+
+        For Each etxFile As String In etxFiles
+            File.WriteAllLines(etxFile, {"FHD|File Header||C1001", Hdr("Q100"), Det("1"), "EOQ|End of Order/Quote|Q100|1", "EOF"})
+            importer.AddImportFile(etxFile)
+        Next
+
+        Assert.Empty(importer.InvalidFiles)
+        Assert.Equal({"Q100", "Q100"}, importer.QuoteList.Select(Function(q) q.QuoteNumber))
+        Assert.All(importer.QuoteList, Sub(q) Assert.Equal("1", q.Details.Single().LineNumber))
+    End Sub
+
+    <Fact>
     Public Sub AFileWithoutItsEndRecordIsRefused()
         Dim etxFile As String = Path.Combine(m_home, "cut.etx")
         File.WriteAllLines(etxFile, {"FHD|File Header||C1001", Hdr("Q100"), "EOQ|End of Order/Quote|Q100|0"})
