@@ -64,7 +64,7 @@ Public Module InstallationMaterialsBeltevexImplementation
                         Case EInstMatStatus.HasInstMat_UpdateNeeded
                             ' At most one generated line per material code is expected;
                             ' SingleOrDefault throws if there are two.
-                            Dim ld As IDetail = quote.Details.SingleOrDefault(Function(iD) ResponseStringFunctions.GetResponseStringValue(iD.ResponseString, m_instMatAttr) = instMatDatum.Value AndAlso iD.Comments.Equals(m_instMatComment, StringComparison.OrdinalIgnoreCase))
+                            Dim ld As IDetail = quote.Details.SingleOrDefault(Function(iD) ResponseStringFunctions.GetResponseStringValue(iD.ResponseString, m_instMatAttr) = instMatDatum.Value AndAlso Not String.IsNullOrEmpty(iD.Comments) AndAlso iD.Comments.Equals(m_instMatComment, StringComparison.OrdinalIgnoreCase))
                             If ld Is Nothing = False Then
                                 If instMatDatum.Quantity > 0 Then
                                     ' If the detail has no line item in the dictionary, its
