@@ -18,6 +18,7 @@ Public Class InstallationMaterialsStandardImplementation
 		Dim metricItems As List(Of String) = New List(Of String)
 		Dim foundError As Boolean = False
 		For Each kvp As KeyValuePair(Of Guid, List(Of Material)) In paInstallationMaterials
+			foundError = False
 			For Each material As Material In kvp.Value
 				' Error placeholders never become lines; they only make the catalog appear in
 				' the error message.
@@ -273,6 +274,7 @@ ErrorHandler:
 		Dim parentAccessory As Accessory = Nothing
 		For Each tempMaterial As KeyValuePair(Of String, Single) In paMaterials
 			parentAccessory = Nothing
+			genericItemID = String.Empty
 			If parentAccessories.TryGetValue(parentID, parentAccessory) Then
 				' This holds the pair count of the value most recently compiled for this
 				' parent. The error report treats the parent as complete when its found parts
@@ -463,9 +465,9 @@ ErrorHandler:
 
                    For Each tmpInstallationMaterial As Material In plItemsBroughtFromCatalog
                        If tmpInstallationMaterial.ItemID = detail.ItemNumber Then
-                           ' A second line with the same item number adds its stored per-parent
-                           ' quantity to the first entry.
-                           tmpInstallationMaterial.Quantity += midevioQty
+                           ' A second line with the same item number adds its line quantity to
+                           ' the first entry.
+                           tmpInstallationMaterial.Quantity += detail.Quantity
                            foundInInstallationMaterial = True
                            Exit For
                        End If
@@ -512,8 +514,10 @@ ErrorHandler:
                        Else
                            ' loop through all the materials and check to see if they exist with the same quantity
                            For Each requestMaterial As Material In installationItems
+                               foundMat = False
                                For Each availableMaterial As Material In plListOfMaterials
                                    If requestMaterial.ItemID = availableMaterial.ItemID Then
+                                       foundMat = True
                                        ' Required quantities are compared after rounding up, and
                                        ' line quantities are whole. For a requirement of 1.5 and
                                        ' a line of 2, no update is needed.
@@ -526,11 +530,14 @@ ErrorHandler:
                                        Else
                                            ' This is set only when an item number matches with
                                            ' the same quantity. A required item with no matching
-                                           ' line leaves the status as it was.
+                                           ' line is marked for update after this loop.
                                            materialStatus = InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_NoUpdateNeeded
                                        End If
                                    End If
                                Next
+                               If Not foundMat Then
+                                   materialStatus = InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_UpdateNeeded
+                               End If
                                If materialStatus = InstallationMaterialsBeltevexImplementation.EInstMatStatus.HasInstMat_UpdateNeeded Then
                                    Exit For
                                End If
