@@ -45,7 +45,8 @@ Public Class LineItemDirectedGraph
         ' Height is the largest sum of item heights along any path ending at a leaf. For
         ' example, stacked items of 30 and 24 inches give 54. Max throws if no path is
         ' produced.
-        Return Me.GetVerticalSubGraph().GetLeafNodes().SelectMany(Function(leafNode) Me.GetPathsToNodes(leafNode)).Select(Function(p) p.Select(Function(node) node.LineItem.GetHeight(IMullValidationRules.MeasurementUnits.Inches)).Sum()).Max()
+        Dim theVerticalSubGraph As ILineItemDirectedGraph = Me.GetVerticalSubGraph()
+        Return theVerticalSubGraph.GetLeafNodes().SelectMany(Function(leafNode) theVerticalSubGraph.GetPathsToNodes(leafNode)).Select(Function(p) p.Select(Function(node) node.LineItem.GetHeight(IMullValidationRules.MeasurementUnits.Inches)).Sum()).Max()
     End Function
 
     Public Function GetNumberOfEdgesOnHighestColumn() As Double Implements ILineItemDirectedGraph.GetNumberOfEdgesOnHighestColumn
@@ -57,12 +58,13 @@ Public Class LineItemDirectedGraph
     End Function
 
     Public Function GetMullWidth() As Double Implements ILineItemDirectedGraph.GetMullWidth
-        Return Me.GetHorizontalSubGraph().GetLeafNodes().SelectMany(Function(leafNode) Me.GetPathsToNodes(leafNode)).Select(Function(p) p.Select(Function(node) node.LineItem.GetWidth(IMullValidationRules.MeasurementUnits.Inches)).Sum()).Max()
+        Dim theHorizontalSubGraph As ILineItemDirectedGraph = Me.GetHorizontalSubGraph()
+        Return theHorizontalSubGraph.GetLeafNodes().SelectMany(Function(leafNode) theHorizontalSubGraph.GetPathsToNodes(leafNode)).Select(Function(p) p.Select(Function(node) node.LineItem.GetWidth(IMullValidationRules.MeasurementUnits.Inches)).Sum()).Max()
     End Function
 
     Public Function GetNumberOfEdgesOnWidestRow() As Double Implements ILineItemDirectedGraph.GetNumberOfEdgesOnWidestRow
         Dim theHorizontalSubGraph As ILineItemDirectedGraph = Me.GetHorizontalSubGraph()
-        Dim vectorsToWidestMostRow As Tuple(Of IEnumerable(Of ILineItemNodeBase), Double) = theHorizontalSubGraph.GetLeafNodes().SelectMany(Function(leafNode) Me.GetPathsToNodes(leafNode)).Select(Function(p) New Tuple(Of IEnumerable(Of ILineItemNodeBase), Double)(p, p.Select(Function(node) node.LineItem.GetWidth(IMullValidationRules.MeasurementUnits.Inches)).Sum())).OrderByDescending(Function(x) x.Item2).First()
+        Dim vectorsToWidestMostRow As Tuple(Of IEnumerable(Of ILineItemNodeBase), Double) = theHorizontalSubGraph.GetLeafNodes().SelectMany(Function(leafNode) theHorizontalSubGraph.GetPathsToNodes(leafNode)).Select(Function(p) New Tuple(Of IEnumerable(Of ILineItemNodeBase), Double)(p, p.Select(Function(node) node.LineItem.GetWidth(IMullValidationRules.MeasurementUnits.Inches)).Sum())).OrderByDescending(Function(x) x.Item2).First()
         ' Three items side by side give 2 joints.
         Return vectorsToWidestMostRow.Item1.Count() - 1
     End Function
