@@ -113,7 +113,9 @@ EH:
 
             ' One pixel is added to each dimension so rounding cannot clip the edge, e.g.
             ' 12.3*4=49.2 gives 50; a zero-sized client gives a 1x1 bitmap.
+            Dim oldImage As System.Drawing.Image = irPicBox.Image
             irPicBox.Image = New System.Drawing.Bitmap(CType(drawing.Width * dScale, Integer) + 1, CType(drawing.Height * dScale, Integer) + 1)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
             sStep = "Creating DrawingSurface"
             Dim drawingSurface As New DrawImplPicBox
             sStep = "Initializing DrawingSurface"
