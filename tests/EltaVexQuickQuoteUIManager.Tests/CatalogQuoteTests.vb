@@ -126,4 +126,17 @@ Partial Public Class CatalogQuoteTests
         Assert.Equal(763.0, again.NetTotal)
     End Sub
 
+    <Fact>
+    Public Sub TheRadiusLitesOfALineAreExportedAsTheImportReadsThem()
+        Dim quote As IQuote = NewQuote()
+        AddCasement(quote, "WHT")
+        Dim detail As IDetail = quote.Details.Single()
+        detail.BLRadiusLitesInfo = New Object(,) {{"1", "8"}, {"2", "9"}, {"3", "10"}, {"4", "11"}, {"5", "12"}, {"6", "13"}, {"7", "14"}}
+
+        Dim dbl As String = New QuoteExport.DetailData(detail).GetEtxLines().Single(Function(line) line.StartsWith("DBL|"))
+
+        ' The import reads eight fields per lite: its seven values, then one left empty.
+        Assert.Equal("1:1,2,3,4,5,6,7,,8,9,10,11,12,13,14,", dbl.Split("|"c)(29))
+    End Sub
+
 End Class

@@ -219,6 +219,9 @@ Namespace QuoteExport
 
                 Dim index As Integer
                 For index = lowerBound To upperBound
+                    ' Each lite's seven values end with a comma, and from the second lite on an
+                    ' empty field goes before them, so the import reads eight fields per lite.
+                    If (index > lowerBound) Then sb.Append(","c)
                     sb.AppendFormat( _
                         "{0},{1},{2},{3},{4},{5},{6},", _
                         RadiusLitesInfo.GetValue(0, index), _
@@ -228,8 +231,6 @@ Namespace QuoteExport
                         RadiusLitesInfo.GetValue(4, index), _
                         RadiusLitesInfo.GetValue(5, index), _
                         RadiusLitesInfo.GetValue(6, index))
-
-                    If (index > lowerBound) Then sb.Append(","c)
                 Next
 
                 replacement(29) = sb.ToString()
