@@ -113,6 +113,7 @@ Namespace QuoteExport
             Dim qList As List(Of String) = New List(Of String)
             Dim dxfList As List(Of String) = New List(Of String)
             Dim eofCount As Integer = 0
+            Dim entityCounts As New Dictionary(Of String, Integer)
             For Each qd As QuoteData In quoteList
                 Dim q As IQuote = qd.Quote
 
@@ -131,7 +132,9 @@ Namespace QuoteExport
                     Dim quoteEntity As String = qd.GetQuoteEntity
                     If Not qtList.ContainsKey(quoteEntity) Then
                         qtList.Add(quoteEntity, New List(Of String))
+                        entityCounts.Add(quoteEntity, 0)
                     End If
+                    entityCounts(quoteEntity) += 1
                     qList = qtList(quoteEntity)
                     qList.AddRange(qd.GetEtxLines(exportToEltaVex))
                     If includeDxfFiles Then
@@ -145,10 +148,8 @@ Namespace QuoteExport
 
                 If qList.Count > 0 Then
                     qList.Insert(0, GetFHD)
-                    ' eofCount covers every quote exported from quoteList across all entities, so
-                    ' each entity file's EOF line carries the total for the whole list, not its
-                    ' own count.
-                    qList.Add(GetEOF(eofCount))
+                    ' Each entity file's EOF line carries the number of quotes written to that file.
+                    qList.Add(GetEOF(entityCounts(valuePair.Key)))
 
                     ' Arguments go in as prefix, entity, site ID, so prefix "CE", entity "E1" and
                     ' site "ab1" give "CE_E1_EPCAB1.ETX".
