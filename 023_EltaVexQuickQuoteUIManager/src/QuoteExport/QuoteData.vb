@@ -374,8 +374,8 @@ Public Class QuoteData
                         constrText = EnumerationFunctions.GetText(ConstructionTypes.Unknown, ConversionFunctions.StandardCultureInfo)
                         constrNumber = CInt(ConstructionTypes.Unknown).ToString
                     Case BuildingTypes.None
-                        constrText = (CInt(m_quote.ConstructionType)).ToString
-                        constrNumber = EnumerationFunctions.GetText(m_quote.ConstructionType, ConversionFunctions.StandardCultureInfo)
+                        constrText = EnumerationFunctions.GetText(m_quote.ConstructionType, ConversionFunctions.StandardCultureInfo)
+                        constrNumber = (CInt(m_quote.ConstructionType)).ToString
                     Case Else
                         constrText = EnumerationFunctions.GetText(ConstructionTypes.SelfStorageOneStoryOrMultistory, ConversionFunctions.StandardCultureInfo)
                         constrNumber = CInt(ConstructionTypes.SelfStorageOneStoryOrMultistory).ToString
@@ -389,8 +389,8 @@ Public Class QuoteData
                         constrText = EnumerationFunctions.GetText(ConstructionTypes.Unknown, ConversionFunctions.StandardCultureInfo)
                         constrNumber = CInt(ConstructionTypes.Unknown).ToString
                     Case BuildingTypes.None
-                        constrText = (CInt(m_quote.ConstructionType)).ToString
-                        constrNumber = EnumerationFunctions.GetText(m_quote.ConstructionType, ConversionFunctions.StandardCultureInfo)
+                        constrText = EnumerationFunctions.GetText(m_quote.ConstructionType, ConversionFunctions.StandardCultureInfo)
+                        constrNumber = (CInt(m_quote.ConstructionType)).ToString
                     Case Else
                         constrText = EnumerationFunctions.GetText(ConstructionTypes.OtherGarage, ConversionFunctions.StandardCultureInfo)
                         constrNumber = CInt(ConstructionTypes.OtherGarage).ToString
