@@ -72,20 +72,17 @@ Partial Public Module QuoteFunctions
                             expireDate = customPricingGroupElement.Attributes.GetNamedItem("expireDate").Value
 
                             'update custom pricing on detail object
-                            If IsNumeric(price) Then
-                                Double.TryParse(price, NumberStyles.Float, StandardCultureInfo.NumberFormat, priceDouble)
+                            If IsNumeric(price) AndAlso IsDate(expireDate) AndAlso
+                                Double.TryParse(price, NumberStyles.Float, StandardCultureInfo.NumberFormat, priceDouble) AndAlso
+                                DateTime.TryParse(expireDate, StandardCultureInfo.DateTimeFormat, DateTimeStyles.None, expireDateDateTime) Then
+
+                                ' The custom price replaces the base list price. Only details updated
+                                ' here are passed on for repricing.
+                                tmpDetail.BaseListPrice = priceDouble
+                                tmpDetail.CustomPriceExpirationDate = expireDateDateTime
+
+                                updatedDetailList.Add(tmpDetail)
                             End If
-
-                            If IsDate(expireDate) Then
-                                DateTime.TryParse(expireDate, StandardCultureInfo.DateTimeFormat, DateTimeStyles.None, expireDateDateTime)
-                            End If
-
-                            ' The custom price replaces the base list price. Only details updated
-                            ' here are passed on for repricing.
-                            tmpDetail.BaseListPrice = priceDouble
-                            tmpDetail.CustomPriceExpirationDate = expireDateDateTime
-
-                            updatedDetailList.Add(tmpDetail)
                         End If
                     End If
                 Next
@@ -485,7 +482,7 @@ Public Class QuoteListExport
                 ' One row is written per distinct non-empty entity in a quote, using the price
                 ' version of the first detail with that entity. A quote whose details all have an
                 ' empty entity produces no row.
-                If Not distinctconfiglist.ContainsKey(dtl.Entity) AndAlso (Not String.IsNullOrEmpty(dtl.Entity)) Then
+                If (Not String.IsNullOrEmpty(dtl.Entity)) AndAlso Not distinctconfiglist.ContainsKey(dtl.Entity) Then
                     distinctconfiglist.Add(dtl.Entity, dtl.PriceVersion)
                     CSVData(qte, dtl.Entity, dtl.PriceVersion, totalQty, csvHeaderSB)
                 End If
