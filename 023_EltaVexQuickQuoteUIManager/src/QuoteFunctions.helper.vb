@@ -174,6 +174,7 @@ L0:
     Public Function RepriceDetails(quote As IQuote, details As List(Of IDetail), lineitems As Dictionary(Of IDetail, ILineItem), useQuoteDiscounts As Boolean, updateVersionCode As Boolean, priceCustomUnits As Boolean, progressIndicator As IProgressIndicator, ByRef discountsChanged As Boolean) As Boolean
         Dim catalogManager As ICatalogManager
         Dim success As Boolean = True
+        Dim initializedHere As Boolean = False
         catalogManager = MyQuickQuoteContainerProperty.QQContainer.CatalogManager
         Try
             ' The total is set only when the indicator is new. A batch total from RepriceQuotes is
@@ -181,6 +182,7 @@ L0:
             ' For example, 4 details give 9.
             If progressIndicator IsNot Nothing AndAlso Not progressIndicator.HasBeenInitialized Then
                 progressIndicator.InitializeObject(My.Resources.I18nQuoteFunctions.RepricingLineItems, details.Count + 5)
+                initializedHere = True
                 progressIndicator.Value = 0
                 progressIndicator.Show()
             End If
@@ -295,9 +297,10 @@ L0:
                             End If
                             Dim mullIsValid As Boolean = lineItem.MullSubLines.IsValid(True)
                         End If
-                        ' success is overwritten for every line priced, so the returned value is
-                        ' that of the last line priced.
-                        success = PriceItem(lineItem, detail, True, True, True, True, priceCustomUnits, discountsChanged)
+                        ' success becomes False when any line priced fails, and stays False.
+                        If Not PriceItem(lineItem, detail, True, True, True, True, priceCustomUnits, discountsChanged) Then
+                            success = False
+                        End If
                         If quote.IsReplacementOrder AndAlso Not detail.IsAccessory AndAlso DoorCodeFunctions.DoorTypeRequiresNonMeasuredData(detail.Symbol) Then
                             FragmentContainerBase.SaveNonMeasurementData(lineItem, quote, detail)
                         ElseIf Not String.IsNullOrEmpty(detail.PerfectFitData) Then
@@ -336,7 +339,7 @@ L0:
             If progressIndicator IsNot Nothing Then
                 progressIndicator.Value += 1
             End If
-            If progressIndicator IsNot Nothing Then
+            If progressIndicator IsNot Nothing AndAlso initializedHere Then
                 progressIndicator.Close()
             End If
             Return success
