@@ -102,8 +102,8 @@ Friend Class ParentAndVirtualDLOs
     End Property
 
     ''' <summary>
-    ''' Only VirtualDloIndex is compared. A different record with an equal index compares as -1,
-    ''' never 0, and a Nothing argument always sorts before this one.
+    ''' Only VirtualDloIndex is compared. A different record with an equal index compares as 0,
+    ''' and a Nothing argument always sorts before this one.
     ''' </summary>
     Public Function CompareTo(ByVal other As ParentAndVirtualDLOs) As Integer Implements IComparable(Of ParentAndVirtualDLOs).CompareTo
 
@@ -120,7 +120,7 @@ Friend Class ParentAndVirtualDLOs
         If thisVdloIndex > otherVdloIndex Then
             Return 1
         End If
-        Return -1
+        Return If(thisVdloIndex < otherVdloIndex, -1, 0)
     End Function
 
 End Class
