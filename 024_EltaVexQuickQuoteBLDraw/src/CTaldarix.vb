@@ -1347,7 +1347,7 @@ err_ProcError:
         Dim lID() As Integer
         Dim pID() As Integer
         Dim Frame1Line As DxfLine, Frame2Line As DxfLine
-        lID = {0, 2, 3, 4, 5, 1}
+        lID = {0, 3, 4, 5, 1}
         pID = {0, 2, 3, 1}
 
         Const sPROC As String = "ResizeWWPeak3W"
