@@ -239,7 +239,7 @@ Public Class JWDlo
             Select Case True
                 Case LeftMostLine.X1 > LeftMostLine.X2
                     x1 = LeftMostLine.X2
-                Case LeftMostLine.X2 > LeftMostLine.X1
+                Case Else
                     x1 = LeftMostLine.X1
             End Select
 
@@ -698,7 +698,7 @@ Public Class JWPoint
             ' Points match only when both X and Y fall within tolerance.
             If CompareEQ(X, pointCandidate.X, tolerance) AndAlso CompareEQ(Y, pointCandidate.Y, tolerance) Then
                 Return 0
-            ElseIf CompareGE(X, pointCandidate.X, tolerance) OrElse CompareEQ(Y, pointCandidate.Y, tolerance) Then
+            ElseIf If(CompareEQ(X, pointCandidate.X, tolerance), CompareGE(Y, pointCandidate.Y, tolerance), CompareGE(X, pointCandidate.X, tolerance)) Then
                 Return 1
             Else
                 Return -1
