@@ -331,12 +331,12 @@ Public Class RadiusSectorOps
       Dim px2b_X As Double = 0.0
       Dim px2b_Y As Double = 0.0
       GetIntersectionOfArcAndLineEx(m_topArc.Center.X, m_topArc.Center.Y, m_topArc.Radius, lit_Lft_X, -99999.0, lit_Lft_X, 99999.0, px1a_X, px1a_Y, px1b_X, px1b_Y)
-      GetIntersectionOfArcAndLineEx(m_topArc.Center.X, m_topArc.Center.Y, m_topArc.Radius, lit_Lft_X, -99999.0, lit_Lft_X, 99999.0, px2a_X, px2a_Y, px2b_X, px2b_Y)
+      GetIntersectionOfArcAndLineEx(m_topArc.Center.X, m_topArc.Center.Y, m_topArc.Radius, leftSpokeInsideX, -99999.0, leftSpokeInsideX, 99999.0, px2a_X, px2a_Y, px2b_X, px2b_Y)
 
       Dim litBarTopY1 As Double = 0.0
       Dim litBarTopY2 As Double = 0.0
       If px1a_Y > px1b_Y Then litBarTopY1 = px1a_Y Else litBarTopY1 = px1b_Y
-      If px2a_Y > px1b_Y Then litBarTopY2 = px2a_Y Else litBarTopY2 = px2b_Y
+      If px2a_Y > px2b_Y Then litBarTopY2 = px2a_Y Else litBarTopY2 = px2b_Y
 
       g_cTGData.CreateBarsHVA(lit_Lft_X, m_bottomLine.Start.Y, lit_Lft_X, litBarTopY1, leftSpokeInsideX, m_bottomLine.Start.Y, leftSpokeInsideX, litBarTopY2, BarWorkTypes.WorkType_SubtractionVolume)
       Exit Sub
@@ -398,7 +398,8 @@ Public Class RadiusSectorOps
     edgeBarRightX = lit_Lft_X1 + dx
     edgeBarRightY = lit_TopLft_Y1 + dy
 
-    GetIntersectionOfArcAndLineEx(m_topArc.Center.X, m_topArc.Center.Y, m_topArc.Radius, edgeBarLeftX, edgeBarLeftY, edgeBarRightX, edgeBarRightY, leftSpokeInsideX, leftSpokeInsideY, 0.0, 0.0)
+    leftSpokeInsideX = edgeBarLeftX
+    leftSpokeInsideY = edgeBarLeftY
     GetIntersectionOfArcAndLineEx(m_topArc.Center.X, m_topArc.Center.Y, m_topArc.Radius, edgeBarLeftX, edgeBarLeftY, edgeBarRightX, edgeBarRightY, leftSpokeOutsideX, leftSpokeOutsideY, 0.0, 0.0)
 
     leftBarLineId = g_cTGData.CreateBarsHVA(lit_Lft_X, lit_TopLft_Y, lit_Lft_X1, lit_TopLft_Y1, leftSpokeInsideX, leftSpokeInsideY, leftSpokeOutsideX, leftSpokeOutsideY, BarWorkTypes.WorkType_IntersectionVolume)
@@ -423,7 +424,8 @@ Public Class RadiusSectorOps
     edgeBarRightX = lit_Rgt_X1 - dx
     edgeBarRightY = lit_TopRgt_Y1 + dy
 
-    GetIntersectionOfArcAndLineEx(m_topArc.Center.X, m_topArc.Center.Y, m_topArc.Radius, edgeBarLeftX, edgeBarLeftY, edgeBarRightX, edgeBarRightY, 0.0, 0.0, rightSpokeInsideX, rightSpokeInsideY)
+    rightSpokeInsideX = edgeBarLeftX
+    rightSpokeInsideY = edgeBarLeftY
     GetIntersectionOfArcAndLineEx(m_topArc.Center.X, m_topArc.Center.Y, m_topArc.Radius, edgeBarLeftX, edgeBarLeftY, edgeBarRightX, edgeBarRightY, 0.0, 0.0, rightSpokeOutsideX, rightSpokeOutsideY)
 
     rightBarLineId = g_cTGData.CreateBarsHVA(lit_ArcHigh, lit_TopArcY, lit_Rgt_X1, lit_TopRgt_Y1, rightSpokeInsideX, rightSpokeInsideY, rightSpokeOutsideX, rightSpokeOutsideY, BarWorkTypes.WorkType_IntersectionVolume)
@@ -688,11 +690,11 @@ Public Class RadiusSectorOps
         ' The top is where the vertical through cX meets the line from bottom center to the left
         ' leg end.
         GetIntersectionOf2LinesEx(cX, 99999.0, cX, -99999.0, centreX, m_bottomLine.Start.Y, m_leftLine.Start.X, m_leftLine.[End].Y, barTopLeft_X, barTopLeft_Y)
-        g_cTGData.CreateBarsHVA(cX, m_legBtmY, cX, barTopLeft_Y, cX, m_legBtmY, cX, barTopLeft_Y, BarWorkTypes.WorkType_SubtractionVolume)
+        g_cTGData.CreateBarsHVA(cX - (m_halfBarSize), m_legBtmY, cX - (m_halfBarSize), barTopLeft_Y, cX + (m_halfBarSize), m_legBtmY, cX + (m_halfBarSize), barTopLeft_Y, BarWorkTypes.WorkType_SubtractionVolume)
 
       ElseIf cX > centreX Then
         GetIntersectionOf2LinesEx(cX, 99999.0, cX, -99999.0, centreX, m_bottomLine.Start.Y, m_rightLine.Start.X, m_rightLine.[End].Y, barTopRight_X, barTopRight_Y)
-        g_cTGData.CreateBarsHVA(cX, m_legBtmY, cX, barTopRight_Y, cX, m_legBtmY, cX, barTopRight_Y, BarWorkTypes.WorkType_SubtractionVolume)
+        g_cTGData.CreateBarsHVA(cX - (m_halfBarSize), m_legBtmY, cX - (m_halfBarSize), barTopRight_Y, cX + (m_halfBarSize), m_legBtmY, cX + (m_halfBarSize), barTopRight_Y, BarWorkTypes.WorkType_SubtractionVolume)
 
       End If
     Next
