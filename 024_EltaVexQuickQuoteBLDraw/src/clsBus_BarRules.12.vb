@@ -434,7 +434,7 @@ ErrHandler:
 
             Case WindowTypes.DLMSSL
                 Select Case index
-                    Case 0
+                    Case 1
                         BF_BottomBar(index)
                         BF_LeftBar(index)
                         BF_RightBar(index)
