@@ -447,19 +447,15 @@ Partial Friend Class clsBus_BarRules
                 Dim dAngleOffset As Double = 0
                 Select Case g_WinType
                     Case WindowTypes.Rectangle_1807
-                        Me.BF_TopBar(index, False)
                         ' For a level edge (angle 0), sin(0 - 270 degrees) = 1, so y1 = 3 and x1 =
                         ' bar size. Rectangle_1808 gives the same result through +90 degrees.
                         ' Rectangle_32 and Rectangle_33 give y1 = -3 and x1 = -bar size.
                         dAngleOffset = dCurrentAngle - (TwoHundredSeventyDegreesInRadians)
                     Case WindowTypes.Rectangle_1808
-                        Me.BF_TopBar(index, False)
                         dAngleOffset = dCurrentAngle + NinetyDegreesInRadians
                     Case WindowTypes.Rectangle_32
-                        Me.BF_BottomBar(index, False, Nothing)
                         dAngleOffset = dCurrentAngle + TwoHundredSeventyDegreesInRadians
                     Case WindowTypes.Rectangle_33
-                        Me.BF_BottomBar(index, False, Nothing)
                         dAngleOffset = dCurrentAngle - NinetyDegreesInRadians
                 End Select
                 ' The fixed drop of 3 and the bar size are both scaled by the sine of the offset
