@@ -73,7 +73,7 @@ Partial Friend Class clsBus_BarRules
                  WindowTypes.AliSliderXS,
                  WindowTypes.Gliderlite,
                  WindowTypes.GliderliteXS,
-                 WindowTypes.Awn_Trip, WindowTypes.Awn_SDBLXO
+                 WindowTypes.Awn_SDBLXO
                 ' For Awn_SDBLXO, a bar string longer than 2 that isn't an OFFSET string is
                 ' reduced to the two characters after the first "TDP". They are then passed
                 ' through Val, so for example "TDP12" becomes "12". When "TDP" is absent, InStr
