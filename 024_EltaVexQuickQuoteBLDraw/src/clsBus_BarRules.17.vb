@@ -34,8 +34,8 @@ Partial Friend Class clsBus_BarRules
         ' line. For example, a bar size of 1.25 gives 0.625.
         dBarSize = RndDbl(g_dCurrentBarSize / 2, 3)
         If offset Then
-            BarAdjust = m_Bar_Adjust
             If m_Bar_Adjust = 0 Then m_Bar_Adjust = 2#
+            BarAdjust = m_Bar_Adjust
         Else
             BarAdjust = 0.0#
         End If
@@ -194,10 +194,10 @@ ErrHandle:
 
             DrawFullBar(BarWorkTypes.FullBar, specialType)
         Else
-            ' This is half the pane height, measured as a distance rather than from
+            ' This is the pane's mid-height, measured from
             ' m_dLightBottom. With top 40 and bottom 0 it is 20, and with inset 5 and half bar
             ' 0.625 the two bars land at 31.25 and 25.625.
-            Dim halfInch = (m_dLightTop - m_dLightBottom) / 2
+            Dim halfInch = m_dLightBottom + (m_dLightTop - m_dLightBottom) / 2
 
             g_cTGData.MouseY = halfInch + ((bIsLoading + dBarSize) * 2)
             DrawFullBar(BarWorkTypes.FullBar, specialType)
