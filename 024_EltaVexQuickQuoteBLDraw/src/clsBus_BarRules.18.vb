@@ -101,7 +101,7 @@ Partial Friend Class clsBus_BarRules
             Case 700, 702 'Straight Half round
                 SetLitesHW(dloIndex)
 
-            Case 411, 412, 413 '2 Spdrl, Diamond Spdrl
+            Case 412, 413 '2 Spdrl
                 SetLitesHW(dloIndex)
 
             Case 16 'Casement
