@@ -638,11 +638,11 @@ ErrHandler:
                         y1Position = RndDbl(y1Position, 4)
                         x1Position = RndDbl(x1Position, 4)
                         x2Position = RndDbl(x2Position, 4)
-                        x2Position = RndDbl(x2Position, 4)
+                        y2Position = RndDbl(y2Position, 4)
                         y3Position = RndDbl(y3Position, 4)
                         x3Position = RndDbl(x3Position, 4)
                         y3Mark = RndDbl(y3Mark, 4)
-                        y3Mark = RndDbl(y3Mark, 4)
+                        x3Mark = RndDbl(x3Mark, 4)
 
                         g_cTGData.CreateBarsHVA(y3Position, y3Mark, x3Position, x3Mark, y1Position, x2Position, x1Position, y2Position, BarWorkTypes.Vert)
                         m_BLErrorCode = 0
@@ -707,7 +707,7 @@ ErrHandler:
                 k = RndDbl(m_dLightTop - i, 4)
 
                 ' smrCount is a Double so the loop can step by a fractional spacing.
-                For smrCount = j To k Step i
+                For smrCount = j To k + i / 2 Step i
                     Dim dxfHatch As New DxfHatch
                     g_oDXFReader.Entities.Add(dxfHatch)
                     g_oDXFReader.SetHandle(dxfHatch)
@@ -734,7 +734,7 @@ ErrHandler:
                 postSpacing = RndDbl((m_dLightRight - m_dLightLeft) / smrTotalAcross, 4)
                 stop1 = RndDbl(m_dLightLeft + postSpacing, 4)
                 stop2 = RndDbl(m_dLightRight - postSpacing, 4)
-                For smrCount = stop1 To stop2 Step postSpacing
+                For smrCount = stop1 To stop2 + postSpacing / 2 Step postSpacing
                     Dim dxfHatch As New DxfHatch
                     g_oDXFReader.Entities.Add(dxfHatch)
                     g_oDXFReader.SetHandle(dxfHatch)

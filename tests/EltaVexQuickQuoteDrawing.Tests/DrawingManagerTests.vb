@@ -85,6 +85,22 @@ Public Class DrawingManagerTests
     End Sub
 
     <Fact>
+    Public Sub DrawsEverySimulatedMuntinStrip()
+        ' Ten panes high in an opening 46 high: nine strips, the last one step of 4.6 below the
+        ' top, which the stepped loop reaches only past rounding error.
+        m_item.Values("BLLiteType") = "None"
+        m_item.Values("BLSmrType") = "EVENHIGH"
+        m_item.Values("BLSmrSpec") = "0.5"
+        m_item.Values("BLSmrHighA") = "10"
+        m_manager.AddDetail(m_item.Detail)
+        m_manager.RefreshDrawing(m_item.Detail, False, True)
+
+        Dim exported As String = Path.Combine(m_export, "smr.dxf")
+        m_manager.SaveDxfFileAs(m_item.Detail, exported, m_temp)
+        Assert.Equal(9, DxfReader.Read(exported).Entities.OfType(Of DxfHatch)().Count(Function(h) h.Layer.Name = "BARLAYER"))
+    End Sub
+
+    <Fact>
     Public Sub DrawsTheStandInCatalogsCasementFromItsOwnTemplate()
         ' The catalog's drawing folder as the build lays it into build/app; its casement
         ' template is 24 by 36, drawn here at that size.
