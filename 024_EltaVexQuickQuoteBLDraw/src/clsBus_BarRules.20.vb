@@ -549,7 +549,7 @@ ErrorHandler:
                                 dNextY = SnapCoords(dNextY)
                                 g_cTGData.MouseX = dCenterX
                                 g_cTGData.MouseY = dNextY
-                                lBarID = DrawFullBar(BarWorkTypes.BarWorkHor)
+                                lBarID = DrawFullBar(BarWorkTypes.BarWorkHor, New Integer?(iY))
                                 ' Deselects each new bar so it is not caught by a later selection.
                                 g_cTGData.DeselectBar(lBarID)
                             Next i
@@ -591,7 +591,7 @@ ErrorHandler:
     ''' <summary>
     ''' Finds where topLine and btmLine cross the DLO's boundary lines, arcs, circles and ellipses,
     ''' and makes one bar of type 7 between the two pairs of crossings. Returns -1 when either line
-    ''' crosses nothing.
+    ''' crosses fewer than two times.
     ''' </summary>
     Private Function DrawOffsetBars(ByVal dloIndex As Integer, ByVal topLine As DxfEntity,
                                     ByVal btmLine As DxfEntity) As Integer
@@ -707,8 +707,8 @@ ErrorHandler:
 
         Next
 
-        ' No crossing with the top line means no bar is made.
-        If listOfIntersection.Count = 0 Then
+        ' Fewer than two crossings with the top line means no bar is made.
+        If listOfIntersection.Count < 2 Then
             Return -1
         End If
 
@@ -805,7 +805,7 @@ ErrorHandler:
             End If
         Next
 
-        If listOfIntersection2.Count = 0 Then
+        If listOfIntersection2.Count < 2 Then
             Return -1
         End If
 
