@@ -1133,12 +1133,12 @@ Partial Class clsBus_BarRules
 
                             SetCurrDLO(currDLO)
 
-                            g_cTGData.MouseX = CSng(m_dLightBottom + bottomRail + Bar_Size)
-                            g_cTGData.MouseY = CSng((m_dLightLeft + m_dLightRight) * 0.5)
+                            g_cTGData.MouseX = CSng((m_dLightLeft + m_dLightRight) * 0.5)
+                            g_cTGData.MouseY = CSng(m_dLightBottom + bottomRail + Bar_Size)
                             DrawFullBar(BarWorkTypes.HorzMul, dlo)
 
-                            g_cTGData.MouseX = CSng(m_dLightTop - bottomRail - Bar_Size)
-                            g_cTGData.MouseY = CSng((m_dLightLeft + m_dLightRight) * 0.5)
+                            g_cTGData.MouseX = CSng((m_dLightLeft + m_dLightRight) * 0.5)
+                            g_cTGData.MouseY = CSng(m_dLightTop - bottomRail - Bar_Size)
                             DrawFullBar(BarWorkTypes.HorzMul, dlo)
 
                             g_BarWork = BarWorkTypes.Piece
@@ -1233,7 +1233,7 @@ Partial Class clsBus_BarRules
 
                             If ptY2 < 0 Then
                                 ptY2 = 0
-                            ElseIf ptY = ptY2 Then
+                            ElseIf ptY < 0 Then
                                 ptY = 0
                             End If
 
