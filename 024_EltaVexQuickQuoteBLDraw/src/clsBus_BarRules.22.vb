@@ -232,8 +232,8 @@ PROC_ERR:
                                 DrawBarSegment(m_dLightBottom, dCenterY - dCircleRadius, dCenterX - dRadius, 4)
                                 DrawBarSegment(dCenterY + dCircleRadius, m_dLightTop, dCenterX - dRadius, 4)
                             Case Else
-                                lEllNum = g_cTGData.CreateEllipse(dCenterX, dCenterY, dWidth, dCircleRadius, 0, 6.283185307179586)
-                                lEllInnerNum = g_cTGData.CreateEllipse(dCenterX, dCenterY, dWidth - g_dCurrentBarSize, dCircleRadius - g_dCurrentBarSize, 0, 6.283185307179586)
+                                lEllNum = g_cTGData.CreateEllipse(dCenterX, dCenterY, If(bClockwise, dCircleRadius, dWidth), If(bClockwise, dWidth, dCircleRadius), 0, 6.283185307179586)
+                                lEllInnerNum = g_cTGData.CreateEllipse(dCenterX, dCenterY, If(bClockwise, dCircleRadius, dWidth) - g_dCurrentBarSize, If(bClockwise, dWidth, dCircleRadius) - g_dCurrentBarSize, 0, 6.283185307179586)
                                 g_cTGData.SaveBarPartnership(lEllNum, lEllInnerNum)
                                 ' These segments only bridge the 4-unit margin between the lite
                                 ' edge and the ellipse.
