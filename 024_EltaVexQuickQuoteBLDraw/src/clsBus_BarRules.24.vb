@@ -41,7 +41,7 @@ Partial Friend Class clsBus_BarRules
         ' Group table, one column per group: row 0 is the DLO index, 1 the lowest coordinate along
         ' the bar, 2 the highest, 3 the bar's centre line (Y for horizontal, X for vertical), and
         ' 4 the number of bars in the group. Zero in rows 1 to 3 means not yet set.
-        Dim lJoinedBarLists(1, -1) As Double
+        Dim lJoinedBarLists(4, -1) As Double
         Dim lJoinedBarList(,) As Double = Nothing
 
         sglX = 0
@@ -60,6 +60,7 @@ Partial Friend Class clsBus_BarRules
             ' 2 and 3 the first two distinct Y values, and row 4 the DLO of the bar's midpoint (-1
             ' when no DLO contains it).
             ReDim lJoinedBarList(4, arrBars.Length - 1)
+            Dim nBarGroup(arrBars.Length - 1) As Integer
 
             'Get edges of all selected bars
             For i = 0 To arrBars.Length - 1
@@ -116,7 +117,10 @@ Partial Friend Class clsBus_BarRules
             ' Horizontal and vertical bars are never joined in one pass; a mixed selection returns
             ' vbObjectError + 6010 before any bar is drawn or deleted.
             If bBarsHorz Then
-                If bBarsVert Then Return vbObjectError + 6010
+                If bBarsVert Then
+                    m_bJoinBarsFlag = False
+                    Return vbObjectError + 6010
+                End If
             End If
 
             j = 0
@@ -177,6 +181,7 @@ Partial Friend Class clsBus_BarRules
 
                     lBarCount = 0
                 End If
+                nBarGroup(i) = lBarCount
 
                 If bBarsHorz Then
 
@@ -230,6 +235,10 @@ Partial Friend Class clsBus_BarRules
 
             Next
 
+
+            For i = 0 To arrBars.Length - 1
+                If lJoinedBarLists(4, nBarGroup(i)) <= 1 Then g_cTGData.DeselectBar(arrBars(i))
+            Next
 
             'Check all barlistings for more than 1 bar
             For i = 0 To UBound(lJoinedBarLists, 2)
@@ -290,6 +299,7 @@ Partial Friend Class clsBus_BarRules
 ErrorHandler:
         If ErrMustStop() Then Resume
         ErrorIn("clsBus_BarRules.JoinBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        m_bJoinBarsFlag = False
         Return 0
     End Function
 
@@ -348,10 +358,12 @@ ErrorHandler:
 
                 MirrorArc(barIndex, mirrorType)
 
+                m_bMirrorActive = False
                 Return -1
 
             Case Else
                 'Mirroring no bars type other than horz, vert, diamond or line
+                m_bMirrorActive = False
                 Return -1
 
         End Select
@@ -536,12 +548,12 @@ ErrorHandler:
                         ' Lowers the value so the two edges straddle the mirrored centre: one
                         ' here, the other a bar size above it at dBarPos.
                         dNewCenterY -= g_dCurrentBarSize
-                        If lBarRight = m_dLightTop Then
+                        If lBarRight = m_dLightRight Then
                             m_bBarEndDLO = True
                         Else
                             m_bBarEndDLO = False
                         End If
-                        If lBarLeft = m_dLightBottom Then
+                        If lBarLeft = m_dLightLeft Then
                             m_bBarStartDLO = True
                         Else
                             m_bBarStartDLO = False
