@@ -747,8 +747,8 @@ derp:
             'just about every piece I have is being setup to work with a concentric (apparently) inner/outer circle for a gothic arch (LLIndex -gt 0). That means the GetDLOFromPoint function will be able to find the correct appropriate dlo using the information
             tmpDLO = GetDloFromPoint(locXX, locYY)
 
-            ' With no light found (0 or less) the array is returned with raw drawing coordinates.
-            If tmpDLO > 0 Then
+            ' With no light found (less than 0) the array is returned with raw drawing coordinates.
+            If tmpDLO >= 0 Then
                 'set the realworld variables and light information
                 SetCurrDLO(tmpDLO)
 
