@@ -275,8 +275,8 @@ Partial Friend Class clsBus_BarRules
                     ' A reeded hub is drawn as a run of concentric circles with no partner entity.
                     ' barPtr ends up holding the last circle created.
                     For i = 1 To 100
-                        rp = rp - (rp * (i / 100))
-                        barPtr = g_cTGData.CreateCircle(x, y, rp, False)
+                        srp = rp * (i / 100)
+                        barPtr = g_cTGData.CreateCircle(x, y, srp, False)
                     Next
                 End If
             Case WindowTypes.wtEllipse
@@ -321,7 +321,7 @@ Partial Friend Class clsBus_BarRules
                         For i = 1 To 100
                             lpw = x - (rxp * (i / 100))
                             rpw = x + (rxp * (i / 100))
-                            barPtr = g_cTGData.CreateCircle(x, y, rxp, False)
+                            barPtr = g_cTGData.CreateCircle(x, y, rxp * (i / 100), False)
                         Next
                     End If
                 Else
@@ -467,7 +467,7 @@ Partial Friend Class clsBus_BarRules
                                         sp.X = sp.X - g_dCurrentBarSize
                                     End If
                                     ep.Y = ep.Y - g_dCurrentBarSize
-                                    barPtr2 = g_cTGData.CreateArc(sp.X + g_dCurrentBarSize, sp.Y, ep.X, ep.Y - g_dCurrentBarSize, rp - g_dCurrentBarSize, False, True, False)
+                                    barPtr2 = g_cTGData.CreateArc(sp.X, sp.Y, ep.X, ep.Y, rp - g_dCurrentBarSize, False, True, False)
                                     g_cTGData.SaveBarPartnership(barPtr, barPtr2)
                             End Select
 
@@ -509,7 +509,7 @@ Partial Friend Class clsBus_BarRules
                             barPtr = g_cTGData.CreateArc(le, ly, re, ry, rp, False, True, False)
                             Select Case t
                                 Case HubTypes.htReeded, HubTypes.htSolid
-                                    g_cTGData.CreateSolidArcHubHatch(barPtr, le, m_dLightBottom, re, m_dLightRight)
+                                    g_cTGData.CreateSolidArcHubHatch(barPtr, le, m_dLightBottom, re, ry)
                                 Case Else
                                     rp = rp - g_dCurrentBarSize
                                     le = m_dLightRight - rp + pr
@@ -531,7 +531,8 @@ Partial Friend Class clsBus_BarRules
                             ry = m_dLightBottom
 
                             If t = HubTypes.htReeded OrElse t = HubTypes.htSolid Then
-                                g_cTGData.CreateSolidArcHubHatch(barPtr, le, re, m_dLightBottom, m_dLightLeft)
+                                barPtr = g_cTGData.CreateArc(le, ly, re, ry, rp, False, True, False)
+                                g_cTGData.CreateSolidArcHubHatch(barPtr, le, ly, re, ry)
                             Else
                                 barPtr = g_cTGData.CreateArc(le, ly, re, ry, rp, False, True, False)
                                 rp = rp - g_dCurrentBarSize
@@ -995,7 +996,7 @@ Partial Friend Class clsBus_BarRules
                     larc = GetArcEntity(barPtr)
                     barPtr2 = g_cTGData.CreateArcFrom3Points(arcL + g_dCurrentBarSize, sideLine.End.Y, arcR - g_dCurrentBarSize, sideLine.End.Y, botLine.Start.X + halfLen, rise + sideLine.End.Y - g_dCurrentBarSize)
                 End If
-                g_cTGData.SaveBarPartnership(barPtr, barPtr2)
+                If t = HubTypes.htTrapazoid Then g_cTGData.SaveBarPartnership(barPtr, barPtr2)
             ' The arc is inset from the top by r − rp and gets the same vertical legs as the
             ' radial circle case above.
             Case WindowTypes.wtJWTopRadius1 To WindowTypes.wtJWTopRadius9, WindowTypes.wtJWTopRadiusCustom
@@ -1053,9 +1054,12 @@ Partial Friend Class clsBus_BarRules
                     ' line.
                     vOpp = (ry - y)
 
-                    ' rp moves from vOpp toward r by percent. For example, with r = 30, vOpp = 0
+                    ' Except for a rectangle hub, which keeps rp from above, rp moves from vOpp
+                    ' toward r by percent. For example, with r = 30, vOpp = 0
                     ' and percent = 0.75, rp = 22.5.
-                    rp = vOpp + (r + y - ry) * percent
+                    If t <> HubTypes.htRectangle Then
+                        rp = vOpp + (r + y - ry) * percent
+                    End If
 
                     hOpp = (rp ^ 2) - (vOpp ^ 2)
                     ' A negative value is also clamped to 0, because no Math.Abs guards the square
@@ -1269,12 +1273,12 @@ Partial Friend Class clsBus_BarRules
                                         hifabw = 3.141592653589793 - vifabw - NinetyDegreesInRadians
                                         vifabw = vifabw - NinetyDegreesInRadians
                                     Else
-                                        fromTheRight = 0
-                                        fromTheLeft = 3.141592653589793
+                                        vifabw = 0
+                                        hifabw = 3.141592653589793
                                     End If
                                 Else
-                                    fromTheRight = 0
-                                    fromTheLeft = 3.141592653589793
+                                    vifabw = 0
+                                    hifabw = 3.141592653589793
                                 End If
                             Case WindowTypes.wtJWEyebrowLeft, WindowTypes.wtJWTallEyebrowLeft
                                 ' Sloperistic is the minor-to-major ratio. Dividing the tangent by
@@ -1365,6 +1369,12 @@ Partial Friend Class clsBus_BarRules
                             ' Types other than solid get an outer and an inner elliptical arc,
                             ' along with a hatch outline built from ellipse edges.
                             If t <> HubTypes.htSolid Then
+                                If g_WinType <> WindowTypes.wtJWEyebrow AndAlso g_WinType <> WindowTypes.wtJWCirclePak Then
+                                    vaw = fromTheRight
+                                    haw = fromTheLeft
+                                    vifabw = fromTheRight
+                                    hifabw = fromTheLeft
+                                End If
                                 barPtr = g_cTGData.CreateEllipse(x, y, rxp, ryp, vaw, haw)
                                 barPtr2 = g_cTGData.CreateEllipse(x, y, rxp - g_dCurrentBarSize, ryp - g_dCurrentBarSize, vifabw, hifabw)
 
@@ -1417,8 +1427,10 @@ Partial Friend Class clsBus_BarRules
                                 bp.Edges.Add(ep2)
 
                                 'fillet connection
-                                bp.Edges.Add(New DxfHatch.BoundaryPath.LineEdge(New Point2D(x - rxp, y + pb), New Point2D(x - rxp + g_dCurrentBarSize, y + pb)))
-                                bp.Edges.Add(New DxfHatch.BoundaryPath.LineEdge(New Point2D(x + rxp - g_dCurrentBarSize, y + pb), New Point2D(x + rxp, y + pb)))
+                                bp.Edges.Add(New DxfHatch.BoundaryPath.LineEdge(New Point2D(x - rxp, pb), New Point2D(x - rxp + g_dCurrentBarSize, pb)))
+                                bp.Edges.Add(New DxfHatch.BoundaryPath.LineEdge(New Point2D(x + rxp - g_dCurrentBarSize, pb), New Point2D(x + rxp, pb)))
+                                g_oDXFReader.Entities.Add(eh)
+                                g_oDXFReader.SetHandle(eh)
 
                                 g_cTGData.SaveBarPartnership(barPtr, barPtr2)
                             Else
