@@ -592,7 +592,7 @@ Partial Friend Class clsBus_BarRules
                 tempWinType = g_WinType
                 ' g_WinType holds -200 while GetSpokes and DoOffsetBars run below, and is set back
                 ' at the end of this block. An error between the two assignments jumps to
-                ' ErrHandler and leaves -200 in place. Keep the restore directly after the last
+                ' ErrHandler, which sets it back as well. Keep the restore directly after the last
                 ' call that needs the changed value.
                 g_WinType = -200
 
@@ -1052,11 +1052,11 @@ Partial Friend Class clsBus_BarRules
                         dblBottomY = dblPts(1, 3)
                         g_cTGData.CreateBarsHVA(barBX, barBY, barEX, barEY, dblLeftBarX, dblTopY, dblRightY, dblBottomY, BarWorkTypes.Spoke)
                     Next
-                    ' After the spokes, one more bar is built from the point (tar3, bottom of the
+                    ' After the spokes, one more bar is built from the point (tar2, bottom of the
                     ' left entity) and the hub (tar2, tar3). It relies on tar2 and tar3 still
                     ' holding the values set above the loop, so nothing may change them in
                     ' between.
-                    tar4 = tar3
+                    tar4 = tar2
                     tar5 = GetEntityInfoDouble(ptrL, EntityInfoTypes.Bottom_of_Entity)
                     dblPts = Bar_Points(tar4, tar5, tar2, tar3)
                     barBX = dblPts(0, 0)
@@ -1353,6 +1353,11 @@ ErrHandler:
         ' When ErrMustStop is set, Resume runs the failing statement again. If that statement
         ' keeps failing while the flag stays set, the two keep alternating.
         If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop Then Resume
+
+        ' Put back the window type changed by the V-jog branches.
+        If g_WinType = -200 AndAlso (tempWinType = WindowTypes.wtRightTriangle OrElse tempWinType = WindowTypes.wtHalfRound OrElse tempWinType = WindowTypes.wtSector) Then
+            g_WinType = tempWinType
+        End If
 
         ' Otherwise the error is logged under this procedure's name and the function returns
         ' False. Bars created before the error are not removed.
