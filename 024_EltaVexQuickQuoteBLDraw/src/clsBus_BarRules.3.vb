@@ -289,7 +289,7 @@ Partial Friend Class clsBus_BarRules
                 m_dLightBottom = lineBottomL.[End].Y
                 lineBottomL = Nothing
                 If tmpMouseValue < dStartBarX Then
-                    Dim lineFrameBotL As DxfLine = GetLineEntity(lngFrameBot)
+                    Dim lineFrameBotL As DxfLine = If(lngFrameBot > -1, GetLineEntity(lngFrameBot), Nothing)
                     ' A negative frame-bottom index marks a shape with no frame bottom. In that
                     ' case the level bottom set above stays.
                     If lngFrameBot > -1 Then
@@ -311,7 +311,7 @@ Partial Friend Class clsBus_BarRules
                 m_dLightBottom = lineBottomR.[End].Y
                 lineBottomR = Nothing
                 If tmpMouseValue > dStartBarX Then
-                    Dim lineFrameBotR As DxfLine = GetLineEntity(lngFrameBot)
+                    Dim lineFrameBotR As DxfLine = If(lngFrameBot > -1, GetLineEntity(lngFrameBot), Nothing)
                     If lngFrameBot > -1 Then
                         If GetIntersectionOf2LinesEx(
                                 lineFrameBotR.Start.X, lineFrameBotR.Start.Y, lineFrameBotR.[End].X, lineFrameBotR.[End].Y,
@@ -817,7 +817,7 @@ Partial Friend Class clsBus_BarRules
         ' as a passed value here.
         If barStart <> Double.MinValue AndAlso m_bBarStartDLO Then
             barStart = m_dLightBottom
-        ElseIf m_bBreakActive AndAlso m_bBarStartDLO Then
+        ElseIf m_bBreakActive Then
             If barStart > m_dLightBottom Then barStart = m_dLightBottom
         End If
 
