@@ -166,7 +166,6 @@ Partial Friend Class clsBus_BarRules
         m_barsStartAtHubShoulder = False
 
         m_sectorBarsDrawn = False
-        Radius_LitePatterns = True
         Return Radius_LitePatterns
 
         Exit Function
