@@ -185,14 +185,14 @@ Partial Friend Class clsBus_BarRules
                        dNewY = oEllipse.MajorAxisEndPoint.Y
                    End If
 
-                   Using cPT1 As DxfPoint = EllipseCoord(cPx, cPy, dNewX, dNewY, dHubAngle)
+                   Using cPT1 As DxfPoint = EllipseCoord(dCenterX, dCenterY, dNewX, dNewY, dHubAngle)
                        dRtrn(2, iCnt) = cPT1.Position.X
                        dRtrn(3, iCnt) = cPT1.Position.Y
                    End Using
 
                    ' The inner hub point shrinks both semi-axes by one bar size. For example, 20
                    ' and 10 become 19 and 9 for a bar size of 1.
-                   Using cPT1 As DxfPoint = EllipseCoord(cPx, cPy, dNewX - g_dCurrentBarSize, dNewY - g_dCurrentBarSize, dHubAngle)
+                   Using cPT1 As DxfPoint = EllipseCoord(dCenterX, dCenterY, dNewX - g_dCurrentBarSize, dNewY - g_dCurrentBarSize, dHubAngle)
                        dRtrn(4, iCnt) = cPT1.Position.X
                        dRtrn(5, iCnt) = cPT1.Position.Y
                    End Using
@@ -418,9 +418,10 @@ ErrHandler:
                        iLite -= 1
                    End If
 
-                   ' Leaves with False after the vertical bars are drawn, with g_BarWork still
-                   ' set to bwSawCutsEndSpkPMA.
+                   ' Leaves with False after the vertical bars are drawn, with g_BarWork put
+                   ' back to wbDefault.
                    If iLite <= 0 Then
+                       g_BarWork = BarWorkTypes.wbDefault
                        Exit Function
                    End If
 
