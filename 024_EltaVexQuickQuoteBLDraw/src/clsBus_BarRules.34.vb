@@ -512,7 +512,7 @@ Err_:
                             ' A bar whose centre X equals the light's mid X matches neither branch
                             ' and keeps the arc results.
                             If dLiteBarEnd > (m_dLightRight + m_dLightLeft) * 0.5 Then
-                                With GetLineEntity(lFrameLeftID)
+                                With GetLineEntity(lFrameRightID)
                                     Call GetIntersectionOf2LinesEx(.Start.X, .Start.Y, .End.X, .End.Y, _
                                             dLiteBarEnd + dHalfBarSize, -99999, _
                                             dLiteBarEnd + dHalfBarSize, 99999, _
