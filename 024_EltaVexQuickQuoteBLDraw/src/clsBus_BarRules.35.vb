@@ -112,23 +112,23 @@ On Error GoTo ErrHandler
                 g_cTGData.MouseY = (m_dLightBottom + m_dLightTop) * 0.5
                 DrawFullBar(BarWorkTypes.bwHVB, dlo)
                 'draw bars for verticals
-                g_cTGData.MouseX = m_dLightLeft + m_dLightRight * 0.333 + dOffset
+                g_cTGData.MouseX = m_dLightLeft + (m_dLightRight - m_dLightLeft) * 0.333 + dOffset
                 g_cTGData.MouseY = (m_dLightBottom + m_dLightTop) * 0.5
                 DrawFullBar(BarWorkTypes.bwHVB, dlo)
-                g_cTGData.MouseX = m_dLightLeft + m_dLightRight * 0.333 + dOffset - 2
+                g_cTGData.MouseX = m_dLightLeft + (m_dLightRight - m_dLightLeft) * 0.333 + dOffset - 2
                 g_cTGData.MouseY = (m_dLightBottom + m_dLightTop) * 0.5
                 DrawFullBar(BarWorkTypes.bwHVB, dlo)
-                g_cTGData.MouseX = m_dLightLeft + m_dLightRight * 0.333 + dOffset + 2
+                g_cTGData.MouseX = m_dLightLeft + (m_dLightRight - m_dLightLeft) * 0.333 + dOffset + 2
                 g_cTGData.MouseY = (m_dLightBottom + m_dLightTop) * 0.5
                 DrawFullBar(BarWorkTypes.bwHVB, dlo)
                 ' Mirror of the group above, measured back from m_dLightRight.
-                g_cTGData.MouseX = m_dLightRight - m_dLightRight * 0.333 - dOffset
+                g_cTGData.MouseX = m_dLightRight - (m_dLightRight - m_dLightLeft) * 0.333 - dOffset
                 g_cTGData.MouseY = (m_dLightBottom + m_dLightTop) * 0.5
                 DrawFullBar(BarWorkTypes.bwHVB, dlo)
-                g_cTGData.MouseX = m_dLightRight - m_dLightRight * 0.333 - dOffset - 2
+                g_cTGData.MouseX = m_dLightRight - (m_dLightRight - m_dLightLeft) * 0.333 - dOffset - 2
                 g_cTGData.MouseY = (m_dLightBottom + m_dLightTop) * 0.5
                 DrawFullBar(BarWorkTypes.bwHVB, dlo)
-                g_cTGData.MouseX = m_dLightRight - m_dLightRight * 0.333 - dOffset + 2
+                g_cTGData.MouseX = m_dLightRight - (m_dLightRight - m_dLightLeft) * 0.333 - dOffset + 2
                 g_cTGData.MouseY = (m_dLightBottom + m_dLightTop) * 0.5
                 DrawFullBar(BarWorkTypes.bwHVB, dlo)
                 'draw bars for horizontals
@@ -1058,7 +1058,7 @@ On Error GoTo ErrHandler
             End If
         End If
 
-        If nC > 0 Then Return True
+        If nAOffset > 0 Then Return True
         Exit Function
 
 ErrHandler:
