@@ -411,16 +411,16 @@ PROC_ERR:
 		dYMid = (GetEntityInfoDouble(nTPos, EntityInfoTypes.PtrP2Y) + GetEntityInfoDouble(nTPos, EntityInfoTypes.PtrP1Y)) / 2
 		dXMid = (GetEntityInfoDouble(nTPos, EntityInfoTypes.PtrP1X) + GetEntityInfoDouble(nTPos, EntityInfoTypes.PtrP2X)) / 2
 		dX1 = dXMid - dHalfBar
-		dY1 = dYMid - dHalfBar
+		dY1 = dYMid
 		dX2 = dXMid + dHalfBar
-		dY2 = dYMid + dHalfBar
+		dY2 = dYMid
 
 		dYMid = (GetEntityInfoDouble(nBPos, EntityInfoTypes.PtrP2Y) + GetEntityInfoDouble(nBPos, EntityInfoTypes.PtrP1Y)) / 2
 		dXMid = (GetEntityInfoDouble(nBPos, EntityInfoTypes.PtrP1X) + GetEntityInfoDouble(nBPos, EntityInfoTypes.PtrP2X)) / 2
 		dX3 = dXMid - dHalfBar
-		dY3 = dYMid - dHalfBar
+		dY3 = dYMid
 		dX4 = dXMid + dHalfBar
-		dY4 = dYMid + dHalfBar
+		dY4 = dYMid
 		g_cTGData.CreateBarsHVA(dX1, dY1, dX2, dY2, dX3, dY3, dX4, dY4)
 
 		'----------------------------------------------
@@ -428,16 +428,16 @@ PROC_ERR:
 		'Get midpoint coordinates
 		dYMid = (GetEntityInfoDouble(nLPos, EntityInfoTypes.PtrP2Y) + GetEntityInfoDouble(nLPos, EntityInfoTypes.PtrP1Y)) / 2
 		dXMid = (GetEntityInfoDouble(nLPos, EntityInfoTypes.PtrP1X) + GetEntityInfoDouble(nLPos, EntityInfoTypes.PtrP2X)) / 2
-		dX1 = dXMid - dHalfBar
+		dX1 = dXMid
 		dY1 = dYMid - dHalfBar
-		dX2 = dXMid + dHalfBar
+		dX2 = dXMid
 		dY2 = dYMid + dHalfBar
 
 		dYMid = (GetEntityInfoDouble(nRPos, EntityInfoTypes.PtrP2Y) + GetEntityInfoDouble(nRPos, EntityInfoTypes.PtrP1Y)) / 2
 		dXMid = (GetEntityInfoDouble(nRPos, EntityInfoTypes.PtrP1X) + GetEntityInfoDouble(nRPos, EntityInfoTypes.PtrP2X)) / 2
-		dX3 = dXMid - dHalfBar
+		dX3 = dXMid
 		dY3 = dYMid - dHalfBar
-		dX4 = dXMid + dHalfBar
+		dX4 = dXMid
 		dY4 = dYMid + dHalfBar
 		g_cTGData.CreateBarsHVA(dX1, dY1, dX2, dY2, dX3, dY3, dX4, dY4)
 
