@@ -395,6 +395,10 @@ Partial Friend Class clsBus_BarRules
 
 		Next
 
+		If barList IsNot Nothing AndAlso barList.Count > 0 Then
+			Do_Matched_SV_Bars(barList, drawCenterBar)
+		End If
+
 		' Clears the sector state so the next call starts fresh. Every early return and Exit
 		' Function skips this.
 		m_nSpokeCount = 0
@@ -690,7 +694,7 @@ LocalError:
 					If XCenter <> m_dLightRight Then
 						dCurLineOffset = XCenter - m_dLightLeft
 					Else
-						dCurLineOffset = 0.0#
+						dCurLineOffset = XCenter - m_dLightLeft
 					End If
 
 					If StartAngle < EndAngle Then ' switch
@@ -703,7 +707,7 @@ LocalError:
 
 					If EndAngle < NinetyDegreesInRadians Then EndAngle = EndAngle + NinetyDegreesInRadians
 
-					' When the center is not on the right edge, this equals XCenter +
+					' This equals XCenter +
 					' |cos(StartAngle)·radius| − bar size, so the bar's right edge sits on the arc
 					' end.
 					dHubBarBegPos = m_dLightLeft + (System.Math.Abs((System.Math.Cos(StartAngle) * Xradius))) + dCurLineOffset - g_dCurrentBarSize
