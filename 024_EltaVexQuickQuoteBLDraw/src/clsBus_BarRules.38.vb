@@ -629,7 +629,7 @@ Partial Friend Class clsBus_BarRules
                 End If
             End If
 
-            lInnerArc = g_cTGData.CreateArc(dTemp1, dTemp3, dTemp2, dTemp4, dArcRadius, False, True, False)
+            lInnerArc = g_cTGData.CreateArc(dTemp1, dTemp3, dTemp2, dTemp4, dUseRadius, False, True, False)
 
             ' Pairs the outer and inner arcs so they are priced and shown together.
             g_cTGData.SaveBarPartnership(lOuterArc, lInnerArc)
