@@ -261,7 +261,7 @@ Partial Friend Class clsBus_BarRules
                     g_cTGData.CreateBarsHVA(dCTL, dYL, dRight1, dYL, dX, dY, dWid, dHt, BarWorkTypes.wt_Hub)
 
                     dCTR = m_dLightRight - dLightBar - g_dCurrentBarSize
-                    dYR = ArcYPoint(lArc2, dCTL, True, -1)
+                    dYR = ArcYPoint(lArc2, dCTR, True, -1)
                     DrawBarSegment(m_dLightBottom, dYR, dCTR, 4)
                     With GetLineEntity(lNextRight)
                         dRight1 = dCTR - g_dCurrentBarSize
