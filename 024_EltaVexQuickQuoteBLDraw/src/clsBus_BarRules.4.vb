@@ -618,7 +618,7 @@ ErrSection:
 
                 DrawUserRadius(vArray)
 
-                g_cTGData.DeleteBar(False, Integer.MinValue)
+                g_cTGData.DeleteBar(False, barIndex)
 
             Case Else
 
