@@ -309,11 +309,11 @@ Partial Friend Class clsBus_BarRules
 
         With GetLineEntity(lPtrLeft)
             ' This is worked out once from the left jamb's top end, and all eight angled pieces
-            ' reuse the same dblHypot. For example, a bar of 0.75 and dSlope 1 give 0.375 / Sin(1)
-            ' ≈ 0.4456. Division by zero on a Double gives infinity or NaN rather than an error,
+            ' reuse the same dblHypot. For example, a bar of 0.75 and dSlope 1 give 0.375 /
+            ' Sin(Atan(1)) ≈ 0.5303. Division by zero on a Double gives infinity or NaN rather than an error,
             ' so LocalErr is not reached in that case.
             dSlope = Math.Abs(.End.Y - dYCntr) / Math.Abs(.End.X - dXCntr)
-            dblHypot = dblInterlockVal / 2 / Math.Sin(dSlope)
+            dblHypot = dblInterlockVal / 2 / Math.Sin(Math.Atan(dSlope))
             X_XLine = .End.X
             Y_YLine = .End.Y
         End With
