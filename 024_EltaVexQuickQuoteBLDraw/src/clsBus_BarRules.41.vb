@@ -18,7 +18,7 @@ Partial Friend Class clsBus_BarRules
         ' A window type not listed here, or an index or pane count not matched inside its case,
         ' draws no bars and raises no error.
         Select Case g_WinType
-            Case 1, 200, 400, 700, 225, 226, 227, 209, 211, 213, 215
+            Case 1, 200, 400, 700, 225, 226, 227, 211, 213, 215
                 ' Types 1 and 200 with exactly two panes set them side by side: pane 0 has no
                 ' right bar and pane 1 has no left bar. Exit Sub stops these panes from also
                 ' getting the shared top, left and right bars below. Any other pane count falls
