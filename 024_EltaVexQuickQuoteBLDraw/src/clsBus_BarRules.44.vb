@@ -133,7 +133,7 @@ Partial Friend Class clsBus_BarRules
             If dArcOffset > 0 Then
                 Select Case g_WinType
                     Case WindowTypes.tw_doorSingleRTextend
-                        dRayDistance = (cDXF_RadGridLineR.End.Y - cDXF_RadGridLineR.Start.Y) * dArcOffset + dBarThird
+                        dRayDistance = (cDXF_RadGridLineR.End.Y - cDXF_RadGridLineR.Start.Y) * dArcOffset - dBarThird
                     Case WindowTypes.tw_doorSingleLTextend
                         dRayDistance = (cDXF_RadGridLineL.End.Y - cDXF_RadGridLineL.Start.Y) * dArcOffset - dBarThird
                     Case Else
@@ -178,7 +178,7 @@ Partial Friend Class clsBus_BarRules
                     Case WindowTypes.tw_doorASYMBUBBLELTextend, WindowTypes.tw_doorHALFBUBBLELTextend
                         c2dStart.X = (cDXF_RadGridLineB.Start.X) + dRayDistance
                         c2dStart.Y = (cDXF_RadGridLineB.End.Y)
-                        Dim r As DxfArc = ArcFrom3Points(cDXF_RadGridLineB.Start.X + dRayDistance, cDXF_RadGridLineB.Start.Y, cDXF_RadGridLineB.Start.X, cDXF_RadGridLineL.Start.Y + (cDXF_RadGridLineL.End.Y - cDXF_RadGridLineL.Start.Y) * dArcOffset - dBarThird, -(cDXF_RadGridLineB.Start.X + dRayDistance), cDXF_RadGridLineB.Start.Y)
+                        Dim r As DxfArc = ArcFrom3Points(cDXF_RadGridLineB.Start.X + dRayDistance, cDXF_RadGridLineB.Start.Y, cDXF_RadGridLineB.Start.X, cDXF_RadGridLineL.Start.Y + (cDXF_RadGridLineL.End.Y - cDXF_RadGridLineL.Start.Y) * dArcOffset - dBarThird, cDXF_RadGridLineB.Start.X - dRayDistance, cDXF_RadGridLineB.Start.Y)
                         c2dEnd.X = cDXF_RadGridLineB.Start.X
                         c2dEnd.Y = cDXF_RadGridLineL.Start.Y + (cDXF_RadGridLineL.End.Y - cDXF_RadGridLineL.Start.Y) * dArcOffset - dBarThird
                         dRayDistance = r.Radius
