@@ -141,9 +141,7 @@ Partial Friend Class clsBus_BarRules
                 dblStudAngle = Math.Sin(dblStud1Angle)
             End If
 
-            ' The tiny extra lets the last angle pass the loop test even after the Double step has
-            ' built up rounding error.
-            dblEndOfCut = Math.PI - dblAngleStart + 0.000001
+            dblEndOfCut = Math.PI - dblAngleStart
             dblHalfBaseOfArc = dblEndOfCut - dblAngleStart
 
             ' With a shoulder, the first and last bars sit on the stud tops. The span is then
@@ -166,7 +164,9 @@ Partial Friend Class clsBus_BarRules
         dxfArcFrame = New DxfArc(ptCenterCir, dblRadius, 0, Math.PI)
 
 
-        For dblAngle = dblAngleStart To dblEndOfCut Step dblBaseOfArc
+        ' The tiny extra lets the last angle pass the loop test even after the Double step has
+        ' built up rounding error.
+        For dblAngle = dblAngleStart To dblEndOfCut + 0.000001 Step dblBaseOfArc
 
             dxfArcBarPt = ArcCoord(dxfArcBar, dblAngle)
 
@@ -177,6 +177,7 @@ Partial Friend Class clsBus_BarRules
             dxfLineStud = New DxfLine(pt2File, pt2File2)
 
             entPoint = Nothing
+            dxfPointBar = Nothing
 
             'Get intersection of arc and line
             entFrame = GetArcEntity(lngArc)
