@@ -536,7 +536,11 @@ ErrorHandler:
 								m_bBarStartDLO = False
 							End If
 
-							If dBarStartBest = m_dLightTop AndAlso dBarEndBest = m_dLightBottom Then
+							If dBarStartBest = m_dLightBottom AndAlso dBarEndBest = m_dLightTop Then
+								g_cTGData.DeleteBar(False, -1)
+								m_bBarEndDLO = False
+								m_bBarStartDLO = False
+								m_bMirrorActive = False
 								Exit Function
 							Else
 								' A segment must be longer than one bar width. For example, an
@@ -637,6 +641,10 @@ ErrorHandler:
 
 							' When nothing bounds the bar on either side, no segment is drawn.
 							If dBarStartBest = m_dLightLeft AndAlso dBarEndBest = m_dLightRight Then
+								g_cTGData.DeleteBar(False, -1)
+								m_bBarEndDLO = False
+								m_bBarStartDLO = False
+								m_bMirrorActive = False
 								Exit Function
 							Else
 								If Math.Abs(dBarStartBest - dBarEndBest) > (dOffset * 2) Then
