@@ -174,7 +174,6 @@ ErrHandler:
         Else
           baseEndX = m_dLightRight
           baseEndY = m_dArc1StartY
-          g_cTGData.CreateBarsHVA(spokeBarEndX, spokeBarEndY, m_dLightRight, m_dArc1StartY, spokeBarEndX, spokeBarEndY, m_dLightRight, m_dArc1StartY, BarWorkTypes.Jamb)
           g_cTGData.CreateBarsHVA(spokeBarEndX, spokeBarEndY, m_dLightRight, m_dArc1StartY, spokeBarEndX + 0.5, spokeBarEndY + 0.5, m_dLightRight + 0.5, m_dArc1StartY + 0.5, BarWorkTypes.Jamb)
         End If
 
