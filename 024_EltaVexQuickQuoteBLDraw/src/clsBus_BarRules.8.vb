@@ -161,6 +161,7 @@ Partial Friend Class clsBus_BarRules
                                     sVertSupports = arrArsitocrat(1)
                                     sHorzSupports = arrArsitocrat(2)
                                     On Error GoTo HandleErr
+                                    ReDim varArrPlus(2)
                                     If (Not String.IsNullOrEmpty(sVertSupports)) Then
                                         If (0 = StrComp(sVertSupports, "NoVertSupports", CompareMethod.Text)) Then
                                             ReDim varArrPlus(3)
@@ -201,7 +202,7 @@ Partial Friend Class clsBus_BarRules
                                 DrawPrairie(varArrPlus, CInt(I))
                             Case arr1DLO(I).StartsWith("EVEN", StringComparison.OrdinalIgnoreCase)
                                 DrawDefaultBars(I, False, False, 0, 0)
-                            Case arr1DLO(I).StartsWith("PRAIRIE", StringComparison.OrdinalIgnoreCase)
+                            Case arr1DLO(I).StartsWith("PRAIRIE", StringComparison.OrdinalIgnoreCase) AndAlso Not arr1DLO(I).StartsWith("Prairie_TopHalfOnly", StringComparison.OrdinalIgnoreCase)
                                 ReDim varArrPlus(2)
                                 Dim lc2 As IBLLineItem = g_clsLineItems.Item(g_sKeyName)
                                 If VarType(lc2.DimensionV) = VariantType.Double Then
