@@ -929,9 +929,9 @@ Done:
             ' "C:\Save\" and "a.dxf" give "C:\Save\a.dxf".
             If String.IsNullOrEmpty(value) = False Then
                 m_sFileName = value
-            End If
-            If String.IsNullOrEmpty(m_sDefaultSaveDir) = False Then
-                m_sFileName = m_sDefaultSaveDir & value
+                If String.IsNullOrEmpty(m_sDefaultSaveDir) = False Then
+                    m_sFileName = m_sDefaultSaveDir & value
+                End If
             End If
         End Set
     End Property
@@ -1669,7 +1669,7 @@ ErrHnd:
         If nMax <= 0 Then
             Return Nothing
         End If
-        Dim vTemp(,) As Double = New Double(1, -1) {}
+        Dim vTemp(,) As Double = New Double(4, -1) {}
         vTmp = vTemp
 
         ' One column per DLO, in g_DLOData order. Rows 0–3 are top, left, bottom and right.
@@ -1877,9 +1877,9 @@ ErrHnd:
                     centerX = GetEntityInfoDouble(nEnt, 20)
                     centerY = GetEntityInfoDouble(nEnt, 21)
                     radius = GetEntityInfoDouble(nEnt, 22)
-                    vTmp(0, n) = centerY + centerY
+                    vTmp(0, n) = centerY + radius
                     vTmp(1, n) = centerX - radius
-                    vTmp(2, n) = centerY - centerY
+                    vTmp(2, n) = centerY - radius
                     vTmp(3, n) = centerX + radius
                     'item 4 = radius
                     vTmp(4, n) = radius
@@ -2100,7 +2100,7 @@ ErrHnd:
             End If
 
             Dim bmp As New System.Drawing.Bitmap(bmpWidth, bmpHeight)
-            DrawingFunctions.DrawToImage(g_oDXFReader, bmp, True)
+            DrawingFunctions.DrawToImage(dxfDoc, bmp, True)
             m_PictureBoxRef.Image = bmp
 Leave:
         End Using
