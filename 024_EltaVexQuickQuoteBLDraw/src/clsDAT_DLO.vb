@@ -160,6 +160,7 @@ Class clsDat_DLOs
         , ByVal hasArc As Boolean, ByVal hasAngle As Boolean, ByVal hasEllipse As Boolean) As clsDat_DLO
         On Error GoTo ErrHandle
 
+        Dim sSource As String
         Dim pDLO As clsDat_DLO = New clsDat_DLO()
 
         pDLO.ptr_Top = topEntityIndex
