@@ -81,7 +81,7 @@ Friend Class clsDHSec_Win : Inherits clsBase_Window
     wAnchor(2).RefX = wAnchor(0).RefX
     wAnchor(2).RefY = wAnchor(0).RefY + ((wAnchor(1).RefY - wAnchor(0).RefY) * 0.5)
     wAnchor(2).NewRefX = 0
-    wAnchor(2).NewRefY = DimB * 0.5
+    wAnchor(2).NewRefY = DimC * 0.5
 
     wAnchor(3).RefX = wAnchor(0).RefX
     ' The top of the left side line maps to DimB, the new side height.
