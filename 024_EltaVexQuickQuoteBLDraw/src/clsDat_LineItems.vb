@@ -179,12 +179,12 @@ ERROR_HANDLER:
         ' failing statement.
         If ErrMustStop Then Stop : Resume
 
-        ErrorIn(kmsModuleName & "AddJW(QuoteNum,Quoteline,SubLine,Location,QuoteRef,DrawName,DrawFlag,ROFlag,Glazing,LiteType,LiteSpec,SmrType,SmrSpec,MullPosition,DimensionA,DimensionB,DimensionC,DimensionD,DimensionE,DimensionF,DimensionV,TotalLites,ModifyDim,LitesWA,LitesWB,LitesWC,LitesWD,LitesWE,LitesWF,LitesHA,LitesHB,LitesHC,LitesHD,LitesHE,LitesHF,SmrWA,SmrWB,SmrWC,SmrWD,SmrHA,SmrHB,SmrHC,SmrHD,Handing1,Handing2,Handing3,Handing4,Handing5,Handing6,ExtTrim,MetaFile,Qty,vRadius,item1,vItem2,vItem3,bItem4,vItem5)",
+        ErrorIn(kmsModuleName & "AddJW(QuoteNum,Quoteline,SubLine,Location,QuoteRef,DrawName,DrawFlag,ROFlag,Glazing,LiteType,LiteSpec,SmrType,SmrSpec,MullPosition,DimensionA,DimensionB,DimensionC,DimensionD,DimensionE,DimensionF,DimensionV,TotalLites,ModifyDim,LitesWA,LitesWB,LitesWC,LitesWD,LitesWE,LitesWF,LitesHA,LitesHB,LitesHC,LitesHD,LitesHE,LitesHF,SmrWA,SmrWB,SmrWC,SmrWD,SmrHA,SmrHB,SmrHC,SmrHD,Handing1,Handing2,Handing3,Handing4,Handing5,Handing6,Handing7,Handing8,ExtTrim,MetaFile,Qty,vRadius,item1,vItem2,vItem3,bItem4,vItem5)",
                 New Object() {QuoteNum, Quoteline, SubLine, Location, QuoteRef, DrawName, DrawFlag, ROFlag, Glazing, LiteType, LiteSpec, SmrType, SmrSpec, MullPosition,
                               DimensionA, DimensionB, DimensionC, DimensionD, DimensionE, DimensionF, DimensionV, TotalLites, ModifyDim,
-                              LitesWA, LitesWB, LitesWC, LitesWD, LitesHA, LitesHB, LitesHC, LitesHD,
+                              LitesWA, LitesWB, LitesWC, LitesWD, LitesWE, LitesWF, LitesHA, LitesHB, LitesHC, LitesHD, LitesHE, LitesHF,
                               SmrWA, SmrWB, SmrWC, SmrWD, SmrHA, SmrHB, SmrHC, SmrHD,
-                              Handing1, Handing2, Handing3, Handing4, Handing5, Handing6, ExtTrim, MetaFile, Qty,
+                              Handing1, Handing2, Handing3, Handing4, Handing5, Handing6, Handing7, Handing8, ExtTrim, MetaFile, Qty,
                               vRadius, item1, vItem2, vItem3, bItem4, vItem5},
                 43, Nothing, Nothing, Nothing, Nothing)
 
