@@ -347,6 +347,7 @@ CONT:
                         lrTopEntityIndex = -1
                         topArcEntityIndex = -1
                         lrTopTwoEntityIndex = -1
+                        foundTopTargetMeasurement = False
                     End If
                 End If
             End If
