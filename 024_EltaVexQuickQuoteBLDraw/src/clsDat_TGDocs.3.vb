@@ -149,6 +149,7 @@ Partial Friend Class clsDat_TGDocs
                             topOfPanel = rightPanelTop
                         End If
                         DrawLRLines(-1, x1PanelRight, x1PanelRight, dloBottom, topOfPanel, layerToDrawOn)
+                        topOfPanel = dloTop
                         If leftPanelTop > 0 Then
                             topOfPanel = leftPanelTop
                         End If
