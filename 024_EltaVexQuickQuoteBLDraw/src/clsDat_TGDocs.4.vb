@@ -39,7 +39,7 @@ Partial Friend Class clsDat_TGDocs
 			With g_oDXFReader.Entities(i)
 				sEntityType = .EntityType
 				bar_color = .Color
-				If Not .Layer Is Nothing Then layer_name = .Layer.Name
+				If Not .Layer Is Nothing Then layer_name = .Layer.Name Else layer_name = String.Empty
 				bar_handle = .Handle
 			End With
 
@@ -160,9 +160,8 @@ ERROR_HANDLER:
 
 			lIndex = g_oDXFReader.Entities.IndexOf(dxfOArc)
 
-			' An index of 0 is reported as -1 and clears g_bUpdate, the same as an entity that was
-			' not found.
-			If lIndex > 0 Then
+			' An entity that was not found is reported as -1 and clears g_bUpdate.
+			If lIndex >= 0 Then
 				g_bUpdate = True
 				CreateArcFrom2PointsAndRadius = lIndex
 			Else
@@ -332,7 +331,7 @@ ERROR_HANDLER:
 
 			lIndex = g_oDXFReader.Entities.IndexOf(tmpArc)
 
-			If lIndex > 0 Then
+			If lIndex >= 0 Then
 				g_bUpdate = True
 				CreateArc = lIndex
 			Else
@@ -462,7 +461,7 @@ ERROR_HANDLER:
 
 			lIndex = g_oDXFReader.Entities.IndexOf(tmpCircle)
 
-			If lIndex > 0 Then
+			If lIndex >= 0 Then
 				g_bUpdate = True
 				CreateCircle = lIndex
 			Else
@@ -617,7 +616,7 @@ ERROR_HANDLER:
 
 			lIndex = g_oDXFReader.Entities.IndexOf(tmpEllipse)
 
-			If lIndex > 0 Then
+			If lIndex >= 0 Then
 				g_bUpdate = True
 				CreateEllipse = lIndex
 			Else
