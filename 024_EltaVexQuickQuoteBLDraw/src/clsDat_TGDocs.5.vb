@@ -90,6 +90,8 @@ ProcErr:
                 Next
 
                 m_nPartnerArray = selectedBarPartners
+            Else
+                ReDim m_nPartnerArray(-1)
             End If
         ElseIf barIndexToRemove = -1 Then 'temp entityIndexes
             RemoveBarIndexes(m_tempEntityIndexes)
