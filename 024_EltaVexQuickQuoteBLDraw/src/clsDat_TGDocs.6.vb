@@ -106,7 +106,7 @@ Partial Friend Class clsDat_TGDocs
                 ' rounded radii the partner's values are used.
                 If dEntityRadius > dBarPartnerEntityRadius Then nThisPartner = nBarIndex
 
-                m_vBarInfo(0) = CULng(nBarPartner)
+                m_vBarInfo(0) = nBarIndex
                 m_vBarInfo(1) = oEntity.EntityType
                 m_vBarInfo(2) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.X1), 4)
                 m_vBarInfo(3) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.Y1), 4)
@@ -132,7 +132,7 @@ Partial Friend Class clsDat_TGDocs
                 ' geometry is used.
                 If dEntityRadius > dBarPartnerEntityRadius Then nThisPartner = nBarIndex
 
-                m_vBarInfo(0) = CULng(nBarPartner)
+                m_vBarInfo(0) = nBarIndex
                 m_vBarInfo(1) = oEntity.EntityType
                 m_vBarInfo(2) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.CenterX), 4)
                 m_vBarInfo(3) = RndDbl(GetEntityInfoDouble(nThisPartner, EntityInfoTypes.CenterY), 4)
