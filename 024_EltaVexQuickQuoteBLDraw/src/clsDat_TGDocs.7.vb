@@ -520,7 +520,7 @@ ERROR_GetSelectedEntityCount:
             g_bBarWork = False
         End If
 
-        If InStr(1, ln.LiteType, "Special", CompareMethod.Text) = 0 OrElse InStr(1, ln.LiteType, "UnEven", CompareMethod.Text) = 0 Then
+        If InStr(1, ln.LiteType, "Special", CompareMethod.Text) = 0 AndAlso InStr(1, ln.LiteType, "UnEven", CompareMethod.Text) = 0 Then
             If BarExists() Then
                 g_bBarWork = False
             Else

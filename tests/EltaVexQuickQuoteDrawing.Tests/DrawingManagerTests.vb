@@ -174,6 +174,25 @@ Public Class DrawingManagerTests
     End Sub
 
     <Fact>
+    Public Sub ResizesAnUnevenItemWhoseDrawingHoldsABar()
+        ' An "Uneven" item's drawing as the bar editor leaves it: a blue bar on BARLAYER.
+        Dim drawing As String = Path.Combine(m_catalog, "withbar.dxf")
+        TestDetail.WriteTemplate(drawing, 1)
+        Dim solid As String = String.Join(vbLf, {"0", "SOLID", "8", "BARLAYER", "62", "5", "10", "1", "20", "5", "11", "9", "21", "5",
+                                                 "12", "1", "22", "5.5", "13", "9", "23", "5.5", "0", "TEXT", ""})
+        File.WriteAllText(drawing, File.ReadAllText(drawing).Replace("0" & vbLf & "TEXT" & vbLf, solid))
+        Dim item As New TestDetail("Q1-6", drawing, "36", "48")
+        item.Values("BLLiteType") = "Uneven"
+        m_manager.AddDetail(item.Detail)
+
+        m_manager.RefreshDrawing(item.Detail, False, True)
+
+        Dim exported As String = Path.Combine(m_export, "withbar.dxf")
+        m_manager.SaveDxfFileAs(item.Detail, exported, m_temp)
+        Assert.Equal({0.0, 0.0, 36.0, 48.0}, Extents(DxfReader.Read(exported), "0"))
+    End Sub
+
+    <Fact>
     Public Sub StitchesTheMullPartsIntoOnePicture()
         ' Two parts side by side, each 10 by 10 at scale 0.5: 480 pixels square.
         Dim files(1) As String
