@@ -159,9 +159,9 @@ ErrHandler:
     Dim dY_Top2 As Double = dY_Top + 1
 
     If bLeft = True Then
-      CreateLine(dXPos - 2.75, dY1, dXPos, dY1)
-      CreateLine(dXPos - 2.75, dY1, dXPos - 2.75, dY1 + 9.5)
-      CreateLine(dXPos - 2.75, dY1 + 9.5, dXPos, dY1 + 9.5)
+      CreateLine(dXPos - 2.75, dY1, dXPos, dY1, "HANDING")
+      CreateLine(dXPos - 2.75, dY1, dXPos - 2.75, dY1 + 9.5, "HANDING")
+      CreateLine(dXPos - 2.75, dY1 + 9.5, dXPos, dY1 + 9.5, "HANDING")
 
       Dim dStartX As Double = dXPos - 1.375
       Dim dEndX As Double = dStartX + 6
@@ -465,8 +465,8 @@ Error_Handler:
         bToggle = False 'CCW
     End Select
     nArcIndex = CreateArc(dSPx, dSPy, dEPx, dEPy, dArcRadius, bToggle, False, bUseUpperCP)
-    ' Only arcs that were created and land above index 0 are tracked as temporary entities.
-    If nArcIndex > 0 Then
+    ' Only arcs that were created, with an index of 0 or more, are tracked as temporary entities.
+    If nArcIndex >= 0 Then
       m_tempEntityIndexes.Add(g_oDXFReader.Entities(nArcIndex))
     End If
     Return nArcIndex
