@@ -226,7 +226,7 @@ ERROR_HANDLER:
             ' A key that is not in the collection throws here and is passed to the error handler.
             objDraw = Me.Item(key)
             If objDraw IsNot Nothing Then
-                objDraw.Model = g_oDXFReader
+                objDraw.Model = oDXFReader
                 objDraw.ScaleX = 1
                 objDraw.ScaleY = 1
                 ' Scale is reset to 1, and the corner, width and height come from the oDXFReader
