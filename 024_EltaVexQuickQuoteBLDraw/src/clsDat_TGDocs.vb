@@ -236,7 +236,7 @@ Partial Friend Class clsDat_TGDocs
 
         If lLastIndex >= 13 Then
             ' "A" and "L" also turn on the left and right stile flags when those rails are
-            ' present. "L" turns on the left flag even without a left rail.
+            ' present.
             Select Case CType(railInfo(13), String)
                 Case "A"
                     bAL = True
@@ -252,7 +252,9 @@ Partial Friend Class clsDat_TGDocs
                     bCrossBuck = True
                 Case "L"
                     bAR = True
-                    bCL = True
+                    If bLeftRail Then
+                        bCL = True
+                    End If
                     If bRightRail Then
                         bCR = True
                     End If
@@ -341,8 +343,8 @@ Partial Friend Class clsDat_TGDocs
 
             dBottomRailOffset = dBottomOfBottomRail - panelWidth
             ' dRailOffset keeps the lowest panel offset of all rails drawn. When there is no
-            ' bottom rail it starts at 0, and the left and right rails only replace it when their
-            ' offset is lower.
+            ' bottom rail the first left or right rail sets it, and later rails only replace it
+            ' when their offset is lower.
             dRailOffset = dBottomRailOffset
             If bCrossBuck Then
                 ' Each index in m_parentAndVirtualDLOs is paired with the same index in
@@ -391,7 +393,7 @@ Partial Friend Class clsDat_TGDocs
 
             dBottomOfLeftRail = dBottomOfLayer + dBottomQuantity
             dLeftRailOffset = (dBottomOfLayer + dBottomQuantity) - panelWidth
-            If dLeftRailOffset < dRailOffset Then
+            If CType(railInfo(4), Boolean) = False OrElse dLeftRailOffset < dRailOffset Then
                 dRailOffset = dLeftRailOffset
             End If
         End If
@@ -414,7 +416,8 @@ Partial Friend Class clsDat_TGDocs
             End If
 
             dBottomOfRightRail = (dBottomOfLayer + dBottomQuantity)
-            If ((dBottomOfRightRail - panelWidth) < dRailOffset) Then
+            If (CType(railInfo(4), Boolean) = False AndAlso bLeftRail = False) OrElse _
+                ((dBottomOfRightRail - panelWidth) < dRailOffset) Then
                 dRailOffset = dBottomOfRightRail - panelWidth
             End If
         End If
