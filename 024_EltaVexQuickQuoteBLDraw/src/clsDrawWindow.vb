@@ -502,7 +502,7 @@ Friend Class clsDrQuad_Door
 
         With wAnchor(4)
             If (dxfPanelWidth > 0) Then
-                .RefX = wAnchor(0).RefX + (wAnchor(1).RefX - dxfPanelWidth)
+                .RefX = wAnchor(1).RefX - dxfPanelWidth
             Else
                 .RefX = wAnchor(0).RefX + (wAnchor(1).RefX - wAnchor(0).RefX) * 0.75
             End If
