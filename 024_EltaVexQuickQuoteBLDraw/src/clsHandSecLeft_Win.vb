@@ -132,12 +132,13 @@ Friend Class clsHandSecLeft_Win
         LR_Height = DimB
 
         Using vaArcCir = ArcFrom2PointsAndRadius(LR_Radius, LR_Height, LR_dx, LR_dy, DimC, False)
-            ' When no circle comes back, NewRadius and the new centre stay 0 and the arc is still
-            ' added to the list.
+            ' When no circle comes back, an error is raised and the arc is not added to the list.
             If vaArcCir IsNot Nothing Then
                 vaOuterArcInfo1.NewRadius = vaArcCir.Radius
                 vaOuterArcInfo1.NewCenterX = vaArcCir.Center.X
                 vaOuterArcInfo1.NewCenterY = vaArcCir.Center.Y
+            Else
+                Throw New InvalidOperationException("No arc of radius DimC fits between the lower left and upper right corners.")
             End If
         End Using
 
