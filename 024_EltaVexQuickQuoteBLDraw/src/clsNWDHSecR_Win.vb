@@ -130,8 +130,8 @@ Friend Class clsNWDHSecR_Win : Inherits clsBase_Window
         Dim sqrDiffY As Double = Math.Abs(wAnchor(1).NewRefY - wAnchor(3).NewRefY)
 
         If CompareEQ(sqrDiffX, sqrDiffY, 0.05) Then
-            Dim pt As New Point3D(DimA, DimB, 0)
-            ' Only the centre (DimA, DimB) and radius DimA are read below; the angles play no
+            Dim pt As New Point3D(0, DimB, 0)
+            ' Only the centre (0, DimB) and radius DimA are read below; the angles play no
             ' part.
             arc = New DxfArc(pt, DimA, 0, 180)
         Else
