@@ -12,7 +12,7 @@ Imports WW.Cad.Drawing.GDI
 ''' </summary>
 Friend Class clsNWSec2_Win : Inherits clsBase_Window
 
-    Private Const MOD_NAME As String = "[clsNWSec2_Win.cls"
+    Private Const MOD_NAME As String = "[clsNWSec2_Win.cls."
 
     Private m_vaOuterArcInfo As List(Of OuterArcInfo)
 
