@@ -29,6 +29,8 @@ Friend Class clsNWSec3_Win : Inherits clsBase_Window
         ' The default DimC makes a half circle over the width. The swap keeps DimC the higher
         ' value.
         If DimC < DimB Then modTGDataUtils.SwapValue(DimC, DimB)
+        ' Equal heights would put the three arc points on one line, and no circle fits them.
+        If DimB = DimC Then DimB = (DimC * 0.8)
 
         Dim wAnchor(4) As Anchor
         Dim vaSumTrimMIDEVIO() As Integer = New Integer() {0, 2, 3, 1}

@@ -124,6 +124,27 @@ Public Class DrawingManagerTests
     End Sub
 
     <Fact>
+    Public Sub DrawsTheSectorTopAtTheOrderedHeightWhenTheSidesAreAsHigh()
+        ' Window type 3533: sides, a flat bottom and a half round top, 10 wide and 15 high.
+        Dim template As String = Path.Combine(m_catalog, "sector.dxf")
+        TestDetail.WriteTemplate(template, 3533)
+        File.WriteAllText(template, File.ReadAllText(template) _
+            .Replace("LINE" & vbLf & "8" & vbLf & "0" & vbLf & "10" & vbLf & "10" & vbLf & "20" & vbLf & "10" & vbLf & "11" & vbLf & "0" & vbLf & "21" & vbLf & "10",
+                     "ARC" & vbLf & "8" & vbLf & "0" & vbLf & "10" & vbLf & "5" & vbLf & "20" & vbLf & "10" & vbLf & "40" & vbLf & "5" & vbLf & "50" & vbLf & "0" & vbLf & "51" & vbLf & "180"))
+        ' Side height and overall height both 48: the top keeps 48 and the sides are lowered.
+        Dim sector As New TestDetail("Q1-6", template, "36", "48")
+        sector.Values("BLDimensionC") = "48"
+        m_manager.AddDetail(sector.Detail)
+        m_manager.RefreshDrawing(sector.Detail, False, True)
+
+        Dim exported As String = Path.Combine(m_export, "sector.dxf")
+        m_manager.SaveDxfFileAs(sector.Detail, exported, m_temp)
+        Dim arc As DxfArc = DxfReader.Read(exported).Entities.OfType(Of DxfArc)().Single()
+        Assert.Equal(18.0, arc.Center.X, 3)
+        Assert.Equal(48.0, arc.Center.Y + arc.Radius, 3)
+    End Sub
+
+    <Fact>
     Public Sub BarEditorSavesTheBarDrawnIntoTheOpening()
         ' Bars are edited by hand only in a drawing whose lites are "Uneven" or "Special".
         m_item.Values("BLLiteType") = "Uneven"
