@@ -67,7 +67,7 @@ Friend Class clsNW_DHRvsCot4_win
         wAnchor(4).NewRefY = 0
 
         wAnchor(5).RefX = wAnchor(0).RefX
-        wAnchor(5).RefY = wAnchor(0).RefY + (wAnchor(1).RefX - wAnchor(0).RefX) * 0.4
+        wAnchor(5).RefY = wAnchor(0).RefY + (wAnchor(1).RefY - wAnchor(0).RefY) * 0.4
         wAnchor(5).NewRefX = 0
         wAnchor(5).NewRefY = DimB * 0.4
 
