@@ -201,7 +201,7 @@ PROC_ERR:
         wAnchor(1).RefY = RndDbl(vOutsideLine_Left.Start.Y)
         ' Example: DimA 40, DimB 40 and DimD 15 put anchor 1 at (25, 0) and anchor 2 at (40, 15),
         ' both 15 from the centre (40, 0).
-        wAnchor(1).NewRefX = DimB - DimD
+        wAnchor(1).NewRefX = DimA - DimD
         wAnchor(1).NewRefY = 0.0#
 
         wAnchor(2).RefX = RndDbl(vOutsideLine_Right.Start.X)
