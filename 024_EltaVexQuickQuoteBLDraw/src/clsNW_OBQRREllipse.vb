@@ -116,20 +116,21 @@ Friend Class clsNW_OBQRREllipse
         m_vaOuterArcInfo = New List(Of OuterArcInfo)
 
 
-        ' The bottom line must be found first, because its End.X locates the side line. These two
+        ' The bottom line must be found first, because its right end locates the side line. These two
         ' calls cannot be swapped.
         Call FindOutsideLine(llcY, MidevioLineTypes.Horizontal, 0, wLine1, 0.05, True, True)
-        Call FindOutsideLine(wLine1.End.X, MidevioLineTypes.Vertical, 0, wBotLine, 0.05, True, True)
 
         wLow = wLine1.Start.X
         wHigh = wLine1.End.X
         SwapValueM(wLow, wHigh)
 
+        Call FindOutsideLine(wHigh, MidevioLineTypes.Vertical, 0, wBotLine, 0.05, True, True)
+
         wEll = FindOutsideEllipse(wLow, wHigh, wIndex, -99999999.99999, 99999999.99999, True, True)
 
-        ' This relies on the bottom line running left to right and the side line running upward.
-        ' Start is the left or bottom end, and End is the right or top end.
-        wAnchor(0).RefX = wLine1.Start.X
+        ' This relies on the side line running upward.
+        ' Start is its bottom end, and End is its top end.
+        wAnchor(0).RefX = wLow
         wAnchor(0).RefY = wBotLine.Start.Y
         wAnchor(0).NewRefX = 0
         wAnchor(0).NewRefY = 0
