@@ -377,7 +377,7 @@ ErrorHandler:
                                 ang1 = Math.Atan(onesiderisestart / sidehyp)
 
                                 totdepth = wAnchor(1).RefY - lUrcy
-                                horzdisp = ang1 * totdepth ' horiz displacement at peak
+                                horzdisp = Math.Tan(ang1) * totdepth ' horiz displacement at peak
 
                                 Dim nonesiderisestart As Double = (wAnchor(1).NewRefX - wAnchor(0).NewRefX) / 2
                                 Dim ntrrise As Double = (Math.Abs(wAnchor(3).NewRefY - wAnchor(4).NewRefY)) / 2
@@ -389,10 +389,10 @@ ErrorHandler:
                                 End If
                                 ang2 = Math.Atan(nonesiderisestart / nsidehyp)
 
-                                ' The line's depth below the peak is scaled by ang1 / ang2. With
-                                ' the old and new half-slopes both at 45 degrees, a depth of 3
+                                ' The line's depth below the peak is scaled by tan(ang1) / tan(ang2).
+                                ' With the old and new half-slopes both at 45 degrees, a depth of 3
                                 ' stays 3.
-                                totdepth = horzdisp / ang2
+                                totdepth = horzdisp / Math.Tan(ang2)
                                 ' The inner slope's peak end moves to the new peak X, DimE.
                                 lUrcX = wAnchor(2).NewRefX
                                 lUrcy = wAnchor(1).NewRefY - totdepth
@@ -444,7 +444,7 @@ ErrorHandler:
                                 ang1 = Math.Atan(onesiderisestart / sidehyp)
 
                                 totdepth = wAnchor(1).RefY - lLlcY
-                                horzdisp = ang1 * totdepth ' horiz displacement at peak
+                                horzdisp = Math.Tan(ang1) * totdepth ' horiz displacement at peak
 
                                 Dim nonesiderisestart As Double = (wAnchor(1).NewRefX - wAnchor(0).NewRefX) / 2
                                 Dim ntrrise As Double = (Math.Abs(wAnchor(3).NewRefY - wAnchor(4).NewRefY)) / 2
@@ -456,7 +456,7 @@ ErrorHandler:
                                 End If
                                 ang2 = Math.Atan(nonesiderisestart / nsidehyp)
 
-                                totdepth = horzdisp / ang2
+                                totdepth = horzdisp / Math.Tan(ang2)
                                 lLlcY = wAnchor(1).NewRefY - totdepth
 
                                 ' The inner right slope's peak end moves to the new peak X, DimE.
