@@ -105,7 +105,7 @@ Friend Class clsNW_QRLEllipse
             oArc = FindOutsideEllipse(sngX1, sngX2, iPtrArc, -99999999.99999, 99999999.99999, True, True)
 
             '--Assign anchor pts
-            wAnchor(0).RefX = oLineLeft.Start.X
+            wAnchor(0).RefX = System.Math.Min(oLineLeft.Start.X, oLineLeft.End.X)
             wAnchor(0).RefY = oLineLeft.Start.Y
 
             ' Anchor 0 maps to the origin and anchor 1 maps to (DimA, DimB).
