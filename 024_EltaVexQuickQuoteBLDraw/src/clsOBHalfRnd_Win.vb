@@ -592,7 +592,7 @@ ErrHandler:
         wAnchor(5).RefY = wAnchor(1).RefY * 0.295
         wAnchor(5).NewRefX = 0.0
         If DimE = 0.0 Then
-            wAnchor(5).NewRefY = DimC * 0.29
+            wAnchor(5).NewRefY = DimC * 0.295
         Else
             wAnchor(5).NewRefY = 0.33 * DimE
         End If
