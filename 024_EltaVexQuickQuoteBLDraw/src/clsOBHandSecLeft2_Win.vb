@@ -146,9 +146,9 @@ Friend Class clsOBHandSecLeft2_Win
         ' As in the half round, sAngle and eAngle are passed as the third point, (0, DimB).
         eAngle = DimB
 
-        ' The middle point sits at 0.43 of the width and 0.97 of DimC; with DimA = 40 and DimC =
-        ' 30 it is (17.2, 29.1).
-        dblCenX = DimA * 0.43
+        ' The middle point sits 0.43 of the width in from the high point at the right edge and at
+        ' 0.97 of DimC; with DimA = 40 and DimC = 30 it is (22.8, 29.1).
+        dblCenX = DimA - DimA * 0.43
         dblCenY = DimC * 0.97
         dblHighX = DimA
         dblHighY = DimC
