@@ -226,7 +226,7 @@ ErrHandler:
         ' Horizontal run between the starts of the template's top and bottom lines.
         dSlope = UR_Horz.Start.X - LL_Horz.Start.X
         ' DimB is derived so that the template's run is kept. Example: run 300 and DimA 1200 give
-        ' DimB 900, so anchor 2 goes to x=900 and anchor 3 to x=300. DimB is ByVal, so the
+        ' DimB 900, so anchor 2 goes to x=300 and anchor 3 to x=900. DimB is ByVal, so the
         ' caller's value is unchanged.
         DimB = DimA - dSlope
 
@@ -256,7 +256,7 @@ ErrHandler:
         wAnchor(2).RefX = UR_Horz.Start.X
         wAnchor(2).RefY = UR_Horz.Start.Y
         'to point this anchor to the new drawing
-        wAnchor(2).NewRefX = DimB
+        wAnchor(2).NewRefX = wAnchor(1).NewRefX - DimB
         wAnchor(2).NewRefY = DimC
 
         '*****************************************************************************
@@ -265,7 +265,7 @@ ErrHandler:
         wAnchor(3).RefX = LL_Horz.End.X
         wAnchor(3).RefY = LL_Horz.Start.Y
         'to point this anchor to the new drawing
-        wAnchor(3).NewRefX = wAnchor(1).NewRefX - DimB
+        wAnchor(3).NewRefX = DimB
         wAnchor(3).NewRefY = 0
 
         Exit Sub
