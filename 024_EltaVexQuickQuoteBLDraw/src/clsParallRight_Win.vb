@@ -200,8 +200,8 @@ ProcError:
 
         ' This offset is taken from the drawing as it stands, in drawing units, and is not scaled
         ' to the new size. For example, a bottom edge starting at x 15 and a top edge at x 5 give
-        ' an offset of 10. With DimA 60 that makes DimB 50, anchor 2 NewRefX 50 and anchor 3
-        ' NewRefX 10.
+        ' an offset of 10. With DimA 60 that makes DimB 50, anchor 2 NewRefX 10 and anchor 3
+        ' NewRefX 50.
         Dim dNewOffset As Double = dlCCWUp.Start.X - dlCWDown.Start.X
         ' The DimB passed in is ignored and replaced here. It is ByVal, so the caller's value is
         ' unchanged.
@@ -220,12 +220,12 @@ ProcError:
 
         wAnchor(2).RefX = dlCCWUp.Start.X
         wAnchor(2).RefY = dlCCWUp.Start.Y
-        wAnchor(2).NewRefX = DimB
+        wAnchor(2).NewRefX = DimA - DimB
         wAnchor(2).NewRefY = 0.0#
 
         wAnchor(3).RefX = dlCWDown.End.X
         wAnchor(3).RefY = dlCWDown.Start.Y
-        wAnchor(3).NewRefX = DimA - DimB
+        wAnchor(3).NewRefX = DimB
         wAnchor(3).NewRefY = DimC
 
         Exit Sub
