@@ -39,10 +39,10 @@ Private Sub ResizeDFPicOver4W(DimA As Double, DimB As Double, DimC As Double, Di
         DimC = DimA / 2
     End If
 
-    ' A zero DimD falls back to half the height. It is the new height of the point one third up
+    ' A zero DimD falls back to one third of the height. It is the new height of the point one third up
     ' the stored left jamb.
     If DimD = 0 Then
-        DimD = DimB / 2
+        DimD = DimB / 3
     End If
 
     ' bottom left corner
