@@ -143,9 +143,9 @@ ProcError:
 
 		With wAnchor(5)
 			.RefX = wAnchor(0).RefX
-			' Six tenths of the sum of the side line's Y values, not its midpoint, mapped to DimE:
-			' Y values 0 and 100 give 60.
-			.RefY = (oOuterVertLine.End.Y + oOuterVertLine.Start.Y) * 0.6
+			' Half the sum of the side line's Y values, its midpoint, mapped to DimE:
+			' Y values 0 and 100 give 50.
+			.RefY = (oOuterVertLine.End.Y + oOuterVertLine.Start.Y) * 0.5
 			.NewRefX = 0
 			.NewRefY = DimE
 		End With
