@@ -298,6 +298,7 @@ ErrHandler:
                                 ' swapping the two tests would treat the outer edge as an offset
                                 ' line.
                                 If CompareEQ(wAnchor(0).RefX, dX1, 0.05) And CompareEQ(wAnchor(1).RefY, dY2, 0.05) Then
+                                    dX1 = wAnchor(2).NewRefX
                                     dY1 = wAnchor(2).NewRefY
                                     dX2 = wAnchor(1).NewRefX
                                     dY2 = wAnchor(1).NewRefY
@@ -361,7 +362,7 @@ ErrHandler:
                                     dX2 = wAnchor(2).NewRefX - dX
 
                                     dRadiusTR = Math.Atan((wAnchor(2).RefX - wAnchor(0).RefX) / (wAnchor(2).RefY - wAnchor(0).RefY))
-                                    If CompareEQ(wAnchor(1).NewRefY, wAnchor(2).NewRefY, 0.05) Then
+                                    If CompareEQ(wAnchor(0).NewRefY, wAnchor(2).NewRefY, 0.05) Then
                                         dRadiusBL = 0
                                     Else
                                         dRadiusBL = Math.Atan((wAnchor(2).NewRefX - wAnchor(0).NewRefX) / (wAnchor(2).NewRefY - wAnchor(0).NewRefY))
