@@ -266,8 +266,9 @@ ErrHandler:
                     Case WindowTypes.Eyebrow
                         'determine if want to adj the min or the max
                         If CompareEQ(wAnchor(1).RefY, lineMinY, 0.05) = True And CompareEQ(wAnchor(1).RefX, lineMaxX, 0.05) = True Then
-                            ' The left end keeps its old X. The line is set to run from height
-                            ' DimC on the left to (DimA, DimB) on the right.
+                            ' The line is set to run from (0, DimC) on the left to (DimA, DimB)
+                            ' on the right.
+                            lineMinX = wAnchor(0).NewRefX
                             lineMinY = wAnchor(1).NewRefY
                             lineMaxX = wAnchor(1).NewRefX
                             lineMaxY = wAnchor(2).NewRefY
