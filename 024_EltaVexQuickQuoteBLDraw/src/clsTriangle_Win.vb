@@ -179,18 +179,18 @@ ErrHandler:
                             'now figure y offset on new offset line at ending point of original offset line
                             dXLen = (wAnchor(1).RefX - wAnchor(0).RefX) * 0.5
                             dYLen = wAnchor(1).RefY - wAnchor(0).RefY
-                            dTanAng = Math.Atan(dXLen / dYLen)
+                            dTanAng = dXLen / dYLen
                             dXDist = wAnchor(1).RefY - dOrigY
                             dYDist = dTanAng * dXDist
 
                             dXLen = (wAnchor(1).NewRefX - wAnchor(0).NewRefX) * 0.5
                             dYLen = wAnchor(1).NewRefY - wAnchor(0).NewRefY
-                            dAng = Math.Atan(dXLen / dYLen)
+                            dAng = dXLen / dYLen
                             ' The end's distance below the top is scaled by the ratio of the
-                            ' old to the new Atan(half width / height). For example, with an
+                            ' old to the new (half width / height). For example, with an
                             ' old half width of 18 and height of 36, and a new half width of
-                            ' 24 and height of 24, a point 4 below the top ends up 4 * 0.4636
-                            ' / 0.7854 = 2.36 below the new top.
+                            ' 24 and height of 24, a point 4 below the top ends up 4 * 0.5
+                            ' / 1 = 2 below the new top.
                             dXDist = dYDist / dAng
                             dOrigY = wAnchor(1).NewRefY - dXDist
                             dOrigX = wAnchor(2).NewRefX
@@ -219,13 +219,13 @@ ErrHandler:
                             'now figure y offset on new offset line at ending point of original offset line
                             dXLen = (wAnchor(1).RefX - wAnchor(0).RefX) * 0.5
                             dYLen = wAnchor(1).RefY - wAnchor(0).RefY
-                            dTanAng = Math.Atan(dXLen / dYLen)
+                            dTanAng = dXLen / dYLen
                             dXDist = wAnchor(1).RefY - dOrigRefY
                             dYDist = dTanAng * dXDist
 
                             dXLen = (wAnchor(1).NewRefX - wAnchor(0).NewRefX) * 0.5
                             dYLen = wAnchor(1).NewRefY - wAnchor(0).NewRefY
-                            dAng = Math.Atan(dXLen / dYLen)
+                            dAng = dXLen / dYLen
                             dXDist = dYDist / dAng
                             dOrigRefY = wAnchor(1).NewRefY - dXDist
                             dOrigRefX = wAnchor(2).NewRefX
