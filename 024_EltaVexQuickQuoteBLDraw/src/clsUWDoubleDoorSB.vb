@@ -56,8 +56,8 @@ Class clsUWDoubleDoorSB
         With wAnchor(0)
             .RefX = llcX
             .RefY = llcY
-            .NewRefX = llcX
-            .NewRefY = llcY
+            .NewRefX = 0
+            .NewRefY = 0
         End With
 
         'right/top anchor pt
