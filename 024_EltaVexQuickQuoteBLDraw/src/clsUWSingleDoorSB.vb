@@ -89,7 +89,7 @@ Class clsUWSingleDoorSB
         'mullion right anchor pt
         With wAnchor(3)
             .RefX = (urcX * 0.5) + (DimC * 0.5)
-            .RefY = 0
+            .RefY = wAnchor(0).RefY
             .NewRefX = (DimA * 0.5) + (DimC * 0.5)
             .NewRefY = 0
         End With
