@@ -117,9 +117,9 @@ Friend Class clsWNDHHalfRnd_Win
             dX3 = DimA : dY3 = DimB
             Using tArc As DxfArc = ArcFrom3Points(dX3, dY3, dX2, dY2, dX1, dY1)
                 With wParams
-                    .NewRadius = ArcOut.Radius
-                    .NewCenterX = ArcOut.Center.X
-                    .NewCenterY = ArcOut.Center.Y
+                    .NewRadius = tArc.Radius
+                    .NewCenterX = tArc.Center.X
+                    .NewCenterY = tArc.Center.Y
                 End With
             End Using
             Me.m_vaOuterArcInfo.Add(wParams)
