@@ -27,9 +27,9 @@ Class clsWWDblSlidePict
                 DimC = DimA * (1 / 2)
                 DXF_Anc_Ref2(llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, wAnchor)
             Case WindowTypes.wt_Slide_Non_Dr_PIC_CV                 'Picture cable vertical
-                ' This default comes from DimA, but DXF_Anc_Ref3 uses DimC as the height of anchor
-                ' 3; e.g. DimA 48 gives 36. DimD is not used in this branch.
-                If DimC = 0 Then DimC = DimA * 0.75                         'Default of mulled width if not passed
+                ' This default comes from DimB, as DXF_Anc_Ref3 uses DimC as the height of anchor
+                ' 3; e.g. DimB 48 gives 36. DimD is not used in this branch.
+                If DimC = 0 Then DimC = DimB * 0.75                         'Default of mulled width if not passed
                 DXF_Anc_Ref3(llcX, llcY, urcX, urcY, DimA, DimB, DimC, wAnchor)
             Case WindowTypes.wt_Slide_Non_Dr_PIC_Hrz                 'Picture cable horizonal
                 If DimC = 0 Then DimC = DimB * 0.5                         'Default of mulled width if not passed
