@@ -52,6 +52,8 @@ Friend Class clsRDoor3_Win
             ' to 80% of DimC.
             DimB = DimC * 0.8
         End If
+        ' A rise still over half the width is limited to exactly half of DimA.
+        If DimB < (DimC - (DimA * 0.5)) Then DimB = DimC - (DimA * 0.5)
 
         'create the anchor information
         DXF_Anc_Ref(llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, wAnchor)
