@@ -228,7 +228,11 @@ PROC_ERR:
             ' the swing line is vertical
             'we could have a 90 degree angle in first or 4th quad,
             'The 1st Quad is pi/2 and the 4th Quad is 3 pi/2
-            tP1deg = NinetyDegreesInRadians
+            If y1 < centerPointY Then
+                tP1deg = 3 * Math.PI / 2
+            Else
+                tP1deg = NinetyDegreesInRadians
+            End If
         ElseIf CompareEQ(y1, centerPointY, 0.05) Then
             If x1 < centerPointX Then
                 tP1deg = Math.PI
@@ -263,7 +267,11 @@ PROC_ERR:
             ' the swing line is vertical
             'we could have a 90 degree angle in first or 4th quad,
             'The 1st Quad is pi/2 and the 4th Quad is 3 pi/2
-            tP3deg = NinetyDegreesInRadians
+            If y2 < centerPointY Then
+                tP3deg = 3 * Math.PI / 2
+            Else
+                tP3deg = NinetyDegreesInRadians
+            End If
         ElseIf CompareEQ(y2, centerPointY, 0.05) Then
             If x2 < centerPointX Then
                 tP3deg = Math.PI
@@ -1264,7 +1272,7 @@ PROC_ERR:
                             End If
                         ElseIf Math.Abs(dPointY) <= dAEpsilon Then
                             ' Same rule on the X axis, with the roles of the two radii exchanged.
-                            If dXRad >= dYRad OrElse Math.Abs(dPointX) >= dXRad - dB / dXRad Then
+                            If dYRad >= dXRad OrElse Math.Abs(dPointX) >= dXRad - dB / dXRad Then
                                 If dPointX >= 0 Then
                                     dEPx = dXRad
                                 Else
