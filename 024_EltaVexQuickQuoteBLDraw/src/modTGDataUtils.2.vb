@@ -1520,14 +1520,13 @@ Partial Module modTGDataUtils
                             'nCount at the end of the loop, then the two nCount
                             'vertical lines were stored in the geArchArray.
                             VerL1 = GetLineEntity(anVDLOArray(nCounter))
-                            ' The same-X test that follows uses exact equality on Double, unlike
-                            ' the CompareDbl matches further down. Two lines whose X differs only
-                            ' by rounding are therefore taken as the left and right of one
-                            ' opening.
+                            ' The same-X test that follows uses CompareDbl, like the matches
+                            ' further down. Two lines whose X differs only by rounding are
+                            ' therefore taken as sharing one X.
                             VerL2 = GetLineEntity(anVDLOArray(nCounter + 1))
 
                             'GET first vertical line.
-                            If VerL1.Start.X = VerL2.Start.X Then
+                            If CompareDbl(VerL1.Start.X, VerL2.Start.X) Then
                                 'this is the vertical of arch
                                 'the two lines are the same X coord, so store 
                                 'these entities
