@@ -635,9 +635,9 @@ HandleError:
         Dim vnWidthCnt As Integer
         Dim vnWidth2Cnt As Integer
         Dim vlBotHorz As Integer
-        Dim vlTopVert As Integer
-        Dim vlLeftVert As Integer
-        Dim vlRightVert As Integer
+        Dim vlTopVert As Integer = -1
+        Dim vlLeftVert As Integer = -1
+        Dim vlRightVert As Integer = -1
         Dim vnTmp As Integer
         Dim vnMax As Integer
         Dim vaWorkDLO(,) As Integer
@@ -699,6 +699,11 @@ HandleError:
                     SwapValue(lTempY1, lTempY2)
                 End If
             End With
+
+            lEndX = lTempX1
+            lEndY = lTempY1
+            lX = lTempX2
+            lY = lTempY2
 
             'END: Get the DX of the Vert DLO
 
@@ -835,7 +840,7 @@ HandleError:
             vaWorkDLO(5, vnCnt) = CInt((lTempX1 + lEndX) / 2)
             vaWorkDLO(6, vnCnt) = CInt((lTempY1 + lTempY2) / 2)
             ' Reset so that an opening whose lines are not found holds -1 rather than the previous
-            ' opening's ids. On the first pass these four start at 0.
+            ' opening's ids. On the first pass these start at -1 from their declarations.
             vlTopVert = -1
             vlBotHorz = -1
             vlLeftVert = -1
