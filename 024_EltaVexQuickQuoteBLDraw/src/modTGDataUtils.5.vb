@@ -461,8 +461,8 @@ ErrHandler:
                     .ArcFlag = True
                 End With
 
-            ' Needs at least eight arcs, since the last bottom is vaArc(7). Openings 0 and 1 both
-            ' take vaArc(4) as Bottom.
+            ' Needs at least eight arcs, since the last bottom is vaArc(7). Opening k takes
+            ' vaArc(k + 4) as Bottom.
             Case WindowTypes.HorInArchDualSunburst
                 ReDim g_aDLOArray(3)
 
@@ -481,7 +481,7 @@ ErrHandler:
 
                 With g_aDLOArray(1)
                     .Top = vaArc(1)
-                    .Bottom = vaArc(4)
+                    .Bottom = vaArc(5)
                     .Left = vaOffset(0)
                     .Right = vaVert(0)
                     .ArcFlag = True
