@@ -270,7 +270,7 @@ ErrorHandler:
 
 		SortVertDLOLines(avVert)
 
-		g_aDLOArray = New DLOEntities(6) {New DLOEntities(), New DLOEntities(), New DLOEntities(), New DLOEntities(), New DLOEntities(), New DLOEntities(), New DLOEntities()}
+		g_aDLOArray = New DLOEntities(5) {New DLOEntities(), New DLOEntities(), New DLOEntities(), New DLOEntities(), New DLOEntities(), New DLOEntities()}
 
 		With g_aDLOArray(0)
 			.Top = avHorz(0)
