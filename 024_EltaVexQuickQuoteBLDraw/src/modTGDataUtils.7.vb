@@ -974,7 +974,7 @@ ErrHandler:
         SortHorzDLOLines(avHorz)
         SortVertDLOLines(avVert)
 
-        ReDim g_aDLOArray(7)
+        ReDim g_aDLOArray(6)
 
         For I = 0 To UBound(g_aDLOArray)
             g_aDLOArray(I) = New DLOEntities
