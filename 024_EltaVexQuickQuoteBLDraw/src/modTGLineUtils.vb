@@ -360,7 +360,7 @@ ER:
                             ProcessEntityAdd(processedEntityIndexes, EntityTop.EntityIndex, EntityBottom.EntityIndex, EntityLeft.EntityIndex, EntityRight.EntityIndex)
 
                             Exit For
-                        ElseIf CompareEQ(EntityIterator.X1, EntityReference.X1, 1 / 20) AndAlso CompareEQ(EntityIterator.Y2, EntityReference.Y1, 1 / 20) Then
+                        ElseIf CompareEQ(EntityIterator.X1, EntityReference.X1, 1 / 20) AndAlso CompareEQ(EntityIterator.Y1, EntityReference.Y2, 1 / 20) Then
 
                             EntityLeft = EntityReference
                             EntityTop = EntityIterator
@@ -374,7 +374,7 @@ ER:
                             ProcessEntityAdd(processedEntityIndexes, EntityTop.EntityIndex, EntityBottom.EntityIndex, EntityLeft.EntityIndex, EntityRight.EntityIndex)
 
                             Exit For
-                        ElseIf CompareEQ(EntityIterator.X1, EntityReference.X2, 1 / 20) AndAlso CompareEQ(EntityIterator.Y2, EntityReference.Y1, 1 / 20) Then
+                        ElseIf CompareEQ(EntityIterator.X2, EntityReference.X1, 1 / 20) AndAlso CompareEQ(EntityIterator.Y2, EntityReference.Y2, 1 / 20) Then
 
                             EntityRight = EntityReference
                             EntityTop = EntityIterator
@@ -583,10 +583,11 @@ ER:
         Dim dArcAngle As Double
         Dim dSlope As Double
 
-        ' When x is within 1/20 the angle is set to π/2 directly, which avoids dividing by a
-        ' near-zero x difference; this branch gets no quadrant adjustment.
+        ' When x is within 1/20 the angle is set to π/2, or 3π/2 for a point below the centre,
+        ' directly, which avoids dividing by a near-zero x difference.
         If CompareEQ(dCPx, dP1x, 1 / 20) Then
             dArcAngle = Math.PI / 2
+            If dP1y < dCPy Then dArcAngle = 3 * Math.PI / 2
         Else
             ' The absolute slope keeps atan within 0 to π/2; AdjustAngleToQuadrant then places it
             ' by the signs of the offsets.
