@@ -305,7 +305,7 @@ Partial Module modUtils
                             bLeftHand = True
                             g_cTGData.CreateHandle(dTGCoord, bLeftHand, True)
                         ElseIf sHand1 = "S" And sHand2 = "S" And sHand3 = "L" Then
-                            vDLOPtr = g_DLOData(1).ptr_Left
+                            vDLOPtr = g_DLOData(3).ptr_Left
                             dTGCoord = GetEntityInfoDouble(vDLOPtr, EntityInfoTypes.XValue)
                             bLeftHand = True
                             g_cTGData.CreateHandle(dTGCoord, bLeftHand, True)
