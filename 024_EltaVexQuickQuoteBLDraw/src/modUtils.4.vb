@@ -357,6 +357,7 @@ Partial Friend Module modUtils
                                             bIsArc = True
                                         Else
                                             idWidth = GetEntityInfoDouble(iiEntPtr, EntityInfoTypes.LowerLeftY_Start)
+                                            bIsArc = False
                                         End If
 
                                         iiEntPtr = oDLO.ptr_Bottom
