@@ -230,6 +230,9 @@ GetDlosToDrawInBasedOnTotalHorzRailCount_Error:
             CDirection = HandingDirections.None
 
             If bUseOriginalDLOsOnly Then
+                If iLoop > clsDat_TGDocs.m_parentAndVirtualDLOs.Length - 1 Then
+                    Return
+                End If
                 If clsDat_TGDocs.m_parentAndVirtualDLOs(iLoop).IsOriginalDLO Then
                     dLO = g_JW_DLOS(iDLONum)
                     iDLONum += 1
