@@ -131,21 +131,21 @@ Partial Module modUtils
             ResizeLine(DLOSArcs, DLOSEllipses, modEntityUtils.GetLineEntity(I), anchors, vertAnc, horzAnc, outerArcInfoList, useOffset)
         Next
 
-        ' Text is placed using the old extents, because the header is only updated after this
-        ' loop. The point is the extent span scaled, not offset from ExtMin. For example, ExtMin
-        ' (0,0) and ExtMax (100,60) give AlignmentPoint1 (45,27) and AlignmentPoint2 (55,33).
+        ' Text is placed using the new extents held in anchors(0) and anchors(1), offset from the
+        ' new minimum corner. For example, minimum (10,0) and maximum (110,60) give
+        ' AlignmentPoint1 (55,27) and AlignmentPoint2 (65,33).
         For J = 0 To g_oDXFReader.Entities.Count - 1
             Ent = g_oDXFReader.Entities(J)
 
             Select Case Ent.EntityType
                 Case "TEXT"
                     oText = CType(Ent, DxfText)
-                    oText.AlignmentPoint1 = New Point3D((g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.45, (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.45, 0)
-                    oText.AlignmentPoint2 = New Point3D((g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.55, (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.55, 0)
+                    oText.AlignmentPoint1 = New Point3D(CDbl(anchors(0).NewRefX) + (CDbl(anchors(1).NewRefX) - CDbl(anchors(0).NewRefX)) * 0.45, CDbl(anchors(0).NewRefY) + (CDbl(anchors(1).NewRefY) - CDbl(anchors(0).NewRefY)) * 0.45, 0)
+                    oText.AlignmentPoint2 = New Point3D(CDbl(anchors(0).NewRefX) + (CDbl(anchors(1).NewRefX) - CDbl(anchors(0).NewRefX)) * 0.55, CDbl(anchors(0).NewRefY) + (CDbl(anchors(1).NewRefY) - CDbl(anchors(0).NewRefY)) * 0.55, 0)
                 Case "MTEXT"
                     oMText = CType(Ent, DxfMText)
-                    oMText.InsertionPoint = New Point3D((g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.45, (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.45, 0)
-                    oMText.XAxis = New Vector3D((g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.55, (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.55, 0)
+                    oMText.InsertionPoint = New Point3D(CDbl(anchors(0).NewRefX) + (CDbl(anchors(1).NewRefX) - CDbl(anchors(0).NewRefX)) * 0.45, CDbl(anchors(0).NewRefY) + (CDbl(anchors(1).NewRefY) - CDbl(anchors(0).NewRefY)) * 0.45, 0)
+                    oMText.XAxis = New Vector3D(1, 0, 0)
             End Select
         Next
 
@@ -252,11 +252,11 @@ cleanup:
                 If (dDX1 < tol) Then dDX1 = 0
                 If (dDX2 < tol) Then dDX2 = 0
                 If (dDX1 < dDX2) Then
-                    dX = wAnchor(lIndex1).NewRefX + dDX1
+                    dX = wAnchor(lIndex1).NewRefX + (dX - wAnchor(lIndex1).RefX)
                 ElseIf (dDX1 > dDX2) Then
-                    dX = wAnchor(lIndex2).NewRefX - dDX2
+                    dX = wAnchor(lIndex2).NewRefX + (dX - wAnchor(lIndex2).RefX)
                 Else
-                    dX = wAnchor(lIndex1).NewRefX + dDX1
+                    dX = wAnchor(lIndex1).NewRefX + (dX - wAnchor(lIndex1).RefX)
                 End If
             Else
                 dSlope = (wAnchor(lIndex2).NewRefX - wAnchor(lIndex1).NewRefX) / (wAnchor(lIndex2).RefX - wAnchor(lIndex1).RefX)
@@ -338,11 +338,11 @@ WhoaNelly:
                 If (dDY1 < tol) Then dDY1 = 0
                 If (dDY2 < tol) Then dDY2 = 0
                 If (dDY1 < dDY2) Then
-                    dY = wAnchor(lIndex1).NewRefY + dDY1
+                    dY = wAnchor(lIndex1).NewRefY + (dY - wAnchor(lIndex1).RefY)
                 ElseIf (dDY1 > dDY2) Then
-                    dY = wAnchor(lIndex2).NewRefY - dDY2
+                    dY = wAnchor(lIndex2).NewRefY + (dY - wAnchor(lIndex2).RefY)
                 Else
-                    dY = wAnchor(lIndex1).NewRefY + dDY1
+                    dY = wAnchor(lIndex1).NewRefY + (dY - wAnchor(lIndex1).RefY)
                 End If
             Else
                 dSlope = (wAnchor(lIndex2).NewRefY - wAnchor(lIndex1).NewRefY) / (wAnchor(lIndex2).RefY - wAnchor(lIndex1).RefY)
