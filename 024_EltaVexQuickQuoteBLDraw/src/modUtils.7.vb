@@ -60,6 +60,7 @@ Partial Module modUtils
 
         ' Find middle angle
         dMidAngle = (dSA + dEA) / 2
+        If dEA < dSA Then dMidAngle = dMidAngle + PI
 
         ' Find coordinates for starting and ending angles
         dSARadX = dCX + dR * Cos(dSA)
@@ -102,14 +103,14 @@ Partial Module modUtils
 
         ' Check coordinate against bounding box
         If CompareLE(dX, dHighX, tolerance) AndAlso
-           CompareGE(dX, dLowX, tol) AndAlso
+           CompareGE(dX, dLowX, tolerance) AndAlso
            CompareLE(dY, dHighY, tolerance) AndAlso
-           CompareGE(dY, dLowY, tol) Then
+           CompareGE(dY, dLowY, tolerance) Then
 
             ' Check that the difference between the centerpoint
             ' and X coordinate is within one radius length
             dDistX = Abs(dCX - dX)
-            ' Upper edges use the 0.5 tolerance and lower edges use tol (0.05).
+            ' All four box edges use the 0.5 tolerance.
             If Not CompareLE(dDistX, dR, tolerance) Then
                 bFound = False
             Else
