@@ -407,7 +407,10 @@ ErrHandler:
 
             ' When no outer arc's center lies within 1.0 of this ellipse's center, the first entry
             ' supplies the new center and radii.
-            If nCt >= vaOuterArcInfo.Count Then nCt = 0
+            If nCt >= vaOuterArcInfo.Count Then
+                nCt = 0
+                dRadius = 0
+            End If
             dXR = vaOuterArcInfo(nCt).NewRadius - dRadius
             ' The same gap taken from the X radius is also taken off the outer arc's new Y radius.
             dYR = vaOuterArcInfo(nCt).NewYRadius - dRadius
