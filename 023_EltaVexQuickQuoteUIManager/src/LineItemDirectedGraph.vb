@@ -52,7 +52,8 @@ Public Class LineItemDirectedGraph
     Public Function GetNumberOfEdgesOnHighestColumn() As Double Implements ILineItemDirectedGraph.GetNumberOfEdgesOnHighestColumn
         ' The column with the largest height sum wins. On ties, OrderByDescending keeps the
         ' first path found. First throws on an empty sequence.
-        Dim vectorsToWidestMostColumn As Tuple(Of IEnumerable(Of ILineItemNodeBase), Double) = Me.GetVerticalSubGraph().GetLeafNodes().SelectMany(Function(leafNode) Me.GetPathsToNodes(leafNode)).Select(Function(p) New Tuple(Of IEnumerable(Of ILineItemNodeBase), Double)(p, p.Select(Function(node) node.LineItem.GetHeight(IMullValidationRules.MeasurementUnits.Inches)).Sum())).OrderByDescending(Function(x) x.Item2).First()
+        Dim theVerticalSubGraph As ILineItemDirectedGraph = Me.GetVerticalSubGraph()
+        Dim vectorsToWidestMostColumn As Tuple(Of IEnumerable(Of ILineItemNodeBase), Double) = theVerticalSubGraph.GetLeafNodes().SelectMany(Function(leafNode) theVerticalSubGraph.GetPathsToNodes(leafNode)).Select(Function(p) New Tuple(Of IEnumerable(Of ILineItemNodeBase), Double)(p, p.Select(Function(node) node.LineItem.GetHeight(IMullValidationRules.MeasurementUnits.Inches)).Sum())).OrderByDescending(Function(x) x.Item2).First()
         ' Joints are the nodes on the path minus one, so three stacked items give 2.
         Return vectorsToWidestMostColumn.Item1.Count() - 1
     End Function
