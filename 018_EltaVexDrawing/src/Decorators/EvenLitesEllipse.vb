@@ -221,8 +221,10 @@ Namespace Decorators
             points = ellipse.IntersectsLine(ray)
             Return New LineSegment(points(0), points(1))
          ElseIf ray.P1.Y > highestY Then
+            ' IntersectsLine gives the right crossing first; past the left side only, the ellipse
+            ' is met on the left, at points(1).
             points = ellipse.IntersectsLine(ray)
-            Return New LineSegment(points(0), Calc.LineLineIntersection(ray, rightLine, False))
+            Return New LineSegment(points(1), Calc.LineLineIntersection(ray, rightLine, False))
          ElseIf ray.P1.Y > highestY2 Then
             points = ellipse.IntersectsLine(ray)
             Return New LineSegment(points(0), Calc.LineLineIntersection(ray, leftLine, False))
