@@ -466,7 +466,7 @@ Namespace Drawings
       m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.ArcExtended, dloRectangle, New List(Of Curve)(curves), topDLOInfo))
 
       ' create bottom DLO (rectangular):
-      dloRectangle = New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, Bounds.Width - 2 * framingWidth, lineY - mullionWidth - framingWidth)
+      dloRectangle = New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + framingWidth, Bounds.Width - 2 * framingWidth, lineY - Bounds.Bottom - mullionWidth - framingWidth)
       m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, dloRectangle, bottomDLOInfo))
     End Sub
 
