@@ -165,13 +165,13 @@ Namespace Drawings
 
             ' OpeningWidth counts the frame share and half the vertical mullion. With fw 50, mw 60
             ' and a width of 600, the left glass runs from 50 to 570 when Left is 0.
-            Dim botLeftRect As New RectangleF(Me.Bounds.Left + fw, Me.Bounds.Bottom + fw, botLeftPanelInfo.OpeningWidth - fw - mw / 2, perpY - mw - fw)
+            Dim botLeftRect As New RectangleF(Me.Bounds.Left + fw, Me.Bounds.Bottom + fw, botLeftPanelInfo.OpeningWidth - fw - mw / 2, perpY - Me.Bounds.Bottom - mw - fw)
             Me.m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, botLeftRect, botLeftPanelInfo))
 
             ' The right pane starts one mullion past the left glass. With a width of 600 it runs
             ' from 630 to 1150. This meets the inner right frame only when the two OpeningWidths
             ' add up to Bounds.Width (1200 here).
-            Dim botRightRect As New RectangleF(Me.Bounds.Left + fw + botLeftRect.Width + mw, Me.Bounds.Bottom + fw, botRightPanelInfo.OpeningWidth - fw - mw / 2, perpY - mw - fw)
+            Dim botRightRect As New RectangleF(Me.Bounds.Left + fw + botLeftRect.Width + mw, Me.Bounds.Bottom + fw, botRightPanelInfo.OpeningWidth - fw - mw / 2, perpY - Me.Bounds.Bottom - mw - fw)
             Me.m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, botRightRect, botRightPanelInfo))
 
         End Sub 'CreateOpenings
