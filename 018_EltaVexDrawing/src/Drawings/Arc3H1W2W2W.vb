@@ -100,7 +100,7 @@ Namespace Drawings
             Dim rectF4 As New RectangleF(Bounds.Left + framingWidth, Bounds.Bottom + dlo4Info.OpeningHeight + mullionWidth / 2, dlo2Info.OpeningWidth - mullionWidth / 2 - framingWidth, dlo2Info.OpeningHeight - mullionWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF4, dlo2Info))
 
-            Dim rectF5 As New RectangleF(dlo2Info.OpeningWidth + mullionWidth / 2, Bounds.Bottom + dlo5Info.OpeningHeight + mullionWidth / 2, dlo3Info.OpeningWidth - mullionWidth / 2 - framingWidth, dlo3Info.OpeningHeight - mullionWidth)
+            Dim rectF5 As New RectangleF(Bounds.Left + dlo2Info.OpeningWidth + mullionWidth / 2, Bounds.Bottom + dlo5Info.OpeningHeight + mullionWidth / 2, dlo3Info.OpeningWidth - mullionWidth / 2 - framingWidth, dlo3Info.OpeningHeight - mullionWidth)
             m_dloList.Add(DrawingElement.CreateDLO(DLOTypes.Rectangle, rectF5, dlo3Info))
 
         End Sub

@@ -336,7 +336,7 @@ Namespace Drawings
             'bottom right
             Dim rectFBottomRightOpening As Geometry.RectangleF = _
                         New Geometry.RectangleF( _
-                                        dloInfoBottomLeft.OpeningWidth + mullionWidth / 2, _
+                                        Me.Bounds.Left + dloInfoBottomLeft.OpeningWidth + mullionWidth / 2, _
                                         Me.Bounds.Bottom + framingWidth, _
                                         dloInfoBottomRight.OpeningWidth - mullionWidth / 2 - framingWidth, _
                                         dloInfoBottomRight.OpeningHeight - mullionWidth / 2 - framingWidth)
@@ -354,7 +354,7 @@ Namespace Drawings
             'center right
             Dim rectFCenterRightOpening As Geometry.RectangleF = _
                         New Geometry.RectangleF( _
-                                        dloInfoCenterLeft.OpeningWidth + mullionWidth / 2, _
+                                        Me.Bounds.Left + dloInfoCenterLeft.OpeningWidth + mullionWidth / 2, _
                                         Me.Bounds.Bottom + dloInfoBottomRight.OpeningHeight + mullionWidth / 2, _
                                         dloInfoCenterRight.OpeningWidth - mullionWidth / 2 - framingWidth, _
                                         dloInfoCenterRight.OpeningHeight - mullionWidth)
