@@ -76,7 +76,7 @@ Namespace Drawings
             circleSegment = New CircleSegment(circleSegment.Center, circleSegment.Radius - framingWidth)
 
             ' top left
-            line = New LineSegment(dliLeft.OpeningWidth - mullionWidth / 2, Bounds.Bottom, dliLeft.OpeningWidth - mullionWidth / 2, Bounds.Top)
+            line = New LineSegment(Bounds.Left + dliLeft.OpeningWidth - mullionWidth / 2, Bounds.Bottom, Bounds.Left + dliLeft.OpeningWidth - mullionWidth / 2, Bounds.Top)
             Dim verticalLine As New LineSegment(Bounds.Left + framingWidth, Bounds.Bottom, Bounds.Left + framingWidth, Bounds.Top)
             ' The arched openings rest directly on the inner edge of the bottom frame.
             Dim arcSill As Double = Bounds.Bottom + framingWidth
@@ -103,11 +103,11 @@ Namespace Drawings
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.ArcExtended, dloBounds, path, dliLeft))
 
             ' do center
-            line = New LineSegment(dliLeft.OpeningWidth + dliCenter.OpeningWidth - mullionWidth / 2, Bounds.Bottom, _
-                                   dliLeft.OpeningWidth + dliCenter.OpeningWidth - mullionWidth / 2, Bounds.Top)
+            line = New LineSegment(Bounds.Left + dliLeft.OpeningWidth + dliCenter.OpeningWidth - mullionWidth / 2, Bounds.Bottom, _
+                                   Bounds.Left + dliLeft.OpeningWidth + dliCenter.OpeningWidth - mullionWidth / 2, Bounds.Top)
             ' The center opening's left edge is the right side of the mullion that the left
             ' opening ends against.
-            verticalLine = New LineSegment(dliLeft.OpeningWidth + mullionWidth / 2, Bounds.Bottom, dliLeft.OpeningWidth + mullionWidth / 2, Bounds.Top)
+            verticalLine = New LineSegment(Bounds.Left + dliLeft.OpeningWidth + mullionWidth / 2, Bounds.Bottom, Bounds.Left + dliLeft.OpeningWidth + mullionWidth / 2, Bounds.Top)
             arcSill = Bounds.Bottom + framingWidth
             horizontalLine = New LineSegment(Bounds.Left, arcSill, Bounds.Right, arcSill)
             framedPoints = New PointF(3) {}
@@ -128,9 +128,9 @@ Namespace Drawings
 
             ' top right
             line = New LineSegment(Bounds.Right - framingWidth, Bounds.Bottom, Bounds.Right - framingWidth, Bounds.Top)
-            ' The right opening starts half a mullion past the sum of the left and center widths.
-            verticalLine = New LineSegment(dliLeft.OpeningWidth + dliCenter.OpeningWidth + mullionWidth / 2, Bounds.Bottom, _
-                 dliLeft.OpeningWidth + dliCenter.OpeningWidth + mullionWidth / 2, Bounds.Top)
+            ' The right opening starts half a mullion past the left and center widths from Bounds.Left.
+            verticalLine = New LineSegment(Bounds.Left + dliLeft.OpeningWidth + dliCenter.OpeningWidth + mullionWidth / 2, Bounds.Bottom, _
+                 Bounds.Left + dliLeft.OpeningWidth + dliCenter.OpeningWidth + mullionWidth / 2, Bounds.Top)
             arcSill = Bounds.Bottom + framingWidth
             horizontalLine = New LineSegment(Bounds.Left, arcSill, Bounds.Right, arcSill)
 
@@ -261,7 +261,7 @@ Namespace Drawings
 
 
             ' Upper left
-            line = New LineSegment(dliUpperLeft.OpeningWidth - mullionWidth / 2, Bounds.Bottom, dliUpperLeft.OpeningWidth - mullionWidth / 2, Bounds.Top)
+            line = New LineSegment(Bounds.Left + dliUpperLeft.OpeningWidth - mullionWidth / 2, Bounds.Bottom, Bounds.Left + dliUpperLeft.OpeningWidth - mullionWidth / 2, Bounds.Top)
             Dim verticalLine As New LineSegment(Bounds.Left + framingWidth, Bounds.Bottom, Bounds.Left + framingWidth, Bounds.Top)
             ' The upper openings sit above the horizontal mullion, so each sill is its lower
             ' opening's height plus half a mullion. A lower height of 40 and a mullion of 2 put
@@ -287,7 +287,7 @@ Namespace Drawings
 
             ' upper center
             line = New LineSegment(Bounds.Right - dliUpperRight.OpeningWidth - mullionWidth / 2, Bounds.Bottom, Bounds.Right - dliUpperRight.OpeningWidth - mullionWidth / 2, Bounds.Top)
-            verticalLine = New LineSegment(dliUpperLeft.OpeningWidth + mullionWidth / 2, Bounds.Bottom, dliUpperLeft.OpeningWidth + mullionWidth / 2, Bounds.Top)
+            verticalLine = New LineSegment(Bounds.Left + dliUpperLeft.OpeningWidth + mullionWidth / 2, Bounds.Bottom, Bounds.Left + dliUpperLeft.OpeningWidth + mullionWidth / 2, Bounds.Top)
             arcSill = dliLowerCenter.OpeningHeight + mullionWidth / 2
             horizontalLine = New LineSegment(Bounds.Left, arcSill, Bounds.Right, arcSill)
             framedPoints = New PointF(3) {}
@@ -341,7 +341,7 @@ Namespace Drawings
             dloBounds = New RectangleF(x, y, openingWidth, openingHeight)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBounds, dliLowerLeft))
 
-            x = dliLowerLeft.OpeningWidth + (mullionWidth / 2)
+            x = Bounds.Left + dliLowerLeft.OpeningWidth + (mullionWidth / 2)
             ' The center opening has a mullion half on each side, so it loses one full mullion
             ' width.
             openingWidth = dliLowerCenter.OpeningWidth - mullionWidth
@@ -349,7 +349,7 @@ Namespace Drawings
             dloBounds = New RectangleF(x, y, openingWidth, openingHeight)
             m_dloList.Add(DrawingElement.CreateDLO(DLO.DLOTypes.Rectangle, dloBounds, dliLowerCenter))
 
-            x = dliLowerLeft.OpeningWidth + dliLowerCenter.OpeningWidth + (mullionWidth / 2)
+            x = Bounds.Left + dliLowerLeft.OpeningWidth + dliLowerCenter.OpeningWidth + (mullionWidth / 2)
             openingWidth = dliLowerRight.OpeningWidth - (mullionWidth / 2) - framingWidth
             openingHeight = dliLowerRight.OpeningHeight - (mullionWidth / 2) - framingWidth
             dloBounds = New RectangleF(x, y, openingWidth, openingHeight)
