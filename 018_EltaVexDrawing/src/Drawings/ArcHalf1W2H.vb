@@ -117,9 +117,9 @@ Namespace Drawings
 				intersects(1) = temp
 			End If
 
-			' Half the chord is the distance from either point to the center line: hits at x 4 and
-			' 56 give 26.
-			Dim topDLOFrame As New RectangleF(innerPoints(0).X, innerPoints(2).Y, (intersects(1).X - intersects(0).X) / 2, Bounds.Top - framingWidth - mullBuffer)
+			' Half the chord is the distance from either point to the center line, the unit's edge;
+			' less the frame it is the glass width: hits at x 4 and 56 with a frame of 3 give 23.
+			Dim topDLOFrame As New RectangleF(innerPoints(0).X, innerPoints(2).Y, (intersects(1).X - intersects(0).X) / 2 - framingWidth, Bounds.Top - framingWidth - mullBuffer)
 
 			' Create the DLO rectangle and build the rectangle curve for the DLO.
 			Dim topDLOPath As New List(Of Curve)(New Curve() {New CircleSegment(innerPoints(0), innerPoints(1), innerArc.Radius, True), _

@@ -128,15 +128,15 @@ Friend NotInheritable Class ArcHalf2H1W2W
             CirclePoints(2) = New PointF(Bounds.Left + FrameWidth, CirclePoints(1).Y)
         End If
 
-        ' Order the intersections left to right. Half their gap is the arched light's rectangle
-        ' width. Example: X 10 and 90 give 40.
+        ' Order the intersections left to right. Half their gap less the frame is the arched
+        ' light's rectangle width. Example: X 10 and 90 with a frame of 3 give 37.
         If (p(0).X > p(1).X) Then
             c1 = p(0)
             p(0) = p(1)
             p(1) = c1
         End If
 
-        TopRect = New RectangleF(CirclePoints(0).X, CirclePoints(2).Y, (p(1).X - p(0).X) / 2.0!, Bounds.Top - FrameWidth - x)
+        TopRect = New RectangleF(CirclePoints(0).X, CirclePoints(2).Y, (p(1).X - p(0).X) / 2.0! - FrameWidth, Bounds.Top - FrameWidth - x)
         Dim c(2) As Curve
 
         ' In both branches point 0 is left of point 1, so the arc always runs left to right.

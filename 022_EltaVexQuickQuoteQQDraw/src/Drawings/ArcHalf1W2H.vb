@@ -126,9 +126,9 @@ Namespace Drawings
                 points(0) = points(1)
                 points(1) = point
             End If
-            ' The width is half the distance between the two intersections, not the span between
-            ' the vertices. The height runs from midY to the inner top.
-            Dim topShape As New RectangleF(verticies(0).X, verticies(2).Y, (points(1).X - points(0).X) / 2, Bounds.Top - framingWidth - midY)
+            ' The width is half the distance between the two intersections less the frame, not the
+            ' span between the vertices. The height runs from midY to the inner top.
+            Dim topShape As New RectangleF(verticies(0).X, verticies(2).Y, (points(1).X - points(0).X) / 2 - framingWidth, Bounds.Top - framingWidth - midY)
             Dim topCurves(2) As Curve
             ' Arc, leg and split edge are joined end to end, giving a closed path.
             topCurves(0) = New CircleSegment(verticies(0), verticies(1), arc2.Radius, True)
