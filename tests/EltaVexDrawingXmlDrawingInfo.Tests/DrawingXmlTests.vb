@@ -62,4 +62,23 @@ Public Class DrawingXmlTests
         Assert.Equal(EltaVex.Drawing.Drawings.DrawingOptions.InternalVerticalLines Or EltaVex.Drawing.Drawings.DrawingOptions.InternalHorizontalLines, info.DrawingOptions)
         Assert.Equal(36.0, info.Width)
     End Sub
+    <Fact>
+    Public Sub UpperRowWithoutFirstMullStaysInsideTheFrame()
+        ' Four upper openings of 10 in a 40-wide unit, framing 2: with DoNotDrawFirstMull they meet
+        ' at 10, 20 and 30 and the last ends on the inner frame at 38, as the lower row does.
+        Dim dlo = Function(pos As String, w As Integer) "<dlo><position>" & pos & "</position><openingWidth>" & w & "</openingWidth><openingHeight>24</openingHeight><barType>None</barType><directionType>None</directionType><measurementUnits>inch</measurementUnits></dlo>"
+        Dim xml As String = "<?xml version=""1.0"" encoding=""utf-8""?><drawing xmlns=""http://www.drawings.example/2004/QQDraw"">" &
+            "<drawingClass>rectangle-2h-4w-3w</drawingClass><drawingOptions>DoNotDrawFirstMull</drawingOptions><width>40</width><height>48</height>" &
+            "<framingWidth>2</framingWidth><mullionWidth>1</mullionWidth><measurementUnits>inch</measurementUnits><dloList>" &
+            dlo("LowerLeft", 12) & dlo("LowerCenter", 16) & dlo("LowerRight", 12) &
+            dlo("UpperLeft", 10) & dlo("UpperCenterLeft", 10) & dlo("UpperCenterRight", 10) & dlo("UpperRight", 10) & "</dloList></drawing>"
+        Using box As New System.Windows.Forms.PictureBox With {.Width = 300, .Height = 200}
+            Assert.True(EltaVex.QuickQuote.UIManager.QQDrawFunctions.DrawXmlToPictureBox(box, xml))
+
+            Dim picture As System.Drawing.Bitmap = DirectCast(box.Image, System.Drawing.Bitmap)
+            Dim drawn = Function(inchX As Double, inchY As Double) picture.GetPixel(CInt(inchX * 200 / 48), CInt(200 - inchY * 200 / 48)).A <> 0
+            Assert.True(drawn(20, 36)) : Assert.True(drawn(30, 36))
+            Assert.False(drawn(33, 36))
+        End Using
+    End Sub
 End Class

@@ -75,8 +75,8 @@ Namespace Drawings
             Me.m_mullionWidth = componentInfo.MullionWidth
 
             Dim mullWidth As Double
-            ' With DoNotDrawFirstMull set, mullWidth is zero and closes the gaps that use it. The
-            ' upper row spaces its openings by m_mullionWidth either way.
+            ' With DoNotDrawFirstMull set, mullWidth is zero and closes the vertical mullion gaps
+            ' in both rows.
             If ((componentInfo.DrawingOptions And DrawingOptions.DoNotDrawFirstMull) = DrawingOptions.None) Then
                 mullWidth = Me.m_mullionWidth
             Else
@@ -122,22 +122,22 @@ Namespace Drawings
                 UpperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
 
             ' The upper row is aligned on the upper-left opening, which sits one mullion above the
-            ' lower row's top edge. Each following opening starts one m_mullionWidth right of its
+            ' lower row's top edge. Each following opening starts one mullWidth right of its
             ' neighbour.
             Dim upperCenterLeftBounds As RectangleF = New RectangleF( _
-                upperLeftBounds.Right + m_mullionWidth, _
+                upperLeftBounds.Right + mullWidth, _
                 upperLeftBounds.Bottom, _
                 UpperCenterLeftInfo.OpeningWidth - mullWidth, _
                 UpperCenterLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
 
             Dim upperCenterRightBounds As RectangleF = New RectangleF( _
-                upperCenterLeftBounds.Right + m_mullionWidth, _
+                upperCenterLeftBounds.Right + mullWidth, _
                 upperLeftBounds.Bottom, _
                 UpperCenterRightInfo.OpeningWidth - mullWidth, _
                 UpperCenterRightInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
 
             Dim upperRightBounds As RectangleF = New RectangleF( _
-                upperCenterRightBounds.Right + m_mullionWidth, _
+                upperCenterRightBounds.Right + mullWidth, _
                 upperLeftBounds.Bottom, _
                 UpperRightInfo.OpeningWidth - mullWidth * 0.5 - m_framingWidth, _
                 UpperRightInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
