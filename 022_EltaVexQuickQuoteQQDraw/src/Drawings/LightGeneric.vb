@@ -188,7 +188,7 @@ Namespace Drawings
             ' centerPoint.
             Dim centerCurves As Curves = Figure.CreateConstantWidthBorder(centerSashBorder, centerPoint, framingWidth)
 
-            Dim centerRect As RectangleF = New RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - framingWidth - lowerLeftDLOInfo.OpeningHeight - mullionWidth / 2.0F)
+            Dim centerRect As RectangleF = New RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - Me.Bounds.Bottom - framingWidth - lowerLeftDLOInfo.OpeningHeight - mullionWidth / 2.0F)
             Me.dloList.Add(DrawingElement.CreateDLO(DLOType.Polygon, centerRect, centerCurves, upperDLOInfo))
 
             ' Both lower lights lose one frame width and half a mullion from their opening width
@@ -293,7 +293,7 @@ Namespace Drawings
             Dim centerCurves As Curves = Figure.CreateConstantWidthBorder(centerSashBorder, centerPoint, framingWidth)
 
             ' The upper light's height leaves out both lower openings and half a mullion.
-            Dim centerRect As RectangleF = New RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - framingWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2.0F)
+            Dim centerRect As RectangleF = New RectangleF(vertices(0).X + framingWidth, vertices(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - Me.Bounds.Bottom - framingWidth - bottomDLOInfo.OpeningHeight - centerDLOInfo.OpeningHeight - mullionWidth / 2.0F)
             Me.dloList.Add(DrawingElement.CreateDLO(DLOType.Polygon, centerRect, centerCurves, topCenterDLOInfo))
 
             ' The bottom light spans the full width inside the frame. Its height loses one frame

@@ -344,7 +344,7 @@ Friend NotInheritable Class Rakehead2H1W2W
 
         Dim topFramingBorder As Curves = Figure.CreateConstantWidthBorder(bottomBoundary, center, framingWidth)
 
-        Dim topMullionRectangle As New RectangleF(bottomBoundaryPoints(0).X + framingWidth, bottomBoundaryPoints(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - framingWidth - bottomLeftInfo.OpeningHeight - mullionWidth / 2)
+        Dim topMullionRectangle As New RectangleF(bottomBoundaryPoints(0).X + framingWidth, bottomBoundaryPoints(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - Me.Bounds.Bottom - framingWidth - bottomLeftInfo.OpeningHeight - mullionWidth / 2)
         dloList.Add(DrawingElement.CreateDLO(DLOType.Polygon, topMullionRectangle, topFramingBorder, topInfo))
 
         ' The lite width and height lose one framing width on the outer side and half a mullion on
@@ -486,7 +486,7 @@ Friend NotInheritable Class Rakehead1W3H
 
         Dim topFramingBorder As Curves = Figure.CreateConstantWidthBorder(bottomBoundary, center, framingWidth)
 
-        Dim topMullionRectangle As New RectangleF(bottomBoundaryPoints(0).X + framingWidth, bottomBoundaryPoints(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - framingWidth - bottomInfo.OpeningHeight - centerInfo.OpeningHeight - mullionWidth / 2)
+        Dim topMullionRectangle As New RectangleF(bottomBoundaryPoints(0).X + framingWidth, bottomBoundaryPoints(0).Y + framingWidth, Me.Bounds.Width - framingWidth * 2, Me.Bounds.Top - Me.Bounds.Bottom - framingWidth - bottomInfo.OpeningHeight - centerInfo.OpeningHeight - mullionWidth / 2)
         dloList.Add(DrawingElement.CreateDLO(DLOType.Polygon, topMullionRectangle, topFramingBorder, topInfo))
 
         ' The bottom lite spans the full inner width. Its height is reduced by the frame below and
