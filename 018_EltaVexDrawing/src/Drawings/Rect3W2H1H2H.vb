@@ -74,8 +74,8 @@ Friend NotInheritable Class Rect3W2H1H2H
     ' For example, opening height 40, mullion 2 and frame 3 give 40 - 1 - 3 = 36.
     Dim lowerLeftRect As New RectangleF(Bounds.Left + m_framingWidth, Bounds.Bottom + m_framingWidth, lowerLeftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, lowerLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
     Dim lowerRightRect As RectangleF
-    ' The width comes from lowerLeftInfo, so both left openings get the same width.
-    Dim upperLeftRect As New RectangleF(lowerLeftRect.Left, lowerLeftRect.Top + m_mullionWidth, lowerLeftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, upperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+    ' The width comes from upperLeftInfo, the opening's own entry.
+    Dim upperLeftRect As New RectangleF(lowerLeftRect.Left, lowerLeftRect.Top + m_mullionWidth, upperLeftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, upperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
     ' The center loses a whole mullion in width, half on each side, and a frame width at both ends
     ' in height. For example, 30 - 2 = 28 and 60 - 2 * 3 = 54.
     centerRect = New RectangleF(lowerLeftRect.Right + m_mullionWidth, lowerLeftRect.Bottom, centerInfo.OpeningWidth - m_mullionWidth, centerInfo.OpeningHeight - 2.0 * m_framingWidth)

@@ -75,9 +75,9 @@ Friend NotInheritable Class Rect3W3H1H1H
     ' frame width. For example, opening height 20 and mullion 2 give 18.
     leftRect = New RectangleF(lowerLeftRect.Left, lowerLeftRect.Top + m_mullionWidth, leftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, leftInfo.OpeningHeight - m_mullionWidth)
     Dim rightRect As RectangleF
-    ' The width comes from lowerLeftInfo. The Y is taken from leftRect, so leftRect must be
+    ' The width comes from upperLeftInfo. The Y is taken from leftRect, so leftRect must be
     ' computed first.
-    Dim upperLeftRect As New RectangleF(lowerLeftRect.Left, leftRect.Top + m_mullionWidth, lowerLeftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, upperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+    Dim upperLeftRect As New RectangleF(lowerLeftRect.Left, leftRect.Top + m_mullionWidth, upperLeftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, upperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
     ' The center starts one mullion past lowerLeftRect.Right. Its height loses the frame width at
     ' both ends.
     centerRect = New RectangleF(lowerLeftRect.Right + m_mullionWidth, lowerLeftRect.Bottom, centerInfo.OpeningWidth - m_mullionWidth, centerInfo.OpeningHeight - 2.0 * m_framingWidth)

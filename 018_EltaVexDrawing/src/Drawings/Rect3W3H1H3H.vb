@@ -77,9 +77,8 @@ Friend NotInheritable Class Rect3W3H1H3H
     ' 18.
     leftRect = New RectangleF(lowerLeftRect.Left, lowerLeftRect.Top + m_mullionWidth, leftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, leftInfo.OpeningHeight - m_mullionWidth)
     Dim lowerRightRect, rightRect As RectangleF
-    ' The width comes from lowerLeftInfo, so the upper and lower left openings match. The Y
-    ' depends on leftRect.
-    Dim upperLeftRect As New RectangleF(lowerLeftRect.Left, leftRect.Top + m_mullionWidth, lowerLeftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, upperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
+    ' The width comes from upperLeftInfo. The Y depends on leftRect.
+    Dim upperLeftRect As New RectangleF(lowerLeftRect.Left, leftRect.Top + m_mullionWidth, upperLeftInfo.OpeningWidth - 0.5 * m_mullionWidth - m_framingWidth, upperLeftInfo.OpeningHeight - 0.5 * m_mullionWidth - m_framingWidth)
     ' For example, a center opening width of 30 with mullion 2 gives 28, and a height of 60 with
     ' frame 3 gives 54.
     centerRect = New RectangleF(lowerLeftRect.Right + m_mullionWidth, lowerLeftRect.Bottom, centerInfo.OpeningWidth - m_mullionWidth, centerInfo.OpeningHeight - 2.0 * m_framingWidth)

@@ -427,7 +427,7 @@ Namespace Drawings
             ' mullion and the frame.
             Dim dloLeftTopRect As Geometry.RectangleF = New Geometry.RectangleF(dloLeftRect.Left, _
                                                         dloLeftRect.Top + mullionWidth, _
-                                                        dloLeftInfo.OpeningWidth - (0.5D * mullionWidth) - framingWidth, _
+                                                        dloLeftTopInfo.OpeningWidth - (0.5D * mullionWidth) - framingWidth, _
                                                         dloLeftTopInfo.OpeningHeight - (0.5D * mullionWidth) - framingWidth)
             ' The center pane spans the full height, so it loses two frame widths. Its width loses
             ' one full mullion.
