@@ -104,7 +104,7 @@ Namespace Drawings
                 innerTriangle = Figure.CreatePolygon(points)
 
                 'setup the bounds based on the shoulder height and framing width.
-                Dim topBounds As New RectangleF(verticies(0).X + framingWidth, verticies(0).Y + framingWidth, Me.Bounds.Width - (framingWidth * 2), Me.Bounds.Top - bottomLeftY)
+                Dim topBounds As New RectangleF(verticies(0).X + framingWidth, verticies(0).Y, Me.Bounds.Width - (framingWidth * 2), Me.Bounds.Top - bottomLeftY)
 
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Polygon, topBounds, innerTriangle, dloInfoTopTriangle))
 
@@ -139,7 +139,7 @@ Namespace Drawings
                 innerTriangle = Figure.CreatePolygon(points)
 
                 'setup the bounds based on the shoulder height and framing width.
-                Dim topBounds As New RectangleF(verticies(0).X + framingWidth, verticies(0).Y + framingWidth, Me.Bounds.Width - (framingWidth * 2), Me.Bounds.Top - bottomLeftY)
+                Dim topBounds As New RectangleF(verticies(0).X + framingWidth, verticies(0).Y, Me.Bounds.Width - (framingWidth * 2), Me.Bounds.Top - bottomLeftY)
 
                 Me.dloList.Add(DrawingElement.CreateDLO(DLO.DLOType.Polygon, topBounds, innerTriangle, dloInfoTopTriangle))
 
