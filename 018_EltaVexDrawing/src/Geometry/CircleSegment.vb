@@ -161,9 +161,8 @@ Namespace Geometry
 
         Public Function ParameterToPoint(ByVal param As Double) As PointF
 
-            ' Cos and sin are rounded to two decimals before scaling, so each coordinate can be
-            ' off by up to 0.005 × radius, about 1 unit at radius 200.
-            Return New PointF(Me.m_radius * Math.Round(Math.Cos(param), 2) + Me.m_center.X, Me.m_radius * Math.Round(Math.Sin(param), 2) + Me.m_center.Y)
+            ' Cos and sin are scaled by the radius unrounded, so the point stays on the circle.
+            Return New PointF(Me.m_radius * Math.Cos(param) + Me.m_center.X, Me.m_radius * Math.Sin(param) + Me.m_center.Y)
 
         End Function
 
