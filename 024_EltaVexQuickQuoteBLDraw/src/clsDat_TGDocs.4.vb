@@ -214,7 +214,7 @@ ERROR_HANDLER:
 
 			lIndex = g_oDXFReader.Entities.IndexOf(TmpArc)
 
-			If lIndex > 0 Then
+			If lIndex >= 0 Then
 				g_bUpdate = True
 				CreateArcFrom2PointsAndCP = lIndex
 			Else
@@ -267,7 +267,7 @@ ERROR_HANDLER:
 
 			lIndex = g_oDXFReader.Entities.IndexOf(TmpArc)
 
-			If lIndex > 0 Then
+			If lIndex >= 0 Then
 				g_bUpdate = True
 				CreateArcFrom3Points = lIndex
 			Else
