@@ -7,7 +7,7 @@ Option Explicit On
 Friend Class clsNW_DHFlats1624
 	Inherits clsBase_Window
 
-	Const MOD_NAME As String = "[clsNW_DHFlats1624"
+	Const MOD_NAME As String = "[clsNW_DHFlats1624."
 
 	Public Sub New()
 		MyBase.New()

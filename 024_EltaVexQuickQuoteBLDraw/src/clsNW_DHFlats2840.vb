@@ -7,7 +7,7 @@ Option Explicit On
 Friend Class clsNW_DHFlats2840
 	Inherits clsBase_Window
 
-	Const MOD_NAME As String = "[clsNW_DHFlats2840"
+	Const MOD_NAME As String = "[clsNW_DHFlats2840."
 
 	Public Sub New()
 		MyBase.New()

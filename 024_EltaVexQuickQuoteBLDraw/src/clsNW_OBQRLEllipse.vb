@@ -13,7 +13,7 @@ Imports WW.Math
 Friend Class clsNW_OBQRLEllipse
     Inherits clsBase_Window
 
-    Private Const MOD_NAME As String = "[clsNW_OBQRLEllipse.cls"
+    Private Const MOD_NAME As String = "[clsNW_OBQRLEllipse.cls."
 
     Private m_vaOuterArcInfo As List(Of OuterArcInfo)
 

@@ -12,7 +12,7 @@ Imports WW.Math
 Friend Class clsNW_OBQRREllipse
     Inherits clsBase_Window
 
-    Private Const MOD_NAME As String = "[clsNW_OBQRREllipse.cls"
+    Private Const MOD_NAME As String = "[clsNW_OBQRREllipse.cls."
 
     Private m_vaOuterArcInfo As List(Of OuterArcInfo)
 

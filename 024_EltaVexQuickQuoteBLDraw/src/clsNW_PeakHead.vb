@@ -15,7 +15,7 @@ Friend Class clsNW_PeakHead
 
 #Region "Constants"
 
-    Private Const MOD_NAME As String = "[clsNW_PeakHead.cls"
+    Private Const MOD_NAME As String = "[clsNW_PeakHead.cls."
     ''' <summary>
     ''' ANC_WIDTH is the tolerance for FindOutsideLine and for the wider sloped-line tests below.
     ''' </summary>
@@ -152,7 +152,7 @@ Friend Class clsNW_PeakHead
         Exit Sub
 ErrorHandler:
         ' Errors raised with source "BLDraw" are tagged with this routine, e.g.
-        ' "[clsNW_PeakHead.clsDXF_Anc_Ref]". Any other source is passed up unchanged, so the
+        ' "[clsNW_PeakHead.cls.DXF_Anc_Ref]". Any other source is passed up unchanged, so the
         ' innermost location survives.
         Dim ErrorMsg As String = If(Err.Source = "BLDraw", MOD_NAME & "DXF_Anc_Ref]", Err.Source)
 

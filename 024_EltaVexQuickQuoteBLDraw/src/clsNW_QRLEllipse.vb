@@ -150,7 +150,7 @@ DXF_ErrorHandler:
         ' Errors tagged "BLDraw" get this routine as their source. Other errors keep their own
         ' source, and the number and description stay unchanged.
         If Err.Source = "BLDraw" Then
-            sSource = "[clsNW_QRLEllipse.clsDXF_Anc_Ref]"
+            sSource = "[clsNW_QRLEllipse.cls.DXF_Anc_Ref]"
         Else
             sSource = Err.Source
         End If

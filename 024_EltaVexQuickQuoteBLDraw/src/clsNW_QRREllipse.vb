@@ -149,7 +149,7 @@ DXF_ErrorHandler:
         ' Errors tagged "BLDraw" get this routine as their source. Other errors keep their own,
         ' with number and description unchanged.
         If Err.Source = "BLDraw" Then
-            sSource = "[clsNW_QRREllipse.clsDXF_Anc_Ref]"
+            sSource = "[clsNW_QRREllipse.cls.DXF_Anc_Ref]"
         Else
             sSource = Err.Source
         End If

@@ -14,7 +14,7 @@ Friend Class clsSW_DHReg_Win
     'Handle         = no
     'Dynamic        = yes
 
-    Private Const MOD_NAME As String = "[clsSW_DHReg_Win"
+    Private Const MOD_NAME As String = "[clsSW_DHReg_Win."
 
     Public Overrides Sub Resize(llcX As Double, llcY As Double,
                                 urcX As Double, urcY As Double,
