@@ -343,7 +343,7 @@ ErrHandler:
                             'determine dTheta1 for lines that connect the two points (i.e., if pic is side.rake_topright either min or max)
                             dTheta1 = Math.Atan((wAnchor(1).RefX - wAnchor(0).RefX) / (wAnchor(2).RefY - wAnchor(0).RefY))
                             'determine dTheta2 for lines that connect the two points
-                            If CompareEQ(wAnchor(1).NewRefY, wAnchor(2).NewRefY, 0.05) = True Then
+                            If CompareEQ(wAnchor(0).NewRefY, wAnchor(2).NewRefY, 0.05) = True Then
                                 dTheta2 = 0  '(second perceived error)
                             Else 'second perceived error
                                 dTheta2 = Math.Atan((wAnchor(1).NewRefX - wAnchor(0).NewRefX) / (wAnchor(2).NewRefY - wAnchor(0).NewRefY))
