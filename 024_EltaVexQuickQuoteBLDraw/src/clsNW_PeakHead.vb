@@ -57,24 +57,22 @@ Friend Class clsNW_PeakHead
             Select Case eEnt.EntityType
                 Case "TEXT"
                     Dim eTxt As WW.Cad.Model.Entities.DxfText = eEnt
-                    ' Labels are placed at 45% and 55% of the extents as loaded, measured from the
-                    ' origin. This loop must therefore run before the extents are reset below. For
-                    ' extents 0..40 by 0..60, the points are (18, 27) and (22, 33).
+                    ' Labels are placed at 45% and 55% of the new extents, from anchor 0 to
+                    ' anchor 1, measured from anchor 0. For new extents 0..40 by 0..60, the points
+                    ' are (18, 27) and (22, 33).
                     eTxt.AlignmentPoint1 = New Point3D(
-                    (g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.45,
-                    (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.45, 0)
+                    tAnc(0).NewRefX + (tAnc(1).NewRefX - tAnc(0).NewRefX) * 0.45,
+                    tAnc(0).NewRefY + (tAnc(1).NewRefY - tAnc(0).NewRefY) * 0.45, 0)
                     eTxt.AlignmentPoint2 = New Point3D(
-                    (g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.55,
-                    (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.55, 0)
+                    tAnc(0).NewRefX + (tAnc(1).NewRefX - tAnc(0).NewRefX) * 0.55,
+                    tAnc(0).NewRefY + (tAnc(1).NewRefY - tAnc(0).NewRefY) * 0.55, 0)
 
                 Case "MTEXT"
                     Dim eTxt As WW.Cad.Model.Entities.DxfMText = eEnt
                     eTxt.InsertionPoint = New Point3D(
-                    (g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.45,
-                    (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.45, 0)
-                    eTxt.XAxis = New Vector3D(
-                    (g_oDXFReader.Header.ExtMax.X - g_oDXFReader.Header.ExtMin.X) * 0.55,
-                    (g_oDXFReader.Header.ExtMax.Y - g_oDXFReader.Header.ExtMin.Y) * 0.55, 0)
+                    tAnc(0).NewRefX + (tAnc(1).NewRefX - tAnc(0).NewRefX) * 0.45,
+                    tAnc(0).NewRefY + (tAnc(1).NewRefY - tAnc(0).NewRefY) * 0.45, 0)
+                    eTxt.XAxis = New Vector3D(1, 0, 0)
 
             End Select
         Next p
