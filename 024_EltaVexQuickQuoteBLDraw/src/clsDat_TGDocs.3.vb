@@ -539,9 +539,9 @@ derp:
                     'This activity in the Draw (clicking the TAG button more than one time repeatedly) results in barway coordinates re-appearing in the DRAW object causing Barway spread across the entire screen. Resolved this issue by checking whether the file is a Temp file or not,only if its not a temp file, we can create the new draw for the barway.
                     If g_bSizeChange = True OrElse Not objnew.FileSaveName.EndsWith("TMP", StringComparison.OrdinalIgnoreCase) Then
                         If g_bShowSectional = False Then
-                            ' This holds unless BarType contains both "Special" and "UnEven",
-                            ' ignoring case. Only that combination takes the Else branch.
-                            If 0 = InStr(1, objnew.BarType, "Special", CompareMethod.Text) OrElse 0 = InStr(1, objnew.BarType, "UnEven", CompareMethod.Text) Then
+                            ' This holds unless BarType contains "Special" or "UnEven", ignoring case.
+                            ' Either word takes the Else branch, which resizes without deleting the bars.
+                            If 0 = InStr(1, objnew.BarType, "Special", CompareMethod.Text) AndAlso 0 = InStr(1, objnew.BarType, "UnEven", CompareMethod.Text) Then
                                 If g_bBarWork Then
                                     'Delete barway during resize
                                     DeleteBar(False, -1)
