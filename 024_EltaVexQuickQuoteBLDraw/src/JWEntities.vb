@@ -246,7 +246,7 @@ Public Class JWDlo
             Select Case True
                 Case RightMostLine.X1 > RightMostLine.X2
                     x2 = RightMostLine.X1
-                Case RightMostLine.X2 > RightMostLine.X1
+                Case Else
                     x2 = RightMostLine.X2
             End Select
 
