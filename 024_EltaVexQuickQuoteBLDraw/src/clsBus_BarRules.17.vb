@@ -126,8 +126,8 @@ ErrHandle:
 
         dBarSize = RndDbl(g_dCurrentBarSize / 2, 3)
         If offset Then
-            BarAdjust = m_Bar_Adjust
             If m_Bar_Adjust = 0 Then m_Bar_Adjust = 2#
+            BarAdjust = m_Bar_Adjust
         Else
             BarAdjust = 0.0#
         End If
@@ -174,8 +174,8 @@ ErrHandle:
 
         dBarSize = RndDbl(g_dCurrentBarSize / 2, 3)
         If offset Then
-            BarAdjust = m_Bar_Adjust
             If m_Bar_Adjust = 0 Then m_Bar_Adjust = 2#
+            BarAdjust = m_Bar_Adjust
         Else
             BarAdjust = 0.0#
         End If
@@ -229,8 +229,8 @@ ErrHandle:
 
         dBarSize = RndDbl(g_dCurrentBarSize / 2, 3)
         If offset Then
-            BarAdjust = m_Bar_Adjust
             If m_Bar_Adjust = 0 Then m_Bar_Adjust = 2#
+            BarAdjust = m_Bar_Adjust
         Else
             BarAdjust = 0.0#
         End If

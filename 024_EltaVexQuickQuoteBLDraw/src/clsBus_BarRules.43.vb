@@ -154,11 +154,9 @@ ERROR_DloWiderThanTall:
         dBarDrop = modMathUtils.RndDbl(g_dCurrentBarSize / 2, 3)
 
         If offset Then
-            ' The caller's adjust value is read before the default is applied, so when it is still
-            ' 0 this call spaces with 0 and only later calls get 2.
-            dVal = m_Bar_Adjust
             If m_Bar_Adjust = 0 Then _
                m_Bar_Adjust = 2
+            dVal = m_Bar_Adjust
         Else
             dVal = 0
         End If
