@@ -420,11 +420,15 @@ ErrHandler:
             ' Ends whose Y values are within tol are made equal, so a flat chord stays flat when
             ' the angles are computed.
             If CompareEQ(dStartY, dEndY, tol) Then dEndY = dStartY
-            ' A start point straight above the center gets π/2. One level with the center gets π
-            ' on the left and 0 on the right. These cases avoid dividing by a zero X difference
-            ' below.
+            ' A start point straight above the center gets π/2, straight below it 3π/2. One level
+            ' with the center gets π on the left and 0 on the right. These cases avoid dividing by a
+            ' zero X difference below.
             If CompareEQ(dStartX, wCenterX, tol) Then
-                wStartOffset = NinetyDegreesInRadians
+                If dStartY < wCenterY Then
+                    wStartOffset = 3 * System.Math.PI / 2
+                Else
+                    wStartOffset = NinetyDegreesInRadians
+                End If
             ElseIf CompareEQ(dStartY, wCenterY, tol) Then
                 If dStartX < wCenterX Then
                     wStartOffset = System.Math.PI
@@ -442,7 +446,11 @@ ErrHandler:
             End If
 
             If CompareEQ(dEndX, wCenterX, tol) Then
-                ln = NinetyDegreesInRadians
+                If dEndY < wCenterY Then
+                    ln = 3 * System.Math.PI / 2
+                Else
+                    ln = NinetyDegreesInRadians
+                End If
             ElseIf CompareEQ(dEndY, wCenterY, tol) Then
                 If dEndX < wCenterX Then
                     ln = System.Math.PI
