@@ -112,7 +112,6 @@ Namespace QuoteExport
             Dim qtList As New Dictionary(Of String, List(Of String))
             Dim qList As List(Of String) = New List(Of String)
             Dim dxfList As List(Of String) = New List(Of String)
-            Dim eofCount As Integer = 0
             Dim entityCounts As New Dictionary(Of String, Integer)
             For Each qd As QuoteData In quoteList
                 Dim q As IQuote = qd.Quote
@@ -127,8 +126,6 @@ Namespace QuoteExport
                 Next
 
                 If canExportQuote Then
-                    eofCount += 1
-
                     Dim quoteEntity As String = qd.GetQuoteEntity
                     If Not qtList.ContainsKey(quoteEntity) Then
                         qtList.Add(quoteEntity, New List(Of String))
