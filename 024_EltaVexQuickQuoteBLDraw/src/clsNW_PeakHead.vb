@@ -52,30 +52,8 @@ Friend Class clsNW_PeakHead
         Call AdjVertLines(tAnc)
         Call AdjHorzLines(tAnc)
 
-        For p As Integer = 0 To g_oDXFReader.Entities.Count - 1
-            Dim eEnt As WW.Cad.Model.Entities.DxfEntity = g_oDXFReader.Entities(p)
-            Select Case eEnt.EntityType
-                Case "TEXT"
-                    Dim eTxt As WW.Cad.Model.Entities.DxfText = eEnt
-                    ' Labels are placed at 45% and 55% of the new extents, from anchor 0 to
-                    ' anchor 1, measured from anchor 0. For new extents 0..40 by 0..60, the points
-                    ' are (18, 27) and (22, 33).
-                    eTxt.AlignmentPoint1 = New Point3D(
-                    tAnc(0).NewRefX + (tAnc(1).NewRefX - tAnc(0).NewRefX) * 0.45,
-                    tAnc(0).NewRefY + (tAnc(1).NewRefY - tAnc(0).NewRefY) * 0.45, 0)
-                    eTxt.AlignmentPoint2 = New Point3D(
-                    tAnc(0).NewRefX + (tAnc(1).NewRefX - tAnc(0).NewRefX) * 0.55,
-                    tAnc(0).NewRefY + (tAnc(1).NewRefY - tAnc(0).NewRefY) * 0.55, 0)
-
-                Case "MTEXT"
-                    Dim eTxt As WW.Cad.Model.Entities.DxfMText = eEnt
-                    eTxt.InsertionPoint = New Point3D(
-                    tAnc(0).NewRefX + (tAnc(1).NewRefX - tAnc(0).NewRefX) * 0.45,
-                    tAnc(0).NewRefY + (tAnc(1).NewRefY - tAnc(0).NewRefY) * 0.45, 0)
-                    eTxt.XAxis = New Vector3D(1, 0, 0)
-
-            End Select
-        Next p
+        ' The labels go between the new extents, which are set below.
+        PlaceTextInNewExtents(tAnc)
 
         ' The new extents run from anchor 0 at (0, 0) to anchor 1 at (DimA, DimB).
         g_oDXFReader.Header.ExtMin = New WW.Math.Point3D(tAnc(0).NewRefX, tAnc(0).NewRefY, 0) ' get the min and max values to reset viewport

@@ -35,8 +35,6 @@ Partial Module modUtils
         Dim oDLOSEntity As DxfArc
         Dim oDLOSEntityEllipse As DxfEllipse
         Dim oDLOSLine As DxfLine
-        Dim oText As DxfText
-        Dim oMText As DxfMText
         Dim arrListIndex As Dictionary(Of DxfEntity, Integer)
         Dim lCounter As Integer
 
@@ -131,23 +129,7 @@ Partial Module modUtils
             ResizeLine(DLOSArcs, DLOSEllipses, modEntityUtils.GetLineEntity(I), anchors, vertAnc, horzAnc, outerArcInfoList, useOffset)
         Next
 
-        ' Text is placed using the new extents held in anchors(0) and anchors(1), offset from the
-        ' new minimum corner. For example, minimum (10,0) and maximum (110,60) give
-        ' AlignmentPoint1 (55,27) and AlignmentPoint2 (65,33).
-        For J = 0 To g_oDXFReader.Entities.Count - 1
-            Ent = g_oDXFReader.Entities(J)
-
-            Select Case Ent.EntityType
-                Case "TEXT"
-                    oText = CType(Ent, DxfText)
-                    oText.AlignmentPoint1 = New Point3D(CDbl(anchors(0).NewRefX) + (CDbl(anchors(1).NewRefX) - CDbl(anchors(0).NewRefX)) * 0.45, CDbl(anchors(0).NewRefY) + (CDbl(anchors(1).NewRefY) - CDbl(anchors(0).NewRefY)) * 0.45, 0)
-                    oText.AlignmentPoint2 = New Point3D(CDbl(anchors(0).NewRefX) + (CDbl(anchors(1).NewRefX) - CDbl(anchors(0).NewRefX)) * 0.55, CDbl(anchors(0).NewRefY) + (CDbl(anchors(1).NewRefY) - CDbl(anchors(0).NewRefY)) * 0.55, 0)
-                Case "MTEXT"
-                    oMText = CType(Ent, DxfMText)
-                    oMText.InsertionPoint = New Point3D(CDbl(anchors(0).NewRefX) + (CDbl(anchors(1).NewRefX) - CDbl(anchors(0).NewRefX)) * 0.45, CDbl(anchors(0).NewRefY) + (CDbl(anchors(1).NewRefY) - CDbl(anchors(0).NewRefY)) * 0.45, 0)
-                    oMText.XAxis = New Vector3D(1, 0, 0)
-            End Select
-        Next
+        PlaceTextInNewExtents(anchors)
 
         ' clean up
         DLOSArcs.Clear()
@@ -168,6 +150,30 @@ cleanup:
         ErrorIn("modUtils.ResizeAll]", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
         ResizeAll = 1
     End Function
+
+    ''' <summary>
+    ''' Places every TEXT and MTEXT at 45% and 55% of the new extents held in anchors(0) and
+    ''' anchors(1), measured from anchors(0), and keeps MTEXT horizontal. For example, minimum
+    ''' (10,0) and maximum (110,60) give AlignmentPoint1 (55,27) and AlignmentPoint2 (65,33).
+    ''' </summary>
+    Friend Sub PlaceTextInNewExtents(anchors() As Anchor)
+        Dim minX As Double = anchors(0).NewRefX
+        Dim minY As Double = anchors(0).NewRefY
+        Dim spanX As Double = anchors(1).NewRefX - minX
+        Dim spanY As Double = anchors(1).NewRefY - minY
+        For J As Integer = 0 To g_oDXFReader.Entities.Count - 1
+            Select Case g_oDXFReader.Entities(J).EntityType
+                Case "TEXT"
+                    Dim oText As DxfText = CType(g_oDXFReader.Entities(J), DxfText)
+                    oText.AlignmentPoint1 = New Point3D(minX + spanX * 0.45, minY + spanY * 0.45, 0)
+                    oText.AlignmentPoint2 = New Point3D(minX + spanX * 0.55, minY + spanY * 0.55, 0)
+                Case "MTEXT"
+                    Dim oMText As DxfMText = CType(g_oDXFReader.Entities(J), DxfMText)
+                    oMText.InsertionPoint = New Point3D(minX + spanX * 0.45, minY + spanY * 0.45, 0)
+                    oMText.XAxis = New Vector3D(1, 0, 0)
+            End Select
+        Next
+    End Sub
 
 
     ''' <summary>
