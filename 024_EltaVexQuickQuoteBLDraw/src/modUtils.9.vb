@@ -145,18 +145,18 @@ Partial Module modUtils
 
             If CompareEQ(dEllipseResult, 1, tol) Then
                 dTopYPoint = EllipseYPointEx(oEllipseEntity, dX, True, dBottomYPoint)
-            End If
 
-            ' A half circle accepts either the upper or the lower curve at dX. Other shapes accept
-            ' only the upper one.
-            If g_WinType = WindowTypes.ARCHED_TOP_HALF_CIRCLE Then
-                If CompareEQ(dY, dTopYPoint, tol) OrElse
-                    CompareEQ(dY, dBottomYPoint, tol) Then
-                    lreturnval = True
-                End If
-            Else
-                If CompareEQ(dY, dTopYPoint, tol) Then
-                    lreturnval = True
+                ' A half circle accepts either the upper or the lower curve at dX. Other shapes accept
+                ' only the upper one.
+                If g_WinType = WindowTypes.ARCHED_TOP_HALF_CIRCLE Then
+                    If CompareEQ(dY, dTopYPoint, tol) OrElse
+                        CompareEQ(dY, dBottomYPoint, tol) Then
+                        lreturnval = True
+                    End If
+                Else
+                    If CompareEQ(dY, dTopYPoint, tol) Then
+                        lreturnval = True
+                    End If
                 End If
             End If
         End If
@@ -207,11 +207,11 @@ Partial Module modUtils
             Return False
         End If
 
-        ' Near-horizontal line. X is tested from P1 to P2 without tolerance, so P1 must be the
-        ' left end.
+        ' Near-horizontal line. X is tested between the two ends without tolerance, in either
+        ' order.
         If CompareEQ(dP1y, dP2y, tol) Then
             If CompareEQ(dY, dP1y, tol) Then
-                If dX >= dP1x AndAlso dX <= dP2x Then
+                If dX >= Math.Min(dP1x, dP2x) AndAlso dX <= Math.Max(dP1x, dP2x) Then
                     Return True
                 End If
             End If
@@ -258,7 +258,7 @@ Partial Module modUtils
         Dim oLine As DxfLine
         Dim oCircle As DxfCircle
         Dim oText As DxfText
-        Dim oMText As DxfText
+        Dim oMText As DxfMText
         Dim lPtr As Integer
         Dim sEntitytype As String
         Dim tmpPoint As Point3D
@@ -399,8 +399,8 @@ Partial Module modUtils
                     End If
 
                 Case "MTEXT"
-                    oMText = DirectCast(oEntity, DxfText)
-                    dXposition = oMText.AlignmentPoint1.Y
+                    oMText = DirectCast(oEntity, DxfMText)
+                    dXposition = oMText.InsertionPoint.Y
                     If dXposition > urcY Then
                         urcY = dXposition
                     ElseIf dXposition < llcY Then
