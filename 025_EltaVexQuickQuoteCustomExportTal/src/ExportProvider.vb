@@ -230,6 +230,7 @@ Public Class ExportProvider
             .Append(orderQuote.JobName & "~")
             .Append(strComments & "~")
             'Add Discount
+            Dim discountWritten As Boolean = False
             For Each det As EltaVex.QuickQuote.Interfaces.OrderEngine.IDetail In orderQuote.Details()
                 For Each diskey As KeyValuePair(Of String, IDiscount) In orderQuote.Discounts(det.CatalogID).GetCustomerDiscounts(det.CatalogID)
                     If diskey.Value.Count <= 0 Then
@@ -239,6 +240,7 @@ Public Class ExportProvider
                     For Each item As KeyValuePair(Of String, Double) In diskey.Value.DiscountDictionary
                         If item.Key = "P" Then
                             .Append(FormatFunctions.FormatDoubleToString(item.Value, 2) & "~")
+                            discountWritten = True
                             Exit For
                         End If
                     Next
@@ -247,6 +249,9 @@ Public Class ExportProvider
                 Next
                 Exit For
             Next
+            If Not discountWritten Then
+                .Append("~")
+            End If
             .Append("1" & "~")
             ' The quote date, in MMddyy form, and the salesman name are each written in two
             ' places.

@@ -295,7 +295,8 @@ Public Class ExportTests
         Dim header As String() = File.ReadAllLines(Path.Combine(m.FtpRoot, m.Quote.QuoteNumber & ".txt")).Single().Split("~"c)
         Assert.Equal({m.Quote.QuoteNumber, "H"}, header.Take(2))
         Assert.Equal("Call before delivery", header(6))
-        Assert.Equal({"1", m.Quote.QuoteDate.ToString("MMddyy")}, header.Skip(7).Take(2))
+        ' No customer discount: its field stays empty, so the later fields keep their places.
+        Assert.Equal({"", "1", m.Quote.QuoteDate.ToString("MMddyy")}, header.Skip(7).Take(3))
         Assert.Equal(sent + 1, m.Received().Length)
     End Sub
 
