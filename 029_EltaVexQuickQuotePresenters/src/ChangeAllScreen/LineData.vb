@@ -351,7 +351,7 @@ Namespace ChangeAllScreen
                     DrawingFunctions.SetLineitemDrawingInfo(m_lineitem)
                     BLDrawingFunctions.UpdateDrawingInfo(m_lineitem, m_quote)
                 End If
-                Dim subLineValid As Boolean = m_lineitem.MullSubLines.IsValid(True)
+                Dim subLineValid As Boolean = m_lineitem.MullSubLines IsNot Nothing AndAlso m_lineitem.MullSubLines.IsValid(True)
             End If
 
             Dim pricedOK As Boolean
