@@ -499,6 +499,7 @@ Namespace ChangeAllScreen
         ''' </summary>
         Public Sub OnAcceptChanges()
             'We need to save the line items first
+            Dim accepted As Boolean = False
             Try
                 'Disable our view
                 m_view.DisableView()
@@ -552,6 +553,7 @@ Namespace ChangeAllScreen
                 Next
                 'Restore our detail data
                 MyQuickQuoteContainerProperty.QQContainer.OrderEngine.RestoreCopiedDetails()
+                accepted = True
             Catch ex As Exception
                 m_logger.ErrorException(String.Empty, ex)
                 Throw
@@ -559,7 +561,9 @@ Namespace ChangeAllScreen
                 'renable the view
                 m_view.EnableView()
                 'Close our view
-                m_view.CloseView(DialogResult.OK)
+                If accepted = True Then
+                    m_view.CloseView(DialogResult.OK)
+                End If
             End Try
         End Sub
         Private Sub RefreshLineItem(line As LineData)
@@ -593,6 +597,7 @@ Namespace ChangeAllScreen
         Public Sub OnSaveChangesToNewQuote()
             'Save our new quote number
             Dim result As Boolean = False
+            Dim progress As IProgressIndicator = Nothing
             Try
                 m_view.DisableView()
                 Dim newQuoteNumber As String = String.Empty
@@ -605,7 +610,7 @@ Namespace ChangeAllScreen
                         Dim newQuote As IQuote = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Quotes(newQuoteNumber)
 
                         'Save the changes to the quote
-                        Dim progress As IProgressIndicator = m_view.GetProgressIndicator(ProgressTypes.ChangingItems)
+                        progress = m_view.GetProgressIndicator(ProgressTypes.ChangingItems)
                         If progress IsNot Nothing Then
                             ' The bar counts top level items only. Sublines are saved within their
                             ' parent's step.
@@ -628,6 +633,7 @@ Namespace ChangeAllScreen
                         newQuote.Save()
                         If progress IsNot Nothing Then
                             progress.Close()
+                            progress = Nothing
                         End If
 
                         result = True
@@ -644,6 +650,9 @@ Namespace ChangeAllScreen
                 'renable the view
                 m_view.EnableView()
                 'Close our view
+                If progress IsNot Nothing Then
+                    progress.Close()
+                End If
                 If result = True Then
                     m_view.CloseView(DialogResult.OK)
                 End If
