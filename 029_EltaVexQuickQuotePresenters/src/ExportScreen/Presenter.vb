@@ -475,7 +475,7 @@ Namespace ExportScreen
                 Case ExportMethods.CustomExportProvider
                     m_view.DisableExportAs()
                     m_view.DisableQqeFileExportMethodControls()
-                    m_view.EnableMeasurementDeviceFileExportMethodControls()
+                    m_view.DisableMeasurementDeviceFileExportMethodControls()
                     m_view.EnableCustomExportControls()
 
                 Case Else
@@ -758,26 +758,29 @@ Namespace ExportScreen
             End If
 
             m_isExporting = True
-            qd.Status = StatusTypes.Processing
-            RefreshQuoteDataOnView(qd)
-
-            Dim measurements As String = measurementExporter.GetMeasurementData(quote, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
-            ' When no measurement data is produced, the row is marked failed and no file is
-            ' written.
-            If String.IsNullOrEmpty(measurements) Then
-                qd.Status = StatusTypes.ExportFailed
+            Try
+                qd.Status = StatusTypes.Processing
                 RefreshQuoteDataOnView(qd)
+
+                Dim measurements As String = measurementExporter.GetMeasurementData(quote, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
+                ' When no measurement data is produced, the row is marked failed and no file is
+                ' written.
+                If String.IsNullOrEmpty(measurements) Then
+                    qd.Status = StatusTypes.ExportFailed
+                    RefreshQuoteDataOnView(qd)
+                    m_isExporting = False
+                    Return False
+                End If
+
+                ' The False argument overwrites an existing file instead of appending to it.
+                My.Computer.FileSystem.WriteAllText(exportFile, measurements, False)
+
+                qd.Status = StatusTypes.Exported
+                RefreshQuoteDataOnView(qd)
+                LogExportOperation(quotesToExport, ExportMethods.MeasurementDevice, True, exportFile)
+            Finally
                 m_isExporting = False
-                Return False
-            End If
-
-            ' The False argument overwrites an existing file instead of appending to it.
-            My.Computer.FileSystem.WriteAllText(exportFile, measurements, False)
-
-            qd.Status = StatusTypes.Exported
-            RefreshQuoteDataOnView(qd)
-            LogExportOperation(quotesToExport, ExportMethods.MeasurementDevice, True, exportFile)
-            m_isExporting = False
+            End Try
 
             m_view.EnablePreview()
             m_view.EnablePrint()
@@ -1062,6 +1065,9 @@ Namespace ExportScreen
             Dim errorMessage As String = String.Empty
             Dim isCommercialError As Boolean = False
             For Each qd As QuoteData In quotesToExport
+                If qd.Status = StatusTypes.UnableToExport Then
+                    Continue For
+                End If
                 Dim lines As List(Of String) = Nothing
                 Dim etxArray As Interfaces.OrderEngine.IQuote() = {qd.Quote}
                 Dim exporter As New UIManager.QuoteExport.QqeExporter(etxArray)
@@ -1120,7 +1126,7 @@ Namespace ExportScreen
                 Else
                     ' Retail quote so we send it via the entry web service
                     For Each etxline As String In lines
-                        If Not UIManager.QuoteFunctions.TrySendEtxToEltaVexOrderEntryWebService(etxline, errorMessage, Nothing) Then
+                        If Not UIManager.QuoteFunctions.TrySendEtxToEltaVexOrderEntryWebService(etxline, errorMessage, blockCustomer) Then
                             hasFailed = True
                             GoTo NextOne
                         End If
