@@ -52,7 +52,7 @@ Public Class Address
         If Name <> other.Name Then Return False
         If Street1 <> other.Street1 Then Return False
         If Street2 <> other.Street2 Then Return False
-
+        If City <> other.City Then Return False
         If State <> other.State Then Return False
         If PostCode <> other.PostCode Then Return False
 
