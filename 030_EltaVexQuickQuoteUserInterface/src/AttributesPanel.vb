@@ -119,6 +119,7 @@ Partial Friend Class AttributesPanel
     ' Only groups that should be visible are refreshed. Hidden groups are still added to the
     ' table, so RefreshControls can show them later.
     For Each oAttributesGroup In m_attrGroupControls.Values
+      oAttributesGroup.[ReadOnly] = m_readonly
       If oAttributesGroup.ShouldBeVisible Then
         oAttributesGroup.RefreshControls()
       End If
@@ -295,7 +296,8 @@ Partial Friend Class AttributesPanel
   End Sub
 
   ''' <summary>
-  ''' The value is pushed only to the groups that exist when it is set.
+  ''' The value is pushed to the groups that exist when it is set, and InitializeObject gives it to
+  ''' the groups it builds.
   ''' </summary>
   Public Property [ReadOnly] As Boolean
     Get
