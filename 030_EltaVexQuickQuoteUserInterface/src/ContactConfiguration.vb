@@ -72,7 +72,7 @@ Public Class ContactConfiguration
         File.WriteAllText(path, "[]") 'Overwrites previously saved contacts
 
         File.WriteAllText(path, jsonString) 'Saving updated contacts
-
+        Return True
     End Function
 
     ''' <summary>
