@@ -187,8 +187,8 @@ ErrorHandler:
 
 		' Handlers are detached before the items are cleared, because this method rebuilds the
 		' menu each time it runs.
-		For Each tsmi In mnuReleaseNotes.DropDownItems
-			RemoveHandler tsmi.Click, AddressOf OnReleaseNotesItemClick
+		For Each item As ToolStripItem In mnuReleaseNotes.DropDownItems
+			RemoveHandler item.Click, AddressOf OnReleaseNotesItemClick
 		Next
 
 		mnuReleaseNotes.DropDownItems.Clear()
@@ -856,6 +856,7 @@ ErrorHandler:
 					Dim textLayoutRectangle As SizeF = New SizeF(tsit.ContentRectangle.Width, tsit.ContentRectangle.Height)
 
 					size = 6
+					fontSize = 6
 					doneSizing = False
 					' Sizes grow from 6 points by 1 until the text no longer fits the item's
 					' content rectangle or 30 points is reached.
@@ -937,7 +938,7 @@ ErrorHandler:
 		If combo.Items.Count > 0 Then
 			' A 1-by-1 bitmap gives a Graphics to measure text with, without using the combo
 			' itself.
-			Using g = Graphics.FromImage(New Bitmap(1, 1))
+			Using bmp As New Bitmap(1, 1), g = Graphics.FromImage(bmp)
 				For Each item As Object In combo.Items
 					Dim sz = g.MeasureString(item.ToString, combo.Font)
 					If sz.Width > maxWidth Then maxWidth = sz.Width
