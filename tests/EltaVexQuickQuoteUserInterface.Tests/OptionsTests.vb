@@ -111,4 +111,21 @@ Public Class OptionsTests
             Assert.True(took)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub TheCatalogPanelListsTheCatalogsProductLinesWithTheChosenOnesChecked()
+        Using session As New ProgramSession()
+            Dim lines As New List(Of String)
+            InOptions(session, Sub(options)
+                                   Dim tree As TreeView = Find(Of TreeView)(options, "uxOptionsTreeView")
+                                   tree.SelectedNode = tree.Nodes.Find("CatalogsOptionsPanel" & session.CatalogManager.Catalogs.Item(0).CatalogConfig.CompanyEPCID, True).Single()
+                                   For Each item As ListViewItem In Find(Of ListView)(options, "uxProductLinesListView").Items
+                                       lines.Add(item.Text & If(item.Checked, " (checked)", ""))
+                                   Next
+                                   Find(Of Button)(options, "uxCancelButton").PerformClick()
+                               End Sub)
+
+            Assert.Equal({"Stand-in Windows and Doors (checked)"}, lines)
+        End Using
+    End Sub
 End Class

@@ -366,6 +366,14 @@ ErrorHandler:
 
         ' product lines
         uxProductLinesListView.Items.Clear()
+        RemoveHandler uxProductLinesListView.ItemCheck, AddressOf uxProductLinesListView_ItemCheck
+        For Each pl As Interfaces.CatalogManager.IProductLine In catalog.ProductLines
+            Dim plItem As New ListViewItem(pl.Description)
+            plItem.Name = pl.ProductLineID
+            plItem.Checked = (0 <> InStr(1, m_catalogData.ProductLineList, String.Format(",{0},", pl.ProductLineID), CompareMethod.Text))
+            uxProductLinesListView.Items.Add(plItem)
+        Next
+        AddHandler uxProductLinesListView.ItemCheck, AddressOf uxProductLinesListView_ItemCheck
         If uxProductLinesListView.Items.Count <= 1 Then
             uxProductLinesListView.Enabled = False
             uxProductLinesListView.BackColor = System.Drawing.SystemColors.Control
@@ -521,7 +529,7 @@ ErrorHandler:
         ' discounts for this supplier; order center mode is on; the single customer number has
         ' pricing discounts; or, with zero or several customer numbers, the catalog's style is
         ' CustomerHasDiscounts.
-        If imfgDiscount.ContainsDiscounts() Then
+        If imfgDiscount IsNot Nothing AndAlso imfgDiscount.ContainsDiscounts() Then
             stdDiscountEditable = False
         Else
             If m_userControlData.License.OrderCenterMode Then   'USA-922
