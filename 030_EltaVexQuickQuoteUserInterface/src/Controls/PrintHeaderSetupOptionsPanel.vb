@@ -162,7 +162,9 @@ ErrHandler:
         ' Logo image
         If Not String.IsNullOrEmpty(m_userControlData.LogoFilePath) _
         AndAlso File.Exists(m_userControlData.LogoFilePath) Then
-            uxCompanyLogoPictureBox.Image = Image.FromFile(m_userControlData.LogoFilePath)
+            Using loadedLogo As Image = Image.FromFile(m_userControlData.LogoFilePath)
+                uxCompanyLogoPictureBox.Image = New Bitmap(loadedLogo)
+            End Using
             uxCompanyLogoPictureBox.Tag = m_userControlData.LogoFilePath
         Else
             ' A message appears only when a path was stored but the file is gone. Tag is left as
@@ -204,7 +206,11 @@ ErrHandler:
             If fileDialog.ShowDialog(Me) = DialogResult.OK Then
                 ' Tag is updated only after the image loads. If loading throws, the previous path
                 ' stays.
-                uxCompanyLogoPictureBox.Image = Image.FromFile(fileDialog.FileName)
+                Dim oldLogo As Image = uxCompanyLogoPictureBox.Image
+                Using loadedLogo As Image = Image.FromFile(fileDialog.FileName)
+                    uxCompanyLogoPictureBox.Image = New Bitmap(loadedLogo)
+                End Using
+                If oldLogo IsNot Nothing Then oldLogo.Dispose()
                 ' Store the file path in the tag
                 uxCompanyLogoPictureBox.Tag = fileDialog.FileName
             End If
@@ -227,7 +233,9 @@ ErrHandler:
 
 
         If response = MsgBoxResult.Yes Then
+            Dim oldLogo As Image = uxCompanyLogoPictureBox.Image
             uxCompanyLogoPictureBox.Image = Nothing
+            If oldLogo IsNot Nothing Then oldLogo.Dispose()
             ' Empty rather than Nothing; LoadOptionsShowCompanyLogo treats both as no logo.
             uxCompanyLogoPictureBox.Tag = String.Empty
         End If
