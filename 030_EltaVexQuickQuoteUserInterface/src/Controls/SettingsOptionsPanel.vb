@@ -125,7 +125,7 @@ Partial Public Class SettingsOptionsPanel
             uxNextQuoteNumberTextBox.Enabled = False
         End If
 
-        SetTextBoxEnabled(Me.uxUserNameTextBox, False)
+        SetTextBoxEnabled(Me.uxUserNameTextBox, Me.uxUseDefaultUserNameCheckBox.Checked)
 
         ShowDefaultQuoteType()
 
@@ -145,6 +145,7 @@ Partial Public Class SettingsOptionsPanel
         ' a minimum of 204.8 and a maximum of 1536. The tick step is (1536 - 204.8) * 0.1 =
         ' 133.12.
         ActualMemCacheLimit = mc.CacheMemoryLimit        'Value in Bytes (Note: This memory cache total acts as a rounded factor to the actual maximum RAM allowed for the caching.  All cache reserves receive up to a 50% bonus of this cache limit in actual RAM depending on system resources.)
+        mc.Dispose()
         MaxMB = ActualMemCacheLimit / (1024 * 1024)      'Convert Bytes To MB
         minCacheSize = MaxMB * 0.1                       'Minimum of 10% of actual maximum (rounded final value)
         CacheMaxSizeMB = MaxMB * 0.75                    '75% of actual maximum to allow room for the 50% bonus (in case the user has downgraded their computer)
@@ -160,9 +161,14 @@ Partial Public Class SettingsOptionsPanel
         Me.uxMemoryCacheTrackBar.SmallChange = 5
         Me.uxMemoryCacheTrackBar.LargeChange = CurrentRange
         ' Value must lie between Minimum and Maximum, or the TrackBar throws. A zero or negative
-        ' stored size falls back to the minimum.
+        ' stored size falls back to the minimum. Any other size outside the range is held to the
+        ' nearest end.
         If CurrentCacheSize <= 0 Then
             Me.uxMemoryCacheTrackBar.Value = minCacheSize
+        ElseIf CurrentCacheSize < Me.uxMemoryCacheTrackBar.Minimum Then
+            Me.uxMemoryCacheTrackBar.Value = Me.uxMemoryCacheTrackBar.Minimum
+        ElseIf CurrentCacheSize > Me.uxMemoryCacheTrackBar.Maximum Then
+            Me.uxMemoryCacheTrackBar.Value = Me.uxMemoryCacheTrackBar.Maximum
         Else
             Me.uxMemoryCacheTrackBar.Value = MyQuickQuoteContainerProperty.QQContainer.Settings.CacheSize
         End If
