@@ -36,9 +36,12 @@ Public Class DealerAgreementApiClient
   End Function
 
   Public Sub SaveDealerStaffAgreement(ByVal ReferenceId As String, ByVal UserId As String)
-    ' All three settings are overwritten on every call. The commercial save, by contrast, only
+    ' All three settings are overwritten on every call that finds an agreement. The commercial save, by contrast, only
     ' fills empty values.
     Dim DealerStaffAgreement As DealerAgreementData = GetDealerAgreement(ReferenceId, UserId)
+    If DealerStaffAgreement Is Nothing Then
+      Return
+    End If
     m_Settings.DealerStaffAgreementUserEmail = DealerStaffAgreement.userId
     m_Settings.DealerStaffAgreementGuid = DealerStaffAgreement.guid
     m_Settings.DealerStaffAgreementExpirationDate = DealerStaffAgreement.expiresDateTime
