@@ -99,8 +99,8 @@ Public Class DisabledToolTip
     End Sub
 
     Private Sub HideCurrentToolTip()
-        If m_currentToolTipControl IsNot Nothing AndAlso Not m_currentToolTipControl.IsDisposed Then
-            Hide(m_currentToolTipControl)
+        If m_currentToolTipControl IsNot Nothing Then
+            If Not m_currentToolTipControl.IsDisposed Then Hide(m_currentToolTipControl)
             m_currentToolTipControl = Nothing
 
             ' Trick base class into thinking this control should be inactive after hiding tool tip.
