@@ -33,7 +33,15 @@ Public Class DiscountGrossCalculation
         ' stay responsive.
         Dim t As New Threading.Thread(Sub()
                                           isProcessRunning = True
-                                          m_quotes.LoadQuotes()
+                                          Try
+                                              m_quotes.LoadQuotes()
+                                          Catch ex As Exception
+                                              isProcessRunning = False
+                                              frmProgress.BeginInvoke(Sub()
+                                                                          frmProgress.Close()
+                                                                      End Sub)
+                                              Return
+                                          End Try
                                           Dim totalQuoteCount = m_quotes.Count
                                           Dim quoteDailCount As Integer = 0
                                           Dim errorCount As Integer = 0
@@ -94,7 +102,8 @@ Public Class DiscountGrossCalculation
                                           m_settings.FirstTimeRepriceCompleted = True
                                       End Sub)
 
-        t.Start()
+        ' The worker starts once the form is shown, so its handle exists for the close call.
+        AddHandler frmProgress.Shown, Sub(s, e) t.Start()
         ' ShowDialog blocks the caller until the worker closes the form.
         frmProgress.ShowDialog()
     End Sub
