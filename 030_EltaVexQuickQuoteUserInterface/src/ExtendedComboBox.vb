@@ -221,6 +221,7 @@ Public Class ExtendedComboBox
                         Text = sCurrentText
                         SelectionLength = 0
                     End If
+                    Exit Sub
                 End If
 
         End Select
