@@ -93,6 +93,10 @@ Public Class ExtendedTextBox
         Me.CheckWaterMark()
     End Sub
 
+    Private Sub ExtendedTextBox_TextChanged(sender As Object, e As EventArgs) Handles Me.TextChanged
+        Me.CheckWaterMark()
+    End Sub
+
     ''' <summary>
     ''' Made OnCreateControl protected.
     ''' </summary>
@@ -144,6 +148,9 @@ Public Class ExtendedTextBox
 
         ' Use default watermark font if one was not provided.
         If font Is Nothing Then
+            If m_defaultWatermarkFont Is Nothing Then
+                m_defaultWatermarkFont = New Font(Me.Font, FontStyle.Italic)
+            End If
             font = m_defaultWatermarkFont
         End If
 
