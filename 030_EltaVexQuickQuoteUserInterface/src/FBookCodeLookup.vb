@@ -641,7 +641,7 @@ ErrorHandler:
         m_matchAttrLabels.Clear()
 
         For Each combo As ComboBox In m_matchAttrCombos
-            RemoveHandler combo.SelectedIndexChanged, AddressOf OnMatchAttributeSelectedValueChanged
+            RemoveHandler combo.SelectedValueChanged, AddressOf OnMatchAttributeSelectedValueChanged
             uxTableLayoutPanel.Controls.Remove(combo)
             combo.Dispose()
         Next
@@ -689,6 +689,7 @@ ErrorHandler:
         For Each ts As ToolStrip In m_toolStrips
             RemoveHandler ts.ItemClicked, AddressOf OnToolStripButtonClick
             uxToolStripPanel.Controls.Remove(ts)
+            ts.Dispose()
             ts.Items.Clear()
         Next
 
