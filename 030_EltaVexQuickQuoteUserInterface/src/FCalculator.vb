@@ -106,8 +106,10 @@ ProcFail:
         SaveFormUISettings()
         ' Cancelling the close and hiding keeps the instance alive. Settings are saved first
         ' because this handler is the only path that writes them.
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
 
         Exit Sub
 ProcFail:
