@@ -355,8 +355,8 @@ ErrorHandler:
     End Function
 
     Private Sub SetExistingProjectByGuid(ByVal projectGuid As Guid, ByVal buildingType As BuildingTypes, ByVal constructionType As ConstructionTypes)
-        ' An empty Guid means a new project. A failed lookup is swallowed and leaves
-        ' SelectedProject as Nothing, so OK then creates instead of updating.
+        ' An empty Guid means a new project. A failed lookup is passed on to the caller's
+        ' error handler after the cursor is reset.
         If projectGuid <> System.Guid.Empty Then
             Try
                 m_ExistingProject = m_ProjectBusiness.GetProject(projectGuid)
@@ -364,6 +364,7 @@ ErrorHandler:
                 Cursor = Cursors.Default
             Catch ex As Exception
                 Cursor = Cursors.Default
+                Throw
             End Try
         End If
         ' Values of two or more digits other than 99 keep only their first digit, so 31 becomes 3,
