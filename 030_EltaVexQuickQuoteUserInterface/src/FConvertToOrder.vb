@@ -125,7 +125,7 @@ Friend Class FConvertToOrder
             If needConstructionType Then
                 uxInstructions2Label.Text = My.Resources.I18nFConvertToOrder.PleaseNoteThatAConstructionTypeMustBeSetBeforeThisQuote
             Else
-                uxInstructions2Label.Visible = False
+                uxInstructions2Label.Text = String.Empty
             End If
             If needBuildingType Then
                 uxInstructions2Label.Text &= vbNewLine & My.Resources.I18nFConvertToOrder.PleaseNoteThatABuildingTYpeMustBeSetBeforeThisQuote
@@ -137,7 +137,7 @@ Friend Class FConvertToOrder
             If needConstructionType Then
                 uxInstructions2Label.Text = My.Resources.I18nFConvertToOrder.PleaseNoteThatEachItemRequiresAConstructionTypeToBe
             Else
-                uxInstructions2Label.Visible = False
+                uxInstructions2Label.Text = String.Empty
             End If
             If needBuildingType Then
                 uxInstructions2Label.Text &= vbNewLine & My.Resources.I18nFConvertToOrder.PleaseNoteThatEachItemRequiresABuildingTypeToBe
@@ -495,9 +495,9 @@ ErrorHandler:
 
         On Error GoTo ErrorHandler
 
-        ' The result follows the Convert button state: OK whenever it is disabled, Cancel
+        ' The result follows the conversion state: OK once a conversion has run, Cancel
         ' otherwise.
-        If uxConvertButton.Enabled Then
+        If Not m_convertHasBeenRun Then
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Else
             Me.DialogResult = Windows.Forms.DialogResult.OK
