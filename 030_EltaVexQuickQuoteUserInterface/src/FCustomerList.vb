@@ -1044,17 +1044,11 @@ EH:
     ''' </summary>
     Private Sub uxExportButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxExportButton.Click
         Dim checkedCustomers = New List(Of ICustomer)
-        ' Each row is compared against every customer.
+        ' Each checked row adds the customer stored under its key, which is the item's Name.
         For index = 0 To lvCustomers.Items.Count - 1
-            For Each customer As ICustomer In mrCustomers
-                ' Matching is by display name, and Option Compare Text makes = case-insensitive.
-                ' Every customer whose Name equals a checked row's text is added, and two rows
-                ' with the same name add each such customer twice. The loop visits rows times
-                ' customers.
-                If (customer.Name = lvCustomers.Items(index).SubItems(0).Text AndAlso lvCustomers.Items(index).Checked) Then
-                    checkedCustomers.Add(customer)
-                End If
-            Next
+            If lvCustomers.Items(index).Checked Then
+                checkedCustomers.Add(mrCustomers.Item(lvCustomers.Items(index).Name))
+            End If
         Next
         UIManager.ContactListExporter.Export(checkedCustomers)
     End Sub

@@ -207,4 +207,37 @@ Public Class CustomerListTests
         Assert.Null(CustomerNamed("Broken Line"))
     End Sub
 
+    <Fact>
+    Public Sub OnlyTheCheckedCustomerIsExportedWhenTwoShareAName()
+        Dim list As Form = ShowCustomerList()
+        For Each city As String In {"Duluth", "Ely"}
+            WhenShown("FCustomerEdit",
+                      Sub(edit)
+                          Find(Of TextBox)(edit, "uxNameTextBox").Text = "Harbor Homes"
+                          Find(Of TextBox)(edit, "uxCityTextBox").Text = city
+                          Find(Of Button)(edit, "uxOkButton").PerformClick()
+                      End Sub)
+            Find(Of Button)(list, "cmdNew").PerformClick()
+        Next
+        Dim customers As ListView = Find(Of ListView)(list, "lvCustomers")
+        For Each row As ListViewItem In customers.Items
+            row.Selected = False
+        Next
+        ' Selecting a row checks it.
+        customers.Items(m_engine.Customers.First(Function(c) c.City = "Ely").Key).Selected = True
+
+        Dim csv As String = Path.Combine(m_home, "export.csv")
+        WhenShown("DialogForm",
+                  Sub(window)
+                      Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                      Dim dialog As FileDialog = CType(window.GetType().GetField("owner", flags).GetValue(window), FileDialog)
+                      CType(GetType(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog), ComboBox).Text = csv
+                      CType(GetType(FileDialog).GetField("openSaveButton", flags).GetValue(dialog), Button).PerformClick()
+                  End Sub)
+        Find(Of Button)(list, "uxExportButton").PerformClick()
+
+        ' One line, the fourth field the city.
+        Assert.Equal({"Ely"}, File.ReadAllLines(csv).Select(Function(line) line.Split(","c)(3).Trim(""""c)))
+    End Sub
+
 End Class
