@@ -944,7 +944,6 @@ Err_:
         sb.AppendLine()
         sb.AppendLine()
         sb.AppendFormat("{1} Pricing Info {1}{0}{2}{0}{0}", vbCrLf, New String("-"c, 33), lineitem.PriceReport)
-        sb.Append(lineitem.PriceReport)
 
         '** print the blueprint information.
         sb.AppendLine()
@@ -1206,7 +1205,8 @@ Err_:
             sb.Append(columns.Item(4).Text.PadRight(20)).Append(ControlChars.Tab)
             sb.Append(columns.Item(5).Text.PadRight(20)).Append(ControlChars.Tab)
             sb.Append(columns.Item(6).Text.PadRight(20)).Append(ControlChars.Tab)
-            sb.Append(columns.Item(7).Text)
+            sb.Append(columns.Item(7).Text.PadRight(20)).Append(ControlChars.Tab)
+            sb.Append(columns.Item(8).Text)
             sb.AppendLine()
             columns = Nothing
 
