@@ -128,7 +128,9 @@ ErrorHandler:
                 If Not (String.IsNullOrEmpty(lsFileName)) Then
                     ' The key is GenericItemID so the button's ImageKey finds this picture. A
                     ' generic with no file name gets no image, and its button shows text only.
-                    ilsImageList.Images.Add(key:=.GenericItemID, image:=Image.FromFile(lsFileName))
+                    Using lrFileImage As Image = Image.FromFile(lsFileName)
+                        ilsImageList.Images.Add(key:=.GenericItemID, image:=New Bitmap(lrFileImage))
+                    End Using
                 End If
             End With
         Next
@@ -153,6 +155,8 @@ ErrorHandler:
         Dim lrButton As ToolStripButton
         Dim lsButtonText As String
 
+        tbrToolBar.Items.Clear()
+        miMaximumButtonWidth = 0
         Using lrGraphics As System.Drawing.Graphics = Me.CreateGraphics()
             For Each lrGeneric In irGenerics
                 lsButtonText = String.Empty
