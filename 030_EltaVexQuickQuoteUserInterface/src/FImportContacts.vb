@@ -634,7 +634,7 @@ Public Class FImportContacts
             If record.SelectedAction = ImportContactRecord.RecordActions_Skip Then Continue For
 
             m_customersList.Add(-1, record.Name(True), record.Contact(True), record.Phone(True), record.Address(True), record.City(True), record.State(True),
-                record.Zip(True), record.Country(True), record.Fax(True), 0, record.EndCustomerID(), record.EMailAddress(True), record.CellPhone(True), Nothing)
+                record.Zip(True), record.Country(True), record.Fax(True), 0, record.EndCustomerID(True), record.EMailAddress(True), record.CellPhone(True), Nothing)
             recordsImported += 1
         Next
 
