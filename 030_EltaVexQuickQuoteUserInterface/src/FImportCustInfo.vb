@@ -156,6 +156,11 @@ ErrorHandler:
       End With
     End If
 
+		' A passing check means any file rejected earlier by the browse dialog has been replaced.
+		If validationError = MsgBoxStyle.OkOnly Then
+			m_userSelectedInvalidCustInfoFile = False
+		End If
+
 		' A message box is shown only when the caller asks for one and a check failed.
 		If showMsgBox And Not (validationError = MsgBoxStyle.OkOnly) Then
 			CustomControls.TaskDialog.TaskDialog.Show(errorMsg, validationError)
@@ -582,8 +587,8 @@ ErrorHandler:
         End If
       Case Else
 
-        ' This flag is only ever set, never cleared, in this form. After the browse dialog has
-        ' rejected a file, OK closes with DialogResult.OK without saving, updating settings or
+        ' This flag is set when the browse dialog rejects a file and cleared when a check passes.
+        ' While it is set, OK closes with DialogResult.OK without saving, updating settings or
         ' reloading.
         If Not m_userSelectedInvalidCustInfoFile Then 
           m_customerNumber = txtCustNum.Text
