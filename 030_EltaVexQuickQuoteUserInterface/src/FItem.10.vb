@@ -44,7 +44,7 @@ Partial Friend Class FItem
 		' from it.
 		UIManager.QuoteFunctions.UpdateThisLineItemInMemory(m_lineItem, m_detail)
 
-		If bOldBaseListPriceMissing Then
+		If bOldBaseListPriceMissing AndAlso m_lineItem IsNot Nothing Then
 
 			If m_lineItem.IsReadyToBePriced Then _
 				UIManager.QuoteFunctions.PriceItem(m_lineItem, m_detail, False, True, True, True, True, False)
@@ -255,7 +255,8 @@ ErrHandler:
 		iTextLen = 0
 		oAddValue = Nothing
 
-		Dim tempGraphics As Graphics = Graphics.FromImage(New Bitmap(1, 1))
+		Dim tempBitmap As New Bitmap(1, 1)
+		Dim tempGraphics As Graphics = Graphics.FromImage(tempBitmap)
 
 		For Each oAddValue In Me.uxGenericComboBox.Items
 			sngTextLen = 0
@@ -265,6 +266,8 @@ ErrHandler:
 				iTextLen = sngTextLen
 			End If
 		Next
+		tempGraphics.Dispose()
+		tempBitmap.Dispose()
 		'Adjust the drop down width if we are going to have a scrollbar
 		If uxGenericComboBox.Items.Count > 8 Then
 			iTextLen += SystemInformation.VerticalScrollBarWidth + 4 'this is hard coded but results in a better fit
@@ -324,7 +327,8 @@ ErrHandler:
 
 		Else
 
-			uxGenericComboBox.SelectedIndex = uxGenericComboBox.FindStringExact(m_productGroup.Generics(m_detail.GenericCode).Description)
+			Dim oDetailGeneric As Interfaces.CatalogManager.IGeneric = m_productGroup.Generics(m_detail.GenericCode)
+			uxGenericComboBox.SelectedIndex = uxGenericComboBox.FindStringExact(If(oDetailGeneric.UseAlternateDescription, oDetailGeneric.AlternateDescription, oDetailGeneric.Description))
 
 			ToolTip1.SetToolTip(uxCancelButton, My.Resources.I18nFItem.CancelChangesToThisLineItem)
 
@@ -736,6 +740,7 @@ ErrHandler:
 					", Item number: " + partsList.ItemNumber + Environment.NewLine + _
 					"Instead, the following response string was found:  '" + _
 					partsList.ItemMidevioResponseString + "'"
+				MessageBox.Show(Me, errStr)
 			End If
 
 			For x = 0 To cnt - 1
