@@ -50,6 +50,7 @@ Partial Friend Class FItem
             For Each filterComboBox In m_filterComboBoxes
                 RemoveHandler filterComboBox.SelectedIndexChanged, AddressOf OnFilterSelectedIndexChanged
                 Controls.Remove(filterComboBox)
+                filterComboBox.Dispose()
             Next
 
             'release the combo boxes
