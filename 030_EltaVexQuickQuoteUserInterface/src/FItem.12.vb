@@ -124,7 +124,7 @@ PROC_ERR:
 	''' <param name="genericDescription">The generic description.</param>
 	''' <param name="midevioGenericItemId">The generic item ID associated to the service part.</param>
 	''' <param name="midevioResStr">The MIDEVIO response string that provides the generic item ID derived from the part number.</param>
-	Private Function IsServicePart(selectedGenericDescription As String, selectedPartNumber As String, ByRef genericItemId As String, ByRef genericDescription As String, midevioGenericItemId As String, midevioResStr As String) As Boolean
+	Private Function IsServicePart(selectedGenericDescription As String, selectedPartNumber As String, ByRef genericItemId As String, ByRef genericDescription As String, ByRef midevioGenericItemId As String, midevioResStr As String) As Boolean
 		Const PROC As String = "FItem.IsServicePart(selectedGenericDescription,selectedPartNumber,genericItemId,genericDescription,midevioGenericItemId,midevioResStr)"
 
 		On Error GoTo PROC_ERR
