@@ -421,6 +421,7 @@ L0:
 
 
             If Not m_lineItem Is Nothing Then
+                RemoveHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
                 AddHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
                 m_lineItem.IsNewItem = False
 
