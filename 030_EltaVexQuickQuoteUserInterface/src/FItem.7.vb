@@ -81,6 +81,7 @@ Partial Friend Class FItem
 
             ' The handler is attached to the kept item here. It is detached before the item is
             ' replaced in the rebuild branch.
+            RemoveHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
             AddHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
             Dim attribute As IAttribute = Nothing
             With m_lineItem.MIDEVIOAttributes
@@ -188,9 +189,12 @@ Partial Friend Class FItem
                 'We now need to create a new line item when the bookcode is altered (by itself)
                 ' or when the new generic was not already used to connect the JSysDriver to our bookcodes.
                 'Create our lineItem based on our choices !!
+                ' Removing the sub-line disposes it, so the attribute panels let it go first.
+                uxLeftAttributesPanel.Clear()
+                uxRightAttributesPanel.Clear()
                 RemoveHandler m_lineItem.DrawingNameChanged, AddressOf OnLineItemDrawingNameChanged
-                m_lineItem = Nothing
                 m_parentLineItem.MullSubLines.Remove(m_lineItem)
+                m_lineItem = Nothing
 
                 Dim chargeCustForCustomerNumber As String
                 Dim customerID As String
