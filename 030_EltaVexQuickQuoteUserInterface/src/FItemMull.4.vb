@@ -271,7 +271,7 @@ ErrHandler:
       Dim sMsg As String
       Dim selectedGeneric As IGeneric = GetSelectedGeneric()
 
-      If selectedGeneric IsNot Nothing Then
+      If selectedGeneric Is Nothing Then
         If uxGenericComboBox.CanFocus Then uxGenericComboBox.Focus()
 
         ControlFunctions.SelectAll(uxGenericComboBox)
