@@ -620,7 +620,7 @@ Err_Handler:
             IsValidDoorCode()
 
             Dim currentDisplayStyle As MullScreenViewStyles = GetCurrentDisplayStyle()
-            Dim requiredDisplayStyle As MullScreenViewStyles = m_catalog.SpecialRules.GetMullScreenViewStyle(m_lineitem)
+            Dim requiredDisplayStyle As MullScreenViewStyles = If(m_catalog Is Nothing OrElse m_catalog.SpecialRules Is Nothing, currentDisplayStyle, m_catalog.SpecialRules.GetMullScreenViewStyle(m_lineitem))
             Dim setDisplayStyle As Boolean = False
 
             ' For Both, the style switches unless it is already Both. For Grid, it switches only
@@ -653,8 +653,9 @@ Err_Handler:
             TaskDialog.Show(message, MsgBoxStyle.Information, title)
             Close()
         Catch ex As Exception
-            ' Other errors are only logged, and the form stays open in whatever state it reached.
-            m_logger.ErrorException("m_detail.LineNumber", ex)
+            ' Other errors are logged with the line number, and the form closes.
+            m_logger.ErrorException(Convert.ToString(m_detail.LineNumber), ex)
+            Close()
         End Try
     End Sub
 End Class
