@@ -264,7 +264,7 @@ ErrorHandler:
 			For Each detail In m_quote.Details
 				' Like items share the selected detail's GenericCode. The selected detail itself
 				' is skipped by its MullLineNumber.
-				If detail.GenericCode = selectedDetail.GenericCode AndAlso detail.MullLineNumber <> selectedDetail.MullLineNumber Then
+				If detail.GenericCode = selectedDetail.GenericCode AndAlso detail.LineNumber = selectedDetail.LineNumber AndAlso detail.MullLineNumber <> selectedDetail.MullLineNumber Then
 					lineItem = m_lineItems(detail)
 
 					lineItem.CopyAttributes(selectedItem.MIDEVIOAttributes)
@@ -727,7 +727,7 @@ ErrorHandler:
 		uxOkButton.Enabled = True
 		uxCancelButton.Enabled = True
 
-		If m_detail Is Nothing Then
+		If m_isNewLineItem Then
 			If Me.uxGenericComboBox.Enabled Then Me.uxGenericComboBox.Focus()
 		Else
 			If uxSubLinesListView.Enabled Then uxSubLinesListView.Focus()
