@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports EltaVex.QuickQuote.Interfaces
 Imports EltaVex.QuickQuote.Interfaces.Attributer
@@ -157,7 +158,7 @@ Partial Friend Class FLineItemProperties
             Dim textSize As SizeF
 
             ' A 1x1 bitmap gives a Graphics object for measuring text before the tab is shown.
-            Using g As Graphics = Graphics.FromImage(New Bitmap(1, 1))
+            Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp)
                 For Each kvp As KeyValuePair(Of String, String) In perfDataList
                     Dim label1 As New Label
 
@@ -399,7 +400,7 @@ PROC_ERR:
         Dim newNetPrice As Double = Nothing
 
         If m_detail.UsesCustomPricing Then
-            listPrice = Val(uxCustomListPriceTextBox.Text)
+            listPrice = GetListPrice()
         Else
             listPrice = m_detail.BaseListPrice
         End If
@@ -444,7 +445,7 @@ PROC_ERR:
 
         If Not m_detail Is Nothing Then
             If m_detail.UsesCustomPricing Then
-                listPrice = Val(uxCustomListPriceTextBox.Text)
+                listPrice = GetListPrice()
             Else
                 listPrice = m_detail.BaseListPrice
             End If
@@ -474,6 +475,17 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         HuntERR31.HuntERR31.ErrorIn("FLineItemProperties.CheckDiscountsEnabled", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
+
+    ''' <summary>
+    '''   Returns the list price in effect: the custom list price box read as currency for
+    '''   custom-priced lines, otherwise the stored base list price.
+    ''' </summary>
+    Private Function GetListPrice() As Double
+        Dim listPrice As Double
+
+        If m_detail.UsesCustomPricing AndAlso Double.TryParse(uxCustomListPriceTextBox.Text, NumberStyles.Currency, CultureInfo.CurrentCulture, listPrice) Then Return listPrice
+        Return m_detail.BaseListPrice
+    End Function
 
     Private Sub UpdateReplacementOrderInfo(ByVal doorCode As String)
         On Error GoTo PROC_ERR
@@ -558,7 +570,7 @@ PROC_ERR:
     Private Sub uxOkButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles uxOkButton.Click
         On Error GoTo PROC_ERR
 
-        Me.Validate()
+        If Not Me.Validate() Then Exit Sub
 
         ApplyChanges()
 
@@ -581,16 +593,16 @@ PROC_ERR:
 
         ' KeyPreview lets the form see Ctrl+Tab first; from tab 0 it moves to tab 1. Marking
         ' the key handled stops the focused control from also acting on it.
-        If (e.KeyCode = Keys.Tab And e.Control = True) Then
+        If (e.KeyCode = Keys.Tab And e.Control = True And e.Shift = False) Then
             With Me.uxTabControl
-                index = (.SelectedIndex Mod .TabCount) + 1
+                index = (.SelectedIndex + 1) Mod .TabCount
                 .SelectTab(index)
             End With
 
             index = 0
-        ElseIf (index = 9 And (e.Shift = True Or e.Control = True)) Then
+        ElseIf (e.KeyCode = Keys.Tab And e.Control = True And e.Shift = True) Then
             With Me.uxTabControl
-                index = ((.SelectedIndex - 2 + .TabCount) Mod .TabCount) + 1
+                index = (.SelectedIndex - 1 + .TabCount) Mod .TabCount
                 .SelectTab(index)
             End With
 
@@ -724,7 +736,7 @@ PROC_ERR:
             If IsNumeric(tmpString) Then
                 ' Converts the typed net price to a discount percent rounded to 4 places. For
                 ' example, list 200 and net 150 give 100 * (1 - 150/200) = 25.
-                netPrice = CSng(FormatNumber(100 * (1 - (CDbl(tmpString) / m_detail.BaseListPrice)), 4, TriState.True, TriState.UseDefault, TriState.UseDefault))
+                netPrice = CSng(FormatNumber(100 * (1 - (CDbl(tmpString) / GetListPrice())), 4, TriState.True, TriState.UseDefault, TriState.UseDefault))
 
                 Dim customerDiscount As IDiscount = uxMarkupControl.GetCustomerDiscounts
                 Dim manufacturerDiscount As IDiscount = uxMarkupControl.GetManufacturerDiscount
@@ -907,7 +919,7 @@ PROC_ERR:
         Dim listPrice As Double
 
         If m_detail.UsesCustomPricing Then
-            listPrice = Val(uxCustomListPriceTextBox.Text)
+            listPrice = GetListPrice()
         Else
             listPrice = m_detail.BaseListPrice
         End If

@@ -339,4 +339,41 @@ Public Class CatalogDataTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' In a quote line's properties (Item > Properties on the quote), Ctrl+Tab on the last tab goes
+    ''' round to the first, and Ctrl+Shift+Tab from there back to the last, with no error window.
+    ''' </summary>
+    <Fact>
+    Public Sub CtrlTabGoesRoundThePropertiesTabsBothWays()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            Drive(ItemSteps("Casement Window", "CS2436").ToList(), {"FItem"}, m_unexpected)
+            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("W").PerformClick()
+            Dim tabCount As Integer
+            Dim pages As New List(Of Integer)
+            Dim steps As New List(Of Func(Of Action)) From {
+                Function()
+                    Dim properties As Form = Shown("FLineItemProperties")
+                    If properties Is Nothing Then Return Nothing
+                    Return Sub()
+                               Dim tabs As TabControl = Find(Of TabControl)(properties, "uxTabControl")
+                               tabCount = tabs.TabCount
+                               tabs.SelectedIndex = tabCount - 1
+                               Raise(properties, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.Tab))
+                               pages.Add(tabs.SelectedIndex)
+                               Raise(properties, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.Shift Or Keys.Tab))
+                               pages.Add(tabs.SelectedIndex)
+                               Find(Of Button)(properties, "uxCancelButton").PerformClick()
+                           End Sub
+                End Function}
+            Drive(steps, {"FLineItemProperties"}, m_unexpected)
+            Find(Of ListView)(quoteWindow, "uxLineItemsListView").Items(0).Selected = True
+            MenuItem(session, quoteWindow, "uxItemPropertiesMenuItem").PerformClick()
+
+            Assert.Empty(m_unexpected)
+            Assert.True(tabCount > 1)
+            Assert.Equal({0, tabCount - 1}, pages)
+        End Using
+    End Sub
+
 End Class
