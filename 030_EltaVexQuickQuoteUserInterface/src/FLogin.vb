@@ -63,7 +63,7 @@ Public Class FLogin
     End If
 
     'Change the cursor back so the user can see it
-    Cursor = Cursors.AppStarting
+    Cursor = Cursors.Default
 
     ' If HandleError returns after an error, the function runs off its end and yields False.
     Return retVal
@@ -82,7 +82,9 @@ ERROR_HANDLER:
   ''' </summary>
   Protected Overrides Sub OnPaintBackground(ByVal e As PaintEventArgs)
     With e.Graphics
-            .DrawImage(My.Resources.I18nGeneral.SplashGraphic, New Rectangle(0, 0, Me.Width, Me.Height))
+      Using splash As Image = My.Resources.I18nGeneral.SplashGraphic
+            .DrawImage(splash, New Rectangle(0, 0, Me.Width, Me.Height))
+      End Using
     End With
   End Sub
 
@@ -109,8 +111,6 @@ ERROR_HANDLER:
     ' A zero key code, set through KeyChar and Handled, drops the keystroke.
     If Not ValidationFunctions.IsValidKey(KeyAscii, ValidationFunctions.KeyValidationTypes.ExceptionAsterisk) Then
       KeyAscii = 0
-    Else
-      uxOkButton.Enabled = Not String.IsNullOrEmpty(uxUserNameComboBox.Text)
     End If
 
     e.KeyChar = Chr(KeyAscii)
@@ -124,6 +124,10 @@ ERROR_HANDLER:
     End If
     HuntERR31.HuntERR31.ErrorIn("FLogin.uxUserNameComboBox_KeyPress(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
+  End Sub
+
+  Private Sub uxUserNameComboBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxUserNameComboBox.TextChanged
+    uxOkButton.Enabled = Not String.IsNullOrEmpty(uxUserNameComboBox.Text)
   End Sub
 
   Private Sub uxOkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxOkButton.Click
@@ -193,7 +197,7 @@ ERROR_HANDLER:
   End Sub
 
   Private Sub FLogin_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
-    ' This restores the cursor, which ValidateUserName leaves as AppStarting.
+    ' This restores the cursor to the default.
     Windows.Forms.Cursor.Current = Cursors.Default
   End Sub
 #End Region
