@@ -508,6 +508,7 @@ errexit:
         Dim x As Integer = CInt((Button.Width - preview.Width) / 2.0)
         Dim y As Integer = CInt((Button.Height - preview.Height) / 2.0)
         e.Graphics.DrawImage(preview, x, y)
+        preview.Dispose()
 
         Button = Nothing
 
@@ -530,6 +531,7 @@ errexit:
         Dim x As Integer = CInt((Button.Width - printer.Width) / 2.0)
         Dim y As Integer = CInt((Button.Height - printer.Height) / 2.0)
         e.Graphics.DrawImage(printer, x, y)
+        printer.Dispose()
 
         Button = Nothing
 
