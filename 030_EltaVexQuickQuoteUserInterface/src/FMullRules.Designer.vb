@@ -15,12 +15,14 @@ Partial Class FMullRules
 			If Not m_imageControls Is Nothing Then
 				For Each control As PictureBox In m_imageControls
 					uxPanel.Controls.Remove(control)
+					control.Dispose()
 				Next
 				m_imageControls.Clear()
 			End If
 			If Not m_labelControls Is Nothing Then
 				For Each control As Label In m_labelControls
 					uxPanel.Controls.Remove(control)
+					control.Dispose()
 				Next
 				m_labelControls.Clear()
 			End If
