@@ -73,7 +73,7 @@ ErrorHandler:
                     MsgBoxStyle.Exclamation, My.Resources.I18nFNonJwItem.DescriptionRequired)
                 uxDescriptionTextBox.Focus()
             ' The empty and numeric tests come before CDec so it only sees numeric text.
-            Case String.IsNullOrEmpty(newQty), Not IsNumeric(newQty), CDec(newQty) <= 0
+            Case String.IsNullOrEmpty(newQty), Not IsNumeric(newQty), CDec(newQty) <= 0, CDec(newQty) <> Decimal.Truncate(CDec(newQty))
                 rc = False
                 CustomControls.TaskDialog.TaskDialog.Show(String.Format(My.Resources.I18nFNonJwItem.AQuantityGreaterThanZeroIsRequired, vbCrLf),
                     MsgBoxStyle.Exclamation, My.Resources.I18nFNonJwItem.InvalidQuantity)
@@ -175,9 +175,9 @@ ErrorHandler:
 
                 .Generic = String.Format(My.Resources.I18nFNonJwItem.Non_0_Item, QQContainer.Configuration.CompanyShortName)
                 .PrintDetails(0) = uxDescriptionTextBox.Text
-                ' Val reads only the leading number, e.g. "12abc" gives 12, and CInt then makes it
-                ' a whole quantity.
-                .Quantity = CInt(Val(uxQuantityTextBox.Text))
+                ' CDec reads the whole validated number, e.g. "1,000" gives 1000, and CInt then makes
+                ' it a whole quantity.
+                .Quantity = CInt(CDec(uxQuantityTextBox.Text))
                 .BaseNetPrice = CDec(Me.uxNetUnitPriceTextBox.Text)
                 ' List and net are kept equal for this kind of line.
                 .BaseListPrice = .BaseNetPrice
@@ -364,13 +364,14 @@ ErrorHandler:
         ' that text change recalculates the extended price.
         If Not String.IsNullOrEmpty(uxNetUnitPriceTextBox.Text) AndAlso IsNumeric(uxNetUnitPriceTextBox.Text) Then
             Dim strU = System.Text.RegularExpressions.Regex.Match(uxNetUnitPriceTextBox.Text, "(\P{Sc})+").Value
-            Dim DU = CDbl(strU)
+            Dim DU As Double
             Select Case True
                 Case String.IsNullOrEmpty(strU)
                     ' Do Nothing
                 Case Not IsNumeric(strU)
                     uxNetUnitPriceTextBox.Text = String.Empty
                 Case Else
+                    DU = CDbl(strU)
                     uxNetUnitPriceTextBox.Text = ConvertToCurrency(DU)
             End Select
         Else
