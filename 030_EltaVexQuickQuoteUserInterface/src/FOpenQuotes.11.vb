@@ -376,7 +376,7 @@ ErrHandler:
 
     ''' <summary>
     ''' The first file has no numeric suffix, and later files get _1, _2 and so on. Export errors
-    ''' are only logged, so the batch loop carries on even if this file is never written.
+    ''' are logged and then rethrown, so the batch loop stops when this file is not written.
     ''' </summary>
     Public Sub CreateQQEFile(selectedQuotes As List(Of IQuote), fileNameIncrementer As Integer)
         Dim creationLoc = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "QQMigrationToQQL")
@@ -412,6 +412,8 @@ ErrHandler:
                 End If
                 msg += ex.StackTrace
                 m_logger.Fatal(msg)
+                _progressForm.Close()
+                Throw
             End Try
         Finally
             RemoveHandler QqeExporter.QuoteListLoaded, AddressOf QqeExporterLoadCatalogEventHandler
