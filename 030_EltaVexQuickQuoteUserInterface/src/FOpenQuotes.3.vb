@@ -390,8 +390,8 @@ ErrorHandler:
         If e.Button = MouseButtons.Left Then
             ' Dragging quotes out is allowed only when export is enabled.
             If uxFileExportMenuItem.Enabled Then
-                Dim dragBoxFromMouseDown As Integer = e.X
-                Dim mouseMovePos As Integer = e.Y
+                Dim dragBoxFromMouseDown As Integer = SystemInformation.DragSize.Width
+                Dim mouseMovePos As Integer = SystemInformation.DragSize.Height
 
                 If (Math.Abs(e.X - m_mouseDownX) > dragBoxFromMouseDown) OrElse (Math.Abs(e.Y - m_mouseDownY) > mouseMovePos) Then
                     ' The selected quotes are exported to files first; if none are produced, no
@@ -400,7 +400,7 @@ ErrorHandler:
                     If (sFiles.Count > 0) Then
                         ' The files are offered as a file drop with Copy, so the quotes stay in
                         ' the database.
-                        uxQuotesListView.DoDragDrop(New DataObject(DataFormats.FileDrop, sFiles), DragDropEffects.Copy)
+                        uxQuotesListView.DoDragDrop(New DataObject(DataFormats.FileDrop, sFiles.ToArray()), DragDropEffects.Copy)
                     End If
                 End If
             End If
