@@ -243,9 +243,11 @@ Partial Friend Class FOpenQuotes
                 exportQuote = QuotesAreValidForExport(quotes)
                 'we want to be able to open a locked quote and print it
                 If IsLockQuote(quote) Then
-                    clone = True
                     exportQuote = False
-                    print = True
+                    If selectedItemCount = 1 Then
+                        clone = True
+                        print = True
+                    End If
                 End If
                 ' Transfer is allowed only when export is valid and no selected quote reported a
                 ' transfer error.
