@@ -118,6 +118,10 @@ ErrorHandler:
 
         Me.Cursor = Cursors.Default
 
+        uxQuotesListView.EndUpdate()
+
+        m_refreshingListOfQuotes = False
+
         ErrorIn("FOpenQuotes.RefreshListOfQuotes(quoteNumber)", quoteNumber)
 
     End Sub
