@@ -94,13 +94,15 @@ HandleErr:
 
         On Error GoTo HandleErr
 
-        If uxLogInfoListView.Items.Count > 0 Then
+        If uxLogInfoListView.Items.Count > 0 AndAlso uxLogInfoListView.Items(0).Tag IsNot Nothing Then
             uxPrintButton.Enabled = True
             uxDeleteButton.Enabled = True
             For Each lItem As ListViewItem In uxLogInfoListView.Items
                 lItem.Selected = True
             Next
-            Call ShowLogInDescription(DirectCast(uxLogInfoListView.FocusedItem.Tag, IOperationLog))
+            If uxLogInfoListView.FocusedItem IsNot Nothing Then
+                Call ShowLogInDescription(DirectCast(uxLogInfoListView.FocusedItem.Tag, IOperationLog))
+            End If
         End If
 
         Exit Sub
@@ -533,7 +535,7 @@ HandleErr:
 
         On Error GoTo HandleErr
 
-        If uxLogInfoListView.Items.Count > 0 Then
+        If uxLogInfoListView.Items.Count > 0 AndAlso uxLogInfoListView.FocusedItem IsNot Nothing Then
             With uxLogInfoListView.FocusedItem
 
                 ' This only acts when the focused item ends up unselected, for example after a
