@@ -339,13 +339,14 @@ HandleError:
             If ok = False Then
                 Dim catPanelInfo As MyPanelInfo = Nothing
                 For Each node As TreeNode In m_nodeLookup.Values
-                    ' Only the first catalog node is used, and only if its panel was ever opened.
+                    ' Only the first catalog node is used.
                     If node.Name.StartsWith("CatalogsOptionsPanel") Then
                         catPanelInfo = DirectCast(node.Tag, MyPanelInfo)
                         Exit For
                     End If
                 Next
                 If Not catPanelInfo Is Nothing Then
+                    ShowPanel(catPanelInfo)
                     If (catPanelInfo.PanelIsInitialized) Then
                         With DirectCast(catPanelInfo.GetPanel(), CatalogsOptionsPanel)
                             .ShowCatalogPanelOnInvalid()
