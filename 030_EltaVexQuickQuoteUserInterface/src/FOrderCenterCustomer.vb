@@ -154,8 +154,13 @@ ErrorHandler:
 
     Private Sub uxCustomerListView_ItemSelectionChanged(sender As Object, e As ListViewItemSelectionChangedEventArgs) Handles uxCustomerListView.ItemSelectionChanged
         On Error GoTo ErrorHandler
-        ' Runs on deselection as well as selection, taking the number from the item's key.
-        m_selectedOrderCtrCustomer = Replace(e.Item.Name, "#", "")
+        ' Runs on deselection as well as selection: a selection takes the number from the item's
+        ' key, and a deselection leaves no customer chosen.
+        If e.IsSelected Then
+            m_selectedOrderCtrCustomer = Replace(e.Item.Name, "#", "")
+        Else
+            m_selectedOrderCtrCustomer = String.Empty
+        End If
         uxOkButton.Enabled = True
         Exit Sub
 ErrorHandler:
