@@ -171,6 +171,7 @@ ErrorHandler:
     Do While liStartPos < Len(isResStr)
       loStartPos = liStartPos + 1
       liStartPos = InStr(loStartPos, isResStr, "=", CompareMethod.Binary)
+      If liStartPos = 0 Then Exit Do
 
       If liStartPos > 0 Then
         ReDim Preserve oasNames(liArrayCounter)
@@ -241,6 +242,7 @@ ErrorHandler:
       Do While .Read()
         numberOfPairs = NamesValuesFromResStr(.ItemMidevioResponseString, namesOfMidevioItem, valuesOfMidevioItem)
         match = False
+        itemPartType = String.Empty
         For i = 0 To numberOfPairs - 1
           If 0 = StrComp(namesOfMidevioItem(i), "type", CompareMethod.Text) Then
             ' Check against names of generics.
