@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports NLog
 Imports EltaVex.QuickQuote.Interfaces.Attributer
 Imports EltaVex.QuickQuote.Attributer
@@ -8,6 +9,7 @@ Friend Class FPickOptionLookup
     Private m_attr As IAttribute
     Private m_maxButtonWidth As Integer
     Private m_maxButtonHeight As Integer
+    Private m_ownedResources As New List(Of IDisposable)
 
     Private m_logger As Logger = LogManager.GetCurrentClassLogger()
 
@@ -52,6 +54,7 @@ ErrHandler:
             If opt.IsEnabled = True Then
                 but = New ToolStripButton
                 but.Font = New Font(Me.Font.Name, Me.Font.SizeInPoints)
+                m_ownedResources.Add(but.Font)
                 but.ImageAlign = ContentAlignment.TopCenter
                 but.TextAlign = ContentAlignment.BottomCenter
                 but.TextImageRelation = TextImageRelation.ImageAboveText
@@ -78,6 +81,7 @@ ErrHandler:
                 ' only.
                 If img.Size.Width <= 600 AndAlso img.Size.Height <= 400 Then
                     tsi.Image = img
+                    m_ownedResources.Add(img)
                     tsi.ImageScaling = ToolStripItemImageScaling.None
                     tsi.AutoSize = True
                 Else
@@ -160,7 +164,7 @@ ErrHandler:
         intColumns = CType(Math.Ceiling(CType(numItems, Double) / intItemsPerColumn), Integer)
         maxHeight = My.Computer.Screen.WorkingArea.Height - (Me.Height - Me.ClientRectangle.Height)
 
-        newWidth = intItemsPerColumn * m_maxButtonWidth + (uxPanel.Width - uxPanel.ClientRectangle.Width) + (Me.Width - uxPanel.Width) + SystemInformation.VerticalScrollBarWidth
+        newWidth = intItemsPerColumn * m_maxButtonWidth + (uxPanel.Width - uxPanel.ClientRectangle.Width) + (Me.ClientRectangle.Width - uxPanel.Width) + SystemInformation.VerticalScrollBarWidth
         newHeight = intColumns * m_maxButtonHeight + (uxPanel.Height - uxPanel.ClientRectangle.Height) + (Me.ClientRectangle.Height - uxPanel.Height) + 10
         ' Height is capped at the screen's working area. Width already reserves room for a
         ' vertical scroll bar.
@@ -174,6 +178,13 @@ ErrHandler:
 ErrHandler:
         If ErrMustStop() Then Resume
         Call ErrorIn("FPickOptionLookup.LayoutToolStrip", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+    End Sub
+
+    Private Sub FPickOptionLookup_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        For Each r As IDisposable In m_ownedResources
+            r.Dispose()
+        Next r
+        m_ownedResources.Clear()
     End Sub
 
     Private Sub FPickOptionLookup_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
