@@ -146,13 +146,13 @@ ErrorHandler:
 		End If
 		
 		' FailureCode holds codes joined by commas, as cmdOK writes them. Each code selects the
-		' first combo entry that begins with it, compared without regard to case. The combo must
+		' first combo entry that begins with it followed by " -", compared without regard to case. The combo must
 		' already be filled for the incident's catalog.
 		asFailureCodeArray = Split(Me.mrProdIncident.FailureCode, ",", , CompareMethod.Binary)
 		For lIndex = 0 To asFailureCodeArray.Length - 1
 			For lCItem = 0 To Me.cboFailureCodes.Items.Count - 1
 				Dim sCodeItemText As String = CStr(Me.cboFailureCodes.Items(lCItem))
-				If 1 = InStr(1, sCodeItemText, asFailureCodeArray(lIndex), CompareMethod.Text) Then
+				If 1 = InStr(1, sCodeItemText, asFailureCodeArray(lIndex) & " -", CompareMethod.Text) Then
 					Me.lstFailureCodes.Items.Add(sCodeItemText)
 					Exit For
 				End If
@@ -190,7 +190,7 @@ ErrorHandler:
 		
 		' Select Case True stops at the first true case, so only one message is shown and focus
 		' goes to that field. The order matters: IsDate must be tested before CDate converts the
-		' date, and IsNumeric before the quantity is compared with "0".
+		' date, and IsNumeric before the quantity is compared with zero.
 		Select Case True
 			Case cboCatalogs.SelectedIndex < 0
 				sError = My.Resources.I18nFProductIncident.PleaseSelectAProductCatalog
@@ -204,7 +204,7 @@ ErrorHandler:
 				sError = My.Resources.I18nFProductIncident.PleaseSelectAtLeastOneFailureCode
 				rFocusItem = Me.cboFailureCodes
 				
-			Case (optWinNumber.Checked) AndAlso Not IsNumeric(txtWinNumber.Text)
+			Case (optWinNumber.Checked) AndAlso (Not IsNumeric(txtWinNumber.Text) OrElse Not (txtWinNumber.Text Like "#############"))
 				sError = My.Resources.I18nFProductIncident.PleaseEnterTheWINNumberTheWINNumberMustBe13DigitsLong
 				rFocusItem = Me.txtWinNumber
 				
@@ -228,7 +228,7 @@ ErrorHandler:
 				sError = My.Resources.I18nFProductIncident.PleaseEnterTheQuantityOfAffectedUnits
 				rFocusItem = Me.txtQuantity
 				
-			Case Trim(txtQuantity.Text) = "0"
+			Case CDbl(Trim(txtQuantity.Text)) = 0
 				sError = My.Resources.I18nFProductIncident.PleaseEnterAQuantityGreaterThanZero
 				rFocusItem = Me.txtQuantity
 				
