@@ -316,10 +316,10 @@ ErrorHandler:
             Case e.Alt AndAlso e.KeyCode >= Keys.D0 AndAlso e.KeyCode <= Keys.D9
                 productCode = String.Empty
 
-                ' Maps Alt+1..Alt+9 to drop-down index 1..9 and Alt+0 to 9 as well, so Alt+3 adds
-                ' the product of the fourth item and index 0 is never reached by a key.
-                index = CInt(e.KeyCode - Keys.D0)
-                If index = 0 Then index = 9
+                ' Maps Alt+1..Alt+9 to drop-down index 0..8 and Alt+0 to 9, so Alt+3 adds
+                ' the product of the third item.
+                index = CInt(e.KeyCode - Keys.D1)
+                If index < 0 Then index = 9
 
                 ' The list needs index + 1 items for the index to exist, e.g. 4 items for index 3.
                 If (uxItemNewMenuItem.DropDownItems.Count >= index + 1) Then
