@@ -177,7 +177,7 @@ Partial Class FQuote
         Catch ex As Exception
             ' The error is logged and a message is shown. It is not rethrown, so the caller
             ' continues with a partly refreshed screen.
-            m_logger.ErrorException("FQuote.RefreshScreen(), Quote Number is " & m_quote.QuoteNumber, ex)
+            m_logger.ErrorException("FQuote.RefreshScreen(), Quote Number is " & If(m_quote Is Nothing, String.Empty, CStr(m_quote.QuoteNumber)), ex)
             MessageBox.Show("Quick Quote having difficulty to open the Quote, please contact Quick Quote support",
                             Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
@@ -257,17 +257,17 @@ Partial Class FQuote
 
         '2.7.307s
         'check if the quote has a price version
-        catguid = m_activeCatalog.CatalogConfig.CatalogID
+        If m_activeCatalog IsNot Nothing Then catguid = m_activeCatalog.CatalogConfig.CatalogID
         Dim priceVersionText As String
         priceVersionText = String.Empty
         'get price version and look up the description
         'using the base product description fixes the currency converter display issue
-        If m_quote.QuoteSettings.Contains(catguid) Then
+        If m_quote IsNot Nothing AndAlso m_activeCatalog IsNot Nothing AndAlso m_quote.QuoteSettings.Contains(catguid) Then
             priceVersionText = getPriceVersionsDescription(catguid)
         End If
-        If String.IsNullOrEmpty(priceVersionText) Then
+        If m_activeCatalog IsNot Nothing AndAlso String.IsNullOrEmpty(priceVersionText) Then
             'no price version from base product; revert to price version at the quoteSettings level
-            If m_quote.QuoteSettings.Contains(catguid) Then
+            If m_quote IsNot Nothing AndAlso m_quote.QuoteSettings.Contains(catguid) Then
                 priceVersionText = m_quote.QuoteSettings(catguid).PriceVersion
             End If
             ' If no price version matches the code, priceVersionText keeps the raw version
@@ -304,8 +304,8 @@ Partial Class FQuote
         End If
 
         'format text and show on the status bar
-        Dim createdDateText As String = String.Format(My.Resources.I18nFQuote.Created_0_, GetFormattedDateString(m_quote.QuoteDate))
-        Dim modifiedDateText As String = String.Format(My.Resources.I18nFQuote.Modified_0_, GetFormattedDateString(m_quote.ModifiedDate))
+        Dim createdDateText As String = If(m_quote Is Nothing, String.Empty, String.Format(My.Resources.I18nFQuote.Created_0_, GetFormattedDateString(m_quote.QuoteDate)))
+        Dim modifiedDateText As String = If(m_quote Is Nothing, String.Empty, String.Format(My.Resources.I18nFQuote.Modified_0_, GetFormattedDateString(m_quote.ModifiedDate)))
         ' The first status text is always empty; the other parts are the created date,
         ' modified date, line count and unit quantity.
         RaiseEvent StatusUpdate(Me, New StatusUpdateEventArgs(String.Empty, createdDateText, modifiedDateText, formattedLineItemCount, unitQuantity))
