@@ -378,7 +378,9 @@ HandleError:
                                 ' Images are keyed by ProductGroupID, and each button's Name and
                                 ' ImageKey are that same ID, so a group without a picture file
                                 ' gets a button with no image.
-                                ilsProductGroupGraphics.Images.Add(productGroup.ProductGroupID, Image.FromFile(fileName))
+                                Using fileImage As Image = Image.FromFile(fileName)
+                                    ilsProductGroupGraphics.Images.Add(productGroup.ProductGroupID, New Bitmap(fileImage))
+                                End Using
                             End If
                         Next
                     End If
@@ -621,7 +623,7 @@ HandleError:
         ' "LVColPosition0", scoped by the form's Name.
         For i As Integer = 0 To uxLineItemsListView.Columns.Count - 1
             m_settings.WriteProgramSetting(defaultName, "LVColWidth" & i, uxLineItemsListView.Columns(i).Width.ToString)
-            m_settings.WriteProgramSetting(defaultName, "LVColPosition" & i, uxLineItemsListView.Columns(i).Index.ToString)
+            m_settings.WriteProgramSetting(defaultName, "LVColPosition" & i, uxLineItemsListView.Columns(i).DisplayIndex.ToString)
         Next
 
         ' The values "none", "small" and "large" match the three picture sizes used when the
