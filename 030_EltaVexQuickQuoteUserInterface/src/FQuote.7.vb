@@ -53,10 +53,10 @@ Private Sub RestoreFormUISettings()
         strPosIndex = m_settings.ReadProgramSetting(strFormName, "LVColPosition" & lngLoopIndex, lngLoopIndex.ToString())
         If IsNumeric(strPosIndex) Then
             Dim pos As Integer = CType(strPosIndex, Integer)
-            ' A stored position is applied only when it lies from 1 to the list's item count and
+            ' A stored position is applied only when it lies from 1 to the last column index and
             ' differs from the column's current index; anything else leaves the column where it
             ' is.
-            If 1 <= pos AndAlso pos <= uxLineItemsListView.Items.Count Then
+            If 1 <= pos AndAlso pos <= uxLineItemsListView.Columns.Count - 1 Then
                 If uxLineItemsListView.Columns(lngLoopIndex).Index <> pos Then
                     Dim col As ColumnHeader = uxLineItemsListView.Columns(lngLoopIndex)
                     ' Removing and reinserting a column shifts the indexes of the others, so later
