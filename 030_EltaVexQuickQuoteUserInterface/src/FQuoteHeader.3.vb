@@ -363,6 +363,7 @@ ERROR_HANDLER:
       '***********************************************
       For Each tmpRepCat In sc.Catalogs
         If tmpRepCat.Visible Then
+          node = Nothing
           repCatId = tmpRepCat.CatalogConfig.CatalogID
 
           ' Get cust discounts.
