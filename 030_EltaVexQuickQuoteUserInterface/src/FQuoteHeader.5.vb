@@ -47,6 +47,8 @@ Partial Friend Class FQuoteHeader
             uxShipToCellPhoneTextBox.Text = oCust.CellPhone
         End If
 
+        Return
+
 ErrHand:
         ' When ErrMustStop returns True, Resume re-executes the statement that raised the error.
         If ErrMustStop() Then Resume
@@ -480,16 +482,16 @@ ErrHand:
         Dim KeyCode As Integer = e.KeyCode
         Dim Shift As Integer = (e.KeyData \ &H10000)
 
-        If KeyCode = VK_TAB AndAlso e.Shift Then
+        If KeyCode = VK_TAB AndAlso e.Shift AndAlso Not e.Control Then
             With uxTabControl
-                Dim index As Integer = (.SelectedIndex Mod .TabPages.Count) + 1
+                Dim index As Integer = (.SelectedIndex + 1) Mod .TabPages.Count
                 .SelectTab(index)
             End With
             KeyCode = 0
             Exit Sub
         ElseIf KeyCode = VK_TAB AndAlso e.Shift AndAlso e.Control Then
             With uxTabControl
-                Dim index As Integer = ((.SelectedIndex - 2 + .TabPages.Count) Mod .TabPages.Count) + 1
+                Dim index As Integer = (.SelectedIndex - 1 + .TabPages.Count) Mod .TabPages.Count
                 .SelectTab(index)
             End With
             KeyCode = 0
