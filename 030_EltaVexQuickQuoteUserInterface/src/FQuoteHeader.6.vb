@@ -193,6 +193,7 @@ Partial Friend Class FQuoteHeader
 
         ControlFunctions.SelectComboItem(uxShipToZipComboBox, objShipTo.Zip)
         If (Not String.IsNullOrEmpty(objShipTo.State) AndAlso String.IsNullOrEmpty(objShipTo.Country)) Then
+            ctlState = Nothing
             If (m_states.Contains(objShipTo.State)) Then
                 ctlState = m_states(objShipTo.State)
             End If
