@@ -91,6 +91,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop Then
             Resume
         End If
+        runNum = False
         Const cProcName As String = "FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)"
         HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
