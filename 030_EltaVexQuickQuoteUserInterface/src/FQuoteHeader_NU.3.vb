@@ -279,6 +279,7 @@ ErrorHandler:
 					m_discounts.CopyManufacturerDiscounts(catalogId, discounts.GetManufacturerDiscount(catalogId))
 
 					discounts = Nothing
+					catalogNode = Nothing
 
 					For Each productLineItem As IProductLine In activeCatalog.ProductLines
 						' A catalog with one product line becomes a single node that carries that
