@@ -179,7 +179,7 @@ Partial Friend Class FQuoteHeader_NU
                 'Ensure that this is the first matching state. This scenario would be 
                 'rather rare and from Titan only so we'll just take the first one and
                 'kindly ask that they send us the country next time.
-                If m_states.Contains(.State) Then state = m_states.Item(.State)
+                If m_states.Contains(.State) Then state = m_states.Item(.State) Else state = Nothing
 
                 If state IsNot Nothing Then SelectComboItem(uxShipToCountryComboBox, state.Country)
                 SelectComboItem(uxShipToStateComboBox, .State)
