@@ -241,7 +241,8 @@ L0:
                     selectedVersionInfo = Nothing
                 End If
             End If
-            If Not catalog Is Nothing Then
+            ' A catalog without a quote setting has no price version to change.
+            If Not catalog Is Nothing AndAlso m_quote.QuoteSettings.Contains(catalog.CatalogConfig.CatalogID) Then
                 guidCatalogId = catalog.CatalogConfig.CatalogID
                 'question: what happens if the update of a catalog's price version fails? Will the rest succeed?
                 If Not String.Equals(m_quote.QuoteSettings(guidCatalogId).PriceVersion, priceVersion, StringComparison.OrdinalIgnoreCase) Then
@@ -419,7 +420,8 @@ L0:
         Dim customerNumber As String = ConfigurationFunctions.GetPriceVersionCustomerNumber(m_quote)
         Dim chargeCustNo As String = Nothing
         Dim license As ILicense = QQContainer.CatalogManager.License
-        Dim entityId As String = m_quote.QuoteSettings(catalog.CatalogConfig.CatalogID).Entity
+        Dim entityId As String = String.Empty
+        If m_quote.QuoteSettings.Contains(catalog.CatalogConfig.CatalogID) Then entityId = m_quote.QuoteSettings(catalog.CatalogConfig.CatalogID).Entity
 
         Dim priceVersionCollection As New MyPriceVersionInfoCollection
 
