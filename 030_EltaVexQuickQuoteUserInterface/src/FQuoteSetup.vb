@@ -211,6 +211,7 @@ ErrorHandler:
         Next lrComboBox
         ' This save runs whenever OK is clicked, even if no setting changed.
         mrQuote.QuoteSettings.Save()
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.Close()
         Exit Sub
 ErrorHandler:
