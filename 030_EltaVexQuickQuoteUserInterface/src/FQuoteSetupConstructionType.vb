@@ -156,10 +156,10 @@ Public Class FQuoteSetupConstructionType
         m_buildingType = CType(uxBuildingTypeComboBox.SelectedItem, BuildingTypeComboBoxItem).Value
         m_constructionType = CType(uxConstructionTypeComboBox.SelectedItem, ConstructionTypeComboBoxItem).Value
         ' For non-sales users CustomerNumber stays empty and no temporary number is requested.
-        If isSalesUser = True AndAlso uxGenerateTempCustomerNumberCheckBox.Checked = True Then
+        If isSalesUser = True AndAlso m_buildingType = BuildingTypes.Commercial AndAlso uxGenerateTempCustomerNumberCheckBox.Checked = True Then
             m_IsGeneratedTempCustomerRequested = True
             m_CustomerNumber = ""
-        ElseIf isSalesUser = True AndAlso uxGenerateTempCustomerNumberCheckBox.Checked = False Then
+        ElseIf isSalesUser = True AndAlso m_buildingType = BuildingTypes.Commercial AndAlso uxGenerateTempCustomerNumberCheckBox.Checked = False Then
             ' Trim is used only for the emptiness check, so the text is stored as typed.
             m_CustomerNumber = uxCustomerNumberTextBox.Text
         End If
