@@ -99,7 +99,9 @@ Partial Class FQuote_NU
                                         SelectCustomer(m_quote.SoldTo.ItemID)
                                         m_ignoreSoldToCustomerSelectedIndexChanged = False
                                     Else
-                                        uxSoldToCustomerNameComboBox.FindStringExact(sName)
+                                        m_ignoreSoldToCustomerSelectedIndexChanged = True
+                                        uxSoldToCustomerNameComboBox.SelectedIndex = uxSoldToCustomerNameComboBox.FindStringExact(m_quote.SoldTo.Name)
+                                        m_ignoreSoldToCustomerSelectedIndexChanged = False
                                     End If
                                 End If
                                 ' Runs after either answer so the combo and fields are
@@ -321,11 +323,10 @@ CatchError:
                 Exit Sub
             Case e.Alt AndAlso (e.KeyCode >= Keys.D0 AndAlso e.KeyCode <= Keys.D9)
                 Dim item As String = String.Empty
-                ' Keys.D0 to D9 are 48 to 57, so Alt+3 gives index 3, the fourth drop-down
-                ' item, and needs at least four items. Alt+0 is mapped to 9, so Alt+0 and
-                ' Alt+9 pick the same item and item 0 has no shortcut.
-                Dim index As Integer = CInt(e.KeyCode) - 48
-                If index = 0 Then index = 9
+                ' Keys.D1 to D9 are 49 to 57, so Alt+3 gives index 2, the third drop-down
+                ' item, and needs at least three items. Alt+0 is mapped to 9, the tenth item.
+                Dim index As Integer = CInt(e.KeyCode) - 49
+                If index < 0 Then index = 9
                 If uxItemNewMenuItem.DropDownItems.Count >= index + 1 Then
                     item = CStr(uxItemNewMenuItem.DropDownItems(index).Tag)
                 End If
@@ -608,6 +609,7 @@ CatchError:
             If processInfo IsNot Nothing Then
                 ' convert from bytes to megabytes
                 memUsage = CLng(processInfo.WorkingSet64 / 1048576)
+                processInfo.Dispose()
             End If
             ' if the memory used is greater than our setting, we clear the caches
             If memUsage > MyQuickQuoteContainerProperty.QQContainer.Settings.CacheSize Then
