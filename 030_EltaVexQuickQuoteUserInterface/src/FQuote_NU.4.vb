@@ -69,17 +69,17 @@ Partial Class FQuote_NU
 
         ' The catalog ID doubles as the key into the quote's per-catalog settings, which hold the
         ' chosen price version.
-        priceVersionID = m_activeCatalog.CatalogConfig.CatalogID
+        If m_activeCatalog IsNot Nothing Then priceVersionID = m_activeCatalog.CatalogConfig.CatalogID
 
         priceVersionDesciption = String.Empty
-        If m_quote.QuoteSettings.Contains(priceVersionID) Then
+        If m_activeCatalog IsNot Nothing AndAlso m_quote IsNot Nothing AndAlso m_quote.QuoteSettings.Contains(priceVersionID) Then
             priceVersionDesciption = getPriceVersionsDescription(priceVersionID)
         End If
 
         ' Fallback when no description was found: take the price version code stored in the quote
         ' settings for this catalog, then swap it for the catalog's matching description, compared
         ' case-insensitively. If no version matches, the raw code itself stays as the label text.
-        If String.IsNullOrEmpty(priceVersionDesciption) Then
+        If String.IsNullOrEmpty(priceVersionDesciption) AndAlso m_activeCatalog IsNot Nothing AndAlso m_quote IsNot Nothing Then
             If m_quote.QuoteSettings.Contains(priceVersionID) Then
                 priceVersionDesciption = m_quote.QuoteSettings.Item(priceVersionID).PriceVersion
             End If
@@ -110,8 +110,13 @@ Partial Class FQuote_NU
         End If
 
 
-        createDateString = String.Format(My.Resources.I18nFQuote.Created_0_, GetFormattedDateString(m_quote.QuoteDate))
-        modifyDateString = String.Format(My.Resources.I18nFQuote.Modified_0_, GetFormattedDateString(m_quote.ModifiedDate))
+        If m_quote Is Nothing Then
+            createDateString = String.Empty
+            modifyDateString = String.Empty
+        Else
+            createDateString = String.Format(My.Resources.I18nFQuote.Created_0_, GetFormattedDateString(m_quote.QuoteDate))
+            modifyDateString = String.Format(My.Resources.I18nFQuote.Modified_0_, GetFormattedDateString(m_quote.ModifiedDate))
+        End If
         RaiseEvent StatusUpdate(Me, New StatusUpdateEventArgs(String.Empty, createDateString, modifyDateString, statusBarLineItemMsg, unitQuantityString))
         Exit Sub
 ErrorHandler:
