@@ -232,7 +232,9 @@ ErrorHandler:
                         fileName = pg.GraphicFileName(graphicsFolder)
                         ' Group pictures with no file name or a missing file are skipped.
                         If Not String.IsNullOrEmpty(fileName) AndAlso File.Exists(fileName) Then
-                            ilsProductGroupGraphics.Images.Add(pg.ProductGroupID, Image.FromFile(fileName))
+                            Using picture As Image = Image.FromFile(fileName)
+                                ilsProductGroupGraphics.Images.Add(pg.ProductGroupID, New Bitmap(picture))
+                            End Using
                         End If
                     Next
                 End If
@@ -460,7 +462,7 @@ ErrorHandler:
             ' "LVColWidth1".
             m_settings.WriteProgramSetting(formName, "LVColWidth" & i, uxLineItemsListView.Columns(i).Width.ToString)
             ' save the column displayorder
-            m_settings.WriteProgramSetting(formName, "LVColPosition" & i, uxLineItemsListView.Columns(i).Index.ToString)
+            m_settings.WriteProgramSetting(formName, "LVColPosition" & i, uxLineItemsListView.Columns(i).DisplayIndex.ToString)
         Next
 
         ' Large is saved when neither None nor Small is checked, matching the default read back on
@@ -511,7 +513,7 @@ ErrorHandler:
             settingNumeric = m_settings.ReadProgramSetting(formName, "LVColPosition" & i, CStr(i))
             If IsNumeric(settingNumeric) Then
                 colIndex = CInt(settingNumeric)
-                If colIndex >= 1 AndAlso colIndex <= uxLineItemsListView.Items.Count Then
+                If colIndex >= 1 AndAlso colIndex <= uxLineItemsListView.Columns.Count - 1 Then
                     If uxLineItemsListView.Columns(i).Index <> colIndex Then
                         Dim c As ColumnHeader = uxLineItemsListView.Columns(i)
                         ' Removing and reinserting a header moves it in the Columns collection.
