@@ -303,11 +303,12 @@ ErrorHandler:
             ' the 20.
             If Len(salesmanName) > 20 Then
                 TaskDialog.Show(My.Resources.I18nFQuote.PleaseLimitTheNameTo20CharactersOrLess, MsgBoxStyle.OkOnly, My.Resources.I18nFQuote.SalesReps)
+                e.Cancel = True
                 uxSalesmanComboBox.Focus()
             Else
-                ' FindString matches the first entry that starts with the text, ignoring case.
-                ' Typing a prefix of an existing rep adds nothing.
-                Dim index As Integer = uxSalesmanComboBox.FindString(uxSalesmanComboBox.Text)
+                ' FindStringExact matches the first entry equal to the trimmed name, ignoring case.
+                ' Typing a prefix of an existing rep still adds a new rep.
+                Dim index As Integer = uxSalesmanComboBox.FindStringExact(salesmanName)
                 If -1 = index Then
                     ' index is always -1 here. It goes to Add unchanged, and the new entry's list
                     ' position is the current item count.

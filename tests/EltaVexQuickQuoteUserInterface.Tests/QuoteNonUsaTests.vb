@@ -37,4 +37,20 @@ Public Class QuoteNonUsaTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ANewSalesRepWhoseNameBeginsAnotherRepsIsAdded()
+        Using session As New ProgramSession(ini:="[Company Info]" & vbCrLf & "NonUSA=1" & vbCrLf)
+            Dim quoteWindow As Form = NewQuote(session, "_NU")
+            Dim salesman As ComboBox = Find(Of ComboBox)(quoteWindow, "uxSalesmanComboBox")
+            ' Each name typed into the box, then the box left.
+            For Each name As String In {"Pat Morgan", "Pat"}
+                salesman.Text = name
+                Raise(salesman, "OnValidating", New ComponentModel.CancelEventArgs())
+            Next
+            Assert.True(session.OrderEngine.Salesmen.Contains("Pat Morgan"))
+            Assert.True(session.OrderEngine.Salesmen.Contains("Pat"))
+            Assert.Equal("Pat", salesman.Text)
+        End Using
+    End Sub
+
 End Class
