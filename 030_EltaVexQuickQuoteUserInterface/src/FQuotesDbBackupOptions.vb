@@ -164,7 +164,7 @@ errHandler:
 
         QQContainer.Settings.DaysBetweenBackups = backupFrequency
         QQContainer.Settings.QuoteDatabaseBackupFolder = Me.uxBackupLocationTextbox.Text
-        QQContainer.Settings.MIDEVIOOrderEngineMDBBackup = Me.uxBackupLocationTextbox.Text
+        QQContainer.Settings.MIDEVIOOrderEngineMDBBackup = Path.Combine(Me.uxBackupLocationTextbox.Text, Path.GetFileName(QQContainer.Settings.MIDEVIOOrderEngineMDBBackup))
 
         Me.DialogResult = DialogResult.OK
         Me.Close()
