@@ -173,44 +173,46 @@ ErrPanel:
       ' Each value is deleted only if present. Passing False to DeleteValue keeps a missing value
       ' from throwing. An exception is logged and ends the loop, so values after the failing one
       ' are left in place.
-      If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX) IsNot Nothing Then
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_REGISTRATIONID) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_REGISTRATIONID, False)
+      Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True)
+      If key IsNot Nothing Then
+        If key.GetValue(REGVAL_REGISTRATIONID) IsNot Nothing Then
+          key.DeleteValue(REGVAL_REGISTRATIONID, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_ADDRESS) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_ADDRESS, False)
+        If key.GetValue(REGVAL_ADDRESS) IsNot Nothing Then
+          key.DeleteValue(REGVAL_ADDRESS, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_City) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_City, False)
+        If key.GetValue(REGVAL_City) IsNot Nothing Then
+          key.DeleteValue(REGVAL_City, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_ZIP) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_ZIP, False)
+        If key.GetValue(REGVAL_ZIP) IsNot Nothing Then
+          key.DeleteValue(REGVAL_ZIP, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_COUNTRY) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_COUNTRY, False)
+        If key.GetValue(REGVAL_COUNTRY) IsNot Nothing Then
+          key.DeleteValue(REGVAL_COUNTRY, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_PHONE) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_PHONE, False)
+        If key.GetValue(REGVAL_PHONE) IsNot Nothing Then
+          key.DeleteValue(REGVAL_PHONE, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_LAST_VERSION_USED) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_LAST_VERSION_USED, False)
+        If key.GetValue(REGVAL_LAST_VERSION_USED) IsNot Nothing Then
+          key.DeleteValue(REGVAL_LAST_VERSION_USED, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_DEALER_NAME) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_DEALER_NAME, False)
+        If key.GetValue(REGVAL_DEALER_NAME) IsNot Nothing Then
+          key.DeleteValue(REGVAL_DEALER_NAME, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_USER_NAME) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_USER_NAME, False)
+        If key.GetValue(REGVAL_USER_NAME) IsNot Nothing Then
+          key.DeleteValue(REGVAL_USER_NAME, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_EMAIL) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_EMAIL, False)
+        If key.GetValue(REGVAL_EMAIL) IsNot Nothing Then
+          key.DeleteValue(REGVAL_EMAIL, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_DATE_LAST_CHECKED) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_DATE_LAST_CHECKED, False)
+        If key.GetValue(REGVAL_DATE_LAST_CHECKED) IsNot Nothing Then
+          key.DeleteValue(REGVAL_DATE_LAST_CHECKED, False)
         End If
-        If My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).GetValue(REGVAL_STATE) IsNot Nothing Then
-          My.Computer.Registry.CurrentUser.OpenSubKey(REGKEY_ELTAVEX, True).DeleteValue(REGVAL_STATE, False)
+        If key.GetValue(REGVAL_STATE) IsNot Nothing Then
+          key.DeleteValue(REGVAL_STATE, False)
         End If
       End If
+      End Using
     Catch ex As Exception
       m_logger.ErrorException("An unexpected error occurred deleting registry values.", ex)
     End Try
@@ -603,11 +605,11 @@ ErrPanel:
         ' attributes.
         Dim registrationNode As XmlElement = AddChildNode(xmlDoc, rootNode, "registration", String.Empty)
         registrationNode.SetAttribute("id", m_registrationId.ToString())
-        registrationNode.SetAttribute("dealername", ReplaceXmlChars(m_dealerName))
-        registrationNode.SetAttribute("username", ReplaceXmlChars(m_userName))
-        registrationNode.SetAttribute("title", ReplaceXmlChars(m_title))
-        registrationNode.SetAttribute("marketcommunication", ReplaceXmlChars(m_marketcommunication.ToString()))
-        registrationNode.SetAttribute("email", ReplaceXmlChars(m_email))
+        registrationNode.SetAttribute("dealername", m_dealerName)
+        registrationNode.SetAttribute("username", m_userName)
+        registrationNode.SetAttribute("title", m_title)
+        registrationNode.SetAttribute("marketcommunication", m_marketcommunication.ToString())
+        registrationNode.SetAttribute("email", m_email)
         'get customer numbers from the license file
         Dim aCustomerNumbers() As String = QQContainer.CatalogManager.License.GetCustomerNumbers()
         Dim i As Integer

@@ -160,8 +160,10 @@ Public Class WebJobTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub TheReminderAtTheStartSendsTheRegistration()
+    <Theory>
+    <InlineData("Harbor Windows")>
+    <InlineData("Harbor & Sons Windows")>
+    Public Sub TheReminderAtTheStartSendsTheRegistration(dealer As String)
         Dim status As String = Nothing
         Dim sent As Action(Of Form) = Nothing
         sent = Sub(window)
@@ -176,7 +178,7 @@ Public Class WebJobTests
                End Sub
         Dim register As Action(Of Form) =
             Sub(window)
-                Find(Of TextBox)(window, "uxDealerNameTextBox").Text = "Harbor Windows"
+                Find(Of TextBox)(window, "uxDealerNameTextBox").Text = dealer
                 Find(Of TextBox)(window, "uxUserNameTextBox").Text = "Ann Lee"
                 Find(Of TextBox)(window, "uxEmailAddressTextBox").Text = "ann@harbor.example"
                 Find(Of TextBox)(window, "uxConfirmEmailAddressTextBox").Text = "ann@harbor.example"
@@ -189,7 +191,7 @@ Public Class WebJobTests
             Assert.Equal("Your registration information has been sent successfully.", status)
             Assert.True(session.Settings.IsRegistered)
             Dim registration As XElement = XDocument.Load(Directory.GetFiles(Path.Combine(session.WebHostFolder, "registrations")).Single()).Root.Element("registration")
-            Assert.Equal({"Harbor Windows", "Ann Lee", "ann@harbor.example", "Sales", session.Settings.RegistrationId},
+            Assert.Equal({dealer, "Ann Lee", "ann@harbor.example", "Sales", session.Settings.RegistrationId},
                          {"dealername", "username", "email", "title", "id"}.Select(Function(name) CStr(registration.Attribute(name))))
         End Using
     End Sub
