@@ -110,7 +110,7 @@ ErrorHandler:
 						If Not String.IsNullOrEmpty(.Country) Then lsAddress.Append(.Country).Append(ControlChars.NewLine)
 						txtAddress.Text = lsAddress.ToString()
 					End With
-				ElseIf irCatalog.CatalogSettings.Entity = String.Empty Then
+				ElseIf irCatalog.CatalogSettings.Entity = String.Empty OrElse lrPlant Is Nothing Then
 					txtEMail.Visible = False
 					txtPhone.Visible = False
 					txtFax.Visible = False
@@ -205,6 +205,7 @@ ErrorHandler:
 		' The paired line pairs keep equal widths.
 		_linLine_1.Width = _linLine_0.Width
 		lblSalesContactInformation.Width = lrGraphics.MeasureString(lblSalesContactInformation.Text, lblSalesContactInformation.Font).ToSize.Width
+		lrGraphics.Dispose()
 		AdjustSectionHeader(_linLine_2, _linLine_3, lblSalesContactInformation)
 		_linLine_2.Width = liRightMargin - _linLine_2.Left
 		_linLine_3.Width = _linLine_2.Width
