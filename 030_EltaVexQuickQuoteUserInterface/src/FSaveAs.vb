@@ -182,8 +182,11 @@ ErrorHandler:
                             Nothing, Nothing, Nothing, isServiceOrder, OrderEngine.EServiceOrderShippingMethod.StandardGround, Nothing, isReplaceOrder, _
                             Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _
                             False, False, Nothing, Nothing)
-        ' Paired with UnlockQuote after the final save, under the same user name.
+        ' Paired with UnlockQuote after the final save, or in the handler on error, under the same
+        ' user name.
+        Dim isLocked As Boolean = False
         quips.LockQuote(irQuote.QuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
+        isLocked = True
         ' Set as soon as the quote exists, so the property is already filled if a later step
         ' raises an error.
         m_newQuoteNumber = irQuote.QuoteNumber
@@ -435,6 +438,7 @@ ErrorHandler:
         ' This is the extra step counted in the progress Maximum.
         prg.Value += 1
         quips.UnlockQuote(irQuote.QuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
+        isLocked = False
 
         TaskDialog.Show(String.Format(My.Resources.I18nFSaveAs.YourNewQuoteNumberIs_0_, m_newQuoteNumber), MsgBoxStyle.Information, My.Resources.I18nFSaveAs.NewQuoteNumber)
 
@@ -450,6 +454,10 @@ ErrorHandler:
         ErrorFunctions.HandleError(True, Nothing)
         ' On error the form is enabled again and stays open for the user. DialogResult remains
         ' Cancel from the start of the handler.
+        If isLocked Then
+            isLocked = False
+            quips.UnlockQuote(m_newQuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
+        End If
         Me.Enabled = True
         Me.Cursor = Cursors.Default
     End Sub
