@@ -156,6 +156,7 @@ ErrHandler:
                 If objProdGroup Is Nothing Then
                     'could not find existing product group in the items catalog, maybe it has been disabled?
                     m_logger.Warn("The product group '{0}' is no longer available.", objProdInc.ProductGroup)
+                    .UseItemStyleForSubItems = False
                     With .SubItems.Add("N/A")
                         .ForeColor = Color.Red
                     End With
