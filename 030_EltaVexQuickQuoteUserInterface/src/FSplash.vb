@@ -55,9 +55,10 @@ Err_Handler:
     'Handles the background image drawing
     Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim g As Graphics = e.Graphics
-        Dim img As Bitmap = My.Resources.I18nGeneral.SplashGraphic
-        ' Stretched to the form's full size, ignoring the image's aspect ratio.
-        g.DrawImage(img, New Rectangle(0, 0, Me.Width, Me.Height))
+        Using img As Bitmap = My.Resources.I18nGeneral.SplashGraphic
+            ' Stretched to the form's full size, ignoring the image's aspect ratio.
+            g.DrawImage(img, New Rectangle(0, 0, Me.Width, Me.Height))
+        End Using
     End Sub
     ''' <summary>
     ''' Private, so calling Close on the form still closes it; through the interface it only hides
@@ -70,6 +71,7 @@ Err_Handler:
 
     Public Sub InitializeObject(caption As String, maxValue As Integer) Implements IProgressIndicator.InitializeObject
         CatalogCount = maxValue
+        Me.Caption = caption
         m_hasBeenInitialized = True
     End Sub
 
