@@ -45,8 +45,11 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         ' With the network database off there is nothing to validate, and the Test Connection
-        ' button is not touched.
-        If Not uxUseNetworkDbCheckBox.Checked Then Return True
+        ' button is disabled.
+        If Not uxUseNetworkDbCheckBox.Checked Then
+            uxTestConnectionButton.Enabled = False
+            Return True
+        End If
 
         Dim bolSuccess As Boolean = True
         Dim aciErrMessage As String = String.Empty
