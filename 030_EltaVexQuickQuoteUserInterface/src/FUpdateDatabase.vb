@@ -115,6 +115,10 @@ Public Class FUpdateDatabase
                 ' first run are reset here.
                 uxDescriptionLabel.Text = message
                 uxStatusTextBox.Text = String.Empty
+                m_dialogResult = DialogResult.None
+                uxUpdateButton.Visible = True
+                uxUpdateButton.Text = "Update"
+                uxCloseButton.Text = My.Resources.I18nFUpdateDatabase.Close
                 uxProgressBar.Maximum = steps
                 uxProgressBar.Value = 0
                 m_updater = m_orderEngine.GetCustomerDbUpdater
@@ -240,8 +244,8 @@ ErrorHandler:
             m_dialogResult = DialogResult.Cancel
         End If
         m_isRunning = False
-        uxDescriptionLabel.Text = String.Format(My.Resources.I18nFUpdateDatabase.TheDatabaseWasSuccessfullyUpdatedClickContinueToOpen_0_, MyQuickQuoteContainerProperty.QQContainer.Configuration.ProductName)
-        uxCloseButton.Text = My.Resources.I18nFUpdateDatabase._Continue
+        uxDescriptionLabel.Text = String.Format(If(e.UpdateCompletedSuccessfully, My.Resources.I18nFUpdateDatabase.TheDatabaseWasSuccessfullyUpdatedClickContinueToOpen_0_, My.Resources.I18nFUpdateDatabase.TheDatabaseCouldNotBeUpdatedClickExitToClose_0_), MyQuickQuoteContainerProperty.QQContainer.Configuration.ProductName)
+        uxCloseButton.Text = If(e.UpdateCompletedSuccessfully, My.Resources.I18nFUpdateDatabase._Continue, My.Resources.I18nFUpdateDatabase._Exit)
         uxCloseButton.Enabled = True
         uxCurrentActionTextBox.Visible = False
         uxCurrentActionLabel.Visible = False
