@@ -39,6 +39,14 @@ ErrorHandler:
           If KeyAscii = System.Windows.Forms.Keys.Escape Then Me.Close()
      End Sub
 
+     Private Sub FZoom_FormClosed(ByVal eventSender As Object, ByVal eventArgs As FormClosedEventArgs) Handles MyBase.FormClosed
+          Dim loadedImage As Image = uxPictureBox.Image
+          If loadedImage IsNot Nothing Then
+               uxPictureBox.Image = Nothing
+               loadedImage.Dispose()
+          End If
+     End Sub
+
      Private Sub FZoom_Load(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles MyBase.Load
           UIManager.FormFunctions.LoadStandardIcon(Me)
           ' An image wider or taller than the primary screen gets a full-screen window and is
