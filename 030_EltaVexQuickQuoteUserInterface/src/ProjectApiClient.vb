@@ -93,7 +93,7 @@ Public Class ProjectApiClient
             If response.ResponseString IsNot Nothing OrElse response.ResponseString <> String.Empty Then
                 Projects = jsSerializer.Deserialize(Of List(Of ProjectResponse))(response.ResponseString)
             End If
-            If Projects.Count > 0 Then
+            If Projects IsNot Nothing AndAlso Projects.Count > 0 Then
                 Return True
             Else
                 Return False
@@ -168,7 +168,7 @@ Public Class ProjectApiClient
         Catch ex As Exception
             m_logger.Info("Request : " + restURL)
             m_logger.ErrorException("An unexpected error occurred while getting a project.", ex)
-            If ex.Message.Contains("(404) Not Found") Then Throw New Exception(My.Resources.I18nFQuoteSetupConstructionType.PleaseEnterValidProjectId)
+            If ex.Message.Contains("(404) Not Found") OrElse ex.Message = My.Resources.I18nFQuoteSetupConstructionType.PleaseEnterValidProjectId Then Throw New Exception(My.Resources.I18nFQuoteSetupConstructionType.PleaseEnterValidProjectId)
             Throw New Exception(My.Resources.I18nFQuoteSetupConstructionType.CouldNotGetProjectList)
         End Try
     End Function
