@@ -187,6 +187,7 @@ Public Class QuoteListFilter_NU
 
 ErrHandler:
         If ErrMustStop() Then Resume
+        mbLoadingFilter = False
         ErrorIn("QuoteListFilter.LoadCurrentFilter", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
