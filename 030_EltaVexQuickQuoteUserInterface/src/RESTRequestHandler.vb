@@ -26,6 +26,9 @@ Public Class RESTRequestHandler
                     Throw
                 End If
             End If
+            If webEx.Response IsNot Nothing Then
+                webEx.Response.Close()
+            End If
             RetryWebServiceHelper.RetryOnException(Sub() webStatusCode = GetWebResponse(url))
         Catch ex As Exception
             ' Non-web failures are retried too. What the caller sees after repeated failures
@@ -68,6 +71,9 @@ Public Class RESTRequestHandler
                     OrElse (CType(webEx.Response, HttpWebResponse).StatusCode = HttpStatusCode.BadRequest) Then
                     Throw
                 End If
+            End If
+            If webEx.Response IsNot Nothing Then
+                webEx.Response.Close()
             End If
             RetryWebServiceHelper.RetryOnException(Sub() webResponse = PostRequest(url, postData))
         Catch ex As Exception
