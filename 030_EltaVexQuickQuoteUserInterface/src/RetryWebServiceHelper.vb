@@ -21,9 +21,10 @@ Friend Module RetryWebServiceHelper
         ' The lambda captures errorString, so the worker's ByRef assignment is visible here once
         ' the dialog closes.
         Dim worker As New Thread(Sub() ExecuteRetryAttempts(progressDialog, times, delay, operation, errorString))
-        worker.Start()
+        AddHandler progressDialog.Shown, Sub(sender As Object, e As EventArgs) worker.Start()
 
         progressDialog.ShowDialog()
+        progressDialog.Dispose()
         Return errorString
     End Function
 
@@ -83,7 +84,9 @@ Friend Module RetryWebServiceHelper
 
         errorString = RunRetryAttempts(times, delay, operation)
 
-        Throw New Exception(errorString)
+        If Not String.IsNullOrEmpty(errorString) Then
+            Throw New Exception(errorString)
+        End If
 
     End Sub
 End Module
