@@ -140,7 +140,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ctlMullBuilder.KillIt", ENUM_ERROR_ACTION.EA_NORERAISE, ENUM_ERROR_ACTION.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ctlMullBuilder.KillIt", Nothing, ENUM_ERROR_ACTION.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         ErrSaveToLogger()
         ' Resuming at the next statement still clears the line item and quote when the reset
         ' fails.
@@ -406,8 +406,8 @@ ErrorHandler:
                                 End If
                             End If
 
-                            posPt.X = startingY
-                            posPt.Y = startingX
+                            posPt.X = startingX
+                            posPt.Y = startingY
                         Else
                             posPt = GetPictureBoxPositionFromScaledPosition(myPb.LineItem.PositionX, myPb.LineItem.PositionY)
                         End If

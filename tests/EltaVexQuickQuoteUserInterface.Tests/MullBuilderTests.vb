@@ -35,6 +35,7 @@ Public Class MullBuilderTests
             Dim quoteWindow As Form = NewQuote(session)
             Dim unexpected As New List(Of String)
             Dim rules As New List(Of String), pages As New List(Of String)
+            Dim placed As System.Drawing.Rectangle() = Nothing
             Dim steps As New List(Of Func(Of Action))
             ' The first sub-line through the Windows button, made bronze before OK; the second by
             ' a double-click on the builder.
@@ -77,6 +78,8 @@ Public Class MullBuilderTests
                           Return Sub() price.PerformClick()
                       End Function)
             steps.Add(OpenSubLine(2, Sub(mull)
+                                         ' The builder's boxes of the two windows, placed as no position was saved for them.
+                                         placed = CType(Member(Member(mull, "ctlMullBuilder"), "m_pictures"), List(Of PictureBox)).Select(Function(box) box.Bounds).ToArray()
                                          CType(Member(mull, "uxSubLinesListView"), ListView).Items(0).Selected = True
                                          CType(Member(mull, "uxEditToolStripButton"), ToolStripButton).PerformClick()
                                      End Sub))
@@ -104,6 +107,9 @@ Public Class MullBuilderTests
             Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
 
             Assert.Empty(unexpected)
+            ' Side by side: the second window right of the first, on the same row.
+            Assert.Equal(placed(0).Top, placed(1).Top)
+            Assert.True(placed(1).Left >= placed(0).Right, String.Join(" ", placed))
             Assert.Equal({"uxCommentsTabPage"}, pages)
             Assert.Equal({"Rules for a Side-by-side unit", "Up to four windows side by side.", "Casement and double-hung windows only.", "A unit costs its windows and the joining."}, rules)
             Dim lines As DataRow() = SavedLines(session, quoteWindow)
