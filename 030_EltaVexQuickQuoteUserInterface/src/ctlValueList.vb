@@ -120,6 +120,9 @@ ErrorHandler:
             For Each ctlCurr As Control In Controls
                 ctlCurr.Font = MyBase.Font
             Next
+            For Each ctlCurr As Control In uxTableLayoutPanel.Controls
+                ctlCurr.Font = MyBase.Font
+            Next
 
             Exit Property
 ErrorHandler:
@@ -293,7 +296,9 @@ ErrorHandler:
         ' Does nothing until some row has received the focus.
         If mLastFocusIndex = -1 Then Exit Function
 
-        RaiseEvent ValidateItem(Me, New ValidateItemEventArgs(ValidateControls, mLastFocusIndex))
+        Dim args As New ValidateItemEventArgs(ValidateControls, mLastFocusIndex)
+        RaiseEvent ValidateItem(Me, args)
+        ValidateControls = args.Cancel
         Exit Function
 
 ErrorHandler:
@@ -385,6 +390,8 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
+        uxTableLayoutPanel.ResumeLayout()
+        Me.ResumeLayout()
         ErrorIn("ctlValueList.AddValue(Caption,Value,Key)", New Object() {Caption, Value, Key})
     End Sub
 
