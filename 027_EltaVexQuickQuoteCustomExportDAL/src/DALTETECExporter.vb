@@ -64,7 +64,7 @@ Friend Class DALTETECLineItem
                 i = i + 1
                 ' A sub-line without its own BookCode uses the parent's EPCRODim value.
                 If (String.IsNullOrEmpty(sublineitem.BookCode)) Then
-                    bookcode = ResponseStringFunctions.GetResponseStringValue("EPCRODim", lineitem.ResponseString)
+                    bookcode = ResponseStringFunctions.GetResponseStringValue(lineitem.ResponseString, "EPCRODim")
                 Else
                     bookcode = sublineitem.BookCode
                 End If
@@ -169,14 +169,14 @@ Friend Class DALTETECLineItem
         End Select
 
         If (lineitem.IsMull = True) Then
-            partnum = String.Format("{0} {1}U {2}", mQuotePrefix, mSubLineItems.Count, ResponseStringFunctions.GetResponseStringValue("EPCRODim", lineitem.ResponseString))
+            partnum = String.Format("{0} {1}U {2}", mQuotePrefix, mSubLineItems.Count, ResponseStringFunctions.GetResponseStringValue(lineitem.ResponseString, "EPCRODim"))
             ' Only combined (mull) part numbers are cut to 24 characters.
             partnum = Left(partnum, 24)
         Else
             If (String.IsNullOrEmpty(lineitem.BookCode) = False) Then
                 partnum = String.Format("{0} {1}", mQuotePrefix, lineitem.BookCode)
             Else
-                partnum = String.Format("{0} {1}", mQuotePrefix, ResponseStringFunctions.GetResponseStringValue("EPCRODim", lineitem.ResponseString))
+                partnum = String.Format("{0} {1}", mQuotePrefix, ResponseStringFunctions.GetResponseStringValue(lineitem.ResponseString, "EPCRODim"))
             End If
         End If
 
