@@ -279,14 +279,14 @@ L1:
     Private Sub FQuoteHeader_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         On Error GoTo L0
         Select Case True
-            Case e.KeyCode = Keys.Tab AndAlso e.Shift
+            Case e.KeyCode = Keys.Tab AndAlso e.Shift AndAlso Not e.Control
                 With uxTabControl
-                    .SelectTab(.SelectedIndex Mod .TabPages.Count + 1)
+                    .SelectTab((.SelectedIndex + 1) Mod .TabPages.Count)
                 End With
 
             Case e.KeyCode = Keys.Tab AndAlso e.Shift AndAlso e.Control
                 With uxTabControl
-                    .SelectTab((.SelectedIndex - 2 + .TabPages.Count) Mod .TabPages.Count + 1)
+                    .SelectTab((.SelectedIndex - 1 + .TabPages.Count) Mod .TabPages.Count)
                 End With
         End Select
         Exit Sub
