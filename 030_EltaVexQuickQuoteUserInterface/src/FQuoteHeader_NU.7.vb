@@ -59,6 +59,7 @@ Partial Class FQuoteHeader_NU
 ErrorHandler:
         ' Resume re-runs the statement that raised the error.
         If HuntERR31.ErrMustStop() Then Resume
+        inHandler = False
         HuntERR31.ErrorIn("FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
