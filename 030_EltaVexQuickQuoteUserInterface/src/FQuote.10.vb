@@ -83,13 +83,14 @@ error_trap:
         If Not String.IsNullOrEmpty(ssSalesman) Then
             If Len(ssSalesman) > 20 Then
                 TaskDialog.Show(My.Resources.I18nFQuote.PleaseLimitTheNameTo20CharactersOrLess, MsgBoxStyle.OkOnly, My.Resources.I18nFQuote.SalesReps)
+                e.Cancel = True
                 uxSalesmanComboBox.Focus()
                 Exit Sub
             End If
 
-            ' FindString matches by prefix and ignores case, so a typed name that begins an
-            ' existing entry counts as found and isn't added.
-            lslngPosition = uxSalesmanComboBox.FindString(uxSalesmanComboBox.Text)
+            ' FindStringExact matches the whole trimmed name and ignores case, so a typed name
+            ' that only begins an existing entry is still added.
+            lslngPosition = uxSalesmanComboBox.FindStringExact(ssSalesman)
             If lslngPosition = -1 Then
                 salesman = m_orderEngine.Salesmen.Add(lslngPosition, ssSalesman)
                 ' The count is read before Add, so it equals the index the new entry lands at.
