@@ -572,6 +572,7 @@ ErrorHandler:
             ' Working set is in bytes, e.g. 1,073,741,824 bytes gives 1024 MB. This is compared
             ' with CacheSize in MB.
             If currentProcess IsNot Nothing Then physicalMemorySizeMB = CLng(currentProcess.WorkingSet64 / 1048576)
+            If currentProcess IsNot Nothing Then currentProcess.Dispose()
             ' Clears the caches of every catalog, not only the active one.
             If physicalMemorySizeMB > QQContainer.Settings.CacheSize Then
                 For Each catalog As ICatalog In QQContainer.CatalogManager.Catalogs
