@@ -116,7 +116,10 @@ Partial Friend Class FQuote
                                 SelectCustomer(m_quote.SoldTo.ItemID)
                                 m_ignoreSoldToCustomerSelectedIndexChanged = False
                             Else 'there is no quote end-user - re-point the combo box
-                                customerListIndex = uxSoldToCustomerNameComboBox.FindStringExact(customerName)
+                                m_ignoreSoldToCustomerSelectedIndexChanged = True
+                                customerListIndex = uxSoldToCustomerNameComboBox.FindStringExact(m_quote.SoldTo.Name)
+                                uxSoldToCustomerNameComboBox.SelectedIndex = customerListIndex
+                                m_ignoreSoldToCustomerSelectedIndexChanged = False
                             End If
                         End If
                         RefreshScreen()
