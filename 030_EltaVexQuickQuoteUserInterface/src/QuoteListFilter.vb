@@ -242,6 +242,7 @@ Public Class QuoteListFilter
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
+        mbLoadingFilter = False
         HuntERR31.HuntERR31.ErrorIn("QuoteListFilter.LoadCurrentFilter", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
