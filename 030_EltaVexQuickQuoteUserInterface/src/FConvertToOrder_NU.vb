@@ -412,9 +412,9 @@ errHandler:
     Private Sub uxCancelButton_Click(sender As System.Object, e As System.EventArgs) Handles uxCancelButton.Click
         On Error GoTo errHandler
 
-        ' Once a run has happened the Convert button stays disabled, so closing then returns OK
-        ' and the caller sees that conversion took place.
-        If uxConvertButton.Enabled Then
+        ' Once a run has happened closing returns OK, so the caller sees that conversion took
+        ' place; before that it returns Cancel, also while Convert is disabled.
+        If Not m_convertHasBeenRun Then
             Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Else
             Me.DialogResult = Windows.Forms.DialogResult.OK
