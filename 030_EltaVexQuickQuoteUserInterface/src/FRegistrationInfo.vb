@@ -149,25 +149,6 @@ ErrPanel:
 
   End Function
 
-  Private Function ReplaceXmlChars(ByVal text As String) As String
-
-    On Error GoTo ErrPanel
-
-    Dim t As String = text
-    ' The ampersand must be replaced first. Otherwise the entities produced by the later
-    ' replacements would be escaped again. For example, "a<b" becomes "a&lt;b".
-    t = Replace(t, "&", "&amp;")
-    t = Replace(t, "<", "&lt;")
-    t = Replace(t, ">", "&gt;")
-    t = Replace(t, """", "&quot;")
-    Return t
-
-ErrPanel:
-    If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.ReplaceXmlChars(text)", text, 43, Nothing, Nothing, Nothing, Nothing)
-
-  End Function
-
   Private Sub DeleteRegistryValues()
     Try
       ' Each value is deleted only if present. Passing False to DeleteValue keeps a missing value
