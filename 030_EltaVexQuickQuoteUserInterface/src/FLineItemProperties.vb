@@ -399,11 +399,7 @@ PROC_ERR:
         Dim listPrice As Double
         Dim newNetPrice As Double = Nothing
 
-        If m_detail.UsesCustomPricing Then
-            listPrice = GetListPrice()
-        Else
-            listPrice = m_detail.BaseListPrice
-        End If
+        listPrice = GetListPrice()
 
         ' Only the first matching case applies, in this order. A flat markup amount is used as
         ' the net price itself, not as a fraction of list. If none matches, the net price
@@ -444,11 +440,7 @@ PROC_ERR:
         Dim listPrice As Double
 
         If Not m_detail Is Nothing Then
-            If m_detail.UsesCustomPricing Then
-                listPrice = GetListPrice()
-            Else
-                listPrice = m_detail.BaseListPrice
-            End If
+            listPrice = GetListPrice()
 
             ' The net price box is editable only for a nonzero list price, since a typed net
             ' price is turned into a percent of the list price. With no detail it stays
@@ -918,11 +910,7 @@ PROC_ERR:
 
         Dim listPrice As Double
 
-        If m_detail.UsesCustomPricing Then
-            listPrice = GetListPrice()
-        Else
-            listPrice = m_detail.BaseListPrice
-        End If
+        listPrice = GetListPrice()
 
         uxNetUnitPriceTextBox.ReadOnly = True
         ' e.Discount is a fraction, so list 200 and 0.25 give a net price of 150. ReadOnly is
