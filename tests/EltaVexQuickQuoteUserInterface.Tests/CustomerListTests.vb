@@ -227,6 +227,8 @@ Public Class CustomerListTests
         customers.Items(m_engine.Customers.First(Function(c) c.City = "Ely").Key).Selected = True
 
         Dim csv As String = Path.Combine(m_home, "export.csv")
+        ' Mono's file dialogs remember their folder and recent names across runs (~/.mono/mwf_config): forgotten here.
+        GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig").GetMethod("RemoveClass").Invoke(Nothing, {"FileDialog"})
         WhenShown("DialogForm",
                   Sub(window)
                       Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
