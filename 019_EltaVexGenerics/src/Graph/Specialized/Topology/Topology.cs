@@ -123,9 +123,7 @@ namespace EltaVex.Generics.Graph.Specialized.Topology
                 serviceId = int.MinValue;
             }
 
-            var edge = new Tuple<int, int>( dataSourceId, serviceId );
-
-            return edge;
+            return new Tuple<int, int>( dataSourceId, serviceId );
         }
 
         protected void Load(IEnumerable<TopologyNodeBase> dataSources, IEnumerable<TopologyNodeBase> services, IEnumerable<Tuple<int, int>> edges)
