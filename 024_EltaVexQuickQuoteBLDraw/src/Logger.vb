@@ -37,7 +37,7 @@ Public Class Logger
         '    in nature, and vary in value by a constant given in 
         '    "errors.bas". VB-generated errors have positive numbers, and
         '    don't vary.
-        lngTruncedErrNum = CInt(lngErrNum)
+        lngTruncedErrNum = lngErrNum
 
         ' Set only after Err has been read, so a failure while posting cannot raise out of the
         ' error logger.

@@ -134,8 +134,8 @@ Partial Friend Class clsBus_BarRules
                         If sRange.IndexOf(","c) <> -1 Then
                             ' tp and lt are split before sArray(0) and sArray(1) are overwritten
                             ' in the loop, so every pass reads the original lists.
-                            Dim tp() As String = Split(CStr(sArray(0)), ",")
-                            Dim lt() As String = Split(CStr(sArray(1)), ",")
+                            Dim tp() As String = Split(sArray(0), ",")
+                            Dim lt() As String = Split(sArray(1), ",")
                             For J = 0 To tp.Length - 1
                                 sArray(0) = tp(J)
                                 sArray(1) = lt(J)
@@ -199,7 +199,7 @@ Partial Friend Class clsBus_BarRules
                                 ' DrawPrairie.
                                 varArrPlus(1) = 1
                                 varArrPlus(2) = 1
-                                DrawPrairie(varArrPlus, CInt(I))
+                                DrawPrairie(varArrPlus, I)
                             Case arr1DLO(I).StartsWith("EVEN", StringComparison.OrdinalIgnoreCase)
                                 DrawDefaultBars(I, False, False, 0, 0)
                             Case arr1DLO(I).StartsWith("PRAIRIE", StringComparison.OrdinalIgnoreCase) AndAlso Not arr1DLO(I).StartsWith("Prairie_TopHalfOnly", StringComparison.OrdinalIgnoreCase)
@@ -213,7 +213,7 @@ Partial Friend Class clsBus_BarRules
                                 lc2 = Nothing
                                 varArrPlus(1) = 0
                                 varArrPlus(2) = 0
-                                DrawPrairie(varArrPlus, CInt(I))
+                                DrawPrairie(varArrPlus, I)
                             Case arr1DLO(I).StartsWith("Prairie_TopHalfOnly", StringComparison.OrdinalIgnoreCase)
                                 BF_TopBar(I, False)
                                 BF_LeftBar(I, False, arr1DLO(I))

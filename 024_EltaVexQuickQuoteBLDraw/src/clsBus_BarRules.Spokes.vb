@@ -605,7 +605,7 @@ Partial Friend Class clsBus_BarRules
                     For i = 1 To i2 + 1
                         ' Each row pair is hub first, then spoke point. The hub is the shape
                         ' centre X on the light bottom.
-                        DoOffsetBars(New Double(,) {{tar0, m_dLightBottom}, {CDbl(uSpokes(0, i)), CDbl(uSpokes(1, i))}}, BarWorkTypes.Spoke)
+                        DoOffsetBars(New Double(,) {{tar0, m_dLightBottom}, {uSpokes(0, i), uSpokes(1, i)}}, BarWorkTypes.Spoke)
                     Next i
                 End If
                 g_WinType = tempWinType

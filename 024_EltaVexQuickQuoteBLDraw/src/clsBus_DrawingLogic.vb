@@ -839,7 +839,7 @@ ErrHnd:
             m_MouseX = fValue
             ' The document is updated at once, so bar selection uses the latest mouse
             ' position.
-            g_cTGData.MouseX = CSng(m_MouseX)
+            g_cTGData.MouseX = m_MouseX
         End Set
     End Property
 
@@ -848,7 +848,7 @@ ErrHnd:
     Private WriteOnly Property IBLBusDrawingLogic_MouseY() As Single Implements Interfaces.BLDraw.IBLBusDrawingLogic.MouseY
         Set(ByVal fValue As Single)
             m_MouseY = fValue
-            g_cTGData.MouseY = CSng(m_MouseY)
+            g_cTGData.MouseY = m_MouseY
         End Set
     End Property
 
