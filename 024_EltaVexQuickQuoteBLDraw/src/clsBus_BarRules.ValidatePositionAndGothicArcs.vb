@@ -137,15 +137,12 @@ derp:
     ''' point below the bottom mirror the same as one equally far above it.
     ''' </summary>
     Private Function MirrorYPoint(ByVal point As Double) As Double
-        Dim ReturnValue As Double = 0
         Dim dDiff As Double = 0
 
         'sets the locations of the bars for the new mirror bar that
         'is to be created.
         dDiff = Math.Abs(point - m_dLightBottom)
-        ReturnValue = m_dLightTop - dDiff
-
-        Return ReturnValue
+        Return m_dLightTop - dDiff
     End Function
 
     ''' <summary>
