@@ -312,7 +312,7 @@ Error_Handler:
     ' the origin.
     Select Case iHand
 
-      Case 1 'Left ARROW, pts start at stem and go CCW
+      Case ARROW_LEFT 'Left ARROW, pts start at stem and go CCW
         ' The outline is centred on the CP and runs dArrowHeight long. The head is half the width
         ' deep and the shaft is half the width wide. For example, CP (0,0), width 8, height 20
         ' gives tip (-10,0), head corners (-6,-4) and (-6,4), and shaft (-6,-2) to (10,2).
@@ -324,7 +324,7 @@ Error_Handler:
         dX6 = dCPx + (dArrowHeight / 2.0) : dY6 = dY3
         dX7 = dX6 : dY7 = dY5
 
-      Case 2 'Right ARROW, pts start at stem and go CCW
+      Case ARROW_RIGHT 'Right ARROW, pts start at stem and go CCW
         dX1 = dCPx + (dArrowHeight / 2.0) : dY1 = dCPy
         dX2 = dX1 - (dArrowWidth / 2.0) : dY2 = dCPy + (dArrowWidth / 2.0)
         dX3 = dX2 : dY3 = dY2 - (dArrowWidth / 4.0)
@@ -333,7 +333,7 @@ Error_Handler:
         dX6 = dCPx - (dArrowHeight / 2.0) : dY6 = dY3
         dX7 = dX6 : dY7 = dY5
 
-      Case 3 'UP ARROW, pts start at stem and go CCW
+      Case ARROW_UP 'UP ARROW, pts start at stem and go CCW
         dX1 = dCPx : dY1 = dCPy + (dArrowHeight / 2.0)
         dX2 = dCPx - (dArrowWidth / 2.0) : dY2 = dY1 - (dArrowWidth / 2.0)
         dX3 = dX2 + (dArrowWidth / 4.0) : dY3 = dY2
@@ -342,7 +342,7 @@ Error_Handler:
         dX6 = dX3 : dY6 = dCPy - (dArrowHeight / 2.0)
         dX7 = dX5 : dY7 = dY6
 
-      Case 4 'DOWN ARROW, pts start at stem and go CCW
+      Case ARROW_DOWN 'DOWN ARROW, pts start at stem and go CCW
         dX1 = dCPx : dY1 = dCPy - (dArrowHeight / 2.0)
         dX2 = dCPx - (dArrowWidth / 2.0) : dY2 = dY1 + (dArrowWidth / 2.0)
         dX3 = dX2 + (dArrowWidth / 4.0) : dY3 = dY2

@@ -541,22 +541,22 @@ ERROR_HANDLER:
         ' active arrow codes draw the same arrows as LA and RA.
         Select Case isArrowType
             Case "RA", "ACTIVERIGHTARROW"
-                idArwDr = 2
+                idArwDr = ARROW_RIGHT
 
             Case "LA", "ACTIVELEFTARROW"
-                idArwDr = 1
+                idArwDr = ARROW_LEFT
 
             Case "UA"
-                idArwDr = 3
+                idArwDr = ARROW_UP
 
             Case "DA"
-                idArwDr = 4
+                idArwDr = ARROW_DOWN
             Case Else
-                idArwDr = 0
+                idArwDr = ARROW_NONE
         End Select
 
         ' Any other code draws nothing.
-        If idArwDr = 0 Then Exit Sub
+        If idArwDr = ARROW_NONE Then Exit Sub
 
         With g_DLOData(iiDLOIndex)
 
