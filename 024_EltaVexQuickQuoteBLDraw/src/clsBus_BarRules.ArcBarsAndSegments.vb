@@ -430,8 +430,8 @@ ErrorHandler:
 				dBarStartSearchX = dStartX
 				dBarEndSearchX = dStartX
 				' -999999 marks that no crossing has been found on that side yet.
-				dBarStartBest = -999999
-				dBarEndBest = -999999
+				dBarStartBest = NUM_FLAG
+				dBarEndBest = NUM_FLAG
 
 				Select Case barType
 					Case BarWorkTypes.binSegVertical
@@ -522,14 +522,14 @@ ErrorHandler:
 							' When nothing stops the bar on this side, it runs to the opening
 							' edge. The flag records this and stays set until the reset at the
 							' end of this function.
-							If (dBarEndBest = -999999) OrElse (dBarEndBest > m_dLightTop) Then 'No potential stopping point above start so we use the DLO
+							If (dBarEndBest = NUM_FLAG) OrElse (dBarEndBest > m_dLightTop) Then 'No potential stopping point above start so we use the DLO
 								dBarEndBest = m_dLightTop
 								m_bBarEndDLO = True
 							Else
 								m_bBarEndDLO = False
 							End If
 
-							If (dBarStartBest = -999999) OrElse (dBarStartBest < m_dLightBottom) Then 'No potential stopping point below start so we use the DLO
+							If (dBarStartBest = NUM_FLAG) OrElse (dBarStartBest < m_dLightBottom) Then 'No potential stopping point below start so we use the DLO
 								dBarStartBest = m_dLightBottom
 								m_bBarStartDLO = True
 							Else
@@ -625,14 +625,14 @@ ErrorHandler:
 								End If
 							Next
 
-							If (dBarEndBest = -999999) OrElse (dBarEndBest > m_dLightRight) Then 'No potential stopping point right of start so we use the DLO
+							If (dBarEndBest = NUM_FLAG) OrElse (dBarEndBest > m_dLightRight) Then 'No potential stopping point right of start so we use the DLO
 								dBarEndBest = m_dLightRight
 								m_bBarEndDLO = True
 							Else
 								m_bBarEndDLO = False
 							End If
 
-							If (dBarStartBest = -999999) OrElse (dBarStartBest < m_dLightLeft) Then 'No potential stopping point left of start so we use the DLO
+							If (dBarStartBest = NUM_FLAG) OrElse (dBarStartBest < m_dLightLeft) Then 'No potential stopping point left of start so we use the DLO
 								dBarStartBest = m_dLightLeft
 								m_bBarStartDLO = True
 							Else
