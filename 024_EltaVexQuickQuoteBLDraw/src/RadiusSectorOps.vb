@@ -382,7 +382,6 @@ Public Class RadiusSectorOps
     ' calculate the intersect point of an arc and a line at which a mull plugin will be inserted
     ' If there is no mull, the fab displays correctly including the line
     ' If there is mull, due to the coordinates of the center, mullwidth and the elevation of the door, the mullplugin will not be centered
-    ' 229734
     angleToRads = ArcAngle(lit_Lft_X, lit_TopLft_Y, lit_Lft_X1, lit_TopLft_Y1, AngleMeasurement.amRadians)
     ' Turning the edge direction by 90 degrees gives the offset that puts the bar's second edge
     ' one full bar width away.
@@ -411,7 +410,6 @@ Public Class RadiusSectorOps
     ' calculate the intersect point of an arc and a line at which a mull plugin will be inserted
     ' If there is no mull, the fab displays correctly including the line
     ' If there is mull, due to the coordinates of the center, mullwidth and the elevation of the door, the mullplugin will not be centered
-    ' 229734
     angleToRads = ArcAngle(lit_ArcHigh, lit_TopArcY, lit_Rgt_X1, lit_TopRgt_Y1, AngleMeasurement.amRadians)
     ' Mirror of the left side: the turn is +90 degrees and the X offset is subtracted.
     angleToDegs = angleToRads + NinetyDegreesInRadians

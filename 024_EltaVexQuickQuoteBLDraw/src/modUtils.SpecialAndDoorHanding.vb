@@ -203,7 +203,7 @@ GetDlosToDrawInBasedOnTotalHorzRailCount_Error:
 
 
         ' Only the part of Handing1 before the first "^" is used.
-        vSplit = Split(uLineItem.Handing1, "^") 'NCR 33725 Only one item in the array and the remainder is on separate line
+        vSplit = Split(uLineItem.Handing1, "^") 'Only one item in the array and the remainder is on separate line
 
         ReDim sHandingField(5)
         sHandingField(0) = vSplit(0)
