@@ -250,7 +250,7 @@ Public Class RadiusSectorOps
     Dim dy As Double = 0.0
 
     Dim angleToRads As Double = 0.0
-    Dim angleToDegs As Double = 0.0
+    Dim offsetAngle As Double = 0.0
 
     Dim leftIntX1 As Double = 0.0
     Dim leftIntY1 As Double = 0.0
@@ -385,9 +385,9 @@ Public Class RadiusSectorOps
     angleToRads = ArcAngle(lit_Lft_X, lit_TopLft_Y, lit_Lft_X1, lit_TopLft_Y1, AngleMeasurement.amRadians)
     ' Turning the edge direction by 90 degrees gives the offset that puts the bar's second edge
     ' one full bar width away.
-    angleToDegs = angleToRads - NinetyDegreesInRadians
-    dx = Math.Cos(angleToDegs) * g_dCurrentBarSize
-    dy = Math.Sin(angleToDegs) * g_dCurrentBarSize
+    offsetAngle = angleToRads - NinetyDegreesInRadians
+    dx = Math.Cos(offsetAngle) * g_dCurrentBarSize
+    dy = Math.Sin(offsetAngle) * g_dCurrentBarSize
     ' spokeAngles gets the left edge angle first and the right edge angle second.
     ' DrawArcsToSpokes reads them at indexes 0 and 1. The list must not be Nothing.
     spokeAngles.Add(angleToRads)
@@ -412,9 +412,9 @@ Public Class RadiusSectorOps
     ' If there is mull, due to the coordinates of the center, mullwidth and the elevation of the door, the mullplugin will not be centered
     angleToRads = ArcAngle(lit_ArcHigh, lit_TopArcY, lit_Rgt_X1, lit_TopRgt_Y1, AngleMeasurement.amRadians)
     ' Mirror of the left side: the turn is +90 degrees and the X offset is subtracted.
-    angleToDegs = angleToRads + NinetyDegreesInRadians
-    dx = Math.Cos(angleToDegs) * g_dCurrentBarSize
-    dy = Math.Sin(angleToDegs) * g_dCurrentBarSize
+    offsetAngle = angleToRads + NinetyDegreesInRadians
+    dx = Math.Cos(offsetAngle) * g_dCurrentBarSize
+    dy = Math.Sin(offsetAngle) * g_dCurrentBarSize
     spokeAngles.Add(angleToRads)
 
     edgeBarLeftX = lit_ArcHigh - dx
@@ -493,13 +493,13 @@ Public Class RadiusSectorOps
         ' side of the spoke each end lands on. Example: a spoke at 135° gives 45°, so both
         ' offsets are about 0.707 of half a bar.
         If spokeAngle > NinetyDegreesInRadians Then
-          angleToDegs = spokeAngle - NinetyDegreesInRadians
+          offsetAngle = spokeAngle - NinetyDegreesInRadians
         Else
-          angleToDegs = NinetyDegreesInRadians - spokeAngle
+          offsetAngle = NinetyDegreesInRadians - spokeAngle
         End If
 
-        dx = Math.Cos(angleToDegs) * m_halfBarSize
-        dy = Math.Sin(angleToDegs) * m_halfBarSize
+        dx = Math.Cos(offsetAngle) * m_halfBarSize
+        dy = Math.Sin(offsetAngle) * m_halfBarSize
         If spokeAngle > NinetyDegreesInRadians Then
           arcLeftX = (leftIntX1 - dx)
           arcLeftY = (leftIntY1 - dy)
