@@ -1812,7 +1812,7 @@ Friend Class LineItem
                 ' engine leaves in them becomes the line's own share.
                 readyToPrice = m_pricingEngine IsNot Nothing AndAlso m_pricingEngine.PriceItem(m_components)
 
-                ' 20140311 - case 70065
+                ' 20140311
                 If readyToPrice OrElse m_catalog.SpecialRules.AllowZeroPrice(Me) Then
                     readyToPrice = True
 
@@ -1888,7 +1888,7 @@ Friend Class LineItem
                                 End If
                             Next
 
-                            ' Added for 2015071901 - Sweep prices are not removed until user changes pricing-affecting controls
+                            ' Sweep prices are not removed until user changes pricing-affecting controls
                         ElseIf ProductCatalog.CatalogConfig.CatalogName.ToLower = "selrivia" And m_sublines.IsValid(True) = False And Not m_settings.OperatingMode = OperatingModes.QuickQuote And Not m_settings.OperatingMode = OperatingModes.QuickQuoteCostOnly Then
                             itemPriceIsValid = False
                         Else
@@ -2376,7 +2376,6 @@ Friend Class LineItem
             End If
             lineEntity = Nothing
 
-            ' Ticket: 118775
             LResult = MyQuickQuoteContainerProperty.QQContainer.CatalogManager.License.GetPriceLevel(m_catalog.CatalogConfig.CompanyEPCID)
 
             If m_catalog.CatalogConfig.DiscountStyle = QuickQuote.CatalogManager.DiscountStyle.Charge Then

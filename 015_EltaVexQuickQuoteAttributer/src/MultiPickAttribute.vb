@@ -348,7 +348,7 @@ Friend Class MultiPickAttribute
             RemoveChildAttributes()
 
             'Reset the options
-            '(CQ 109103) Options need to be reset, So that when the panel gets opened, Options will have fresh Copy of Attributes from the Server. 
+            'Options need to be reset, So that when the panel gets opened, Options will have fresh Copy of Attributes from the Server. 
             m_options.ProcessOptions()
         End If
 
