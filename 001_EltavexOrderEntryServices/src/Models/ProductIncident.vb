@@ -22,7 +22,7 @@ Namespace Global.Eltavex.OrderEntry.Services.Models
             ' MemberwiseClone copies every property value, and all of them are value types or
             ' immutable strings, so the copy shares nothing that can be changed through the
             ' original.
-            Dim copy As Models.ProductIncident = DirectCast(DirectCast(Me.MemberwiseClone(), Interfaces.IProductIncident), Models.ProductIncident)
+            Dim copy As Models.ProductIncident = DirectCast(Me.MemberwiseClone(), Models.ProductIncident)
             ' Only the identifier changes; ServiceOrderId, OrderNumber and LineNumber are kept, so
             ' the copy stays on the same service order and line.
             copy.ProductIncidentId = Guid.NewGuid

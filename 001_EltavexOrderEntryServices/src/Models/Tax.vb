@@ -23,7 +23,7 @@ Namespace Global.Eltavex.OrderEntry.Services.Models
     ''' original's ID.
     ''' </summary>
     Friend Function Clone() As Interfaces.Container.ITax Implements Interfaces.Container.ITax.Clone
-      Dim clonedTax As Tax = DirectCast(DirectCast(Me.MemberwiseClone(), Interfaces.Container.ITax), Tax)
+      Dim clonedTax As Tax = DirectCast(Me.MemberwiseClone(), Tax)
       clonedTax.ID = Guid.NewGuid
       Return clonedTax
     End Function
