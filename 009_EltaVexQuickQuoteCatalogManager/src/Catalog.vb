@@ -239,7 +239,7 @@ ErrorHandler:
                 ' The count query runs only while the flag has no value. ClearHasBookCodes
                 ' sets it back to Nothing to force a new query on the next read.
                 If Not m_hasBookCodes.HasValue Then
-                    m_hasBookCodes = CBool(m_dataManager.GetBookCodeCount > 0)
+                    m_hasBookCodes = m_dataManager.GetBookCodeCount > 0
                 End If
                 Return m_hasBookCodes
             End SyncLock
@@ -2850,7 +2850,7 @@ ErrorHandler:
         enabledProductLineCount = 0
         For Each productLine In Me.ProductLines
             valid = license.IsProductLineValid(m_productCatalog.CatalogInfo.CompanyEPCID, productLine.ProductLineID)
-            productLine.Enabled = CBool(valid)
+            productLine.Enabled = valid
 
             If productLine.Enabled Then
                 enabledProductLineCount = enabledProductLineCount + 1
@@ -2902,7 +2902,7 @@ ErrorHandler:
                     ' A line is made visible when ",ID," occurs in the list. Disabled lines
                     ' keep their current visibility, and an empty list skips this loop
                     ' entirely.
-                    productline.Visible = Not CBool((0 = InStr(1, m_catalogSettings.CatalogCodeList, "," & productline.ProductLineID & ",")))
+                    productline.Visible = Not (0 = InStr(1, m_catalogSettings.CatalogCodeList, "," & productline.ProductLineID & ","))
                 End If
             Next productline
         End If
