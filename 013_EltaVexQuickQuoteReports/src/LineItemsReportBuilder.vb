@@ -919,7 +919,7 @@ CATCH_EXCEPTION1:
             If m_quote.Details.Count > 0 Then
                 If Not (m_quote.Details(0) Is Nothing) Then
                     If Not String.IsNullOrEmpty(m_quote.TitanOrderNumber) Then
-                        detail = CType(m_quote.Details(0), Interfaces.OrderEngine.IDetail)
+                        detail = m_quote.Details(0)
                         m_params(CStr(ParameterIndexes.TitanOrderNumber)).Values(0) = detail.Entity & "-" & m_quote.TitanOrderNumber
                     End If
                 End If
