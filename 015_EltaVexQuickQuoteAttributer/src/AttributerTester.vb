@@ -342,7 +342,7 @@ ErrorHandler:
             llTests = (UBound(masResults, 2) - LBound(masResults, 2)) + 1
 
             'finish by outputting the test stats
-            lrOutput.WriteLine(String.Format("' {0}/{1} ({2}%) lines were tested without issues.", llFailedTests, llTests, CDbl(llFailedTests / llTests * 100).ToString("0.00")))
+            lrOutput.WriteLine(String.Format("' {0}/{1} ({2}%) lines were tested without issues.", llFailedTests, llTests, (llFailedTests / llTests * 100).ToString("0.00")))
 
             'close the stream since we're done with it
             lrOutput.Close()

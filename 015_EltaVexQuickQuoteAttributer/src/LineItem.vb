@@ -213,7 +213,7 @@ Friend Class LineItem
                 End If
 
                 If Not m_pricingEngine Is Nothing Then
-                    CType(m_pricingEngine, IDisposable).Dispose()
+                    m_pricingEngine.Dispose()
                     m_pricingEngine = Nothing
                 End If
             End If
@@ -2744,7 +2744,7 @@ Friend Class LineItem
         ' refreshes for a default generic.
         If Not m_isDefaultGeneric Then
             If Not m_pricingEngine Is Nothing Then
-                CType(m_pricingEngine, IDisposable).Dispose()
+                m_pricingEngine.Dispose()
             End If
             ' Instantiate the pricing object.
             m_pricingEngine = m_catalog.GetPricingEngine(Me, m_settings.OperatingMode)
@@ -3171,7 +3171,7 @@ Friend Class LineItem
 
         If Not m_isDefaultGeneric Then
             If Not m_pricingEngine Is Nothing Then
-                CType(m_pricingEngine, IDisposable).Dispose()
+                m_pricingEngine.Dispose()
             End If
             ' Instantiate the pricing object.
             m_pricingEngine = m_catalog.GetPricingEngine(Me, m_settings.OperatingMode)
@@ -4632,12 +4632,12 @@ Friend Class LineItem
 
                 Case IMullValidationRules.MeasurementUnits.Millimeters
                     If Not m_heightMM.HasValue OrElse m_heightMM.Value = 0.0R Then
-                        m_heightMM = CDbl(m_catalog.SpecialRules.GetUnitHeight(Me, IMullValidationRules.MeasurementUnits.Millimeters, False))
+                        m_heightMM = m_catalog.SpecialRules.GetUnitHeight(Me, IMullValidationRules.MeasurementUnits.Millimeters, False)
                     End If
                     Return m_heightMM.Value
                 Case Else
                     If Not m_heightInches.HasValue OrElse m_heightInches.Value = 0.0R Then
-                        m_heightInches = CDbl(m_catalog.SpecialRules.GetUnitHeight(Me, IMullValidationRules.MeasurementUnits.Inches, False))
+                        m_heightInches = m_catalog.SpecialRules.GetUnitHeight(Me, IMullValidationRules.MeasurementUnits.Inches, False)
                     End If
                     Return m_heightInches.Value
 
@@ -4661,12 +4661,12 @@ Friend Class LineItem
 
                 Case IMullValidationRules.MeasurementUnits.Millimeters
                     If Not m_widthMM.HasValue OrElse m_widthMM.Value = 0.0R Then
-                        m_widthMM = CDbl(m_catalog.SpecialRules.GetUnitWidth(Me, IMullValidationRules.MeasurementUnits.Millimeters))
+                        m_widthMM = m_catalog.SpecialRules.GetUnitWidth(Me, IMullValidationRules.MeasurementUnits.Millimeters)
                     End If
                     Return m_widthMM.Value
                 Case Else
                     If Not m_widthInches.HasValue OrElse m_widthInches.Value = 0.0R Then
-                        m_widthInches = CDbl(m_catalog.SpecialRules.GetUnitWidth(Me, IMullValidationRules.MeasurementUnits.Inches))
+                        m_widthInches = m_catalog.SpecialRules.GetUnitWidth(Me, IMullValidationRules.MeasurementUnits.Inches)
                     End If
                     Return m_widthInches.Value
             End Select

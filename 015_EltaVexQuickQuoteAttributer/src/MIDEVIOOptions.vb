@@ -415,7 +415,7 @@ Partial Friend Class MIDEVIOOptions
             value = Nothing
             Return False
         End If
-        value = DirectCast(opt, IOption)
+        value = opt
         Return True
     End Function
 End Class

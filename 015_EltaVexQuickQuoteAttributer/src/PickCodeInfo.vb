@@ -84,7 +84,7 @@ Friend Class PickCodeInfo
         Dim headerType As String = String.Empty
 
         If m_data.Header IsNot Nothing Then
-            m_isEnabled = Not m_data.Header.CheckIfExcluded(DirectCast(parentAttr.ParentLineItem, ILineItem), headerType, headerMask)
+            m_isEnabled = Not m_data.Header.CheckIfExcluded(parentAttr.ParentLineItem, headerType, headerMask)
         End If
 
         ' Every option receives the same disabled flag and header details. With no header, the
