@@ -16,8 +16,7 @@ Namespace Global.Eltavex.OrderEntry.Services.Models
     ''' original.
     ''' </summary>
     Friend Function Clone() As Interfaces.Container.IImageData Implements Interfaces.Container.IImageData.Clone
-      Dim result As ImageData = CType(Me.MemberwiseClone, ImageData)
-      Return result
+      Return CType(Me.MemberwiseClone, ImageData)
     End Function
     Private Function Clone1() As Object Implements System.ICloneable.Clone
       Return Me.Clone
