@@ -659,8 +659,7 @@ ErrSection:
             'if we are successful then return the path to the image.
             Dim dxfPath As String = Me.CreateDxfFile(detail, drawingsFolder, False)
             If System.IO.File.Exists(dxfPath) Then
-                Dim meta As String = Me.m_bldraw.CreateMetaFile(dxfPath, scale)
-                Return meta
+                Return Me.m_bldraw.CreateMetaFile(dxfPath, scale)
             End If
         Catch ex As Exception
             Dim logger = LogManager.GetCurrentClassLogger()
