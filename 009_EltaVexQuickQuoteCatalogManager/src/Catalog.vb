@@ -612,9 +612,7 @@ ErrorHandler:
 
         Const ThisMethodName As String = "Catalog.ICatalog_GetEndRuleCode(genericItemId)"
 
-        Dim retVal = m_dataManager.GetCodexDescription("end-rule-code", genericItemId)
-
-        Return retVal
+        Return m_dataManager.GetCodexDescription("end-rule-code", genericItemId)
 
 ErrorHandler_Exit:
         Exit Function
@@ -1824,9 +1822,7 @@ ErrorHandler:
 
         Const ThisMethodName As String = "Catalog.ICatalog_GetJAskAttrStdData(genericItemId,attributeName)"
 
-        Dim retVal As StandardValueList = New StandardValueList(m_dataManager, genericItemId, attributeName)
-
-        Return retVal
+        Return New StandardValueList(m_dataManager, genericItemId, attributeName)
 
 ErrorHandler_Exit:
         Exit Function
@@ -2302,9 +2298,7 @@ ErrorHandler:
 
             ' Rules are looked up in the "attributer" category, the same category the CSV
             ' overload uses.
-            Dim rule = m_dataManager.GetRuleHeader("attributer", ruleCode)
-
-            Return rule
+            Return m_dataManager.GetRuleHeader("attributer", ruleCode)
         Catch ex As Exception
             m_logger.ErrorException("An unexpected error occurred.", ex)
             Throw
@@ -2359,9 +2353,7 @@ ErrorHandler:
     Private Function GetRuleList(ByVal ruleCategory As String, ByVal key1 As String, ByVal key2 As String, ByVal key3 As String, ByVal key4 As String, ByVal key5 As String) As List(Of Interfaces.Model.IRuleHeader) Implements ICatalog.GetRuleList
         Try
 
-            Dim rules = m_dataManager.GetRuleHeaders(ruleCategory, key1, key2, key3, key4, key5)
-
-            Return rules
+            Return m_dataManager.GetRuleHeaders(ruleCategory, key1, key2, key3, key4, key5)
         Catch ex As Exception
             m_logger.ErrorException("An unexpected error occurred.", ex)
             Throw
@@ -2465,9 +2457,7 @@ ErrorHandler:
 
         Const ThisMethodName As String = "Catalog.ICatalog_GetStandardValueList(genericItemId,attributeName)"
 
-        Dim retVal As StandardValueList = New StandardValueList(m_dataManager, genericItemId, attributeName)
-
-        Return retVal
+        Return New StandardValueList(m_dataManager, genericItemId, attributeName)
 
 ErrorHandler_Exit:
         Exit Function
