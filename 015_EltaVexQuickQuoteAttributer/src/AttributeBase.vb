@@ -1149,9 +1149,7 @@ Partial Friend MustInherit Class AttributeBase
     End Sub
 
     Protected Overridable Function CheckResStringPrecedence_ShouldRemoveItemValue(ByVal itemValue As AttributeValue) As Boolean
-        Dim removeItem As Boolean = False
-
-        Return removeItem
+        Return False
     End Function
 
     Protected Overridable Function CheckResStringPrecedence_ShouldResetInvalidCurrentValue() As Boolean
