@@ -647,7 +647,7 @@ Partial Friend MustInherit Class AttributeBase
 
     Public Overridable ReadOnly Property Operand As OperatorTypes Implements IAttribute.Operand
         Get
-            If m_currentValue Is Nothing Then Return CType(0, OperatorTypes)
+            If m_currentValue Is Nothing Then Return OperatorTypes.Unknown
 
             Return Me.m_currentValue.OperatorType
         End Get
@@ -719,7 +719,7 @@ Partial Friend MustInherit Class AttributeBase
     Public Overridable ReadOnly Property PrecedenceType As PrecedenceTypes Implements IAttribute.PrecedenceType
         Get
             If m_currentValue Is Nothing Then
-                Return CType(999, PrecedenceTypes)
+                Return PrecedenceTypes.Unknown
             Else
                 Return Me.m_currentValue.PrecedenceType
             End If

@@ -866,7 +866,7 @@ Friend Class MultiPickAttribute
             Dim tmpMidevioAttributes As MIDEVIOAttributes = m_parent.MIDEVIOAttributes
 
             'get the lowest precedence
-            Dim value As PrecedenceTypes = CType(999, PrecedenceTypes)
+            Dim value As PrecedenceTypes = PrecedenceTypes.Unknown
             For Each option1 As MIDEVIOOption In m_options.Values
                 If option1.IsEntityExcluded Then Continue For
                 If option1.IsSelected Then
