@@ -188,7 +188,7 @@ Public NotInheritable Class IniFunctions
     ReadIniSection_Err:
         '   Halt Program - Does not Trap Errors inside .dll
         If HuntERR31.ErrMustStop Then Debug.Assert(False) : Resume
-        Call HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Return Nothing
 
@@ -244,7 +244,7 @@ Public NotInheritable Class IniFunctions
 ReadIniSection_Err:
         '   Halt Program - Does not Trap Errors inside .dll
         If HuntERR31.ErrMustStop Then Debug.Assert(False) : Resume
-        Call HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Return Nothing
 
@@ -283,7 +283,7 @@ ReadIniSection_Err:
 ReadIniGuid_Err:
         '   Halt Program - Does not Trap Errors inside .dll
         If HuntERR31.ErrMustStop Then Debug.Assert(False) : Resume
-        Call HuntERR31.ErrorIn("IniFunctions.ReadIniGuid(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("IniFunctions.ReadIniGuid(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         ' A malformed entry yields the caller's defaultValue.
         Return defaultValue
@@ -354,7 +354,7 @@ ReadIniGuid_Err:
     ReadIniString_Err:
         '   Halt Program - Does not Trap Errors inside .dll
         If HuntERR31.ErrMustStop Then Debug.Assert(False) : Resume
-        Call HuntERR31.ErrorIn("IniFunctions.ReadIniString(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("IniFunctions.ReadIniString(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

@@ -206,7 +206,7 @@ MainExit:
 MainErr:
         If HuntERR31.ErrMustStop Then Debug.Assert(False, "") : Resume
         '   Write this ERROR to the ERRORLOG, DO NOT CALL InitErrorHandler USER Code may not exist
-        Call HuntERR31.ErrorIn("MMain.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("MMain.Main", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         bSuccess = False
         Resume MainExit
     End Sub
@@ -234,7 +234,7 @@ FindINIFileExit:
         Return sINIPath
 FindINIFileErr:
         If HuntERR31.ErrMustStop Then Debug.Assert(False, "") : Resume
-        Call HuntERR31.ErrorIn("MMain.FindINIFile", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("MMain.FindINIFile", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Resume FindINIFileExit
     End Function
 
@@ -262,7 +262,7 @@ FindLOGFileExit:
         Return asFiles
 FindLOGFileErr:
         If HuntERR31.ErrMustStop Then Debug.Assert(False, "") : Resume
-        Call HuntERR31.ErrorIn("MMain.FindLOGFile", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("MMain.FindLOGFile", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Resume FindLOGFileExit
 
     End Function
@@ -282,7 +282,7 @@ GetCustomerNumberExit:
         Return sReturn
 GetCustomerNumberErr:
         If HuntERR31.ErrMustStop Then Debug.Assert(False, "") : Resume
-        Call HuntERR31.ErrorIn("MMain.GetCustomerNumber(isINIPath)", isINIPath, 42, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("MMain.GetCustomerNumber(isINIPath)", isINIPath, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Resume GetCustomerNumberExit
     End Function
 
@@ -325,7 +325,7 @@ GetLICFileErr:
         Return sShortPath
 GetShortFileNameErr:
         If HuntERR31.ErrMustStop Then Debug.Assert(False, "") : Resume
-        Call HuntERR31.ErrorIn("MMain.GetShortFileName(isFilePath)", isFilePath, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("MMain.GetShortFileName(isFilePath)", isFilePath, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

@@ -198,7 +198,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.AddDetail(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.AddDetail(detail)", detail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function DetailExists(irDetail As Interfaces.OrderEngine.IDetail) As Boolean
@@ -226,7 +226,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DetailExists(irDetail)", irDetail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DetailExists(irDetail)", irDetail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -267,7 +267,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DetailHasBitmapImage(irDetail)", irDetail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DetailHasBitmapImage(irDetail)", irDetail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub DrawBLDrawing(irDetail As Interfaces.OrderEngine.IDetail, ibIsMullSubline As Boolean, ibPreserveAspectRatioOfImages As Boolean)
@@ -395,7 +395,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DrawBLDrawing(irDetail)", irDetail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DrawBLDrawing(irDetail)", irDetail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -433,7 +433,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DrawNoDrawingMessage", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.DrawNoDrawingMessage", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -486,7 +486,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.GetMaxHeight(irDetail)", irDetail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.GetMaxHeight(irDetail)", irDetail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -561,7 +561,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.SetDisplayScale(irDetail)", irDetail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.SetDisplayScale(irDetail)", irDetail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function IBLDrawManager_CreateDxfFile(irDetail As IDetail, isDrawingsFolder As String) As String Implements IBLDrawManager.CreateDxfFile
@@ -645,7 +645,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_CreateDxfFile(detail,drawingsFolder,drawToImage)", New Object() {detail, drawingsFolder, drawToImage}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_CreateDxfFile(detail,drawingsFolder,drawToImage)", New Object() {detail, drawingsFolder, drawToImage}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -694,7 +694,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_IsDrawingInfoValid(irDetail)", irDetail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_IsDrawingInfoValid(irDetail)", irDetail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub IBLDrawManager_RefreshDrawing(irDetail As Interfaces.OrderEngine.IDetail, ibIsMullSubline As Boolean, ibPreserveAspectRatioOfImages As Boolean) Implements IBLDrawManager.RefreshDrawing
@@ -791,7 +791,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_Reset(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_Reset(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub IBLDrawManager_SaveDxfFileAs(irDetail As Interfaces.OrderEngine.IDetail, isFilePath As String, isApplicationDataFolder As String) Implements IBLDrawManager.SaveDxfFileAs
@@ -820,7 +820,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_SaveDxfFileAs(irDetail,isFilePath,isApplicationDataFolder)", New Object() {irDetail, isFilePath, isApplicationDataFolder}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_SaveDxfFileAs(irDetail,isFilePath,isApplicationDataFolder)", New Object() {irDetail, isFilePath, isApplicationDataFolder}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub IBLDrawManager_SetCatalogDrawingFolders(asDrawingFolders() As String) Implements IBLDrawManager.SetCatalogDrawingFolders
@@ -843,7 +843,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_SetCatalogDrawingFolders(asDrawingFolders)", asDrawingFolders, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_SetCatalogDrawingFolders(asDrawingFolders)", asDrawingFolders, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -862,7 +862,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_SetImageSize(width,height)", New Object() {width, height}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_SetImageSize(width,height)", New Object() {width, height}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub IBLDrawManager_SetTemporaryFolder(isTempFolder As String) Implements IBLDrawManager.SetTemporaryFolder
@@ -884,7 +884,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_GetBarEditor(quote,detail,lineitem,exportFolder)", New Object() {quote, detail, lineitem, exportFolder}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_GetBarEditor(quote,detail,lineitem,exportFolder)", New Object() {quote, detail, lineitem, exportFolder}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function IBLDrawManager_StitchPicture(isTempFolder As String, scale As Double, mullWidth As Double, mullHeight As Double,
@@ -970,7 +970,7 @@ ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_StitchPicture(isTempFolder,scale,mullWidth,mullHeight,topY,leftX,afPictureX,afPictureY,afPictureWidth,afPictureHeight,asFileNames)", New Object() {isTempFolder, scale, mullWidth, mullHeight, topY, leftX, afPictureX, afPictureY, afPictureWidth, afPictureHeight, asFileNames}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("DrawingManager.IBLDrawManager_StitchPicture(isTempFolder,scale,mullWidth,mullHeight,topY,leftX,afPictureX,afPictureY,afPictureWidth,afPictureHeight,asFileNames)", New Object() {isTempFolder, scale, mullWidth, mullHeight, topY, leftX, afPictureX, afPictureY, afPictureWidth, afPictureHeight, asFileNames}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #End Region

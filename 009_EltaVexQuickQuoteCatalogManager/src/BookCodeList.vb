@@ -149,7 +149,7 @@ ErrorHandler:
         ' When ErrMustStop returns True, Resume runs the failing statement again. Otherwise
         ' the error is reported with the method name.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(Method, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(Method, Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     'Get all booke codes for this generic
@@ -200,7 +200,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         ' The arguments are passed in the same order as the method name constant lists them,
         ' so the report shows the inputs that were in use.
-        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, genericItemId, priceVersion, entityId}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, genericItemId, priceVersion, entityId}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     'Get subline generic first... if nothing, use mull generic and look at subline attributes; else get all book codes for mull product group and subline generic
@@ -291,7 +291,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, parentLineItem, mullGenericItemId, matchAttr1, matchAttr2, matchAttr3, productGroupId, priceVersion, entityId, sublineGenericItemId}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, parentLineItem, mullGenericItemId, matchAttr1, matchAttr2, matchAttr3, productGroupId, priceVersion, entityId, sublineGenericItemId}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     'get the list of book codes for product group and valid mull/subline combos with this prefix
@@ -363,7 +363,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, parentLineitem, mullGenericItemId, matchAttr1, matchAttr2, matchAttr3, productGroupId, bookCodePrefix, priceVersion, entityId}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, parentLineitem, mullGenericItemId, matchAttr1, matchAttr2, matchAttr3, productGroupId, bookCodePrefix, priceVersion, entityId}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     'get the book codes for mull generic that are for product group
@@ -429,7 +429,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, parentLineitem, mullGenericItemId, matchAttr1, matchAttr2, matchAttr3, productGroupId, priceVersion, entityId}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, parentLineitem, mullGenericItemId, matchAttr1, matchAttr2, matchAttr3, productGroupId, priceVersion, entityId}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     'Get all book codes for the product group with this prefix
@@ -479,7 +479,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, bookCodePrefix, productGroupId, priceVersion, entityId}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, bookCodePrefix, productGroupId, priceVersion, entityId}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     'Gets all of the Book codes for a Product Group
@@ -528,7 +528,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, productGroupId, priceVersion, entityId}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(Method, New Object() {dataManager, specialRules, lineitem, productGroupId, priceVersion, entityId}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

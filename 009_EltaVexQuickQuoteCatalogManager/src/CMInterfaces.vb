@@ -36,7 +36,7 @@ Friend Class ProductLineCollection
 dataerror:
     ' When ErrMustStop returns True, Resume runs the failing statement again.
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("ProductLineCollection.New(irCatalog,irDataManager)", New Object() {irCatalog, irDataManager}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ProductLineCollection.New(irCatalog,irDataManager)", New Object() {irCatalog, irDataManager}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Protected Overrides Function GetKeyForItem(item As ProductLine) As String
@@ -140,7 +140,7 @@ Friend Class ServicePartGroupList
     Exit Function
 dataerror:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("ServicePartGroupList.IServicePartGroupList_Read", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ServicePartGroupList.IServicePartGroupList_Read", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -159,7 +159,7 @@ dataerror:
     Exit Sub
 dataerror:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("ServicePartGroupList.InitializeObject(irDataManager)", irDataManager, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ServicePartGroupList.InitializeObject(irDataManager)", irDataManager, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -453,7 +453,7 @@ Friend Class SKUList
     Exit Function
 dataerror:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("SKUList.ISKUList_Read", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("SKUList.ISKUList_Read", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -465,7 +465,7 @@ dataerror:
     Exit Sub
 dataerror:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("SKUList.ISKUList_Reset", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("SKUList.ISKUList_Reset", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Friend Sub InitializeObject(dataManager As IDataManager, entityID As String, whsCode As String, genericItemID As String,
@@ -540,7 +540,7 @@ dataerror:
 dataerror:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("SKUList.InitializeObject(dataManager,entityID,whsCode,genericItemID,description,itemNumber,productGroupID,priceVersion)",
-            New Object() {dataManager, entityID, whsCode, genericItemID, description, itemNumber, productGroupID, priceVersion}, 43, Nothing, Nothing, Nothing, Nothing)
+            New Object() {dataManager, entityID, whsCode, genericItemID, description, itemNumber, productGroupID, priceVersion}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 End Class

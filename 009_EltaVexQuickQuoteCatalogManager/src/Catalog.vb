@@ -1971,7 +1971,7 @@ ErrorHandler_Exit:
 
 ErrorHandler:
         If ErrMustStop() Then Stop : Resume
-        HuntERR31.ErrorIn(ThisMethodName, isAttrDescription, 42)
+        HuntERR31.ErrorIn(ThisMethodName, isAttrDescription, HuntERR31.EA_NORERAISE)
         Resume ErrorHandler_Exit
     End Function
 

@@ -85,7 +85,7 @@ Friend Class CatalogCollection
 
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_Item(key)", CatalogID, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_Item(key)", CatalogID, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -108,7 +108,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_ItemByDatabaseID(isDatabaseID)", isDatabaseID, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_ItemByDatabaseID(isDatabaseID)", isDatabaseID, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function ItemByEntityID(isEntityID As String) As Interfaces.CatalogManager.ICatalog Implements Interfaces.CatalogManager.ICatalogCollection.ItemByEntityID
@@ -134,7 +134,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_ItemByDatabaseID(isEntityID)", isEntityID, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_ItemByDatabaseID(isEntityID)", isEntityID, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -159,7 +159,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_ItemByEPCID(isEPCID)", isEPCID, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CatalogCollection.ICatalogCollection_ItemByEPCID(isEPCID)", isEPCID, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #Region " ICatalogCollection IEnumerable(Of T) Members "
@@ -225,7 +225,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CatalogCollection.AddCatalog(initializationContext,settings,listener)", New Object() {initializationContext, settings, listener}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CatalogCollection.AddCatalog(initializationContext,settings,listener)", New Object() {initializationContext, settings, listener}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Friend Sub ResetInnerProductCatalog(catalog As Catalog, initializationContext As Interfaces.CatalogManager.ICatalogInitializationContext)
@@ -242,7 +242,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CatalogCollection.ResetInnerProductCatalog(catalog,initializationContext)", New Object() {catalog, initializationContext}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CatalogCollection.ResetInnerProductCatalog(catalog,initializationContext)", New Object() {catalog, initializationContext}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Protected Overrides Function GetKeyForItem(ByVal item As Catalog) As Guid

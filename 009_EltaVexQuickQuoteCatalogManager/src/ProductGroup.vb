@@ -173,7 +173,7 @@ Friend Class ProductGroup
 ' error is reported and an empty string is returned.
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ProductGroup.IProductGroup_GraphicFileName(drawingsFolder)", drawingsFolder, 42, Nothing, "ProductGroupID", m_productGroupId, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ProductGroup.IProductGroup_GraphicFileName(drawingsFolder)", drawingsFolder, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, "ProductGroupID", m_productGroupId, Nothing)
         Return String.Empty
     End Function
 
@@ -223,6 +223,6 @@ ErrorHandler:
 ' If ErrorIn returns, the function ends with the Boolean default, False, so the group is hidden.
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, New Object() {customerNumber, entityId, priceVersion}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, New Object() {customerNumber, entityId, priceVersion}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 End Class

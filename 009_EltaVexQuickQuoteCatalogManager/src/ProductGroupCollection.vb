@@ -28,7 +28,7 @@ Friend Class ProductGroupCollection
 
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, index, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, index, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -58,7 +58,7 @@ ErrorHandler:
 
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -73,7 +73,7 @@ ErrorHandler:
 
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -100,7 +100,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function GetEnumerator1() As Collections.Generic.IEnumerator(Of Interfaces.CatalogManager.IProductGroup) _
@@ -169,7 +169,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, New Object() {irCatalog, irDataManager, isProductLineID}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, New Object() {irCatalog, irDataManager, isProductLineID}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Protected Overrides Function GetKeyForItem(ByVal item As ProductGroup) As String

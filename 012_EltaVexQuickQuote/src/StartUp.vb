@@ -254,7 +254,7 @@ ErrorHandler:
                 If InitializeContainer Then Resume Next
 
             Case -2147219488, -2147219493  'table doesn't exist, and invalid db status
-                HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+                HuntERR31.ErrorIn("Startup.Main", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HuntERR31.ErrSaveToLogger()
                 mLogger.Info("StartUp.InitializeContainer() - Corrupted Quotes Database!  Abnormal Termination!")
                 sVersionInfo = String.Format(My.Resources.Resources.YourQuotesDatabaseAppearsToBeSeriouslyCorrupted, vbCrLf, QQContainer.Configuration.ProductName)
@@ -262,7 +262,7 @@ ErrorHandler:
                 InitializeContainer = AbnormalExit()
 
             Case -2147219497
-                HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+                HuntERR31.ErrorIn("Startup.Main", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HuntERR31.ErrSaveToLogger()
                 MsgBox(HuntERR31.ErrOrigDescription & vbLf & vbLf & QQContainer.Configuration.ProductName & My.Resources.Resources.WillNowShutDown, MsgBoxStyle.Critical, My.Resources.Resources.QuotesDatabaseCannotBeUpdated)
                 InitializeContainer = AbnormalExit()
@@ -271,7 +271,7 @@ ErrorHandler:
                 ' When ErrMustStop returns True, Resume re-runs the statement that raised the
                 ' error.
                 If HuntERR31.ErrMustStop() Then Resume
-                HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+                HuntERR31.ErrorIn("Startup.Main", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HuntERR31.ErrSaveToLogger()
                 ' curObjectName is set just before each component is created and cleared right
                 ' after, so it names the component whose creation failed, or is empty when the
@@ -281,7 +281,7 @@ ErrorHandler:
                 InitializeContainer = False
 
             Case -2147219501
-                HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+                HuntERR31.ErrorIn("Startup.Main", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HuntERR31.ErrSaveToLogger()
                 mLogger.Info("StartUp.InitializeContainer() -  Corrupted Quotes Database!  Abnormal Termination!")
                 sVersionInfo = String.Format(My.Resources.Resources.TheQuotesDatabaseIsNotAvailableRightNowBecauseItIsBeingUpgraded, vbCrLf, QQContainer.Configuration.ProductName)
@@ -290,7 +290,7 @@ ErrorHandler:
 
             Case Else
                 If HuntERR31.ErrMustStop() Then Resume
-                HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+                HuntERR31.ErrorIn("Startup.Main", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HuntERR31.ErrSaveToLogger()
                 MsgBox(String.Format(My.Resources.Resources.HasEncounteredAnErrorWhileStartingUpAndWillNowShutDown, QQContainer.Configuration.ProductName), MsgBoxStyle.OkOnly)
                 InitializeContainer = AbnormalExit()
@@ -320,7 +320,7 @@ ErrorHandler:
                 ' Restores the error preserved at the start of the handler so ErrorIn and the log
                 ' report it rather than anything from the dialog.
                 HuntERR31.ErrRestore()
-                HuntERR31.ErrorIn("Startup.Main", Nothing, 42, Nothing, Nothing, Nothing, Nothing)
+                HuntERR31.ErrorIn("Startup.Main", Nothing, HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
                 HuntERR31.ErrSaveToLogger()
                 MsgBox(String.Format(My.Resources.Resources.AppWillNotFunctionWithoutAValidDatabasePathThisApplicationWillNowExit, QQContainer.Configuration.ProductName), MsgBoxStyle.Critical, My.Resources.Resources.QuotesDatabaseInvalid)
                 brc = False
@@ -501,7 +501,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("StartUp.ValidateCoreVersionForCatalogs(irCatalogManager)", irCatalogManager, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("StartUp.ValidateCoreVersionForCatalogs(irCatalogManager)", irCatalogManager, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -538,7 +538,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("Startup.ValidateSiteID(irSettings,irConfig)", New Object() {irSettings, irConfig}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("Startup.ValidateSiteID(irSettings,irConfig)", New Object() {irSettings, irConfig}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -623,7 +623,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("Startup.ValidateEntity(irCatalogManager,irConfig)", New Object() {irCatalogManager, irConfig}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("Startup.ValidateEntity(irCatalogManager,irConfig)", New Object() {irCatalogManager, irConfig}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>

@@ -46,7 +46,7 @@ Public Class ConvertToOrderReportBuilder
     Exit Sub
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("ConvertToOrderReportBuilder.New()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ConvertToOrderReportBuilder.New()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Sub InitializeDataSource(reportData As List(Of String))
@@ -67,7 +67,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("ConvertToOrderReportBuilder.InitializeDataSource()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ConvertToOrderReportBuilder.InitializeDataSource()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub SetupReportParameters()
@@ -127,7 +127,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("ConvertToOrderReportBuilder.FetchData()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("ConvertToOrderReportBuilder.FetchData()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Overrides Sub SetPaperSize(PK As System.Drawing.Printing.PaperKind)

@@ -49,7 +49,7 @@ Public Class CostSummaryReportBuilder
 ErrorHandler:
         ' Resume re-runs the statement that raised the error.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("CostSummaryReportBuilder.New", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("CostSummaryReportBuilder.New", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -77,7 +77,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("CostSummaryReportBuilder.InitializeDataSource", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("CostSummaryReportBuilder.InitializeDataSource", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -351,7 +351,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("CostSummaryReportBuilder.AddReportDetail(detail, lineitem)", New Object() {detail, lineitem}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("CostSummaryReportBuilder.AddReportDetail(detail, lineitem)", New Object() {detail, lineitem}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -378,7 +378,7 @@ ErrorHandler:
         Return prcdisc
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("rptCostSummary.GetPriceDiscount(catalog,detail,priceLevel)", New Object() {catalog, detail, priceLevel}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("rptCostSummary.GetPriceDiscount(catalog,detail,priceLevel)", New Object() {catalog, detail, priceLevel}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Overrides Sub SetPaperSize(PK As PaperKind)

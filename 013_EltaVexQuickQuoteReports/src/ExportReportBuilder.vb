@@ -68,7 +68,7 @@ Public Class ExportReportBuilder
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ExportReportBuilder.New()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ExportReportBuilder.New()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -85,7 +85,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ExportReportBuilder.InitializeDataSource", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ExportReportBuilder.InitializeDataSource", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -140,7 +140,7 @@ End Sub
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ExportReportBuilder.ShowReport(errors)", errors, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ExportReportBuilder.ShowReport(errors)", errors, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 

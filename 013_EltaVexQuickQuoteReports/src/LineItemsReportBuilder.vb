@@ -793,7 +793,7 @@ Public Class LineItemsReportBuilder : Inherits ReportBuilder
 
 CATCH_EXCEPTION1:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.InitializeDataSource(quote,progressForm,eltaVexLogo,eltaVexPerfectFitLogo)", New Object() {quote, progressForm, eltaVexLogo, eltaVexPerfectFitLogo}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.InitializeDataSource(quote,progressForm,eltaVexLogo,eltaVexPerfectFitLogo)", New Object() {quote, progressForm, eltaVexLogo, eltaVexPerfectFitLogo}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -982,7 +982,7 @@ CATCH_EXCEPTION1:
 
 CATCH_EXCEPTION3:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.ReportHeader_Format(eltaVexLogo,eltaVexPerfectFitLogo)", New Object() {eltaVexLogo, eltaVexPerfectFitLogo}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.ReportHeader_Format(eltaVexLogo,eltaVexPerfectFitLogo)", New Object() {eltaVexLogo, eltaVexPerfectFitLogo}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
     Private Sub TryLoadImage(ByVal filepath As String)
@@ -1016,7 +1016,7 @@ CATCH_EXCEPTION3:
 
 CATCH_EXCEPTION4:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.PageHeader_Format", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.PageHeader_Format", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -1101,7 +1101,7 @@ CATCH_EXCEPTION4:
 
 CATCH_EXCEPTION5:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.Detail_Format(row)", row, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.Detail_Format(row)", row, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -1143,7 +1143,7 @@ CATCH_EXCEPTION5:
 
 CATCH_EXCEPTION6:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReport.PageFooter_Format", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReport.PageFooter_Format", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -1402,7 +1402,7 @@ CATCH_EXCEPTION6:
 
 CATCH_EXCEPTION2:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.CondenseDetail(detail, detailText)", New Object() {detail, detailText}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.CondenseDetail(detail, detailText)", New Object() {detail, detailText}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -1442,7 +1442,7 @@ CATCH_EXCEPTION2:
 
 CATCH_EXCEPTION3:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.RemoveTaggedText(text,startTag,endTag)", New Object() {text, startTag, endTag}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.RemoveTaggedText(text,startTag,endTag)", New Object() {text, startTag, endTag}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -2051,7 +2051,7 @@ CATCH_EXCEPTION3:
 
 CATCH_EXCEPTION9:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetOverhangText", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetOverhangText", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
     ''' <summary>Yields an integer depicting the total number of units in this order.</summary>
@@ -2172,7 +2172,7 @@ CATCH_EXCEPTION9:
 
 CATCH_EXCEPTION4:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.BuildItemDetailDrawing(detail,isMullSubLine,isMullSubSubLine,showScale,row)", New Object() {detail, isMullSubLine, isMullSubSubLine, showScale, row}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.BuildItemDetailDrawing(detail,isMullSubLine,isMullSubSubLine,showScale,row)", New Object() {detail, isMullSubLine, isMullSubSubLine, showScale, row}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -2470,7 +2470,7 @@ CATCH_EXCEPTION4:
 
 CATCH_EXCEPTION3:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.TryCreateGraphic(detail,isMullSubline,isMullSubSubline,returnImage,scale,scaleDescription,drawingScale,imageSourceType)", New Object() {detail, isMullSubline, isMullSubSubline, returnImage, scale, scaleDescription, drawingScale, imageSourceType}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.TryCreateGraphic(detail,isMullSubline,isMullSubSubline,returnImage,scale,scaleDescription,drawingScale,imageSourceType)", New Object() {detail, isMullSubline, isMullSubSubline, returnImage, scale, scaleDescription, drawingScale, imageSourceType}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
     Private Function CalculateUnitDimensions(ByVal pictureWidth() As Double, ByVal pictureHeight() As Double, ByVal pictureX() As Double, ByVal pictureY() As Double, ByVal curDetail As Interfaces.OrderEngine.IDetail) As Tuple(Of Double, Double, Double, Double)
@@ -2693,7 +2693,7 @@ CATCH_EXCEPTION3:
 
 CATCH_EXCEPTION8:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("rptLineItems.CreateMullGraphic(mullItemID,scale)", New Object() {mullItemKey, scale}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("rptLineItems.CreateMullGraphic(mullItemID,scale)", New Object() {mullItemKey, scale}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -2733,7 +2733,7 @@ CATCH_EXCEPTION8:
 
 CATCH_EXCEPTION3:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.CreateGraphicFromXml(drawingXml,scaleFactor)", New Object() {drawingXml, scaleFactor}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.CreateGraphicFromXml(drawingXml,scaleFactor)", New Object() {drawingXml, scaleFactor}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -2753,7 +2753,7 @@ CATCH_EXCEPTION3:
 
 CATCH_EXCEPTION5:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetHeight(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetHeight(detail)", detail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -2772,7 +2772,7 @@ CATCH_EXCEPTION5:
 
 CATCH_EXCEPTION6:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetWidth(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetWidth(detail)", detail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -2794,7 +2794,7 @@ CATCH_EXCEPTION6:
 
 CATCH_EXCEPTION7:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetHeight(dimB,dimC,dimD)", New Object() {dimB, dimC, dimD}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetHeight(dimB,dimC,dimD)", New Object() {dimB, dimC, dimD}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -2827,7 +2827,7 @@ CATCH_EXCEPTION7:
 
 CATCH_EXCEPTION7:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetStandardCulturePrintScale", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("LineItemsReportBuilder.GetStandardCulturePrintScale", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

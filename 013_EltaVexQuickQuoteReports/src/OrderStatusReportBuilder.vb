@@ -37,7 +37,7 @@ Public Class OrderStatusReportBuilder
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("OrderStatusReportBuilder.New()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("OrderStatusReportBuilder.New()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Public Sub InitializeDataSource(isOrderNumber As String, isCustomerNumber As String, isXML As String)
         On Error GoTo errHandler
@@ -64,7 +64,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("OrderStatusReportBuilder.InitializeDataSource()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("OrderStatusReportBuilder.InitializeDataSource()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub SetupReportParameters()
         m_params(ParamIndexes.lblHeader) = New Microsoft.Reporting.WinForms.ReportParameter("lblHeader", I18nRptOrderStatus.OrderStatusForQuote)
@@ -160,7 +160,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("rptOrderStatus.ShowOrderDetails(isOrderNumber,iiInitialOrderLine)", New Object() {isOrderNumber, iiInitialOrderLine}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("rptOrderStatus.ShowOrderDetails(isOrderNumber,iiInitialOrderLine)", New Object() {isOrderNumber, iiInitialOrderLine}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Loads msXML, builds the display name from the quote number and the status date, then fills
@@ -205,7 +205,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("rptOrderStatus.ShowOrderStatus", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("rptOrderStatus.ShowOrderStatus", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Adds one row per collected orderLine, in document order.
@@ -259,7 +259,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("OrderStatusReportBuilder.FetchData()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("OrderStatusReportBuilder.FetchData()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 

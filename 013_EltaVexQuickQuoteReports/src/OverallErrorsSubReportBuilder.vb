@@ -28,7 +28,7 @@ Public Class OverallErrorsSubReportBuilder
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("OverallErrorsSubReportBuilder.New", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("OverallErrorsSubReportBuilder.New", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Public Sub InitializeDataSource(errors As List(Of IMismatchedSuppliersError))
         On Error GoTo errHandler
@@ -46,7 +46,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("OverallErrorsSubReportBuilder.InitializeDataSource(errors)", errors, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("OverallErrorsSubReportBuilder.InitializeDataSource(errors)", errors, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub SetupReportParameters()
         ' The report parameter is named "lblOverallTransferErrors", not "lblHeader"; the .rdlc
@@ -74,7 +74,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("OverallErrorsSubReportBuilder.FetchData(errors)", errors, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("OverallErrorsSubReportBuilder.FetchData(errors)", errors, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #Region "Parameters"
     ''' <summary>

@@ -86,7 +86,7 @@ Public Class PrintQuoteReportBuilder
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PrintQuoteReportBuilder.InitializeDataSource(quote,progressForm,eltaVexLogo,eltaVexPerfectFitLogo,prefixes)", New Object() {quote, progressForm, eltaVexLogo, eltaVexPerfectFitLogo, prefixes}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PrintQuoteReportBuilder.InitializeDataSource(quote,progressForm,eltaVexLogo,eltaVexPerfectFitLogo,prefixes)", New Object() {quote, progressForm, eltaVexLogo, eltaVexPerfectFitLogo, prefixes}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides ReadOnly Property SubDataSources() As ReportDataSource()

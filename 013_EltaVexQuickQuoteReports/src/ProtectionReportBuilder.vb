@@ -35,7 +35,7 @@ Public Class ProtectionReportBuilder
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ProtectionReportBuilder.New()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProtectionReportBuilder.New()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -55,7 +55,7 @@ errHandler:
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ProtectionReportBuilder.InitializeDataSource()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProtectionReportBuilder.InitializeDataSource()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overrides Sub SetPaperSize(ByVal PK As System.Drawing.Printing.PaperKind)

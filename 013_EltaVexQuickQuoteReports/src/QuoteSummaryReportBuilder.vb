@@ -85,7 +85,7 @@ hell:
 		' Resume retries the statement that raised the error; otherwise the error is reported
 		' under this method's name.
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.New", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.New", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Public Sub InitializeDataSource(ByVal quote As IQuote, ByVal eltaVexLogo As Image)
@@ -112,7 +112,7 @@ hell:
 		Exit Sub
 hell:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.InitializeDataSource(quote,eltaVexLogo)", New Object() {quote, eltaVexLogo}, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.InitializeDataSource(quote,eltaVexLogo)", New Object() {quote, eltaVexLogo}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	Private Sub SetupReportParameters()
@@ -398,7 +398,7 @@ hell:
 		Exit Sub
 hell:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.ReportStart(eltaVexLogo)", eltaVexLogo, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.ReportStart(eltaVexLogo)", eltaVexLogo, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 	''' <summary>
@@ -449,7 +449,7 @@ hell:
 		Return s
 hell:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.GetAdditionalAttributeValues(catalog,attrName)", New Object() {catalog, attrName}, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("QuoteSummaryReportBuilder.GetAdditionalAttributeValues(catalog,attrName)", New Object() {catalog, attrName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Public Overrides Sub SetPaperSize(ByVal PK As System.Drawing.Printing.PaperKind)

@@ -41,7 +41,7 @@ Public Class ServiceCaseReportBuilder
 ErrorHandler:
         ' When ErrMustStop returns True, Resume reruns the statement that failed.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.New()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.New()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region ' Constructors
 
@@ -78,7 +78,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.InitializeDataSource()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.InitializeDataSource()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub FetchData()
@@ -167,7 +167,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.FetchData()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.FetchData()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -242,7 +242,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.PageFooter_Format()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.PageFooter_Format()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -324,7 +324,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.ReportHeader_Format()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCaseReportBuilder.ReportHeader_Format()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 

@@ -65,7 +65,7 @@ Public Class PdfPrintSummaryReportBuilder
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PdfPrintSummaryReportBuilder.New()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PdfPrintSummaryReportBuilder.New()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -103,7 +103,7 @@ errHandler:
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PdfPrintSummaryReportBuilder.InitializeDataSource()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PdfPrintSummaryReportBuilder.InitializeDataSource()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -262,7 +262,7 @@ errHandler:
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("PdfPrintSummaryReportBuilder.FetchData()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("PdfPrintSummaryReportBuilder.FetchData()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -390,7 +390,7 @@ Public Class QuoteErrorsSubReportBuilder
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("QuoteErrorsSubReportBuilder.New", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("QuoteErrorsSubReportBuilder.New", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -414,7 +414,7 @@ errHandler:
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("QuoteErrorsSubReportBuilder.InitializeDataSource(errors)", errors, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("QuoteErrorsSubReportBuilder.InitializeDataSource(errors)", errors, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 
@@ -487,7 +487,7 @@ errHandler:
         Return
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("QuoteErrorsSubReportBuilder.FetchData(errors)", errors, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("QuoteErrorsSubReportBuilder.FetchData(errors)", errors, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

@@ -234,7 +234,7 @@ Friend Class AttributerTester
 
 ErrorHandler:
         If (ErrMustStop()) Then Resume
-        ErrorIn("AttributerTester.InitializeObject(isInputFile,ibTestAttributeString,ibTestFullDescription,ibTestShortDescription,ibTestPricing,ibIgnorePriceDiffOf5Dollars)", New Object() {isInputFile, ibTestAttributeString, ibTestFullDescription, ibTestShortDescription, ibTestPricing, ibIgnorePriceDiffOf5Dollars}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("AttributerTester.InitializeObject(isInputFile,ibTestAttributeString,ibTestFullDescription,ibTestShortDescription,ibTestPricing,ibIgnorePriceDiffOf5Dollars)", New Object() {isInputFile, ibTestAttributeString, ibTestFullDescription, ibTestShortDescription, ibTestPricing, ibIgnorePriceDiffOf5Dollars}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     ''' <summary>
     ''' Checks only the header and the first data line, skipping blank and comment lines before
@@ -292,7 +292,7 @@ ErrorHandler:
 
 ErrorHandler:
         If (ErrMustStop()) Then Resume
-        ErrorIn("AttributerTester.IsValidTestFile", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("AttributerTester.IsValidTestFile", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     ''' <summary>
     ''' Expects a successful InitializeObject, because the header line is written from the
@@ -351,7 +351,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If (ErrMustStop()) Then Resume
-        ErrorIn("AttributerTester.Save(isFilePath)", isFilePath, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("AttributerTester.Save(isFilePath)", isFilePath, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Tests every remaining line from CurrentLine + 1 to the end. Once it finishes, calling it
@@ -367,7 +367,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If (ErrMustStop()) Then Resume
-        ErrorIn("AttributerTester.RunTest", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("AttributerTester.RunTest", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 #Region " Private Methods "
@@ -652,7 +652,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If (ErrMustStop()) Then Resume
-        ErrorIn("AttributerTester.AddResult(isDesc,ieStatus,isDetail,isLine)", New Object() {isDesc, ieStatus, isDetail, isLine}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("AttributerTester.AddResult(isDesc,ieStatus,isDetail,isLine)", New Object() {isDesc, ieStatus, isDetail, isLine}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 

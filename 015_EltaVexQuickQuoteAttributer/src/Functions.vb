@@ -35,7 +35,7 @@ procError:
     If HuntERR31.HuntERR31.ErrMustStop() Then
       Resume
     End If
-    HuntERR31.HuntERR31.ErrorIn("Functions.GetCustomerNumber", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("Functions.GetCustomerNumber", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 End Module

@@ -21,7 +21,7 @@ ErrorHandler:
     ' When ErrMustStop is true, Resume runs the failing statement again. Otherwise the error goes
     ' to ErrorIn along with the arguments.
     If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("Functions2.PadRightString(isStringToPad,iiTotalWidth,icPaddingChar)", New Object() {isStringToPad, iiTotalWidth, icPaddingChar}, 43, Nothing, Nothing, Nothing, Nothing)
+    EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("Functions2.PadRightString(isStringToPad,iiTotalWidth,icPaddingChar)", New Object() {isStringToPad, iiTotalWidth, icPaddingChar}, EltaVex.QuickQuote.HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   'Purpose: Pads a string to a particular length (iiTotalWidth) all on the left using a character
@@ -36,7 +36,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("Functions2.PadLeftString(isStringToPad,iiTotalWidth,icPaddingChar)", New Object() {isStringToPad, iiTotalWidth, icPaddingChar}, 43, Nothing, Nothing, Nothing, Nothing)
+    EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("Functions2.PadLeftString(isStringToPad,iiTotalWidth,icPaddingChar)", New Object() {isStringToPad, iiTotalWidth, icPaddingChar}, EltaVex.QuickQuote.HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   'Purpose: Determines if a string is all the same 
@@ -62,7 +62,7 @@ ErrorHandler:
     Return IsRepeated
 ErrorHandler:
     If EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("Functions2.StringIsRepeatedCharacter(isStringToTest,iiCharsToCheck,icPassedInCharacter)", New Object() {isStringToTest, iiCharsToCheck, icPassedInCharacter}, 43, Nothing, Nothing, Nothing, Nothing)
+    EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("Functions2.StringIsRepeatedCharacter(isStringToTest,iiCharsToCheck,icPassedInCharacter)", New Object() {isStringToTest, iiCharsToCheck, icPassedInCharacter}, EltaVex.QuickQuote.HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 End Module

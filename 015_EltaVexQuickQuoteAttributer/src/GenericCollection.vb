@@ -36,7 +36,7 @@ ErrorHandler:
             ' whenever this call returns True.
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("GenericCollection.IGenericCollection_AddGeneric(irGeneric)", irGeneric, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("GenericCollection.IGenericCollection_AddGeneric(irGeneric)", irGeneric, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private ReadOnly Property ICount As Integer Implements EltaVex.QuickQuote.Interfaces.CatalogManager.IGenericCollection.Count

@@ -33,7 +33,7 @@ Friend Class LineItemComponentCollection
 ErrHandler:
       ' Resume runs the failing statement again.
       If HuntERR31.ErrMustStop() Then Resume
-      Call HuntERR31.ErrorIn("LineItemComponentCollection.Add(ComponentDescription,ComponentPrice)", {ComponentDescription, ComponentPrice}, 43)
+      Call HuntERR31.ErrorIn("LineItemComponentCollection.Add(ComponentDescription,ComponentPrice)", {ComponentDescription, ComponentPrice}, HuntERR31.EA_DEFAULT)
    End Function
 
    Private ReadOnly Property ILineItemComponentCollection_Item(ByVal index As Integer) As ILineItemComponent Implements ILineItemComponentCollection.Item

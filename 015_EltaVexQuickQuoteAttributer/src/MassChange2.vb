@@ -154,7 +154,7 @@ ErrorHandler:
 			Resume
 		End If
 		HuntERR31.HuntERR31.ErrorIn("MassChange2.GetAttributeFromValueFromLineItem(lineitem,attrName,attrFromValues)",
-									New Object() {lineitem, attrName, attrFromValues}, 43, Nothing, Nothing, Nothing, Nothing)
+									New Object() {lineitem, attrName, attrFromValues}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 #End Region

@@ -224,7 +224,7 @@ ErrorHandler:
 
 			' Any error code not handled above is passed on to ErrorIn together with the
 			' pricing flag.
-			ErrorIn("MullSubLines.IsValid(ibPricing)", ibPricing, 43, Nothing, Nothing, Nothing, Nothing)
+			ErrorIn("MullSubLines.IsValid(ibPricing)", ibPricing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 		End Get
 	End Property
