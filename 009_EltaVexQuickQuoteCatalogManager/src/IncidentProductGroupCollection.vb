@@ -50,9 +50,9 @@ Friend Class IncidentProductGroupCollection
                 CachePerformanceCounterManager.Instance.IncrementCounter(pcsIncidentProductGroupCollection, CacheHIT)
             Else
                 Item = Nothing
-                For Each genAtt As IncidentProductGroup In Me
-                    If StrComp(key, genAtt.ProductGroupDescription, CompareMethod.Text) = 0 Then
-                        Item = genAtt
+                For Each productGroup As IncidentProductGroup In Me
+                    If StrComp(key, productGroup.ProductGroupDescription, CompareMethod.Text) = 0 Then
+                        Item = productGroup
                         Exit For
                     End If
                 Next
@@ -103,8 +103,8 @@ L0:
             Contains = True
         Else
             Contains = False
-            For Each genAtt As IncidentProductGroup In Me
-                If StrComp(key, genAtt.ProductGroupDescription, CompareMethod.Text) = 0 Then
+            For Each productGroup As IncidentProductGroup In Me
+                If StrComp(key, productGroup.ProductGroupDescription, CompareMethod.Text) = 0 Then
                     Contains = True
                     Exit For
                 End If
