@@ -46,7 +46,7 @@ Module StartUp
         ' Starts True; each step below runs only while the result is still True.
         InitializeContainer = True
         Dim curObjectName As String = String.Empty
-        Dim frmOrderSource As UserInterface.FLogin = Nothing 'we are not declaring these forms With events, in case we need to close them only after the application is setup, and MIDEVIO is done loading, then we CAN close them after initialization.
+        Dim frmUser As UserInterface.FLogin = Nothing 'we are not declaring these forms With events, in case we need to close them only after the application is setup, and MIDEVIO is done loading, then we CAN close them after initialization.
 
         ' NOTE: This is the initializer method for setting up our singleton instances and importing our components
 
@@ -163,8 +163,8 @@ Module StartUp
             'We do not have everything set up, end here
             DeletePerSessionInfo(frmSetup)
             ' DeletePerSessionInfo skips Nothing, so forms that were never created, like
-            ' frmOrderSource or the splash in test mode, can be passed as they are.
-            DeletePerSessionInfo(frmOrderSource)
+            ' frmUser or the splash in test mode, can be passed as they are.
+            DeletePerSessionInfo(frmUser)
             DeletePerSessionInfo(frmSplash)
             Return False
         End If
@@ -193,7 +193,7 @@ Module StartUp
         'Initialize and validate catalog manager
         If InitializeContainer Then
             curObjectName = "CatalogManager"
-            InitializeContainer = ValidateCatalogManager(ibTestMode, curICatalogManager, curISettings, frmOrderSource, frmSplash)
+            InitializeContainer = ValidateCatalogManager(ibTestMode, curICatalogManager, curISettings, frmUser, frmSplash)
             curObjectName = String.Empty
         End If
 
@@ -216,7 +216,7 @@ Module StartUp
         curISettings.WriteProgramSetting("SessionState", Nothing, Nothing)
 
         DeletePerSessionInfo(frmSetup)
-        DeletePerSessionInfo(frmOrderSource)
+        DeletePerSessionInfo(frmUser)
         DeletePerSessionInfo(frmSplash)
         Exit Function
 
