@@ -1775,7 +1775,7 @@ CATCH_EXCEPTION3:
         Dim orderCollection As List(Of String)
         Dim itemsWithFooterNote As List(Of String)
         Dim catalogConfig As Interfaces.CatalogManager.ICatalog
-        Dim quoteLayout As Interfaces.ProductCatalogs.ISpecialRules
+        Dim specialRules As Interfaces.ProductCatalogs.ISpecialRules
         Dim entireFooterNote As String
         Dim printAuralastWarranty As Boolean
         Dim ufactorampshgcprint As Boolean
@@ -1818,14 +1818,14 @@ CATCH_EXCEPTION3:
                 If catalogConfig IsNot Nothing AndAlso catalogConfig.Enabled = True Then
                     'Look through the catalog and see if it matches the triggers
                     '  that would cause the special finish warnings to print.
-                    quoteLayout = catalogConfig.SpecialRules
+                    specialRules = catalogConfig.SpecialRules
 
-                    If quoteLayout.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.CopperFinish, m_quote) = True Then
+                    If specialRules.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.CopperFinish, m_quote) = True Then
                         entireFooterNote = I18nRptLineItems.CopperWarning
                         If Not itemsWithFooterNote.Contains(entireFooterNote) Then itemsWithFooterNote.Add(entireFooterNote)
                     End If
 
-                    If quoteLayout.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.SilverFinish, m_quote) = True Then
+                    If specialRules.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.SilverFinish, m_quote) = True Then
                         ' A catalog whose company ID is "SW" gets the vinyl silver text; every
                         ' other catalog gets the wood text.
                         If String.Equals("SW", catalogConfig.CatalogConfig.CompanyEPCID, StringComparison.OrdinalIgnoreCase) Then
@@ -1836,17 +1836,17 @@ CATCH_EXCEPTION3:
                         If Not itemsWithFooterNote.Contains(entireFooterNote) Then itemsWithFooterNote.Add(entireFooterNote)
                     End If
 
-                    If quoteLayout.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.TaldarixFinish, m_quote) = True Then
+                    If specialRules.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.TaldarixFinish, m_quote) = True Then
                         entireFooterNote = I18nRptLineItems.TaldarixMetallicsWarning
                         If Not itemsWithFooterNote.Contains(entireFooterNote) Then itemsWithFooterNote.Add(entireFooterNote)
                     End If
 
-                    If quoteLayout.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.AnodizedAluminum, m_quote) = True Then
+                    If specialRules.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.AnodizedAluminum, m_quote) = True Then
                         entireFooterNote = I18nRptLineItems.AnodizedWarning
                         If Not itemsWithFooterNote.Contains(entireFooterNote) Then itemsWithFooterNote.Add(entireFooterNote)
                     End If
 
-                    If quoteLayout.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.Metal_Linear, m_quote) = True Then
+                    If specialRules.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.Metal_Linear, m_quote) = True Then
                         entireFooterNote = I18nRptLineItems.MindblindsWarning
                         If Not itemsWithFooterNote.Contains(entireFooterNote) Then itemsWithFooterNote.Add(entireFooterNote)
                     End If
@@ -1855,7 +1855,7 @@ CATCH_EXCEPTION3:
                                                                      Where detail.CatalogID = catalogID
                                                                      Select detail.ResponseString).ToList
 
-                    Dim itemsWithSpecialRules As List(Of String) = quoteLayout.GetFooterNote(catalogIDSelectedItems)
+                    Dim itemsWithSpecialRules As List(Of String) = specialRules.GetFooterNote(catalogIDSelectedItems)
 
                     If itemsWithSpecialRules IsNot Nothing AndAlso itemsWithSpecialRules.Count > 0 Then
                         'Add the footer notes of all items matching the configured triggers
@@ -2023,9 +2023,9 @@ CATCH_EXCEPTION3:
             If catalogConfig IsNot Nothing AndAlso catalogConfig.Enabled = True Then
                 'Look through the catalog and see if it matches the triggers
                 '  that would cause the overhang comments to print.
-                Dim quoteLayout As Interfaces.ProductCatalogs.ISpecialRules = catalogConfig.SpecialRules
+                Dim specialRules As Interfaces.ProductCatalogs.ISpecialRules = catalogConfig.SpecialRules
 
-                If quoteLayout.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.Overhang, m_quote) = True Then
+                If specialRules.ShowSpecialFinishWarning(ProductCatalogs.SpecialColorWarningTypes.Overhang, m_quote) = True Then
                     overhangentireFooterNote = I18nRptLineItems.Overhangcomments
                     If Not overhangitemsWithFooterNote.Contains(overhangentireFooterNote) Then overhangitemsWithFooterNote.Add(overhangentireFooterNote)
 
