@@ -673,8 +673,8 @@ ErrorHandler:
 
 	Private Function AttributeToChangeIsValid(ByVal lineitemsBeingChanged As List(Of ILineItem), ByVal attributeToChange As MCAttribDescr) As Boolean
 		For Each attrName In attributeToChange.GetAttributeNames
-			For Each table In lineitemsBeingChanged
-				If AttributeToChangeIsValidForLineItem(DirectCast(table, LineItem), attrName) Then
+			For Each li In lineitemsBeingChanged
+				If AttributeToChangeIsValidForLineItem(DirectCast(li, LineItem), attrName) Then
 					Return True
 				End If
 			Next
