@@ -549,8 +549,8 @@ Friend Class MultiPickAttribute
         Dim possibleValueList As List(Of AttributeValue) = m_possibleValues.FindAll(OperatorTypes.PickValueFromList, PrecedenceTypes.LevelSetMenuDefaultsI)
         If possibleValueList IsNot Nothing AndAlso possibleValueList.Count > 0 Then
             'Bring the item back
-            For Each pvList As AttributeValue In possibleValueList
-                CheckResStringPrecedence_ResurrectItemPrecedenceValues(pvList)
+            For Each possibleValue As AttributeValue In possibleValueList
+                CheckResStringPrecedence_ResurrectItemPrecedenceValues(possibleValue)
             Next
         End If
 
