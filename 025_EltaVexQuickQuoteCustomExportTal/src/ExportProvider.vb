@@ -294,9 +294,9 @@ Public Class ExportProvider
                 Else
                     Dim linedetail As EltaVex.QuickQuote.Interfaces.Attributer.ILineItem
                     linedetail = QuoteFunctions.CreateLineItemFromDetail(orderQuote, Nothing, det)
-                    Dim catNum As EltaVex.QuickQuote.Interfaces.CatalogManager.ICatalog
-                    catNum = det.Catalog
-                    Dim ExtendedDiscount As Double = GetPriceDiscount(catNum, det, linedetail)
+                    Dim catalog As EltaVex.QuickQuote.Interfaces.CatalogManager.ICatalog
+                    catalog = det.Catalog
+                    Dim ExtendedDiscount As Double = GetPriceDiscount(catalog, det, linedetail)
 
                     .AppendLine()
                     strComments = ReplaceInvalidCharacters(det.Comments)
