@@ -27,7 +27,7 @@ Friend Class DALTETECLineItem
 
     Public Function GetFileData() As String
 
-        Dim degsublineitem As EltaVex.QuickQuote.Interfaces.CustomExport.ILineItem
+        Dim sublineitem As EltaVex.QuickQuote.Interfaces.CustomExport.ILineItem
         Dim sb As New System.Text.StringBuilder
 
         sb.Append(Me.GetLRecord(mLineItem))
@@ -36,8 +36,8 @@ Friend Class DALTETECLineItem
         ' the parent's. The CRLF after the loop ends that line.
         sb.Append(Me.GetJRecord(mLineItem))
 
-        For Each degsublineitem In mSubLineItems
-            sb.Append(Me.GetJRecord(degsublineitem))
+        For Each sublineitem In mSubLineItems
+            sb.Append(Me.GetJRecord(sublineitem))
         Next
 
         sb.Append(vbCrLf)
