@@ -46,7 +46,7 @@ Friend Class GenericCollection
             ' An out-of-range index returns Nothing instead of throwing as the base indexer
             ' does.
             If index < 0 OrElse index >= Me.Count Then Return Nothing
-            Return DirectCast(MyBase.Item(index), EltaVex.QuickQuote.Interfaces.CatalogManager.IGeneric)
+            Return MyBase.Item(index)
         End Get
     End Property
 
@@ -96,7 +96,7 @@ L0:
     End Sub
 
     Private Function IEnumerable_GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
-        Return DirectCast(MyBase.GetEnumerator, System.Collections.IEnumerator)
+        Return MyBase.GetEnumerator
     End Function
 
     ''' <summary>
