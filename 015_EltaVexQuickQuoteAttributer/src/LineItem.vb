@@ -4818,17 +4818,17 @@ Friend Class LineItem
     ''' the mull position for a sub-line. Also returns False for a mull without sub-lines.
     ''' </summary>
     Public Function IsDone(ByRef errorMessage As String) As Boolean Implements ILineItem.IsDone
-        Dim reqAttrCount As IEnumerable(Of AttributeBase)
+        Dim missingReqAttrs As IEnumerable(Of AttributeBase)
 
-        reqAttrCount = m_attributes.Values.Where(AddressOf IsReqAttrCount)    ' 2009-06-04 08:53
+        missingReqAttrs = m_attributes.Values.Where(AddressOf IsMissingReqAttr)    ' 2009-06-04 08:53
 
 
-        If reqAttrCount.Count > 0 Then
+        If missingReqAttrs.Count > 0 Then
             Dim reqAttr As AttributeBase
             ' There is still one or more required attributes
             ' that need to be answered.
 
-            reqAttr = reqAttrCount.First
+            reqAttr = missingReqAttrs.First
 
             If IsMullSublineItem Then
                 errorMessage = String.Format("Generic '{0}' Attribute '{1}-{2}' for location '{3}' has no value.",
@@ -4886,7 +4886,7 @@ Friend Class LineItem
     ''' formula, drawing checkbox, hidden reference, button or multi-pick checkbox; the
     ''' attribute is not skipped; and its response value is empty.
     ''' </summary>
-    Private Shared Function IsReqAttrCount(attr As AttributeBase) As Boolean
+    Private Shared Function IsMissingReqAttr(attr As AttributeBase) As Boolean
         ' Check each visible and required attribute for a value
         If attr.AttributeID = 999 OrElse attr.AttributeTypeValue = AttributeTypeValues.Label OrElse
             attr.AttributeTypeValue = AttributeTypeValues.ValidationFormula OrElse
