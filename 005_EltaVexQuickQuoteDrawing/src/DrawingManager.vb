@@ -873,12 +873,8 @@ ErrSection:
     Private Function IBLDrawManager_GetBarEditor(quote As IQuote, detail As IDetail, lineitem As ILineItem, exportFolder As String) As IBEBarEditorEngine Implements IBLDrawManager.GetBarEditor
         On Error GoTo ErrSection
 
-        Dim editor As IBEBarEditorEngine = Nothing
-
         ' The editor receives the same bldraw reference this manager draws with.
-        editor = New QuickQuote.BLDraw.BarEditor.BarEditorEngine(exportFolder, Me.m_bldraw, quote, detail, lineitem)
-
-        Return editor
+        Return New QuickQuote.BLDraw.BarEditor.BarEditorEngine(exportFolder, Me.m_bldraw, quote, detail, lineitem)
 
 ErrSection:
         If HuntERR31.HuntERR31.ErrMustStop() Then
