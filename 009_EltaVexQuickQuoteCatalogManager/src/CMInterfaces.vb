@@ -167,37 +167,25 @@ dataerror:
   ''' </summary>
   Private ReadOnly Property IServicePartGroupList_Description As String Implements IServicePartGroupList.Description
     Get
-      Dim retVal As String
-
-      retVal = EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldDescription)
-      Return retVal
+      Return EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldDescription)
     End Get
   End Property
 
   Private ReadOnly Property IServicePartGroupList_GraphicFile As String Implements IServicePartGroupList.GraphicFile
     Get
-      Dim retVal As String
-
-      retVal = EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldGraphicFile)
-      Return retVal
+      Return EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldGraphicFile)
     End Get
   End Property
 
   Private ReadOnly Property IServicePartGroupList_Keywords As String Implements IServicePartGroupList.Keywords
     Get
-      Dim retVal As String
-
-      retVal = EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldKeywords)
-      Return retVal
+      Return EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldKeywords)
     End Get
   End Property
 
   Private ReadOnly Property IServicePartGroupList_MapFile As String Implements IServicePartGroupList.MapFile
     Get
-      Dim retVal As String
-
-      retVal = EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldMapFile)
-      Return retVal
+      Return EltaVex.QuickQuote.DataReaderFunctions.GetStringFromDataReader(mrsListData, mfldMapFile)
     End Get
   End Property
 
