@@ -2744,12 +2744,8 @@ CATCH_EXCEPTION3:
         If (detail Is Nothing) Then Return 0.0
 
         Dim myCatalog As Interfaces.CatalogManager.ICatalog = MyQuickQuoteContainerProperty.QQContainer.CatalogManager.Catalogs(detail.CatalogID)
-        Dim height As Double
-
         ' Height in inches from the catalog's rules. A missing detail gives 0.
-        height = myCatalog.SpecialRules.GetUnitHeight(detail, Interfaces.ProductCatalogs.IMullValidationRules.MeasurementUnits.Inches, True)
-
-        Return height
+        Return myCatalog.SpecialRules.GetUnitHeight(detail, Interfaces.ProductCatalogs.IMullValidationRules.MeasurementUnits.Inches, True)
 
 CATCH_EXCEPTION5:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
@@ -2765,10 +2761,7 @@ CATCH_EXCEPTION5:
 
         Dim myCatalog As Interfaces.CatalogManager.ICatalog = MyQuickQuoteContainerProperty.QQContainer.CatalogManager.Catalogs(detail.CatalogID)
 
-        Dim width As Double
-        width = myCatalog.SpecialRules.GetUnitWidth(detail, Interfaces.ProductCatalogs.IMullValidationRules.MeasurementUnits.Inches)
-
-        Return width
+        Return myCatalog.SpecialRules.GetUnitWidth(detail, Interfaces.ProductCatalogs.IMullValidationRules.MeasurementUnits.Inches)
 
 CATCH_EXCEPTION6:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
