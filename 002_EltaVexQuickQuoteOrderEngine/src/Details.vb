@@ -423,7 +423,6 @@ PROC_ERR:
         End If
       End If
 
-      ' --- EIR #66714 ---
       ' --- Skip setting Discounts on Exported Items ---
       If Not String.Equals(m_parentQuote.Status, "X", StringComparison.OrdinalIgnoreCase) Then
         ' With no discounts passed, the detail gets a repository built from the quote's discount
