@@ -40,8 +40,6 @@ Partial Public Module QuoteFunctions
     Public Function GetUIString(ByVal ieMessage As Enumerations.EQuoteMessages, ByVal ieType As Enumerations.EQuoteSelectionTypes) As String
         ' -- Returns a uniform message for user prompts.
 
-        ' TTP 41081 - I18n
-
         On Error GoTo ErrorHandler
 
         ' Gives the function a defined result for any pair with no matching Case. Without it
@@ -182,7 +180,7 @@ Partial Public Module QuoteFunctions
                         ' then "Recalculate?". A translation without {0} simply gets no break.
                         ' A stray brace or a {1} throws FormatException, which sends control
                         ' to ErrorHandler.
-                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisOrderHaveChanged, Environment.NewLine)  ' TTP 2226
+                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisOrderHaveChanged, Environment.NewLine)
 
                     Case Enumerations.EQuoteMessages.EditComments
                         GetUIString = My.Resources.I18nQuoteFunctions.EditOrderComments
@@ -317,7 +315,7 @@ Partial Public Module QuoteFunctions
 
                     Case Enumerations.EQuoteMessages.DiscountsHaveChanged
                         'The discounts for this quote have changed.  Do you want to recalculate line item prices based on these new discounts?
-                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisQuoteHaveChanged, Environment.NewLine)  ' TTP 2226
+                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisQuoteHaveChanged, Environment.NewLine)
 
                     Case Enumerations.EQuoteMessages.Converting
                         GetUIString = My.Resources.I18nQuoteFunctions.ConvertingQuote
@@ -364,7 +362,6 @@ Partial Public Module QuoteFunctions
                         GetUIString = My.Resources.I18nQuoteFunctions.ThisQuoteCannotBeTransferredToELTAVEXBecauseTheLicenseSettingsPreventIt
 
                     Case Enumerations.EQuoteMessages.NoTransferNonJWOnly
-                        'TTP #43669 - 15 March 2014
                         GetUIString = My.Resources.I18nQuoteFunctions.ThisQuoteCannotBeTransferredToELTAVEXBecauseItConsistsOfOnlyNonJWItems
 
                     Case Enumerations.EQuoteMessages.NoConvertNonJWOnly
@@ -466,7 +463,7 @@ Partial Public Module QuoteFunctions
                         ' Formatted the same way as the Order text: {0} in the resource
                         ' becomes Environment.NewLine, and a malformed placeholder sends
                         ' control to ErrorHandler.
-                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisReplacementOrderHaveChanged, Environment.NewLine)  ' TTP 2226
+                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisReplacementOrderHaveChanged, Environment.NewLine)
 
                     Case Enumerations.EQuoteMessages.EditComments
                         GetUIString = My.Resources.I18nQuoteFunctions.EditReplacementOrderComments
@@ -598,7 +595,7 @@ Partial Public Module QuoteFunctions
                         ' Formatted the same way as the Order text: {0} in the resource
                         ' becomes Environment.NewLine, and a malformed placeholder sends
                         ' control to ErrorHandler.
-                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisServiceOrderHaveChanged, Environment.NewLine)  ' TTP 2226
+                        GetUIString = String.Format(My.Resources.I18nQuoteFunctions.TheDiscountsForThisServiceOrderHaveChanged, Environment.NewLine)
 
                     Case Enumerations.EQuoteMessages.EditComments
                         GetUIString = My.Resources.I18nQuoteFunctions.EditServiceOrderComments
