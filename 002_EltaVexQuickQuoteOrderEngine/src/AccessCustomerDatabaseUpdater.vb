@@ -183,9 +183,7 @@ Class AccessCustomerDatabaseUpdater
     ''' <returns>True if indexes are missing. False otherwise.</returns>
     Private Function IndexesAreMissing() As Boolean
         ' Always False, so CheckForUpdates decides on the version alone.
-        Dim haveMissingIndexes As Boolean = False
-
-        Return haveMissingIndexes
+        Return False
     End Function
 
     ''' <summary>
@@ -194,9 +192,7 @@ Class AccessCustomerDatabaseUpdater
     ''' <returns>True if keys are missing, false otherwise.</returns>
     Private Function KeysAreMissing() As Boolean
         ' Always False, so keys never force an update.
-        Dim haveMissingKeys As Boolean = False
-
-        Return haveMissingKeys
+        Return False
     End Function
 
     ''' <summary>

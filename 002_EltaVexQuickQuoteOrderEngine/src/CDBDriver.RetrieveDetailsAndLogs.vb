@@ -320,8 +320,7 @@ PROC_ERR:
                 lprm.Value = quoteNumber
                 cmd.Parameters.Add(lprm)
             End If
-            Dim lrReader As IDataReader = mrOrderEngine.QuotesDbConnection.ExecuteReader(cmd)
-            Return lrReader
+            Return mrOrderEngine.QuotesDbConnection.ExecuteReader(cmd)
         End Using
 
 PROC_EXIT:

@@ -413,9 +413,7 @@ ProcError:
   ''' </summary>
   Private Function IDbConnection_IsDbWritable() As Boolean Implements IJwDbConnection.IsDbWritable
     On Error GoTo ProcError
-    Dim blnIsDbWritable As Boolean = True
-
-    Return blnIsDbWritable
+    Return True
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume

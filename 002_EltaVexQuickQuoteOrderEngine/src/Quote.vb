@@ -998,8 +998,7 @@ ErrorHandler:
     Get
       If m_discounts Is Nothing Then LoadDiscountsFromQuoteDB()
 
-      Dim originalDiscounts As IDiscountRepository = m_discounts
-      Return originalDiscounts
+      Return m_discounts
     End Get
     Set(value As IDiscountRepository)
       m_discounts = value

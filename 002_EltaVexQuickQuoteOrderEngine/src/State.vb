@@ -195,7 +195,6 @@ PROC_ERR:
   ''' does not move it.
   ''' </summary>
   Protected Overrides Function GetKeyForItem(item As IState) As String
-    Dim sKey As String = $"{item.Country}-{item.Abbrev}"
-    Return sKey
+    Return $"{item.Country}-{item.Abbrev}"
   End Function
 End Class

@@ -13,8 +13,7 @@ Class TaxItem
 
   Public Shadows Function Clone() As TaxItem
     ' A shallow copy is enough because the fields are a String and a Double.
-    Dim CloneTax As TaxItem = MemberwiseClone()
-    Return CloneTax
+    Return MemberwiseClone()
   End Function
 
   Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
