@@ -487,8 +487,7 @@ Partial Public MustInherit Class DataManagerBase
             End If
             ' The first driver whose price code matches wins. The result is Nothing if none
             ' matches or if priceVersion is empty.
-            Dim pd As IPriceDriver = priceDrivers.FirstOrDefault(Function(item) item.PriceCode = priceCode)
-            Return pd
+            Return priceDrivers.FirstOrDefault(Function(item) item.PriceCode = priceCode)
         Catch ex As Exception
             m_logger.ErrorException(String.Format("priceVersion={0}, priceCode={1}", priceVersion, priceCode), ex)
             Throw

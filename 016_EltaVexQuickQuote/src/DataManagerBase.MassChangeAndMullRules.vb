@@ -26,9 +26,7 @@ Partial Public MustInherit Class DataManagerBase
                ' This returns every column of MatchReference, so callers should read columns by
                ' name.
                Dim sql As String = "SELECT * FROM MatchReference"
-               Dim reader As IDataReader = Me.CreateDataReaderFromText(sql)
-
-               Return reader
+               Return Me.CreateDataReaderFromText(sql)
 
            Catch ex As Exception
 
@@ -293,9 +291,7 @@ Partial Public MustInherit Class DataManagerBase
                sql.Append("  ORDER BY j_book.MIDEVIOBookCodeSort, j_book.bookcode ; ")
 
                ' Generate and return a reader.
-               Dim reader As IDataReader = Me.CreateDataReaderFromText(sql.ToString())
-
-               Return reader
+               Return Me.CreateDataReaderFromText(sql.ToString())
 
            Catch ex As Exception
 
@@ -350,9 +346,7 @@ Partial Public MustInherit Class DataManagerBase
                sql.Append("  ORDER BY j_book.MIDEVIOBookCodeSort, j_book.bookcode ; ")
 
                ' Generate and return a reader.
-               Dim reader As IDataReader = Me.CreateDataReaderFromText(sql.ToString())
-
-               Return reader
+               Return Me.CreateDataReaderFromText(sql.ToString())
 
            Catch ex As Exception
 

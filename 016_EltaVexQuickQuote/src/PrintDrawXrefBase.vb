@@ -650,8 +650,7 @@ ErrorHandler:
 
   Protected Overridable ReadOnly Property ModifyDim As Boolean Implements Interfaces.ProductCatalogs.IPrintDrawXRef.ModifyDim
       Get
-          Dim bResult As Boolean = False
-          Return bResult
+          Return False
       End Get
   End Property
 

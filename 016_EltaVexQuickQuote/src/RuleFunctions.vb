@@ -173,9 +173,7 @@ Public NotInheritable Class RuleFunctions
 
         ' ruleCodes fills the first key and the other keys are empty. Neither single-match nor
         ' lowest-value selection is used.
-        Dim ruleReturn As String = RulesProcessing.RULES_DotP.Run(rule_li, "StructuralData", ruleCodes, String.Empty, String.Empty, String.Empty, String.Empty, False, False, valueList)
-
-        Return ruleReturn
+        Return RulesProcessing.RULES_DotP.Run(rule_li, "StructuralData", ruleCodes, String.Empty, String.Empty, String.Empty, String.Empty, False, False, valueList)
     End Function
     <Obsolete("Use the newer version of this function.  Left for backwards compatibility.")>
     Public Shared Function GetStructuralData_DotP(ByVal lineitem As Interfaces.Attributer.ILineItem, ByVal dataManager As DataManagerBase, ByVal ruleCodes As String, ByRef valueList As List(Of RuleFunctions.RuleValueData)) As String
