@@ -24,7 +24,7 @@ Public Module DataReaderFunctions
         ' GetOrdinalFromDataReader gives -1 for a missing column, so the default comes back
         ' without the reader being touched.
         If ordinal < 0 Then
-            Return CType(defaultIfNull, T)
+            Return defaultIfNull
         End If
 
         ' The field is read once into o so the DBNull test and the conversion see the same value.
@@ -32,7 +32,7 @@ Public Module DataReaderFunctions
 
         'return the default value if the data in the field is DBNull
         If IsDBNull(o) Then
-            Return CType(defaultIfNull, T)
+            Return defaultIfNull
         Else
             Return CType(o, T)
         End If

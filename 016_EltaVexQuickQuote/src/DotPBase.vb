@@ -426,7 +426,7 @@ Public MustInherit Class DotPBase
 																						m_catalogInfo,
 																						lineitem.GenericItemID,
 																						lineitem.GetAttributeString(),
-																						CStr(String.Empty)),
+																						String.Empty),
 															   EndFormulaBase)
 				formulaDotP.RunFormula()
 				setFullDesc = formulaDotP.FullDescription
@@ -566,8 +566,8 @@ Public MustInherit Class DotPBase
 																						m_dataManagerImpl,
 																						m_catalogInfo,
 																						lineitem.GenericItemID,
-																						CStr(String.Empty),
-																						CStr(String.Empty)),
+																						String.Empty,
+																						String.Empty),
 															   SetFormulaBase)
 				formulaDotP.RunFormula()
 				setFullDesc = formulaDotP.FullDescription
@@ -600,7 +600,7 @@ Public MustInherit Class DotPBase
 																						m_dataManagerImpl,
 																						m_catalogInfo,
 																						lineitem.GenericItemID,
-																						CStr(String.Empty),
+																						String.Empty,
 																						askForVal),
 															   ValFormulaBase)
 				Return formulaDotP.RunFormula()
@@ -663,7 +663,7 @@ Public MustInherit Class DotPBase
 																							m_dataManagerImpl,
 																							m_catalogInfo,
 																							lineitem.GenericItemID,
-																							CStr(String.Empty),
+																							String.Empty,
 																							askForVal),
 																   ValTextFormulaBase)
 				Return formulaDotP.RunFormula()

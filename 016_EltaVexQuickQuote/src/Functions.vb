@@ -659,7 +659,7 @@ SafeExit:
         ' halves both. dec2 is an Integer, so the CInt result is rounded.
         dec2 = CInt(dec2 - (CDbl(dec2) / CDbl(i)))
         dec1 = dec1 - (dec1 / i)
-        If (dec2 / dec1 <> (CDbl(dec1) / (CDbl(10) ^ lnth))) Then
+        If (dec2 / dec1 <> (dec1 / (CDbl(10) ^ lnth))) Then
           reduce_frac(dec1, dec2, lnth)
         End If
       End If
@@ -700,7 +700,7 @@ SafeExit:
 
     ' True only when input squared is 1, that is for 1 and -1. In that case output is returned
     ' unchanged, not cleared.
-    If (CDbl(lnRet) / CDbl(ldecTmp)) = (CDbl(ldecTmp) / (CDbl(10) ^ lnth)) Then
+    If (CDbl(lnRet) / ldecTmp) = (ldecTmp / (CDbl(10) ^ lnth)) Then
       Return
     End If
 
@@ -868,7 +868,7 @@ SafeExit:
 
     If ldNumerator <> 0 Then
       ' CStr uses the current culture for the decimal separator.
-      output = CStr(CDbl(lnWholeInches) + (CDbl(ldNumerator) / CDbl(lnDenominator)))
+      output = CStr(lnWholeInches + (ldNumerator / lnDenominator))
     Else
       output = CStr(lnWholeInches)
     End If
