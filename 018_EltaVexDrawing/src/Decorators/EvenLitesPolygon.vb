@@ -35,7 +35,7 @@ Namespace Decorators
          ' Every opening curve must be a LineSegment; the typed loop variable throws an
          ' InvalidCastException on any other curve.
          For Each poly As LineSegment In dloCurves
-            With DirectCast(poly, LineSegment)
+            With poly
                minX = Math.Min(minX, Math.Min(.P0.X, .P1.X))
                maxX = Math.Max(maxX, Math.Max(.P0.X, .P1.X))
                minY = Math.Min(minY, Math.Min(.P0.Y, .P1.Y))
