@@ -406,7 +406,7 @@ Partial Public MustInherit Class DataManagerBase
 			Dim table As DataTable = GetJMullSubData(genericName, matchVal1, matchVal2, matchVal3)
 			If (table IsNot Nothing AndAlso table.Rows.Count > 0) Then
 				' Only the first matching row is used.
-				Return CStr(DataRowFunctions.GetStringFromDataRow(table.Rows(0), "valid_generic", String.Empty))
+				Return DataRowFunctions.GetStringFromDataRow(table.Rows(0), "valid_generic", String.Empty)
 			End If
 
 			Return String.Empty
