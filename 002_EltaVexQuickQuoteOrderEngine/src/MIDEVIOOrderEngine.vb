@@ -245,17 +245,17 @@ ErrHandler:
     Private Function IOrderEngine_ChangeToNewAccessCustomerDb(ByVal newCustomerDbPath As String) As Integer Implements IOrderEngine.ChangeToNewAccessCustomerDb
         On Error GoTo ErrHandler
 
-        Dim result As DatabaseActionResultTypes = 0
+        Dim result As DatabaseActionResultTypes = DatabaseActionResultTypes.Success
 
-        If result = 0 Then
+        If result = DatabaseActionResultTypes.Success Then
             If Not System.IO.File.Exists(newCustomerDbPath) Then result = DatabaseActionResultTypes.NewDatabaseFileNotFound
         End If
 
-        If result = 0 Then
+        If result = DatabaseActionResultTypes.Success Then
             If Not IOrderEngine_IsValidAccessCustomerDatabase(newCustomerDbPath) Then result = DatabaseActionResultTypes.NewDatabaseNotValid
         End If
 
-        If result = 0 Then
+        If result = DatabaseActionResultTypes.Success Then
 
             Dim sameAsQuoteDb As Boolean = False
             If mrQuotesDbConnection.DatabaseFormat = DatabaseFormatTypes.AccessFormat Then
@@ -298,17 +298,17 @@ ErrHandler:
     Private Function IOrderEngine_ChangeToNewAccessQuotesDb(ByVal newQuotesDbPath As String) As Integer Implements IOrderEngine.ChangeToNewAccessQuotesDb
         On Error GoTo ErrHandler
 
-        Dim result As DatabaseActionResultTypes = 0
+        Dim result As DatabaseActionResultTypes = DatabaseActionResultTypes.Success
 
-        If result = 0 Then
+        If result = DatabaseActionResultTypes.Success Then
             If Not System.IO.File.Exists(newQuotesDbPath) Then result = DatabaseActionResultTypes.DatabaseFileNotFound
         End If
 
-        If result = 0 Then
+        If result = DatabaseActionResultTypes.Success Then
             If Not IOrderEngine_IsValidAccessQuotesDatabase(newQuotesDbPath) Then result = DatabaseActionResultTypes.NewDatabaseNotValid
         End If
 
-        If result = 0 Then
+        If result = DatabaseActionResultTypes.Success Then
 
             Dim sameAsCurrentDb As Boolean = False
             If mrQuotesDbConnection.DatabaseFormat = DatabaseFormatTypes.AccessFormat Then
