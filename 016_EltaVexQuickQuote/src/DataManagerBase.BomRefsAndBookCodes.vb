@@ -33,12 +33,12 @@ Partial Public MustInherit Class DataManagerBase
             ' The query runs while the lock is held, so concurrent callers of any method
             ' locking m_cache wait until it finishes.
             SyncLock m_cache
-                If m_cache.TryGetValue(CacheObjectTypes.BomRef, BomRefKeyIndexes.DeductionDictionaryByConcatField, cacheData) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.DeductionDictionaryByConcatField, cacheData) Then
                     lookupDictionary = cacheData
                 Else
                     ' OrdinalIgnoreCase makes "ab" and "AB" share one cached result.
                     lookupDictionary = New Dictionary(Of String, Nullable(Of Double))(StringComparer.OrdinalIgnoreCase)
-                    m_cache.Add(CacheObjectTypes.BomRef, BomRefKeyIndexes.DeductionDictionaryByConcatField, lookupDictionary)
+                    m_cache.Add(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.DeductionDictionaryByConcatField, lookupDictionary)
                 End If
 
                 ' see if we already have a stored deduction result for the requested concat field...
@@ -106,18 +106,18 @@ Partial Public MustInherit Class DataManagerBase
             Dim cacheDictionary As Dictionary(Of String, IBomRef) = Nothing
             ' The Integer value is never read; only the presence of the key matters.
             Dim cacheDictionaryForTryGet As Dictionary(Of String, Integer) = Nothing
-            If m_cache.TryGetValue(CacheObjectTypes.BomRef, BomRefKeyIndexes.BomRefDictionaryForTryGet, cacheData) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.BomRefDictionaryForTryGet, cacheData) Then
                 cacheDictionaryForTryGet = cacheData
             Else
                 cacheDictionaryForTryGet = New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
-                m_cache.Add(CacheObjectTypes.BomRef, BomRefKeyIndexes.BomRefDictionaryForTryGet, cacheDictionaryForTryGet)
+                m_cache.Add(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.BomRefDictionaryForTryGet, cacheDictionaryForTryGet)
             End If
 
-            If m_cache.TryGetValue(CacheObjectTypes.BomRef, BomRefKeyIndexes.BomRefDictionary, cacheData) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.BomRefDictionary, cacheData) Then
                 cacheDictionary = cacheData
             Else
                 cacheDictionary = New Dictionary(Of String, IBomRef)(StringComparer.OrdinalIgnoreCase)
-                m_cache.Add(CacheObjectTypes.BomRef, BomRefKeyIndexes.BomRefDictionary, cacheDictionary)
+                m_cache.Add(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.BomRefDictionary, cacheDictionary)
             End If
 
             ' Get list of BomReffs for Entity-SeriesName-Config if not already obtained
@@ -130,14 +130,14 @@ Partial Public MustInherit Class DataManagerBase
 
                     If Not (reader Is Nothing) Then
                         Dim dictOrdinals As Dictionary(Of String, Integer) = Nothing
-                        If m_cache.TryGetValue(CacheObjectTypes.BomRef, BomRefKeyIndexes.OrdinalsDictionary, cacheData) Then
+                        If m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.OrdinalsDictionary, cacheData) Then
                             dictOrdinals = cacheData
                         Else
                             ' The column ordinals come from the first bom_ref reader and are
                             ' reused for every later query. This holds only while every
                             ' bom_ref SELECT * returns the same column order.
                             dictOrdinals = DataReaderFunctions.GetOrdinals(reader)
-                            m_cache.Add(CacheObjectTypes.BomRef, BomRefKeyIndexes.OrdinalsDictionary, dictOrdinals)
+                            m_cache.Add(DataManagerCache.CacheType.BomRef, BomRefKeyIndexes.OrdinalsDictionary, dictOrdinals)
                         End If
 
                         Dim bomRefNameOrdinal As Integer = DataReaderFunctions.GetOrdinal(dictOrdinals, "code_name")
@@ -222,7 +222,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim bookCodeAddChargeList As List(Of IBookCodeAddCharge)
 
             SyncLock m_cache
-                If m_cache.TryGetValue(CacheObjectTypes.BookCodeAddCharge, bookCodeAddChargeLookupKey, added) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.BookCodeAddCharge, bookCodeAddChargeLookupKey, added) Then
                     bookCodeAddChargeList = CType(added, List(Of IBookCodeAddCharge))
                 Else
                     bookCodeAddChargeList = New List(Of IBookCodeAddCharge)
@@ -236,11 +236,11 @@ Partial Public MustInherit Class DataManagerBase
                             Dim ordinals As Dictionary(Of String, Integer) = Nothing
                             ' Ordinals are cached once from the first j_book_add reader and
                             ' reused, so every later query must return the same column order.
-                            If m_cache.TryGetValue(CacheObjectTypes.BookCodeAddCharge, JBookAddKeys.Ordinals, added) Then
+                            If m_cache.TryGetValue(DataManagerCache.CacheType.BookCodeAddCharge, JBookAddKeys.Ordinals, added) Then
                                 ordinals = added
                             Else
                                 ordinals = DataReaderFunctions.GetOrdinals(reader)
-                                m_cache.Add(CacheObjectTypes.BookCodeAddCharge, JBookAddKeys.Ordinals, ordinals)
+                                m_cache.Add(DataManagerCache.CacheType.BookCodeAddCharge, JBookAddKeys.Ordinals, ordinals)
                             End If
                             Dim addDescOrdinal As Integer = DataReaderFunctions.GetOrdinal(ordinals, "add_desc")
                             Dim addOnOrdinal As Integer = DataReaderFunctions.GetOrdinal(ordinals, "add_on")
@@ -262,7 +262,7 @@ Partial Public MustInherit Class DataManagerBase
 
                     ' The list is cached even when empty or when the reader was Nothing, so a
                     ' pair without rows is not queried again.
-                    m_cache.Add(CacheObjectTypes.BookCodeAddCharge, bookCodeAddChargeLookupKey, bookCodeAddChargeList)
+                    m_cache.Add(DataManagerCache.CacheType.BookCodeAddCharge, bookCodeAddChargeLookupKey, bookCodeAddChargeList)
                 End If
             End SyncLock
 
@@ -297,7 +297,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim bookCodeListForGeneric As List(Of IBookCode) = Nothing
             ' The generic name itself is the cache key under BookCode. The ordinals entry
             ' shares that cache type under its own key.
-            If m_cache.TryGetValue(CacheObjectTypes.BookCode, genericName, cacheData) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.BookCode, genericName, cacheData) Then
                 bookCodeListForGeneric = cacheData
             Else
                 bookCodeListForGeneric = New List(Of IBookCode)
@@ -309,11 +309,11 @@ Partial Public MustInherit Class DataManagerBase
                         ' Ordinals are taken from the first j_book reader and reused for every
                         ' generic, which relies on SELECT * returning the same column order
                         ' each time.
-                        If m_cache.TryGetValue(CacheObjectTypes.BookCode, JBookKeys.Ordinals, cacheData) Then
+                        If m_cache.TryGetValue(DataManagerCache.CacheType.BookCode, JBookKeys.Ordinals, cacheData) Then
                             dictOrdinals = cacheData
                         Else
                             dictOrdinals = DataReaderFunctions.GetOrdinals(reader)
-                            m_cache.Add(CacheObjectTypes.BookCode, JBookKeys.Ordinals, dictOrdinals)
+                            m_cache.Add(DataManagerCache.CacheType.BookCode, JBookKeys.Ordinals, dictOrdinals)
                         End If
 
                         Dim bookcodeNameOrdinal As Integer = DataReaderFunctions.GetOrdinal(dictOrdinals, "bookcode")
@@ -412,7 +412,7 @@ Partial Public MustInherit Class DataManagerBase
 
                 ' The list is cached even when empty, so a generic with no j_book rows is not
                 ' queried again.
-                m_cache.Add(CacheObjectTypes.BookCode, genericName, bookCodeListForGeneric)
+                m_cache.Add(DataManagerCache.CacheType.BookCode, genericName, bookCodeListForGeneric)
             End If
 
             ' Returning inside SyncLock still releases the lock.

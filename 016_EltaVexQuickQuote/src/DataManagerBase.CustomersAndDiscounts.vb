@@ -67,7 +67,7 @@ Partial Public MustInherit Class DataManagerBase
         ' The whole lookup, including the database query, runs under the cache lock. Lookups of
         ' every cache type wait while it runs.
         SyncLock m_cache
-            If (m_cache.TryGetValue(DataManagerCacheTypes.BookCodeAttributes, genericName, obj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.BookCodeAttributes, genericName, obj)) Then
                 model = obj
             Else
                 Dim sql As String = String.Format("SELECT * FROM j_book_attr WHERE generic_item_no = '{0}' ", EscapeSqlText(genericName))
@@ -77,11 +77,11 @@ Partial Public MustInherit Class DataManagerBase
                         ' Key 0 holds the column-ordinal map and is shared by every later lookup
                         ' of this table. It is built from the first reader, so every query here
                         ' must return the same column layout.
-                        If (m_cache.TryGetValue(DataManagerCacheTypes.BookCodeAttributes, 0, obj)) Then
+                        If (m_cache.TryGetValue(DataManagerCache.CacheType.BookCodeAttributes, 0, obj)) Then
                             dict = obj
                         Else
                             dict = DataReaderFunctions.GetOrdinals(dr)
-                            m_cache.Add(DataManagerCacheTypes.BookCodeAttributes, 0, dict)
+                            m_cache.Add(DataManagerCache.CacheType.BookCodeAttributes, 0, dict)
                         End If
                         Dim ordAttr1 As Integer = DataReaderFunctions.GetOrdinal(dict, "attr1")
                         Dim ordAttr2 As Integer = DataReaderFunctions.GetOrdinal(dict, "attr2")
@@ -111,7 +111,7 @@ Partial Public MustInherit Class DataManagerBase
                 End Using
                 ' The entry is added even when no row was found, so a Nothing model is stored
                 ' under this name.
-                m_cache.Add(DataManagerCacheTypes.BookCodeAttributes, genericName, model)
+                m_cache.Add(DataManagerCache.CacheType.BookCodeAttributes, genericName, model)
             End If
         End SyncLock
 
@@ -156,7 +156,7 @@ Partial Public MustInherit Class DataManagerBase
         SyncLock m_cache
             ' The whole cfg_spr table is read once and cached under key 0. Later calls only filter
             ' that list.
-            If (m_cache.TryGetValue(DataManagerCacheTypes.CfgSpr, 0, obj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.CfgSpr, 0, obj)) Then
                 fullList = obj
             Else
                 fullList = New List(Of ICfgSpr)
@@ -183,7 +183,7 @@ Partial Public MustInherit Class DataManagerBase
                         End While
                     End If
                 End Using
-                m_cache.Add(DataManagerCacheTypes.CfgSpr, 0, fullList)
+                m_cache.Add(DataManagerCache.CacheType.CfgSpr, 0, fullList)
             End If
         End SyncLock
 
@@ -214,7 +214,7 @@ Partial Public MustInherit Class DataManagerBase
             dict = Nothing
             SyncLock m_cache
 
-                If (m_cache.TryGetValue(DataManagerCacheTypes.CustEnt, customerNumber, obj)) Then
+                If (m_cache.TryGetValue(DataManagerCache.CacheType.CustEnt, customerNumber, obj)) Then
                     CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.custEnt, CachePerformanceCounterManager.CacheActionType.Hit)
                     dict = obj
                 Else
@@ -230,11 +230,11 @@ Partial Public MustInherit Class DataManagerBase
                             ' Key 0 holds this table's column-ordinal map and sits beside the
                             ' per-customer entries. The first reader fixes the layout used for all
                             ' later readers.
-                            If (m_cache.TryGetValue(DataManagerCacheTypes.CustEnt, 0, obj)) Then
+                            If (m_cache.TryGetValue(DataManagerCache.CacheType.CustEnt, 0, obj)) Then
                                 dict2 = obj
                             Else
                                 dict2 = DataReaderFunctions.GetOrdinals(dr)
-                                m_cache.Add(DataManagerCacheTypes.CustEnt, 0, dict2)
+                                m_cache.Add(DataManagerCache.CacheType.CustEnt, 0, dict2)
                             End If
                             Dim ordEntCode As Integer = DataReaderFunctions.GetOrdinal(dict2, "entity_code")
                             Dim ordCustCharge As Integer = DataReaderFunctions.GetOrdinal(dict2, "cust_charge_num")
@@ -249,7 +249,7 @@ Partial Public MustInherit Class DataManagerBase
                             End While
                         End If
                     End Using
-                    m_cache.Add(DataManagerCacheTypes.CustEnt, customerNumber, dict)
+                    m_cache.Add(DataManagerCache.CacheType.CustEnt, customerNumber, dict)
                     CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.custEnt, CachePerformanceCounterManager.CacheActionType.Add)
                 End If
             End SyncLock
@@ -380,7 +380,7 @@ Partial Public MustInherit Class DataManagerBase
         obj = Nothing
         SyncLock m_cache
 
-            If (m_cache.TryGetValue(DataManagerCacheTypes.Customer, customerNumber, obj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.Customer, customerNumber, obj)) Then
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.customer, CachePerformanceCounterManager.CacheActionType.Hit)
                 retList = obj
             Else
@@ -394,11 +394,11 @@ Partial Public MustInherit Class DataManagerBase
                         Dim dict As Dictionary(Of String, Integer)
                         ' The column-ordinal map is cached under key 0 and reused for every
                         ' customer. It assumes SELECT * always returns columns in the same order.
-                        If (m_cache.TryGetValue(DataManagerCacheTypes.Customer, 0, obj)) Then
+                        If (m_cache.TryGetValue(DataManagerCache.CacheType.Customer, 0, obj)) Then
                             dict = obj
                         Else
                             dict = DataReaderFunctions.GetOrdinals(dr)
-                            m_cache.Add(DataManagerCacheTypes.Customer, 0, dict)
+                            m_cache.Add(DataManagerCache.CacheType.Customer, 0, dict)
                         End If
                         Dim ordAccumNum As Integer = DataReaderFunctions.GetOrdinal(dict, "accum_num")
                         Dim ordArea As Integer = DataReaderFunctions.GetOrdinal(dict, "area")
@@ -423,7 +423,7 @@ Partial Public MustInherit Class DataManagerBase
                 End Using
                 ' An empty list is cached for unknown customers, so repeat lookups return Nothing
                 ' without another query.
-                m_cache.Add(DataManagerCacheTypes.Customer, customerNumber, retList)
+                m_cache.Add(DataManagerCache.CacheType.Customer, customerNumber, retList)
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.customer, CachePerformanceCounterManager.CacheActionType.Add)
             End If
 
@@ -547,7 +547,7 @@ Partial Public MustInherit Class DataManagerBase
         Dim model As Discount = Nothing
         SyncLock m_cache
             Dim obj As Object = Nothing
-            If (m_cache.TryGetValue(DataManagerCacheTypes.discount, discountCode, obj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.discount, discountCode, obj)) Then
                 model = obj
             Else
                 Dim sql As String = String.Format(DISCOUNT_SELECT, EscapeSqlText(discountCode))
@@ -561,7 +561,7 @@ Partial Public MustInherit Class DataManagerBase
                     End If
                 End Using
                 ' A Nothing model is also added when the code has no row.
-                m_cache.Add(DataManagerCacheTypes.discount, discountCode, model)
+                m_cache.Add(DataManagerCache.CacheType.discount, discountCode, model)
             End If
             ' Returning inside SyncLock still releases the lock.
             Return model
@@ -589,12 +589,12 @@ Partial Public MustInherit Class DataManagerBase
 
             ' GenRef uses key 1. The empty dictionary is stored before it is returned, so every
             ' caller gets the same instance, and entries added through it stay in the cache.
-            If (m_cache.TryGetValue(DataManagerCacheTypes.GenRef, 1, obj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.GenRef, 1, obj)) Then
                 dict = obj
             Else
                 ' Keys compare case-insensitively.
                 dict = New Dictionary(Of String, IGenRef)(StringComparer.OrdinalIgnoreCase)
-                m_cache.Add(DataManagerCacheTypes.GenRef, 1, dict)
+                m_cache.Add(DataManagerCache.CacheType.GenRef, 1, dict)
             End If
 
         End SyncLock
@@ -642,7 +642,7 @@ Partial Public MustInherit Class DataManagerBase
         SyncLock m_cache
 
             Dim obj As Object = Nothing
-            If (m_cache.TryGetValue(DataManagerCacheTypes.PricDisc, key, obj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.PricDisc, key, obj)) Then
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.PricDisc, CachePerformanceCounterManager.CacheActionType.Hit)
                 pricDiscList = obj
             Else
@@ -728,7 +728,7 @@ Partial Public MustInherit Class DataManagerBase
                     pricDiscList = Nothing
                 End If
 
-                m_cache.Add(DataManagerCacheTypes.PricDisc, key, pricDiscList)
+                m_cache.Add(DataManagerCache.CacheType.PricDisc, key, pricDiscList)
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.PricDisc, CachePerformanceCounterManager.CacheActionType.Add)
             End If
 

@@ -106,7 +106,7 @@ Partial Public MustInherit Class DataManagerBase
             End If
         End Using
 
-        m_cache.Add(CacheObjectType.EntityResults, 0, entities)
+        m_cache.Add(DataManagerCache.CacheType.EntityResults, 0, entities)
         m_logger.Debug("Loaded and cached {0} entity records.  m_jaControlExists={1}", entities.Count, m_jaControlExists)
     End Sub
 
@@ -118,11 +118,11 @@ Partial Public MustInherit Class DataManagerBase
             ' The load runs inside the lock, so only one thread populates the cache while others
             ' wait for the result.
             SyncLock m_cache
-                If m_cache.TryGetValue(CacheObjectType.EntityResults, 0, value) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.EntityResults, 0, value) Then
                     entities = DirectCast(value, Dictionary(Of String, IEntity))
                 Else
                     PopulateEntityDataInCache()
-                    If m_cache.TryGetValue(CacheObjectType.EntityResults, 0, value) Then
+                    If m_cache.TryGetValue(DataManagerCache.CacheType.EntityResults, 0, value) Then
                         entities = DirectCast(value, Dictionary(Of String, IEntity))
                     End If
                 End If
@@ -235,11 +235,11 @@ Partial Public MustInherit Class DataManagerBase
 
                     'Retrieve cached generics in group or create and ad if not found.                    
                     Dim groupGenerics As Dictionary(Of String, IGeneric) = Nothing
-                    If m_cache.TryGetValue(CacheObjectType.GenericsByGroupResults, generic.ProductGroupId, value) Then
+                    If m_cache.TryGetValue(DataManagerCache.CacheType.GenericsByGroupResults, generic.ProductGroupId, value) Then
                         groupGenerics = DirectCast(value, Dictionary(Of String, IGeneric))
                     Else
                         groupGenerics = New Dictionary(Of String, IGeneric)(StringComparer.OrdinalIgnoreCase)
-                        m_cache.Add(CacheObjectType.GenericsByGroupResults, generic.ProductGroupId, groupGenerics)
+                        m_cache.Add(DataManagerCache.CacheType.GenericsByGroupResults, generic.ProductGroupId, groupGenerics)
                     End If
                     ' A generic name repeated within a group, compared case-insensitively, throws
                     ' here. A name repeated across groups throws at the next Add. Either way the
@@ -257,8 +257,8 @@ Partial Public MustInherit Class DataManagerBase
         ' GenericsByGroupResults space as the product group ids. They are written only after the
         ' loop finishes, so a failed load leaves both absent. A Nothing reader still writes both,
         ' with Nothing ordinals and an empty map.
-        m_cache.Add(CacheObjectType.GenericsByGroupResults, 0, ordinals)
-        m_cache.Add(CacheObjectType.GenericsByGroupResults, 1, generics)
+        m_cache.Add(DataManagerCache.CacheType.GenericsByGroupResults, 0, ordinals)
+        m_cache.Add(DataManagerCache.CacheType.GenericsByGroupResults, 1, generics)
         m_logger.Debug("Loaded and cached {0} generic records.", generics.Count)
     End Sub
 
@@ -276,11 +276,11 @@ Partial Public MustInherit Class DataManagerBase
 
 
             SyncLock m_cache
-                If m_cache.TryGetValue(CacheObjectType.GenericsByGroupResults, 1, value) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.GenericsByGroupResults, 1, value) Then
                     generics = DirectCast(value, Dictionary(Of String, Generic))
                 Else
                     PopulateGenericDataInCache()
-                    If m_cache.TryGetValue(CacheObjectType.GenericsByGroupResults, 1, value) Then
+                    If m_cache.TryGetValue(DataManagerCache.CacheType.GenericsByGroupResults, 1, value) Then
                         generics = DirectCast(value, Dictionary(Of String, Generic))
                     End If
                 End If
@@ -307,14 +307,14 @@ Partial Public MustInherit Class DataManagerBase
             Dim value As Object = Nothing
 
             SyncLock m_cache
-                If m_cache.TryGetValue(CacheObjectType.GenericsByGroupResults, productGroupId, value) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.GenericsByGroupResults, productGroupId, value) Then
                     genericsByGroup = DirectCast(value, Dictionary(Of String, IGeneric))
                 Else
                     ' Population runs only when key 0 is absent. After a load, an unknown group id
                     ' returns Nothing and does not trigger a requery.
-                    If Not m_cache.ContainsKey(CacheObjectType.GenericsByGroupResults, 0) Then
+                    If Not m_cache.ContainsKey(DataManagerCache.CacheType.GenericsByGroupResults, 0) Then
                         PopulateGenericDataInCache()
-                        If m_cache.TryGetValue(CacheObjectType.GenericsByGroupResults, productGroupId, value) Then
+                        If m_cache.TryGetValue(DataManagerCache.CacheType.GenericsByGroupResults, productGroupId, value) Then
                             genericsByGroup = DirectCast(value, Dictionary(Of String, IGeneric))
                         End If
                     End If
@@ -397,7 +397,7 @@ Partial Public MustInherit Class DataManagerBase
         ' The database read runs while the lock is held, so a slow query blocks every other cache
         ' user on this instance until it finishes.
         SyncLock (m_cache)
-            If m_cache.TryGetValue(CacheObjectType.SystemDriverResults, genericName, value) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.SystemDriverResults, genericName, value) Then
                 Return DirectCast(value, List(Of ISystemDriver))
             End If
 
@@ -410,11 +410,11 @@ Partial Public MustInherit Class DataManagerBase
                     Dim ordinals As Dictionary(Of String, Integer) = Nothing
                     ' The ordinals are read once from the first reader and reused for every
                     ' generic. This holds only while the template's column layout stays fixed.
-                    If m_cache.TryGetValue(CacheObjectType.SystemDriverResults, 0, value) Then
+                    If m_cache.TryGetValue(DataManagerCache.CacheType.SystemDriverResults, 0, value) Then
                         ordinals = DirectCast(value, Dictionary(Of String, Integer))
                     Else
                         ordinals = GetOrdinals(reader)
-                        m_cache.Add(CacheObjectType.SystemDriverResults, 0, ordinals)
+                        m_cache.Add(DataManagerCache.CacheType.SystemDriverResults, 0, ordinals)
                     End If
 
                     ' genericItemNo, mullLocation, seqNo (smallint)
@@ -454,7 +454,7 @@ Partial Public MustInherit Class DataManagerBase
 
             ' An empty list is cached as well, including when the reader was Nothing. A generic
             ' without drivers is therefore not queried again.
-            m_cache.Add(CacheObjectType.SystemDriverResults, genericName, systemDrivers)
+            m_cache.Add(DataManagerCache.CacheType.SystemDriverResults, genericName, systemDrivers)
             Return systemDrivers
         End SyncLock
     End Function
@@ -496,14 +496,14 @@ Partial Public MustInherit Class DataManagerBase
 
 
             SyncLock (m_cache)
-                If m_cache.TryGetValue(CacheObjectType.LineAttributeResults, lineOptionListKey, value) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.LineAttributeResults, lineOptionListKey, value) Then
                     CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Hit)
                     lineOptionList = DirectCast(value, PickOptionList)
                 Else
                     ' The bare genericName key marks that every list for this generic has been
                     ' loaded. Once it is present, an attributeId with no rows returns Nothing
                     ' without another query.
-                    If (Not m_cache.TryGetValue(CacheObjectType.LineAttributeResults, genericName, value)) Then
+                    If (Not m_cache.TryGetValue(DataManagerCache.CacheType.LineAttributeResults, genericName, value)) Then
                         CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Miss)
                         'Fill line option list cache for generic
                         Dim selectSql As String = String.Format(JATTRLINE_SELECT_TEMPLATE, If(genericName, String.Empty).Replace("'", "''"))
@@ -515,11 +515,11 @@ Partial Public MustInherit Class DataManagerBase
                                 Dim ordinals As Dictionary(Of String, Integer) = Nothing
                                 ' The ordinals are cached once under key 0 and reused for every
                                 ' generic. The select template must keep the same columns.
-                                If m_cache.TryGetValue(CacheObjectType.LineAttributeResults, 0, value) Then
+                                If m_cache.TryGetValue(DataManagerCache.CacheType.LineAttributeResults, 0, value) Then
                                     ordinals = DirectCast(value, Dictionary(Of String, Integer))
                                 Else
                                     ordinals = GetOrdinals(reader)
-                                    m_cache.Add(CacheObjectType.LineAttributeResults, 0, ordinals)
+                                    m_cache.Add(DataManagerCache.CacheType.LineAttributeResults, 0, ordinals)
                                 End If
 
                                 Dim ordinalAttributeNo As Integer = GetOrdinal(ordinals, "attr_no")
@@ -569,13 +569,13 @@ Partial Public MustInherit Class DataManagerBase
 
                                     ' These counters sit inside the row loop, so they count once
                                     ' per row, not once per request.
-                                    If m_cache.TryGetValue(CacheObjectType.LineAttributeResults, pickOptionListKey, value) Then
+                                    If m_cache.TryGetValue(DataManagerCache.CacheType.LineAttributeResults, pickOptionListKey, value) Then
                                         CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Hit)
                                         lineOptionList = DirectCast(value, PickOptionList)
                                     Else
                                         CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Miss)
                                         lineOptionList = New PickOptionList(pickOptionListKey)
-                                        m_cache.Add(CacheObjectType.LineAttributeResults, pickOptionListKey, lineOptionList)
+                                        m_cache.Add(DataManagerCache.CacheType.LineAttributeResults, pickOptionListKey, lineOptionList)
                                         CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Add)
                                     End If
 
@@ -587,7 +587,7 @@ Partial Public MustInherit Class DataManagerBase
                         End Using
 
                         'Mark this generic as cached
-                        m_cache.Add(CacheObjectType.LineAttributeResults, genericName, Nothing)
+                        m_cache.Add(DataManagerCache.CacheType.LineAttributeResults, genericName, Nothing)
                         ' After the loop lineOptionList holds the list for the last row read, not
                         ' necessarily the one requested, so the lookup below is needed. The marker
                         ' above is written even when the reader was Nothing or returned no rows,
@@ -595,7 +595,7 @@ Partial Public MustInherit Class DataManagerBase
                         CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Add)
 
                         'return specific list
-                        If (m_cache.TryGetValue(CacheObjectType.LineAttributeResults, lineOptionListKey, value)) Then
+                        If (m_cache.TryGetValue(DataManagerCache.CacheType.LineAttributeResults, lineOptionListKey, value)) Then
                             CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_attr_line, CachePerformanceCounterManager.CacheActionType.Hit)
                             lineOptionList = DirectCast(value, PickOptionList)
                         Else

@@ -206,7 +206,7 @@ Partial Public MustInherit Class DataManagerBase
         ' The query runs inside the lock, so concurrent callers for the same generic name
         ' trigger a single load.
         SyncLock m_cache
-            If m_cache.TryGetValue(DataManagerCacheType.j_rawxref, genericName, o) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.j_rawxref, genericName, o) Then
                 result = CType(o, List(Of IJRawXRef))
                 ' A cache hit returns the list stored for this generic name by the first load.
                 m_logger.Debug("Retrieved {0} cached j_rawxref records for generic '{1}'.", result.Count, genericName)
@@ -227,7 +227,7 @@ Partial Public MustInherit Class DataManagerBase
                     End If
                 End Using
 
-                m_cache.Add(DataManagerCacheType.j_rawxref, genericName, result)
+                m_cache.Add(DataManagerCache.CacheType.j_rawxref, genericName, result)
                 m_logger.Debug("Loaded and cached {0} j_rawxref records for entity '{1}'.", result.Count, genericName)
             End If
         End SyncLock
@@ -257,7 +257,7 @@ Partial Public MustInherit Class DataManagerBase
         ' The lookup and the database load run under one lock, so each entity is loaded only
         ' once. Callers for other entities wait for the load to finish.
         SyncLock m_cache
-            If m_cache.TryGetValue(DataManagerCacheType.ItemWhs, entityId, o) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.ItemWhs, entityId, o) Then
                 result = CType(o, List(Of IItemWhs))
                 m_logger.Debug("Retrieved {0} cached item_whs records for entity '{1}'.", result.Count, entityId)
             Else
@@ -274,12 +274,12 @@ Partial Public MustInherit Class DataManagerBase
                         ' Column ordinals are cached once under key 0 of the ItemWhs cache and
                         ' reused for every entity. They stay valid only while "SELECT * FROM
                         ' item_whs" returns its columns in the same order.
-                        If m_cache.TryGetValue(DataManagerCacheType.ItemWhs, 0, o) Then
+                        If m_cache.TryGetValue(DataManagerCache.CacheType.ItemWhs, 0, o) Then
                             ordinals = CType(o, Dictionary(Of String, Integer))
                         Else
                             ' Only cache tables if we use a "select *" query
                             ordinals = DataReaderFunctions.GetOrdinals(reader)
-                            m_cache.Add(DataManagerCacheType.ItemWhs, 0, ordinals)
+                            m_cache.Add(DataManagerCache.CacheType.ItemWhs, 0, ordinals)
                         End If
 
                         Dim itmIDIdx As Integer = DataReaderFunctions.GetOrdinal(ordinals, "item_no")
@@ -339,7 +339,7 @@ Partial Public MustInherit Class DataManagerBase
 
                 ' The list stored in the cache is the same instance returned at the end.
                 ' Anything a caller changes in it changes the cached data for that entity.
-                m_cache.Add(DataManagerCacheType.ItemWhs, entityId, result)
+                m_cache.Add(DataManagerCache.CacheType.ItemWhs, entityId, result)
                 m_logger.Debug("Loaded and cached {0} item_whs records for entity '{1}'.", result.Count, entityId)
             End If
         End SyncLock
@@ -373,7 +373,7 @@ Partial Public MustInherit Class DataManagerBase
         SyncLock m_cache
             ' Items are cached per entity. A miss loads the whole entity once, and the filters
             ' below run on the in-memory list.
-            If m_cache.TryGetValue(DataManagerCacheType.Item, entityId, o) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.Item, entityId, o) Then
                 result = CType(o, List(Of IItem))
             Else
                 result = PopulateItemDataByEntityInCache(entityId)
@@ -541,7 +541,7 @@ Partial Public MustInherit Class DataManagerBase
         SyncLock m_cache
             ' The full table is cached under key 0. The filtered lists from GetRuleHeaders
             ' share this cache type under string keys.
-            If m_cache.TryGetValue(DataManagerCacheType.j_rules_hdr, 0, o) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.j_rules_hdr, 0, o) Then
                 results = CType(o, List(Of Model.IRuleHeader))
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_rules_hdr, CachePerformanceCounterManager.CacheActionType.Hit)
             Else
@@ -583,7 +583,7 @@ Partial Public MustInherit Class DataManagerBase
                 ' Counts one Add per master-list load, alongside the Miss counted before the
                 ' query.
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_rules_hdr, CachePerformanceCounterManager.CacheActionType.Add)
-                m_cache.Add(DataManagerCacheType.j_rules_hdr, 0, results)
+                m_cache.Add(DataManagerCache.CacheType.j_rules_hdr, 0, results)
             End If
         End SyncLock
 
@@ -617,7 +617,7 @@ Partial Public MustInherit Class DataManagerBase
             Dim o As Object = Nothing
             Dim results As List(Of Model.IRuleHeader) = Nothing
             SyncLock m_cache
-                If m_cache.TryGetValue(DataManagerCacheType.j_rules_hdr, cacheKey, o) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.j_rules_hdr, cacheKey, o) Then
                     results = CType(o, List(Of Model.IRuleHeader))
                 Else
                     Dim predicates As New List(Of Predicate(Of Model.IRuleHeader))
@@ -659,7 +659,7 @@ Partial Public MustInherit Class DataManagerBase
                     results = ListFunctions.FilterList(GetRuleHeaderMasterList(), predicates)
                     ' Filtered results are cached with no expiry here. Later calls with the
                     ' same arguments return this same list instance.
-                    m_cache.Add(DataManagerCacheType.j_rules_hdr, cacheKey, results)
+                    m_cache.Add(DataManagerCache.CacheType.j_rules_hdr, cacheKey, results)
                 End If
             End SyncLock
             Return results

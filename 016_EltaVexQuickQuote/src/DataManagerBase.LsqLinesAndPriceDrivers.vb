@@ -28,7 +28,7 @@ Partial Public MustInherit Class DataManagerBase
             ' The database read happens inside the lock, so concurrent cache misses on any entry
             ' wait for each other.
             SyncLock m_cache
-                If m_cache.TryGetValue(DataManagerCacheEntries.JUFactors, key, val) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.JUFactors, key, val) Then
                     factors = CType(val, List(Of JUFactor))
                 Else
                     factors = New List(Of JUFactor)
@@ -42,13 +42,13 @@ Partial Public MustInherit Class DataManagerBase
                             ' of the same cache entry and reused for every later query on that
                             ' entry. This assumes the SELECT * column layout stays the same while
                             ' the cache lives.
-                            If m_cache.TryGetValue(DataManagerCacheEntries.JUFactors, 0, val) Then
+                            If m_cache.TryGetValue(DataManagerCache.CacheType.JUFactors, 0, val) Then
                                 dict = CType(val, Dictionary(Of String, Integer))
                             Else
                                 dict = DataReaderFunctions.GetOrdinals(rdr)
                                 ' Only the first reader on this entry builds the map; later
                                 ' readers reuse it.
-                                m_cache.Add(DataManagerCacheEntries.JUFactors, 0, dict)
+                                m_cache.Add(DataManagerCache.CacheType.JUFactors, 0, dict)
                             End If
                             Dim airspaceAttrOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "airspace_attr")
                             Dim unitPrefixUOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "u_aa")
@@ -118,7 +118,7 @@ Partial Public MustInherit Class DataManagerBase
                     End Using
                     ' An empty list is cached as well, including when no reader was returned.
                     ' Later calls with the same key then return nothing without querying again.
-                    m_cache.Add(DataManagerCacheEntries.JUFactors, key, factors)
+                    m_cache.Add(DataManagerCache.CacheType.JUFactors, key, factors)
                 End If
             End SyncLock
             ' A new list is built on every call, so callers never receive the cached list itself.
@@ -153,7 +153,7 @@ Partial Public MustInherit Class DataManagerBase
             val = Nothing
             Dim lsqLines As List(Of ILsqLine)
             SyncLock m_cache
-                If m_cache.TryGetValue(DataManagerCacheEntries.LsqLines, key, val) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.LsqLines, key, val) Then
                     lsqLines = CType(val, List(Of ILsqLine))
                 Else
                     lsqLines = New List(Of ILsqLine)
@@ -161,11 +161,11 @@ Partial Public MustInherit Class DataManagerBase
                     Using rdr As IDataReader = CreateDataReaderFromText(sql)
                         If rdr IsNot Nothing Then
                             Dim dict As Dictionary(Of String, Integer) = Nothing
-                            If m_cache.TryGetValue(DataManagerCacheEntries.LsqLines, 0, val) Then
+                            If m_cache.TryGetValue(DataManagerCache.CacheType.LsqLines, 0, val) Then
                                 dict = CType(val, Dictionary(Of String, Integer))
                             Else
                                 dict = DataReaderFunctions.GetOrdinals(rdr)
-                                m_cache.Add(DataManagerCacheEntries.LsqLines, 0, dict)
+                                m_cache.Add(DataManagerCache.CacheType.LsqLines, 0, dict)
                             End If
                             Dim setNameOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "set_name")
                             Dim seqNoOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "seq_no")
@@ -203,7 +203,7 @@ Partial Public MustInherit Class DataManagerBase
                         End If
                     End Using
                     ' The list is cached under the three-part key even when it is empty.
-                    m_cache.Add(DataManagerCacheEntries.LsqLines, key, lsqLines)
+                    m_cache.Add(DataManagerCache.CacheType.LsqLines, key, lsqLines)
                 End If
             End SyncLock
             ' The cached list instance is returned directly. Whatever a caller changes in it is
@@ -243,7 +243,7 @@ Partial Public MustInherit Class DataManagerBase
             val = Nothing
             Dim lsqLines As List(Of ILsqLine)
             SyncLock m_cache
-                If m_cache.TryGetValue(DataManagerCacheEntries.LsqLines, key, val) Then
+                If m_cache.TryGetValue(DataManagerCache.CacheType.LsqLines, key, val) Then
                     lsqLines = CType(val, List(Of ILsqLine))
                 Else
                     lsqLines = New List(Of ILsqLine)
@@ -251,11 +251,11 @@ Partial Public MustInherit Class DataManagerBase
                     Using rdr As IDataReader = CreateDataReaderFromText(sql)
                         If rdr IsNot Nothing Then
                             Dim dict As Dictionary(Of String, Integer) = Nothing
-                            If m_cache.TryGetValue(DataManagerCacheEntries.LsqLines, 0, val) Then
+                            If m_cache.TryGetValue(DataManagerCache.CacheType.LsqLines, 0, val) Then
                                 dict = CType(val, Dictionary(Of String, Integer))
                             Else
                                 dict = DataReaderFunctions.GetOrdinals(rdr)
-                                m_cache.Add(DataManagerCacheEntries.LsqLines, 0, dict)
+                                m_cache.Add(DataManagerCache.CacheType.LsqLines, 0, dict)
                             End If
                             Dim setNameOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "set_name")
                             Dim seqNoOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "seq_no")
@@ -293,7 +293,7 @@ Partial Public MustInherit Class DataManagerBase
                     End Using
                     ' This caches the versioned result, including an empty one, under the
                     ' four-part key.
-                    m_cache.Add(DataManagerCacheEntries.LsqLines, key, lsqLines)
+                    m_cache.Add(DataManagerCache.CacheType.LsqLines, key, lsqLines)
                 End If
             End SyncLock
             Return lsqLines
@@ -355,7 +355,7 @@ Partial Public MustInherit Class DataManagerBase
         Dim val As Object = Nothing
         Dim priceDrivers As List(Of IPriceDriver)
         SyncLock m_cache
-            If m_cache.TryGetValue(DataManagerCacheEntries.PriceDrivers, priceVersion, val) Then
+            If m_cache.TryGetValue(DataManagerCache.CacheType.PriceDrivers, priceVersion, val) Then
                 priceDrivers = CType(val, List(Of IPriceDriver))
             Else
                 priceDrivers = New List(Of IPriceDriver)
@@ -363,11 +363,11 @@ Partial Public MustInherit Class DataManagerBase
                 Using rdr As IDataReader = CreateDataReaderFromText(sql)
                     If rdr IsNot Nothing Then
                         Dim dict As Dictionary(Of String, Integer) = Nothing
-                        If m_cache.TryGetValue(DataManagerCacheEntries.PriceDrivers, 0, val) Then
+                        If m_cache.TryGetValue(DataManagerCache.CacheType.PriceDrivers, 0, val) Then
                             dict = CType(val, Dictionary(Of String, Integer))
                         Else
                             dict = DataReaderFunctions.GetOrdinals(rdr)
-                            m_cache.Add(DataManagerCacheEntries.PriceDrivers, 0, dict)
+                            m_cache.Add(DataManagerCache.CacheType.PriceDrivers, 0, dict)
                         End If
                         Dim genericNoOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "generic_item_no")
                         Dim priceTypeOrdinal As Integer = DataReaderFunctions.GetOrdinal(dict, "price_type")
@@ -411,7 +411,7 @@ Partial Public MustInherit Class DataManagerBase
                     End If
                 End Using
                 ' Drivers are cached per price version, and an empty list is cached too.
-                m_cache.Add(DataManagerCacheEntries.PriceDrivers, priceVersion, priceDrivers)
+                m_cache.Add(DataManagerCache.CacheType.PriceDrivers, priceVersion, priceDrivers)
             End If
         End SyncLock
         Return priceDrivers

@@ -321,7 +321,7 @@ Partial Public MustInherit Class DataManagerBase
             SyncLock (m_cache)
 
                 Dim cachedValue As Object = Nothing
-                If (m_cache.TryGetValue(CacheType.j_askattr, genericName, cachedValue)) Then
+                If (m_cache.TryGetValue(DataManagerCache.CacheType.j_askattr, genericName, cachedValue)) Then
                     tmpAskAttrDictionary = DirectCast(cachedValue, Dictionary(Of String, JAskAttrRecord))
                     CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_askattr, CachePerformanceCounterManager.CacheActionType.Hit)
                 Else
@@ -346,7 +346,7 @@ Partial Public MustInherit Class DataManagerBase
                     End Using
                     ' The dictionary is cached even when empty, so a generic with no j_askattr
                     ' rows is not queried again.
-                    m_cache.Add(CacheType.j_askattr, genericName, tmpAskAttrDictionary)
+                    m_cache.Add(DataManagerCache.CacheType.j_askattr, genericName, tmpAskAttrDictionary)
                     CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.j_askattr, CachePerformanceCounterManager.CacheActionType.Add)
                 End If
             End SyncLock
@@ -400,11 +400,11 @@ Partial Public MustInherit Class DataManagerBase
 
             SyncLock (m_cache)
 
-                If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, dicObj)) Then
+                If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, dicObj)) Then
                     returnDictionary = DirectCast(dicObj, Dictionary(Of String, Interfaces.Model.IBomRef))
                 Else
                     returnDictionary = New Dictionary(Of String, Interfaces.Model.IBomRef)(StringComparer.OrdinalIgnoreCase)
-                    m_cache.Add(CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, returnDictionary)
+                    m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, returnDictionary)
                 End If
 
                 If Not returnDictionary.TryGetValue(tmpKey, returnBomRef) Then
@@ -420,11 +420,11 @@ Partial Public MustInherit Class DataManagerBase
                             ' The ordinal map is shared by all three bom_ref readers and built by
                             ' whichever runs first. It is valid only while every bom_ref query
                             ' returns the same SELECT * column layout.
-                            If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.Ordinals, dicObj)) Then
+                            If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.Ordinals, dicObj)) Then
                                 tempOrdinalDic = DirectCast(dicObj, Dictionary(Of String, Integer))
                             Else
                                 tempOrdinalDic = GetOrdinals(dr)
-                                m_cache.Add(CacheType.BomRef, CacheDictionaryType.Ordinals, tempOrdinalDic)
+                                m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.Ordinals, tempOrdinalDic)
                             End If
 
                             Dim codeNameCol As Integer = GetOrdinal(tempOrdinalDic, "code_name")
@@ -490,18 +490,18 @@ Partial Public MustInherit Class DataManagerBase
 
             ' This dictionary is used as a set of prefixes already queried. The stored 0 carries
             ' no meaning.
-            If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.SelectByLikeConfig, dataObj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByLikeConfig, dataObj)) Then
                 tempOrdinalDic = DirectCast(dataObj, Dictionary(Of String, Integer))
             Else
                 tempOrdinalDic = New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
-                m_cache.Add(CacheType.BomRef, CacheDictionaryType.SelectByLikeConfig, tempOrdinalDic)
+                m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByLikeConfig, tempOrdinalDic)
             End If
 
-            If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, dataObj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, dataObj)) Then
                 tempBomRefDic = DirectCast(dataObj, Dictionary(Of String, Interfaces.Model.IBomRef))
             Else
                 tempBomRefDic = New Dictionary(Of String, Interfaces.Model.IBomRef)(StringComparer.OrdinalIgnoreCase)
-                m_cache.Add(CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, tempBomRefDic)
+                m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, tempBomRefDic)
             End If
 
             ' A prefix is recorded only after its rows are loaded, so a read that throws is
@@ -517,11 +517,11 @@ Partial Public MustInherit Class DataManagerBase
                         Dim concatsKey As String
 
                         Dim tempOrdinalsDic As Dictionary(Of String, Integer) = Nothing
-                        If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.Ordinals, dataObj)) Then
+                        If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.Ordinals, dataObj)) Then
                             tempOrdinalsDic = DirectCast(dataObj, Dictionary(Of String, Integer))
                         Else
                             tempOrdinalsDic = GetOrdinals(dr)
-                            m_cache.Add(CacheType.BomRef, CacheDictionaryType.Ordinals, tempOrdinalsDic)
+                            m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.Ordinals, tempOrdinalsDic)
                         End If
 
                         Dim codeNameCol As Integer = GetOrdinal(tempOrdinalsDic, "code_name")
@@ -582,18 +582,18 @@ Partial Public MustInherit Class DataManagerBase
             Dim tempBomRefDic As Dictionary(Of String, Interfaces.Model.IBomRef) = Nothing
             Dim templist As List(Of Predicate(Of Interfaces.Model.IBomRef))
 
-            If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.SelectByConcat, dataObj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByConcat, dataObj)) Then
                 tempOrdinalDic = DirectCast(dataObj, Dictionary(Of String, Integer))
             Else
                 tempOrdinalDic = New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
-                m_cache.Add(CacheType.BomRef, CacheDictionaryType.SelectByConcat, tempOrdinalDic)
+                m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByConcat, tempOrdinalDic)
             End If
 
-            If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, dataObj)) Then
+            If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, dataObj)) Then
                 tempBomRefDic = DirectCast(dataObj, Dictionary(Of String, Interfaces.Model.IBomRef))
             Else
                 tempBomRefDic = New Dictionary(Of String, Interfaces.Model.IBomRef)(StringComparer.OrdinalIgnoreCase)
-                m_cache.Add(CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, tempBomRefDic)
+                m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.SelectByEntitySeriesConfigCodeName, tempBomRefDic)
             End If
 
             ' concat must not be Nothing. ContainsKey throws here, before the null guard used when
@@ -609,11 +609,11 @@ Partial Public MustInherit Class DataManagerBase
                         Dim tmpBomRef As Interfaces.Model.IBomRef
 
                         Dim tempOrdinalsDic As Dictionary(Of String, Integer) = Nothing
-                        If (m_cache.TryGetValue(CacheType.BomRef, CacheDictionaryType.Ordinals, dataObj)) Then
+                        If (m_cache.TryGetValue(DataManagerCache.CacheType.BomRef, CacheDictionaryType.Ordinals, dataObj)) Then
                             tempOrdinalsDic = DirectCast(dataObj, Dictionary(Of String, Integer))
                         Else
                             tempOrdinalsDic = GetOrdinals(dr)
-                            m_cache.Add(CacheType.BomRef, CacheDictionaryType.Ordinals, tempOrdinalsDic)
+                            m_cache.Add(DataManagerCache.CacheType.BomRef, CacheDictionaryType.Ordinals, tempOrdinalsDic)
                         End If
 
                         Dim codeNameCol As Integer = GetOrdinal(tempOrdinalsDic, "code_name")
