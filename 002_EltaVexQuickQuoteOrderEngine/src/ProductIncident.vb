@@ -280,11 +280,7 @@ eh:
     ''' copy goes to the original stored incident.
     ''' </summary>
     Friend Function Clone() As ProductIncident
-        Dim cloned As ProductIncident
-
-        cloned = CType(Me.MemberwiseClone, ProductIncident)
-
-        Return cloned
+        Return CType(Me.MemberwiseClone, ProductIncident)
     End Function
 
     Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
