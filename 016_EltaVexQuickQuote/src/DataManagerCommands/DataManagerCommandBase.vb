@@ -25,11 +25,7 @@ Friend Class DataManagerCommandBase
     ''' </summary>
     Public Function GetReader() As System.Data.IDataReader
 
-        Dim reader As IDataReader
-
-        reader = Me.m_connection.ExecuteReader(Me.m_command)
-
-        Return reader
+        Return Me.m_connection.ExecuteReader(Me.m_command)
 
     End Function
 
