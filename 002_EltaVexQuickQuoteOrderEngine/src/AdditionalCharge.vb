@@ -128,7 +128,7 @@ Public Class AdditionalCharge
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("AdditionalCharges.LoadFromRecordSet(rdr)", rdr, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("AdditionalCharges.LoadFromRecordSet(rdr)", rdr, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -162,7 +162,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("AdditionalCharge.Save", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("AdditionalCharge.Save", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Friend Shadows Function Clone() As AdditionalCharge

@@ -30,7 +30,7 @@ Public Class AdditionalChargeCollection
 ErrHandler:
         ' When ErrMustStop returns True, Resume runs the failing statement again.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.New(quoteId)", quoteId, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.New(quoteId)", quoteId, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -92,7 +92,7 @@ ErrHandler:
         Exit Function
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.Add(chargeCode,description,userInput,unitCharge)", New Object() {chargeCode, description, userInput, unitCharge}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.Add(chargeCode,description,userInput,unitCharge)", New Object() {chargeCode, description, userInput, unitCharge}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -161,7 +161,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.Reload", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.Reload", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub Save() Implements IAdditionalChargeCollection.Save
@@ -175,7 +175,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.Save", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("AdditionalChargeCollection.Save", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Friend Shadows Function Clone() As AdditionalChargeCollection

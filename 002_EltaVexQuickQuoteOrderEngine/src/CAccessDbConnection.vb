@@ -163,7 +163,7 @@ ErrHandler:
                 New Object() {srcPath,
                               destPath,
                               reopenAfterCompact},
-                42)
+                EA_NORERAISE)
 
         ' Jet reports both failures below as &H80004005, so only the description text tells them
         ' apart. The older-format message becomes -2147219489, which a non-silent Compact treats
@@ -223,7 +223,7 @@ ErrHandler:
         ErrorIn(sPROC,
                 New Object() {dbPath,
                               openExclusive},
-                43,
+                EA_DEFAULT,
                 Connection)
     End Sub
 
@@ -541,7 +541,7 @@ ErrHandler:
             Call ErrorIn("CAccessDbConnection.IDbConnection_Compact(ibSilent,iiMaxRetries)",
                          New Object() {ibSilent,
                                        iiMaxRetries},
-                         42,
+                         EA_NORERAISE,
                          Nothing,
                          "sStep", sStep)
             ErrSaveToLogger()
@@ -558,7 +558,7 @@ ErrHandler:
                     Call ErrorIn("CAccessDbConnection.IDbConnection_Compact(ibSilent,iiMaxRetries)",
                                  New Object() {ibSilent,
                                                iiMaxRetries},
-                                 42,
+                                 EA_NORERAISE,
                                  Nothing,
                                  "sStep", sStep)
                     ErrSaveToLogger()
@@ -569,7 +569,7 @@ ErrHandler:
                     Call ErrorIn("CAccessDbConnection.IDbConnection_Compact(ibSilent,iiMaxRetries)",
                                  New Object() {ibSilent,
                                                iiMaxRetries},
-                                 43,
+                                 EA_DEFAULT,
                                  Nothing,
                                  "sStep", sStep)
                     Exit Function

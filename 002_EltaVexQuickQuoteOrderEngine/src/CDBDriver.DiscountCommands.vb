@@ -101,7 +101,7 @@ ErrorHandler:
         ' When ErrMustStop returns True, Resume runs the failing statement again. Otherwise the
         ' error is reported with discountType and conn as context.
         If HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.ErrorIn("CDBDriver.CreateDbCommandsForDiscounts(discountType,conn)", New Object() {discountType, conn}, 43, conn, Nothing, Nothing, Nothing)
+        Call HuntERR31.ErrorIn("CDBDriver.CreateDbCommandsForDiscounts(discountType,conn)", New Object() {discountType, conn}, HuntERR31.EA_DEFAULT, conn, Nothing, Nothing, Nothing)
     End Sub
 
 

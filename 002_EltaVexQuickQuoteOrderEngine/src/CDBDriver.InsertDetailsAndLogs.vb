@@ -204,7 +204,7 @@ Partial Friend Class CDBDriver
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertDetail(detail)", detail, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertDetail(detail)", detail, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 
     Public Sub InsertDetailComponent(ByVal detailID As Integer, ByVal component As Interfaces.ProductCatalogs.ILineItemComponent)
@@ -220,7 +220,7 @@ errHandler:
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertDetailComponent(detailID,component)", New Object() {detailID, component}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertDetailComponent(detailID,component)", New Object() {detailID, component}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Sub
 
     Public Function InsertDetailNotes(ByVal detailNotes As DetailNotes) As Integer
@@ -247,7 +247,7 @@ errHandler:
         Exit Function
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertDetailNotes(detailNotes)", detailNotes, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertDetailNotes(detailNotes)", detailNotes, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 
     Public Sub InsertPrintDetail(ByVal parentLineItemID As Integer, ByVal detailLineNumber As Integer, ByVal detailText As String, ByVal trans As IDbTransaction)
@@ -264,7 +264,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertPrintDetail(parentLineItemID,detailLineNumber,detailText,trans)", New Object() {parentLineItemID, detailLineNumber, detailText, trans}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertPrintDetail(parentLineItemID,detailLineNumber,detailText,trans)", New Object() {parentLineItemID, detailLineNumber, detailText, trans}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Sub
     Public Sub InsertPrintDetail(ByVal parentLineItemID As Integer, ByVal detailLineNumber As Integer, ByVal detailText As String)
         On Error GoTo errHandler
@@ -278,7 +278,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertPrintDetail(parentLineItemID,detailLineNumber,detailText)", New Object() {parentLineItemID, detailLineNumber, detailText}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertPrintDetail(parentLineItemID,detailLineNumber,detailText)", New Object() {parentLineItemID, detailLineNumber, detailText}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 
@@ -320,7 +320,7 @@ errHandler:
         Exit Function
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertPayments(payments)", payments, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertPayments(payments)", payments, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 
 #End Region
@@ -354,7 +354,7 @@ errHandler:
         Exit Sub
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertDiscount(discountType,itemID,pricingGroup,discount,catalogID)", New Object() {discountType, itemID, pricingGroup, discount, catalogID}, 43, dbConnection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertDiscount(discountType,itemID,pricingGroup,discount,catalogID)", New Object() {discountType, itemID, pricingGroup, discount, catalogID}, EA_DEFAULT, dbConnection, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 
@@ -387,7 +387,7 @@ errHandler:
         Exit Function
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertLog(log)", log, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertLog(log)", log, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 
     Public Function InsertLogDetail(ByVal logDetail As IOperationLogDetail) As Integer
@@ -411,7 +411,7 @@ errHandler:
         Exit Function
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("CDBDriver.InsertLogDetail(logDetail)", logDetail, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        ErrorIn("CDBDriver.InsertLogDetail(logDetail)", logDetail, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 #End Region
 

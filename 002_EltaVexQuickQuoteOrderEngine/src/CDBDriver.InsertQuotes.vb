@@ -48,7 +48,7 @@ errHandler:
         ' Resume re-runs the statement that raised the error. Otherwise the error goes to ErrorIn,
         ' and if control comes back the function ends with its default value.
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertProdIncident(prodIncident)", prodIncident, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertProdIncident(prodIncident)", prodIncident, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -89,7 +89,7 @@ errHandler:
         Return lRtn
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertQuoteProject(quoteProject)", lRtn, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertQuoteProject(quoteProject)", lRtn, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -203,7 +203,7 @@ errHandler:
         Return lRtn
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertQuote(quote)", quote, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertQuote(quote)", quote, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -240,7 +240,7 @@ errHandler:
         Return lRtn
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertQuoteNotes(quoteNotes)", quoteNotes, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertQuoteNotes(quoteNotes)", quoteNotes, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -280,7 +280,7 @@ errHandler:
         Exit Sub
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertQuoteSettings(quoteSettings)", quoteSettings, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertQuoteSettings(quoteSettings)", quoteSettings, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -300,7 +300,7 @@ errHandler:
         Exit Sub
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertQuoteTemplate(quoteNumber,catalogID,entityID)", New Object() {quoteNumber, catalogID, entityID}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertQuoteTemplate(quoteNumber,catalogID,entityID)", New Object() {quoteNumber, catalogID, entityID}, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -366,7 +366,7 @@ errHandler:
         Return RtnVal
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.LockQuote(quote,username)", New Object() {quote, username}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.LockQuote(quote,username)", New Object() {quote, username}, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -385,7 +385,7 @@ errHandler:
 
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.QuoteExists(isQuoteNumber)", quoteNumber, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.QuoteExists(isQuoteNumber)", quoteNumber, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -411,7 +411,7 @@ errHandler:
         Return lRtn > 0
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.QuoteTemplateExists(catalogID)", catalogID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.QuoteTemplateExists(catalogID)", catalogID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -453,7 +453,7 @@ errHandler:
         Return lRtn
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.RetrieveCustomerByAddress(name,address,city,state,zip,country,endCustomerID,soldToID)", New Object() {name, address, city, state, zip, country, endCustomerID, soldToID}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.RetrieveCustomerByAddress(name,address,city,state,zip,country,endCustomerID,soldToID)", New Object() {name, address, city, state, zip, country, endCustomerID, soldToID}, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -470,7 +470,7 @@ errHandler:
 
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.SetNextQuoteCounter(nextQuoteNumber,lastQuoteNumber)", New Object() {nextQuoteNumber, lastQuoteNumber}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.SetNextQuoteCounter(nextQuoteNumber,lastQuoteNumber)", New Object() {nextQuoteNumber, lastQuoteNumber}, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -498,7 +498,7 @@ errHandler:
 
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertNextQuoteNumber(nextQuoteNumber)", nextQuoteNumber, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertNextQuoteNumber(nextQuoteNumber)", nextQuoteNumber, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
     Sub InsertSalesman(
@@ -520,7 +520,7 @@ errHandler:
         Exit Sub
 errHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertSalesman(salesmanName)", salesmanName, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertSalesman(salesmanName)", salesmanName, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -103,7 +103,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("CDBDriver.RefreshCustomerDbCommands", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("CDBDriver.RefreshCustomerDbCommands", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -125,7 +125,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("CDBDriver.RefreshQuotesDbCommands", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("CDBDriver.RefreshQuotesDbCommands", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -215,7 +215,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("CDBDriver.DestroyCustomerDbCommands", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("CDBDriver.DestroyCustomerDbCommands", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -585,7 +585,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("CDBDriver.CreateCommands", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("CDBDriver.CreateCommands", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -48,7 +48,7 @@ PROC_ERR:
         ' leaves through PROC_EXIT with its default result. That result is Nothing for readers
         ' and strings and 0 for integers. Every method below follows the same pattern.
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetDetailFirstEntity(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetDetailFirstEntity(quoteItemID)", quoteItemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -62,7 +62,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetDetailNotesByDetailID(detailItemID)", detailItemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetDetailNotesByDetailID(detailItemID)", detailItemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -90,7 +90,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetDetailResponseStrings(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetDetailResponseStrings(quoteItemID)", quoteItemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -104,7 +104,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetDetailsByQuoteID(quoteID)", quoteID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetDetailsByQuoteID(quoteID)", quoteID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -118,7 +118,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetDetailMullSubLines(quoteItemID,parentLineNumber)", New Object() {quoteItemID, parentLineNumber}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetDetailMullSubLines(quoteItemID,parentLineNumber)", New Object() {quoteItemID, parentLineNumber}, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -132,7 +132,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetDiscounts(tableType,itemID)", New Object() {tableType, itemID}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetDiscounts(tableType,itemID)", New Object() {tableType, itemID}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -178,7 +178,7 @@ PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
         ' The handler receives whichever connection was chosen above, so errors are tied to
         ' the database that was actually queried.
-        HuntERR31.ErrorIn("CDBDriver.GetDiscounts(tableType,itemID,catalogID)", New Object() {discountType, itemID, catalogID}, 43, lcm, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetDiscounts(tableType,itemID,catalogID)", New Object() {discountType, itemID, catalogID}, HuntERR31.EA_DEFAULT, lcm, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -199,7 +199,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetLastLineNumber(quoteID)", quoteID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetLastLineNumber(quoteID)", quoteID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -218,7 +218,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetLastMullLineNumber(quoteID,parentLineNumber)", New Object() {quoteID, parentLineNumber}, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetLastMullLineNumber(quoteID,parentLineNumber)", New Object() {quoteID, parentLineNumber}, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -230,7 +230,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetLineItemTotal(quoteID)", quoteID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetLineItemTotal(quoteID)", quoteID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -277,7 +277,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetLogCount(quoteNumber)", quoteNumber, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetLogCount(quoteNumber)", quoteNumber, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -289,7 +289,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetLogDetails(logID)", logID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetLogDetails(logID)", logID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -328,7 +328,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetLogs(quoteNumber)", quoteNumber, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetLogs(quoteNumber)", quoteNumber, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -351,7 +351,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetNextQuoteCounter", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetNextQuoteCounter", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -363,7 +363,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetPaymentsByQuoteID(quoteID)", quoteID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetPaymentsByQuoteID(quoteID)", quoteID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -375,7 +375,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetPrintDetails(parentLineItemID)", parentLineItemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetPrintDetails(parentLineItemID)", parentLineItemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -388,7 +388,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetPrintDetailCount(parentLineItemID)", parentLineItemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetPrintDetailCount(parentLineItemID)", parentLineItemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -400,7 +400,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetProdIncidentByItemID(itemID)", itemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetProdIncidentByItemID(itemID)", itemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -413,7 +413,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetQuoteProjectByQuoteNumber(quoteNumber)", quoteNumber, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetQuoteProjectByQuoteNumber(quoteNumber)", quoteNumber, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 
@@ -425,7 +425,7 @@ PROC_EXIT:
 
 PROC_ERR:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetProdIncidentsByQuoteID(quoteID)", quoteID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetProdIncidentsByQuoteID(quoteID)", quoteID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         GoTo PROC_EXIT
     End Function
 

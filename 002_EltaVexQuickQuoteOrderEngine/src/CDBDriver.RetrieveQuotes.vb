@@ -323,7 +323,7 @@ Partial Friend Class CDBDriver
 
 L4:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetQuotes", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetQuotes", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -337,7 +337,7 @@ L4:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetQuoteNotesByQuoteID(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetQuoteNotesByQuoteID(quoteItemID)", quoteItemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -349,7 +349,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetQuoteSettings(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetQuoteSettings(quoteItemID)", quoteItemID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -360,7 +360,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetQuoteTemplate", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetQuoteTemplate", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -378,7 +378,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetSalesmen", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetSalesmen", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -400,7 +400,7 @@ L0:
         Return rtnValue
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetAllSalesRepNames", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetAllSalesRepNames", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
     Public Function GetServiceCaseByQuoteID(ByVal quoteID As Integer) As IDataReader
         On Error GoTo L0
@@ -411,7 +411,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetServiceCaseByQuoteID(quoteID)", quoteID, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetServiceCaseByQuoteID(quoteID)", quoteID, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetStates() As IDataReader
@@ -427,7 +427,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetStates", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetStates", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -444,7 +444,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetZipCodes", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetZipCodes", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -470,7 +470,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.GetSoldToCustomerList", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.GetSoldToCustomerList", Nothing, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -505,7 +505,7 @@ L0:
 
 L0:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("CDBDriver.InsertAdditionalCharge(addCharge)", addCharge, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertAdditionalCharge(addCharge)", addCharge, HuntERR31.EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -568,6 +568,6 @@ L0:
         If HuntERR31.ErrMustStop() Then Resume
         ' Reports the error against the customer connection, because that is the one this method
         ' uses.
-        HuntERR31.ErrorIn("CDBDriver.InsertCustomer(customer)", customer, 43, mrOrderEngine.CustomerDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("CDBDriver.InsertCustomer(customer)", customer, HuntERR31.EA_DEFAULT, mrOrderEngine.CustomerDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
 End Class

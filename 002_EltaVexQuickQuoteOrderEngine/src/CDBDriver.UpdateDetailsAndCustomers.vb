@@ -58,7 +58,7 @@ Partial Friend Class CDBDriver
       Exit Function
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.InsertServiceCase(serviceCase)", serviceCase, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.InsertServiceCase(serviceCase)", serviceCase, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
    End Function
 
 #End Region
@@ -77,7 +77,7 @@ Err_:
       Exit Sub
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.UnlockQuote(quote)", quote, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.UnlockQuote(quote)", quote, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
    End Sub
 
 #End Region
@@ -108,7 +108,7 @@ Err_:
       Exit Sub
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.UpdateAdditionalCharge(addCharge)", addCharge, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.UpdateAdditionalCharge(addCharge)", addCharge, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
    End Sub
 
 #End Region
@@ -164,7 +164,7 @@ Err_:
       Exit Sub
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.UpdateCustomer(customer)", customer, 43, mrOrderEngine.CustomerDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.UpdateCustomer(customer)", customer, EA_DEFAULT, mrOrderEngine.CustomerDbConnection.Connection, Nothing, Nothing, Nothing)
    End Sub
 
 #End Region
@@ -367,7 +367,7 @@ Err_:
       Exit Sub
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.UpdateDetail(detail)", detail, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.UpdateDetail(detail)", detail, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
    End Sub
 
 
@@ -389,7 +389,7 @@ Err_:
       Exit Sub
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.UpdateDetailNotes(detailNotes)", detailNotes, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.UpdateDetailNotes(detailNotes)", detailNotes, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
 
    End Sub
 
@@ -425,7 +425,7 @@ Err_:
       Exit Sub
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.UpdatePayments(payments)", payments, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.UpdatePayments(payments)", payments, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
    End Sub
 
 #End Region
@@ -458,7 +458,7 @@ Err_:
       Exit Sub
 Err_:
       If ErrMustStop() Then Resume
-      ErrorIn("CDBDriver.UpdateProdIncident(prodIncident)", prodIncident, 43, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+      ErrorIn("CDBDriver.UpdateProdIncident(prodIncident)", prodIncident, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
    End Sub
 
 #End Region

@@ -111,7 +111,7 @@ errHandler:
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
 
-        ErrorIn("CDBDriver.DeleteDiscounts(tableType,itemID,catalogID)", New Object() {tableType, itemID, catalogID}, 43, dbConnection)
+        ErrorIn("CDBDriver.DeleteDiscounts(tableType,itemID,catalogID)", New Object() {tableType, itemID, catalogID}, EA_DEFAULT, dbConnection)
     End Sub
 
 
@@ -131,7 +131,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteLog(logID)", logID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteLog(logID)", logID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
     End Sub
 
 
@@ -146,7 +146,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeletePayments(paymentID)", paymentID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeletePayments(paymentID)", paymentID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
     End Sub
 
 #End Region
@@ -167,7 +167,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeletePrintDetails(parentLineItemID)", parentLineItemID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeletePrintDetails(parentLineItemID)", parentLineItemID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Sub
 
@@ -187,7 +187,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeletePrintDetails(parentLineItemID,transaction)", New Object() {parentLineItemID, transaction}, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeletePrintDetails(parentLineItemID,transaction)", New Object() {parentLineItemID, transaction}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Sub
 
@@ -205,7 +205,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeletePrintDetails(parentLineItemID, detailLineNumber)", New Object() {parentLineItemID, detailLineNumber}, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeletePrintDetails(parentLineItemID, detailLineNumber)", New Object() {parentLineItemID, detailLineNumber}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Sub
 
@@ -222,7 +222,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteProdIncident(prodIncidentID)", prodIncidentID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteProdIncident(prodIncidentID)", prodIncidentID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
     End Sub
 
 
@@ -238,7 +238,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteQuoteProject(quoteNum)", quoteNum, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteQuoteProject(quoteNum)", quoteNum, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
     End Sub
 
     ''' <summary>
@@ -350,7 +350,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteQuote(quote,userName)", New Object() {quote, username}, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteQuote(quote,userName)", New Object() {quote, username}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
     End Sub
 
 
@@ -366,7 +366,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteQuoteSettings(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteQuoteSettings(quoteItemID)", quoteItemID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Sub
 
@@ -386,7 +386,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteQuoteSettings(quoteItemID,transaction)", New Object() {quoteItemID, transaction}, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteQuoteSettings(quoteItemID,transaction)", New Object() {quoteItemID, transaction}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Sub
 
@@ -404,7 +404,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteQuoteSettingsByCatalog(quoteItemID,catalogID)", New Object() {quoteItemID, catalogID}, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteQuoteSettingsByCatalog(quoteItemID,catalogID)", New Object() {quoteItemID, catalogID}, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Sub
 
@@ -428,7 +428,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.DeleteSalesman(salesmanName)", salesmanName, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.DeleteSalesman(salesmanName)", salesmanName, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
         ' If ErrorIn returns, the count is still 0 when the failure happened before
         ' ExecuteNonQuery completed.
         Return iRowsAffected
@@ -452,7 +452,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.FindCustomerByName(customerName)", customerName, 43, mrOrderEngine.CustomerDbConnection.Connection)
+        ErrorIn("CDBDriver.FindCustomerByName(customerName)", customerName, EA_DEFAULT, mrOrderEngine.CustomerDbConnection.Connection)
 
     End Function
 
@@ -468,7 +468,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.FindCustomerBySoldToID(soldToID)", soldToID, 43, mrOrderEngine.CustomerDbConnection.Connection)
+        ErrorIn("CDBDriver.FindCustomerBySoldToID(soldToID)", soldToID, EA_DEFAULT, mrOrderEngine.CustomerDbConnection.Connection)
 
     End Function
 
@@ -485,7 +485,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetAdditionalChargesByQuoteID(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.GetAdditionalChargesByQuoteID(quoteItemID)", quoteItemID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Function
 
@@ -501,7 +501,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetAdditionalChargesTotal(quoteID)", quoteID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.GetAdditionalChargesTotal(quoteID)", quoteID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Function
 
@@ -517,7 +517,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetCountries", Nothing, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.GetCountries", Nothing, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Function
 
@@ -559,7 +559,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetCustomerDbInfo(isReadOnly,lastUpdated,version)", New Object() {isReadOnly, lastUpdated, version}, 43, mrOrderEngine.CustomerDbConnection.Connection)
+        ErrorIn("CDBDriver.GetCustomerDbInfo(isReadOnly,lastUpdated,version)", New Object() {isReadOnly, lastUpdated, version}, EA_DEFAULT, mrOrderEngine.CustomerDbConnection.Connection)
 
     End Sub
 
@@ -574,7 +574,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetCustomers", Nothing, 43, mrOrderEngine.CustomerDbConnection.Connection)
+        ErrorIn("CDBDriver.GetCustomers", Nothing, EA_DEFAULT, mrOrderEngine.CustomerDbConnection.Connection)
 
     End Function
 
@@ -589,7 +589,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetDetailByItemID(itemID)", itemID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.GetDetailByItemID(itemID)", itemID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Function
 
@@ -606,7 +606,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetDetailComponents(itemID)", itemID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.GetDetailComponents(itemID)", itemID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Function
 
@@ -624,7 +624,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetDetailCount(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.GetDetailCount(quoteItemID)", quoteItemID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Function
 
@@ -642,7 +642,7 @@ errHandler:
         If ErrMustStop() Then
             Resume ' reapplies the action that caused the error, after the error is corrected by user code added in the Error dialog.  If you do not add user code to handle the error, then Resume results in an infinite loop
         End If
-        ErrorIn("CDBDriver.GetDetailCountOfInvalidPrices(quoteItemID)", quoteItemID, 43, mrOrderEngine.QuotesDbConnection.Connection)
+        ErrorIn("CDBDriver.GetDetailCountOfInvalidPrices(quoteItemID)", quoteItemID, EA_DEFAULT, mrOrderEngine.QuotesDbConnection.Connection)
 
     End Function
 

@@ -49,7 +49,7 @@ Friend Class CSqlDbConnection
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.Connect(serverName,databaseName,useWindowsAuth,username,password,dbType,errorCode,errorDescription)",
-                            New Object() {serverName, databaseName, useWindowsAuth, username, password, dbType, errorCode, errorDescription}, 43, Nothing, Nothing, Nothing, Nothing)
+                            New Object() {serverName, databaseName, useWindowsAuth, username, password, dbType, errorCode, errorDescription}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -99,7 +99,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IsValidDatabase", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IsValidDatabase", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -130,7 +130,7 @@ ProcError:
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("SqlDbConnection.OpenConnection(serverName,databaseName,useWindowsAuth,username,password,errorCode,errorDescription)",
-                            New Object() {serverName, databaseName, useWindowsAuth, username, password, errorCode, errorDescription}, 43, Nothing, Nothing, Nothing, Nothing)
+                            New Object() {serverName, databaseName, useWindowsAuth, username, password, errorCode, errorDescription}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -162,7 +162,7 @@ ProcError:
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("SqlDbConnection.OpenConnection(connectionString,errorCode,errorDescription)",
-                            New Object() {connectionString, errorCode, errorDescription}, 43, Nothing, Nothing, Nothing, Nothing)
+                            New Object() {connectionString, errorCode, errorDescription}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -194,7 +194,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_Backup(isBackupPath,ibZipFile)", New Object() {isBackupPath, ibZipFile}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_Backup(isBackupPath,ibZipFile)", New Object() {isBackupPath, ibZipFile}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_BeginTransaction() As IDbTransaction Implements IJwDbConnection.BeginTransaction
@@ -206,7 +206,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_BeginTransaction", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_BeginTransaction", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private ReadOnly Property IDbConnection_CanBackup As Boolean Implements IJwDbConnection.CanBackup
@@ -261,7 +261,7 @@ ProcError:
       Exit Property
 ProcError:
       If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-      HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_DatabaseMode(value)", value, 43, Nothing, Nothing, Nothing, Nothing)
+      HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_DatabaseMode(value)", value, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Set
   End Property
 
@@ -279,7 +279,7 @@ ProcError:
     Exit Sub
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_CloseDb", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_CloseDb", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -293,7 +293,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_Compact(ibSilent,iiMaxRetries)", New Object() {ibSilent, iiMaxRetries}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_Compact(ibSilent,iiMaxRetries)", New Object() {ibSilent, iiMaxRetries}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_DBConnectionList() As String() Implements IJwDbConnection.DBConnectionList
@@ -304,7 +304,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_DBConnectionList()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_DBConnectionList()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_AddDateTimeParameterToCommand(ByVal command As IDbCommand, ByVal parameterName As String) As IDataParameter Implements IJwDbConnection.AddDateTimeParameterToCommand
@@ -314,7 +314,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddDateTimeParameterToCommand(command,parameterName)", New Object() {command, parameterName}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddDateTimeParameterToCommand(command,parameterName)", New Object() {command, parameterName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_AddLongBinaryParameterToCommand(ByVal command As IDbCommand, ByVal parameterName As String) As IDataParameter Implements IJwDbConnection.AddLongBinaryParameterToCommand
@@ -324,7 +324,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddLongBinaryParameterToCommand(command,parameterName)", New Object() {command, parameterName}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddLongBinaryParameterToCommand(command,parameterName)", New Object() {command, parameterName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_AddLongTextParameterToCommand(ByVal command As IDbCommand, ByVal parameterName As String) As IDataParameter Implements IJwDbConnection.AddLongTextParameterToCommand
@@ -334,7 +334,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddLongTextParameterToCommand(command,parameterName)", New Object() {command, parameterName}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddLongTextParameterToCommand(command,parameterName)", New Object() {command, parameterName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -347,7 +347,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddParameterToCommand(command,parameterName,dbType,size,direction,isNullable)", New Object() {command, parameterName, dbType, size, direction, isNullable}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_AddParameterToCommand(command,parameterName,dbType,size,direction,isNullable)", New Object() {command, parameterName, dbType, size, direction, isNullable}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -374,7 +374,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ExecuteNonQuery(command,params)", New Object() {command, params}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ExecuteNonQuery(command,params)", New Object() {command, params}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_ExecuteReader(ByVal command As IDbCommand, ByVal ParamArray params() As Object) As IDataReader Implements IJwDbConnection.ExecuteReader
@@ -384,7 +384,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ExecuteReader(command,params)", New Object() {command, params}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ExecuteReader(command,params)", New Object() {command, params}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_ExecuteScalar(ByVal command As IDbCommand, ByVal ParamArray params() As Object) As Object Implements IJwDbConnection.ExecuteScalar
@@ -394,7 +394,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ExecuteReader(command,params)", New Object() {command, params}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ExecuteReader(command,params)", New Object() {command, params}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function IDbConnection_HasAccessToTable(ByVal tableName As String, ByVal accessType As DbAccessTypes) As Boolean Implements IJwDbConnection.HasAccessToTable
@@ -404,7 +404,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_HasAccessToTable(tableName,accessType)", New Object() {tableName, accessType}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_HasAccessToTable(tableName,accessType)", New Object() {tableName, accessType}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -417,7 +417,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_IsDbWritable", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_IsDbWritable", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -430,7 +430,7 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_Restore(isSrcPath,ibSilent)", New Object() {isSrcPath, ibSilent}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_Restore(isSrcPath,ibSilent)", New Object() {isSrcPath, ibSilent}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -443,6 +443,6 @@ ProcError:
 
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ShouldCompact", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("CSqlDbConnection.IDbConnection_ShouldCompact", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 End Class

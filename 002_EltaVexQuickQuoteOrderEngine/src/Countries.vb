@@ -61,7 +61,7 @@ Friend Class Countries
     Exit Function
 ProcError:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("Countries.ICountryCollection_Contains(Country)", Country, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("Countries.ICountryCollection_Contains(Country)", Country, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Sub ICountryCollection_Refresh() Implements ICountryCollection.Refresh
@@ -119,7 +119,7 @@ ProcError:
       Resume
     End If
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("Countries.IOECountryCollection_Refresh", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("Countries.IOECountryCollection_Refresh", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>

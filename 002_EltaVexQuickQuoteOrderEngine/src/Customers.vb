@@ -69,7 +69,7 @@ Friend Class Customers
 
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -102,7 +102,7 @@ ErrorHandler:
 
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, index, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, index, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -200,7 +200,7 @@ ExitSub:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub ICustomerCollection_Flush() Implements Interfaces.OrderEngine.ICustomerCollection.Flush
@@ -232,7 +232,7 @@ ExitSub:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function ICustomerCollection_Add(ByRef ItemID As Integer, Name As String, Contact As String, Phone As String, Optional Address As String = vbNullString, Optional City As String = vbNullString, Optional State As String = vbNullString, Optional Zip As String = vbNullString, Optional Country As String = vbNullString, Optional Fax As String = vbNullString, Optional SoldToID As Integer = 0, Optional EndCustomerID As String = vbNullString, Optional EmailAddress As String = vbNullString, Optional CellPhone As String = vbNullString, Optional Footer As String = vbNullString) As ICustomer Implements Interfaces.OrderEngine.ICustomerCollection.Add
@@ -296,7 +296,7 @@ ExitSub:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, New Object() {ItemID, Name, Contact, Phone, Address, City, State, Zip, Country, Fax, SoldToID}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, New Object() {ItemID, Name, Contact, Phone, Address, City, State, Zip, Country, Fax, SoldToID}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Overloads Sub Remove(key As String) Implements ICustomerCollection.Remove
@@ -338,7 +338,7 @@ ExitSub:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overloads Sub Remove(index As Integer) Implements ICustomerCollection.Remove
@@ -367,7 +367,7 @@ ExitSub:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, index, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, index, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub New()
@@ -391,7 +391,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, key, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ICustomerCollection_RemoveBySoldToID(ByVal iiSoldToID As Integer) Implements Interfaces.OrderEngine.ICustomerCollection.RemoveBySoldToID
@@ -423,7 +423,7 @@ ExitSub:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, iiSoldToID, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(METHOD_NAME, iiSoldToID, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Protected Overrides Function GetKeyForItem(item As ICustomer) As String

@@ -876,7 +876,7 @@ ErrLabel:
             ' ErrMustStop decides whether Resume re-runs the failing statement; otherwise ErrorIn
             ' handles the error. The same handler pattern is used throughout this class.
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.Components", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.Components", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -1015,7 +1015,7 @@ ErrLabel:
             Return m_discounts
 ErrLabel:
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.Discounts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.Discounts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
 
         Set(value As IDiscountRepository)
@@ -1588,7 +1588,7 @@ ErrLabel:
             End If
 ErrLabel:
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.ICELineItem_GenericDescription", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.ICELineItem_GenericDescription", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -1636,7 +1636,7 @@ ErrLabel:
 
 ErrLabel:
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.ICELineItem_ProductGroupDescription", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.ICELineItem_ProductGroupDescription", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -1693,7 +1693,7 @@ ErrLabel:
         Exit Sub
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.ClearComponents", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.ClearComponents", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -1707,7 +1707,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.IDetail_Copy", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.IDetail_Copy", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function IDetail_Copy(copyXmlMeasurementData As Boolean, copyDoorCode As Boolean) As IDetail Implements IDetail.Copy
@@ -1717,7 +1717,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.IDetail_Copy(copyXmlMeasurementData,copyDoorCode)", New Object() {copyXmlMeasurementData, copyDoorCode}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.IDetail_Copy(copyXmlMeasurementData,copyDoorCode)", New Object() {copyXmlMeasurementData, copyDoorCode}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function Copy() As Detail
@@ -1726,7 +1726,7 @@ ErrLabel:
         Return Copy(False, False)
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.Copy", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.Copy", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function Copy(copyXmlMeasurementData As Boolean, copyDoorCode As Boolean) As Detail
@@ -1891,7 +1891,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.Copy(copyXmlMeasurementData, copyDoorCode)", New Object() {copyXmlMeasurementData, copyDoorCode}, 43, Nothing, "LineNumber,MullLineNumber", New Object() {m_lineNumber, m_mullLineNumber}, Nothing)
+        ErrorIn("Detail.Copy(copyXmlMeasurementData, copyDoorCode)", New Object() {copyXmlMeasurementData, copyDoorCode}, EA_DEFAULT, Nothing, "LineNumber,MullLineNumber", New Object() {m_lineNumber, m_mullLineNumber}, Nothing)
     End Function
 
     Private Sub CreateNewSerialNumber() Implements IDetail.CreateNewSerialNumber
@@ -1939,7 +1939,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.Reload", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.Reload", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -2079,7 +2079,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.IDetail_Reload(copy)", source, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.IDetail_Reload(copy)", source, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Sub Save() Implements IDetail.Save
@@ -2120,7 +2120,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.IDetail_Save", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.IDetail_Save", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -2481,7 +2481,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.LoadFromRecordSet(rdr,quoteItemId,quoteNumber)", New Object() {rdr, quoteItemId, quoteNumber}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.LoadFromRecordSet(rdr,quoteItemId,quoteNumber)", New Object() {rdr, quoteItemId, quoteNumber}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function BlobLoad(data As Object) As Byte
@@ -2508,7 +2508,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.BlobLoad(data)", data, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.BlobLoad(data)", data, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub LoadComponents()
@@ -2533,7 +2533,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.LoadComponents", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.LoadComponents", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub SaveComponents()
@@ -2554,7 +2554,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.SaveComponents", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.SaveComponents", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -2643,7 +2643,7 @@ ErrLabel:
 
 ErrLabel:
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.MullParent", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.MullParent", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         End Get
     End Property
@@ -2656,7 +2656,7 @@ ErrLabel:
 
 ErrLabel:
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.IDetail_MullParent", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.IDetail_MullParent", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -2676,7 +2676,7 @@ ErrLabel:
 
 ErrLabel:
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.IDetail_DetailNotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.IDetail_DetailNotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -2696,7 +2696,7 @@ ErrLabel:
 
 ErrLabel:
             If ErrMustStop() Then Resume
-            ErrorIn("Detail.DetailNotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("Detail.DetailNotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
     Private Sub SetMullParent(parent As IDetail) Implements IDetail.SetMullParent
@@ -2714,7 +2714,7 @@ ErrLabel:
 
 ErrLabel:
         If ErrMustStop() Then Resume
-        ErrorIn("Detail.IDetail_SetMullParent(parent)", parent, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Detail.IDetail_SetMullParent(parent)", parent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>

@@ -126,7 +126,7 @@ ErrHandler:
             ' Otherwise the error goes to ErrorIn. The same pattern is used throughout this
             ' class.
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Countries", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Countries", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
     Private ReadOnly Property IOrderEngine_Customers() As ICustomerCollection Implements IOrderEngine.Customers
@@ -137,7 +137,7 @@ ErrHandler:
             Return mrCustomers
 ErrHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Customers", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Customers", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
     Private ReadOnly Property IOrderEngine_CustomerDbConnection As IJwDbConnection Implements IOrderEngine.CustomerDbConnection
@@ -165,7 +165,7 @@ ErrHandler:
 
 ErrHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Quotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Quotes", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
     Private ReadOnly Property IOrderEngine_QuotesDbConnection() As IJwDbConnection Implements IOrderEngine.QuotesDbConnection
@@ -181,7 +181,7 @@ ErrHandler:
             Return m_Salesmen
 ErrHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Salesmen", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_Salesmen", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
     Private ReadOnly Property IOrderEngine_States As IStateCollection Implements IOrderEngine.States
@@ -194,7 +194,7 @@ ErrHandler:
             Return m_states
 ErrHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_States", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_States", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
     Private ReadOnly Property IOrderEngine_Version() As Version Implements IOrderEngine.Version
@@ -213,7 +213,7 @@ ErrHandler:
 
 ErrHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ZipCodes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ZipCodes", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
     Private Function IOrderEngine_SoldToCustomersList() As String() Implements IOrderEngine.SoldToCustomersList
@@ -222,7 +222,7 @@ ErrHandler:
         Return g_rDBDriver.GetSoldToCustomerList
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_SoldToCustomersList", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_SoldToCustomersList", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Private Function IOrderEngine_ChangeCustomerDbToQuoteDb() As Integer Implements IOrderEngine.ChangeCustomerDbToQuoteDb
         On Error GoTo ErrHandler
@@ -240,7 +240,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeCustomerDbToQuoteDb", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeCustomerDbToQuoteDb", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Private Function IOrderEngine_ChangeToNewAccessCustomerDb(ByVal newCustomerDbPath As String) As Integer Implements IOrderEngine.ChangeToNewAccessCustomerDb
         On Error GoTo ErrHandler
@@ -293,7 +293,7 @@ ErrHandler:
         Return CInt(result)
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeToNewAccessCustomerDb(newCustomerDbPath)", newCustomerDbPath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeToNewAccessCustomerDb(newCustomerDbPath)", newCustomerDbPath, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Private Function IOrderEngine_ChangeToNewAccessQuotesDb(ByVal newQuotesDbPath As String) As Integer Implements IOrderEngine.ChangeToNewAccessQuotesDb
         On Error GoTo ErrHandler
@@ -353,7 +353,7 @@ ErrHandler:
         Return CInt(result)
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeToNewAccessQuotesDb(newQuotesDbPath)", newQuotesDbPath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeToNewAccessQuotesDb(newQuotesDbPath)", newQuotesDbPath, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function IOrderEngine_ChangeToNewSqlQuotesDb(ByVal isServerName As String, ByVal isDbName As String, ByVal ibUseWindowsAuth As Boolean, ByVal Optional isUsername As String = Nothing, ByVal Optional isPassword As String = Nothing) As Integer Implements IOrderEngine.ChangeToNewSqlQuotesDb
@@ -434,7 +434,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         ' The password is masked in the values passed to the error handler, so it never
         ' appears in the error report.
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeToNewSqlQuotesDb(isServerName,isDbName,ibUseWindowsAuth,isUsername,isPassword)", New Object() {isServerName, isDbName, ibUseWindowsAuth, isUsername, "********"}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_ChangeToNewSqlQuotesDb(isServerName,isDbName,ibUseWindowsAuth,isUsername,isPassword)", New Object() {isServerName, isDbName, ibUseWindowsAuth, isUsername, "********"}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Private Function IOrderEngine_CreateOperationLog() As IOperationLog Implements IOrderEngine.CreateOperationLog
         On Error GoTo ErrHandler
@@ -443,7 +443,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_CreateOperationLog", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_CreateOperationLog", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Private Function IOrderEngine_GetOperationLogList(Optional filterQuote As String = Nothing) As IOperationLogList Implements IOrderEngine.GetOperationLogList
         On Error GoTo ErrHandler
@@ -454,7 +454,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("Quote.IOrderEngine_GetOperationLogList(filterQuote)", filterQuote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Quote.IOrderEngine_GetOperationLogList(filterQuote)", filterQuote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Private Function IOrderEngine_IsValidAccessCustomerDatabase(ByVal dbPath As String) As Boolean Implements IOrderEngine.IsValidAccessCustomerDatabase
         On Error GoTo ErrHandler
@@ -494,7 +494,7 @@ ErrHandler:
         Return isValid
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_IsValidAccessCustomerDatabase(dbPath)", dbPath, 43, Nothing, "isValid", New Object() {isValid}, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_IsValidAccessCustomerDatabase(dbPath)", dbPath, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, "isValid", New Object() {isValid}, Nothing)
     End Function
     Private Function IOrderEngine_IsValidAccessQuotesDatabase(ByVal dbPath As String) As Boolean Implements IOrderEngine.IsValidAccessQuotesDatabase
         On Error GoTo ErrHandler
@@ -530,7 +530,7 @@ ErrHandler:
         Return isValid
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_IsValidAccessQuotesDatabase(dbPath)", dbPath, 43, Nothing, "isValid", New Object() {isValid}, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_IsValidAccessQuotesDatabase(dbPath)", dbPath, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, "isValid", New Object() {isValid}, Nothing)
     End Function
     ''' <summary>
     ''' oiResult is reset to Success, then narrowed in stages: connect, then recognised schema,
@@ -601,7 +601,7 @@ ErrHandler:
         Return (oiResult = ConnectionFailureTypes.Success)
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_IsValidSqlQuotesDatabase(isServerName,isDbName,ibUseWindowsAuth,isUsername,isPassword)", New Object() {isServerName, isDbName, ibUseWindowsAuth, isUsername, "********"}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.IOrderEngine_IsValidSqlQuotesDatabase(isServerName,isDbName,ibUseWindowsAuth,isUsername,isPassword)", New Object() {isServerName, isDbName, ibUseWindowsAuth, isUsername, "********"}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     ''' <summary>
     ''' Only the customer collection is reloaded here, and only if it has already been created.
@@ -614,7 +614,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.RefreshCustomerDbObjects", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.RefreshCustomerDbObjects", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Only collections that have already been created are reloaded. Ones never accessed are
@@ -643,7 +643,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.RefreshQuoteDbObjects", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.RefreshQuoteDbObjects", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region 'Interface Methods/Properties
@@ -738,7 +738,7 @@ ErrHandler:
                 Err.Raise(Err.Number, Err.Source, Err.Description, Err.HelpFile, Err.HelpContext)
             Case Else
                 If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-                HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.OpenDatabases", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+                HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.OpenDatabases", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Select
     End Sub
     Public Function CheckIfDatabasesAreValid(ByRef errorDescription As String) As Boolean Implements IOrderEngine.CheckIfDatabasesAreValid
@@ -757,7 +757,7 @@ ErrHandler:
         Return True
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.CheckIfDatabasesAreValid(errorDescription)", errorDescription, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.CheckIfDatabasesAreValid(errorDescription)", errorDescription, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Public Sub CheckForCustomerDbUpdates(ByRef updateRequired As Boolean, ByRef updateMessage As String, ByRef canUpdate As Boolean, ByRef updateSteps As Integer) Implements IOrderEngine.CheckForCustomerDbUpdates
         On Error GoTo ErrHandler
@@ -789,7 +789,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.CheckForCustomerDbUpdates(updateRequired,updateMessage,canUpdate,updateSteps)", New Object() {updateRequired, updateMessage, canUpdate, updateSteps}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.CheckForCustomerDbUpdates(updateRequired,updateMessage,canUpdate,updateSteps)", New Object() {updateRequired, updateMessage, canUpdate, updateSteps}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Public Sub CheckForQuoteDbUpdates(ByRef updateRequired As Boolean, ByRef updateMessage As String, ByRef canUpdate As Boolean, ByRef updateSteps As Integer) Implements IOrderEngine.CheckForQuoteDbUpdates
         On Error GoTo ErrHandler
@@ -819,7 +819,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.CheckForQuoteDbUpdates(updateRequired,updateMessage,canUpdate,updateSteps)", New Object() {updateRequired, updateMessage, canUpdate, updateSteps}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.CheckForQuoteDbUpdates(updateRequired,updateMessage,canUpdate,updateSteps)", New Object() {updateRequired, updateMessage, canUpdate, updateSteps}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Public Function GetCustomerDbUpdater() As IDatabaseUpdater Implements IOrderEngine.GetCustomerDbUpdater
         On Error GoTo ErrHandler
@@ -828,7 +828,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.GetCustomerDbUpdater", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.GetCustomerDbUpdater", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetQuoteDbUpdater() As IDatabaseUpdater Implements IOrderEngine.GetQuoteDbUpdater
@@ -838,7 +838,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.GetQuoteDbUpdater", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.GetQuoteDbUpdater", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     ''' <summary>
     ''' The quote side is refreshed before the customer side. On each side, driver commands are
@@ -861,6 +861,6 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.Refresh", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MIDEVIOOrderEngine.Refresh", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 End Class

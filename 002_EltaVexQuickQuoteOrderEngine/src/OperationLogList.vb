@@ -82,7 +82,7 @@ eh:
         ' Resume re-runs the statement that raised the error whenever ErrMustStop returns
         ' True.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("OperationLogList.Read()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("OperationLogList.Read()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -98,7 +98,7 @@ eh:
         Exit Sub
 eh:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("OperationLogList.InitializeObject(filterQuote)", filterQuote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("OperationLogList.InitializeObject(filterQuote)", filterQuote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

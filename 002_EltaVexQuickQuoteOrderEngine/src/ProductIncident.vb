@@ -203,7 +203,7 @@ Partial Friend Class ProductIncident
         Return rVal
 eh:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ProdIncident.IProductIncident_Reload", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ProdIncident.IProductIncident_Reload", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub Save() Implements IProductIncident.Save
@@ -219,7 +219,7 @@ eh:
         Exit Sub
 eh:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ProdIncident.IProductIncident_Save", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ProdIncident.IProductIncident_Save", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -272,7 +272,7 @@ eh:
         Exit Sub
 eh:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ProdIncident.LoadFromRecordSet(irRdr)", irRdr, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ProdIncident.LoadFromRecordSet(irRdr)", irRdr, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>

@@ -27,7 +27,7 @@ ErrorHandler:
         ' When ErrMustStop returns True, Resume runs the failing statement again; otherwise
         ' ErrorIn reports it.
         If ErrMustStop() Then Resume
-        ErrorIn("ProdIncidentCollection.New(quoteId)", parent, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProdIncidentCollection.New(quoteId)", parent, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private mParent As Quote
 
@@ -62,7 +62,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ProdIncidentCollection.Reload", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProdIncidentCollection.Reload", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -78,7 +78,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ProdIncidentCollection.Clear", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProdIncidentCollection.Clear", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function IProductIncidentCollection_Contains(ProductIncidentID As String) As Boolean Implements IProductIncidentCollection.Contains
@@ -95,7 +95,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ProdIncidentCollection.IProductIncidentCollection_Flush", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProdIncidentCollection.IProductIncidentCollection_Flush", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function IProductIncidentCollection_Add(igCatalogID As Guid, Optional isEntity As String = Nothing, Optional iiLineNumber As Integer = 0, Optional isOrderNumber As String = Nothing, Optional isFailureCode As String = Nothing, Optional isIncidentMethodID As String = Nothing, Optional iiIncidentQuantity As Integer = 0, Optional isPartID As String = Nothing, Optional isLocation As String = Nothing, Optional isProductGroup As String = Nothing, Optional idtInstallationDate As Date = #12/30/1899#, Optional isComments As String = Nothing) As IProductIncident Implements IProductIncidentCollection.Add
@@ -132,7 +132,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
         ErrorIn("ProdIncidentCollection.IProductIncidentCollection_Add(igCatalogID,isEntity,isOrderNumber,iiLineNumber,isIncidentMethodID,iiIncidentQuantity,isPartID,isFailureCode,isLocation,isProductGroup,idtInstallationDate,isComments)", New Object() {igCatalogID, isEntity, isOrderNumber, iiLineNumber,
-                                                                                                                                                                                     isIncidentMethodID, iiIncidentQuantity, isPartID, isFailureCode, isLocation, isProductGroup, idtInstallationDate, isComments}, 43, Nothing, Nothing, Nothing, Nothing)
+                                                                                                                                                                                     isIncidentMethodID, iiIncidentQuantity, isPartID, isFailureCode, isLocation, isProductGroup, idtInstallationDate, isComments}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function IProductIncidentCollection_Remove(iiProdIncidentID As Integer) As Boolean Implements IProductIncidentCollection.Remove
@@ -153,7 +153,7 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ProdIncidentCollection.IProductIncidentCollection_Remove(iiProdIncidentID)", iiProdIncidentID, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProdIncidentCollection.IProductIncidentCollection_Remove(iiProdIncidentID)", iiProdIncidentID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>

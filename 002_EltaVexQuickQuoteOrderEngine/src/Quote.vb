@@ -134,7 +134,7 @@ ErrorHandler:
       ' When ErrMustStop asks for it, Resume runs the failing statement again. The same pattern is
       ' used throughout the class.
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.AdditionalCharges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.AdditionalCharges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -144,7 +144,7 @@ ErrorHandler:
       Return AdditionalCharges
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.IQuote_AdditionalCharges", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.IQuote_AdditionalCharges", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -225,7 +225,7 @@ ErrorHandler:
       Return QuoteSettings(igCatalogID).CustomColourCharge
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.CustomColourCharge", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.CustomColourCharge", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
     Set(ByVal value As Double)
       On Error GoTo ErrorHandler
@@ -233,7 +233,7 @@ ErrorHandler:
       Exit Property
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.CustomColourCharge(value)", value, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.CustomColourCharge(value)", value, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Set
   End Property
 
@@ -248,7 +248,7 @@ ErrorHandler:
       Return dtotal
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.CustomColourChargeTotal", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.CustomColourChargeTotal", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -281,7 +281,7 @@ ErrorHandler:
       Return m_details
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.Details", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.Details", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -291,7 +291,7 @@ ErrorHandler:
       Return Details
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.IQuote_Details", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.IQuote_Details", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -434,7 +434,7 @@ ErrorHandler:
       Return QuoteSettings(igCatalogID).NetCustomColourCharge
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.NetCustomColourCharge", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.NetCustomColourCharge", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
     Set(ByVal value As Double)
       On Error GoTo ErrorHandler
@@ -442,7 +442,7 @@ ErrorHandler:
       Exit Property
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.NetCustomColourCharge(value)", value, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.NetCustomColourCharge(value)", value, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Set
   End Property
 
@@ -456,7 +456,7 @@ ErrorHandler:
       Return dtotal
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.NetCustomColourChargeTotal", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.NetCustomColourChargeTotal", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -525,7 +525,7 @@ ErrorHandler:
       Return mrQuoteNotes
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.QuoteNotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.QuoteNotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -535,7 +535,7 @@ ErrorHandler:
       Return QuoteNotes
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.IQuote_QuoteNotes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.IQuote_QuoteNotes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -557,7 +557,7 @@ ErrorHandler:
       Return m_quoteSettingsList
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.QuoteSettings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.QuoteSettings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -599,7 +599,7 @@ ErrorHandler:
       Return m_serviceCase
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.ServiceCase", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.ServiceCase", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -609,7 +609,7 @@ ErrorHandler:
       Return ServiceCase
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.IQuote_ServiceCase", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.IQuote_ServiceCase", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -731,7 +731,7 @@ ErrorHandler:
       Exit Property
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.ICEQuote_CatalogCompanyName", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.ICEQuote_CatalogCompanyName", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -752,7 +752,7 @@ ErrorHandler:
       Exit Property
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.ICEQuote_CatalogEPCID", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.ICEQuote_CatalogEPCID", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -773,7 +773,7 @@ ErrorHandler:
       Exit Property
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.ICEQuote_CatalogQuotePrefix", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.ICEQuote_CatalogQuotePrefix", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -801,7 +801,7 @@ ErrorHandler:
       Return CustomColourChargeTotal
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.ICEQuote_CustomColourCharge", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.ICEQuote_CustomColourCharge", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -881,7 +881,7 @@ ErrorHandler:
     Return rResult
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.CanPasteDetails()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.CanPasteDetails()", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Function CopyDetail(oldDetail As Detail) As CopiedDetailInfo
@@ -914,7 +914,7 @@ ErrorHandler:
     Return copiedDetailInfo
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.CopyDetail(oldDetail)", oldDetail, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.CopyDetail(oldDetail)", oldDetail, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Public Sub CopyDetails(keys As List(Of String)) Implements IQuote.CopyDetails
@@ -935,7 +935,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.CopyDetails(keys)", keys, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.CopyDetails(keys)", keys, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Function CustomColourCheck() As Boolean Implements IQuote.CustomColourCheck
@@ -985,7 +985,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.Discounts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.Discounts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
 
     <Obsolete("To set all the discounts on a Quote object, use the QuoteDiscountRepository property instead.")>
@@ -1230,7 +1230,7 @@ ErrorHandler:
     Return sError
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.GetExportErrorText(ieExportCode)", ieExportCode, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.GetExportErrorText(ieExportCode)", ieExportCode, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Public Function GetOrderCode() As String Implements IQuote.GetOrderCode
@@ -1251,7 +1251,7 @@ ErrorHandler:
 
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.GetOrderCode", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.GetOrderCode", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   '******************************************************************************
@@ -1345,7 +1345,7 @@ ErrorHandler:
 
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.IQuote_IsComplete", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.IQuote_IsComplete", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   '******************************************************************************
@@ -1376,7 +1376,7 @@ ErrorHandler:
 
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.IQuote_IsExportable", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.IQuote_IsExportable", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   '******************************************************************************
@@ -1444,7 +1444,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.IQuote_IsExportableToMeasuringDevice", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.IQuote_IsExportableToMeasuringDevice", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Public Function IsMultiCatalogQuote() As Boolean Implements IQuote.IsMultiCatalogQuote
@@ -1482,7 +1482,7 @@ ErrorHandler:
     Return rValue
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.IsMultiCatalogQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.IsMultiCatalogQuote", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   '******************************************************************************
@@ -1945,7 +1945,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.IsTransferrable", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.IsTransferrable", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Public Function PasteDetails() As List(Of IDetail) Implements IQuote.PasteDetails
@@ -2008,7 +2008,7 @@ ErrorHandler:
 
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.PasteDetails", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.PasteDetails", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   'This will only be set when the Quote is an order and the quote is suppose to
@@ -2026,7 +2026,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.Payments", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.Payments", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -2055,7 +2055,7 @@ ErrorHandler:
 
 ErrorHandler:
       If ErrMustStop() Then Resume
-      ErrorIn("Quote.Payments", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+      ErrorIn("Quote.Payments", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Get
   End Property
 
@@ -2100,7 +2100,7 @@ ErrorHandler:
 
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.GetRequestedDate", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.GetRequestedDate", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Public Function GetEnergyStarZipCode() As String Implements IQuote.GetEnergyStarZipCode
@@ -2116,7 +2116,7 @@ ErrorHandler:
     Return sReturnZip
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.GetEnergyStarZipCode", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.GetEnergyStarZipCode", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Sub UpdateTotalDiscountandGross()
@@ -2189,7 +2189,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.Save", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.Save", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Property StoreDeposit() As Double Implements IQuote.StoreDeposit
@@ -2276,7 +2276,7 @@ ErrorHandler:
     Exit Function
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.SupportsLeadTime", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.SupportsLeadTime", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Public Sub UpdateEPCDBVersion(isEPCDBVersion As String,
@@ -2294,7 +2294,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.UpdateEPCDBVersion(isEPCDBVersion,ibSaveQuoteAfterUpdate)", New Object() {isEPCDBVersion, ibSaveQuoteAfterUpdate}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.UpdateEPCDBVersion(isEPCDBVersion,ibSaveQuoteAfterUpdate)", New Object() {isEPCDBVersion, ibSaveQuoteAfterUpdate}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 
@@ -2339,7 +2339,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.UpdatePrice", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.UpdatePrice", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 #Region " Discount Functions "
@@ -2382,7 +2382,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.LoadDiscountsFromQuoteDB", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.LoadDiscountsFromQuoteDB", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 
@@ -2431,7 +2431,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.LoadProductLineDiscountsFromQuoteDB(discountList,catalogID,productLineID,productLineDescription)", New Object() {discountList, catalogID, productLineID, productLineDescription}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.LoadProductLineDiscountsFromQuoteDB(discountList,catalogID,productLineID,productLineDescription)", New Object() {discountList, catalogID, productLineID, productLineDescription}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -2466,7 +2466,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.SaveDiscounts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.SaveDiscounts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Function GetManufDiscounts(igCatalogID As Guid) As IDiscount Implements IQuote.GetManufDiscounts
@@ -2487,7 +2487,7 @@ ErrorHandler:
 
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.GetManufDiscounts(igCatalogID)", igCatalogID, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.GetManufDiscounts(igCatalogID)", igCatalogID, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -2508,7 +2508,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.InitializeDiscountsFromCatalogs", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.InitializeDiscountsFromCatalogs", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 #End Region
@@ -2536,7 +2536,7 @@ ErrorHandler:
 
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.PasteDetail(detailToPaste)", detailToPaste, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.PasteDetail(detailToPaste)", detailToPaste, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Private Sub PasteSubDetails(mainLineDetail As Detail, subLinesToPaste As List(Of CopiedDetailInfo))
@@ -2565,7 +2565,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.PasteSubDetails(mainLineDetail,subLinesToPaste)", New Object() {mainLineDetail, subLinesToPaste}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.PasteSubDetails(mainLineDetail,subLinesToPaste)", New Object() {mainLineDetail, subLinesToPaste}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Friend Sub MakeReplacementOrder()
@@ -2583,7 +2583,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.MakeReplacementOrder", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.MakeReplacementOrder", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Friend Sub MakeServiceCase()
@@ -2596,7 +2596,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("Quote.MakeServiceCase", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Quote.MakeServiceCase", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Friend Sub New()

@@ -29,7 +29,7 @@ Friend Class Salesmen
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Reload", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Reload", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     '#########################################################################################################
     Public Sub Flush() Implements ISalesmanCollection.Flush
@@ -93,7 +93,7 @@ ErrHandler:
             End If
         End If
 
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Flush", Nothing, 43, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Flush", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Sub
     '#########################################################################################################
 
@@ -139,7 +139,7 @@ ErrHandler:
             End If
         End If
 
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Add(ItemID,SalesmanName)", New Object() {ItemID, SalesmanName}, 43, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Add(ItemID,SalesmanName)", New Object() {ItemID, SalesmanName}, HuntERR31.HuntERR31.EA_DEFAULT, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
         Return Nothing
     End Function
     '#########################################################################################################
@@ -188,7 +188,7 @@ ErrHandler:
             Resume
         End If
 
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Remove(index)", index, 43, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Remove(index)", index, HuntERR31.HuntERR31.EA_DEFAULT, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Sub
     '#########################################################################################################
 
@@ -212,7 +212,7 @@ ErrHandler:
             Resume
         End If
 
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Remove(SalesmanName)", SalesmanName, 43, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Remove(SalesmanName)", SalesmanName, HuntERR31.HuntERR31.EA_DEFAULT, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Sub
     '#########################################################################################################
 
@@ -232,7 +232,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Contains(SalesmanName)", SalesmanName, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.ISalesmanCollection_Contains(SalesmanName)", SalesmanName, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     '#########################################################################################################
 
@@ -283,7 +283,7 @@ ErrHandler:
             Resume
         End If
 
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.RefreshSalesRepCollection", Nothing, 43, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.RefreshSalesRepCollection", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Sub
     '#########################################################################################################
 
@@ -304,7 +304,7 @@ ErrHandler:
         Return nameList.ToArray()
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("Salesmen.AllSalesRepNames", Nothing, 43, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("Salesmen.AllSalesRepNames", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, m_orderEngine.QuotesDbConnection.Connection, Nothing, Nothing, Nothing)
     End Function
     '#########################################################################################################
 

@@ -367,7 +367,7 @@ Partial Friend Class ServiceCase
 ' If ErrorIn returns, the function ends without a Return and gives the default EExportError value.
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCase.IServiceCase_IsComplete", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCase.IServiceCase_IsComplete", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     '###########################################################################################################################
     Public Sub Save() Implements IServiceCase.Save
@@ -391,7 +391,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCase.IServiceCase_Save", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCase.IServiceCase_Save", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     '###########################################################################################################################
     Public Sub Reload() Implements IServiceCase.Reload
@@ -448,7 +448,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCase.Reload", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCase.Reload", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     '###########################################################################################################################
     Friend Sub New(ByVal parent As Quote)
@@ -464,7 +464,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCase.New(parent)", parent, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCase.New(parent)", parent, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     '###########################################################################################################################
     Private Function AddressInfoIsComplete() As Boolean
@@ -485,7 +485,7 @@ ErrHandler:
 ' incomplete address data.
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ServiceCase.AddressInfoIsComplete", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ServiceCase.AddressInfoIsComplete", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
     '###########################################################################################################################

@@ -101,7 +101,7 @@ HandleEx:
         ' ErrMustStop decides whether the failing statement is retried. If it is not, the
         ' error is logged with the call arguments and the Sub exits.
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("BarFunctions.DrawBars(controlType,barworkType)", New Object() {controlType, barworkType}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("BarFunctions.DrawBars(controlType,barworkType)", New Object() {controlType, barworkType}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Sub
     Public Function BreakBar(ByVal ivEntityArray() As Object) As Boolean
@@ -262,7 +262,7 @@ HandleEx:
                 Exit Sub
         End Select
         If HuntERR31.HuntERR31.ErrMustStop Then Resume
-        HuntERR31.HuntERR31.ErrorIn("BarFunctions.DrawPointBars(dPointsArray,eWorkType)", New Object() {dPointsArray, eWorkType}, 43, Nothing, "dTmpRad,bGood", New Object() {dTmpRad, bGood}, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("BarFunctions.DrawPointBars(dPointsArray,eWorkType)", New Object() {dPointsArray, eWorkType}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, "dTmpRad,bGood", New Object() {dTmpRad, bGood}, Nothing)
         Exit Sub
     End Sub
     Public Sub JoinBars()

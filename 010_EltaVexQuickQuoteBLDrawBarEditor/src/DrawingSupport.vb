@@ -361,7 +361,7 @@ Error_Handler:
         ' Resume retries the failing statement; otherwise iMax is returned as computed so far,
         ' which is 0 at the start.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("DrawingSupport.GetMaxHeight(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("DrawingSupport.GetMaxHeight(detail)", detail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Resume Error_Handler_Exit
     End Function
 

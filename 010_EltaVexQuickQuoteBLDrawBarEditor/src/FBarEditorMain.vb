@@ -238,7 +238,7 @@ Friend Class FBarEditorMain
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "KeyDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "KeyDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)
     End Sub
 
@@ -299,7 +299,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "NudgeSelectedBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "NudgeSelectedBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -331,7 +331,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "UpdateStatusPanel(index,msgText)", New Object() {index, msgText}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "UpdateStatusPanel(index,msgText)", New Object() {index, msgText}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Shows the position of the one selected bar. With any other count, only the X label is
@@ -379,7 +379,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "UpdateStatusPanelForSelectedBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "UpdateStatusPanelForSelectedBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Shift+A selects all bars, in addition to the Ctrl+A menu shortcut. Delete acts on key up.
@@ -396,7 +396,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "KeyUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "KeyUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     ''' <summary>
@@ -418,7 +418,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "SelectAllBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "SelectAllBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -443,7 +443,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "DeleteSelectedBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "DeleteSelectedBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DisableAllToolBarButtons(ByVal toolbar As ToolStrip)
@@ -456,7 +456,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "DisableAllToolBarButtons(toolbar)", toolbar, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "DisableAllToolBarButtons(toolbar)", toolbar, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -499,7 +499,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "RefreshControls", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "RefreshControls", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -553,7 +553,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     ''' <summary>
@@ -592,7 +592,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "InitializeDrawings", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "InitializeDrawings", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Private Sub DestroyPicBoxes()
         On Error GoTo ErrHandler
@@ -605,7 +605,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "DestroyPicBoxes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "DestroyPicBoxes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub uxCancelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxCancelButton.Click
@@ -636,7 +636,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxEditToolStripMenuItem_DropDownOpening(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxEditToolStripMenuItem_DropDownOpening(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxEditDeleteAllBarsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxEditDeleteAllBarsToolStripMenuItem.Click
@@ -649,7 +649,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxEditDeleteAllBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxEditDeleteAllBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxEditDeleteSelectedBarsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxEditDeleteSelectedBarsToolStripMenuItem.Click
@@ -660,7 +660,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxEditDeleteSelectedBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxEditDeleteSelectedBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxEditSelectAllBarsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxEditSelectAllBarsToolStripMenuItem.Click
@@ -671,7 +671,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxEditSelectAllBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxEditSelectAllBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxEditUnSelectAllBarsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxEditUnSelectAllBarsToolStripMenuItem.Click
@@ -683,7 +683,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxEditUnSelectAllBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxEditUnSelectAllBarsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxViewRefreshToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxViewRefreshToolStripMenuItem.Click
@@ -693,7 +693,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxViewRefreshToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxViewRefreshToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxHelpContentsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxHelpContentsToolStripMenuItem.Click
@@ -702,7 +702,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxHelpContentsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxHelpContentsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
     Private Sub uxHelpIndexToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxHelpIndexToolStripMenuItem.Click
         On Error GoTo ErrHandler
@@ -710,7 +710,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxHelpIndexToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxHelpIndexToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxStandardsToolStripMenuItem_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxStandardsToolStripMenuItem.DropDownOpening
@@ -725,7 +725,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxStandardsToolStripMenuItem_DropDownOpening(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxStandardsToolStripMenuItem_DropDownOpening(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxStandardsSquareToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxStandardsSquareToolStripMenuItem.Click
@@ -741,7 +741,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxStandardsSquareToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxStandardsSquareToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxStandardsPrairieToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxStandardsPrairieToolStripMenuItem.Click
@@ -755,7 +755,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxStandardsPrairieToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxStandardsPrairieToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxStandardsGothicToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxStandardsGothicToolStripMenuItem.Click
@@ -769,7 +769,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxStandardsGothicToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxStandardsGothicToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxStandardsDiamondToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxStandardsDiamondToolStripMenuItem.Click
@@ -783,7 +783,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxStandardsDiamondToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxStandardsDiamondToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub uxStandardsRadiusToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles uxStandardsRadiusToolStripMenuItem.Click
@@ -797,7 +797,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxStandardsRadiusToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxStandardsRadiusToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
 
@@ -812,7 +812,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "uxStandardsSpokesAndHubsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "uxStandardsSpokesAndHubsToolStripMenuItem_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     ''' <summary>
@@ -880,7 +880,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "m_picDraw_MouseDown(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "m_picDraw_MouseDown(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     ''' <summary>
@@ -909,7 +909,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "OnPictureBoxMouseDown(X,Y)", New Object() {X, Y}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "OnPictureBoxMouseDown(X,Y)", New Object() {X, Y}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -955,7 +955,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "m_picDraw_MouseMove(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "m_picDraw_MouseMove(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
     ''' <summary>
     ''' Gives the buttons of one strip radio behaviour. CheckOnClick alone would let several stay
@@ -975,7 +975,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "SelectSingleToolStripButton(btn", btn, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "SelectSingleToolStripButton(btn", btn, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Finishes the current tool's action. Horizontal and vertical bars are placed on a single
@@ -1131,7 +1131,7 @@ ErrHandler:
                 TaskDialog.Show(Err.Description, MsgBoxStyle.Information, My.Application.Info.ProductName)
             Case Else
                 If ErrMustStop() Then Resume
-                ErrorIn(kmsModuleName & "m_picDraw_MouseUp(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+                ErrorIn(kmsModuleName & "m_picDraw_MouseUp(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
         End Select
     End Sub
 
@@ -1153,7 +1153,7 @@ ErrHandler:
 ErrHandler:
 
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "m_picDraw_Paint(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "m_picDraw_Paint(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
 
@@ -1206,7 +1206,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "OnBarActionToolStripButtonClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "OnBarActionToolStripButtonClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     Private Sub OnBarLengthToolStripButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles uxDrawSegmentBarToolStripButton.Click, uxDrawFullBarToolStripButton.Click
@@ -1228,7 +1228,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "OnBarLengthToolStripButtonClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "OnBarLengthToolStripButtonClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     ''' <summary>
@@ -1313,7 +1313,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "OnBarStyleToolStripButtonClick(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
+        ErrorIn(kmsModuleName & "OnBarStyleToolStripButtonClick(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing) : HandleError(True, Nothing)
     End Sub
 
     ''' <summary>
@@ -1361,7 +1361,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         If ErrMustStop() Then Resume
-        ErrorIn(kmsModuleName & "InitializeScale(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(kmsModuleName & "InitializeScale(detail)", detail, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

@@ -71,7 +71,7 @@ Public Class FSpokeAndHub
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.DisableOptions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.DisableOptions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Sub
 
@@ -124,7 +124,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.SetFormControls(mode)", mode, 43, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.SetFormControls(mode)", mode, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Sub
 
@@ -267,7 +267,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.uxOkButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.uxOkButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
         Exit Sub
     End Sub
@@ -289,7 +289,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.uxNavigateBackButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.uxNavigateBackButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
         Exit Sub
     End Sub
@@ -308,7 +308,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.uxNavigateNextButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.uxNavigateNextButton_Click(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
         Exit Sub
     End Sub
@@ -344,7 +344,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.Load(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
         Exit Sub
     End Sub
@@ -360,7 +360,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.OnHubRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.OnHubRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
         Exit Sub
     End Sub
@@ -377,7 +377,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.OnLitePatternRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.OnLitePatternRadioButtonCheckedChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
         Exit Sub
     End Sub
@@ -394,7 +394,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        Call ErrorIn("FStandard.uxHubDistanceTextBox_TextChanged(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        Call ErrorIn("FStandard.uxHubDistanceTextBox_TextChanged(sender,e)", New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         Call HandleError(True, Nothing)
     End Sub
 

@@ -53,7 +53,7 @@ ErrHandler:
             Resume
         End If
         Dim msMsg As String = kmsModuleName & "uxTopDownLitesDistanceFromTopRadioButton_CheckedChanged(sender,e)"
-        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -147,7 +147,7 @@ ErrHandler:
             Resume
         End If
         Dim msMsg As String = kmsModuleName & "uxOkButton_Click(sender,e)"
-        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -207,7 +207,7 @@ ErrHandler:
             Resume
         End If
         Dim msMsg As String = kmsModuleName & "Load(sender,e)"
-        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -222,7 +222,7 @@ ErrHandler:
             Resume
         End If
         Dim msMsg As String = kmsModuleName & "OnTextBoxEnter(sender,e)"
-        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -243,7 +243,7 @@ ErrHandler:
             Resume
         End If
         Dim msMsg As String = kmsModuleName & "OnTextBoxKeyPress(sender,e)"
-        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 
@@ -261,7 +261,7 @@ ErrHandler:
             Resume
         End If
         Dim msMsg As String = kmsModuleName & "OnTextBoxValidating(sender,e)"
-        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(msMsg, New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         UIManager.ErrorFunctions.HandleError(True, Nothing)
     End Sub
 End Class

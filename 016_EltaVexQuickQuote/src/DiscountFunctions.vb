@@ -80,7 +80,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.GetAddChargeDiscountFactor(license,quote,catalogID,productLineID,pricingGroup)",
-                                    New Object() {license, quote, catalogID, productLineID, pricingGroup}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {license, quote, catalogID, productLineID, pricingGroup}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -177,7 +177,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.GetDiscountFactor(license, detail, catalog)",
-                                    New Object() {license, detail, catalog}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {license, detail, catalog}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -262,7 +262,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.GetDiscountFactor(license, lineItem, dataManager)",
-                                    New Object() {license, lineItem, dataManager}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {license, lineItem, dataManager}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -375,7 +375,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.GetPersistedDiscount(catalog,license,pricingGroup,customerID,chargeCustomerID,catalogEPCID)",
-                                    New Object() {catalog, license, pricingGroup, customerID, chargeCustomerID, catalogEPCID}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {catalog, license, pricingGroup, customerID, chargeCustomerID, catalogEPCID}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Shared Function GetCompanyDiscount(ByVal customerDiscounts As Interfaces.IDiscount,
@@ -404,7 +404,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.GetCompanyDiscount(customerDiscounts, manufacturerDiscounts)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -440,7 +440,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.CalculateDiscountFromMarginPercent(customerDiscounts, manufacturerDiscounts)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -491,7 +491,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.CalculateDiscountFromMarkupAmount(customerDiscounts,manufacturerDiscounts,listPrice)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -534,7 +534,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.CalculateMarkupAmount(customerDiscounts, manufacturerDiscounts, listPrice)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts, listPrice}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -565,7 +565,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.CalculateCompanyDiscountMultiplier(customerDiscounts, manufacturerDiscounts)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -609,7 +609,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.CalculateDiscountFromMarkupPercent(customerDiscounts, manufacturerDiscounts)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -652,7 +652,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions..GetDiscountPercentage(customerDiscounts, manufacturerDiscounts, license, detail, catalog)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts, license, detail, catalog}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts, license, detail, catalog}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -696,7 +696,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions..GetDiscountPercentage(customerDiscounts, manufacturerDiscounts, license, lineitem, dataManager)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts, license, lineitem, dataManager}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts, license, lineitem, dataManager}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -783,7 +783,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.CalculateDiscountPercentage(customerDiscounts, manufacturerDiscounts,factor,listPrice)",
-                                    New Object() {customerDiscounts, manufacturerDiscounts, factor, listPrice}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {customerDiscounts, manufacturerDiscounts, factor, listPrice}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Shared Sub LoadIniPersistedDiscounts(ByVal settings As ISettings,
@@ -825,7 +825,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.LoadIniPersistedDiscounts(settings,section,keys,discounts)",
-                                    New Object() {settings, section, keys, discounts}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {settings, section, keys, discounts}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Shared Sub SaveIniPersistedDiscounts(ByVal settings As ISettings, ByVal discount As Interfaces.IDiscount)
@@ -847,6 +847,6 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("DiscountFunctions.SaveIniPersistedDiscounts(settings, discount)",
-                                    New Object() {settings, discount}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {settings, discount}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 End Class

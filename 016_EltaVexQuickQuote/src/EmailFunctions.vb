@@ -63,7 +63,7 @@ Public NotInheritable Class EmailFunctions
         Return success
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MAPI.SendEMail(recipient,subject,fileNames,showEmail)", New Object() {recipient, subject, fileNames, showEmail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MAPI.SendEMail(recipient,subject,fileNames,showEmail)", New Object() {recipient, subject, fileNames, showEmail}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Enum MapiErrorCodes

@@ -27,7 +27,7 @@ Public Module FileFunctions
 
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileFunctions.IsFileWritable(path)", path, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileFunctions.IsFileWritable(path)", path, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -73,7 +73,7 @@ errHandler:
 
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileFunctions.IsPathSamePath(path1,path2)", New Object() {path1, path2}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileFunctions.IsPathSamePath(path1,path2)", New Object() {path1, path2}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -126,7 +126,7 @@ errHandler:
 
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileFunctions.IsPathNetPath(path)", path, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileFunctions.IsPathNetPath(path)", path, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Declare Function GetDriveType Lib "kernel32.dll" Alias "GetDriveTypeA" (ByVal lpRootPathName As String) As EDriveType
@@ -150,7 +150,7 @@ errHandler:
 
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FileFunctions.TryGetFullPath(inputPath,outputPath)", New Object() {inputPath, outputPath}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FileFunctions.TryGetFullPath(inputPath,outputPath)", New Object() {inputPath, outputPath}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>

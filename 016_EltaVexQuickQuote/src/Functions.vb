@@ -62,7 +62,7 @@ Public NotInheritable Class Functions
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.AssembleAttributeDescription(irLineItem,isAttrName)", New Object() {irLineItem, isAttrName}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.AssembleAttributeDescription(irLineItem,isAttrName)", New Object() {irLineItem, isAttrName}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -133,7 +133,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.BOM_REF_DotP(dataManager,input1,input2,input3,input4,output)", New Object() {dataManager, input1, input2, input3, input4, output}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.BOM_REF_DotP(dataManager,input1,input2,input3,input4,output)", New Object() {dataManager, input1, input2, input3, input4, output}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Shared Sub BOM_REF_DotP(dataManager As Interfaces.ProductCatalogs.IDataManager, input1 As String, input2 As String, input3 As String, input4 As String, ByRef output As Double)
@@ -149,7 +149,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.BOM_REF_DotP(dataManager,input1,input2,input3,input4,output)", New Object() {dataManager, input1, input2, input3, input4, output}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.BOM_REF_DotP(dataManager,input1,input2,input3,input4,output)", New Object() {dataManager, input1, input2, input3, input4, output}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Shared Function CalculateOrderDiscountFactor(lineItemRef As WeakReference, dataManager As Interfaces.ProductCatalogs.IDataManager, cryptoKey As String, Optional useMainLinePricingGroup As Boolean = False) As Double
@@ -174,7 +174,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.CalculateOrderDiscountFactor(lineItem, dataManager, cryptoKey, useMainLinePricingGroup", New Object() {lineItem, dataManager, cryptoKey, useMainLinePricingGroup}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.CalculateOrderDiscountFactor(lineItem, dataManager, cryptoKey, useMainLinePricingGroup", New Object() {lineItem, dataManager, cryptoKey, useMainLinePricingGroup}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -241,7 +241,7 @@ SafeExit:
       Case Else
         'Exit the program with an error message.
         If ErrMustStop() Then Resume
-        ErrorIn("Functions.ConvertBase32ToInches(is32)", is32, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Functions.ConvertBase32ToInches(is32)", is32, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return Nothing
     End Select
   End Function
@@ -364,7 +364,7 @@ SafeExit:
       Case Else
         'Exit the program with an error message.
         If ErrMustStop() Then Resume
-        ErrorIn("Functions.ConvertFeetToInches(isFeet)", isFeet, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Functions.ConvertFeetToInches(isFeet)", isFeet, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return Nothing
     End Select
 
@@ -440,7 +440,7 @@ SafeExit:
       Case Else
         'Exit the program with an error message.
         If ErrMustStop() Then Resume
-        ErrorIn("Functions.ConvertInchesToFeet(idInches)", idInches, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Functions.ConvertInchesToFeet(idInches)", idInches, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return Nothing
     End Select
 
@@ -457,7 +457,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.ConvertInchesToMM(inchValue)", inchValue, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.ConvertInchesToMM(inchValue)", inchValue, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -476,7 +476,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.ConvertInchesToMmValue(inchValue)", inchValue, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.ConvertInchesToMmValue(inchValue)", inchValue, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -613,7 +613,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.ConvertMMToInches(millimeters)", millimeters, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.ConvertMMToInches(millimeters)", millimeters, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -956,7 +956,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.ExpRaiseToPower(numberToRaise,powerToRaiseTo)", New Object() {numberToRaise, powerToRaiseTo}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.ExpRaiseToPower(numberToRaise,powerToRaiseTo)", New Object() {numberToRaise, powerToRaiseTo}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -986,7 +986,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.GET_SHDESC_DotP(lineitem,dataManager,entityId,genericItemNo,inputString,attributeName,setcode,shortDescription)", New Object() {lineitem, dataManager, entityId, genericItemNo, inputString, attributeName, setcode, shortDescription}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.GET_SHDESC_DotP(lineitem,dataManager,entityId,genericItemNo,inputString,attributeName,setcode,shortDescription)", New Object() {lineitem, dataManager, entityId, genericItemNo, inputString, attributeName, setcode, shortDescription}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Shared Sub IS_BOOKCODE_DotP(lineitem As ILineItem, attr_val1 As Double, attr_val2 As Double, attr_val3 As Double, ByRef obFound As Boolean, dataManager As DataManagerBase, ibBookcodeLookupRequiresMatchVal As Boolean)
@@ -1016,7 +1016,7 @@ SafeExit:
 
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("Functions.IS_BOOKCODE_DotP(LineItem,attr_val1,attr_val2,attr_val3,obFound,DataManager)", New Object() {lineitem, attr_val1, attr_val2, attr_val3, obFound, dataManager}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Functions.IS_BOOKCODE_DotP(LineItem,attr_val1,attr_val2,attr_val3,obFound,DataManager)", New Object() {lineitem, attr_val1, attr_val2, attr_val3, obFound, dataManager}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Select
   End Sub
@@ -1040,7 +1040,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.IsAttrAvail(lineitem,attrName,oper,attrValue)", New Object() {lineitem, attrName, oper, attrValue}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.IsAttrAvail(lineitem,attrName,oper,attrValue)", New Object() {lineitem, attrName, oper, attrValue}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -1163,7 +1163,7 @@ SafeExit:
 
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("MFunctions.JW_ACOS_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("MFunctions.JW_ACOS_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Select
   End Sub
@@ -1184,7 +1184,7 @@ SafeExit:
 
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("Functions.JW_ASIN_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Functions.JW_ASIN_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Select
   End Sub
@@ -1205,7 +1205,7 @@ SafeExit:
 
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("Functions.JW_ATAN_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("Functions.JW_ATAN_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Select
   End Sub
@@ -1231,7 +1231,7 @@ SafeExit:
 
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("MFunctions.JW_COT_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("MFunctions.JW_COT_DotP(idInput,odOutput)", New Object() {idInput, odOutput}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Exit Sub
     End Select
   End Sub
@@ -1289,7 +1289,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.ResponseStringMatches(lineitem,responseString,isIgnoredAttributes)", New Object() {lineitem, responseString, isIgnoredAttributes}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.ResponseStringMatches(lineitem,responseString,isIgnoredAttributes)", New Object() {lineitem, responseString, isIgnoredAttributes}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -1421,7 +1421,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.TitanInteger(number)", number, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.TitanInteger(number)", number, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return i
   End Function
 
@@ -1450,7 +1450,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.TitanInteger(number)", number, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.TitanInteger(number)", number, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return value
   End Function
 
@@ -1464,7 +1464,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.TitanLeftTrim(text,trimChar)", New Object() {text, trimChar}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.TitanLeftTrim(text,trimChar)", New Object() {text, trimChar}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 
@@ -1478,7 +1478,7 @@ SafeExit:
 
 SafeExit:
     If ErrMustStop() Then Resume
-    ErrorIn("Functions.TitanLeftTrim(text,trimChars)", New Object() {text, trimChars}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("Functions.TitanLeftTrim(text,trimChars)", New Object() {text, trimChars}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     Return Nothing
   End Function
 

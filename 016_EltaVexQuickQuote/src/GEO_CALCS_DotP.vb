@@ -451,7 +451,7 @@ ERROR_HANDLER:
       Case Else
         ' Resume re-runs the failing statement itself when ErrMustStop returns True.
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP(LineItem,t_resstr,t_parent_resstr,shrad_deduct,glsrad_Deduct,grlrad_Deduct,scrnrad_Deduct)", New Object() {LineItem, t_resstr, t_parent_resstr, shrad_Deduct, glsrad_deduct, grlrad_Deduct, scrnrad_Deduct}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP(LineItem,t_resstr,t_parent_resstr,shrad_deduct,glsrad_Deduct,grlrad_Deduct,scrnrad_Deduct)", New Object() {LineItem, t_resstr, t_parent_resstr, shrad_Deduct, glsrad_deduct, grlrad_Deduct, scrnrad_Deduct}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -475,7 +475,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_CALCSEGMENTANGLE(LineItem,vifWidth,vifRadius,vifAngle,t_resstr,t_parent_resstr)", New Object() {LineItem, vifWidth, vifRadius, vifAngle, t_resstr, t_parent_resstr}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_CALCSEGMENTANGLE(LineItem,vifWidth,vifRadius,vifAngle,t_resstr,t_parent_resstr)", New Object() {LineItem, vifWidth, vifRadius, vifAngle, t_resstr, t_parent_resstr}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -614,7 +614,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_CALCANGLES(LineItem,style,osm_w,osm_h,osm_wl,osm_hl,CalcAngle,UW_DG,UH_DG,DG_DG,UW_UH,LH_DG,LW_DG,UW_LH,UH_LW,BiUW_DG,BIUH_DG,BiDG_DG,BiLH_DG,BiLW_DG,BiUW_UH,BiUW_LH,BiUH_LW,TanBiUW_DG,TanBIUH_DG,TanBiLH_DG,TanBiLW_DG,TanBiDG_DG,SinBiDG_DG,SinUW_DG,SinUH_DG)", New Object() {LineItem, style, osm_w, osm_h, osm_wl, osm_hl, CalcAngle, UW_DG, UH_DG, DG_DG, UW_UH, LH_DG, LW_DG, UW_LH, UH_LW, BiUW_DG, BIUH_DG, BiDG_DG, BiLH_DG, BiLW_DG, BiUW_UH, BiUW_LH, BiUH_LW, TanBiUW_DG, TanBIUH_DG, TanBiLH_DG, TanBiLW_DG, TanBiDG_DG, SinBiDG_DG, SinUW_DG, SinUH_DG}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_CALCANGLES(LineItem,style,osm_w,osm_h,osm_wl,osm_hl,CalcAngle,UW_DG,UH_DG,DG_DG,UW_UH,LH_DG,LW_DG,UW_LH,UH_LW,BiUW_DG,BIUH_DG,BiDG_DG,BiLH_DG,BiLW_DG,BiUW_UH,BiUW_LH,BiUH_LW,TanBiUW_DG,TanBIUH_DG,TanBiLH_DG,TanBiLW_DG,TanBiDG_DG,SinBiDG_DG,SinUW_DG,SinUH_DG)", New Object() {LineItem, style, osm_w, osm_h, osm_wl, osm_hl, CalcAngle, UW_DG, UH_DG, DG_DG, UW_UH, LH_DG, LW_DG, UW_LH, UH_LW, BiUW_DG, BIUH_DG, BiDG_DG, BiLH_DG, BiLW_DG, BiUW_UH, BiUW_LH, BiUH_LW, TanBiUW_DG, TanBIUH_DG, TanBiLH_DG, TanBiLW_DG, TanBiDG_DG, SinBiDG_DG, SinUW_DG, SinUH_DG}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -1122,7 +1122,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_CALCLENGTHS(LineItem,t_resstr,style,TanBiUW_DG,TanBiDG_DG,TanBIUH_DG,SinUW_DG,SinUH_DG,osm_w,osm_h,TanBiLH_DG,TanBiLW_DG,SinBiDG_DG,netrad,osm_ang,rrise,netrad2,osm_wl,osm_hl,osm_dg,shrad_Deduct,glsrad_Deduct,grlrad_Deduct,scrnrad_Deduct,pr_line,pr_type,exttype,osm_rad)", New Object() {LineItem, t_resstr, style, TanBiUW_DG, TanBiDG_DG, TanBIUH_DG, SinUW_DG, SinUH_DG, osm_w, osm_h, TanBiLH_DG, TanBiLW_DG, SinBiDG_DG, netrad, osm_ang, rrise, netrad2, osm_wl, osm_hl, osm_dg, shrad_Deduct, glsrad_deduct, grlrad_Deduct, scrnrad_Deduct, pr_line, pr_type, exttype, osm_rad}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_CALCLENGTHS(LineItem,t_resstr,style,TanBiUW_DG,TanBiDG_DG,TanBIUH_DG,SinUW_DG,SinUH_DG,osm_w,osm_h,TanBiLH_DG,TanBiLW_DG,SinBiDG_DG,netrad,osm_ang,rrise,netrad2,osm_wl,osm_hl,osm_dg,shrad_Deduct,glsrad_Deduct,grlrad_Deduct,scrnrad_Deduct,pr_line,pr_type,exttype,osm_rad)", New Object() {LineItem, t_resstr, style, TanBiUW_DG, TanBiDG_DG, TanBIUH_DG, SinUW_DG, SinUH_DG, osm_w, osm_h, TanBiLH_DG, TanBiLW_DG, SinBiDG_DG, netrad, osm_ang, rrise, netrad2, osm_wl, osm_hl, osm_dg, shrad_Deduct, glsrad_deduct, grlrad_Deduct, scrnrad_Deduct, pr_line, pr_type, exttype, osm_rad}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -1141,7 +1141,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_SETDECRESSTR(LineItem,t_resstr,cAttr,cAttrVal)", New Object() {LineItem, t_resstr, cAttr, cAttrVal}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_SETDECRESSTR(LineItem,t_resstr,cAttr,cAttrVal)", New Object() {LineItem, t_resstr, cAttr, cAttrVal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -1333,7 +1333,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_POPULATEANGLEOFFSETS(LineItem,arttOffsets,pr_line)", New Object() {LineItem, arttOffsets, pr_line}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_POPULATEANGLEOFFSETS(LineItem,arttOffsets,pr_line)", New Object() {LineItem, arttOffsets, pr_line}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
   ''' <summary>
@@ -1566,7 +1566,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_POPULATERADIUSOFFSETS(LineItem,shrad_deduct,glsrad_deduct,grlrad_deduct,scrnrad_deduct)", New Object() {LineItem, shrad_Deduct, glsrad_deduct, grlrad_Deduct, scrnrad_Deduct}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_POPULATERADIUSOFFSETS(LineItem,shrad_deduct,glsrad_deduct,grlrad_deduct,scrnrad_deduct)", New Object() {LineItem, shrad_Deduct, glsrad_deduct, grlrad_Deduct, scrnrad_Deduct}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -1695,7 +1695,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_QtrSeg(LineItem,CurOffsetHorz,CurOffsetVert,CurOffsetName,CurUWOffset,CurUHOffset,CurLHOffset)", New Object() {LineItem, CurOffsetHorz, CurOffsetVert, CurOffsetName, CurUWOffset, CurUHOffset, CurLHOffset}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_QtrSeg(LineItem,CurOffsetHorz,CurOffsetVert,CurOffsetName,CurUWOffset,CurUHOffset,CurLHOffset)", New Object() {LineItem, CurOffsetHorz, CurOffsetVert, CurOffsetName, CurUWOffset, CurUHOffset, CurLHOffset}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -1715,7 +1715,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_STEP_HEIGHT(SWIDTH,SRAD,SHEIGHT)", New Object() {sWidth, SRAD, sHeight}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_STEP_HEIGHT(SWIDTH,SRAD,SHEIGHT)", New Object() {sWidth, SRAD, sHeight}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -1734,7 +1734,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_CHORD_WIDTH(SHEIGHT,SRAD,SWIDTH)", New Object() {sHeight, SRAD, sWidth}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_CHORD_WIDTH(SHEIGHT,SRAD,SWIDTH)", New Object() {sHeight, SRAD, sWidth}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 
@@ -1875,7 +1875,7 @@ ERROR_HANDLER:
         Resume Next
       Case Else
         If ErrMustStop() Then Resume
-        ErrorIn("GEO_CALCS_DotP_SXQtrSegGls(LineItem,CurOffsetHorz,CurOffsetVert,CurOffsetName,CurUWOffset,CurUHOffset,CurLHOffset)", New Object() {LineItem, CurOffsetHorz, CurOffsetVert, CurOffsetName, CurUWOffset, CurUHOffset, CurLHOffset}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("GEO_CALCS_DotP_SXQtrSegGls(LineItem,CurOffsetHorz,CurOffsetVert,CurOffsetName,CurUWOffset,CurUHOffset,CurLHOffset)", New Object() {LineItem, CurOffsetHorz, CurOffsetVert, CurOffsetName, CurUWOffset, CurUHOffset, CurLHOffset}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Select
   End Sub
 

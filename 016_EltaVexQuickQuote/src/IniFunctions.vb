@@ -121,7 +121,7 @@ Public NotInheritable Class IniFunctions
 errHandler:
         ' When ErrMustStop returns True, Resume re-runs the statement that raised the error.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return sections
     End Function
     Public Shared Function ReadIniSectionKeys(ByVal sectionName As String, ByVal iniFilePath As String) As String()
@@ -147,7 +147,7 @@ errHandler:
 
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniSection(sectionName,iniFilePath)", New Object() {sectionName, iniFilePath}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Public Shared Function ReadIniGuid(ByVal sectionName As String, ByVal keyName As String, ByVal defaultValue As Guid, ByVal iniFilePath As String) As Guid
         On Error GoTo errHandler
@@ -159,7 +159,7 @@ errHandler:
         Return result
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniGuid(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniGuid(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     ''' <summary>
     ''' Reads one value, or a null-separated list of names when sectionName or keyName is empty; an
@@ -200,7 +200,7 @@ errHandler:
         Return Left(value.Trim(), ret)
 errHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniString(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("IniFunctions.ReadIniString(sectionName,keyName,defaultValue,iniFilePath)", New Object() {sectionName, keyName, defaultValue, iniFilePath}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>

@@ -45,7 +45,7 @@ Class JwMidevioFilter
 
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.New", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.New", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 #Region " Properties "
@@ -94,7 +94,7 @@ ErrorHandler:
 
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.Load(isFilterName,isINIFilePath)", New Object() {isFilterName, isINIFilePath}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.Load(isFilterName,isINIFilePath)", New Object() {isFilterName, isINIFilePath}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Sub Save(ByVal isINIFilePath As String)
@@ -114,7 +114,7 @@ ErrorHandler:
 
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.Save(isINIFilePath)", isINIFilePath, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.Save(isINIFilePath)", isINIFilePath, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub ClearFields()
@@ -140,7 +140,7 @@ ErrorHandler:
 
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.ClearFields", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.ClearFields", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Overloads Function ToDataString() As String
@@ -159,7 +159,7 @@ ErrorHandler:
 
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.ToDataString", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilter.ToDataString", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 #Region " IEPCFilter Implementation "

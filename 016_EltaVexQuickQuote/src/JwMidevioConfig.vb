@@ -82,7 +82,7 @@ ErrorHandler:
     ' When ErrMustStop is true, Resume re-runs the failed statement; otherwise ErrorIn is called
     ' and the constructor ends with only the paths set so far.
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioConfig.New", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioConfig.New", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 #End Region
 

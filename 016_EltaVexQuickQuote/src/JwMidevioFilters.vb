@@ -43,7 +43,7 @@ Class JwMidevioFilters
 
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilters.IEPCFilters_Add(value)", value, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilters.IEPCFilters_Add(value)", value, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Function IFilterCollection_Contains(ByVal key As String) As Boolean Implements IFilterCollection.Contains
@@ -77,7 +77,7 @@ ErrorHandler:
 
 ErrorHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilters.IEPCFilters_Save(INIFilePath)", INIFilePath, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("JwMidevioFilters.IEPCFilters_Save(INIFilePath)", INIFilePath, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 #End Region
 

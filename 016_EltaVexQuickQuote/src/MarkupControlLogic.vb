@@ -83,7 +83,7 @@ Public NotInheritable Class MarkupControlLogic
         Return m_customerDiscount
 hell:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MarkupControlLogic.GetDiscountPercent", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MarkupControlLogic.GetDiscountPercent", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetManufacturerDiscountPercent() As Double
@@ -94,7 +94,7 @@ hell:
         Return m_manufacturerDiscount
 hell:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("MarkupControlLogic.GetManufacturerDiscountPercent()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("MarkupControlLogic.GetManufacturerDiscountPercent()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetMarginDiscount() As Double

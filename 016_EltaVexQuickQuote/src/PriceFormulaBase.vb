@@ -81,7 +81,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.ErrorIn("PriceFormulaBase.SetPricingReportData(lineitem,priceCode,description,priceType,addDesc,formulaCode,valueCodeA,valueCodeB,addOn)",
-            New Object() {lineitem, priceCode, description, priceType, addDesc, formulaCode, valueCodeA, valueCodeB, addOn}, 43, Nothing, Nothing, Nothing, Nothing)
+            New Object() {lineitem, priceCode, description, priceType, addDesc, formulaCode, valueCodeA, valueCodeB, addOn}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Protected Function Findjbookadd(

@@ -41,7 +41,7 @@ Public NotInheritable Class PriceVersionFunctions
         Exit Function
 hell:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("PriceVersionFunctions.HasInvalidPriceVersions(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("PriceVersionFunctions.HasInvalidPriceVersions(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -87,7 +87,7 @@ hell:
         Return result
 hell:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("PriceVersionFunctions.GetExpiredPriceVersionsForQuote(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("PriceVersionFunctions.GetExpiredPriceVersionsForQuote(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -130,7 +130,7 @@ hell:
         Return result
 hell:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.GetMostRecentPriceVersionByCatalog(catalog,priceVersionName,entity,quoteCustomerNumber)", New Object() {catalog, priceVersionName, entity, quoteCustomerNumber}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("FOpenQuotes.GetMostRecentPriceVersionByCatalog(catalog,priceVersionName,entity,quoteCustomerNumber)", New Object() {catalog, priceVersionName, entity, quoteCustomerNumber}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 End Class

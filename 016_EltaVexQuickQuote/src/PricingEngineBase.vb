@@ -45,7 +45,7 @@ ErrorHandler:
       Resume
     End If
     Call ErrorIn("PricingEngineBase.RunMullValidationAttributerProgram(lineitem,dataManager)",
-                 New Object() {lineitem, dataManager}, 43, Nothing, Nothing, Nothing, Nothing)
+                 New Object() {lineitem, dataManager}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -66,7 +66,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    Call ErrorIn("PricingEngineBase.GetCurrentBookCodeID", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    Call ErrorIn("PricingEngineBase.GetCurrentBookCodeID", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -82,7 +82,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    Call ErrorIn("PricingEngineBase.IsDimensional", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    Call ErrorIn("PricingEngineBase.IsDimensional", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -100,7 +100,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    Call ErrorIn("PricingEngineBase.PriceItem", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    Call ErrorIn("PricingEngineBase.PriceItem", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Protected Overridable Function CurrentStockNumber() As String Implements IPricingEngine.GetCurrentStockNumber
@@ -166,7 +166,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    Call ErrorIn("PricingEngineBase.SetPricingReportData", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    Call ErrorIn("PricingEngineBase.SetPricingReportData", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -255,7 +255,7 @@ ErrorHandler:
     Call ErrorIn(
       "PricingEngineBase.PriceAccessory(dataManager,lineItem,priceVersion,listUnitPrice,listExtPrice,netUnitPrice,netExtPrice)",
       New Object() {dataManager, lineItem, priceVersion, listUnitPrice, listExtPrice, netUnitPrice, netExtPrice},
-      43, Nothing, Nothing, Nothing, Nothing)
+      EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Protected Overridable Function PriceAccessory(ByVal dataManager As DataManagerBase, ByVal lineItem As ILineItem,
@@ -335,7 +335,7 @@ ErrorHandler:
       "PricingEngineBase.PriceAccessory(dataManager,lineItem,priceVersion,cryptoKey,listUnitPrice,listExtPrice,netUnitPrice,netExtPrice)",
       New Object() {dataManager, lineItem, priceVersion, "(omitted)", listUnitPrice, listExtPrice,
                     netUnitPrice, netExtPrice},
-      43, Nothing, Nothing, Nothing, Nothing)
+      EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   Protected Overridable Sub PriceUnit(ByVal operatingMode As OperatingModes, ByRef price As Double,
@@ -399,7 +399,7 @@ ErrorHandler:
       "PricingEngineBase.PriceUnit(price, lineItem, dataManager, cryptoKey, listUnitPrice, listExtPrice, netUnitPrice, netExtPrice)",
       New Object() {price, lineItem, dataManager, "(omitted)", listUnitPrice, listExtPrice, netUnitPrice,
                     netExtPrice},
-      43, Nothing, Nothing, Nothing, Nothing)
+      EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>

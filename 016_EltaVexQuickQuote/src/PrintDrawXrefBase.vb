@@ -66,7 +66,7 @@ ErrorHandler:
                   ' Resume re-executes the statement that raised the error. If ErrorIn returns,
                   ' the function ends and returns Nothing rather than a string.
                   If ErrMustStop() Then Resume
-                  ErrorIn("PrintDrawXrefBase.GetAttributeValue(lineitem,attrName,returnAsDecimal)", New Object() {lineitem, attrName, returnAsDecimal}, 43, Nothing, Nothing, Nothing, Nothing)
+                  ErrorIn("PrintDrawXrefBase.GetAttributeValue(lineitem,attrName,returnAsDecimal)", New Object() {lineitem, attrName, returnAsDecimal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
           End Select
       End Function
@@ -126,7 +126,7 @@ ErrorHandler:
 
               Case Else
                   If ErrMustStop() Then Resume
-                  ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrName,returnAsDecimal)", New Object() {lineitem, attrName, returnAsDecimal}, 43, Nothing, Nothing, Nothing, Nothing)
+                  ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrName,returnAsDecimal)", New Object() {lineitem, attrName, returnAsDecimal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
           End Select
 
@@ -148,7 +148,7 @@ ErrorHandler:
 
               Case Else
                   If ErrMustStop() Then Resume
-                  ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrName,returnAsDecimal)", New Object() {attributer, attrName, returnAsDecimal}, 43, Nothing, Nothing, Nothing, Nothing)
+                  ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrName,returnAsDecimal)", New Object() {attributer, attrName, returnAsDecimal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
           End Select
 
@@ -180,7 +180,7 @@ ErrorHandler:
 
 ErrorHandler:
           If ErrMustStop() Then Resume
-          ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrNames,returnAsDecimal)", New Object() {lineitem, attrNames, returnAsDecimal}, 43, Nothing, Nothing, Nothing, Nothing)
+          ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrNames,returnAsDecimal)", New Object() {lineitem, attrNames, returnAsDecimal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
       End Function
 
@@ -207,7 +207,7 @@ ErrorHandler:
 
 ErrorHandler:
           If ErrMustStop() Then Resume
-          ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrNames,returnAsDecimal)", New Object() {attributer, attrNames, returnAsDecimal}, 43, Nothing, Nothing, Nothing, Nothing)
+          ErrorIn("PrintDrawXrefBase.GetDimension(lineitem,attrNames,returnAsDecimal)", New Object() {attributer, attrNames, returnAsDecimal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
       End Function
 
@@ -228,7 +228,7 @@ ErrorHandler:
 
               Case Else
                   If ErrMustStop() Then Resume
-                  ErrorIn("PrintDrawXrefBase.GetDimension(isAttribute,ibAsDecimal)", New Object() {isAttribute, ibAsDecimal}, 43, Nothing, Nothing, Nothing, Nothing)
+                  ErrorIn("PrintDrawXrefBase.GetDimension(isAttribute,ibAsDecimal)", New Object() {isAttribute, ibAsDecimal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
           End Select
 
@@ -244,7 +244,7 @@ ErrorHandler:
 
 ErrorHandler:
           If ErrMustStop() Then Resume
-          ErrorIn("PrintDrawXrefBase.GetDimension(iasAttribute,ibAsDecimal)", New Object() {iasAttribute, ibAsDecimal}, 43, Nothing, Nothing, Nothing, Nothing)
+          ErrorIn("PrintDrawXrefBase.GetDimension(iasAttribute,ibAsDecimal)", New Object() {iasAttribute, ibAsDecimal}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
       End Function
 
@@ -258,7 +258,7 @@ ErrorHandler:
 
 ErrorHandler:
           If ErrMustStop() Then Resume
-          ErrorIn("PrintDrawXrefBase.GetResponseStringValue(attributeName)", attributeName, 43, Nothing, Nothing, Nothing, Nothing)
+          ErrorIn("PrintDrawXrefBase.GetResponseStringValue(attributeName)", attributeName, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
       End Function
 
       Protected Function GetResponseStringValue(ByVal attributer As Eltavex.OrderEntry.Services.Interfaces.Strategy.IAttributerStrategy, 
@@ -384,7 +384,7 @@ ErrorHandler:
 
 ErrorHandler:
           If ErrMustStop() Then Resume
-          ErrorIn("PrintDrawXrefBase.New(irLineItem)", irLineItem, 43, Nothing, Nothing, Nothing, Nothing)
+          ErrorIn("PrintDrawXrefBase.New(irLineItem)", irLineItem, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
       End Sub
 
@@ -457,7 +457,7 @@ ErrorHandler:
 
 ErrorHandler:
               If ErrMustStop() Then Resume
-              ErrorIn("PrintDrawXrefBase.DrawFlag", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+              ErrorIn("PrintDrawXrefBase.DrawFlag", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
           End Get
       End Property
 
@@ -664,7 +664,7 @@ ErrorHandler:
 
 ErrorHandler:
               If ErrMustStop() Then Resume
-              ErrorIn("PrintDrawXrefBase.MullPosition", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+              ErrorIn("PrintDrawXrefBase.MullPosition", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
           End Get
       End Property
 
@@ -712,7 +712,7 @@ ErrorHandler:
 
 ErrorHandler:
               If ErrMustStop() Then Resume
-              ErrorIn("PrintDrawXrefBase.Quantity", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+              ErrorIn("PrintDrawXrefBase.Quantity", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
           End Get
       End Property

@@ -53,7 +53,7 @@ Partial Public MustInherit Class ProductCatalogBase
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("ProductCatalogBase.InitializeObject(databaseFilePath,drawingsFolderPath,initializationContext)", New Object() {databaseFilePath, drawingsFolderPath, initializationContext}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("ProductCatalogBase.InitializeObject(databaseFilePath,drawingsFolderPath,initializationContext)", New Object() {databaseFilePath, drawingsFolderPath, initializationContext}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

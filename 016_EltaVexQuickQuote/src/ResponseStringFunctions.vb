@@ -160,7 +160,7 @@ Public NotInheritable Class ResponseStringFunctions
         '  End Code
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.TryFindAttribute(responseString,attributeName,startPos,nameStartPos,valueStartPos,valueEndPos)", New Object() {responseString, attributeName, startPos, nameStartPos, valueStartPos, valueEndPos}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.TryFindAttribute(responseString,attributeName,startPos,nameStartPos,valueStartPos,valueEndPos)", New Object() {responseString, attributeName, startPos, nameStartPos, valueStartPos, valueEndPos}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ' 10/2/09 there is already phasing code in calulateprice
@@ -210,7 +210,7 @@ ErrorHandler:
         '  End Code 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.RemoveAttribute(responseString,attributeName)", New Object() {responseString, attributeName}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.RemoveAttribute(responseString,attributeName)", New Object() {responseString, attributeName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ' 1/26/17 added this more explicit function to make it easier to remember what we are getting 
@@ -339,7 +339,7 @@ ErrorHandler:
         Return False
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.TryParseResponseStringFragment(fragment,name,operand,value)", New Object() {fragment, name, operand, value}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.TryParseResponseStringFragment(fragment,name,operand,value)", New Object() {fragment, name, operand, value}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Shared Function ParseResponseString(ByVal responseString As String) As ResponseStringItemCollection
@@ -456,7 +456,7 @@ ErrorHandler:
         ' End Code
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.ParseResponseStringItems(responseString,allowZeroLengthValue)", New Object() {responseString, allowZeroLengthValue}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("ResponseStringFunctions.ParseResponseStringItems(responseString,allowZeroLengthValue)", New Object() {responseString, allowZeroLengthValue}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Structure AttributePosition

@@ -317,7 +317,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         ' If ErrorIn returns, control falls off the end of the function and the result is the
         ' Boolean default, False, so an error refuses the generic.
-        HuntERR31.HuntERR31.ErrorIn("SpecialRulesBase.GenericIsPermittedForCustomer(genericItemID,entityID,priceVersion,customerID)", New Object() {genericItemID, entityID, priceVersion, customerID}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("SpecialRulesBase.GenericIsPermittedForCustomer(genericItemID,entityID,priceVersion,customerID)", New Object() {genericItemID, entityID, priceVersion, customerID}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Protected Overridable Function GenericIsPermittedOnMainLine(ByVal genericItemId As String, ByVal entityId As String, ByVal priceVersion As String, ByVal customerId As String) As Boolean _
@@ -355,7 +355,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         ' output is a Double, so the argument array holds a boxed copy of whatever value it
         ' had when the error was raised.
-        HuntERR31.HuntERR31.ErrorIn("SpecialRulesBase.GetDeductValue(input1,input2,input3,input4,output)", New Object() {input1, input2, input3, iInput4, output}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("SpecialRulesBase.GetDeductValue(input1,input2,input3,input4,output)", New Object() {input1, input2, input3, iInput4, output}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Protected Overridable Function GetDiscountFactorFromPriceLevel(ByVal priceLevel As Integer, ByVal entityID As String, ByVal genericItemID As String, Optional ByVal whsCode As String = Nothing) As Double Implements EltaVex.QuickQuote.Interfaces.ProductCatalogs.ISpecialRules.GetDiscountFactorFromPriceLevel
@@ -559,7 +559,7 @@ ErrHandler:
         ' Resume retries the statement that failed. If ErrorIn returns, the function ends with
         ' Nothing rather than a message or String.Empty.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("SpecialRulesBase.MassChangePermittedForLineItem(lineItem)", lineItem, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("SpecialRulesBase.MassChangePermittedForLineItem(lineItem)", lineItem, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>

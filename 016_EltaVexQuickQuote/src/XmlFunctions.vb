@@ -29,7 +29,7 @@ Public NotInheritable Class XmlFunctions
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("XmlFunctions.SetAttribute(xmlDoc,xmlNode,name,value)", New Object() {xmlDoc, xmlNode, name, value}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("XmlFunctions.SetAttribute(xmlDoc,xmlNode,name,value)", New Object() {xmlDoc, xmlNode, name, value}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Shared Sub AddCrlfToXml(ByVal xmlDoc As XmlDocument, ByVal xmlNode As XmlNode, ByVal indentLevel As Integer)
@@ -46,7 +46,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("XmlFunctions.AddCrlfToXml(xmlDoc,xmlNode,indentLevel)", New Object() {xmlDoc, xmlNode, indentLevel}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("XmlFunctions.AddCrlfToXml(xmlDoc,xmlNode,indentLevel)", New Object() {xmlDoc, xmlNode, indentLevel}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Shared Sub AddNode(ByVal xmlDoc As XmlDocument, ByVal xmlNode As XmlNode, ByVal nodeName As String, ByVal nodeValue As String)
@@ -56,7 +56,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("XmlFunctions.AddNode(xmlDoc,xmlNode,nodeName,nodeValue)", New Object() {xmlDoc, xmlNode, nodeName, nodeValue}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("XmlFunctions.AddNode(xmlDoc,xmlNode,nodeName,nodeValue)", New Object() {xmlDoc, xmlNode, nodeName, nodeValue}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Shared Sub AddNode(ByVal xmlDoc As XmlDocument, ByVal xmlNode As XmlNode, ByVal nodeName As String, ByVal nodeValue As String, ByVal attributeNames() As String, ByVal attributeValues() As String)
@@ -84,7 +84,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("XmlFunctions.AddNode(xmlDoc,xmlNode,nodeName,nodeValue,attributeNames,attributeValues)", New Object() {xmlDoc, xmlNode, nodeName, nodeValue, attributeNames, attributeValues}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("XmlFunctions.AddNode(xmlDoc,xmlNode,nodeName,nodeValue,attributeNames,attributeValues)", New Object() {xmlDoc, xmlNode, nodeName, nodeValue, attributeNames, attributeValues}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -110,7 +110,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("XmlFunctions.GetNodeValue(node)", node, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("XmlFunctions.GetNodeValue(node)", node, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -133,7 +133,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("XmlFunctions.SetNodeValue(node,value)", New Object() {node, value}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("XmlFunctions.SetNodeValue(node,value)", New Object() {node, value}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>

@@ -32,7 +32,7 @@ Public Class DrawImplMetaFile
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.New(filePath,scaleFactor)", New Object() {filePath, scaleFactor}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.New(filePath,scaleFactor)", New Object() {filePath, scaleFactor}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub IDraw_CloseDrawing() Implements EltaVex.Drawing.IDraw.CloseDrawing
@@ -45,7 +45,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_CloseDrawing", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_CloseDrawing", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub IDraw_DrawCircle(ByVal centerX As Double, ByVal centerY As Double, ByVal radius As Double) Implements EltaVex.Drawing.IDraw.DrawCircle
@@ -73,7 +73,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_DrawLine(x0,y0,x1,y1)", New Object() {x0, y0, x1, y1}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_DrawLine(x0,y0,x1,y1)", New Object() {x0, y0, x1, y1}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub IDraw_DrawLineByPoints(ByVal p0 As EltaVex.Drawing.Geometry.PointF, ByVal p1 As EltaVex.Drawing.Geometry.PointF) Implements EltaVex.Drawing.IDraw.DrawLineByPoints
@@ -85,7 +85,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_DrawLineByPoints(p0,p1)", New Object() {p0, p1}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_DrawLineByPoints(p0,p1)", New Object() {p0, p1}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub IDraw_DrawRectangle(ByVal rectangle As EltaVex.Drawing.Geometry.RectangleF) Implements EltaVex.Drawing.IDraw.DrawRectangle
@@ -101,7 +101,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_DrawRectangle(rectangle)", rectangle, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_DrawRectangle(rectangle)", rectangle, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Property IDraw_ForeColor() As System.Drawing.Color Implements EltaVex.Drawing.IDraw.ForeColor
@@ -126,7 +126,7 @@ ErrorHandler:
 
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-            Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_ForeColor(value)", value, 43, Nothing, Nothing, Nothing, Nothing)
+            Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_ForeColor(value)", value, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Set
     End Property
 
@@ -185,7 +185,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_SetDrawingExtents(rectangle)", rectangle, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("DrawImplMetaFile.IDraw_SetDrawingExtents(rectangle)", rectangle, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #Region " IDisposable Support "

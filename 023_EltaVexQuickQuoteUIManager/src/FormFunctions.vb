@@ -60,7 +60,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FormFunctions.CenterForm(frm)", frm, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FormFunctions.CenterForm(frm)", frm, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Shared Sub CenterForm(ByVal parent As Windows.Forms.Form, ByVal child As Windows.Forms.Form)
@@ -73,7 +73,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FormFunctions.CenterForm(parent,child)", New Object() {parent, child}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FormFunctions.CenterForm(parent,child)", New Object() {parent, child}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Shared Sub LoadStandardIcon(ByVal frm As Windows.Forms.Form)
@@ -85,7 +85,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("FormFunctions.LoadStandardIcon(frm)", frm, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FormFunctions.LoadStandardIcon(frm)", frm, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     Public Shared Sub RestoreFormPlacement(ByVal frm As Windows.Forms.Form)
         Try

@@ -144,7 +144,7 @@ Public NotInheritable Class HelpFunctions
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("HelpFunctions.ShowHelp(parent,mode)", New Object() {parent, mode}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("HelpFunctions.ShowHelp(parent,mode)", New Object() {parent, mode}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -166,7 +166,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("HelpFunctions.ShowHelp(parent,mode,helpFileName)", New Object() {parent, mode, helpFileName}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("HelpFunctions.ShowHelp(parent,mode,helpFileName)", New Object() {parent, mode, helpFileName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -206,7 +206,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("HelpFunctions.ShowHelp(parent,mode,helpFileName,tableOfContentsName)", New Object() {parent, mode, helpFileName, tableOfContentsName}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("HelpFunctions.ShowHelp(parent,mode,helpFileName,tableOfContentsName)", New Object() {parent, mode, helpFileName, tableOfContentsName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

@@ -104,7 +104,7 @@ Public Class ImportContactRecord
 ErrorHandler:
     ' When ErrMustStop returns true, Resume runs the failing statement again.
     If ErrMustStop() Then Resume
-    ErrorIn("ImportContactRecord.New", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("ImportContactRecord.New", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Enum PropertyNames
@@ -471,7 +471,7 @@ ErrorHandler:
     Exit Sub
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("ImportContactRecord.ProcessErrors", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("ImportContactRecord.ProcessErrors", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -486,7 +486,7 @@ ErrorHandler:
     Return returnList
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("ImportContactRecord.GetPossibleActions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("ImportContactRecord.GetPossibleActions", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -585,7 +585,7 @@ ErrorHandler:
     Return errorFlag
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("ImportContactRecord.IsPropertyInError", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("ImportContactRecord.IsPropertyInError", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
   Private Function FindState(ByVal state As String) As IState
     'LinesOfCode:=13
@@ -624,7 +624,7 @@ ErrorHandler:
     Return retVal
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("ImportContactRecord.FindCountry", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("ImportContactRecord.FindCountry", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
   Private Function CustomerExists() As Boolean
     'LinesOfCode:=13
@@ -649,6 +649,6 @@ ErrorHandler:
     Return retVal
 ErrorHandler:
     If ErrMustStop() Then Resume
-    ErrorIn("ImportContactRecord.CustomerExists", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("ImportContactRecord.CustomerExists", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 End Class

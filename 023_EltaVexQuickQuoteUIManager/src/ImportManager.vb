@@ -421,7 +421,7 @@ ErrorHandler:
         ' falls through to ErrorIn and the method ends. The same pattern appears in every handler
         ' below.
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("ImportManager.AddImportFile(filePath)", importFilePath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.AddImportFile(filePath)", importFilePath, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -451,7 +451,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.ExtractEtxFilesFromQqeFile(qqeFilePath)", qqeFilePath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.ExtractEtxFilesFromQqeFile(qqeFilePath)", qqeFilePath, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         ' On error Nothing is returned, and AddImportFile checks for that before parsing.
         Return Nothing
     End Function
@@ -504,7 +504,7 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.CheckEtxFileForErrors(etxFilePath)", etxFilePath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.CheckEtxFileForErrors(etxFilePath)", etxFilePath, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -553,7 +553,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.GetInitialQuoteState(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.GetInitialQuoteState(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return Nothing
     End Function 'GetInitialQuoteState
 
@@ -584,7 +584,7 @@ ErrorHandler:
         Return parsedDate
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.ParseDateText(dateText)", dateText, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.ParseDateText(dateText)", dateText, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -602,7 +602,7 @@ ErrorHandler:
         Return doubleResult
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.DoubleFromString(importedString)", importedString, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.DoubleFromString(importedString)", importedString, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function 'DoubleFromString
 
     ''' <summary>
@@ -622,7 +622,7 @@ ErrorHandler:
         Return singleResult
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.SingleFromString(importedString)", importedString, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.SingleFromString(importedString)", importedString, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function 'SingleFromString
 
     ''' <summary>
@@ -638,7 +638,7 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.UnEscape(data)", data, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.UnEscape(data)", data, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -665,7 +665,7 @@ ErrorHandler:
         Return True
 ErrorHandler:
         If HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.ErrorIn("ImportManager.FileIsValidForImport(filepath)", filepath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("ImportManager.FileIsValidForImport(filepath)", filepath, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #Region " Nested Classes "
@@ -1092,7 +1092,7 @@ ErrorHandler:
             Exit Sub
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.AddError(errorText)", errorText, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.AddError(errorText)", errorText, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         ''' <summary>
@@ -1357,7 +1357,7 @@ ErrorHandler:
             Exit Function
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.CreateNewQuote", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.CreateNewQuote", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
             CreateNewQuote = Nothing
         End Function
@@ -1420,7 +1420,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileQuoteCHG(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuoteCHG(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileQuoteCHG
 
         Private Sub DecompileQuoteHDC(quote As IQuote)
@@ -1441,7 +1441,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDC(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDC(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileQuoteHDC
 
         ''' <summary>
@@ -1464,7 +1464,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDN(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDN(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         ''' <summary>
@@ -1508,7 +1508,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileQuoteMKT(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuoteMKT(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         ''' <summary>
@@ -1796,7 +1796,7 @@ ErrorHandler:
             Exit Sub
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDR(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDR(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileQuoteHDR
 
         ''' <summary>
@@ -1875,7 +1875,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDS(quote,catalog,discount)", New Object() {quote, quoteCatalog, discount}, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuoteHDS(quote,catalog,discount)", New Object() {quote, quoteCatalog, discount}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         ''' <summary>
@@ -1899,7 +1899,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileQuoteORD(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuoteORD(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         ''' <summary>
@@ -1979,7 +1979,7 @@ ErrorHandler:
             Exit Sub
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.DecompileQuotePFD(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileQuotePFD(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileQuotePFD
 
         Private Sub DecompileServiceOrder(serviceCase As IServiceCase)
@@ -1996,7 +1996,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileServiceOrder(serviceCase)", serviceCase, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileServiceOrder(serviceCase)", serviceCase, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         Private Sub DecompileServiceOrderCAS(serviceCase As IServiceCase)
@@ -2070,7 +2070,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("QuoteData.DecompileServiceOrderCAS(serviceCase)", serviceCase, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.DecompileServiceOrderCAS(serviceCase)", serviceCase, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         ''' <summary>
@@ -2110,7 +2110,7 @@ ErrorHandler:
             Exit Function
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.GetPossibleActions", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.GetPossibleActions", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
             Return Nothing
         End Function
@@ -2153,7 +2153,7 @@ ErrorHandler:
             Exit Function
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.GetQuoteTypeText", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.GetQuoteTypeText", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
             Return Nothing
         End Function
@@ -2290,7 +2290,7 @@ Finished:
 
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.Import(action,orderCenterCustomerDialog)", New Object() {action, orderCenterCustomerDialog}, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.Import(action,orderCenterCustomerDialog)", New Object() {action, orderCenterCustomerDialog}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
             Return Nothing
         End Function
@@ -2327,7 +2327,7 @@ ErrorHandler:
             Exit Sub
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.UpdateQuoteStatus(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.UpdateQuoteStatus(quote)", quote, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         Private Sub ValidateStateCountry(stateText As String, countryText As String)
@@ -2397,7 +2397,7 @@ ErrorHandler:
             Exit Sub
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
-            HuntERR31.ErrorIn("QuoteData.ValidateStateCountry(stateText,countryText)", New Object() {stateText, countryText}, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("QuoteData.ValidateStateCountry(stateText,countryText)", New Object() {stateText, countryText}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 #End Region
 
@@ -2744,7 +2744,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDAS(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDAS(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDAS
 
         ''' <summary>
@@ -2810,7 +2810,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDBL(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDBL(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDBL
 
         ''' <summary>
@@ -2844,7 +2844,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDCM(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDCM(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDCM
 
         ''' <summary>
@@ -2893,7 +2893,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDDS(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDDS(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDDS
 
         Private Sub DecompileDetailDDX(detail As IDetail)
@@ -2912,7 +2912,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDDX(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDDX(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDDX
 
         ''' <summary>
@@ -3118,7 +3118,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDLD(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDLD(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDLD
 
         ''' <summary>
@@ -3175,7 +3175,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDPR(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDPR(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDPR
 
         Private Sub DecompileDetailDRC(detail As IDetail)
@@ -3191,7 +3191,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDRC(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDRC(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDRC
 
         Private Sub DecompileDetailDRN(detail As IDetail)
@@ -3211,7 +3211,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDRN(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDRN(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDRN
 
         ''' <summary>
@@ -3255,7 +3255,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDRS(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDRS(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDRS
 
         Private Sub DecompileDetailDSD(detail As IDetail)
@@ -3271,7 +3271,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailDSD(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailDSD(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailDSD
 
         Private Sub DecompileDetailPFM(detail As IDetail)
@@ -3287,7 +3287,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileDetailPFM(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileDetailPFM(detail)", detail, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub 'DecompileDetailPFM
 
         ''' <summary>
@@ -3330,7 +3330,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("DetailData.DecompileRadiusLitesInfo(data)", data, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("DetailData.DecompileRadiusLitesInfo(data)", data, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Function 'DecompileRadiusLitesInfo
 
 #End Region '  Decompile Methods 
@@ -3398,7 +3398,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("ProdIncidentData.CreateServiceOrderPRI(serviceCase)", serviceCase, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("ProdIncidentData.CreateServiceOrderPRI(serviceCase)", serviceCase, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
             Return Nothing
         End Function 'CreateServiceOrderPRI
@@ -3415,7 +3415,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("ProdIncidentData.CreateProductIncident(serviceCase)", serviceCase, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("ProdIncidentData.CreateProductIncident(serviceCase)", serviceCase, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
 
         ''' <summary>
@@ -3435,7 +3435,7 @@ ErrorHandler:
 ErrorHandler:
             If HuntERR31.ErrMustStop() Then Resume
 
-            HuntERR31.ErrorIn("ProdIncidentData.DecompileServiceOrderPRC(prodIncident)", prodIncident, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.ErrorIn("ProdIncidentData.DecompileServiceOrderPRC(prodIncident)", prodIncident, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Sub
     End Class
 

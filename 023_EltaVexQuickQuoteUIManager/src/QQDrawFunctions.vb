@@ -73,7 +73,7 @@ EH:
         ' When ErrMustStop is True, Resume reruns the failing statement; otherwise the
         ' function ends returning False.
         If (HuntERR31.HuntERR31.ErrMustStop()) Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("QQDrawFunctions.DrawXmlToMetaFile(filePath,xml,scaleFactor)", New Object() {filePath, xml, scaleFactor}, 42, Nothing, "drawingStep", drawingStep, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("QQDrawFunctions.DrawXmlToMetaFile(filePath,xml,scaleFactor)", New Object() {filePath, xml, scaleFactor}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, "drawingStep", drawingStep, Nothing)
     End Function
 
     ''' <summary>
@@ -148,7 +148,7 @@ EH:
             Return False
         End If
         If (HuntERR31.HuntERR31.ErrMustStop()) Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("QQDrawFunctions.DrawXmlToMetaFile(irPicBox,isXML)", New Object() {irPicBox, isXML}, 43, Nothing, "sStep", sStep, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("QQDrawFunctions.DrawXmlToMetaFile(irPicBox,isXML)", New Object() {irPicBox, isXML}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, "sStep", sStep, Nothing)
     End Function
 
 End Module

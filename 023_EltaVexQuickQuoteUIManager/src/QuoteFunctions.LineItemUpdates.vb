@@ -55,7 +55,7 @@ ErrorHandler:
         inSave = False
 
         ' Call the common error handling routine.
-        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -192,7 +192,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         ' Call the common error handling routine.
-        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail, quote}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail, quote}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -218,7 +218,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         ' Call the common error handling routine.
-        HuntERR31.HuntERR31.ErrorIn(method, lineitem, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, lineitem, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -410,7 +410,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         ' Call the common error handling routine.
-        HuntERR31.HuntERR31.ErrorIn(method, New Object() {detail, lineItem}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, New Object() {detail, lineItem}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -432,7 +432,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         ' Call the common error handling routine.
-        HuntERR31.HuntERR31.ErrorIn(method, New Object() {quote, changeMode}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, New Object() {quote, changeMode}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -570,7 +570,7 @@ ErrorHandler:
 
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
-        HuntERR31.HuntERR31.ErrorIn(method, New Object() {quote, changeMode, previousDiscounts, catalogId}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, New Object() {quote, changeMode, previousDiscounts, catalogId}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -611,7 +611,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         ' Call the common error handling routine.
-        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail, quote}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail, quote}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -703,7 +703,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
 
         ' Call the common error handling routine.
-        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(method, New Object() {lineItem, detail}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

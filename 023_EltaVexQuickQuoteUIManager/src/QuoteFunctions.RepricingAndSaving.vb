@@ -38,7 +38,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFuncitons.HasPriceLevelChanged(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFuncitons.HasPriceLevelChanged(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function RepriceQuotes(quotes As List(Of IQuote), Optional useQuoteDiscounts As Boolean = False, Optional updateVersionCode As Boolean = False, Optional progressIndicator As IProgressIndicator = Nothing, Optional ByRef discountsChanged As Boolean = False) As Boolean
@@ -75,7 +75,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.RepriceQuotes(quotes,useQuoteDiscounts,updateVersionCode,progressIndicator,discountsChanged)", New Object() {quotes, useQuoteDiscounts, updateVersionCode, progressIndicator, discountsChanged}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.RepriceQuotes(quotes,useQuoteDiscounts,updateVersionCode,progressIndicator,discountsChanged)", New Object() {quotes, useQuoteDiscounts, updateVersionCode, progressIndicator, discountsChanged}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function RepriceQuote(quote As IQuote, Optional useQuoteDiscounts As Boolean = False, Optional updateVersionCode As Boolean = False, Optional progressIndicator As IProgressIndicator = Nothing, Optional ByRef discountsChanged As Boolean = False) As Boolean
@@ -101,7 +101,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.RepriceQuote(quote,useQuoteDiscounts,updateVersionCode,progressIndicator,discountsChanged)", New Object() {quote, useQuoteDiscounts, updateVersionCode, progressIndicator, discountsChanged}, 43, Nothing, "quoteNumber", New Object() {quoteNumber}, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.RepriceQuote(quote,useQuoteDiscounts,updateVersionCode,progressIndicator,discountsChanged)", New Object() {quote, useQuoteDiscounts, updateVersionCode, progressIndicator, discountsChanged}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, "quoteNumber", New Object() {quoteNumber}, Nothing)
     End Function
 
     Public Function LineItemProductGroupShortDescription(detail As IDetail) As String
@@ -145,7 +145,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.LineItemProductGroupShortDescription(irDetail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.LineItemProductGroupShortDescription(irDetail)", detail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Sub RefreshCustomDrawingsForQuote(irQuote As IQuote, Optional ibForceFileUpdate As Boolean = False)
@@ -168,7 +168,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.RefreshCustomDrawingsForQuote(irQuote,ibForceFileUpdate)", New Object() {irQuote, ibForceFileUpdate}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.RefreshCustomDrawingsForQuote(irQuote,ibForceFileUpdate)", New Object() {irQuote, ibForceFileUpdate}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Function RepriceDetails(quote As IQuote, details As List(Of IDetail), lineitems As Dictionary(Of IDetail, ILineItem), useQuoteDiscounts As Boolean, updateVersionCode As Boolean, priceCustomUnits As Boolean, progressIndicator As IProgressIndicator, ByRef discountsChanged As Boolean) As Boolean
@@ -441,7 +441,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.SaveAdditionalCharges(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.SaveAdditionalCharges(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub SaveLineItemToDetail(lineitem As ILineItem, quote As IQuote)
@@ -472,7 +472,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.SaveLineItemToDetail(lineitem,quote)", New Object() {lineitem, quote}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.SaveLineItemToDetail(lineitem,quote)", New Object() {lineitem, quote}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Module

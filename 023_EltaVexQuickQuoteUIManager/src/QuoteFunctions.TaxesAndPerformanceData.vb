@@ -53,7 +53,7 @@ L0:
         ' ErrMustStop decides between retrying the failing statement with Resume and logging
         ' through ErrorIn. After logging, the routine just ends.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CustomColourCheck(quote,suppressDialog)", New Object() {quote, suppressDialog}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CustomColourCheck(quote,suppressDialog)", New Object() {quote, suppressDialog}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub CustomColourCheck(ByVal quote As IQuote)
@@ -83,7 +83,7 @@ L0:
         Exit Function
 L3:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.DetailHasBitmapImage(irDetail,isFileExt)", New Object() {irDetail, isFileExt}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.DetailHasBitmapImage(irDetail,isFileExt)", New Object() {irDetail, isFileExt}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Sub DisplayMeasurementDataImportReport(quote As IQuote, status As String, importMsg As String, validationReport As IQuoteValidationReport)
@@ -108,7 +108,7 @@ L3:
         Exit Sub
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.DisplayMeasurementDataImportReport(quote,status,importMsg,validationReport)", New Object() {quote, status, importMsg, validationReport}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.DisplayMeasurementDataImportReport(quote,status,importMsg,validationReport)", New Object() {quote, status, importMsg, validationReport}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Function CalculateTaxes(quote As IQuote) As Dictionary(Of String, Double)
@@ -242,7 +242,7 @@ L0:
         Exit Function
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetAvailabilityDate(irQuote)", irQuote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetAvailabilityDate(irQuote)", irQuote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetCustomerID(ByVal quote As IQuote) As String
@@ -258,7 +258,7 @@ L0:
         Exit Function
 L1:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetCustomerID(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetCustomerID(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetPerformanceData(ByVal detail As IDetail, ByRef performanceItems As Dictionary(Of String, String)) As Boolean
@@ -360,7 +360,7 @@ L1:
         Return bHasPerformance
 L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetPerformanceData(detail)", detail, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetPerformanceData(detail)", detail, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetPerformanceData(ByVal lineitem As ILineItem, ByRef uFactor As Double, ByRef shgc As Double,
@@ -409,7 +409,7 @@ L0:
         Return bHasPerformance
 L2:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetPerformanceData(lineitem)", lineitem, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.GetPerformanceData(lineitem)", lineitem, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function GetUIString(ByVal ieMessage As EQuoteMessages, ByVal quote As IQuote) As String

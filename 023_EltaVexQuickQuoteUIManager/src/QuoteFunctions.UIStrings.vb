@@ -991,7 +991,7 @@ ErrorHandler:
 
         ' Reached only when ErrMustStop returned False. Both arguments are passed in an Object
         ' array, and the function then leaves with Nothing.
-        ErrorIn("QuoteFunctions.GetUIString(ieMessage,ieType)", New Object() {ieMessage, ieType}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("QuoteFunctions.GetUIString(ieMessage,ieType)", New Object() {ieMessage, ieType}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         ' The error path returns Nothing, not the String.Empty set at the top, so the two
         ' failure results differ.

@@ -87,7 +87,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CheckForDiscountChange(lineItem,detail,beSilent)", New Object() {lineItem, detail, beSilent}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CheckForDiscountChange(lineItem,detail,beSilent)", New Object() {lineItem, detail, beSilent}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -110,7 +110,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CheckQuoteListForErrors(quoteList,progressIndicator,exportReport)", New Object() {quoteList, progressIndicator, exportReport}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CheckQuoteListForErrors(quoteList,progressIndicator,exportReport)", New Object() {quoteList, progressIndicator, exportReport}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -138,7 +138,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CreatePictureDXFFile(quote,detail)", New Object() {quote, detail}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CreatePictureDXFFile(quote,detail)", New Object() {quote, detail}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -341,7 +341,7 @@ L0:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CreateSubLineItems(quote,lineitems,parentLineitem,parentDetail,progressIndicator,useQuoteDiscounts)", New Object() {quote, lineitems, parentLineitem, parentDetail, progressIndicator, useQuoteDiscounts}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("QuoteFunctions.CreateSubLineItems(quote,lineitems,parentLineitem,parentDetail,progressIndicator,useQuoteDiscounts)", New Object() {quote, lineitems, parentLineitem, parentDetail, progressIndicator, useQuoteDiscounts}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>

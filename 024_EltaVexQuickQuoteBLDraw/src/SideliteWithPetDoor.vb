@@ -17,7 +17,7 @@ ErrHandler:
     ' When ErrMustStop is True, Resume re-runs the statement that raised the error instead of
     ' logging it.
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("SideliteWithPetDoor.Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("SideliteWithPetDoor.Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub ResizeSideliteWithPetDoor(DimA As Double, DimB As Double, DimC As Double, DimD As Double, DimE As Double, DimF As Double)
@@ -59,6 +59,6 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("SideliteWithPetDoor.ResizeSideliteWithPetDoor(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("SideliteWithPetDoor.ResizeSideliteWithPetDoor(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 End Class

@@ -23,7 +23,7 @@ ErrHandler:
     ' When ErrMustStop is True, Resume re-runs the statement that raised the error; otherwise the
     ' call and its arguments are logged.
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Trapezoids.Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Trapezoids.Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub ResizeInvertedTrapezoidLeft(DimA As Double, DimB As Double, DimC As Double, DimD As Double, DimE As Double, DimF As Double)
@@ -70,7 +70,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Trapezoids.ResizeInvertedTrapezoidLeft(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Trapezoids.ResizeInvertedTrapezoidLeft(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub ResizeInvertedTrapezoidRight(DimA As Double, DimB As Double, DimC As Double, DimD As Double, DimE As Double, DimF As Double)
@@ -114,7 +114,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Trapezoids.ResizeInvertedTrapezoidRight(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Trapezoids.ResizeInvertedTrapezoidRight(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub ResizeSidewaysTrapezoidLeft(DimA As Double, DimB As Double, DimC As Double, DimD As Double, DimE As Double, DimF As Double)
@@ -158,7 +158,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Trapezoids.ResizeSidewaysTrapezoidLeft(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Trapezoids.ResizeSidewaysTrapezoidLeft(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub ResizeSidewaysTrapezoidRight(DimA As Double, DimB As Double, DimC As Double, DimD As Double, DimE As Double, DimF As Double)
@@ -197,7 +197,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Trapezoids.ResizeSidewaysTrapezoidRight(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Trapezoids.ResizeSidewaysTrapezoidRight(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
   ''' <summary>
   ''' Builds a single daylight-opening entry for the current trapezoid type.
@@ -257,6 +257,6 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Trapezoids.BuildDlo(vaHorz,vaVert,vaOffset)", New Object() {vaHorz, vaVert, vaOffset}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Trapezoids.BuildDlo(vaHorz,vaVert,vaOffset)", New Object() {vaHorz, vaVert, vaOffset}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 End Class

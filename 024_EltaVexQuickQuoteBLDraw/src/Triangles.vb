@@ -21,7 +21,7 @@ Friend Class Triangles
 ErrHandler:
     ' Resume retries the failing statement when ErrMustStop is True.
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Triangles.Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Triangles.Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -65,7 +65,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Triangles.ResizeInvertedRightTriangle_Left(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Triangles.ResizeInvertedRightTriangle_Left(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -108,7 +108,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Triangles.ResizeInvertedRightTriangle_Right(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Triangles.ResizeInvertedRightTriangle_Right(DimA,DimB,DimC,DimD,DimE,DimF)", New Object() {DimA, DimB, DimC, DimD, DimE, DimF}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
   ''' <summary>
   ''' Builds one daylight-opening entry; unlike the trapezoid version, the offset lines are sorted
@@ -147,6 +147,6 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.ErrMustStop Then Resume
-    HuntERR31.ErrorIn("Triangles.BuildDlo(horz,vert,offset)", New Object() {horz, vert, offset}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.ErrorIn("Triangles.BuildDlo(horz,vert,offset)", New Object() {horz, vert, offset}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 End Class

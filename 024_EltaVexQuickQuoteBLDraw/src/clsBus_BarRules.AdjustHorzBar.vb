@@ -1039,7 +1039,7 @@ ErrHand:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
         ' If ErrorIn returns, the function falls out with Double's default result of 0, not the
         ' bar height. The edge fields may be partly updated.
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.AdjustHorzBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.AdjustHorzBar", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 End Class

@@ -828,7 +828,7 @@ ProcError:
         ' Otherwise the error is reported under this method's name. If ErrorIn returns, the
         ' function ends with the Double default of 0 instead of the X.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.AdjustVertBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.AdjustVertBar", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 #End Region
 

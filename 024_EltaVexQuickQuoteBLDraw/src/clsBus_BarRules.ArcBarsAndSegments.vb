@@ -335,7 +335,7 @@ ErrorHandler:
 			Case Else
 				' When ErrMustStop returns True, Resume runs the failing statement again.
 				If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-				HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoArcBars(aBarRadius,vPointArray,eBarType)", New Object() {barRadius, pointArray, barType}, 43, Nothing, Nothing, Nothing, Nothing)
+				HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoArcBars(aBarRadius,vPointArray,eBarType)", New Object() {barRadius, pointArray, barType}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		End Select
 
 	End Function
@@ -674,7 +674,7 @@ ErrorHandler:
 
 ErrorHandler:
 		If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-		HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoBarSegments", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoBarSegments", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		' Any error that is not retried returns -1.
 		DoBarSegments = -1
 

@@ -139,7 +139,7 @@ ProbExit:
 ErrHandler:
         ' Resume re-runs the line that failed; otherwise the error is logged and 0 is returned.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.ReturnArcDim", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.ReturnArcDim", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         ReturnArcDim = 0
         GoTo ProbExit
     End Function

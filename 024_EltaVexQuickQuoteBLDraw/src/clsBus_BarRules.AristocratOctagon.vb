@@ -544,7 +544,7 @@ LocalErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawAristocrat_Octagon", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawAristocrat_Octagon", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -49,7 +49,7 @@ ErrHandler:   'http://support.microsoft.com/kb/262556
 	If HuntERR31.HuntERR31.ErrMustStop() Then
 		Resume
 	Else
-		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BorderFrame10Lite(index)", index, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BorderFrame10Lite(index)", index, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End If
 End Sub
 
@@ -106,7 +106,7 @@ ErrHandler:   'http://support.microsoft.com/kb/262556
 	If HuntERR31.HuntERR31.ErrMustStop() Then
 		Resume
 	Else
-		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Border_Frame_3Lite", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Border_Frame_3Lite", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End If
 End Sub
 
@@ -210,7 +210,7 @@ ErrHandler:   'http://support.microsoft.com/kb/262556
 	If HuntERR31.HuntERR31.ErrMustStop() Then
 		Resume
 	Else
-		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CC2", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CC2", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End If
 End Sub
 
@@ -431,7 +431,7 @@ ErrHandler:   'http://support.microsoft.com/kb/262556
 	If HuntERR31.HuntERR31.ErrMustStop() Then
 		Resume
 	Else
-		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CC3(glass)", glass, 43, Nothing, Nothing, Nothing, Nothing)
+		Call HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CC3(glass)", glass, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End If
 End Sub
 

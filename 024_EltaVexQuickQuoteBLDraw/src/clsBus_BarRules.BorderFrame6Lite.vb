@@ -500,6 +500,6 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.Border_Frame_6Lite", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Border_Frame_6Lite", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 End Class

@@ -182,7 +182,7 @@ ERROR_LABEL:
         ' When ErrMustStop is true, Resume runs the failing statement again; otherwise the error
         ' is logged and the routine ends.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Border_Frame_6LiteCW", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Border_Frame_6LiteCW", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -232,7 +232,7 @@ ERROR_LABEL:
 
 FUNC_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterVertBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterVertBar", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         ' The result is Long, so False is returned as 0.
         BF_CenterVertBar = False
 
@@ -306,7 +306,7 @@ FUNC_ERROR:
 
 FUNC_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterHorzSeg", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterHorzSeg", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -374,7 +374,7 @@ FUNC_ERROR:
 
 FUNC_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterVertSeg", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterVertSeg", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -418,7 +418,7 @@ FUNC_ERROR:
 
 FUNC_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterHorzBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.BF_CenterHorzBar", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         BF_CenterHorzBar = False
 
     End Function
@@ -526,7 +526,7 @@ FUNC_ERROR:
 
 FUNC_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawStandardPattern", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawStandardPattern", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DrawCustomPattern(barType As String, lineItem As IBLLineItem)
@@ -614,7 +614,7 @@ FUNC_ERROR:
 
 FUNC_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawCustomPattern(barType,lineItem)", New Object() {barType, lineItem}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawCustomPattern(barType,lineItem)", New Object() {barType, lineItem}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -645,7 +645,7 @@ FUNC_ERROR:
 
 FUNC_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawCustomPatternLP16", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawCustomPatternLP16", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

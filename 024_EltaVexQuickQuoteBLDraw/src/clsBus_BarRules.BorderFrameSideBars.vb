@@ -106,7 +106,7 @@ ErrHandle:
         ' Resume re-runs the statement that raised the error. Otherwise the error is reported and
         ' the rest of the placement is skipped.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.BF_TopBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.BF_TopBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub BF_LeftBar(ByVal dlo As Integer, Optional ByVal offset As Boolean = False,
@@ -156,7 +156,7 @@ ErrHandle:
 
 ErrHandle:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.BF_LeftBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.BF_LeftBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub BF_BottomBar(ByVal dlo As Integer, Optional ByVal offset As Boolean = False,
@@ -210,7 +210,7 @@ ErrHandle:
 
 ErrHandle:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.BF_BottomBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.BF_BottomBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub BF_RightBar(ByVal dlo As Integer, Optional ByVal offset As Boolean = False,
@@ -257,7 +257,7 @@ ErrHandle:
 
 ErrHandle:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.BF_RightBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.BF_RightBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

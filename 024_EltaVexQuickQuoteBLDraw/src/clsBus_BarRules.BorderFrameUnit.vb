@@ -322,7 +322,7 @@ HandleErr:
         ' When ErrMustStop is true, Resume retries the statement that raised the error. Otherwise
         ' the error is passed to ErrorIn under this method's name and the method ends.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.Border_Frame_Unit", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Border_Frame_Unit", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

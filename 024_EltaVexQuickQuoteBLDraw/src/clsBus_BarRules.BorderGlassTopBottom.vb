@@ -147,7 +147,7 @@ ErrorHandler:
         ' Resume re-runs the statement that failed. Otherwise the error is passed to ErrorIn with
         ' this routine's name and the sub ends.
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_Top", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_Top", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 	'-------------------------------------------------------------------------------
@@ -272,7 +272,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_Bottom", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_Bottom", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 	'-------------------------------------------------------------------------------
@@ -289,7 +289,7 @@ ErrorHandler:
 
 ErrorHandler:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_6Lite_VerticalBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_6Lite_VerticalBar", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 	'-------------------------------------------------------------------------------
@@ -307,7 +307,7 @@ ErrorHandler:
 		Exit Sub
 ErrorHandler: 
         If HuntERR31.ErrMustStop Then Resume
-		HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_6Lite_HorizontalBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)		
+		HuntERR31.ErrorIn("clsBus_BarRules.Border_Glass_6Lite_HorizontalBar", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)		
 	End Sub
 
 	''' <summary>

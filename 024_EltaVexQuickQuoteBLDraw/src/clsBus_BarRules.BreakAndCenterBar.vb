@@ -213,7 +213,7 @@ ErrSection:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.BreakBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.BreakBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -402,7 +402,7 @@ ErrSection:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.CalcDiamondBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.CalcDiamondBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -557,7 +557,7 @@ ErrSection:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.CalcGothicSegments", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.CalcGothicSegments", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Function CenterBar(ByVal barIndex As Integer) As Double
@@ -672,7 +672,7 @@ ErrSection:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.CenterBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.CenterBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         ' The error path returns 0.
         CenterBar = 0
     End Function
@@ -849,7 +849,7 @@ ErrSection:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.CreateTempLines", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.CreateTempLines", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

@@ -766,7 +766,7 @@ HandleErr:
             Resume
         End If
         ' Otherwise the error is reported with barType as context, and the Sub ends.
-        EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Do_CustomGrill(barType)", barType, 43, Nothing, Nothing, Nothing, Nothing)
+        EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Do_CustomGrill(barType)", barType, EltaVex.QuickQuote.HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

@@ -60,7 +60,7 @@ Partial Friend Class clsBus_BarRules
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoDefaultBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoDefaultBars", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -81,7 +81,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Parse_Values", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Parse_Values", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Return String.Empty
     End Function
@@ -104,7 +104,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Prcorcust_Value", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Prcorcust_Value", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return 0
     End Function
 
@@ -259,7 +259,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Do_GeoTopGrid", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Do_GeoTopGrid", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -502,7 +502,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.ExtendedQuarterEllipse_OpenHub_StarburstNoHub(details)", details, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.ExtendedQuarterEllipse_OpenHub_StarburstNoHub(details)", details, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
     ''' <summary>
@@ -703,7 +703,7 @@ ErrHandler:
 
 ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Ext_Qtr_Seg_Openhub_StarburstNoHub(details)", details, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Ext_Qtr_Seg_Openhub_StarburstNoHub(details)", details, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

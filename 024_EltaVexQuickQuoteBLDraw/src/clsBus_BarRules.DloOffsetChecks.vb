@@ -178,7 +178,7 @@ ErrorHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.IS_DLO_OffsetVert", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.IS_DLO_OffsetVert", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         IS_DLO_OffsetVert = False
 
     End Function
@@ -309,7 +309,7 @@ ErrorHandler:
         End If
         ' No error can reach here after True is set, so the function returns the Boolean default
         ' of False.
-        ErrorIn("clsBus_BarRules.IS_DLO_OffsetHorz", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.IS_DLO_OffsetHorz", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 

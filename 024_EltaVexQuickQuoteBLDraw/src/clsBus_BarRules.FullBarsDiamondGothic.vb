@@ -56,7 +56,7 @@ ErrorHandler:
         ' When ErrMustStop is True, Resume retries the failing line. Otherwise the error is logged
         ' and the sub exits.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.DrawDiamond", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawDiamond", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo ExitHandler
 
 
@@ -375,7 +375,7 @@ ErrorHandler:
         ' When ErrMustStop is True, Resume retries the failing line. Otherwise the error is logged
         ' and 0 is returned, meaning no bar was created.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.DrawFullBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawFullBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         DrawFullBar = 0
         GoTo ExitHandler
 
@@ -583,7 +583,7 @@ ExitHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.DrawGothic", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawGothic", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo ExitHandler
 
     End Sub
@@ -832,7 +832,7 @@ ErrorHandler:
 ' crossing is found.
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.DrawOffsetBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawOffsetBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return -1
 
     End Function

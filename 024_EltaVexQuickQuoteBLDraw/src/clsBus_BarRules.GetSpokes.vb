@@ -809,7 +809,7 @@ ErrorHandler:
 		' records the error, and if it returns, the function returns Nothing because GetSpokes has
 		' not been assigned.
 		If ErrMustStop() Then Resume
-		ErrorIn("clsBus_BarRules.GetSpokes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("clsBus_BarRules.GetSpokes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Function
 End Class

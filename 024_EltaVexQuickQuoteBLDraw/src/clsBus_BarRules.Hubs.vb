@@ -1538,6 +1538,6 @@ ERRH:
         ' When ErrMustStop returns True, Resume retries the statement that failed. Otherwise the
         ' error is logged with the arguments and the function returns False.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.Do_Hubs(temp,barPtr,barPtr2)", New Object() {temp, barPtr, barPtr2}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Do_Hubs(temp,barPtr,barPtr2)", New Object() {temp, barPtr, barPtr2}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 End Class

@@ -298,7 +298,7 @@ Partial Friend Class clsBus_BarRules
         Exit Function
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.JoinBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.JoinBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         m_bJoinBarsFlag = False
         Return 0
     End Function
@@ -648,7 +648,7 @@ ErrorHandler:
         Exit Function
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.MirrorBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.MirrorBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return 0
     End Function
 
@@ -659,7 +659,7 @@ ErrorHandler:
         Return True
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.MsgInvalidBar", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.MsgInvalidBar", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return False
     End Function
 
@@ -719,7 +719,7 @@ ErrorHandler:
         Return -1
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.GetDloFromPoint", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.GetDloFromPoint", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return -1
 
     End Function
@@ -754,7 +754,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.SetCurrDLO", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.SetCurrDLO", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -828,7 +828,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.SetLitesHW", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.SetLitesHW", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region
@@ -869,7 +869,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.StandardBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.StandardBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

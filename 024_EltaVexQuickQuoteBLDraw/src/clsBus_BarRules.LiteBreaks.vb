@@ -943,7 +943,7 @@ err_handler:
         ' Resume runs the failing statement again when the error helper says so. Otherwise the
         ' error is reported with this routine's name and the panel index, and the sub ends.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoLiteBreaks(dloIndex)", dloIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoLiteBreaks(dloIndex)", dloIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -412,7 +412,7 @@ LocalError:
 		' When ErrMustStop is true, Resume retries the failing statement. Otherwise the error is
 		' logged and False is returned.
 		If ErrMustStop() Then Resume
-		ErrorIn("clsBus_BarRules.Do_Matched_Spokes_Hubs_Bars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("clsBus_BarRules.Do_Matched_Spokes_Hubs_Bars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		Do_Matched_Spokes_Hubs_Bars = False
 	End Function
 	''' <summary>
@@ -460,7 +460,7 @@ LocalError:
 
 LocalError:
 		If ErrMustStop() Then Resume
-		ErrorIn("clsBus_BarRules.StoreBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("clsBus_BarRules.StoreBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 	''' <summary>
 	''' Draws vertical bars from the light bottom up to the hub arcs, using the first entity of each
@@ -845,7 +845,7 @@ LocalError:
 		Exit Function
 LocalError:
 		If ErrMustStop() Then Resume
-		ErrorIn("clsBus_BarRules.Do_Matched_SV_Bars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("clsBus_BarRules.Do_Matched_SV_Bars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		Do_Matched_SV_Bars = False
 	End Function
 	''' <summary>

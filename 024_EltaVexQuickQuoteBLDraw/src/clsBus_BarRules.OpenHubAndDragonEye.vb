@@ -92,7 +92,7 @@ ErrHandler:
     ' its arguments are reported.
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Draw_OpenHub_RadialBars(radialBarCount,leftHanding,primaryRad_Start_Y,primaryRadialBar,baseSpokeBar)",
-                      New Object() {radialBarCount, leftHanding, primaryRad_Start_Y, primaryRadialBar, baseSpokeBar}, 43, Nothing, Nothing, Nothing, Nothing)
+                      New Object() {radialBarCount, leftHanding, primaryRad_Start_Y, primaryRadialBar, baseSpokeBar}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub Draw_OpenHub_Spokebars(ByVal dloTopArc As DxfArc, ByVal spokeBarCount As Integer, ByVal primaryRadialBar As DxfArc, ByVal leftHanding As Boolean,
@@ -196,7 +196,7 @@ ErrHandler:
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Draw_OpenHub_Spokebars(dloTopArc,spokeBarCount,primaryRadialBar,leftHanding,baseIntersect,litesW_Max,baseSpokeBar,spokebarVertXpos)",
-                      New Object() {dloTopArc, spokeBarCount, primaryRadialBar, leftHanding, baseIntersect, litesW_Max, baseSpokeBar, spokebarVertXpos}, 43, Nothing, Nothing, Nothing, Nothing)
+                      New Object() {dloTopArc, spokeBarCount, primaryRadialBar, leftHanding, baseIntersect, litesW_Max, baseSpokeBar, spokebarVertXpos}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Private Sub Draw_DragonEye(ByVal totalSpokes As Integer)
@@ -323,6 +323,6 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Draw_DragonEye(totalSpokes)", totalSpokes, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Draw_DragonEye(totalSpokes)", totalSpokes, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 End Class

@@ -1498,7 +1498,7 @@ ErrorHandler:
         ' If ErrMustStop is True, Resume retries the failing statement. Otherwise the error is
         ' reported under STR_ProcName and the method ends.
         If ErrMustStop() Then Resume
-        ErrorIn(STR_ProcName, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(STR_ProcName, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #End Region

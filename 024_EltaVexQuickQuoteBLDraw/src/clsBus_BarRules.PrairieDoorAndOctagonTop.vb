@@ -424,7 +424,7 @@ Partial Friend Class clsBus_BarRules
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.DrawPrairie_DHHS", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawPrairie_DHHS", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -643,7 +643,7 @@ Partial Friend Class clsBus_BarRules
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.DrawPrairie_RDoor", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawPrairie_RDoor", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -904,7 +904,7 @@ Partial Friend Class clsBus_BarRules
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.DrawPrairie_OctagonTop", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawPrairie_OctagonTop", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -143,7 +143,7 @@ PROC_ERR:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.DrawUserRadius", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawUserRadius", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -253,7 +253,7 @@ PROC_ERR:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.DrawRadius", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawRadius", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 End Class

@@ -592,7 +592,7 @@ ErrHandler:
         End If
         ' This is reached when ErrMustStop is False. The sub then ends, so glass areas after
         ' the failing one get no bars.
-        ErrorIn("clsBus_BarRules.DrawRadiusAristocrat", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawRadiusAristocrat", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

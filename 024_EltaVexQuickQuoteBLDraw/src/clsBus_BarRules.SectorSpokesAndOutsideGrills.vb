@@ -208,7 +208,7 @@ ErrHandler:
            If ErrMustStop() Then
                Resume
            End If
-           ErrorIn("clsBus_BarRules.GetSectSpokes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+           ErrorIn("clsBus_BarRules.GetSectSpokes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
            Return Nothing
 
        End Function
@@ -492,7 +492,7 @@ ErrHandler:
            If ErrMustStop() Then
                Resume
            End If
-           ErrorIn("clsBus_BarRules.Draw_OS_Grill", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+           ErrorIn("clsBus_BarRules.Draw_OS_Grill", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
            Draw_OS_Grill = False
 
        End Function
@@ -664,7 +664,7 @@ ErrHandler:
            If ErrMustStop() Then
                Resume
            End If
-           ErrorIn("clsBus_BarRules.Draw_OSSect_Grill", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+           ErrorIn("clsBus_BarRules.Draw_OSSect_Grill", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
            Draw_OSSect_Grill = False
 
        End Function
@@ -780,7 +780,7 @@ ErrHandler:
            If ErrMustStop() Then
                Resume
            End If
-           ErrorIn("clsBus_BarRules.Draw_SpecialOutSideSectGrillForSummitLP08", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+           ErrorIn("clsBus_BarRules.Draw_SpecialOutSideSectGrillForSummitLP08", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
            Draw_SpecialOutSideSectGrillForSummitLP08 = False
 
        End Function

@@ -284,7 +284,7 @@ ErrorHandler:
         ' Resume retries the statement that failed. Otherwise the error is logged and the function
         ' returns False.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.DoSectorVerticalBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DoSectorVerticalBars", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         DoSectorVerticalBars = False
         Exit Function
     End Function
@@ -551,7 +551,7 @@ ErrorHandler:
         ' Resume retries the statement that failed. Otherwise the error is logged and the function
         ' returns False.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.Do_SectSpokes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Do_SectSpokes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         Return False
     End Function
 

@@ -187,7 +187,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.Draw_SpeciaPrairieGrids", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Draw_SpeciaPrairieGrids", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -816,7 +816,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.Ext_Seg_Grills", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Ext_Seg_Grills", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -1065,7 +1065,7 @@ ErrHandler:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.Seg_Grills", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Seg_Grills", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 

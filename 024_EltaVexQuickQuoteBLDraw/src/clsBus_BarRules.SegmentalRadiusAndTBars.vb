@@ -131,7 +131,7 @@ SkipStdMath:
 
 ERROR_DloWiderThanTall:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DloWiderThanTall(dloIndex)", dloIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DloWiderThanTall(dloIndex)", dloIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Function DrawTBars(ByVal dlo As Integer, ByVal offset As Boolean) As Integer
@@ -187,7 +187,7 @@ ERROR_DloWiderThanTall:
         Exit Function
 ERROR_DrawTBars:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawTBars(dlo,offset)", New Object() {dlo, offset}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DrawTBars(dlo,offset)", New Object() {dlo, offset}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         DrawTBars = 0
     End Function
 
@@ -223,7 +223,7 @@ ERROR_DrawTBars:
         Exit Sub
 ERROR_DoMultLitetypes_In_1DLO:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoMultLitetypes_In_1DLO(litetypes,dlotoDraw)", New Object() {litetypes, dlotoDraw}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.DoMultLitetypes_In_1DLO(litetypes,dlotoDraw)", New Object() {litetypes, dlotoDraw}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub LH_LW_Setup(ByVal liteDetails() As String, ByVal liteTypes As Integer, ByVal dloToDraw As Integer)
@@ -276,7 +276,7 @@ ERROR_DoMultLitetypes_In_1DLO:
         Exit Sub
 ERROR_LH_LW_Setup:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.LH_LW_Setup(liteDetails,liteTypes,dlotoDraw)", New Object() {liteDetails, liteTypes, dloToDraw}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.LH_LW_Setup(liteDetails,liteTypes,dlotoDraw)", New Object() {liteDetails, liteTypes, dloToDraw}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

@@ -501,7 +501,7 @@ axErrorHandler:
         ' When ErrMustStop is true, Resume retries the failing statement. Otherwise the error is
         ' logged and the sub ends, and bars already created are not removed here.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.DrawSeries", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawSeries", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -587,7 +587,7 @@ axErrorHandler:
 
 axErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.ExistingBarPoint", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.ExistingBarPoint", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -609,7 +609,7 @@ axErrorHandler:
 axErrorHandler:
         Const cProcAlias As String = "clsBus_BarRules.FillDLOArray"
         If ErrMustStop() Then Resume
-        ErrorIn(cProcAlias, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cProcAlias, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         FillDLOArray = {}
     End Function
 
@@ -684,7 +684,7 @@ axErrorHandler:
 axErrorHandler:
         Const cProcAlias As String = "clsBus_BarRules.GetDLOLine"
         If ErrMustStop() Then Resume
-        ErrorIn(cProcAlias, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn(cProcAlias, Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GetDLOLine = -1
     End Function
 

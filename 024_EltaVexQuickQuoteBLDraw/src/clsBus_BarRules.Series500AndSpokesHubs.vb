@@ -233,7 +233,7 @@ Error_Renamed:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.DrawSeries_500", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.DrawSeries_500", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -301,7 +301,7 @@ Error_Renamed:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.Get_BarsPnts", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Get_BarsPnts", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -321,7 +321,7 @@ Error_Renamed:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.MirrorArc", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.MirrorArc", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -497,7 +497,7 @@ Error_Renamed:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.Do_Spokes_Hubs", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Do_Spokes_Hubs", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         ' After a reported error the function returns False.
         Do_Spokes_Hubs = False
@@ -746,7 +746,7 @@ Error_Renamed:
         If ErrMustStop() Then
             Resume
         End If
-        ErrorIn("clsBus_BarRules.Ext_Seg_SunGrills", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Ext_Seg_SunGrills", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Return False
 

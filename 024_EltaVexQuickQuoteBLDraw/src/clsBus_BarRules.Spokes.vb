@@ -1361,7 +1361,7 @@ ErrHandler:
 
         ' Otherwise the error is logged under this procedure's name and the function returns
         ' False. Bars created before the error are not removed.
-        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Do_Spokes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call EltaVex.QuickQuote.HuntERR31.HuntERR31.ErrorIn("clsBus_BarRules.Do_Spokes", Nothing, EltaVex.QuickQuote.HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Do_Spokes = False
 

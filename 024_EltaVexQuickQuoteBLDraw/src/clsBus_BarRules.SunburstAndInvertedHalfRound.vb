@@ -240,7 +240,7 @@ Err_:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.ErrorIn("clsBus_BarRules.Draw_SunburstEXArcs", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("clsBus_BarRules.Draw_SunburstEXArcs", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -649,7 +649,7 @@ Err_:
         If HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.ErrorIn("clsBus_BarRules.DrawInvertedHalfRoundBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("clsBus_BarRules.DrawInvertedHalfRoundBars", Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

@@ -976,7 +976,7 @@ ErrorHandler:
         ' ErrMustStop decides between retrying the failing statement and reporting the error.
         ' After a report the method ends, and no more bars are drawn.
         If ErrMustStop() Then Resume
-        ErrorIn("clsBus_BarRules.Do_Top_Half", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsBus_BarRules.Do_Top_Half", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

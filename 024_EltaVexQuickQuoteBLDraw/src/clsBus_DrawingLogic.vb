@@ -164,7 +164,7 @@ Done:
 
 [Catch]:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn("IBLBusDrawingLogic_SetDrawingFolders(" & msSignature & ")", asDrawings, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn("IBLBusDrawingLogic_SetDrawingFolders(" & msSignature & ")", asDrawings, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo Done
 
     End Sub
@@ -914,7 +914,7 @@ Done:
 
 [Catch]:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn(msMod & "(" & msSig & ")", New Object() {filepath, scale}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(msMod & "(" & msSig & ")", New Object() {filepath, scale}, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo Done
 
     End Function
@@ -1381,7 +1381,7 @@ ErrHnd:
 
         End Select
 
-        HuntERR31.ErrorIn(msMod & "(" & msSig & ")", New Object() {sKey, enumControl, enumBarWork}, 43, Nothing,
+        HuntERR31.ErrorIn(msMod & "(" & msSig & ")", New Object() {sKey, enumControl, enumBarWork}, HuntERR31.EA_DEFAULT, Nothing,
                           "enumControl,m_sFileName,sTmpFileName,tmpFilePath,g_sTempDir,g_ExportDXF,g_bShowSectional,g_WinType,g_DLOCount,g_bBarWork",
                           New Object() {enumControl, m_sFileName, sTmpFileName, tmpFilePath, g_sTempDir, g_ExportDXF, g_bShowSectional, g_WinType, g_DLOCount, g_bBarWork}, Nothing)
         Exit Function
@@ -1413,7 +1413,7 @@ Done:
 
 [Catch]:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn(msMod, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(msMod, Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo Done
 
     End Sub
@@ -1431,7 +1431,7 @@ Done:
 
 [Catch]:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn(msMod, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(msMod, Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo Done
 
     End Sub
@@ -1454,7 +1454,7 @@ Done:
 
 [Catch]:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn(msMod, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(msMod, Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo Done
     End Sub
 
@@ -1897,7 +1897,7 @@ Done:
 
 [Catch]:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn(msMod, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(msMod, Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         ' Any error here is logged and returns Nothing, the same result as an unsupported
         ' window type. Callers cannot tell the two apart.
@@ -2004,7 +2004,7 @@ Done:
 ErrHnd:
 
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn(sPROCEDURE, Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(sPROCEDURE, Nothing, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         GoTo Done
     End Function
 
@@ -2168,7 +2168,7 @@ ErrHnd:
 
 [Catch]:
         If HuntERR31.ErrMustStop Then Resume
-        HuntERR31.ErrorIn(msMod & "(" & msSig & ")", dxfPath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.ErrorIn(msMod & "(" & msSig & ")", dxfPath, HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 End Class

@@ -186,7 +186,7 @@ ERROR_HANDLER:
                               SmrWA, SmrWB, SmrWC, SmrWD, SmrHA, SmrHB, SmrHC, SmrHD,
                               Handing1, Handing2, Handing3, Handing4, Handing5, Handing6, Handing7, Handing8, ExtTrim, MetaFile, Qty,
                               vRadius, item1, vItem2, vItem3, bItem4, vItem5},
-                43, Nothing, Nothing, Nothing, Nothing)
+                EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

@@ -82,7 +82,7 @@ TrapLoopEnd:
 
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
-		ErrorIn("clsDat_TGDocs.BarExists", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("clsDat_TGDocs.BarExists", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Public ReadOnly Property BarSelected() As Boolean
@@ -106,7 +106,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
 			If ErrMustStop() Then Resume
-			ErrorIn("clsDat_TGDocs.BarsSelectedArray", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+			ErrorIn("clsDat_TGDocs.BarsSelectedArray", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 		End Get
 	End Property
 
@@ -180,7 +180,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateArc(startX,startY,endX,endY,radius)", _
-			New Object() {startX, startY, endX, endY, radius}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {startX, startY, endX, endY, radius}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Function CreateArcFrom2PointsAndCP(startX As Double, startY As Double, _
@@ -231,7 +231,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateArc(startX,startY,endX,endY,centerX,centerY)", _
-			New Object() {startX, startY, endX, endY, centerX, centerY}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {startX, startY, endX, endY, centerX, centerY}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Function CreateArcFrom3Points(startX As Double, startY As Double, _
@@ -284,7 +284,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateArcFrom3Points(startX,startY,endX,endY,centerX,centerY)", _
-			New Object() {startX, startY, endX, endY, centerX, centerY}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {startX, startY, endX, endY, centerX, centerY}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Function CreateArc(sPx As Double, sPy As Double, ePx As Double, ePy As Double, _
@@ -348,7 +348,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateArc(dSPx,dSPy,dEPx,dEPy,dArcRadius,bFlagType,bCreateHandle,bUseUpperCP)", _
-			New Object() {sPx, sPy, ePx, ePy, arcRadius, flagType, createHandle, useUpperCp}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {sPx, sPy, ePx, ePy, arcRadius, flagType, createHandle, useUpperCp}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	''' Entry point called from frames to create each of the bar solids one at a time.
@@ -365,7 +365,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateBarsHVA(dP1x,dP1y,dP2x,dP2y,dP3x,dP3y,dP4x,dP4y,eBarType)", _
-			New Object() {dP1x, dP1y, dP2x, dP2y, dP3x, dP3y, dP4x, dP4y, eBarType}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {dP1x, dP1y, dP2x, dP2y, dP3x, dP3y, dP4x, dP4y, eBarType}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Function CreateBarsHVA(ByVal dP1x As Double, ByVal dP1y As Double, ByVal dP2x As Double, ByVal dP2y As Double, _
@@ -418,7 +418,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateBarsHVA(dP1x,dP1y,dP2x,dP2y,dP3x,dP3y,dP4x,dP4y,eBarType,layerName)", _
-			New Object() {dP1x, dP1y, dP2x, dP2y, dP3x, dP3y, dP4x, dP4y, eBarType, layerName}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {dP1x, dP1y, dP2x, dP2y, dP3x, dP3y, dP4x, dP4y, eBarType, layerName}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 
@@ -478,7 +478,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateCircle(dCPx,dCPy,dRadius,bFlag)", _
-			New Object() {cPx, cPy, radius, flag}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {cPx, cPy, radius, flag}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 
@@ -551,7 +551,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.SaveBarPartnership(entity1,entity2)", _
-			New Object() {entity1, entity2}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {entity1, entity2}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 
@@ -633,7 +633,7 @@ ERROR_HANDLER:
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
 		ErrorIn("clsDat_TGDocs.CreateEllipse(dCPx,dCPy,xRad,yRad,dSA,dEA)", _
-			New Object() {cPx, cPy, xRad, yRad, startAngle, endAngle}, 43, Nothing, Nothing, Nothing, Nothing)
+			New Object() {cPx, cPy, xRad, yRad, startAngle, endAngle}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Function
 
 	Private Sub RemoveBarIndexes(ByVal lst As List(Of DxfEntity))
@@ -643,7 +643,7 @@ ERROR_HANDLER:
 
 ERROR_HANDLER:
 		If ErrMustStop() Then Resume
-		ErrorIn("clsDat_TGDocs.RemoveBarIndexes(lst)", lst, 43, Nothing, Nothing, Nothing, Nothing)
+		ErrorIn("clsDat_TGDocs.RemoveBarIndexes(lst)", lst, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 	End Sub
 
 End Class

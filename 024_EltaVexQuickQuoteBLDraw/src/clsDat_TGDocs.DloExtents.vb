@@ -633,7 +633,7 @@ Partial Friend Class clsDat_TGDocs
 
 errHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsDat_TGDocs.GetDloExtents(dloIndex,arcBoth,arcTop,arcBottom,arcLeft,arcRight,angle,angleBoth,angleLeft,angleRight,elliptical,lightTop,lightBottom,lightLeft,lightRight,arc1StartX,arc1StartY,arc1EndX,arc1EndY,arc2StartX,arc2StartY,arc2EndX,arc2EndY)", New Object() {dloIndex, arcBoth, arcTop, arcBottom, arcLeft, arcRight, angle, angleBoth, angleLeft, angleRight, elliptical, lightTop, lightBottom, lightLeft, lightRight, arc1StartX, arc1StartY, arc1EndX, arc1EndY, arc2StartX, arc2StartY, arc2EndX, arc2EndY}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsDat_TGDocs.GetDloExtents(dloIndex,arcBoth,arcTop,arcBottom,arcLeft,arcRight,angle,angleBoth,angleLeft,angleRight,elliptical,lightTop,lightBottom,lightLeft,lightRight,arc1StartX,arc1StartY,arc1EndX,arc1EndY,arc2StartX,arc2StartY,arc2EndX,arc2EndY)", New Object() {dloIndex, arcBoth, arcTop, arcBottom, arcLeft, arcRight, angle, angleBoth, angleLeft, angleRight, elliptical, lightTop, lightBottom, lightLeft, lightRight, arc1StartX, arc1StartY, arc1EndX, arc1EndY, arc2StartX, arc2StartY, arc2EndX, arc2EndY}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 #End Region
 

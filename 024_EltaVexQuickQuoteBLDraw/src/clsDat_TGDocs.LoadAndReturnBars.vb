@@ -152,7 +152,7 @@ Partial Friend Class clsDat_TGDocs
 ProcError:
         ' When ErrMustStop is true, Resume runs the failing statement again.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.LoadBarInfo(nBarIndex)", New Object() {nBarIndex}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.LoadBarInfo(nBarIndex)", New Object() {nBarIndex}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -316,7 +316,7 @@ next_loop:
         Exit Function
 ProcError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.LoadSelectedBars", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.LoadSelectedBars", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -473,7 +473,7 @@ ProcError:
         Exit Function
 ProcError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ProcessDLO", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ProcessDLO", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -494,7 +494,7 @@ ProcError:
         Exit Sub
 ProcError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.Remove(key)", key, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.Remove(key)", key, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Overloads Sub Remove(ByVal index As Integer)
@@ -508,7 +508,7 @@ ProcError:
         Exit Sub
 ProcError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.Remove(index)", index, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.Remove(index)", index, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Function ReturnBarArray(ByVal nBarIndex As Integer, ByVal nBarType As Integer) As Integer()
@@ -549,7 +549,7 @@ ProcError:
         Exit Function
 ProcError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ReturnBarArray(nBarIndex,nBarType)", New Object() {nBarIndex, nBarType}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ReturnBarArray(nBarIndex,nBarType)", New Object() {nBarIndex, nBarType}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -596,7 +596,7 @@ ProcError:
         Exit Function
 ProcError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ReturnBarType(nBarIndex)", New Object() {nBarIndex}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ReturnBarType(nBarIndex)", New Object() {nBarIndex}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -651,7 +651,7 @@ ProcError:
         Exit Function
 ProcError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ReturnBarTypes(nBarType)", New Object() {nBarType}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ReturnBarTypes(nBarType)", New Object() {nBarType}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

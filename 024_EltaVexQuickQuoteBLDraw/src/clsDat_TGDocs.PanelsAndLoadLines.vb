@@ -171,7 +171,7 @@ derp:
         End If
         HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.DrawVerticalPanels(dloLayer,dloBottom,dloTop,layerToDrawOn,unitTypeToSkip)",
                                     New Object() {dloCollection, dloBottom, dloTop, layerToDrawOn, unitTypeToSkip},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Sub DrawLRArcs(entIndex As Int32, x1 As Double, x2 As Double, y1 As Double, y2 As Double, layer As String, ByRef arcRadius As Double, originalArcIndex As Int32)
@@ -233,7 +233,7 @@ derp:
         End If
         HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.DrawLRArcs(entIndex,x1,x2,y1,y2,layer,arcRadius)",
                                     New Object() {entIndex, x1, x2, y1, y2, layer, arcRadius},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -293,7 +293,7 @@ derp:
         End If
         HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.DrawLRLines(nEntIndex,dX1,dX2,dY1,dY2,sLayer)",
                                     New Object() {nEntIndex, x1, x2, y1, y2, sLayer},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Private Function ValidDims(objTest As IBLLineItem) As Boolean
@@ -328,7 +328,7 @@ derp:
         End If
         HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.ValidDims(objTest)",
                                     New Object() {objTest},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -447,7 +447,7 @@ derp:
         End If
         HuntERR31.HuntERR31.ErrorIn("clsDat_TGDocs.Load_Lines(vDLO,vZero)",
                                     New Object() {vDLO, vZero},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 

@@ -536,7 +536,7 @@ Partial Friend Class clsDat_TGDocs
 ErrorHandler:
         ' Resume runs the failing statement again. Otherwise the error is passed to ErrorIn.
         If ErrMustStop() Then Resume
-        ErrorIn("clsDat_TGDocs.Do_Rails(vRailInfo)", railInfo, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsDat_TGDocs.Do_Rails(vRailInfo)", railInfo, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -664,7 +664,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsDat_TGDocs.SetupParentAndVirtualDlos", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsDat_TGDocs.SetupParentAndVirtualDlos", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -687,7 +687,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsDat_TGDocs.OrderXAndYValues(vLayer)", vLayer, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsDat_TGDocs.OrderXAndYValues(vLayer)", vLayer, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -719,7 +719,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsDat_TGDocs.FindBottomDistance(vOther,dDLOBottom)", New Object() {vZero, dDLOBottom}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsDat_TGDocs.FindBottomDistance(vOther,dDLOBottom)", New Object() {vZero, dDLOBottom}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Private Sub ModifyZeroConnectingLines(ByVal vZero() As modTGLineUtils.TempEntityInfo, _
@@ -762,7 +762,7 @@ ErrorHandler:
 ErrorHandler:
         If ErrMustStop() Then Resume
         ErrorIn("clsDat_TGDocs.ModifyZeroConnectingLines(vZero,dTargetMeasurement,dBottomAdd)", _
-                New Object() {vZero, dTargetMeasurement, dBottomAdd}, 43, Nothing, Nothing, Nothing, Nothing)
+                New Object() {vZero, dTargetMeasurement, dBottomAdd}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -787,7 +787,7 @@ ErrorHandler:
 
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsDat_TGDocs.FindBottomOfLayer(vLayer)", vLayer, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsDat_TGDocs.FindBottomOfLayer(vLayer)", vLayer, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -815,7 +815,7 @@ ErrorHandler:
 ' If ErrorIn returns, the function returns its default of 0.
 ErrorHandler:
         If ErrMustStop() Then Resume
-        ErrorIn("clsDat_TGDocs.FindTopOfLayer(vLayer)", vLayer, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("clsDat_TGDocs.FindTopOfLayer(vLayer)", vLayer, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 End Class

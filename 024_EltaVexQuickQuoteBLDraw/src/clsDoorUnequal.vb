@@ -41,7 +41,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("clsDoorUnequal.clsBase_Window_Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("clsDoorUnequal.clsBase_Window_Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub 'Resize
 
   Private Sub DXF_Anc_Ref_3W(ByVal llcX As Double, ByVal llcY As Double, ByVal urcX As Double, ByVal urcY As Double, ByVal DimA As Double, ByVal DimB As Double, ByVal DimC As Double, ByVal DimD As Double, ByVal DimE As Double, ByVal DimF As Double, ByVal idDxfPanelWidth As Double, ByRef Anc() As Anchor, ByRef VertAnc() As Integer, ByRef HorzAnc() As Integer)
@@ -135,7 +135,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("clsDoorUnequal.DXF_Anc_Ref_3W(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,VertAnc,HorzAnc)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, VertAnc, HorzAnc}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("clsDoorUnequal.DXF_Anc_Ref_3W(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,VertAnc,HorzAnc)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, VertAnc, HorzAnc}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub 'DXF_Anc_Ref_3W
 
   Private Sub DXF_Anc_Ref_4W(ByVal llcX As Double, ByVal llcY As Double, ByVal urcX As Double, ByVal urcY As Double, ByVal DimA As Double, ByVal DimB As Double, ByVal DimC As Double, ByVal DimD As Double, ByVal DimE As Double, ByVal DimF As Double, ByVal idDxfPanelWidth As Double, ByRef Anc() As Anchor, ByRef VertAnc() As Integer, ByRef HorzAnc() As Integer)
@@ -275,7 +275,7 @@ ErrorHandler:
     If ErrMustStop() Then
       Resume
     End If
-    ErrorIn("clsDoorUnequal.DXF_Anc_Ref_4W(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,VertAnc,HorzAnc)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, VertAnc, HorzAnc}, 43, Nothing, Nothing, Nothing, Nothing)
+    ErrorIn("clsDoorUnequal.DXF_Anc_Ref_4W(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,VertAnc,HorzAnc)", New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, VertAnc, HorzAnc}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub 'DXF_Anc_Ref_4W
 
 End Class '[clsDoorUnequal]

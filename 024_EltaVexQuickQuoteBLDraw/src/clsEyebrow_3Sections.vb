@@ -40,7 +40,7 @@ ErrorHandler:
         End If
         Dim sPrefix As String = "clsSec3_Win." & "clsBase_Window_Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)"
         ' The call's argument values are passed to ErrorIn along with the method name.
-        Call HuntERR31.HuntERR31.ErrorIn(sPrefix, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn(sPrefix, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -137,7 +137,7 @@ ErrorHandler:
             Resume
         End If
         Dim sPrefix As String = "clsSec3_Win." & "DXF_Anc_Ref(llcX,llcY,urcX,urcY,DimA,DimB,DimC)"
-        Call HuntERR31.HuntERR31.ErrorIn(sPrefix, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC}, 43, Nothing, Nothing, Nothing, Nothing)
+        Call HuntERR31.HuntERR31.ErrorIn(sPrefix, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -54,7 +54,7 @@ ProcError:
 
 		sModule = "clsSec3_Win.Resize(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE,DimF,DimV)"
 
-		Call ErrorIn(sModule, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn(sModule, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE, DimF, DimV}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 
@@ -187,7 +187,7 @@ ProcError:
 
 		sModule = "clsSec3_Win.DXF_Anc_Ref(llcX,llcY,urcX,urcY,DimA,DimB,DimC,DimD,DimE)"
 
-		Call ErrorIn(sModule, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE}, 43, Nothing, Nothing, Nothing, Nothing)
+		Call ErrorIn(sModule, New Object() {llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, DimE}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
 	End Sub
 

@@ -883,7 +883,7 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipseIndex)", ellipseIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipseIndex)", ellipseIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -910,7 +910,7 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipse)", ellipse, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipse)", ellipse, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Return majorAxis
 
@@ -937,7 +937,7 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipseIndex)", ellipseIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipseIndex)", ellipseIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -965,7 +965,7 @@ PROC_ERR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipse)", ellipse, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn(kmsModuleName & "GetEllipseMinorAxis(ellipse)", ellipse, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         Return minorAxis
     End Function

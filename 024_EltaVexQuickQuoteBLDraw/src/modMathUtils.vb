@@ -124,7 +124,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.ArcCoord(arc,angle)", New Object() {arc, angle}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.ArcCoord(arc,angle)", New Object() {arc, angle}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ' ********************************************************************************************
@@ -155,7 +155,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.ArcCoord(centerX,centerY,radius,angle)", New Object() {centerX, centerY, radius, angle}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.ArcCoord(centerX,centerY,radius,angle)", New Object() {centerX, centerY, radius, angle}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     '------------------------------------------------------------------------------
@@ -461,7 +461,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.ArcYPoint(arc,dX,bReturnHighPnt,dOtherPnt)", New Object() {arc, dX, bReturnHighPnt, dOtherPnt}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.ArcYPoint(arc,dX,bReturnHighPnt,dOtherPnt)", New Object() {arc, dX, bReturnHighPnt, dOtherPnt}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     '------------------------------------------------------------------------------
@@ -1319,7 +1319,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseCoord(ellipse,angle)", New Object() {ellipse, angle}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseCoord(ellipse,angle)", New Object() {ellipse, angle}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function EllipseCoord(ByVal centerX As Double, ByVal centerY As Double, ByVal xAxisLength As Double, _
@@ -1344,7 +1344,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseCoord(centerX,centerY,xAxisLength,yAxisLength,angle)", New Object() {centerX, centerY, xAxisLength, yAxisLength, angle}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseCoord(centerX,centerY,xAxisLength,yAxisLength,angle)", New Object() {centerX, centerY, xAxisLength, yAxisLength, angle}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function EllipseHighPoint(ByVal nEntIndex As Integer) As Double
@@ -1441,7 +1441,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseX(ellipseIndex)", ellipseIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseX(ellipseIndex)", ellipseIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function StartEllipseX(ByVal ellipse As WW.Cad.Model.Entities.DxfEllipse) As Double
@@ -1460,7 +1460,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseX(ellipse)", ellipse, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseX(ellipse)", ellipse, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function EndEllipseX(ByVal ellipseIndex As Integer) As Double
@@ -1485,7 +1485,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseX(ellipseIndex)", ellipseIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseX(ellipseIndex)", ellipseIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function EndEllipseX(ByVal ellipse As WW.Cad.Model.Entities.DxfEllipse) As Double
@@ -1505,7 +1505,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseX(ellipse)", ellipse, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseX(ellipse)", ellipse, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function StartEllipseY(ByVal ellipseIndex As Integer) As Double
@@ -1530,7 +1530,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseY(ellipseIndex)", ellipseIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseY(ellipseIndex)", ellipseIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function StartEllipseY(ByVal ellipse As WW.Cad.Model.Entities.DxfEllipse) As Double
@@ -1549,7 +1549,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseY(ellipse)", ellipse, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.StartEllipseY(ellipse)", ellipse, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Public Function EndEllipseY(ByVal ellipseIndex As Integer) As Double
         On Error GoTo ROUTINE_ERROR
@@ -1573,7 +1573,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseY(ellipseIndex)", ellipseIndex, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseY(ellipseIndex)", ellipseIndex, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function EndEllipseY(ByVal ellipse As WW.Cad.Model.Entities.DxfEllipse) As Double
@@ -1592,7 +1592,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseY(ellipse)", ellipse, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EndEllipseY(ellipse)", ellipse, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function EllipseYPoint(ByVal nEntIndex As Integer, ByVal dX As Double, Optional ByVal bReturnHigh As Boolean = True, _
@@ -1728,7 +1728,7 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseXPointEx(centerX,centerY,xRadius,yRadius,dY,bReturnHigh,dOtherPnt)", New Object() {centerX, centerY, xRadius, yRadius, dY, bReturnHigh, dOtherPnt}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseXPointEx(centerX,centerY,xRadius,yRadius,dY,bReturnHigh,dOtherPnt)", New Object() {centerX, centerY, xRadius, yRadius, dY, bReturnHigh, dOtherPnt}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function EllipseYPointEx(ByVal centerX As Double, ByVal centerY As Double, _
@@ -1772,6 +1772,6 @@ ROUTINE_ERROR:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseYPointEx(centerX,centerY,xRadius,yRadius,dX,bReturnHigh,dOtherPnt)", New Object() {centerX, centerY, xRadius, yRadius, dX, bReturnHigh, dOtherPnt}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modMathUtils.EllipseYPointEx(centerX,centerY,xRadius,yRadius,dX,bReturnHigh,dOtherPnt)", New Object() {centerX, centerY, xRadius, yRadius, dX, bReturnHigh, dOtherPnt}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 End Module

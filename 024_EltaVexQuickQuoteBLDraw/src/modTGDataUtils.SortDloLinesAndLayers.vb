@@ -65,7 +65,7 @@ Partial Module modTGDataUtils
 HandleError:
         ' When ErrMustStop is True, Resume retries the statement that failed.
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_3W(avHorz,avVert)", New Object() {avHorz, avVert}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_3W(avHorz,avVert)", New Object() {avHorz, avVert}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub 'BuildDLO_3W
 
     Private Sub BuildDLO_3W_FixedWindowW_HalfRndTransom(ByVal avHorz() As Integer, ByVal avVert() As Integer, ByVal avArc() As Integer)
@@ -109,7 +109,7 @@ HandleError:
         Exit Sub
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_3W_FixedWindowW_HalfRndTransom(avHorz,avVert,avArc)", New Object() {avHorz, avVert, avArc}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_3W_FixedWindowW_HalfRndTransom(avHorz,avVert,avArc)", New Object() {avHorz, avVert, avArc}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub 'BuildDLO_3W_FixedWindowW_HalfRndTransom
 
     Private Sub BuildDLO_4W(ByVal avHorz() As Integer, ByVal avVert() As Integer)
@@ -150,7 +150,7 @@ HandleError:
         Exit Sub
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_4W(avHorz,avVert)", New Object() {avHorz, avVert}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_4W(avHorz,avVert)", New Object() {avHorz, avVert}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub 'BuildDLO_4W
 
     Private Sub BuildDLO_CWPentagon(ByVal aTmpArc() As Integer, ByVal aTmpHorz() As Integer, ByVal aTmpVert() As Integer, ByVal aTmpAngle() As Integer)
@@ -913,7 +913,7 @@ HandleError:
         Exit Sub
 HandleError:
         If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_Rectangular(aTmpHorz,aTmpVert)", New Object() {aTmpHorz, aTmpVert}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modTGDataUtils.BuildDLO_Rectangular(aTmpHorz,aTmpVert)", New Object() {aTmpHorz, aTmpVert}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub 'BuildDLO_Rectangular
 
 End Module

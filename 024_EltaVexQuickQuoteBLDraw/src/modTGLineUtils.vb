@@ -175,7 +175,7 @@ ER:
         ' ErrMustStop decides whether to retry the failing statement with Resume; otherwise the
         ' error goes to ErrorIn.
         If ErrMustStop() Then Resume
-        ErrorIn("modTGLineUtils.FindEntityWithEntityToConnectTo_X_Y", , 43)
+        ErrorIn("modTGLineUtils.FindEntityWithEntityToConnectTo_X_Y", , EA_DEFAULT)
     End Function
 
     Private Sub ProcessEntityAdd(ByVal processedEntityIndexes As List(Of Integer), ByVal topEntityIndex As Integer, ByVal bottomEntityIndex As Integer, ByVal leftEntityIndex As Integer, ByVal rightEntityIndex As Integer)
@@ -504,7 +504,7 @@ NextSet:
 
 ER:
         If ErrMustStop() Then Resume
-        ErrorIn("modTGLineUtils.SortAllLinesAndPointers", , 43)
+        ErrorIn("modTGLineUtils.SortAllLinesAndPointers", , EA_DEFAULT)
 
     End Function
 

@@ -218,7 +218,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.FindClosestOutsideLine(dAxisVal,eLineType,dAxisVal2,oLineEntity,dTOL,bReturnHigh,bReturnY)", New Object() {dAxisVal, eLineType, dAxisVal2, oLineEntity, dTOL, bReturnHigh, bReturnY}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.FindClosestOutsideLine(dAxisVal,eLineType,dAxisVal2,oLineEntity,dTOL,bReturnHigh,bReturnY)", New Object() {dAxisVal, eLineType, dAxisVal2, oLineEntity, dTOL, bReturnHigh, bReturnY}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -331,7 +331,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.AdjustLineToArc(oldArcEntity,newArcEntity,oldLineEntity,x1,y1,x2,y2)", New Object() {oldArcEntity, newArcEntity, oldLineEntity, x1, y1, x2, y2}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.AdjustLineToArc(oldArcEntity,newArcEntity,oldLineEntity,x1,y1,x2,y2)", New Object() {oldArcEntity, newArcEntity, oldLineEntity, x1, y1, x2, y2}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     ''' <summary>
@@ -509,7 +509,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.ResizeEllipse(oEntity,wAnchor,VertAnc,HorzAnc,vaOuterArcInfo,bUseOffset)", New Object() {oEntity, wAnchor, VertAnc, HorzAnc, vaOuterArcInfo, bUseOffset}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.ResizeEllipse(oEntity,wAnchor,VertAnc,HorzAnc,vaOuterArcInfo,bUseOffset)", New Object() {oEntity, wAnchor, VertAnc, HorzAnc, vaOuterArcInfo, bUseOffset}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
     ''' <summary>
     ''' Returns the ellipse whose computed end points fit the given bounds, or Nothing. With
@@ -603,7 +603,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.FindOutsideEllipse(dLowX,dHighX,nEntIndex,dLowY,dHighY,bBaseOnX,bExactMatch)", New Object() {dLowX, dHighX, nEntIndex, dLowY, dHighY, bBaseOnX, bExactMatch}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.FindOutsideEllipse(dLowX,dHighX,nEntIndex,dLowY,dHighY,bBaseOnX,bExactMatch)", New Object() {dLowX, dHighX, nEntIndex, dLowY, dHighY, bBaseOnX, bExactMatch}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         ' After an error, the best ellipse found so far is returned, or Nothing.
         Return oEllipse
     End Function
@@ -667,7 +667,7 @@ ErrHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.AdjustLineToEllipse(oOldEllipseEntity,oNewEllipseEntity,oOldLineEntity,dX1,dY1,dX2,dY2)", New Object() {oOldEllipseEntity, oNewEllipseEntity, oOldLineEntity, dX1, dY1, dX2, dY2}, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.AdjustLineToEllipse(oOldEllipseEntity,oNewEllipseEntity,oOldLineEntity,dX1,dY1,dX2,dY2)", New Object() {oOldEllipseEntity, oNewEllipseEntity, oOldLineEntity, dX1, dY1, dX2, dY2}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 

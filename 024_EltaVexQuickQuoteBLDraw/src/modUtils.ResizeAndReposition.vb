@@ -147,7 +147,7 @@ cleanup:
         ' If ErrMustStop is true, Resume retries the failing line. Otherwise the error is logged
         ' and the function still returns 1.
         If ErrMustStop() Then Resume
-        ErrorIn("modUtils.ResizeAll]", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("modUtils.ResizeAll]", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         ResizeAll = 1
     End Function
 
@@ -274,7 +274,7 @@ cleanup:
 
 WhoaNelly:
         If ErrMustStop() Then Resume
-        ErrorIn("modUtils.RepositionX(VertAnc,wAnchor,dX,bUseOffset)", New Object() {VertAnc, wAnchor, dX, bUseOffset}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("modUtils.RepositionX(VertAnc,wAnchor,dX,bUseOffset)", New Object() {VertAnc, wAnchor, dX, bUseOffset}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 
@@ -360,7 +360,7 @@ WhoaNelly:
 
 WhoaNelly:
         If ErrMustStop() Then Resume
-        ErrorIn("modUtils.RepositionX(HorzAnc,wAnchor,dY,bUseOffset)", New Object() {HorzAnc, wAnchor, dY, bUseOffset}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("modUtils.RepositionX(HorzAnc,wAnchor,dY,bUseOffset)", New Object() {HorzAnc, wAnchor, dY, bUseOffset}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     ''' <summary>
@@ -591,7 +591,7 @@ WhoaNelly:
 
 WhoaNelly:
         If ErrMustStop() Then Resume
-        ErrorIn("modUtils.ResizeArc(oEntity,wAnchor,VertAnc,HorzAnc,vaOuterArcInfo,bUseOffset)", New Object() {oEntity, wAnchor, VertAnc, HorzAnc, vaOuterArcInfo, bUseOffset}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("modUtils.ResizeArc(oEntity,wAnchor,VertAnc,HorzAnc,vaOuterArcInfo,bUseOffset)", New Object() {oEntity, wAnchor, VertAnc, HorzAnc, vaOuterArcInfo, bUseOffset}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 

@@ -240,7 +240,7 @@ ProcErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.ResizeLine]", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.ResizeLine]", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -369,7 +369,7 @@ ProcErr:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.RecalculateAngles", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.RecalculateAngles", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -451,7 +451,7 @@ ProcErr:
         End If
         HuntERR31.HuntERR31.ErrorIn("modUtils.ResizeCircle(oEntity,wAnchor,VertAnc,HorzAnc,vaOuterArcInfo,bUseOffset)",
                                     New Object() {oEntity, wAnchor, VertAnc, HorzAnc, vaOuterArcInfo, bUseOffset},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
 
@@ -574,7 +574,7 @@ ProcErr:
         End If
         HuntERR31.HuntERR31.ErrorIn("modUtils.FindOutsideCircle(oCircleEntity,nEntIndex)",
                                     New Object() {oCircleEntity, nEntIndex},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -817,7 +817,7 @@ ProcErr:
         End If
         HuntERR31.HuntERR31.ErrorIn("modUtils.FindOutsideLine(dAxisVal,eLineType,dAxisVal2,oLineEntity,dTOL,bReturnHigh,bReturnY)",
                                     New Object() {dAxisVal, eLineType, dAxisVal2, oLineEntity, dTOL, bReturnHigh, bReturnY},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 
@@ -983,7 +983,7 @@ ProcErr:
         End If
         HuntERR31.HuntERR31.ErrorIn("modUtils.FindOutsideLineInBounds(dAxisVal,eLineType,dLowerBound,dUpperBound,dAxisVal2,oLineEntity,dTOL,bReturnHigh,bReturnY)",
                                     New Object() {dAxisVal, eLineType, dLowerBound, dUpperBound, dAxisVal2, oLineEntity, dTOL, bReturnHigh, bReturnY},
-                                    43, Nothing, Nothing, Nothing, Nothing)
+                                    HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Function
 

@@ -447,7 +447,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.RemoveHandings(model)", model, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.RemoveHandings(model)", model, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Sub ResizeByAnchorPoints(
@@ -629,7 +629,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("modUtils.ResizeByAnchorPoints(wAnchor,vaArcInfo)",
-                                    New Object() {wAnchor, vaArcInfo}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {wAnchor, vaArcInfo}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
     Public Function FindLongestOffsetLine(
@@ -692,7 +692,7 @@ ErrorHandler:
         End If
         HuntERR31.HuntERR31.ErrorIn(
             "modUtils.FindLongestOffsetLine(dLowerBoundX,dLowerBoundY,dUpperBoundX,dUpperBoundY)",
-            New Object() {dLowerBoundX, dLowerBoundY, dUpperBoundX, dUpperBoundY}, 43, Nothing, Nothing, Nothing, Nothing)
+            New Object() {dLowerBoundX, dLowerBoundY, dUpperBoundX, dUpperBoundY}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 
@@ -733,7 +733,7 @@ ErrorHandler:
             Resume
         End If
         HuntERR31.HuntERR31.ErrorIn("modUtils.IsPathSamePath(isPath1,isPath2)",
-                                    New Object() {isPath1, isPath2}, 43, Nothing, Nothing, Nothing, Nothing)
+                                    New Object() {isPath1, isPath2}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function IsCatalogFolder(ByVal sPath As String) As Boolean
@@ -757,7 +757,7 @@ ErrorHandler:
         If HuntERR31.HuntERR31.ErrMustStop() Then
             Resume
         End If
-        HuntERR31.HuntERR31.ErrorIn("modUtils.IsCatalogFolder(sPath)", sPath, 43, Nothing, Nothing, Nothing, Nothing)
+        HuntERR31.HuntERR31.ErrorIn("modUtils.IsCatalogFolder(sPath)", sPath, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Function IsValidArray(ByVal vtmpArray() As Integer) As Boolean

@@ -160,7 +160,7 @@ Namespace Core
             Exit Sub
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop Then Stop : Resume
-            HuntERR31.HuntERR31.ErrorIn("DiscountList.Copy(discountDictionary)", discountDictionary, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("DiscountList.Copy(discountDictionary)", discountDictionary, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         End Sub
 
@@ -184,7 +184,7 @@ ErrorHandler:
             Exit Sub
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop Then Stop : Resume
-            HuntERR31.HuntERR31.ErrorIn("DiscountList.Copy(discounts)", discounts, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("DiscountList.Copy(discounts)", discounts, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         End Sub
 
@@ -212,7 +212,7 @@ ErrorHandler:
 
 ErrorHandler:
             If HuntERR31.HuntERR31.ErrMustStop Then Stop : Resume
-            HuntERR31.HuntERR31.ErrorIn("DiscountList.ContainsDiscounts()", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            HuntERR31.HuntERR31.ErrorIn("DiscountList.ContainsDiscounts()", Nothing, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
         End Function
 

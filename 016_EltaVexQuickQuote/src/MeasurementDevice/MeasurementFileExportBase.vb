@@ -33,7 +33,7 @@ Public MustInherit Class MeasurementFileExportBase
     Exit Function
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FileExportBase.GetExporter(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FileExportBase.GetExporter(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 #End Region

@@ -43,7 +43,7 @@ Public MustInherit Class MeasurementFileImportBase
     Exit Function
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FileImportBase.GetImporter(quote,filepath)", New Object() {quote, filepath}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FileImportBase.GetImporter(quote,filepath)", New Object() {quote, filepath}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -74,7 +74,7 @@ ErrHandler:
     Exit Function
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FileImportBase.GetImporter(quote,xmlDoc)", New Object() {quote, xmlDoc}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FileImportBase.GetImporter(quote,xmlDoc)", New Object() {quote, xmlDoc}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 #End Region

@@ -34,7 +34,7 @@ Friend NotInheritable Class MeasurementXmlFunctions
     Exit Function
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.FindXmlNode(parentNode,nodeName)", New Object() {parentNode, nodeName}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.FindXmlNode(parentNode,nodeName)", New Object() {parentNode, nodeName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
   ''' <summary>
@@ -48,7 +48,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNode(xmlDoc,parentNode,nodeName,nodeValue)", New Object() {xmlDoc, parentNode, nodeName, nodeValue}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNode(xmlDoc,parentNode,nodeName,nodeValue)", New Object() {xmlDoc, parentNode, nodeName, nodeValue}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -76,7 +76,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNode(xmlDoc,parentNode,nodeName,nodeValue,indentLevel)", New Object() {xmlDoc, parentNode, nodeName, nodeValue, indentLevel}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNode(xmlDoc,parentNode,nodeName,nodeValue,indentLevel)", New Object() {xmlDoc, parentNode, nodeName, nodeValue, indentLevel}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -97,7 +97,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.RemoveNode(parentNode,nodeName)", New Object() {parentNode, nodeName}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.RemoveNode(parentNode,nodeName)", New Object() {parentNode, nodeName}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -111,7 +111,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name)", New Object() {xmlDoc, parentNode, values, name}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name)", New Object() {xmlDoc, parentNode, values, name}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Shared Sub SetTextNodeFromDictionary(ByVal xmlDoc As XmlDocument, ByVal parentNode As XmlNode, ByVal values As Dictionary(Of String, String), ByVal name As String, ByVal indentLevel As Integer)
@@ -122,7 +122,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name,indentLevel)", New Object() {xmlDoc, parentNode, values, name, indentLevel}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name,indentLevel)", New Object() {xmlDoc, parentNode, values, name, indentLevel}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   Public Shared Sub SetTextNodeFromDictionary(ByVal xmlDoc As XmlDocument, ByVal parentNode As XmlNode, ByVal values As Dictionary(Of String, String), ByVal name As String, ByVal defaultValue As String)
@@ -133,7 +133,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name,defaultValue)", New Object() {xmlDoc, parentNode, values, name, defaultValue}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name,defaultValue)", New Object() {xmlDoc, parentNode, values, name, defaultValue}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
   ''' <summary>
@@ -155,7 +155,7 @@ ErrHandler:
     Exit Sub
 ErrHandler:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name,defaultValue,indentLevel)", New Object() {xmlDoc, parentNode, values, name, defaultValue, indentLevel}, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("MeasurementXmlFunctions.SetTextNodeFromDictionary(xmlDoc,parentNode,values,name,defaultValue,indentLevel)", New Object() {xmlDoc, parentNode, values, name, defaultValue, indentLevel}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Sub
 
 End Class

@@ -33,7 +33,7 @@ Public NotInheritable Class DoorCodeFunctionsEltaVex
 errHnd:
         ' When ErrMustStop is true, Resume re-runs the statement that failed.
         If ErrMustStop() Then Resume
-        ErrorIn("DoorCodeFunctionsEltaVex.AssembleDoorCode(floor,room,roomNumber,doorType,doorNumber,doorSide)", New Object() {floor, room, roomNumber, doorType, doorNumber, doorSide}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("DoorCodeFunctionsEltaVex.AssembleDoorCode(floor,room,roomNumber,doorType,doorNumber,doorSide)", New Object() {floor, room, roomNumber, doorType, doorNumber, doorSide}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Shared Function DoorTypeIsBifoldDoor(ByVal doorCode As String) As Boolean
@@ -153,7 +153,7 @@ errHnd:
         Return "DoorDwgMeasure.pci"
 errHnd:
         If ErrMustStop() Then Resume
-        ErrorIn("DoorCodeFunctionsEltaVex.GetDoorTypePCI(doorCode)", doorCode, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("DoorCodeFunctionsEltaVex.GetDoorTypePCI(doorCode)", doorCode, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #End Region
@@ -175,7 +175,7 @@ errHnd:
             Return m_doorNumberCodes
 errHnd:
             If ErrMustStop() Then Resume
-            ErrorIn("DoorCodeFunctionsEltaVex.DoorNumberCodes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("DoorCodeFunctionsEltaVex.DoorNumberCodes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -191,7 +191,7 @@ errHnd:
             Return m_doorSideCodes
 errHnd:
             If ErrMustStop() Then Resume
-            ErrorIn("DoorCodeFunctionsEltaVex.DoorSideCodes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("DoorCodeFunctionsEltaVex.DoorSideCodes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -207,7 +207,7 @@ errHnd:
             Return m_doorTypeCodes
 errHnd:
             If ErrMustStop() Then Resume
-            ErrorIn("DoorCodeFunctionsEltaVex.DoorTypeCodes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("DoorCodeFunctionsEltaVex.DoorTypeCodes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -223,7 +223,7 @@ errHnd:
             Return m_floorCodes
 errHnd:
             If ErrMustStop() Then Resume
-            ErrorIn("DoorCodeFunctionsEltaVex.FloorCodes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("DoorCodeFunctionsEltaVex.FloorCodes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -239,7 +239,7 @@ errHnd:
             Return m_roomCodes
 errHnd:
             If ErrMustStop() Then Resume
-            ErrorIn("DoorCodeFunctionsEltaVex.RoomCodes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("DoorCodeFunctionsEltaVex.RoomCodes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -255,7 +255,7 @@ errHnd:
             Return m_roomNumberCodes
 errHnd:
             If ErrMustStop() Then Resume
-            ErrorIn("DoorCodeFunctionsEltaVex.RoomNumberCodes", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+            ErrorIn("DoorCodeFunctionsEltaVex.RoomNumberCodes", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
         End Get
     End Property
 
@@ -371,7 +371,7 @@ errHnd:
 
 errHnd:
         If ErrMustStop() Then Resume
-        ErrorIn("DoorCodeFunctionsEltaVex.InitializeDoorPartCollections", Nothing, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("DoorCodeFunctionsEltaVex.InitializeDoorPartCollections", Nothing, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 #Region " Door Code Validation"
@@ -423,7 +423,7 @@ errHnd:
 
 errHnd:
         If ErrMustStop() Then Resume
-        ErrorIn("DoorCodeFunctionsEltaVex.IsDoorCodeValid(doorCode)", doorCode, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("DoorCodeFunctionsEltaVex.IsDoorCodeValid(doorCode)", doorCode, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 #End Region

@@ -107,7 +107,7 @@ Public Class FileExportEltaVex
 errHnd:
 
         If ErrMustStop() Then Resume
-        ErrorIn("FileExportEltaVex.GetMeasurementData(quote,author)", New Object() {quote, author}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FileExportEltaVex.GetMeasurementData(quote,author)", New Object() {quote, author}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
 End Class

@@ -46,7 +46,7 @@ Friend Class FileImportEltaVex
 
 errHnd:
         If ErrMustStop() Then Resume
-        ErrorIn("FileImportEltaVex.IsValidForQuote(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FileImportEltaVex.IsValidForQuote(quote)", quote, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
 
     Public Overrides Sub UpdateDetailsFromData(ByVal quote As IQuote, ByVal progressForm As IProgressIndicator, ByVal measuredDoorCodes As System.Collections.Generic.List(Of String), ByVal notMeasuredDoorCodes As System.Collections.Generic.List(Of String))
@@ -112,7 +112,7 @@ errHnd:
 errHnd:
         If ErrMustStop() Then Resume
         If Not progressForm Is Nothing Then progressForm.Close()
-        ErrorIn("FileImportEltaVex.UpdateDetailsFromData(quote,progressForm,measuredDoorCodes,notMeasuredDoorCodes)", New Object() {quote, progressForm, measuredDoorCodes, notMeasuredDoorCodes}, 43, Nothing, Nothing, Nothing, Nothing)
+        ErrorIn("FileImportEltaVex.UpdateDetailsFromData(quote,progressForm,measuredDoorCodes,notMeasuredDoorCodes)", New Object() {quote, progressForm, measuredDoorCodes, notMeasuredDoorCodes}, EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Sub
 
 End Class

@@ -48,7 +48,7 @@ Namespace MeasurementDevice.HiMarkDevice
 
 ErrorHandler:
       If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-      HuntERR31.HuntERR31.ErrorIn("FileImportHiMark.IsValidForQuote(quote)", quote, 43, Nothing, Nothing, Nothing, Nothing)
+      HuntERR31.HuntERR31.ErrorIn("FileImportHiMark.IsValidForQuote(quote)", quote, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
     End Function
     Public Overrides Sub UpdateDetailsFromData(ByVal quote As IQuote, ByVal progressForm As IProgressIndicator, ByVal measuredDoorCodes As List(Of String), ByVal notMeasuredDoorCodes As List(Of String))
 
@@ -139,7 +139,7 @@ ErrorHandler:
       If progressForm IsNot Nothing Then
         progressForm.Close()
       End If
-      HuntERR31.HuntERR31.ErrorIn("FileImportHiMark.UpdateDetailsFromData(quote,progressForm,measuredDoorCodes,notMeasuredDoorCodes)", New Object() {quote, progressForm, measuredDoorCodes, notMeasuredDoorCodes}, 43, Nothing, Nothing, Nothing, Nothing)
+      HuntERR31.HuntERR31.ErrorIn("FileImportHiMark.UpdateDetailsFromData(quote,progressForm,measuredDoorCodes,notMeasuredDoorCodes)", New Object() {quote, progressForm, measuredDoorCodes, notMeasuredDoorCodes}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
     End Sub
   End Class
