@@ -84,8 +84,8 @@ Partial Friend Class FQuote
                         ' no project.
                         ResetQuoteProject()
                         If commercialProjectWindow.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                            m_quote.Project = CStr(commercialProjectWindow.Project.ProjectTitle)
-                            m_quote.QuoteProject.ProjectId = CStr(commercialProjectWindow.Project.ProjectId)
+                            m_quote.Project = commercialProjectWindow.Project.ProjectTitle
+                            m_quote.QuoteProject.ProjectId = commercialProjectWindow.Project.ProjectId
                             m_quote.QuoteProject.ProjectGuid = Guid.Parse(commercialProjectWindow.Project.Guid)
                             ' When CustNum equals CurrentCustomerNumber.SALES, ignoring case, the
                             ' end customer comes from the chosen project; otherwise it stays the

@@ -177,7 +177,7 @@ Partial Class FQuote
         Catch ex As Exception
             ' The error is logged and a message is shown. It is not rethrown, so the caller
             ' continues with a partly refreshed screen.
-            m_logger.ErrorException("FQuote.RefreshScreen(), Quote Number is " & If(m_quote Is Nothing, String.Empty, CStr(m_quote.QuoteNumber)), ex)
+            m_logger.ErrorException("FQuote.RefreshScreen(), Quote Number is " & If(m_quote Is Nothing, String.Empty, m_quote.QuoteNumber), ex)
             MessageBox.Show("Quick Quote having difficulty to open the Quote, please contact Quick Quote support",
                             Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try

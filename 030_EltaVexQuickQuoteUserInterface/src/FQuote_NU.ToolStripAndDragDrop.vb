@@ -53,7 +53,7 @@ Partial Friend Class FQuote_NU
                     With New CustomControls.TaskDialog.TaskDialog
                         .WindowTitle = My.Application.Info.ProductName
                         .MainInstruction = My.Resources.I18nFQuote.PartNumbersNotFound & vbCrLf & partNumbersNotFound
-                        .MainIcon = CType(CustomControls.TaskDialog.TaskDialogIcon.Warning, CustomControls.TaskDialog.TaskDialogIcon)
+                        .MainIcon = CustomControls.TaskDialog.TaskDialogIcon.Warning
                         .UseCommandLinks = True
                         .Buttons = New CustomControls.TaskDialog.TaskDialogButton() _
                                     {New CustomControls.TaskDialog.TaskDialogButton(6, _
