@@ -22,8 +22,7 @@ Public Class CommercialAgreemetApiClient
     Try
       Dim response As Response = m_RESTRequestHandler.MakeRequest(url, HttpRequestMethodType.Get, Nothing)
       Dim js As New JavaScriptSerializer()
-      Dim commercialWarrantyAgreement As CommercialAgreementData = js.Deserialize(Of CommercialAgreementData)(response.ResponseString)
-      Return commercialWarrantyAgreement
+      Return js.Deserialize(Of CommercialAgreementData)(response.ResponseString)
     Catch ex As Exception
       m_logger.Info("Request : " & url)
       m_logger.ErrorException(My.Resources.I18nFQuoteSetupConstructionType.UnExpectedErrorAgreementGet, ex)

@@ -103,8 +103,7 @@ Public Class ContactConfiguration
     ''' </summary>
     Private Function GetPlants(jsonString As String) As List(Of Plants)
         Dim jsSerializer As JavaScriptSerializer = New JavaScriptSerializer()
-        Dim Plants As List(Of Plants) = jsSerializer.Deserialize(Of List(Of Plants))(jsonString)
-        Return Plants
+        Return jsSerializer.Deserialize(Of List(Of Plants))(jsonString)
     End Function
 
     Private Function LocalJsonString() As String

@@ -20,8 +20,7 @@ Public Class DealerAgreementApiClient
     Try
       Dim response As Response = m_RESTRequestHandler.MakeRequest(url, HttpRequestMethodType.Get, Nothing)
       Dim js As New System.Web.Script.Serialization.JavaScriptSerializer()
-      Dim DealerStaffAgreement As DealerAgreementData = JsonDeserialize(Of DealerAgreementData)(response.ResponseString)
-      Return DealerStaffAgreement
+      Return JsonDeserialize(Of DealerAgreementData)(response.ResponseString)
     Catch ex As Exception
       m_logger.Info("Request : " & url)
       If ex.Message.Contains(ErrorResponse.NotFound) Then

@@ -111,8 +111,7 @@ Public Class FOptions
     Private Shared Function GetInitialPanelName() As String
         ' The section, key and default must match the values FormClosed writes, or the dialog will
         ' not reopen on the last category.
-        Dim initialPanelName As String = MyQuickQuoteContainerProperty.QQContainer.Settings.ReadProgramSetting("SessionState", "Options.LastOptionsCategoryName", "LicenseOptionsPanel").ToString
-        Return initialPanelName
+        Return MyQuickQuoteContainerProperty.QQContainer.Settings.ReadProgramSetting("SessionState", "Options.LastOptionsCategoryName", "LicenseOptionsPanel").ToString
     End Function
 
     Private Sub FOptions_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed

@@ -8,8 +8,7 @@ Public Class OrderBusiness
     End Sub
     Public Function CreateOrderRequest(ByRef orderApprovalRequest As OrderApprovalRequest) As OrderApprovalResponse
 
-        Dim response = m_OrderAPIClient.CreateOrderApprovalRequest(orderApprovalRequest)
-        Return response
+        Return m_OrderAPIClient.CreateOrderApprovalRequest(orderApprovalRequest)
 
     End Function
 End Class

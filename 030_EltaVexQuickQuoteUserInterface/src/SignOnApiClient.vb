@@ -18,8 +18,7 @@ Public Class SignOnApiClient
     Try
       Dim response As Response = m_RESTRequestHandler.MakeRequest(url, HttpRequestMethodType.Get, Nothing)
       Dim js As New JavaScriptSerializer()
-      Dim SignOnCommercialAgreement As SignOnAgreement = js.Deserialize(Of SignOnAgreement)(response.ResponseString)
-      Return SignOnCommercialAgreement
+      Return js.Deserialize(Of SignOnAgreement)(response.ResponseString)
     Catch ex As Exception
       m_logger.Info("Request : " & url)
       m_logger.ErrorException(My.Resources.I18nFQuoteSetupConstructionType.UnExpectedErrorAgreementSigning, ex)
