@@ -638,15 +638,15 @@ ErrorHandler:
             If uxDataGridView.Rows.Count > 0 Then
                 ' Convert requires a construction type on every row; the building type is not
                 ' checked here.
-                Dim cooper As Boolean = True
+                Dim bOkToConvert As Boolean = True
                 For Each dgvrow As DataGridViewRow In uxDataGridView.Rows
                     Dim md = DirectCast(dgvrow.Tag, MyConversionData)
                     If md.ConstructionType = ConstructionTypes.None Then
-                        cooper = False
+                        bOkToConvert = False
                         Exit For
                     End If
                 Next
-                uxConvertButton.Enabled = cooper
+                uxConvertButton.Enabled = bOkToConvert
             Else
                 uxConvertButton.Enabled = False
             End If

@@ -215,10 +215,10 @@ ErrorHandler:
 
 		On Error GoTo ErrorHandler
 
-		Dim catalogncf As String
+		Dim sFilename As String
 		Dim hasItems As Integer = 0
 
-		catalogncf = String.Empty
+		sFilename = String.Empty
 
 		' Hidden first, so the menu stays hidden when there is no readme or an error occurs.
 		uxHelpReleaseNotesMenuItem.Visible = False
@@ -226,13 +226,13 @@ ErrorHandler:
 
 		'' Populate the quick quote release notes if there are any.
 		hasItems = 0
-		catalogncf = GetReadmeFile(m_catalog)
-		If Not String.IsNullOrEmpty(catalogncf) Then
+		sFilename = GetReadmeFile(m_catalog)
+		If Not String.IsNullOrEmpty(sFilename) Then
 			uxHelpReleaseNotesMenuItem.DropDownItems.Clear()
 			With uxHelpReleaseNotesMenuItem.DropDownItems.Add(
 				String.Format(My.Resources.I18nFItemMull.ReleaseNotesVersion, m_catalog.CatalogConfig.CatalogName, m_catalog.Version))
 				' The click handler reads the readme value from Tag.
-				.Tag = catalogncf
+				.Tag = sFilename
 				AddHandler .Click, AddressOf OnHelpReleaseNotesClick
 			End With
 			uxHelpReleaseNotesMenuItem.Visible = True

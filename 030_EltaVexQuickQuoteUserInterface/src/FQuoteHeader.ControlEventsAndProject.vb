@@ -43,16 +43,16 @@ ErrorHandler:
         ' Static flag guards against re-entry: writing Checked on both boxes below raises
         ' CheckedChanged on the other box, and this flag makes that nested call do nothing. It
         ' is shared by both boxes because one handler serves both.
-        Static runNum As Boolean = False
+        Static inHandler As Boolean = False
 
         If Not m_loading Then
-            If runNum = False Then
-                runNum = True
+            If inHandler = False Then
+                inHandler = True
                 m_infoChanged = True
                 m_shipToSameAsSold = CType(sender, CheckBox).Checked
 
                 If m_shipToSameAsSold Then
-                    Dim dozero As Boolean = True
+                    Dim reallyDoIt As Boolean = True
                     ' The replace prompt is shown only when a ship-to name is already entered.
                     ' With an empty name, ship-to data is copied without asking.
                     If Not String.IsNullOrEmpty(uxShipToNameComboBox.Text) Then
@@ -62,11 +62,11 @@ ErrorHandler:
                                                           False,
                                                           My.Resources.I18nFQuoteHeader.ReplaceShipToInformation) Then
 
-                            dozero = False
+                            reallyDoIt = False
                         End If
                     End If
 
-                    If dozero Then
+                    If reallyDoIt Then
                         EnableShipToControls(False)
                         SetShipToData()
                     Else
@@ -81,7 +81,7 @@ ErrorHandler:
                 ' prompt unticks the box the user just ticked.
                 uxUseSoldToForShipToCheckBox1.Checked = m_shipToSameAsSold
                 uxUseSoldToForShipToCheckBox2.Checked = m_shipToSameAsSold
-                runNum = False
+                inHandler = False
             End If
         End If
 
@@ -91,7 +91,7 @@ ErrorHandler:
         If HuntERR31.ErrMustStop Then
             Resume
         End If
-        runNum = False
+        inHandler = False
         Const cProcName As String = "FQuoteHeader.OnUseSoldToForShipToCheckBoxCheckedChanged(sender,e)"
         HuntERR31.ErrorIn(cProcName, New Object() {sender, e}, EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
         HandleError(True, Nothing)

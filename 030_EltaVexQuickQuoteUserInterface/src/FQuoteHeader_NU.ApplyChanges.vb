@@ -561,26 +561,26 @@ ErrorHandler:
             ' Settings whose catalog is not found, or with no valid versions at all, keep their
             ' price version unchanged.
             If lcCatalog IsNot Nothing Then
-                Dim cars As List(Of IPriceVersion) = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(endCustomerIdToUse, loQuoteSetting.Entity, True)
+                Dim prices As List(Of IPriceVersion) = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(endCustomerIdToUse, loQuoteSetting.Entity, True)
 
-                If cars.Count = 0 Then cars = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(endCustomerIdToUse, "*", True)
+                If prices.Count = 0 Then prices = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(endCustomerIdToUse, "*", True)
 
-                If cars.Count = 0 Then
+                If prices.Count = 0 Then
                     Dim liChargeCustNum As String = lcCatalog.GetChargeCustForCustNo(endCustomerIdToUse, loQuoteSetting.Entity)
-                    cars = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(liChargeCustNum, loQuoteSetting.Entity, True)
-                    If cars.Count = 0 Then cars = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(liChargeCustNum, "*", True)
+                    prices = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(liChargeCustNum, loQuoteSetting.Entity, True)
+                    If prices.Count = 0 Then prices = lcCatalog.PriceVersions.GetValidPriceVersionsByCustomerAndEntity(liChargeCustNum, "*", True)
                 End If
 
                 Dim lbcurrentVersion As IPriceVersion = Nothing
-                If cars.Count > 0 Then
-                    For Each lcPriceVersion As IPriceVersion In cars
+                If prices.Count > 0 Then
+                    For Each lcPriceVersion As IPriceVersion In prices
                         If String.Equals(lcPriceVersion.VersionCode, loQuoteSetting.PriceVersion, StringComparison.OrdinalIgnoreCase) Then
                             lbcurrentVersion = lcPriceVersion
                             Exit For
                         End If
                     Next
                     If lbcurrentVersion Is Nothing Then
-                        lbcurrentVersion = cars(0)
+                        lbcurrentVersion = prices(0)
                         endCustomerIdChanged = True
                         loQuoteSetting.PriceVersion = lbcurrentVersion.VersionCode
                     End If

@@ -151,7 +151,7 @@ ErrorHandler:
         'However if the same user re-enters the autofactory, by selecting the CI010 screen instead of the CI002, it changes the Specialty back to Commercial Swing Door. This is by design so that the same Construction type is there as long as the project is a "Commercial" type anything else changes it to "Specialty".   So the work around for this would be to choose the CI002 screen instead of the CI010 screen when going into the Autofactory to see and or make changes.
         '
         '1/11/08 - Since the From Orders->Replacement functionality also uses this function, the fix is also applied here, so that Replacement Quotes do not create a new project type of Specialty.
-        Dim quips As IQuoteCollection = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Quotes
+        Dim quotes As IQuoteCollection = MyQuickQuoteContainerProperty.QQContainer.OrderEngine.Quotes
         Me.Cursor = Cursors.WaitCursor
         Me.Enabled = False
         ' Set first so that every exit except the successful end leaves the result as Cancel. A
@@ -173,7 +173,7 @@ ErrorHandler:
 
         ' The new quote starts with Undefined construction and building types. The real values are
         ' set from the old quote further down.
-        Dim irQuote As IQuote = quips.Add(Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, OrderEngine.ConstructionTypes.Undefined, OrderEngine.BuildingTypes.Undefined, _
+        Dim irQuote As IQuote = quotes.Add(Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, OrderEngine.ConstructionTypes.Undefined, OrderEngine.BuildingTypes.Undefined, _
                             Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _
                             Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _
                             Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _
@@ -185,7 +185,7 @@ ErrorHandler:
         ' Paired with UnlockQuote after the final save, or in the handler on error, under the same
         ' user name.
         Dim isLocked As Boolean = False
-        quips.LockQuote(irQuote.QuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
+        quotes.LockQuote(irQuote.QuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
         isLocked = True
         ' Set as soon as the quote exists, so the property is already filled if a later step
         ' raises an error.
@@ -437,7 +437,7 @@ ErrorHandler:
         irQuote.Save()
         ' This is the extra step counted in the progress Maximum.
         prg.Value += 1
-        quips.UnlockQuote(irQuote.QuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
+        quotes.UnlockQuote(irQuote.QuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
         isLocked = False
 
         TaskDialog.Show(String.Format(My.Resources.I18nFSaveAs.YourNewQuoteNumberIs_0_, m_newQuoteNumber), MsgBoxStyle.Information, My.Resources.I18nFSaveAs.NewQuoteNumber)
@@ -456,7 +456,7 @@ ErrorHandler:
         ' Cancel from the start of the handler.
         If isLocked Then
             isLocked = False
-            quips.UnlockQuote(m_newQuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
+            quotes.UnlockQuote(m_newQuoteNumber, MyQuickQuoteContainerProperty.QQContainer.Settings.UserName)
         End If
         Me.Enabled = True
         Me.Cursor = Cursors.Default

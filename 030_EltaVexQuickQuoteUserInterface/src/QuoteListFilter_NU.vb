@@ -198,8 +198,8 @@ ErrHandler:
     Public Sub SaveFilter()
         On Error GoTo ErrHandler
 
-        Dim rCatalischkItem As CatalogListInfo = Nothing
-        If uxCatalogComboBox.SelectedItem IsNot Nothing Then rCatalischkItem = CType(uxCatalogComboBox.SelectedItem, CatalogListInfo)
+        Dim rCatalogItem As CatalogListInfo = Nothing
+        If uxCatalogComboBox.SelectedItem IsNot Nothing Then rCatalogItem = CType(uxCatalogComboBox.SelectedItem, CatalogListInfo)
 
         If Not String.IsNullOrEmpty(mrSettings.CurrentFilter) Then
             With mrSettings.Filters(mrSettings.CurrentFilter)
@@ -207,7 +207,7 @@ ErrHandler:
                 ' text. Any other text is taken to come from a selected catalog entry, and that
                 ' entry's catalog ID is stored.
                 If Not String.Equals(uxCatalogComboBox.Text, My.Resources.I18nQuoteListFilter.All, StringComparison.OrdinalIgnoreCase) Then
-                    .CatalogID = rCatalischkItem.Catalog.CatalogConfig.CatalogID
+                    .CatalogID = rCatalogItem.Catalog.CatalogConfig.CatalogID
                 Else
                     .CatalogID = Guid.Empty
                 End If
