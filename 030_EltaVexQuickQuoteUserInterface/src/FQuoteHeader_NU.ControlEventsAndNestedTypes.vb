@@ -271,9 +271,9 @@ ErrorHandler:
             'If the payment method is changed 
             If m_previousPaymentType > 0 Then
                 If m_previousPaymentType <> uxPaymentTypeComboBox.SelectedIndex + 1 Then
-                    ' 6 is MsgBoxResult.Yes. Only Yes clears the card and bank fields. On No the
+                    ' Only Yes clears the card and bank fields. On No the
                     ' old values stay, although the group boxes have already switched above.
-                    If 6 = CustomControls.TaskDialog.TaskDialog.Show(My.Resources.I18nFQuoteHeader.PaymentTypeChangeWillClearPreviousValues, MsgBoxStyle.YesNo) Then
+                    If MsgBoxResult.Yes = CustomControls.TaskDialog.TaskDialog.Show(My.Resources.I18nFQuoteHeader.PaymentTypeChangeWillClearPreviousValues, MsgBoxStyle.YesNo) Then
                         uxCardTypeComboBox.SelectedIndex = -1
                         uxCardLast4DigitsTextBox.Text = String.Empty
                         uxCardSecurityCodeTextBox.Text = String.Empty

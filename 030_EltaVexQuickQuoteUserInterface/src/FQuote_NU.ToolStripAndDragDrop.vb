@@ -56,7 +56,7 @@ Partial Friend Class FQuote_NU
                         .MainIcon = CustomControls.TaskDialog.TaskDialogIcon.Warning
                         .UseCommandLinks = True
                         .Buttons = New CustomControls.TaskDialog.TaskDialogButton() _
-                                    {New CustomControls.TaskDialog.TaskDialogButton(6, _
+                                    {New CustomControls.TaskDialog.TaskDialogButton(System.Windows.Forms.DialogResult.Yes, _
                                                                      My.Resources.I18nFQuote.Ok)}
                         .Show(Me)
                     End With
