@@ -601,7 +601,7 @@ ErrorHandler:
 			' FindStringExact ignores case and returns -1 when nothing matches, which also
 			' clears the current selection.
 			comboBox.SelectedIndex = comboBox.FindStringExact(textValue)
-			happyFinding = CBool(comboBox.SelectedIndex <> -1)
+			happyFinding = comboBox.SelectedIndex <> -1
 
 			If Not happyFinding Then
 				' Only an editable DropDown can hold text outside its list; a DropDownList is
