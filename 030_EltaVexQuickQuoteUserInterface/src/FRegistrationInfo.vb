@@ -145,7 +145,7 @@ Public Class FRegistrationInfo
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.ShowUserRegistration(alwaysAsk)", alwaysAsk, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.ShowUserRegistration(alwaysAsk)", alwaysAsk, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -257,7 +257,7 @@ ErrPanel:
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
     HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.AddChildNode(xmlDoc,parentNode,name,value)", _
-            New Object() {xmlDoc, parentNode, name, value}, 43, Nothing, Nothing, Nothing, Nothing)
+            New Object() {xmlDoc, parentNode, name, value}, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
 
   End Function
 
@@ -402,7 +402,7 @@ ErrPanel:
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.OnWebRequestStatusUpdate(sender,e)", New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
 
   End Sub
@@ -430,7 +430,7 @@ ErrPanel:
     Return t
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.UrlEncode(text)", text, 43, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.UrlEncode(text)", text, HuntERR31.HuntERR31.EA_DEFAULT, Nothing, Nothing, Nothing, Nothing)
   End Function
 
 
@@ -472,7 +472,7 @@ ErrPanel:
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.Form_Load(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.Form_Load(sender,e)", New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
 
   End Sub
@@ -489,7 +489,7 @@ ErrPanel:
 
 ErrPanel:
     If HuntERR31.HuntERR31.ErrMustStop() Then Resume
-    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.uxCloseButton_Click(sender,e)", New Object() {sender, e}, 42, Nothing, Nothing, Nothing, Nothing)
+    HuntERR31.HuntERR31.ErrorIn("FRegistrationInfo.uxCloseButton_Click(sender,e)", New Object() {sender, e}, HuntERR31.HuntERR31.EA_NORERAISE, Nothing, Nothing, Nothing, Nothing)
     ErrorFunctions.HandleError(True, Nothing)
 
 
