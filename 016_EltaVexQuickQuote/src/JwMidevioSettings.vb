@@ -2086,10 +2086,10 @@ Public Class JwMidevioSettings : Implements ISettings
         m_custAddress = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_CUSTADDRESS, String.Empty, m_iniFilePath)
         m_custCity = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_CUSTCITY, String.Empty, m_iniFilePath)
         m_custEmailAddress = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_CUSTEMAILADDRESS, String.Empty, m_iniFilePath)
-        ' #242: Commercial Agreement
+        ' Commercial Agreement
         m_commercialAgreementReferenceId = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_COMMERCIALAGREEMENTREFERENCEID, String.Empty, m_iniFilePath)
         m_commercialAgreementDate = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_COMMERCIALAGREEMENTDATE, String.Empty, m_iniFilePath)
-        ' #242: Dealer Staff Agreement
+        ' Dealer Staff Agreement
         m_dealerStaffAgreementUserEmail = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_DEALERSTAFFAGREEMENTUSEREMAIL, String.Empty, m_iniFilePath)
         m_dealerStaffAgreementGuid = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_DEALERSTAFFAGREEMENTGUID, String.Empty, m_iniFilePath)
         m_dealerStaffAgreementExpirationDate = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_DEALERSTAFFAGREEMENTEXPIRATIONDATE, String.Empty, m_iniFilePath)
@@ -2104,7 +2104,7 @@ Public Class JwMidevioSettings : Implements ISettings
         m_siteID = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_SITEID, String.Empty, m_iniFilePath)
         m_nonUSA = IniFunctions.ReadIniFlag(c_SECTION_COMPANYINFO, c_KEY_NONUSA, False, m_iniFilePath)
         '=======================================================================
-        '#1138 Set Dealer Class based on Info.dbf
+        'Set Dealer Class based on Info.dbf
         '=======================================================================
         m_custBlockDate = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_CUSTBLOCKDATE, String.Empty, m_iniFilePath)
         m_blockNextValidationDate = IniFunctions.ReadIniString(c_SECTION_COMPANYINFO, c_KEY_BLOCKNEXTVALIDATIONDATE, String.Empty, m_iniFilePath)
