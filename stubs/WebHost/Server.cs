@@ -84,7 +84,16 @@ namespace WebHost
             }
             var authority = new Mono.Security.X509.X509Certificate(File.ReadAllBytes(caFile));
             X509StoreManager.NewCurrentUser.TrustedRoot.Import(authority);
-            var key = new RSACryptoServiceProvider(2048);
+            // Mono's TLS fails the handshake (a NullReferenceException on the server side) with a key
+            // one of whose private numbers starts with a zero byte, about one key in seventy: such a
+            // key is made again.
+            RSACryptoServiceProvider key;
+            RSAParameters numbers;
+            do
+            {
+                key = new RSACryptoServiceProvider(2048);
+                numbers = key.ExportParameters(true);
+            } while (new[] { numbers.D, numbers.P, numbers.Q, numbers.DP, numbers.DQ, numbers.InverseQ }.Any(number => number[0] == 0));
             string[] hosts = m_routes.Keys.Select(route => route.Substring(0, route.IndexOf('/'))).Distinct().ToArray();
             var pfx = new PKCS12 { Password = "webhost" };
             pfx.AddCertificate(new Mono.Security.X509.X509Certificate(Issue("CN=" + hosts[0], authority.SubjectName, key, caKey, hosts)));
