@@ -518,7 +518,7 @@ Partial Public MustInherit Class DataManagerBase
                                                       EscapeSqlLiteral(matchAttrVal1),
                                                       EscapeSqlLiteral(matchAttrVal2),
                                                       EscapeSqlLiteral(matchAttrVal3),
-                                                      gridbarAttrVal)
+                                                      gridbarAttrVal.ToString(ConversionFunctions.StandardCultureInfo))
                     Using rdr As IDataReader = CreateDataReaderFromText(sql)
                         If rdr IsNot Nothing Then
                             'Get ordinals.

@@ -100,6 +100,19 @@ Public Class CatalogItemTests
     End Sub
 
     <Fact>
+    Public Sub TheEnergyLabelLookupFindsItsRowsUnderACultureWithADecimalComma()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim labels As Interfaces.Model.IJShgcVltList = m_catalog.DataManager.GetJShgcVlt("NFRC", "CSMT", "LOE", "", 0.5)
+
+            Assert.Equal(101, Assert.Single(labels).LabelNumber)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnAttributerTestReportBeginsWithTheScriptsHeaderSoItsLinesCanBeRunAgain()
         Dim script As String = Path.Combine(m_home, "script.txt")
         Dim report As String = Path.Combine(m_home, "report.txt")

@@ -151,6 +151,9 @@ INSERT INTO gen_ref VALUES (2, 'MAXAREA-DHNG', '', 24);
 INSERT INTO gen_ref VALUES (3, 'MAXAREA-DOOR', '', 27);
 INSERT INTO gen_ref VALUES (4, 'EXCLGLASS-BRZ', 'OBS', 0);
 INSERT INTO gen_ref VALUES (5, 'GRILLE-MINWIDTH', '', 24);
+-- Energy-label values by glass and grille bar width (j_shgc_vlt): the rows at or above a bar width.
+CREATE TABLE j_shgc_vlt (label_type TEXT(10), match_attr1 TEXT(20), match_attr2 TEXT(20), match_attr3 TEXT(20), gridbar_attr DOUBLE, label_number LONG, shgc_aa DOUBLE, shgc_bb DOUBLE, vlt_aa DOUBLE, vlt_bb DOUBLE, mask_list TEXT(50), mask_type TEXT(5));
+INSERT INTO j_shgc_vlt VALUES ('NFRC', 'CSMT', 'LOE', '', 0.75, 101, 0.27, 0.25, 0.51, 0.49, '', '');
 
 -- Items: the screens, sold by item number at their warehouse price; each has its own attribute
 -- string, since a priced line finds its item again by generic and attribute string.
