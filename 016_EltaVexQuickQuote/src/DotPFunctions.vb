@@ -835,19 +835,19 @@ Public NotInheritable Class DotPFunctions
     ''' multi-pick expansion.
     ''' </summary>
     Public Shared Sub SetMullChar(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As String, Optional ByVal dotPName As String = Nothing)
-        SetChar(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetChar(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullChar(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Boolean, Optional ByVal dotPName As String = Nothing)
-        SetChar(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetChar(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullChar(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Double, Optional ByVal dotPName As String = Nothing)
-        SetChar(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetChar(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullChar(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Integer, Optional ByVal dotPName As String = Nothing)
-        SetChar(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetChar(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
 #End Region
@@ -855,19 +855,19 @@ Public NotInheritable Class DotPFunctions
 #Region "SetMullDef"
 
     Public Shared Sub SetMullDef(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As String, Optional ByVal dotPName As String = Nothing)
-        SetDef(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetDef(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullDef(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Boolean, Optional ByVal dotPName As String = Nothing)
-        SetDef(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetDef(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullDef(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Double, Optional ByVal dotPName As String = Nothing)
-        SetDef(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetDef(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullDef(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Integer, Optional ByVal dotPName As String = Nothing)
-        SetDef(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetDef(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
 #End Region
@@ -875,19 +875,19 @@ Public NotInheritable Class DotPFunctions
 #Region "SetMullAss"
 
     Public Shared Sub SetMullAss(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As String, Optional ByVal dotPName As String = Nothing)
-        SetAss(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetAss(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullAss(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Boolean, Optional ByVal dotPName As String = Nothing)
-        SetAss(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetAss(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullAss(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Double, Optional ByVal dotPName As String = Nothing)
-        SetAss(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetAss(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
     Public Shared Sub SetMullAss(ByVal lineitem As ILineItem, ByVal location As String, ByVal attributeName As String, ByVal attributeValue As Integer, Optional ByVal dotPName As String = Nothing)
-        SetAss(lineitem, location & "^" & attributeName, attributeValue, dotPName)
+        SetAss(lineitem, location & ":" & attributeName, attributeValue, dotPName)
     End Sub
 
 #End Region

@@ -100,6 +100,20 @@ Public Class CatalogItemTests
     End Sub
 
     <Fact>
+    Public Sub AMullFormulaSetsAnAttributeOfTheSubLineAtItsPosition()
+        Dim engine As IAttributerEngine = MIDEVIOEngine.Default
+        Dim settings As New AttributerSettings(True, True, True, OperatingModes.QuickQuote)
+        Dim mull As ILineItem = engine.NewLineItemByGeneric(m_catalog, "SI", "STD", "", True, "C1001", "", "1", "Mulled Unit", Nothing, Nothing, "", 0, 0, settings)
+        Dim casement As ILineItem = engine.NewLineItemByGeneric(m_catalog, "SI", "STD", "", True, "C1001", "", "1", "Casement Window", Nothing, mull, "A1", 0, 0, settings)
+
+        DotPFunctions.SetMullAss(mull, "A1", "COLOR", "TAN")
+        casement.CheckAllAttributes(True)
+
+        Assert.Equal("Tan", casement.MIDEVIOAttributes("COLOR").Value)
+        Assert.False(mull.MIDEVIOAttributes.Contains("A1^COLOR"))
+    End Sub
+
+    <Fact>
     Public Sub TheEnergyLabelLookupFindsItsRowsUnderACultureWithADecimalComma()
         Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
