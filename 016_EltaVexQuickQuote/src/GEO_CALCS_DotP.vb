@@ -1061,8 +1061,8 @@ ERROR_HANDLER:
 
           End If
         End If
-        ' The written value is osm_hl − lcircH.
-        GEO_CALCS_DotP_SETDECRESSTR(LineItem, t_resstr, offsetName, osm_hl - lcircH)
+        ' The written value is jogHeight: osm_hl − lcircH, or the leg that the style's arc leaves.
+        GEO_CALCS_DotP_SETDECRESSTR(LineItem, t_resstr, offsetName, jogHeight)
       End If
 
       ' Glass Radius Look-ups
