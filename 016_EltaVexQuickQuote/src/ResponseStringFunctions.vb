@@ -430,8 +430,8 @@ ErrorHandler:
                         ' The kludge is to check for an attribute of the same name in the Dictionary before adding it.
                         Dim preDef As ResponseStringItem = Nothing
                         ' The first entry of a name is added. A later entry with the same name
-                        ' replaces the value only when it uses |= or was set by SetDec; every
-                        ' other duplicate is dropped, so the first one wins. The stored item
+                        ' replaces the value only when it uses a plain = or was set by SetDec;
+                        ' every other duplicate is dropped, so the first one wins. The stored item
                         ' keeps its own operand and ValueSetBy.
                         If Not result.TryGetValue(ResponseStringItem.Name, preDef) Then
                             If ResponseStringItem.Operand = Attributer.OperatorTypes.EqualsDisplay Then
@@ -441,7 +441,7 @@ ErrorHandler:
                                 ResponseStringItem.SetOperand(Attributer.OperatorTypes.Equals)
                             End If
                             result.Add(ResponseStringItem.Name, ResponseStringItem)
-                        ElseIf ResponseStringItem.Operand = Attributer.OperatorTypes.EqualsDisplay _
+                        ElseIf ResponseStringItem.Operand = Attributer.OperatorTypes.Equals _
                             OrElse ResponseStringItem.ValueSetBy = Attributer.MIDEVIOValueSetBy.SetDec Then
                             preDef.SetValue(ResponseStringItem.Value)
                         End If

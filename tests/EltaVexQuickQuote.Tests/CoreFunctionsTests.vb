@@ -15,4 +15,9 @@ Public Class CoreFunctionsTests
         Assert.True(Functions.IsSize("1 - 1/2"))
     End Sub
 
+    <Fact>
+    Public Sub APlainEqualsAfterADisplayEqualsOfTheSameAttributeWins()
+        Assert.Equal("BRZ", ResponseStringFunctions.ParseResponseString("COLOR?=WHT,WIDTH=24,COLOR=BRZ")("COLOR").Value)
+    End Sub
+
 End Class
