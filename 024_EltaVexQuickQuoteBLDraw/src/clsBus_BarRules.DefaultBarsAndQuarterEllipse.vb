@@ -392,8 +392,8 @@ ErrHandler:
 
                 g_cTGData.CreateArc(d_x2, d_y2, d_x1, d_y1, d_y2 - tmp_line.Start.Y, False, True, False)
 
-                d_y2 = bottom_line.End.Y - d_final_gap - d_1cut
-                d_x1 = tmp_line.Start.X + d_total_hor + d_1cut
+                d_y2 = bottom_line.End.Y - d_final_vert - d_1cut
+                d_x1 = tmp_line.Start.X + d_curr_x + d_1cut
                 i_index = g_cTGData.CreateArc(d_x2, d_y2, d_x1, d_y1, d_y2 - tmp_line.Start.Y, False, True, False)
 
                 ' Only the last arc created stays in tmp_arc, and the vertical bars and spokes

@@ -144,6 +144,34 @@ Public Class DrawingManagerTests
         Assert.Equal(48.0, arc.Center.Y + arc.Radius, 3)
     End Sub
 
+    <Theory>
+    <InlineData("L", "5", "9", "7", "71.56505118", "161.56505118")>
+    Public Sub DrawsEachArcOfAQuarterRadiusGridAtItsOwnStep(side As String, leftTop As String, rightTop As String, centerX As String, startAngle As String, endAngle As String)
+        ' An opening whose sides (from 1 up) differ in height, under an arc from the one top to the
+        ' other. From the lower side: two arcs of two edges each, three lites wide.
+        Dim template As String = Path.Combine(m_catalog, "quarter.dxf")
+        TestDetail.WriteTemplate(template, 1)
+        File.WriteAllText(template, File.ReadAllText(template) _
+            .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "9", "20", "9", "11", "1", "21", "9"}),
+                     String.Join(vbLf, {"ARC", "8", "DLO", "10", centerX, "20", "3", "40", "6.32455532", "50", startAngle, "51", endAngle})) _
+            .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "1", "20", "9", "11", "1", "21", "1"}),
+                     String.Join(vbLf, {"LINE", "8", "DLO", "10", "1", "20", "1", "11", "1", "21", leftTop})) _
+            .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "9", "20", "1", "11", "9", "21", "9"}),
+                     String.Join(vbLf, {"LINE", "8", "DLO", "10", "9", "20", "1", "11", "9", "21", rightTop})))
+        Dim item As New TestDetail("Q1-7", template, "10", "10")
+        item.Values("BLLiteType") = "EXT_QTR_ELLIPSE_RADIUS^" & side & "^2^0"
+        item.Values("BLLitesWideA") = "3"
+        m_manager.AddDetail(item.Detail)
+        m_manager.RefreshDrawing(item.Detail, False, True)
+
+        Dim exported As String = Path.Combine(m_export, "quarter.dxf")
+        m_manager.SaveDxfFileAs(item.Detail, exported, m_temp)
+        ' The arcs step a third of the height down the higher side and a third of the width along
+        ' the lower top; the edges of each arc lie a bar (0.75) apart.
+        Dim radii = DxfReader.Read(exported).Entities.OfType(Of DxfArc)().Where(Function(a) a.Layer.Name = "BARLAYER").Select(Function(a) Math.Round(a.Radius, 3)).OrderBy(Function(r) r)
+        Assert.Equal({4.958, 5.708, 6.292, 7.042}, radii)
+    End Sub
+
     <Fact>
     Public Sub BarEditorSavesTheBarDrawnIntoTheOpening()
         ' Bars are edited by hand only in a drawing whose lites are "Uneven" or "Special".
