@@ -417,7 +417,7 @@ ErrHandler:
                 d_x1 = tmp_line.Start.X
                 d_y1 = tmp_line.End.Y - d_final_vert + d_1cut
 
-                modEntityUtils.ArcFrom2PointsAndRadius(d_x2, d_y2, d_x1, d_y1, d_y1 - tmp_line.Start.Y, False)
+                g_cTGData.CreateArc(d_x2, d_y2, d_x1, d_y1, d_y1 - tmp_line.Start.Y, False, True, False)
 
                 d_x2 = bottom_line.Start.X - d_curr_x - d_1cut
                 d_y1 = tmp_line.End.Y - d_final_vert - d_1cut

@@ -146,6 +146,7 @@ Public Class DrawingManagerTests
 
     <Theory>
     <InlineData("L", "5", "9", "7", "71.56505118", "161.56505118")>
+    <InlineData("R", "9", "5", "3", "18.43494882", "108.43494882")>
     Public Sub DrawsEachArcOfAQuarterRadiusGridAtItsOwnStep(side As String, leftTop As String, rightTop As String, centerX As String, startAngle As String, endAngle As String)
         ' An opening whose sides (from 1 up) differ in height, under an arc from the one top to the
         ' other. From the lower side: two arcs of two edges each, three lites wide.
