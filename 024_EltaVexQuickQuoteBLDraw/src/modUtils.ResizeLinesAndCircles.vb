@@ -306,9 +306,9 @@ ProcErr:
                         ' Computed once from the first qualifying line, then reused for every
                         ' later line in this window type. Example: anchors (0,0) to (100,10) give
                         ' Atan(0.1); for a line (0,50)-(40,80) the rise is 0.1*40 = 4, so the
-                        ' stored Y is 80-4 = 76. A vertical first line has dDeltaX 0, so it stores
-                        ' its own end Y.
-                        m_adjustedYCoord = dNewC2Y - dDeltaY
+                        ' stored Y is 80-4 = 76. A vertical first line has no rise, so it stores
+                        ' its lower end's Y and keeps its length.
+                        m_adjustedYCoord = If(bVertical, Min(dNewC1Y, dNewC2Y), dNewC2Y - dDeltaY)
                     End If
 
                     ' Only the lower endpoint is moved to the stored Y; X is kept. In the example,
@@ -346,8 +346,8 @@ ProcErr:
                         ' Get the new y coordinate
                         dNewL = Tan(dHorzAngle) * dNewH
                         ' Same rise as the cross-check case, but taken from the start Y. The
-                        ' example line gives 50-4 = 46.
-                        m_adjustedYCoord = dNewC1Y - dNewL
+                        ' example line gives 50-4 = 46. A vertical first line stores its lower end.
+                        m_adjustedYCoord = If(bVertical, Min(dNewC1Y, dNewC2Y), dNewC1Y - dNewL)
                     End If
 
                     If dNewC1Y < dNewC2Y Then
