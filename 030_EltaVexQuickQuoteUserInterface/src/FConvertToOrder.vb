@@ -65,6 +65,8 @@ Friend Class FConvertToOrder
     Private m_reportData As List(Of String)
     Private m_convertToReplacementOrder As Boolean = False
     Private m_convertHasBeenRun As Boolean = False
+    ' True while Convert runs: RefreshUI then leaves the buttons as the run set them.
+    Private m_converting As Boolean = False
     ''' <summary>
     ''' Keys are detail objects from all quotes in the dialog. The dictionary is shared across
     ''' quotes and never cleared while the form lives.
@@ -170,6 +172,7 @@ ErrorHandler:
     Private Sub Convert()
 
         Try
+            m_converting = True
             Cursor = Cursors.WaitCursor
             Me.Refresh()
 
@@ -310,6 +313,7 @@ ErrorHandler:
             ' exception escapes, m_convertHasBeenRun stays False.
             Throw
         Finally
+            m_converting = False
             Cursor = Cursors.Default
         End Try
     End Sub
@@ -605,6 +609,7 @@ ErrorHandler:
     Private Sub RefreshUI()
 
         On Error GoTo ErrorHandler
+        If m_converting Then Exit Sub
 
         Dim dgvr As DataGridViewRow = GetSelectedRow()
         If dgvr IsNot Nothing AndAlso dgvr.Tag IsNot Nothing Then

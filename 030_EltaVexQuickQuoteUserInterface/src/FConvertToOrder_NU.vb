@@ -45,6 +45,8 @@ Friend Class FConvertToOrder_NU
     Private m_reportData As List(Of String)
     Private m_convertToReplacementOrder As Boolean = False
     Private m_convertHasBeenRun As Boolean = False
+    ' True while Convert runs: RefreshUI then leaves the buttons as the run set them.
+    Private m_converting As Boolean = False
     ''' <summary>
     ''' Keyed by detail and passed into every reprice. It is never cleared, so entries build up
     ''' across all quotes in a run.
@@ -118,6 +120,7 @@ errHandler:
 #Region "Methods"
     Private Sub Convert()
         Try
+            m_converting = True
 
 
             Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -267,6 +270,7 @@ errHandler:
         Catch ex As Exception
             Throw
         Finally
+            m_converting = False
             Cursor = System.Windows.Forms.Cursors.Default
         End Try
     End Sub
@@ -491,6 +495,7 @@ errHandler:
     End Sub
     Private Sub RefreshUI()
         On Error GoTo errHandler
+        If m_converting Then Exit Sub
         Dim selectedRow = GetSelectedRow()
         If selectedRow IsNot Nothing AndAlso selectedRow.Tag IsNot Nothing Then
             uxChangePoButton.Enabled = True
