@@ -18,7 +18,7 @@ Runtime:    iSel = 0
                 If listBox.SelectedItems.Count = 0 Then
                     iSel = -1
                 Else
-                    iSel = listBox.SelectedItems.Count
+                    iSel = listBox.SelectedItems(0).Index
                 End If
             End If
             Return iSel
