@@ -482,7 +482,7 @@ HandleErr:
         Dim compareToThisCatalogIndex As Integer = CType(uxCatalogsComboBox.SelectedItem, CatalogListInfo).Catalog.Index
         ' With no Tag yet, -1 makes the first selection always load.
         Dim selectedCatalogIndex As Integer = If(uxCatalogsComboBox.Tag Is Nothing, -1, CType(uxCatalogsComboBox.Tag, Integer))
-        If compareToThisCatalogIndex <> selectedCatalogIndex Then
+        If uxCatalogsComboBox.SelectedIndex <> selectedCatalogIndex Then
 
             If uxApplyButton.Enabled Then
                 Dim msg As String = _
