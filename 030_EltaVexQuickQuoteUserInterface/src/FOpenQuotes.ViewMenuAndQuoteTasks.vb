@@ -316,10 +316,10 @@ errHandler:
                         AndAlso InStr(1, quote.SoldTo.Name, f.Customer, CompareMethod.Text) = 0 _
                         Then Exit Do
                 If f.Type = FilterTypes.IncludeOrders _
-                        AndAlso Not quote.IsQuote _
+                        AndAlso Not quote.IsOrder _
                         Then Exit Do
                 If f.Type = FilterTypes.IncludeQuotes _
-                        AndAlso Not quote.IsOrder _
+                        AndAlso Not quote.IsQuote _
                         Then Exit Do
                 If f.Type = FilterTypes.IncludeAvailable _
                         AndAlso Not (
