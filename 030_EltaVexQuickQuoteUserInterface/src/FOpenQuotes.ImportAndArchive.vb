@@ -478,9 +478,8 @@ ErrorHandler:
             If m_quotes.Contains(sQuoteNumber) Then
                oQuote = m_quotes.Item(sQuoteNumber)
             End If
-            If oQuote IsNot Nothing Then
-               nSelectedItems += 1
-            End If
+            If oQuote Is Nothing Then Continue For
+            nSelectedItems += 1
             ' The first quote found in the collection supplies the project and sold-to name that
             ' every later quote is compared against.
             If nSelectedItems = 1 Then

@@ -67,6 +67,41 @@ Public Class QuoteListTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Tools > Archive with three quotes of one project selected, the last of which another
+    ''' workstation on the quotes database has deleted since the list showed it: the quotes as the
+    ''' program reads them again lack it, while its row stays. The archive offers the project's name.
+    ''' </summary>
+    <Fact>
+    Public Sub ArchiveOffersTheProjectsNameWhenASelectedQuoteIsGone()
+        Using session As New ProgramSession(register:=
+            Sub(window)
+                For Each i As Integer In {1, 2, 3}
+                    QQContainer.OrderEngine.Quotes.Add(SoldName:="Lakeside Builders", Project:="Lakeside")
+                Next
+                Find(Of Button)(window, "uxCloseButton").PerformClick()
+            End Sub)
+            Dim list As Form = QuoteList(session)
+            ClickMenu(list, "uxEditSelectAllMenuItem")
+            Dim selected As ListView.SelectedListViewItemCollection = Find(Of ListView)(list, "uxQuotesListView").SelectedItems
+            Assert.Equal(3, selected.Count)
+            session.OrderEngine.Quotes.Remove(selected(2).Text)
+            Dim shown As New List(Of String)
+            Using answer As New System.Windows.Forms.Timer With {.Interval = 100}
+                AddHandler answer.Tick,
+                    Sub()
+                        For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso (f.GetType().Name = "FError" OrElse ButtonWithText(f, "Cancel") IsNot Nothing)).ToList()
+                            shown.Add(CatalogDataTests.LabelText(open))
+                            If open.GetType().Name = "FError" Then open.DialogResult = DialogResult.OK Else ButtonWithText(open, "Cancel").PerformClick()
+                        Next
+                    End Sub
+                answer.Start()
+                ClickMenu(list, "uxToolsArchiveMenuItem")
+            End Using
+            Assert.Contains("""Lakeside.qqe""", Assert.Single(shown))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DeleteAsksForTheQuotesAndRemovesTheQuoteFromTheDatabase()
         Using session As ProgramSession = SessionWithTwoQuotes()
