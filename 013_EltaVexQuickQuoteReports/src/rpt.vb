@@ -467,7 +467,7 @@ errHandler:
                     dr("Customer") = updatedQuote.SoldTo.Name
                     ' Messages are joined one per line; an empty list gives an empty string.
                     dr("QuoteErrors") = String.Join(Environment.NewLine, quoteErrors.ToArray)
-                    dr("LineNo") = detailError.Key
+                    dr("LineNo") = detailError.Key.LineNumber
                     dr("LineError") = String.Join(Environment.NewLine, detailError.Value.ToArray)
                     m_dataSet.Tables(DataSourceTableName).Rows.Add(dr)
                 Next

@@ -61,7 +61,7 @@ Public Class ReportTests
     End Function
 
     ''' <summary>A quote saved with one line of the catalog, read back in a new session.</summary>
-    Private Function SavedQuote() As IQuote
+    Private Function SavedQuote(Optional itemType As String = "Z") As IQuote
         Dim engine As IOrderEngine = Start()
         Using done As New ManualResetEvent(False), updater As IDatabaseUpdater = engine.GetQuoteDbUpdater()
             AddHandler updater.StatusCompleted, Sub(sender, e) done.Set()
@@ -72,7 +72,7 @@ Public Class ReportTests
         Dim quote As IQuote = engine.Quotes.Add(SoldName:="Ann Smith", SoldAddress:="1 Main St", SoldCity:="Springfield",
                                                 SoldState:="IL", SoldZip:="62701", Reference:="Kitchen")
         Dim catalogId As Guid = QQContainer.CatalogManager.Catalogs(0).CatalogConfig.CatalogID
-        Dim detail As IDetail = quote.Details.NewDetail(String.Empty, 0, 1, 0, catalogId, "E1", Nothing, Nothing, "Z", "Door", "G1")
+        Dim detail As IDetail = quote.Details.NewDetail(String.Empty, 0, 1, 0, catalogId, "E1", Nothing, Nothing, itemType, "Door", "G1")
         detail.Quantity = 2
         detail.QtyListPrice = 100
         detail.BLLocation = "Back porch"
@@ -103,6 +103,17 @@ Public Class ReportTests
         Assert.StartsWith("%PDF", text)
         Assert.Contains(quote.QuoteNumber, text)
         Assert.Contains("Back porch", text)
+    End Sub
+
+    <Fact>
+    Public Sub TheExportErrorReportShowsTheNumberOfTheLineWithErrors()
+        ' A catalog line priced at zero keeps the quote from being exported.
+        Dim errors As IQuoteListErrors = QuoteErrorFunctions.GetExportErrors(New List(Of IQuote) From {SavedQuote("S")}, Nothing)
+        Dim builder As New QuoteErrorsSubReportBuilder()
+
+        builder.InitializeDataSource(errors.QuoteErrors)
+
+        Assert.Equal("1", DirectCast(builder.DataSource.Value, DataTable).Rows.Cast(Of DataRow)().Single()("LineNo"))
     End Sub
 
     <Fact>
