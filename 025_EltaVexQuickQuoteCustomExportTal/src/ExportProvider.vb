@@ -93,7 +93,7 @@ Public Class ExportProvider
 
         'Send the file.
         Using ftp As New FtpToEltaVex
-            ftp.SendFile(filePath, "ftp.orders.example", 0, "", "qquser", "<ftp-password>", Nothing)
+            If Not ftp.SendFile(filePath, "ftp.orders.example", 0, "", "qquser", "<ftp-password>", Nothing) Then Return False
         End Using
 
         Return True

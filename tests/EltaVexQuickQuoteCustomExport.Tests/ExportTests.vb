@@ -301,6 +301,25 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub TalmelioReportsAFailedUploadAndSendsNothingToTheOrderEntry()
+        ' The order server refuses the file: a folder stands where it would be written.
+        Dim target As String = Path.Combine(m.FtpRoot, m.Quote.QuoteNumber & ".txt")
+        File.Delete(target)
+        Directory.CreateDirectory(target)
+        Dim sent As Integer = m.Received().Length
+        Dim results As ExportResultTypes()
+
+        Try
+            results = m.Export(m.Provider("Talmelio", "EltaVex.QuickQuote.CustomExport.Talmelio.ExportProvider"))
+        Finally
+            Directory.Delete(target)
+        End Try
+
+        Assert.Equal({ExportResultTypes.Successful, ExportResultTypes.Failed}, results)
+        Assert.Equal(sent, m.Received().Length)
+    End Sub
+
+    <Fact>
     Public Sub DaltetecUploadsTheLineRecordsToTheDealerThenSendsTheEtxWhenTheUserAgrees()
         File.WriteAllText(Path.Combine(m.ProgramFolder, "CustomExport", "DALTETECExportLib.ini"),
                           "[DALTETECExportFTP]" & vbLf & "Server=127.0.0.1" & vbLf & "Port=" & m.FtpPort & vbLf & "User=dealer" & vbLf & "Password=dealer" & vbLf)
