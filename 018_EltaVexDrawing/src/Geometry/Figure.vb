@@ -255,6 +255,20 @@ Friend NotInheritable Class Figure
                         fullList.Add(New CircleSegment(prevList(IntersecCheckEllipseX), _
                             nextList(IntersectTopEllipseY), topCircle.Radius, topCircle.BelowMidpoint))
 
+                    ElseIf TypeOf loadCurves(i) Is EllipseSegment Then
+                        topEllipse = loadCurves(i)
+
+                        ' As for a circle, the arc runs from the larger-Y hit with the curve before
+                        ' it to the larger-Y hit with the curve after it.
+                        Dim prevPoints() As PointF = topEllipse.IntersectsLine(loadCurves(lastCol))
+                        Dim nextPoints() As PointF = topEllipse.IntersectsLine(loadCurves(nextCol))
+                        IntersecCheckEllipseX = If(prevPoints(0).Y > prevPoints(1).Y, 0, 1)
+                        IntersectTopEllipseY = If(nextPoints(0).Y > nextPoints(1).Y, 0, 1)
+                        intersectAngleA = Math.Atan2(prevPoints(IntersecCheckEllipseX).Y - topEllipse.Center.Y, prevPoints(IntersecCheckEllipseX).X - topEllipse.Center.X)
+                        intersectAngleB = Math.Atan2(nextPoints(IntersectTopEllipseY).Y - topEllipse.Center.Y, nextPoints(IntersectTopEllipseY).X - topEllipse.Center.X)
+                        endAngle = intersectAngleB - intersectAngleA
+                        fullList.Add(New EllipseSegment(topEllipse.Center, topEllipse.RadiusA, topEllipse.RadiusB, intersectAngleA, endAngle))
+
                     ElseIf TypeOf loadCurves(i) Is LineSegment Then
                         topLine = loadCurves(i)
 
@@ -267,6 +281,23 @@ Friend NotInheritable Class Figure
                             If nextList.Count >= 2 AndAlso Not (nextList(0).Y > nextList(1).Y) Then IntersectTopEllipseY = 1
                             fullList.Add(New LineSegment(Calc.LineLineIntersection(loadCurves(lastCol), _
                                 topLine, False), nextList(IntersectTopEllipseY)))
+
+                        ElseIf TypeOf loadCurves(nextCol) Is EllipseSegment Then
+
+                            ' The line ends at the larger-Y hit on the next ellipse, where that
+                            ' ellipse starts.
+                            Dim nextPoints() As PointF = DirectCast(loadCurves(nextCol), EllipseSegment).IntersectsLine(topLine)
+                            IntersectTopEllipseY = If(nextPoints(0).Y > nextPoints(1).Y, 0, 1)
+                            fullList.Add(New LineSegment(Calc.LineLineIntersection(loadCurves(lastCol), _
+                                topLine, False), nextPoints(IntersectTopEllipseY)))
+
+                        ElseIf TypeOf loadCurves(lastCol) Is EllipseSegment Then
+
+                            ' The line starts at the larger-Y hit on the preceding ellipse.
+                            Dim prevPoints() As PointF = DirectCast(loadCurves(lastCol), EllipseSegment).IntersectsLine(topLine)
+                            IntersecCheckEllipseX = If(prevPoints(0).Y > prevPoints(1).Y, 0, 1)
+                            fullList.Add(New LineSegment(prevPoints(IntersecCheckEllipseX), _
+                                Calc.LineLineIntersection(loadCurves(nextCol), topLine, False)))
 
                         ElseIf TypeOf loadCurves(lastCol) Is CircleSegment Then
 
