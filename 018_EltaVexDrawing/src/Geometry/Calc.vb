@@ -59,6 +59,7 @@ Namespace Geometry
                     parameters.Add(circleSegment.ParameterFromPoint(point))
                 Next
             Next
+            Dim crossings As Integer = parameters.Count
 
             '   Sort the parameter list
             '   Form sub-CircleSegments from the parameter list
@@ -94,6 +95,10 @@ Namespace Geometry
                     ' The start point is inside, so the whole input arc is kept.
                     newP0 = circleSegment.ParameterToPoint(circleSegment.StartAngle)
                     newP1 = circleSegment.ParameterToPoint(circleSegment.StartAngle + circleSegment.SweepAngle)
+                ElseIf crossings = 0 Then
+                    ' The start point is outside and nothing crosses, so the whole arc is outside
+                    ' and is dropped: an arc of no sweep at its start is returned.
+                    Return New CircleSegment(circleSegment.Center, circleSegment.Radius, True) With {.StartAngle = circleSegment.StartAngle, .SweepAngle = 0}
                 Else
                     With circleSegment
                         newP0 = .ParameterToPoint(parameters(0))
