@@ -2383,6 +2383,8 @@ CATCH_EXCEPTION4:
                             Else
                                 scale = (imgHeightRestriction / imgHeight)
                             End If
+                            ' The integer factor for XML drawings, as GetScaleInfo works it out.
+                            scale1 = CInt(Math.Ceiling(1.0 / scale))
 
 
                         Else
