@@ -124,6 +124,12 @@ Namespace My
 
             GetInstalledCatalogs()
             Me.MainForm = My.Forms.NotifyIconHost
+            ' The clean command closes the form while it is made: the application then ends
+            ' without showing it.
+            If Me.MainForm.IsDisposed Then
+                e.Cancel = True
+                Return
+            End If
             m_autoUpdateController = New QQAutoUpdateController(Me.MainForm)
 
         End Sub
