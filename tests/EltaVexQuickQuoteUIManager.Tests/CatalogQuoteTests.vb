@@ -139,4 +139,23 @@ Partial Public Class CatalogQuoteTests
         Assert.Equal("1:1,2,3,4,5,6,7,,8,9,10,11,12,13,14,", dbl.Split("|"c)(29))
     End Sub
 
+    <Fact>
+    Public Sub AnExportToEltaVexLeavesOutTheLinesOfAnotherManufacturersItem()
+        Dim quote As IQuote = NewQuote()
+        AddCasement(quote, "WHT")
+        ' Another manufacturer's item, as the non-EltaVex item screen adds it.
+        Dim other As IDetail = quote.Details.NewDetail(String.Empty, 0, quote.Details.LastLineNumber() + 1, 0, m_catalog.CatalogConfig.CatalogID, String.Empty, Nothing, Nothing, "Z", String.Empty, String.Empty)
+        quote.Details.Add(other)
+        other.PrintDetails = {"Door mat", String.Empty}
+        other.BaseNetPrice = 12.5
+        other.Discounts = m_catalog.CatalogSettings.Discounts.CopyRepository()
+        other.PriceValid = True
+        other.Save()
+
+        Dim etx As String = Assert.Single(New QuoteExport.QqeExporter({quote}).ExportToEtxStrings(True))
+
+        Dim det As String = Assert.Single(etx.Split({vbCrLf}, StringSplitOptions.None), Function(line) line.StartsWith("DET|"))
+        Assert.Equal("1", det.Split("|"c)(2))
+    End Sub
+
 End Class

@@ -627,7 +627,10 @@ Public Class QuoteData
             lineList.Add(GetHDN())
             lineList.Add(GetHDS)
             For Each detailItem In m_detailDataList
-                lineList.AddRange(detailItem.GetEtxLines())
+                ' With jwItemsOnly, the lines of other manufacturers' items are left out.
+                If Not (jwItemsOnly AndAlso detailItem.Detail.IsNonEltaVexItem) Then
+                    lineList.AddRange(detailItem.GetEtxLines())
+                End If
             Next
             If m_quote.IsServiceCase Then
                 lineList.AddRange(GetProductIncidentLines())
