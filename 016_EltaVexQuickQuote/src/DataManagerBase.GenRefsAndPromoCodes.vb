@@ -105,9 +105,9 @@ Partial Public MustInherit Class DataManagerBase
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.GenRef, CachePerformanceCounterManager.CacheActionType.Hit)
                 Dim filters As New List(Of Predicate(Of IGenRef))
                 ' The cached path filters the whole master list, including entries added by
-                ' exact-match calls and other prefixes. The one-argument StartsWith compares
-                ' with the current culture, case-sensitively.
-                filters.Add(Function (itemIn As IGenRef) (itemIn.LookUp.StartsWith(lookupBegins)))
+                ' exact-match calls and other prefixes. StartsWith ignores case, as the query's
+                ' LIKE does.
+                filters.Add(Function (itemIn As IGenRef) (itemIn.LookUp.StartsWith(lookupBegins, StringComparison.OrdinalIgnoreCase)))
                 rtnValues = ListFunctions.FilterDictionaryToList(Of String, IGenRef)(masterList, filters)
             Else
                 CachePerformanceCounterManager.Instance.IncrementCounter(CachePerformanceCounterManager.CacheType.GenRef, CachePerformanceCounterManager.CacheActionType.Miss)
@@ -136,7 +136,9 @@ Partial Public MustInherit Class DataManagerBase
                                                        GetStringFromDataReader(rdr, decRef))
                                 masterList.Add(lookup, newGenRef)
                             End If
-                            rtnValues.Add(newGenRef)
+                            ' LIKE also reads % and _ in the prefix as wildcards; only look_up values
+                            ' that begin with the prefix itself are returned, as the cached path does.
+                            If lookup.StartsWith(lookupBegins, StringComparison.OrdinalIgnoreCase) Then rtnValues.Add(newGenRef)
                         Loop
                     End If
                 End Using

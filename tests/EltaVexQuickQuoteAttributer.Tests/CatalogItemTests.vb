@@ -127,6 +127,13 @@ Public Class CatalogItemTests
     End Sub
 
     <Fact>
+    Public Sub APrefixAskedAgainInOtherLetterCaseFindsTheSameRules()
+        Assert.Equal(3, m_catalog.DataManager.GetGenRefListByBegins("MAXAREA-").Count)
+
+        Assert.Equal(3, m_catalog.DataManager.GetGenRefListByBegins("maxarea-").Count)
+    End Sub
+
+    <Fact>
     Public Sub AnAttributerTestReportBeginsWithTheScriptsHeaderSoItsLinesCanBeRunAgain()
         Dim script As String = Path.Combine(m_home, "script.txt")
         Dim report As String = Path.Combine(m_home, "report.txt")
