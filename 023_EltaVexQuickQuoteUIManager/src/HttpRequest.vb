@@ -536,7 +536,8 @@ Public Class HttpRequest
 
         ' Retrieve the response stream
         msResponseContentType = TheResponse.ContentType
-        Dim Encod As System.Text.Encoding = System.Text.Encoding.GetEncoding(1252)
+        ' JSON comes in UTF-8.
+        Dim Encod As System.Text.Encoding = System.Text.Encoding.UTF8
 
         ' Read in the response and close the stream
         Using ReadStream As New StreamReader(TheResponse.GetResponseStream, Encod)

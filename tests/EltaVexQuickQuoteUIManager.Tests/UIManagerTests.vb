@@ -112,4 +112,12 @@ Public Class UIManagerTests
         Assert.Equal(EHttpRequestStatus.NoDataReturned, request.RequestStatus)
     End Sub
 
+    <Fact>
+    Public Sub TheCommercialProjectServicesJsonAnswerKeepsItsAccents()
+        Dim received As New StringBuilder()
+        Dim answer As String = New HttpRequest().PostCPTData(Serve("application/json; charset=utf-8", "{""message"":""Projet déjà approuvé""}", received), "{}")
+
+        Assert.Equal("{""message"":""Projet déjà approuvé""}", answer)
+    End Sub
+
 End Class
