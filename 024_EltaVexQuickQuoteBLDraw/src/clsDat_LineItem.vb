@@ -3,7 +3,7 @@ Imports EltaVex.QuickQuote.Interfaces.BLDraw
 ''' <summary>
 ''' Holds one quote line item for a drawing. Every member is Private and reached only through
 ''' IBLLineItem, so callers must hold the object as that interface. Setting a dimension can set
-''' g_bSizeChange, and setting a lite, muntin, glazing or spec value can set or clear
+''' g_bSizeChange, and setting a lite, muntin, glazing or spec value to a new value sets
 ''' g_BarSpecsChanged.
 ''' </summary>
 Friend Class clsDat_LineItem
@@ -327,17 +327,15 @@ Friend Class clsDat_LineItem
     End Property
 
     ''' <summary>
-    ''' Each lite and muntin setter overwrites g_BarSpecsChanged rather than only raising it. The
-    ''' flag reflects only the most recent assignment, so setting LitesWA to a new value and then
-    ''' LitesWB to its current value leaves the flag False. Read the flag after each individual
-    ''' change, or assign changed fields last.
+    ''' Each lite and muntin setter only raises g_BarSpecsChanged, so assigning an unchanged value
+    ''' after a changed one keeps the flag True.
     ''' </summary>
     Private Property LitesWA As Integer Implements Interfaces.BLDraw.IBLLineItem.LitesWA
         Get
             Return m_dLitesWA
         End Get
         Set(value As Integer)
-            If value <> m_dLitesWA Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesWA Then g_BarSpecsChanged = True
             m_dLitesWA = value
         End Set
     End Property
@@ -347,7 +345,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesWB
         End Get
         Set(value As Integer)
-            If value <> m_dLitesWB Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesWB Then g_BarSpecsChanged = True
             m_dLitesWB = value
         End Set
     End Property
@@ -357,7 +355,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesWC
         End Get
         Set(value As Integer)
-            If value <> m_dLitesWC Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesWC Then g_BarSpecsChanged = True
             m_dLitesWC = value
         End Set
     End Property
@@ -367,7 +365,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesWD
         End Get
         Set(value As Integer)
-            If value <> m_dLitesWD Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesWD Then g_BarSpecsChanged = True
             m_dLitesWD = value
         End Set
     End Property
@@ -377,7 +375,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesWE
         End Get
         Set(value As Integer)
-            If value <> m_dLitesWE Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesWE Then g_BarSpecsChanged = True
             m_dLitesWE = value
         End Set
     End Property
@@ -387,7 +385,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesWF
         End Get
         Set(value As Integer)
-            If value <> m_dLitesWF Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesWF Then g_BarSpecsChanged = True
             m_dLitesWF = value
         End Set
     End Property
@@ -397,7 +395,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesHA
         End Get
         Set(value As Integer)
-            If value <> m_dLitesHA Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesHA Then g_BarSpecsChanged = True
             m_dLitesHA = value
         End Set
     End Property
@@ -407,7 +405,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesHB
         End Get
         Set(value As Integer)
-            If value <> m_dLitesHB Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesHB Then g_BarSpecsChanged = True
             m_dLitesHB = value
         End Set
     End Property
@@ -417,7 +415,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesHC
         End Get
         Set(value As Integer)
-            If value <> m_dLitesHC Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesHC Then g_BarSpecsChanged = True
             m_dLitesHC = value
         End Set
     End Property
@@ -427,7 +425,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesHD
         End Get
         Set(value As Integer)
-            If value <> m_dLitesHD Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesHD Then g_BarSpecsChanged = True
             m_dLitesHD = value
         End Set
     End Property
@@ -437,7 +435,7 @@ Friend Class clsDat_LineItem
             Return m_dLitesHE
         End Get
         Set(value As Integer)
-            If value <> m_dLitesHE Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesHE Then g_BarSpecsChanged = True
             m_dLitesHE = value
         End Set
     End Property
@@ -447,21 +445,21 @@ Friend Class clsDat_LineItem
             Return m_dLitesHF
         End Get
         Set(value As Integer)
-            If value <> m_dLitesHF Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLitesHF Then g_BarSpecsChanged = True
             m_dLitesHF = value
         End Set
     End Property
 
     ''' <summary>
-    ''' Muntin counts follow the same rule as the lite counts: any assignment of an unchanged value
-    ''' clears g_BarSpecsChanged.
+    ''' Muntin counts follow the same rule as the lite counts: an unchanged value leaves
+    ''' g_BarSpecsChanged as it was.
     ''' </summary>
     Private Property SmrWA As Integer Implements Interfaces.BLDraw.IBLLineItem.SmrWA
         Get
             Return m_SmrWA
         End Get
         Set(value As Integer)
-            If value <> m_SmrWA Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrWA Then g_BarSpecsChanged = True
             m_SmrWA = value
         End Set
     End Property
@@ -471,7 +469,7 @@ Friend Class clsDat_LineItem
             Return m_SmrWB
         End Get
         Set(value As Integer)
-            If value <> m_SmrWB Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrWB Then g_BarSpecsChanged = True
             m_SmrWB = value
         End Set
     End Property
@@ -481,7 +479,7 @@ Friend Class clsDat_LineItem
             Return m_SmrWC
         End Get
         Set(value As Integer)
-            If value <> m_SmrWC Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrWC Then g_BarSpecsChanged = True
             m_SmrWC = value
         End Set
     End Property
@@ -491,7 +489,7 @@ Friend Class clsDat_LineItem
             Return m_SmrWD
         End Get
         Set(value As Integer)
-            If value <> m_SmrWD Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrWD Then g_BarSpecsChanged = True
             m_SmrWD = value
         End Set
     End Property
@@ -501,7 +499,7 @@ Friend Class clsDat_LineItem
             Return m_SmrHA
         End Get
         Set(value As Integer)
-            If value <> m_SmrHA Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrHA Then g_BarSpecsChanged = True
             m_SmrHA = value
         End Set
     End Property
@@ -511,7 +509,7 @@ Friend Class clsDat_LineItem
             Return m_SmrHB
         End Get
         Set(value As Integer)
-            If value <> m_SmrHB Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrHB Then g_BarSpecsChanged = True
             m_SmrHB = value
         End Set
     End Property
@@ -521,7 +519,7 @@ Friend Class clsDat_LineItem
             Return m_SmrHC
         End Get
         Set(value As Integer)
-            If value <> m_SmrHC Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrHC Then g_BarSpecsChanged = True
             m_SmrHC = value
         End Set
     End Property
@@ -531,7 +529,7 @@ Friend Class clsDat_LineItem
             Return m_SmrHD
         End Get
         Set(value As Integer)
-            If value <> m_SmrHD Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrHD Then g_BarSpecsChanged = True
             m_SmrHD = value
         End Set
     End Property
@@ -712,8 +710,8 @@ Friend Class clsDat_LineItem
         End Get
         Set(value As String)
             ' VB string inequality treats Nothing and "" as equal. Assigning "" to an unset
-            ' glazing therefore counts as no change and clears g_BarSpecsChanged.
-            If value <> m_sGlazing Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            ' glazing therefore counts as no change and leaves g_BarSpecsChanged as it was.
+            If value <> m_sGlazing Then g_BarSpecsChanged = True
             m_sGlazing = value
         End Set
     End Property
@@ -723,7 +721,7 @@ Friend Class clsDat_LineItem
             Return m_sLiteType
         End Get
         Set(value As String)
-            If value <> m_sLiteType Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_sLiteType Then g_BarSpecsChanged = True
             m_sLiteType = value
         End Set
     End Property
@@ -733,7 +731,7 @@ Friend Class clsDat_LineItem
             Return m_SmrType
         End Get
         Set(value As String)
-            If value <> m_SmrType Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrType Then g_BarSpecsChanged = True
             m_SmrType = value
         End Set
     End Property
@@ -747,7 +745,7 @@ Friend Class clsDat_LineItem
             Return m_dLiteSpecs
         End Get
         Set(value As Double)
-            If value <> m_dLiteSpecs Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_dLiteSpecs Then g_BarSpecsChanged = True
             m_dLiteSpecs = value
         End Set
     End Property
@@ -757,7 +755,7 @@ Friend Class clsDat_LineItem
             Return m_SmrSpecs
         End Get
         Set(value As Double)
-            If value <> m_SmrSpecs Then g_BarSpecsChanged = True Else g_BarSpecsChanged = False
+            If value <> m_SmrSpecs Then g_BarSpecsChanged = True
             m_SmrSpecs = value
         End Set
     End Property
