@@ -54,8 +54,12 @@ Friend Class clsDrSR10_Door
                         dxfPanelWidth = DimA - DimC
                     End If
                 ElseIf wDrawingName.StartsWith("NH") Then
-                    ' A DimC of 0 gives a width of DimA, which places the new boundary at X 0.
-                    dxfPanelWidth = DimA - DimC
+                    ' A DimC of 0 takes the standard width of 16, as for NHE.
+                    If DimC = 0 Then
+                        dxfPanelWidth = 16
+                    Else
+                        dxfPanelWidth = DimA - DimC
+                    End If
                 Else
                     dxfPanelWidth = 30
                 End If
