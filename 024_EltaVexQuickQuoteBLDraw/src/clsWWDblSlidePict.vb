@@ -22,9 +22,10 @@ Class clsWWDblSlidePict
 
         Select Case g_WinType
             Case WindowTypes.wt_Slide_Non_Dr_PIC_Cont
-                ' DimC is always overwritten here, so a passed value is ignored. DimD is passed on
-                ' with no default.
+                ' DimC is always overwritten here, so a passed value is ignored. DimD defaults to
+                ' four fifths of DimB, where DXF_Anc_Ref2 takes its height point.
                 DimC = DimA * (1 / 2)
+                If DimD = 0 Then DimD = DimB * 4 / 5                         'Default of mulled height if not passed
                 DXF_Anc_Ref2(llcX, llcY, urcX, urcY, DimA, DimB, DimC, DimD, wAnchor)
             Case WindowTypes.wt_Slide_Non_Dr_PIC_CV                 'Picture cable vertical
                 ' This default comes from DimB, as DXF_Anc_Ref3 uses DimC as the height of anchor
