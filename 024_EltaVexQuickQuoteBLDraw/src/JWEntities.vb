@@ -258,8 +258,8 @@ Public Class JWDlo
 
     Private Sub CalculateHeight()
         Dim height As Double
-        ' Both top and bottom are level within 0.5. For an arc top, the height is the arc's
-        ' highest Y (center Y plus radius), not a difference from the bottom.
+        ' Both top and bottom are level within 0.5. For an arc top, the height runs from the
+        ' bottom line up to the arc's highest Y (center Y plus radius).
         If CompareEQ(TopMostLine.Y1, TopMostLine.Y2, 0.5) AndAlso CompareEQ(BottomMostLine.Y1, BottomMostLine.Y2, 0.5) Then
             If TopMostLine.MyLinetype.StartsWith("ARC", StringComparison.OrdinalIgnoreCase) Then
                 Dim circle As WW.Cad.Model.Entities.DxfArc = GetArcEntity(TopMostLine.EntityIndex)
@@ -278,6 +278,7 @@ Public Class JWDlo
                             height = TopMostLine.Y1
                     End Select
                 End If
+                height = height - BottomMostLine.Y1
             Else
                 ' For level lines, one Y per line is enough. For example, 80.3 - 20 = 60.3.
                 height = TopMostLine.Y1 - BottomMostLine.Y1

@@ -243,6 +243,19 @@ Public Class DrawingManagerTests
     End Sub
 
     <Fact>
+    Public Sub MeasuresAnArcTopOpeningFromItsBottomEdge()
+        ' An opening from Y 5 up to an arc top whose ends lie at Y 7; no arc entity is at hand, so
+        ' the top's ends are used: two high.
+        Dim opening As New EltaVex.QuickQuote.BLDraw.JWDlo()
+        For Each edge As Double() In {({1.0, 5, 9, 5}), ({9.0, 5, 9, 7}), ({9.0, 7, 1, 7}), ({1.0, 7, 1, 5})}
+            opening.AddLine(New EltaVex.QuickQuote.BLDraw.JWLine With {.X1 = edge(0), .Y1 = edge(1), .X2 = edge(2), .Y2 = edge(3),
+                                                                       .MyLinetype = If(edge(1) = 7 AndAlso edge(3) = 7, "ARC", "LINE"), .EntityIndex = -1})
+        Next
+
+        Assert.Equal(2.0, opening.DLOHeight, 3)
+    End Sub
+
+    <Fact>
     Public Sub StitchesTheMullPartsIntoOnePicture()
         ' Two parts side by side, each 10 by 10 at scale 0.5: 480 pixels square.
         Dim files(1) As String
