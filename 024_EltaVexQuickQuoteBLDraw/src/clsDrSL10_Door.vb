@@ -32,16 +32,16 @@ Friend Class clsDrSL10_Door
         wDrawingName = IO.Path.GetFileName(g_oDXFReader.Filename)
         '
         Select Case g_WinType
-            Case WindowTypes.Block6_10
-                ' Block6 types keep the left panel at a fixed width in both the drawing and
-                ' the order. With DimA 72 here, DimC is 10 and DimD 62, so only the rest of
-                ' the door stretches.
+            Case WindowTypes.Block6_10, WindowTypes.DrSL10, WindowTypes.cwFrenchDrSL10
+                ' Block6 types and sidelite doors keep the left panel at a fixed width in both
+                ' the drawing and the order. With DimA 72 here, DimC is 10 and DimD 62, so only
+                ' the rest of the door stretches.
                 DXF_Anc_Ref(llcX, llcY, urcX, urcY, DimA, DimB, 10, DimA - 10, wAnchor, 10)
 
-            Case WindowTypes.Block6_12
+            Case WindowTypes.Block6_12, WindowTypes.DrSL12
                 DXF_Anc_Ref(llcX, llcY, urcX, urcY, DimA, DimB, 12, DimA - 12, wAnchor, 12)
 
-            Case WindowTypes.Block6_14
+            Case WindowTypes.Block6_14, WindowTypes.DrSL14
                 DXF_Anc_Ref(llcX, llcY, urcX, urcY, DimA, DimB, 14, DimA - 14, wAnchor, 14)
 
             Case WindowTypes.Block7_Bottom_Panel

@@ -27,15 +27,15 @@ Friend Class clsDrSR10_Door
 
         '* Get the Anchor angles
         Select Case g_WinType
-            Case WindowTypes.Block6_10
+            Case WindowTypes.Block6_10, WindowTypes.DrSR10, WindowTypes.cwFrenchDrSR10
                 ' DXF_Anc_Ref here reads only dxfPanelWidth, so the right panel stays 10 wide.
                 ' For DimA 72 the boundary moves to X 62.
                 DXF_Anc_Ref(llcX, llcY, urcX, urcY, DimA, DimB, DimA - 10, 10, wAnchor, 10)
 
-            Case WindowTypes.Block6_12
+            Case WindowTypes.Block6_12, WindowTypes.DrSR12
                 DXF_Anc_Ref(llcX, llcY, urcX, urcY, DimA, DimB, DimA - 12, 12, wAnchor, 12)
 
-            Case WindowTypes.Block6_14
+            Case WindowTypes.Block6_14, WindowTypes.DrSR14
                 DXF_Anc_Ref(llcX, llcY, urcX, urcY, DimA, DimB, DimA - 14, 14, wAnchor, 14)
 
             Case WindowTypes.Block7_Top_Panel

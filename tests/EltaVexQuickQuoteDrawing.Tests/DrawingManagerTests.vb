@@ -173,6 +173,22 @@ Public Class DrawingManagerTests
         Assert.Equal({4.958, 5.708, 6.292, 7.042}, radii)
     End Sub
 
+    <Theory>
+    <InlineData(WindowTypes.DrSL10)>
+    <InlineData(WindowTypes.DrSR10)>
+    Public Sub ResizesASideliteDoorToItsSize(doorType As WindowTypes)
+        ' A door of 30 with a sidelite of 10, drawn 70 wide and 80 high.
+        Dim template As String = Path.Combine(m_catalog, "sidelite.dxf")
+        TestDetail.WriteTemplate(template, doorType, 40)
+        Dim door As New TestDetail("Q1-8", template, "70", "80")
+        m_manager.AddDetail(door.Detail)
+        m_manager.RefreshDrawing(door.Detail, False, True)
+
+        Dim exported As String = Path.Combine(m_export, "sidelite.dxf")
+        m_manager.SaveDxfFileAs(door.Detail, exported, m_temp)
+        Assert.Equal({0.0, 0.0, 70.0, 80.0}, Extents(DxfReader.Read(exported), "0"))
+    End Sub
+
     <Fact>
     Public Sub BarEditorSavesTheBarDrawnIntoTheOpening()
         ' Bars are edited by hand only in a drawing whose lites are "Uneven" or "Special".

@@ -66,10 +66,11 @@ Friend Class TestDetail
     End Function
 
     ''' <summary>
-    ''' Writes a DXF window template as text: a frame of 10 by 10 on layer 0, one daylight opening
-    ''' from 1 to 9 on layer DLO, an empty BARLAYER and the window type number as TEXT.
+    ''' Writes a DXF window template as text: a frame of 10 (or width) by 10 on layer 0, one
+    ''' daylight opening an inch inside it on layer DLO, an empty BARLAYER and the window type
+    ''' number as TEXT.
     ''' </summary>
-    Public Shared Sub WriteTemplate(ByVal path As String, ByVal windowType As Integer)
+    Public Shared Sub WriteTemplate(ByVal path As String, ByVal windowType As Integer, Optional ByVal width As Integer = 10)
         Dim sb As New Text.StringBuilder
         Dim add = Sub(code As Integer, value As String) sb.Append(code).Append(vbLf).Append(value).Append(vbLf)
         Dim line = Sub(layer As String, x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer)
@@ -80,8 +81,8 @@ Friend Class TestDetail
             add(0, "LAYER") : add(2, layer) : add(70, "0") : add(62, "7") : add(6, "Continuous")
         Next
         add(0, "ENDTAB") : add(0, "ENDSEC") : add(0, "SECTION") : add(2, "ENTITIES")
-        line("0", 0, 0, 10, 0) : line("0", 10, 0, 10, 10) : line("0", 10, 10, 0, 10) : line("0", 0, 10, 0, 0)
-        line("DLO", 1, 1, 9, 1) : line("DLO", 9, 1, 9, 9) : line("DLO", 9, 9, 1, 9) : line("DLO", 1, 9, 1, 1)
+        line("0", 0, 0, width, 0) : line("0", width, 0, width, 10) : line("0", width, 10, 0, 10) : line("0", 0, 10, 0, 0)
+        line("DLO", 1, 1, width - 1, 1) : line("DLO", width - 1, 1, width - 1, 9) : line("DLO", width - 1, 9, 1, 9) : line("DLO", 1, 9, 1, 1)
         add(0, "TEXT") : add(8, "0") : add(10, "20") : add(20, "20") : add(40, "1") : add(1, CStr(windowType))
         add(0, "ENDSEC") : add(0, "EOF")
         IO.File.WriteAllText(path, sb.ToString())
