@@ -663,10 +663,11 @@ HandleErr:
 
         Dim listItem As ListViewItem = uxTemplatesListView.SelectedItems.Item(EIndices.FirstItemIndex)
 
-        ' A foreground color other than WindowText is taken as the deleted mark.
-        If listItem.ForeColor <> SystemColors.WindowText Then
+        ' The image is the deleted mark; a template grayed as disabled (it has a tool tip) stays
+        ' gray when restored.
+        If listItem.ImageIndex = EImages.DeletedUnchanged OrElse listItem.ImageIndex = EImages.DeletedChanged Then
             ' Change it to non-deleted
-            listItem.ForeColor = SystemColors.WindowText
+            If String.IsNullOrEmpty(listItem.ToolTipText) Then listItem.ForeColor = SystemColors.WindowText
             ' Change image index
             If listItem.ImageIndex = EImages.DeletedUnchanged Then
                 listItem.ImageIndex = EImages.Unchanged

@@ -271,6 +271,44 @@ Public Class CatalogDataTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A template of a generic that the catalog no longer has, as an earlier catalog left it: the
+    ''' templates window lists it grayed, Delete marks it deleted, and OK removes it.
+    ''' </summary>
+    <Fact>
+    Public Sub ATemplateOfAGenericNoLongerAvailableIsDeleted()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            Dim catalog As Interfaces.CatalogManager.ICatalog = session.CatalogManager.Catalogs.Item(0)
+            Dim details As IDetailCollection = session.OrderEngine.Quotes.ItemTemplates.Details
+            Dim retired As IDetail = details.NewDetail(String.Empty, 0, details.LastLineNumber + 1, 0, catalog.CatalogConfig.CatalogID, catalog.CatalogSettings.Entity,
+                                                       Nothing, Nothing, catalog.DefaultGeneric.ProductGroupID, "Retired window", "RETIRED")
+            retired.Symbol = "Retired"
+            details.Add(retired)
+            retired.Save()
+            Dim image As Integer = -1
+            Dim steps As New List(Of Func(Of Action))
+            steps.Add(Function()
+                          Dim templates As Form = Shown("FItemTemplates")
+                          If templates Is Nothing Then Return Nothing
+                          Return Sub()
+                                     Dim listed As ListView = Find(Of ListView)(templates, "uxTemplatesListView")
+                                     listed.Items(0).Selected = True
+                                     Find(Of Button)(templates, "uxDeleteButton").PerformClick()
+                                     image = listed.Items(0).ImageIndex
+                                     Find(Of Button)(templates, "uxOkButton").PerformClick()
+                                 End Sub
+                      End Function)
+            Drive(steps, {"FItemTemplates"}, m_unexpected)
+            MenuItem(session, quoteWindow, "uxToolsItemTemplatesMenuItem").PerformClick()
+
+            Assert.Empty(m_unexpected)
+            ' Image 2: deleted.
+            Assert.Equal(2, image)
+            Assert.DoesNotContain(details, Function(d) d.Symbol = "Retired")
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AnAccessoryFoundByItsPartNumberIsAddedToTheQuote()
         Using session As New ProgramSession()
