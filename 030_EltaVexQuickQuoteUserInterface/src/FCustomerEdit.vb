@@ -121,6 +121,7 @@ Friend Class FCustomerEdit
 
                     Dim productLineDiscountUpdates As New Dictionary(Of String, IDiscount)
                     For Each keyValuePair In catalog.CatalogSettings.Discounts.GetCustomerDiscounts(catalogID)
+                        tmpDiscount = New Core.Discount
                         tmpDiscount.CopyObject(keyValuePair.Value)
                         productLineDiscountUpdates.Add(keyValuePair.Key, tmpDiscount)
                     Next
