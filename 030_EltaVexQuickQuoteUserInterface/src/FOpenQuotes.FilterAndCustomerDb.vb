@@ -131,7 +131,7 @@ ErrHandler:
             ' An open dialog is used as a save dialog. Turning off CheckFileExists lets the user
             ' type a new file name.
             saveDialog.CheckFileExists = False
-            Dim initialDirectory As String = Path.GetDirectoryName(m_settings.CustomerDBBackup)
+            Dim initialDirectory As String = If(String.IsNullOrEmpty(m_settings.CustomerDBBackup), String.Empty, Path.GetDirectoryName(m_settings.CustomerDBBackup))
             If Not String.IsNullOrEmpty(initialDirectory) Then
                 If Not Directory.Exists(initialDirectory) Then
                     ' If the directory doesn't exists try using the active DB directory.

@@ -159,6 +159,45 @@ Public Class QuoteListTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Tools > Database > Back up address book, on an external address book (a copy of the quotes
+    ''' database template) that has never been backed up: the file window is offered, and cancelled.
+    ''' </summary>
+    <Fact>
+    Public Sub TheAddressBookBackupIsOfferedAndCancelled()
+        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(folder, "build", "app", "qqdata.proto"))
+            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Dim addressBook As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() & ".mdb")
+        File.Copy(Path.Combine(folder, "build", "app", "qqdata.proto"), addressBook)
+        Try
+            Using session As New ProgramSession(ini:="[Databases]" & vbLf & "UseExternalAddressBook=1" & vbLf & "CustomerDB=" & addressBook & vbLf)
+                Dim asked As Boolean = False
+                Dim shown As New List(Of String)
+                Using answer As New System.Windows.Forms.Timer With {.Interval = 100}
+                    AddHandler answer.Tick,
+                        Sub()
+                            For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f IsNot session.Main AndAlso Not f.IsMdiChild).ToList()
+                                If open.GetType().Name = "DialogForm" Then
+                                    asked = True
+                                    ButtonWithText(open, "Cancel").PerformClick()
+                                Else
+                                    shown.Add(MessageText(open) & " " & CatalogDataTests.LabelText(open))
+                                    open.Close()
+                                End If
+                            Next
+                        End Sub
+                    answer.Start()
+                    ClickMenu(QuoteList(session), "uxToolsDatabaseBackupAddressBookMenuItem")
+                End Using
+                Assert.True(asked, String.Join("|", shown))
+            End Using
+        Finally
+            File.Delete(addressBook)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub TechSupportMailCarriesThisRunsLogAndSettings()
         Using session As ProgramSession = SessionWithTwoQuotes()
