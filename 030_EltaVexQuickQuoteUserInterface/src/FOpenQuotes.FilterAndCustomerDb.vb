@@ -93,6 +93,7 @@ ErrHandler:
     ''' </summary>
     Private Sub BackupCustomerDB(ByVal beSilent As Boolean)
         Dim backupOK As Boolean
+        Dim backupTried As Boolean
         Dim msg As String
         On Error GoTo ErrHandler
         If Not m_orderEngine.QuotesDbConnection.CanBackup Then
@@ -166,6 +167,7 @@ ErrHandler:
                         fileName = String.Format("{0}.{1}", fileName, ext)
                     End If
                     Cursor.Current = Cursors.WaitCursor
+                    backupTried = True
                     backupOK = m_orderEngine.CustomerDbConnection.Backup(fileName, zipDB)
                 End If
             End If
@@ -181,7 +183,7 @@ ErrHandler:
                                 MsgBoxStyle.Information, _
                                 My.Resources.I18nFOpenQuotes.DatabaseBackedUpOK)
             End If
-        Else
+        ElseIf backupTried Then
             If zipDB Then
                 TaskDialog.Show(My.Resources.I18nFOpenQuotes.ZipOfDatabaseFailed, _
                             MsgBoxStyle.Exclamation, _

@@ -161,7 +161,8 @@ Public Class QuoteListTests
 
     ''' <summary>
     ''' Tools > Database > Back up address book, on an external address book (a copy of the quotes
-    ''' database template) that has never been backed up: the file window is offered, and cancelled.
+    ''' database template) that has never been backed up: the file window is offered, and cancelled
+    ''' there; nothing was tried, so no message says that the backup failed.
     ''' </summary>
     <Fact>
     Public Sub TheAddressBookBackupIsOfferedAndCancelled()
@@ -192,6 +193,7 @@ Public Class QuoteListTests
                     ClickMenu(QuoteList(session), "uxToolsDatabaseBackupAddressBookMenuItem")
                 End Using
                 Assert.True(asked, String.Join("|", shown))
+                Assert.Empty(shown)
             End Using
         Finally
             File.Delete(addressBook)
