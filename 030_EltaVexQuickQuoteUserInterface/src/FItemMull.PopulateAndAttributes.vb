@@ -201,7 +201,7 @@ Runtime:    Using llist As Interfaces.CatalogManager.ILocationList = m_catalog.G
             ' A configured length of 0 means no limit. The limit can only lower MaxLength: a
             ' config of 30 against 32767 gives 30, while a config of 40000 changes nothing.
             attrMaxLen = m_catalog.CatalogConfig.LocationMaxLength
-            If isCombo Then
+            If Not isCombo Then
                 If attrMaxLen <> 0 Then
                     If attrMaxLen < uxLocationComboBox.MaxLength Then uxLocationComboBox.MaxLength = attrMaxLen
                 End If

@@ -227,4 +227,30 @@ Public Class MullBuilderTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The stand-in catalog lists no locations, so the builder offers its free-text location box,
+    ''' which takes the catalog's location length (30).
+    ''' </summary>
+    <Fact>
+    Public Sub TheLocationBoxTakesTheCatalogsLengthLimit()
+        Using session As New ProgramSession()
+            Dim quoteWindow As Form = NewQuote(session)
+            Dim unexpected As New List(Of String)
+            Dim boxShown As Boolean, maxLength As Integer
+            Dim steps As New List(Of Func(Of Action)) From {
+                OpenSubLine(0, Sub(mull)
+                                   Dim location As TextBox = CType(Member(mull, "uxLocationTextBox"), TextBox)
+                                   boxShown = location.Visible
+                                   maxLength = location.MaxLength
+                                   CType(Member(mull, "uxCancelButton"), Button).PerformClick()
+                               End Sub)}
+            Drive(steps, {"FItemMull"}, unexpected)
+            Find(Of ToolStrip)(quoteWindow, "uxProductGroupsToolBar").Items("M").PerformClick()
+
+            Assert.Empty(unexpected)
+            Assert.True(boxShown)
+            Assert.Equal(30, maxLength)
+        End Using
+    End Sub
+
 End Class
