@@ -303,7 +303,8 @@ Block_Err:
                 ' This compares only the first two tax entries. For tax 1, a difference counts
                 ' only when the stored description is non-empty or the stored rate is non-zero.
                 ' The rate is checked only when the description did not already decide. Tax 2 is
-                ' checked only if tax 1 showed no difference, and it has no such guards.
+                ' checked only if tax 1 showed no difference, and it has no such guards. A blank or
+                ' non-numeric rate compares as 0, the rate that Val saves for it below.
                 If m_taxInfoChanged Then
                     bRC = False
                     Dim t As ITaxRate
@@ -316,7 +317,7 @@ Block_Err:
                         If t.Description <> uxTaxDescription1TextBox.Text AndAlso String.IsNullOrEmpty(t.Description) = False Then
                             bRC = True
 
-                        ElseIf t.Rate <> CSng(uxTaxRate1TextBox.Text) AndAlso t.Rate <> 0 Then
+                        ElseIf t.Rate <> If(IsNumeric(uxTaxRate1TextBox.Text), CSng(uxTaxRate1TextBox.Text), 0) AndAlso t.Rate <> 0 Then
                             bRC = True
 
                         End If
@@ -328,7 +329,7 @@ Block_Err:
                             t = Nothing
                         End If
                         If Not t Is Nothing Then
-                            If t.Description <> uxTaxDescription2TextBox.Text OrElse t.Rate <> CSng(uxTaxRate2TextBox.Text) Then
+                            If t.Description <> uxTaxDescription2TextBox.Text OrElse t.Rate <> If(IsNumeric(uxTaxRate2TextBox.Text), CSng(uxTaxRate2TextBox.Text), 0) Then
                                 bRC = True
                             End If
                         End If

@@ -3,7 +3,7 @@ Imports EltaVex.QuickQuote.UserInterface.Tests.CatalogDataTests
 Imports EltaVex.QuickQuote.UserInterface.Tests.ProgramSession
 Imports Xunit
 
-''' <summary>The quote window outside the USA (MIDEVIO.INI's NonUSA=1): FQuote_NU and its header.</summary>
+''' <summary>The quote window outside the USA (MIDEVIO.INI's NonUSA=1): FQuote_NU and its header, and the USA's header where both do the same job.</summary>
 Public Class QuoteNonUsaTests
 
     <Fact>
@@ -50,6 +50,45 @@ Public Class QuoteNonUsaTests
             Assert.True(session.OrderEngine.Salesmen.Contains("Pat Morgan"))
             Assert.True(session.OrderEngine.Salesmen.Contains("Pat"))
             Assert.Equal("Pat", salesman.Text)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' OK in the header (the USA's or this one) of a quote for a customer whose taxes are what the
+    ''' header saves as her default for GST 5 with no second tax (GST 5, and a blank one at 0): tax 1
+    ''' typed as GST 5, tax 2 left blank. The quote is saved with its tax.
+    ''' </summary>
+    <Theory>
+    <InlineData("FQuoteHeader", "")>
+    Public Sub AHeaderWithABlankSecondTaxRateIsSaved(window As String, ini As String)
+        Using session As New ProgramSession(ini:=ini)
+            Dim customer As ICustomer = session.OrderEngine.Customers.Add(0, "Ann Smith", "", "")
+            customer.Taxes.Add("GST", 5)
+            customer.Taxes.Add("", 0)
+            Dim quote As IQuote = EnumJobTests.QuoteWithTwoCasements(session)
+            ReportJobTests.SelectInList(session, quote)
+            QuoteListTests.ClickMenu(QuoteListTests.QuoteList(session), "uxFileOpenMenuItem")
+            Dim opened As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = window.Replace("Header", ""))
+            Assert.True(WaitFor(Function() CBool(Member(opened, "m_formLoaded"))))
+            Dim unexpected As New List(Of String)
+            Drive(New List(Of Func(Of Action)) From {
+                      Function()
+                          Dim header As Form = Shown(window)
+                          If header Is Nothing Then Return Nothing
+                          Return Sub()
+                                     Find(Of TextBox)(header, "uxTaxDescription1TextBox").Text = "GST"
+                                     Find(Of TextBox)(header, "uxTaxRate1TextBox").Text = "5.0000"
+                                     Find(Of Button)(header, "uxOkButton").PerformClick()
+                                 End Sub
+                      End Function}, {window}, unexpected)
+            MenuItem(session, opened, "uxViewHeaderMenuItem").PerformClick()
+            Assert.Empty(unexpected)
+            Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & session.Settings.MIDEVIOOrderEngineMDB),
+                  command As New System.Data.OleDb.OleDbCommand("SELECT TaxDescr1 FROM Quote WHERE QuoteNumber = ?", connection)
+                command.Parameters.AddWithValue("QuoteNumber", quote.QuoteNumber)
+                connection.Open()
+                Assert.Equal("GST", CStr(command.ExecuteScalar()))
+            End Using
         End Using
     End Sub
 
