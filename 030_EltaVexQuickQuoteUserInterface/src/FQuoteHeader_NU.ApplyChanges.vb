@@ -186,11 +186,11 @@ Partial Friend Class FQuoteHeader_NU
                     If loTaxRate IsNot Nothing Then
                         ' For the first tax, a difference counts only when the stored description
                         ' is non-empty or the stored rate is non-zero. A customer whose first tax
-                        ' is blank or 0 is never prompted over tax 1. CSng needs numeric rate
-                        ' text, or the error handler runs.
+                        ' is blank or 0 is never prompted over tax 1. A blank or non-numeric rate
+                        ' compares as 0, the rate that Val saves for it below.
                         If (loTaxRate.Description <> uxTaxDescription1TextBox.Text _
                             AndAlso Not String.IsNullOrEmpty(loTaxRate.Description)) OrElse _
-                            (loTaxRate.Rate <> CSng(uxTaxRate1TextBox.Text) AndAlso loTaxRate.Rate <> 0) Then
+                            (loTaxRate.Rate <> If(IsNumeric(uxTaxRate1TextBox.Text), CSng(uxTaxRate1TextBox.Text), 0) AndAlso loTaxRate.Rate <> 0) Then
                             lbSave = True
                         End If
                     End If
@@ -204,7 +204,7 @@ Partial Friend Class FQuoteHeader_NU
                             ' The second tax has no blank or zero exemption; any difference in
                             ' description or rate prompts.
                             If loTaxRate.Description <> uxTaxDescription2TextBox.Text OrElse _
-                                (loTaxRate.Rate <> CSng(uxTaxRate2TextBox.Text)) Then
+                                (loTaxRate.Rate <> If(IsNumeric(uxTaxRate2TextBox.Text), CSng(uxTaxRate2TextBox.Text), 0)) Then
                                 lbSave = True
                             End If
                         End If

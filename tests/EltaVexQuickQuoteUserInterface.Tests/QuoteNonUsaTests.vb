@@ -60,6 +60,7 @@ Public Class QuoteNonUsaTests
     ''' </summary>
     <Theory>
     <InlineData("FQuoteHeader", "")>
+    <InlineData("FQuoteHeader_NU", "[Company Info]" & vbCrLf & "NonUSA=1" & vbCrLf)>
     Public Sub AHeaderWithABlankSecondTaxRateIsSaved(window As String, ini As String)
         Using session As New ProgramSession(ini:=ini)
             Dim customer As ICustomer = session.OrderEngine.Customers.Add(0, "Ann Smith", "", "")
