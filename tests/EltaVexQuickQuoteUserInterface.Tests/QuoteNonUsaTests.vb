@@ -54,24 +54,40 @@ Public Class QuoteNonUsaTests
     End Sub
 
     ''' <summary>
-    ''' OK in the header (the USA's or this one) of a quote for a customer whose taxes are what the
-    ''' header saves as her default for GST 5 with no second tax (GST 5, and a blank one at 0): tax 1
-    ''' typed as GST 5, tax 2 left blank. The quote is saved with its tax.
+    ''' OK in the header (the USA's or this one) after an earlier OK there saved GST 5 with no
+    ''' second tax as the customer's default (she had PST 7, entered in the customer list): the
+    ''' default holds a blank second tax at 0. Tax 1 retyped as 5 and the reference changed, the
+    ''' quote is saved.
     ''' </summary>
     <Theory>
     <InlineData("FQuoteHeader", "")>
     <InlineData("FQuoteHeader_NU", "[Company Info]" & vbCrLf & "NonUSA=1" & vbCrLf)>
     Public Sub AHeaderWithABlankSecondTaxRateIsSaved(window As String, ini As String)
         Using session As New ProgramSession(ini:=ini)
-            Dim customer As ICustomer = session.OrderEngine.Customers.Add(0, "Ann Smith", "", "")
-            customer.Taxes.Add("GST", 5)
-            customer.Taxes.Add("", 0)
+            Dim unexpected As New List(Of String)
+            Drive(New List(Of Func(Of Action)) From {
+                      Function() If(Shown("FCustomerList") Is Nothing, Nothing, Sub() Find(Of Button)(Shown("FCustomerList"), "cmdNew").PerformClick()),
+                      Function()
+                          Dim edit As Form = Shown("FCustomerEdit")
+                          If edit Is Nothing Then Return Nothing
+                          Return Sub()
+                                     Find(Of TextBox)(edit, "uxNameTextBox").Text = "Ann Smith"
+                                     Find(Of TextBox)(edit, "uxTax1DescriptionTextBox").Text = "PST"
+                                     Find(Of TextBox)(edit, "uxTax1RateTextBox").Text = "7"
+                                     Find(Of Button)(edit, "uxOkButton").PerformClick()
+                                 End Sub
+                      End Function,
+                      Function() If(Shown("FCustomerEdit") IsNot Nothing, Nothing, Sub() Find(Of Button)(Shown("FCustomerList"), "cmdClose").PerformClick())},
+                  {"FCustomerList", "FCustomerEdit"}, unexpected)
+            QuoteListTests.ClickMenu(QuoteListTests.QuoteList(session), "uxViewCustomersMenuItem")
             Dim quote As IQuote = EnumJobTests.QuoteWithTwoCasements(session)
             ReportJobTests.SelectInList(session, quote)
             QuoteListTests.ClickMenu(QuoteListTests.QuoteList(session), "uxFileOpenMenuItem")
             Dim opened As Form = session.Main.MdiChildren.Single(Function(f) f.GetType().Name = window.Replace("Header", ""))
             Assert.True(WaitFor(Function() CBool(Member(opened, "m_formLoaded"))))
-            Dim unexpected As New List(Of String)
+
+            ' First OK: GST 5, tax 2 left blank, Yes to saving them as her default.
+            Dim asked As String = Nothing
             Drive(New List(Of Func(Of Action)) From {
                       Function()
                           Dim header As Form = Shown(window)
@@ -81,12 +97,33 @@ Public Class QuoteNonUsaTests
                                      Find(Of TextBox)(header, "uxTaxRate1TextBox").Text = "5.0000"
                                      Find(Of Button)(header, "uxOkButton").PerformClick()
                                  End Sub
+                      End Function,
+                      Function()
+                          Dim box As Form = Shown("MessageBoxForm")
+                          If box Is Nothing Then Return Nothing
+                          asked = MessageText(box)
+                          Return Sub() box.DialogResult = DialogResult.Yes
+                      End Function}, {window, "MessageBoxForm"}, unexpected)
+            MenuItem(session, opened, "uxViewHeaderMenuItem").PerformClick()
+            Assert.Equal("Do you want to save the current taxes as the default" & vbNewLine & "for Ann Smith?", asked)
+
+            ' Second OK: tax 1 retyped, so that tax 2 is compared with the stored blank one.
+            Drive(New List(Of Func(Of Action)) From {
+                      Function()
+                          Dim header As Form = Shown(window)
+                          If header Is Nothing Then Return Nothing
+                          Return Sub()
+                                     Find(Of TextBox)(header, "uxTaxRate1TextBox").Text = "5"
+                                     Find(Of TextBox)(header, "uxReferenceTextBox").Text = "Bath"
+                                     Find(Of Button)(header, "uxOkButton").PerformClick()
+                                 End Sub
                       End Function}, {window}, unexpected)
             MenuItem(session, opened, "uxViewHeaderMenuItem").PerformClick()
             Assert.Empty(unexpected)
             Using connection As New System.Data.OleDb.OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & session.Settings.MIDEVIOOrderEngineMDB),
-                  command As New System.Data.OleDb.OleDbCommand("SELECT TaxDescr1 FROM Quote WHERE QuoteNumber = ?", connection)
+                  command As New System.Data.OleDb.OleDbCommand("SELECT TaxDescr1 FROM Quote WHERE QuoteNumber = ? AND Reference = ?", connection)
                 command.Parameters.AddWithValue("QuoteNumber", quote.QuoteNumber)
+                command.Parameters.AddWithValue("Reference", "Bath")
                 connection.Open()
                 Assert.Equal("GST", CStr(command.ExecuteScalar()))
             End Using
