@@ -182,6 +182,9 @@ Public Class HttpRequest
 
         Catch ex As WebException
 
+            ' The error answer (a 401 or 500) holds its connection until it is closed.
+            If Not ex.Response Is Nothing Then ex.Response.Close()
+
             Select Case ex.Status
 
                 Case WebExceptionStatus.ProtocolError
