@@ -2000,10 +2000,10 @@ SafeExit:
     If searchSubs AndAlso attributer.IsMull Then
       For Each skim As IAttributerStrategy In attributer.SubLineItems
         If skipGenericCheck OrElse Array.IndexOf(generics, skim.Generic) > -1 Then
-          ' The name comparison here is case-sensitive. The attribute must exist on every line
-          ' checked, because its Value is read without a check.
-          attribute = skim.Attributes.Where(Function(attr As IAttributeStrategy) (attr.Name.Equals(attrName))).FirstOrDefault()
-          If Array.IndexOf(valuesToHunt, attribute.Value.ToUpper()) > -1 Then
+          ' Names are compared ignoring case, and a line without the attribute reads as empty,
+          ' as StrategyFunctions.GetChar reads them.
+          attribute = skim.Attributes.Where(Function(attr As IAttributeStrategy) (String.Equals(attr.Name, attrName, StringComparison.OrdinalIgnoreCase))).FirstOrDefault()
+          If Array.IndexOf(valuesToHunt, If(attribute IsNot Nothing, attribute.Value, String.Empty).ToUpper()) > -1 Then
             return_StringAttrInList = True
             Exit For
           End If
@@ -2011,8 +2011,8 @@ SafeExit:
       Next
     Else
       If skipGenericCheck OrElse Array.IndexOf(generics, attributer.Generic) > -1 Then
-        attribute = attributer.Attributes.Where(Function(attr As IAttributeStrategy) (attr.Name.Equals(attrName))).FirstOrDefault()
-        If Array.IndexOf(valuesToHunt, attribute.Value.ToUpper()) > -1 Then
+        attribute = attributer.Attributes.Where(Function(attr As IAttributeStrategy) (String.Equals(attr.Name, attrName, StringComparison.OrdinalIgnoreCase))).FirstOrDefault()
+        If Array.IndexOf(valuesToHunt, If(attribute IsNot Nothing, attribute.Value, String.Empty).ToUpper()) > -1 Then
           return_StringAttrInList = True
         End If
       End If
