@@ -92,9 +92,15 @@ Namespace Geometry
                 ' There were no intersections with the drawing path
                 ' Either the circle is fully within the drawing path, fully outside the drawing path, or perpendicular to the edge
                 If PointInPolygon(circleSegment.ParameterToPoint(circleSegment.StartAngle), drawingPath) Then
-                    ' The start point is inside, so the whole input arc is kept.
+                    ' The start point is inside: the whole input arc is kept, unless it leaves the
+                    ' path at a first crossing past its start (angles are rounded to 0.01) and runs
+                    ' outside until the second; then it is kept up to the first crossing.
+                    Dim endAngle As Double = circleSegment.StartAngle + circleSegment.SweepAngle
+                    If crossings = 2 AndAlso parameters(0) >= circleSegment.StartAngle + 0.01 AndAlso Not PointInPolygon(circleSegment.ParameterToPoint((parameters(0) + parameters(1)) / 2), drawingPath) Then
+                        endAngle = parameters(0)
+                    End If
                     newP0 = circleSegment.ParameterToPoint(circleSegment.StartAngle)
-                    newP1 = circleSegment.ParameterToPoint(circleSegment.StartAngle + circleSegment.SweepAngle)
+                    newP1 = circleSegment.ParameterToPoint(endAngle)
                 ElseIf crossings = 0 Then
                     ' The start point is outside and nothing crosses, so the whole arc is outside
                     ' and is dropped: an arc of no sweep at its start is returned.
