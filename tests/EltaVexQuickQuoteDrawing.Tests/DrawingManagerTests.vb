@@ -189,6 +189,30 @@ Public Class DrawingManagerTests
         Assert.Equal({0.0, 0.0, 70.0, 80.0}, Extents(DxfReader.Read(exported), "0"))
     End Sub
 
+    <Theory>
+    <InlineData(WindowTypes.RDoor10)>
+    Public Sub DrawsARoundTopDoorWhoseTotalHeightIsItsJambHeight(doorType As WindowTypes)
+        ' A half round top over jambs 10 high, drawn 36 wide with total and jamb height both 80.
+        Dim template As String = Path.Combine(m_catalog, "rdoor.dxf")
+        TestDetail.WriteTemplate(template, doorType, 40)
+        ' The door is found between the extents that the header gives.
+        File.WriteAllText(template, String.Join(vbLf, {"0", "SECTION", "2", "HEADER", "9", "$EXTMIN", "10", "0", "20", "0", "9", "$EXTMAX", "10", "40", "20", "30", "0", "ENDSEC", ""}) &
+                          File.ReadAllText(template).Replace(String.Join(vbLf, {"LINE", "8", "0", "10", "40", "20", "10", "11", "0", "21", "10"}),
+                                                             String.Join(vbLf, {"ARC", "8", "0", "10", "20", "20", "10", "40", "20", "50", "0", "51", "180"})))
+        Dim door As New TestDetail("Q1-9", template, "36", "80")
+        door.Values("BLDimensionC") = "80"
+        m_manager.AddDetail(door.Detail)
+        m_manager.RefreshDrawing(door.Detail, False, True)
+
+        Dim exported As String = Path.Combine(m_export, "rdoor.dxf")
+        m_manager.SaveDxfFileAs(door.Detail, exported, m_temp)
+        ' The crown keeps the total height; the jambs stand lower.
+        Dim arc As DxfArc = DxfReader.Read(exported).Entities.OfType(Of DxfArc)().Single()
+        Assert.Equal(18.0, arc.Center.X, 3)
+        Assert.Equal(80.0, arc.Center.Y + arc.Radius, 3)
+        Assert.InRange(arc.Center.Y + arc.Radius * Math.Sin(arc.StartAngle), 60.0, 75.0)
+    End Sub
+
     <Fact>
     Public Sub BarEditorSavesTheBarDrawnIntoTheOpening()
         ' Bars are edited by hand only in a drawing whose lites are "Uneven" or "Special".
