@@ -28,6 +28,8 @@ ByVal DimV As Object)
 
     ' A zero DimC puts the crown 15% above the jamb height. Example: DimB 70 gives DimC 80.5.
     If DimC = 0 Then DimC = DimB * 1.15
+    ' Equal heights would put the three arc points on one line; the jambs drop to DimC * 0.85, as in clsRDoor1_Win.
+    If DimB = DimC Then DimB = DimC * 0.85
 
     ReDim wSort(0 To 2)
     ReDim wOneWLines(0 To 4)

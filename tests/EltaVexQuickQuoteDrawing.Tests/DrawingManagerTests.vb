@@ -191,6 +191,7 @@ Public Class DrawingManagerTests
 
     <Theory>
     <InlineData(WindowTypes.RDoor10)>
+    <InlineData(WindowTypes.RDoor5)>
     Public Sub DrawsARoundTopDoorWhoseTotalHeightIsItsJambHeight(doorType As WindowTypes)
         ' A half round top over jambs 10 high, drawn 36 wide with total and jamb height both 80.
         Dim template As String = Path.Combine(m_catalog, "rdoor.dxf")
