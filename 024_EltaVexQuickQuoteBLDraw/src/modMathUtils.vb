@@ -269,20 +269,17 @@ ROUTINE_ERROR:
         ElseIf CompareEQ(dAngle, -1.0#, 0.05) Then
             dTemp = Math.PI
         Else
-            ' ArcCosine builds the angle from Atan(Sqrt(1 - x²) / x). For a negative ratio it
-            ' therefore returns a negative angle between -π/2 and 0 (for example -0.5 gives -π/3),
-            ' not one above π/2. The Sin of that angle is negative, which puts the point below the
-            ' centre.
+            ' For a negative ratio ArcCosine returns an angle between π/2 and π (for example -0.5
+            ' gives 2π/3), whose Sin puts the point above the centre.
             dTemp = modMathUtils.ArcCosine(dAngle, modBLDGlobals.AngleMeasurement.amRadians)
         End If
 
         If Not bUpperPntsOnly Then
             YArcCoord = dCPy + dRadius * System.Math.Sin(dTemp)
         Else
-            ' Abs turns the negative angle that ArcCosine gives for a negative ratio into a
-            ' positive one, so the point is always at or above the centre. Example: centre (0,0),
-            ' radius 10 and X = -5 give ratio -0.5 and angle -π/3. The result is Y = 10·sin(π/3) ≈
-            ' 8.66, where the other branch gives -8.66.
+            ' The angle is never negative here, so Abs leaves it as it is and the point is at or
+            ' above the centre. Example: centre (0,0), radius 10 and X = -5 give ratio -0.5 and
+            ' angle 2π/3, so Y = 10·sin(2π/3) ≈ 8.66, as in the other branch.
             YArcCoord = dCPy + dRadius * System.Math.Sin(Math.Abs(dTemp))
         End If
 
@@ -1016,10 +1013,10 @@ ROUTINE_ERROR:
         ElseIf cosResultInRadians < -1.0# Then
             dAngleInRadians = Math.PI
         Else
-            ' Range of this formula: 0 < x ≤ 1 gives an angle in [0, π/2). x = 0 divides by zero,
-            ' giving +Infinity and an Atan of π/2. x < 0 gives an angle between -π/2 and 0, and x
-            ' = -1 gives 0. Inputs past ±1 are handled above as 0 and π.
-            dAngleInRadians = System.Math.Atan(System.Math.Sqrt(1.0# - System.Math.Pow(cosResultInRadians, 2.0#)) / cosResultInRadians)
+            ' Range of this formula: 0 < x ≤ 1 gives an angle in [0, π/2), x = 0 gives π/2, and
+            ' x < 0 gives an angle between π/2 and π (-1 gives π). Inputs past ±1 are handled
+            ' above as 0 and π.
+            dAngleInRadians = System.Math.Atan2(System.Math.Sqrt(1.0# - System.Math.Pow(cosResultInRadians, 2.0#)), cosResultInRadians)
         End If
 
         Select Case measurementType
