@@ -207,10 +207,10 @@ ROUTINE_ERROR:
         End If
 
         ' With dSA at 90 or less the angle lies in -π/2..π/2 and its cosine is not negative, so
-        ' the result is at or left of the centre. A dSA above 90 mirrors the angle to π minus the
-        ' angle and the point to the right. Example: centre (0,0), radius 10, Y = 6 give ratio 0.6
-        ' and cosine 0.8, so X = -8, or 8 when dSA is above 90.
-        XArcCoord = dCPx - dRadius * System.Math.Cos(dTemp)
+        ' the result is at or right of the centre. A dSA above 90 mirrors the angle to π minus the
+        ' angle and the point to the left. Example: centre (0,0), radius 10, Y = 6 give ratio 0.6
+        ' and cosine 0.8, so X = 8, or -8 when dSA is above 90.
+        XArcCoord = dCPx + dRadius * System.Math.Cos(dTemp)
         Exit Function
 
 ROUTINE_ERROR:
