@@ -153,7 +153,7 @@ Block_Err:
                         tmpCustDiscount = customerDiscounts.Item(kvp.Key)
 
                         ' 2) loops over the discount keys and compare the discount values 
-                        For Each discDesc As String In kvp.Value.Keys
+                        For Each discDesc As String In kvp.Value.Keys.Union(tmpCustDiscount.Keys)
                             ' Reset for each key, so a key that is missing on one side compares as
                             ' 0. A key whose value is 0 on one side and absent on the other counts
                             ' as unchanged.

@@ -67,7 +67,7 @@ Partial Friend Class FQuoteHeader_NU
                         ' Every discount key in the quote must also exist in m_discounts;
                         ' otherwise Item throws and the error handler takes over.
                         lhoTableDiscount = lhoCustomerDiscounts.Item(loDiscount.Key)
-                        For Each lsCustomer In loDiscount.Value.Keys
+                        For Each lsCustomer In loDiscount.Value.Keys.Union(lhoTableDiscount.Keys)
                             ' Assigning Nothing to a Double gives 0, so a customer present on only
                             ' one side is compared against 0 and counts as changed only when the
                             ' other side is non-zero.
