@@ -506,7 +506,7 @@ Partial Friend Class FPrint
                 For Each quote As IQuote In m_quotes
                     Dim details As List(Of IDetail)
                     details = quote.Details.Where(Function(item) item.IsMullSubline = False).ToList
-                    filePath = Path.Combine(MyQuickQuoteContainerProperty.QQContainer.Settings.ExportFolder, quote.QuoteNumber & ".PDF")
+                    filePath = Path.Combine(MyQuickQuoteContainerProperty.QQContainer.Configuration.ApplicationTempFolder, quote.QuoteNumber & ".PDF")
                     fileNames.Add(ExportReport(quote, details, filePath))
 
                     If (quote.IsOrder) Then
@@ -556,7 +556,8 @@ Partial Friend Class FPrint
                 End If
 
                 ' The per-quote PDFs are removed only after sending returns. If sending throws,
-                ' they stay in the export folder. The summary PDF is always left there.
+                ' they stay in the application temp folder. The summary PDF is always left in the
+                ' export folder.
                 For Each fileName As String In fileNames
                     File.Delete(fileName)
                 Next

@@ -115,7 +115,7 @@ Public Class ReportJobTests
     End Sub
 
     <Fact>
-    Public Sub TheSummaryPdfOfTwoQuotesIsWrittenFromTheQuoteList()
+    Public Sub TheSummaryPdfOfTwoQuotesIsWrittenFromTheQuoteListAndKeptByTheirEmail()
         Using session As New ProgramSession()
             Dim quotes As IQuote() = {QuoteWithTwoItems(session, "Kitchen"), QuoteWithTwoItems(session, "Porch")}
             SelectInList(session, quotes)
@@ -132,8 +132,20 @@ Public Class ReportJobTests
             Dim text As String = PdfText(summary)
             For Each quote As IQuote In quotes
                 Assert.Contains(quote.QuoteNumber, text)
-                Assert.True(File.Exists(Path.Combine(session.Settings.ExportFolder, quote.QuoteNumber & ".PDF")))
             Next
+
+            ' E-mail of the same quotes then leaves the PDFs exported there.
+            Dim mail As String = Directory.CreateDirectory(Path.Combine(session.Home, "mail")).FullName
+            Environment.SetEnvironmentVariable("QQ_MAIL_DIR", mail)
+            Try
+                SelectInList(session, quotes)
+                WhenPrintShown(Sub(print) Find(Of Button)(print, "uxEmailPdfButton").PerformClick())
+                MenuItem(session.Main, "uxFilePrintMenuItem").PerformClick()
+            Finally
+                Environment.SetEnvironmentVariable("QQ_MAIL_DIR", Nothing)
+            End Try
+            Assert.Single(Directory.GetFiles(mail))
+            Assert.All(quotes, Sub(quote) Assert.True(File.Exists(Path.Combine(session.Settings.ExportFolder, quote.QuoteNumber & ".PDF"))))
         End Using
     End Sub
 
