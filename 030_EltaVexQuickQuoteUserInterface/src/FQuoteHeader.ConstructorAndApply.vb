@@ -623,10 +623,10 @@ Block_Err:
 
                     Case 1, 4 'credit/debit
                         If String.IsNullOrEmpty(uxCardExpirationDateMonthComboBox.Text) = False AndAlso String.IsNullOrEmpty(uxCardExpirationDateYearComboBox.Text) = False Then
-                            ' Builds month/day/year text, with the day taken from
-                            ' GetLastDayOfMonth. If either box is empty, tmpStr stays empty and
-                            ' the expiry stays Nothing.
-                            tmpStr = String.Format("{0}/{1}/{2}", uxCardExpirationDateMonthComboBox.Text, GetLastDayOfMonth(uxCardExpirationDateMonthComboBox.Text, uxCardExpirationDateYearComboBox.Text), uxCardExpirationDateYearComboBox.Text)
+                            ' Builds year-month-day text, which every culture reads, with the day
+                            ' taken from GetLastDayOfMonth. If either box is empty, tmpStr stays
+                            ' empty and the expiry stays Nothing.
+                            tmpStr = String.Format("{2}-{0}-{1}", uxCardExpirationDateMonthComboBox.Text, GetLastDayOfMonth(uxCardExpirationDateMonthComboBox.Text, uxCardExpirationDateYearComboBox.Text), uxCardExpirationDateYearComboBox.Text)
                         End If
 
                         ' CardType is the combo index plus one, so the item order must match the

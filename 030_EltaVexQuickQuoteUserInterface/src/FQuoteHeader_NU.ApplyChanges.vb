@@ -475,9 +475,9 @@ Partial Friend Class FQuoteHeader_NU
                 Case PaymentTypes.CreditCard, PaymentTypes.ATBCreditCard
                     If Not String.IsNullOrEmpty(uxCardExpirationDateMonthComboBox.Text) AndAlso _
                         Not String.IsNullOrEmpty(uxCardExpirationDateYearComboBox.Text) Then
-                        ' Builds month/last-day/year so the card expires at the end of its month,
-                        ' e.g. month 4 gives "4/30/" plus the year.
-                        lsCheckExpirationDate = String.Format("{0}/{1}/{2}", uxCardExpirationDateMonthComboBox.Text,
+                        ' Builds year-month-last-day so the card expires at the end of its month,
+                        ' e.g. month 4 gives the year plus "-4-30".
+                        lsCheckExpirationDate = String.Format("{2}-{0}-{1}", uxCardExpirationDateMonthComboBox.Text,
                             GetLastDayOfMonth(CInt(uxCardExpirationDateMonthComboBox.Text), CInt(uxCardExpirationDateYearComboBox.Text)),
                                                               uxCardExpirationDateYearComboBox.Text)
                     End If
@@ -489,8 +489,8 @@ Partial Friend Class FQuoteHeader_NU
                     lcPayments.CardBillingAddress = uxCardBillingAddressTextBox.Text
                     lcPayments.CardBillingZipcode = uxCardBillingZipCodeTextBox.Text
 
-                    ' IsDate and CDate parse with the current culture, so this month-first string
-                    ' is used only where that culture accepts it.
+                    ' IsDate and CDate parse with the current culture, which reads this
+                    ' year-first string in any culture.
                     If IsDate(lsCheckExpirationDate) Then
                         lcPayments.CardExpiryDate = CDate(lsCheckExpirationDate)
                     End If

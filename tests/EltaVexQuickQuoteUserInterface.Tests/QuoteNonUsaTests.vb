@@ -130,4 +130,39 @@ Public Class QuoteNonUsaTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A new replacement order on a machine whose culture puts the day first (en-GB): credit card,
+    ''' expiry month 3 of next year in the header (the USA's or this one), OK. The order keeps the
+    ''' expiry, the last day of that month.
+    ''' </summary>
+    <Theory>
+    <InlineData("FQuoteHeader", "")>
+    <InlineData("FQuoteHeader_NU", "[Company Info]" & vbCrLf & "NonUSA=1" & vbCrLf)>
+    Public Sub ACardExpiryIsKeptUnderADayFirstCulture(window As String, ini As String)
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Using session As New ProgramSession(ini:=ini)
+                Dim suffix As String = window.Replace("FQuoteHeader", "")
+                WhenConstructionTypeAsked(suffix)
+                MenuItem(session, QuoteListTests.QuoteList(session), "uxFileNewReplacementOrderMenuItem").PerformClick()
+                Dim order As Form = Nothing
+                Assert.True(WaitFor(Function()
+                                        order = session.Main.MdiChildren.FirstOrDefault(Function(f) f.GetType().Name = "FQuote" & suffix)
+                                        Return order IsNot Nothing AndAlso CBool(Member(order, "m_formLoaded"))
+                                    End Function))
+                WhenShown(window, Sub(header)
+                                      Find(Of ComboBox)(header, "uxPaymentTypeComboBox").SelectedIndex = 0
+                                      Find(Of ComboBox)(header, "uxCardExpirationDateMonthComboBox").SelectedIndex = 2
+                                      Find(Of ComboBox)(header, "uxCardExpirationDateYearComboBox").SelectedIndex = 1
+                                      Find(Of Button)(header, "uxOkButton").PerformClick()
+                                  End Sub)
+                MenuItem(session, order, "uxViewHeaderMenuItem").PerformClick()
+                Assert.Equal(New Date(Now.Year + 1, 3, 31), CType(Member(order, "m_quote"), IQuote).Payments.CardExpiryDate)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
 End Class
