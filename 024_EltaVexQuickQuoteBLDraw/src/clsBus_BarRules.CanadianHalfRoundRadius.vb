@@ -75,14 +75,13 @@ Partial Friend Class clsBus_BarRules
         entFrame = Nothing
         'Bottom Header piece
         dxfLineHeader = GetLineEntity(y)
+        dblHalfBase = (dxfLineHeader.Start.X + dxfLineHeader.End.X) * 0.5
 
         If patternString.IndexOf("SOLIDHUB", System.StringComparison.OrdinalIgnoreCase) > -1 Then
 
             Select Case g_WinType
 
                 Case WindowTypes.Feather_Hatch
-                    dblHalfBase = (dxfLineHeader.Start.X + dxfLineHeader.End.X) * 0.5
-
                     pt2File = New Point2D(dblHalfBase - 3, dxfLineHeader.Start.Y)
                     pt2File2 = New Point2D(dblHalfBase + 3, dxfLineHeader.Start.Y)
 
@@ -102,8 +101,7 @@ Partial Friend Class clsBus_BarRules
 
         'Gets center line for grid
         If (k = 0) Then
-            ' k is always 0 here, so the hub arc is lngJoin. Without SOLIDHUB that is 0, and
-            ' entity 0 is used as the hub.
+            ' k is always 0 here, so the hub arc is lngJoin, which stays 0 without SOLIDHUB.
             k = lngJoin
         End If
 
@@ -150,8 +148,13 @@ Partial Friend Class clsBus_BarRules
         End If
         '------------------
 
-        dxfEntBarPos = g_oDXFReader.Entities(k)
-        dxfArcBar = CType(dxfEntBarPos, DxfArc)
+        If k = 0 Then
+            ' Without a hub the bars start at the centre of the bottom header.
+            dxfArcBar = New DxfArc(New Point3D(dblHalfBase, dxfLineHeader.End.Y, 0), 0, 0, Math.PI)
+        Else
+            dxfEntBarPos = g_oDXFReader.Entities(k)
+            dxfArcBar = CType(dxfEntBarPos, DxfArc)
+        End If
         dxfPointBar = Nothing
         ptCenterCir = Nothing
 
