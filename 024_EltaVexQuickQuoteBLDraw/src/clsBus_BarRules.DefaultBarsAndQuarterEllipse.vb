@@ -345,6 +345,9 @@ ErrHandler:
 
         i_hor = Val(v_tmp(2))
         i_counts = Val(v_tmp(3))
+        ' The inner vertical bars stop at the last arc and the spokes start on it, so at least one
+        ' arc is needed, otherwise nothing is drawn.
+        If i_hor < 1 Then Exit Sub
 
         If String.Equals(m_key, "L", StringComparison.OrdinalIgnoreCase) Then b_start_left = True
 

@@ -173,6 +173,26 @@ Public Class DrawingManagerTests
         Assert.Equal({4.958, 5.708, 6.292, 7.042}, radii)
     End Sub
 
+    <Fact>
+    Public Sub DrawsAQuarterRadiusGridOfNoArcs()
+        ' The opening above with its left side to 5, and a grid of no arcs and no spokes.
+        Dim template As String = Path.Combine(m_catalog, "quarter.dxf")
+        TestDetail.WriteTemplate(template, 1)
+        File.WriteAllText(template, File.ReadAllText(template) _
+            .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "9", "20", "9", "11", "1", "21", "9"}),
+                     String.Join(vbLf, {"ARC", "8", "DLO", "10", "7", "20", "3", "40", "6.32455532", "50", "71.56505118", "51", "161.56505118"})) _
+            .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "1", "20", "9", "11", "1", "21", "1"}),
+                     String.Join(vbLf, {"LINE", "8", "DLO", "10", "1", "20", "1", "11", "1", "21", "5"})))
+        Dim item As New TestDetail("Q1-9", template, "10", "10")
+        item.Values("BLLiteType") = "EXT_QTR_ELLIPSE_RADIUS^L^0^0"
+        item.Values("BLLitesWideA") = "2"
+        m_manager.AddDetail(item.Detail)
+        m_manager.RefreshDrawing(item.Detail, False, True)
+
+        ' The drawing shows, not the notice that stands in for a drawing that failed.
+        Assert.NotEqual(New System.Drawing.Size(250, 100), m_manager.Image.Size)
+    End Sub
+
     <Theory>
     <InlineData(WindowTypes.DrSL10)>
     <InlineData(WindowTypes.DrSR10)>
