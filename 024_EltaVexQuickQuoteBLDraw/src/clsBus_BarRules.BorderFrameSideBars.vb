@@ -92,7 +92,7 @@ Partial Friend Class clsBus_BarRules
                 g_cTGData.MouseX = (m_dLightRight + m_dLightLeft) * 0.5
                 ' A positive custom offset replaces the standard inset.
                 If m_dPrcorcust > 0.0# Then
-                    g_cTGData.MouseY = m_dLightTop - m_dPrcorcust + dBarSize
+                    g_cTGData.MouseY = m_dLightTop - m_dPrcorcust - dBarSize
                 Else
                     g_cTGData.MouseY = m_dLightTop - bIsLoading - dBarSize
                 End If
@@ -187,7 +187,7 @@ ErrHandle:
 
         If String.IsNullOrEmpty(specialType) Then
             If m_dPrcorcust > 0.0# Then
-                g_cTGData.MouseY = m_dLightBottom + m_dPrcorcust - dBarSize
+                g_cTGData.MouseY = m_dLightBottom + m_dPrcorcust + dBarSize
             Else
                 g_cTGData.MouseY = m_dLightBottom + bIsLoading + dBarSize
             End If
