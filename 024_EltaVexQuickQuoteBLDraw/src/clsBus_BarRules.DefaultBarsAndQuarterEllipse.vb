@@ -221,7 +221,7 @@ ErrHandler:
             'Vertical lites
             d_x_gap = (d_light_width + d_light_height) * 0.5
             d_curr_y = y_position
-            Select Case i_pos
+            Select Case i_pos + 1
                 Case 1
                     i_counts = clsLineItem.LitesWA
                 Case 2
