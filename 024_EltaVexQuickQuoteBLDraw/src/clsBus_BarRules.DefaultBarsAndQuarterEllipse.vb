@@ -496,8 +496,8 @@ ErrHandler:
         Next
 
         'Horizontal lite bars
-        For i_pos = 1 To i_vert
-            ' The last bar lands a full d_light_height above the bottom.
+        For i_pos = 1 To i_vert - 1
+            ' The bars split d_light_height into i_vert rows, so one row gets none.
             DrawBarSegment(m_dLightLeft, m_dLightRight, m_dLightBottom + d_total_vert * i_pos, 3)
         Next
 
