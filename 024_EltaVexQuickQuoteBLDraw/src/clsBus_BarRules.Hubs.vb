@@ -1258,6 +1258,9 @@ Partial Friend Class clsBus_BarRules
                                     vaw = 0
                                     haw = 3.141592653589793
                                 End If
+                                ' A solid hub's ellipses run between the same ends.
+                                fromTheRight = vaw
+                                fromTheLeft = haw
                                 tp1 = New Point2D(le, ly)
                                 tp2 = New Point2D(re, ry)
                                 If GetIntersectionOfEllipseAndLineEx(x, y, rxp - g_dCurrentBarSize, ryp - g_dCurrentBarSize, -99999, pb, 99999, pb, le, ly, re, ry) Then
