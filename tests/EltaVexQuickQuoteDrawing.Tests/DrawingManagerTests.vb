@@ -171,6 +171,8 @@ Public Class DrawingManagerTests
         ' the lower top; the edges of each arc lie a bar (0.75) apart.
         Dim radii = DxfReader.Read(exported).Entities.OfType(Of DxfArc)().Where(Function(a) a.Layer.Name = "BARLAYER").Select(Function(a) Math.Round(a.Radius, 3)).OrderBy(Function(r) r)
         Assert.Equal({4.958, 5.708, 6.292, 7.042}, radii)
+        ' Three lites wide: two upright bars.
+        Assert.Equal(2, DxfReader.Read(exported).Entities.OfType(Of DxfSolid)().Count(Function(b) b.Points.Max(Function(p) p.X) - b.Points.Min(Function(p) p.X) < 1))
     End Sub
 
     <Fact>

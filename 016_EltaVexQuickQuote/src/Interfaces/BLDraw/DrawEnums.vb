@@ -58,8 +58,8 @@ Namespace Interfaces.BLDraw
 		HVABar = 116
 		FullBar = 117
 		SpecialBar = 118
-		BreakVert = 119
-		BreakHorz = 120
+		BreakVert = bwHorzSeg
+		BreakHorz = bwVertSeg
 		Horz = 121
 		Vert = 122
 		BarWorkFullLH = 123
