@@ -785,7 +785,7 @@ HandleErr:
         On Error GoTo HandleErr
 
         uxTemplatesListView.Focus()
-        uxTemplatesListView.FocusedItem.BeginEdit()
+        uxTemplatesListView.SelectedItems.Item(EIndices.FirstItemIndex).BeginEdit()
 
         Exit Sub
 HandleErr:

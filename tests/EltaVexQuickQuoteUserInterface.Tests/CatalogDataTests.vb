@@ -309,6 +309,41 @@ Public Class CatalogDataTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' A saved template in the templates window from the quote list's Tools menu: New adds one,
+    ''' selected, its name in edit; Rename after that renames the selected one, not the first.
+    ''' </summary>
+    <Fact>
+    Public Sub RenameRenamesTheSelectedTemplate()
+        Using session As New ProgramSession()
+            Dim catalog As Interfaces.CatalogManager.ICatalog = session.CatalogManager.Catalogs.Item(0)
+            Dim details As IDetailCollection = session.OrderEngine.Quotes.ItemTemplates.Details
+            Dim template As IDetail = details.NewDetail(String.Empty, 0, details.LastLineNumber + 1, 0, catalog.CatalogConfig.CatalogID, catalog.CatalogSettings.Entity,
+                                                        Nothing, Nothing, catalog.DefaultGeneric.ProductGroupID, catalog.DefaultGeneric.Description, catalog.DefaultGeneric.GenericItemID)
+            template.Symbol = "Kitchen"
+            details.Add(template)
+            template.Save()
+            Dim steps As New List(Of Func(Of Action))
+            steps.Add(Function()
+                          Dim templates As Form = Shown("FItemTemplates")
+                          If templates Is Nothing Then Return Nothing
+                          Return Sub()
+                                     Find(Of Button)(templates, "uxNewButton").PerformClick()
+                                     Raise(templates.ActiveControl, "OnKeyDown", New KeyEventArgs(Keys.Return))
+                                     Find(Of Button)(templates, "uxRenameButton").PerformClick()
+                                     templates.ActiveControl.Text = "Pantry"
+                                     Raise(templates.ActiveControl, "OnKeyDown", New KeyEventArgs(Keys.Return))
+                                     Find(Of Button)(templates, "uxOkButton").PerformClick()
+                                 End Sub
+                      End Function)
+            Drive(steps, {"FItemTemplates"}, m_unexpected)
+            QuoteListTests.ClickMenu(QuoteListTests.QuoteList(session), "uxToolsItemTemplatesMenuItem")
+
+            Assert.Empty(m_unexpected)
+            Assert.Equal({"Kitchen", "Pantry"}, details.Cast(Of IDetail)().Select(Function(d) d.Symbol).OrderBy(Function(s) s))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AnAccessoryFoundByItsPartNumberIsAddedToTheQuote()
         Using session As New ProgramSession()
