@@ -1079,7 +1079,7 @@ HandleErr:
 
         If Not String.Equals(itemName, m_previousItemKey, StringComparison.OrdinalIgnoreCase) Then
             m_previousItemKey = itemName
-            DisplayTemplate(uxTemplatesListView.SelectedItems.Item(EIndices.FirstItemIndex))
+            If uxTemplatesListView.SelectedItems.Count = 1 Then DisplayTemplate(uxTemplatesListView.SelectedItems.Item(EIndices.FirstItemIndex))
             UpdateUI()
         End If
 

@@ -311,7 +311,8 @@ Public Class CatalogDataTests
 
     ''' <summary>
     ''' A saved template in the templates window from the quote list's Tools menu: New adds one,
-    ''' selected, its name in edit; Rename after that renames the selected one, not the first.
+    ''' selected, its name in edit; Rename after that renames the selected one, not the first. A
+    ''' ctrl-click that takes the selection off it leaves nothing to rename, and no error shows.
     ''' </summary>
     <Fact>
     Public Sub RenameRenamesTheSelectedTemplate()
@@ -323,6 +324,7 @@ Public Class CatalogDataTests
             template.Symbol = "Kitchen"
             details.Add(template)
             template.Save()
+            Dim renamable As Boolean = True
             Dim steps As New List(Of Func(Of Action))
             steps.Add(Function()
                           Dim templates As Form = Shown("FItemTemplates")
@@ -333,6 +335,10 @@ Public Class CatalogDataTests
                                      Find(Of Button)(templates, "uxRenameButton").PerformClick()
                                      templates.ActiveControl.Text = "Pantry"
                                      Raise(templates.ActiveControl, "OnKeyDown", New KeyEventArgs(Keys.Return))
+                                     Dim listed As ListView = Find(Of ListView)(templates, "uxTemplatesListView")
+                                     listed.SelectedItems(0).Selected = False
+                                     Raise(listed, "OnClick", EventArgs.Empty)
+                                     renamable = Find(Of Button)(templates, "uxRenameButton").Enabled
                                      Find(Of Button)(templates, "uxOkButton").PerformClick()
                                  End Sub
                       End Function)
@@ -340,6 +346,7 @@ Public Class CatalogDataTests
             QuoteListTests.ClickMenu(QuoteListTests.QuoteList(session), "uxToolsItemTemplatesMenuItem")
 
             Assert.Empty(m_unexpected)
+            Assert.False(renamable)
             Assert.Equal({"Kitchen", "Pantry"}, details.Cast(Of IDetail)().Select(Function(d) d.Symbol).OrderBy(Function(s) s))
         End Using
     End Sub
