@@ -262,6 +262,7 @@ Friend Class FCustomerEdit
                     Continue For
                 End If
 
+                tmpNode = Nothing
                 For Each productLine In catalog.ProductLines
 
                     ' A catalog with one product line becomes a single leaf node with the catalog
