@@ -208,8 +208,9 @@ ErrorHandler:
     ''' <summary>
     ''' The order of steps matters. A blocking CheckQuotesDB result stops everything. Otherwise
     ''' ChangeToNewQuotesDB really switches the order engine and shows its own dialog on failure.
-    ''' That call also runs ChangeToNewCustomerDB while building the QuotesDBChanged arguments, so
-    ''' the address book is switched before the CheckCustomerDB step below runs.
+    ''' That call builds the QuotesDBChanged arguments with ChangeToNewCustomerDB, which switches the
+    ''' address book before the CheckCustomerDB step below runs; RaiseEvent builds them only when a
+    ''' handler is joined to the event, and none is.
     ''' </summary>
     Public Overrides Function ValidatePanel() As Boolean
         Dim bIsOKToClose As Boolean = True
@@ -620,8 +621,8 @@ ErrorHandler:
             End If
 
             ' Raised on every pass that gets here, whether or not the quotes database changed or
-            ' the switch failed. ChangeToNewCustomerDB runs while the arguments are built, before
-            ' any handler sees the event, and its result is what the arguments carry.
+            ' the switch failed. The arguments carry ChangeToNewCustomerDB's result; RaiseEvent builds
+            ' them, and so runs it, only when a handler is joined to the event, and none is.
             RaiseEvent QuotesDBChanged(Me, New FileLocationsQuoteDBChangedEventArgs(ChangeToNewCustomerDB()))
 
             Return quotesDatabaseSame
@@ -634,9 +635,10 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Returns True when the external address book is off, or when its setting and path are
-    ''' unchanged. Otherwise it asks the order engine to switch, and shows a dialog for any result
-    ''' but SuccessfullyConnected.
+    ''' Returns True when the external address book is off and the settings in force use none, or
+    ''' when its setting and path are unchanged. Otherwise it asks the order engine to switch (back
+    ''' to the quotes database when the box is unchecked), and shows a dialog for any result but
+    ''' SuccessfullyConnected.
     ''' </summary>
     Private Function ChangeToNewCustomerDB() As Boolean
         On Error GoTo ErrorHandler
@@ -645,7 +647,7 @@ ErrorHandler:
 
         Dim success As Boolean = False
 
-        If Not uxUseExternalAddressBookCheckBox.Checked Then
+        If Not uxUseExternalAddressBookCheckBox.Checked AndAlso Not MyQuickQuoteContainerProperty.QQContainer.Settings.UseExternalAddressBook Then
             Return True
         End If
 
