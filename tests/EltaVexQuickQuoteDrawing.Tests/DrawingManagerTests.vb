@@ -144,12 +144,11 @@ Public Class DrawingManagerTests
         Assert.Equal(48.0, arc.Center.Y + arc.Radius, 3)
     End Sub
 
-    <Theory>
-    <InlineData("L", "5", "9", "7", "71.56505118", "161.56505118")>
-    <InlineData("R", "9", "5", "3", "18.43494882", "108.43494882")>
-    Public Sub DrawsEachArcOfAQuarterRadiusGridAtItsOwnStep(side As String, leftTop As String, rightTop As String, centerX As String, startAngle As String, endAngle As String)
-        ' An opening whose sides (from 1 up) differ in height, under an arc from the one top to the
-        ' other. From the lower side: two arcs of two edges each, three lites wide.
+    ''' <summary>
+    ''' Writes an opening whose sides (from 1 up) differ in height, under an arc from the one top
+    ''' to the other, and returns its path.
+    ''' </summary>
+    Private Function QuarterOpening(leftTop As String, rightTop As String, centerX As String, startAngle As String, endAngle As String) As String
         Dim template As String = Path.Combine(m_catalog, "quarter.dxf")
         TestDetail.WriteTemplate(template, 1)
         File.WriteAllText(template, File.ReadAllText(template) _
@@ -159,7 +158,15 @@ Public Class DrawingManagerTests
                      String.Join(vbLf, {"LINE", "8", "DLO", "10", "1", "20", "1", "11", "1", "21", leftTop})) _
             .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "9", "20", "1", "11", "9", "21", "9"}),
                      String.Join(vbLf, {"LINE", "8", "DLO", "10", "9", "20", "1", "11", "9", "21", rightTop})))
-        Dim item As New TestDetail("Q1-7", template, "10", "10")
+        Return template
+    End Function
+
+    <Theory>
+    <InlineData("L", "5", "9", "7", "71.56505118", "161.56505118")>
+    <InlineData("R", "9", "5", "3", "18.43494882", "108.43494882")>
+    Public Sub DrawsEachArcOfAQuarterRadiusGridAtItsOwnStep(side As String, leftTop As String, rightTop As String, centerX As String, startAngle As String, endAngle As String)
+        ' From the lower side: two arcs of two edges each, three lites wide.
+        Dim item As New TestDetail("Q1-7", QuarterOpening(leftTop, rightTop, centerX, startAngle, endAngle), "10", "10")
         item.Values("BLLiteType") = "EXT_QTR_ELLIPSE_RADIUS^" & side & "^2^0"
         item.Values("BLLitesWideA") = "3"
         m_manager.AddDetail(item.Detail)
@@ -178,14 +185,7 @@ Public Class DrawingManagerTests
     <Fact>
     Public Sub DrawsAQuarterRadiusGridOfNoArcs()
         ' The opening above with its left side to 5, and a grid of no arcs and no spokes.
-        Dim template As String = Path.Combine(m_catalog, "quarter.dxf")
-        TestDetail.WriteTemplate(template, 1)
-        File.WriteAllText(template, File.ReadAllText(template) _
-            .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "9", "20", "9", "11", "1", "21", "9"}),
-                     String.Join(vbLf, {"ARC", "8", "DLO", "10", "7", "20", "3", "40", "6.32455532", "50", "71.56505118", "51", "161.56505118"})) _
-            .Replace(String.Join(vbLf, {"LINE", "8", "DLO", "10", "1", "20", "9", "11", "1", "21", "1"}),
-                     String.Join(vbLf, {"LINE", "8", "DLO", "10", "1", "20", "1", "11", "1", "21", "5"})))
-        Dim item As New TestDetail("Q1-9", template, "10", "10")
+        Dim item As New TestDetail("Q1-9", QuarterOpening("5", "9", "7", "71.56505118", "161.56505118"), "10", "10")
         item.Values("BLLiteType") = "EXT_QTR_ELLIPSE_RADIUS^L^0^0"
         item.Values("BLLitesWideA") = "2"
         m_manager.AddDetail(item.Detail)
